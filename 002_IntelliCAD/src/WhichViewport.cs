@@ -1,0 +1,11 @@
+namespace IntelliCAD
+{
+    /// <summary>
+    /// Specifies the value associated with the viewports.
+    /// </summary>
+    public enum WhichViewport
+    {
+        vicActiveViewport,
+        vicAllViewports
+    }
+}

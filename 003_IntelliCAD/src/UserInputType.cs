@@ -1,0 +1,17 @@
+using System.Runtime.InteropServices;
+namespace IntelliCAD
+{
+	/// <summary>
+	/// Values are distinct powers of two, so several restrictions can be combined with bitwise OR.
+	/// </summary>
+	[TypeIdentifier("77e49e57-976b-11cf-8ccb-00a0245b09eb", "IntelliCAD.UserInputType")]
+	public enum UserInputType
+	{
+		vicNoNull = 1,
+		vicNoZero = 2,
+		vicNoNegative = 4,
+		vicNoLimitsCheck = 8,
+		vicNoZ = 16,
+		vicNoRestrictions = 128
+	}
+}

@@ -1,0 +1,91 @@
+using System.Web;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.Collections.Generic;
+using System.Reflection;
+using ZALDELIX;
+
+namespace ClassLibrary1
+{
+    public partial class CadAddInHost
+    {
+        public partial class Class_CadCommands_Zwcad
+        {
+            private ZcadApplication application;
+            private List<mylayer> layerList;
+            private ZcadSelectionSet activeSelection;
+            /// <summary>
+            /// Records every layer's state, then builds a crossing selection from two picked
+            /// corners. Does nothing when feature 48 is enabled.
+            /// </summary>
+            public void selectAllEntitiesWindow()
+            {
+                if (StringResources.IsFeatureEnabled(48)) { }
+                else
+                {
+                    // Failing to bring the CAD window forward does not stop the command; the error
+                    // is recorded and then cleared.
+                    try
+                    {
+                        myAppActivate();
+                    }
+                    catch (Exception ex)
+                    {
+                        ProjectData.SetProjectError(ex);
+                        ProjectData.ClearProjectError();
+                    }
+                    Prompt(StringResources.GetResourceString(4502));
+                    Prompt(
+                        StringResources.GetResourceString(4604));
+                    double[] startpt;
+                    double[] endpt;
+                    // Cleared first so that the list holds only the layers of the current drawing,
+                    // one entry per layer, in collection order.
+                    layerList.Clear();
+                    foreach (ZcadLayer i in application.ActiveDocument.Layers)
+                    {
+                        mylayer temp = new mylayer();
+                        temp.LayerName = i.Name;
+                        temp.LayerColor = i.TrueColor.ColorIndex.ToString();
+                        temp.LayerOn = i.LayerOn;
+                        temp.layerFreeze = i.Freeze;
+                        temp.Layerlineweight = ((int)i.Lineweight).ToString();
+                        layerList.Add(temp);
+                    }
+
+                    startpt = new double[3] {0, 0, 0};
+                    endpt = new double[3] {0, 0, 0};
+                    // Both arrays hold X, Y and Z. The zero values are replaced by the points the
+                    // user picks.
+                    startpt = (double[])application.ActiveDocument.Utility.GetPoint(Missing.Value,
+                        StringResources.GetResourceString(4612));
+                    // GetCorner takes the first point as its base, so the second corner is picked
+                    // relative to it.
+                    endpt = (double[])application.ActiveDocument.Utility.GetCorner(startpt,
+                        StringResources.GetResourceString(4688));
+                    try
+                    {
+                        activeSelection = application.ActiveDocument.SelectionSets
+                            .Add(StringResources.GetResourceString(4764));
+                    }
+                    catch (Exception ex)
+                    {
+                        ProjectData.SetProjectError(ex);
+                        application.ActiveDocument.SelectionSets
+                            .Item(StringResources.GetResourceString(4804)).Delete();
+                        activeSelection = application.ActiveDocument.SelectionSets.Add(
+                            StringResources.GetResourceString(4844));
+                        ProjectData.ClearProjectError();
+                    }
+
+                    // A crossing selection takes entities that lie inside the rectangle or cross
+                    // its edges.
+                    activeSelection.Select(ZcSelect.zcSelectionSetCrossing, startpt, endpt, Missing.Value,
+                        Missing.Value);
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,3 @@
+Option Explicit On
+Partial Public Class Form_msg
+End Class

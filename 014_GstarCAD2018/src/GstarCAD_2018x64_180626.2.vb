@@ -1,0 +1,339 @@
+Imports System.Data.Sql
+Imports gs2wg
+Imports System.Threading
+Imports System.Media
+Imports System.ComponentModel
+Imports GstarCAD_2018.e6Md9cVaPXo7dBt9Fx
+Imports GstarCAD_2018.e6Md9cVaPXo7dBt9Fx.ee61OGMEwZPWbxbx8C
+
+Partial Public Class GstarCAD_2018x64_180626
+    Partial Public Class Class_CadCommands_GstarCAD
+
+        Private eITX5aKe6 As List(Of mylayer)
+        Private e1OeGEwZP As List(Of mylayer)
+
+        Private eWbCxbx8C As List(Of mylwPoliline)
+        Private e6Mqd9caP As List(Of myPoint)
+
+        Private eXo47dBt9 As List(Of my3dPolyline)
+        Private eFxTa3dSS As List(Of myLine)
+
+        Private eHVPpGUoj As List(Of myText)
+        Private eYs7h3xee As List(Of myMText)
+
+        Private eGFf8W4PB As List(Of myCircle)
+        Private ebY9pLgQO As List(Of my3dFace)
+        Private eEgEaoukA As GcadVbaLib.GcadSelectionSet
+
+        ''' <summary>
+        ''' Returns one text row per point found in the picked window: first blocks matching the
+        ''' name filter, then point entities. Each row is X, Y and elevation joined by separators.
+        ''' Each COM step waits time_wait_order_execute milliseconds. With the default 75, each
+        ''' block costs three waits, about 225 ms.
+        ''' </summary>
+        Public Function SelectLorlefenPointsForDtm(ByVal Optional time_wait_order_execute As Int32 = 75) As List(Of String)
+            Dim ListOfLorlefenPoints As New List(Of String)
+
+            '##################### select points ################
+
+            Try
+                ' A set with this name left by an earlier run is removed first. Errors here are
+                ' ignored so the new set can still be added.
+                For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
+                    If selection.Name = eSk2jp4UEx(5670) Then
+                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(5722)).Delete()
+                        Exit For
+                    End If
+
+                Next
+
+            Catch ex As Exception
+
+            End Try
+
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+            Dim ss As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(5774))
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+
+            Dim myfilterType(0) As Int16
+            ' DXF group code 2 filters by block name.
+            myfilterType(0) = 2
+            Dim myfilterData(0) As Object
+            myfilterData(0) = eSk2jp4UEx(5826)
+
+            ' The same two corners are reused for the point-entity selection below, so the user
+            ' picks the window only once.
+            Dim LLcorner() As Double = GetPoint(eSk2jp4UEx(5848))
+            Dim URcorner() As Double = GetCorner(LLcorner, eSk2jp4UEx(5904))
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+            ss.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner, myfilterType, myfilterData)
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+
+            Prompt(eSk2jp4UEx(5958))
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+
+            ' Counts across both loops, so prompt numbering carries on from blocks into point
+            ' entities.
+            Dim pointName As Integer = 0
+            Dim myZpoint As Double
+
+            Dim point_coor_list() As Double
+
+            ' Each item is taken as a block reference. The block-name filter above is what keeps
+            ' other entity types out of this loop.
+            For Each entity_gr As GcadVbaLib.GcadBlockReference In ss
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+                Prompt(eSk2jp4UEx(6010) & CType(pointName + 1, Int32))
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+
+                point_coor_list = entity_gr.InsertionPoint
+
+                Dim attribs As Object = entity_gr.GetAttributes
+
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+                For i = 0 To UBound(attribs)
+                    Dim attr As GcadVbaLib.GcadAttributeReference = attribs(i)
+
+                    If attr.TagString = eSk2jp4UEx(6066) Then
+                        Try
+                            ' Text that does not convert to Double gives an elevation of 0.
+                            myZpoint = attr.TextString
+                        Catch ex As Exception
+                            myZpoint = 0
+                        End Try
+
+                    End If
+
+
+                Next
+
+                ' The & operator formats each Double with the current culture. In a comma-decimal
+                ' culture, 12.5 becomes "12,5".
+                Dim displayPolilineRow As String = point_coor_list(0) & eSk2jp4UEx(6088) & point_coor_list(1) & eSk2jp4UEx(6094) & myZpoint
+
+                ListOfLorlefenPoints.Add(displayPolilineRow)
+
+                pointName = pointName + 1
+
+
+            Next
+
+            Try
+                For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
+                    If selection.Name = eSk2jp4UEx(6100) Then
+                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(6154)).Delete()
+                        Exit For
+                    End If
+
+                Next
+
+            Catch ex As Exception
+
+            End Try
+
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+            Dim ss_p As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6208))
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+
+            Dim myfilterType_p(0) As Int16
+            ' DXF group code 0 filters by entity type.
+            myfilterType_p(0) = 0
+            Dim myfilterData_p(0) As Object
+            myfilterData_p(0) = eSk2jp4UEx(6262)
+
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+            ss_p.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner, myfilterType_p, myfilterData_p)
+            System.Threading.Thread.Sleep(time_wait_order_execute)
+
+            For Each entity_p As GcadVbaLib.GcadPoint In ss_p
+
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+                Prompt(eSk2jp4UEx(6276) & CType(pointName + 1, Int32))
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+
+                Dim coor_p(2) As Double
+                coor_p = entity_p.Coordinates
+
+                ' Point entities carry their own Z, so no attribute lookup is needed here.
+                Dim displayPolilineRow As String = coor_p(0) & eSk2jp4UEx(6332) & coor_p(1) & eSk2jp4UEx(6338) & coor_p(2)
+
+                ListOfLorlefenPoints.Add(displayPolilineRow)
+
+                pointName = pointName + 1
+
+
+            Next
+
+
+            Return ListOfLorlefenPoints
+
+        End Function
+
+#Region "SELECT FUNCTIONS"
+
+        ''' <summary>
+        ''' Empties all eight entity lists. The properties below return these same list objects, so
+        ''' callers holding them see them emptied too.
+        ''' </summary>
+        Private Sub ClearSelectedEntityLists()
+            ebY9pLgQO.Clear()
+            eXo47dBt9.Clear()
+            eGFf8W4PB.Clear()
+            eFxTa3dSS.Clear()
+            eWbCxbx8C.Clear()
+            eYs7h3xee.Clear()
+            e6Mqd9caP.Clear()
+            eHVPpGUoj.Clear()
+        End Sub
+
+        Public ReadOnly Property XTempListOfLayers() As List(Of mylayer)
+
+            Get
+                ' Returns the field itself, not a copy. Changes made by callers affect this
+                ' class's list.
+                Return eITX5aKe6
+            End Get
+
+        End Property
+
+        Public ReadOnly Property ListOfSelectedLayers() As List(Of mylayer)
+
+            Get
+                Return e1OeGEwZP
+            End Get
+
+        End Property
+
+        Public ReadOnly Property ListOfSelectedLwPolylines() As List(Of mylwPoliline)
+
+            Get
+                Return eWbCxbx8C
+            End Get
+
+        End Property
+
+        Public ReadOnly Property ListOfSelectedPoints() As List(Of myPoint)
+
+            Get
+                Return e6Mqd9caP
+            End Get
+
+        End Property
+
+        Public ReadOnly Property ListOfSelected3dPolylines() As List(Of my3dPolyline)
+
+            Get
+                Return eXo47dBt9
+            End Get
+
+        End Property
+
+        Public ReadOnly Property ListOfSelectedLines() As List(Of myLine)
+
+            Get
+                Return eFxTa3dSS
+            End Get
+
+        End Property
+
+
+        Public ReadOnly Property ListOfSelectedTexts() As List(Of myText)
+
+            Get
+                Return eHVPpGUoj
+            End Get
+
+        End Property
+        Public ReadOnly Property ListOfSelectedMTexts() As List(Of myMText)
+
+            Get
+                Return eYs7h3xee
+            End Get
+
+        End Property
+        Public ReadOnly Property ListOfSelectedCircles() As List(Of myCircle)
+
+            Get
+                Return eGFf8W4PB
+            End Get
+
+        End Property
+
+
+        Public ReadOnly Property ListOfSelected3dFaces() As List(Of my3dFace)
+
+            Get
+                Return ebY9pLgQO
+            End Get
+
+        End Property
+
+
+        Public Sub selectAllEntitiesWindow()
+
+            ' Nothing runs, not even the layer refresh, unless this returns True.
+            If e5Z20uqKgH(64) Then
+
+                Try
+
+                    ' A failed activation is ignored so the command still proceeds.
+                    myAppActivate()
+
+                Catch ex As Exception
+
+                End Try
+
+                Prompt(eSk2jp4UEx(6344))
+
+                Prompt(eSk2jp4UEx(6446))
+
+                ' Cleared before refilling, so repeated calls do not duplicate layers.
+                eITX5aKe6.Clear()
+
+                For Each layer_i As GcadVbaLib.GcadLayer In eo6ttpbsl.ActiveDocument.Layers
+
+                    Dim templayer As New mylayer
+
+                    templayer.LayerName = layer_i.Name
+
+                    ' The colour index is stored as text.
+                    templayer.LayerColor = layer_i.TrueColor.ColorIndex.ToString
+
+                    templayer.LayerOn = layer_i.LayerOn
+
+                    templayer.layerFreeze = layer_i.Freeze
+
+                    templayer.Layerlineweight = layer_i.Lineweight
+
+                    eITX5aKe6.Add(templayer)
+
+                Next
+
+                Dim LLcorner(2) As Double
+                Dim URcorner(2) As Double
+
+                LLcorner = eo6ttpbsl.ActiveDocument.Utility.GetPoint(, eSk2jp4UEx(6454))
+                URcorner = eo6ttpbsl.ActiveDocument.Utility.GetCorner(LLcorner, eSk2jp4UEx(6530))
+
+
+                Try
+                    ' If Add throws, the existing set is deleted and Add is retried. A second
+                    ' failure is not caught.
+                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6606))
+                Catch ex As Exception
+                    eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(6646)).Delete()
+                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6686))
+                End Try
+
+                ' No filter is given, so every entity type crossing the window is selected.
+                eEgEaoukA.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner)
+
+            End If
+
+        End Sub
+
+#End Region
+
+
+    End Class
+End Class

@@ -1,0 +1,372 @@
+#Region "Imports directives"
+Imports System.Windows.Forms
+Imports System.Drawing
+Imports System.Management
+Imports System.Runtime.InteropServices
+Imports System
+Imports System.Math
+Imports gs2wg
+#End Region
+
+#Region "AcadAddinClass"
+Partial Public Class acad2009_x32_300
+#Region "Cadcommands as a new class"
+	Partial Public Class Class_CadCommands
+#Region "Get All Entities"
+		''' <summary>
+		''' Rebuilds every in-memory list from the current selection set, so each call replaces the
+		''' previous import rather than adding to it. An empty selection leaves all lists empty and
+		''' alllayers empty.
+		''' </summary>
+		Public Sub IndexAllEntities()
+			'Import data into memory
+
+			alllayers.Clear()
+			allPolilines.Clear()
+			All3dpolylines.Clear()
+			allPoints.Clear()
+			allLines.Clear()
+			allTexts.Clear()
+			allmtexts.Clear()
+			allcircles.Clear()
+			allfaces.Clear()
+
+			For i = 0 To _AcadSSetSortable.Count - 1
+				' ObjectName decides the branch. Any type not listed here, and any block reference
+				' without a recognised tag, is skipped.
+				Select Case _AcadSSetSortable.Item(i).ObjectName
+					Case "AcDbPolyline"
+						Dim newpoly As New mylwPoliline
+						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						' The typed assignment only works because ObjectName has already confirmed
+						' the entity is a lightweight polyline.
+						Dim oldpolycstyped As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline = oldpoly
+						newpoly.Closed = oldpolycstyped.Closed
+						' Lightweight polyline coordinates are flat x,y pairs, with the height
+						' held separately in Elevation. Both values are copied so z can be rebuilt
+						' later.
+						newpoly.Coordinates = oldpolycstyped.Coordinates
+						newpoly.Elevation = oldpolycstyped.Elevation
+						newpoly.LayerName = oldpolycstyped.Layer
+						newpoly.lineweight = oldpolycstyped.Lineweight
+						' Colour is stored as the AutoCAD colour index turned into a string, not
+						' as RGB.
+						newpoly.Color = oldpolycstyped.TrueColor.ColorIndex.ToString
+						allPolilines.Add(newpoly)
+					Case "AcDbPoint"
+						Dim newpoint As New myPoint
+						Dim oldpoint As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldpointcstyped As Autodesk.AutoCAD.Interop.Common.AcadPoint = oldpoint
+						newpoint.x = oldpointcstyped.Coordinates(0)
+						newpoint.y = oldpointcstyped.Coordinates(1)
+						newpoint.z = oldpointcstyped.Coordinates(2)
+						newpoint.Color = oldpointcstyped.TrueColor.ColorIndex.ToString
+						newpoint.LayerName = oldpointcstyped.Layer
+						allPoints.Add(newpoint)
+
+					Case "AcDb3dPolyline"
+						Dim newpoly As New my3dPolyline
+						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldpolycstyped As Autodesk.AutoCAD.Interop.Common.Acad3DPolyline = oldpoly
+						newpoly.Closed = oldpolycstyped.Closed
+						' 3D polyline coordinates are flat x,y,z triples and carry no separate
+						' elevation.
+						newpoly.Coordinates = oldpolycstyped.Coordinates
+						newpoly.LayerName = oldpolycstyped.Layer
+						newpoly.lineweight = oldpolycstyped.Lineweight
+						newpoly.Color = oldpolycstyped.TrueColor.ColorIndex.ToString
+						All3dpolylines.Add(newpoly)
+					Case "AcDbLine"
+						Dim newline As New myLine
+						Dim oldline As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldlinecstyped As Autodesk.AutoCAD.Interop.Common.AcadLine = oldline
+						newline.x1 = oldlinecstyped.StartPoint(0)
+						newline.y1 = oldlinecstyped.StartPoint(1)
+						newline.z1 = oldlinecstyped.StartPoint(2)
+						newline.x2 = oldlinecstyped.EndPoint(0)
+						newline.y2 = oldlinecstyped.EndPoint(1)
+						newline.z2 = oldlinecstyped.EndPoint(2)
+						newline.LayerName = oldlinecstyped.Layer
+						newline.Color = oldlinecstyped.TrueColor.ColorIndex.ToString
+						allLines.Add(newline)
+
+					Case "AcDbText"
+						Dim newtext As New myText
+						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldtextcstyped As Autodesk.AutoCAD.Interop.Common.AcadText = oldtext
+						newtext.x = oldtextcstyped.InsertionPoint(0)
+						newtext.y = oldtextcstyped.InsertionPoint(1)
+						newtext.z = oldtextcstyped.InsertionPoint(2)
+						newtext.Height = oldtextcstyped.Height
+						newtext.Color = oldtextcstyped.TrueColor.ColorIndex.ToString
+						newtext.LayerName = oldtextcstyped.Layer
+						newtext.TextString = ParseVsExtendedChars2(oldtextcstyped.TextString)
+						allTexts.Add(newtext)
+
+					Case "AcDbMText"
+						Dim newtext As New myMText
+						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldmtextcstyped As Autodesk.AutoCAD.Interop.Common.AcadMText = oldtext
+						newtext.x = oldmtextcstyped.InsertionPoint(0)
+						newtext.y = oldmtextcstyped.InsertionPoint(1)
+						newtext.z = oldmtextcstyped.InsertionPoint(2)
+						newtext.Height = oldmtextcstyped.Height
+						newtext.Color = oldmtextcstyped.TrueColor.ColorIndex.ToString
+						newtext.LayerName = oldmtextcstyped.Layer
+						newtext.TextString = ParseVsExtendedChars2(oldmtextcstyped.TextString)
+						allmtexts.Add(newtext)
+
+					Case "AcDbCircle"
+						Dim newcircle As New myCircle
+						Dim oldcircle As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldcirclecstyped As Autodesk.AutoCAD.Interop.Common.AcadCircle = oldcircle
+						newcircle.x = oldcirclecstyped.Center(0)
+						newcircle.y = oldcirclecstyped.Center(1)
+						newcircle.z = oldcirclecstyped.Center(2)
+						newcircle.Radius = oldcirclecstyped.Radius
+						newcircle.Color = oldcirclecstyped.TrueColor.ColorIndex.ToString
+						newcircle.LayerName = oldcirclecstyped.Layer
+						newcircle.lineweight = oldcirclecstyped.Lineweight
+						allcircles.Add(newcircle)
+					Case "AcDbFace"
+						Dim newface As New my3dFace
+						Dim oldface As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldfacecstyped As Autodesk.AutoCAD.Interop.Common.Acad3DFace = oldface
+						' A 3D face always returns 12 values, four vertices of x,y,z. Vertex n
+						' starts at index 3*(n-1), e.g. vertex 3 uses indices 6, 7 and 8.
+						newface.x1 = oldfacecstyped.Coordinates(0)
+						newface.y1 = oldfacecstyped.Coordinates(1)
+						newface.z1 = oldfacecstyped.Coordinates(2)
+
+						newface.x2 = oldfacecstyped.Coordinates(3)
+						newface.y2 = oldfacecstyped.Coordinates(4)
+						newface.z2 = oldfacecstyped.Coordinates(5)
+
+						newface.x3 = oldfacecstyped.Coordinates(6)
+						newface.y3 = oldfacecstyped.Coordinates(7)
+						newface.z3 = oldfacecstyped.Coordinates(8)
+
+						newface.x4 = oldfacecstyped.Coordinates(9)
+						newface.y4 = oldfacecstyped.Coordinates(10)
+						newface.z4 = oldfacecstyped.Coordinates(11)
+
+						newface.Color = oldfacecstyped.TrueColor.ColorIndex.ToString
+						newface.LayerName = oldfacecstyped.Layer
+						newface.lineweight = oldfacecstyped.Lineweight
+						allfaces.Add(newface)
+
+
+					Case "AcDbBlockReference"
+
+						Dim SPODescr As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
+						Dim Repositioning As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
+						Dim SPO As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
+						Dim insPoint(2) As Double
+						Dim bl As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = _AcadSSetSortable.Item(i)
+						insPoint = bl.InsertionPoint
+						Dim attributes As Object = bl.GetAttributes
+						Dim bChangeExists As Boolean = False
+						' Every attribute is checked. Any one of the three tags marks the block as
+						' a change block, and later matches of the same tag overwrite earlier
+						' ones.
+						For j As Integer = 0 To (UBound(attributes))
+
+							Dim attr As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = attributes(j)
+
+							If attr.TagString = "改造凝渣砂锤破碎，开采增加，费用改变" Then
+								SPODescr = attr
+
+								bChangeExists = True
+
+							ElseIf attr.TagString = "改造TM05M-3挖掘机改装为短臂,TM05M-3挖掘机改造为ETM-05M型短臂遥控挖掘机，费用改变" Then
+								Repositioning = attr
+
+								bChangeExists = True
+
+							ElseIf attr.TagString = "attribute1" Then
+								SPO = attr
+								bChangeExists = True
+
+							End If
+
+						Next
+						' Blocks with none of the three tags add nothing to any list.
+						If bChangeExists = False Then Continue For
+
+						Dim newpoint As New myPoint
+						newpoint.x = insPoint(0)
+						newpoint.y = insPoint(1)
+						newpoint.z = insPoint(2)
+						' findHCorTM runs before acadcolors is read, so the marker point takes
+						' whatever colour that call leaves there.
+						Call findHCorTM()
+						newpoint.Color = acadcolors
+						' The marker point and its three labels share this fixed layer. It only
+						' reaches alllayers if AcadLayers has a layer with exactly this name.
+						newpoint.LayerName = "全局变更"
+
+						allPoints.Add(newpoint)
+
+						' Each label is placed at its attribute's own insertion point, not at the
+						' block's. Each of the three gets its own fixed colour variable.
+						Dim newtext1 As New myText
+						Dim oldtext1 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = SPODescr
+						Dim oldtext2 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = Repositioning
+						Dim oldtext3 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = SPO
+						Dim oldtext1ip As Object = oldtext1.InsertionPoint
+						newtext1.x = oldtext1ip(0)
+
+						newtext1.y = oldtext1ip(1)
+						newtext1.z = oldtext1ip(2)
+						newtext1.Height = oldtext1.Height
+
+						newtext1.Color = hscg4tmcolor
+						newtext1.LayerName = "全局变更"
+						newtext1.TextString = ParseVsExtendedChars2(oldtext1.TextString)
+
+						allTexts.Add(newtext1)
+
+						Dim newtext2 As New myText
+						Dim oldtext2ip As Object = oldtext2.InsertionPoint
+						newtext2.x = oldtext2ip(0)
+						newtext2.y = oldtext2ip(1)
+						newtext2.z = oldtext2ip(2)
+						newtext2.Height = oldtext2.Height
+
+						newtext2.Color = gldConstrcolor
+						newtext2.LayerName = "全局变更"
+						newtext2.TextString = ParseVsExtendedChars2(oldtext2.TextString)
+
+						allTexts.Add(newtext2)
+
+						Dim newtext3 As New myText
+						Dim oldtext3ip As Object = oldtext3.InsertionPoint
+						newtext3.x = oldtext3ip(0)
+						newtext3.y = oldtext3ip(1)
+						newtext3.z = oldtext3ip(2)
+						newtext3.Height = oldtext3.Height
+
+						newtext3.Color = SPOcolor
+						newtext3.LayerName = "全局变更"
+						newtext3.TextString = ParseVsExtendedChars2(oldtext3.TextString)
+
+						allTexts.Add(newtext3)
+				End Select
+
+			Next
+
+			' Only layers that hold at least one imported object are kept. They are added in
+			' AcadLayers order.
+			alllayers.Clear()
+
+			' Each inner loop stops at the first object found on the current layer. The Contains
+			' check keeps a layer that several object types share from being added more than once.
+			For Each ly In AcadLayers
+
+				For d = 0 To allPolilines.Count - 1
+					Dim tpolyline As New mylwPoliline
+					tpolyline = allPolilines(d)
+					If tpolyline.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+
+				' Marker points and labels from change blocks are in allPoints and allTexts at
+				' this stage, so their layer is counted like any other.
+				For e As Integer = 0 To allPoints.Count - 1
+					Dim tpoint As New myPoint
+					tpoint = allPoints(e)
+					If tpoint.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+
+				For f = 0 To All3dpolylines.Count - 1
+					Dim tpoly3d As New my3dPolyline
+					tpoly3d = All3dpolylines(f)
+					If tpoly3d.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+
+					End If
+				Next
+
+				For g = 0 To allLines.Count - 1
+
+					Dim tline As New myLine
+					tline = allLines(g)
+					If tline.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+
+					End If
+				Next
+
+				For h = 0 To allTexts.Count - 1
+					Dim ttext As New myText
+					ttext = allTexts(h)
+					If ttext.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+				For i = 0 To allmtexts.Count - 1
+					Dim ttext As New myMText
+					ttext = allmtexts(i)
+					If ttext.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+				For j = 0 To allcircles.Count - 1
+					Dim tc As New myCircle
+					tc = allcircles(j)
+					If tc.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+				For k = 0 To allfaces.Count - 1
+					Dim tface As New my3dFace
+					tface = allfaces(k)
+					If tface.LayerName = ly.LayerName Then
+						If Not (alllayers.Contains(ly)) Then
+							alllayers.Add(ly)
+							Exit For
+						End If
+					End If
+				Next
+
+			Next
+
+
+			Exit Sub
+
+
+		End Sub
+
+#End Region
+
+
+
+	End Class
+#End Region
+
+End Class
+#End Region

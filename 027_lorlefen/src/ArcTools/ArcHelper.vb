@@ -1,0 +1,100 @@
+Imports lorlefen
+Namespace Global.ArcTools
+Module ArcHelper
+    Public Structure ProfilePoint
+        ' 几何剖面上的点 横坐标x 纵坐标y
+        Public Distance As Double
+        '圆上的点对应原始断面上起始横坐标  eOqH9hyeLV和eHiHOULSft
+        Public StartPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        '圆上的点对应原始断面上终止横坐标 eOqH9hyeLV和eHiHOULSft
+        Public EndPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    End Structure
+
+    ''' <summary>
+    ''' Direction matters: FindPointAtElevation measures its offset from StartPoint toward EndPoint.
+    ''' </summary>
+    Public Structure Segment
+        '计算开始段       开始点     和       终止点
+        Public StartPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Public EndPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    End Structure
+    ''' <summary>
+    ''' Linearly interpolates designElevation between the two end elevations. The result is not
+    ''' clamped: a design elevation outside that range lands beyond EndPoint or behind StartPoint.
+    ''' </summary>
+    Public Function FindPointAtElevation(ByVal span As ArcHelper.Segment,
+                                         ByVal designElevation As System.Double) As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim result As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim startZ As Double
+        Dim endZ As Double
+        Dim heightDiff As Double
+        Dim designDiff As Double
+        Dim distance As Double
+        Dim offset As Double
+        result = Nothing
+
+        ' 计算视距差
+
+        distance = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(span.StartPoint.eOqH9hyeLV, span.StartPoint.eHiHOULSft, span.EndPoint.eOqH9hyeLV, span.EndPoint.eHiHOULSft)
+        startZ = span.StartPoint.eGoHZapVwe
+        endZ = span.EndPoint.eGoHZapVwe
+        If startZ = designElevation Then
+            result.eOqH9hyeLV = span.StartPoint.eOqH9hyeLV
+            result.eHiHOULSft = span.StartPoint.eHiHOULSft
+            result.eGoHZapVwe = designElevation
+            Return result
+        ElseIf endZ > startZ Then     '起始点高程低于终点高程
+            ' Both sloped branches use the ratio (design - startZ)/(endZ - startZ). With startZ
+            ' 100, endZ 120, design 110 and distance 50, offset is 25.
+            heightDiff = endZ - startZ
+            designDiff = designElevation - startZ    '设计高程减起点高程,
+            '假如起点高程是100，终点高程是120，设计高程是110，n=10;假如起点高程120，终点高程100，设计高程是110，n=-10
+            offset = designDiff * distance / heightDiff
+            ' GetAzimuth measures from the eHiHOULSft axis, so sin gives the eOqH9hyeLV share of
+            ' the direction and cos gives the eHiHOULSft share.
+            result.eOqH9hyeLV = span.StartPoint.eOqH9hyeLV + offset * System.Math.Sin(GetAzimuth(span.StartPoint, span.EndPoint))
+            result.eHiHOULSft = span.StartPoint.eHiHOULSft + offset * System.Math.Cos(GetAzimuth(span.StartPoint, span.EndPoint))
+
+            result.eGoHZapVwe = designElevation
+            Return result
+        ElseIf endZ < startZ Then     '起始点高程高于终点高程
+            ' Same ratio as the rising branch with both signs flipped. startZ 100, endZ 80 and
+            ' design 90 give half of distance.
+            heightDiff = startZ - endZ
+            designDiff = startZ - designElevation   '起点高程减设计高程,
+            '假如起点高程是100，终点高程是80，设计高程是90，n=10;假如起点高程80，终点高程100，设计高程是90，n=-10
+            offset = designDiff * distance / heightDiff
+            result.eOqH9hyeLV = span.StartPoint.eOqH9hyeLV + offset * System.Math.Sin(GetAzimuth(span.StartPoint, span.EndPoint))
+            result.eHiHOULSft = span.StartPoint.eHiHOULSft + offset * System.Math.Cos(GetAzimuth(span.StartPoint, span.EndPoint))
+
+            result.eGoHZapVwe = designElevation
+            Return result
+        ElseIf endZ = startZ Then
+            result.eOqH9hyeLV = span.StartPoint.eOqH9hyeLV
+            result.eHiHOULSft = span.StartPoint.eHiHOULSft
+            result.eGoHZapVwe = designElevation
+
+            Return result
+        End If
+
+        ' Reached only when an elevation is NaN and every comparison fails. The result is then all
+        ' zero.
+        Return result
+    End Function
+'【功能】：计算point2相对于point1的方向
+    Public Function GetAzimuth(ByVal fromPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal toPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy) As System.Double
+        Dim dx, dy, angle As Double
+        dx = toPoint.eOqH9hyeLV - fromPoint.eOqH9hyeLV
+        dy = toPoint.eHiHOULSft - fromPoint.eHiHOULSft
+        angle = Math.Atan2(dy, dx)
+        If angle < 0 Then
+            angle = angle + 2 * Math.PI '转换为正角度
+        End If
+        ' Turns the Atan2 angle into a bearing from the +eHiHOULSft axis toward +eOqH9hyeLV, in
+        ' the range (0, 2π]. Due +eHiHOULSft gives 2π rather than 0, and dx 1 with dy 0 gives π/2.
+        angle = 2.5 * Math.PI - angle
+        If angle > 2 * Math.PI Then angle = angle - 2 * Math.PI
+        Return angle
+    End Function
+End Module
+End Namespace

@@ -1,0 +1,7 @@
+''' <summary>
+''' Declares no members. The polygon math lives in Class_DxfToCad.
+''' </summary>
+Public Class Class_Math
+
+
+End Class

@@ -1,0 +1,69 @@
+Imports lorlefen
+Namespace Global.Common
+Module Globals
+    Public PointA As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Public PointB As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Public ScaleValue As Double
+    Public PointC As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Public StartScreenPoint As Point
+    Public EndScreenPoint As Point
+    Public MaxImageSize As Integer = 800
+    Public CurrentUrl As String
+    Public MapImage As Image
+    Public Flag1 As Boolean = False
+    Public Flag2 As Boolean = True
+    Public Flag3 As Boolean = False
+    Public Flag4 As Boolean = True
+
+    ''' <summary>
+    ''' The box spans viewSize pixels, each counted as scale units, around center; a 800x600 view at
+    ''' scale 0.5 covers 400x300. Both corners are converted to WGS84 before being written.
+    ''' </summary>
+    Public Function GetBoxQuery(ByVal viewSize As System.Drawing.Size, ByVal center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal scale As System.Double) As String
+        Dim converter As gs2wg.Class1 = New gs2wg.Class1()
+
+        Dim minCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim maxCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim minCornerWgs As GMap.NET.PointLatLng
+        minCorner.eOqH9hyeLV = center.eOqH9hyeLV - (viewSize.Width / 2) * scale
+        minCorner.eHiHOULSft = center.eHiHOULSft - (viewSize.Height / 2) * scale
+        maxCorner.eOqH9hyeLV = center.eOqH9hyeLV + (viewSize.Width / 2) * scale
+        maxCorner.eHiHOULSft = center.eHiHOULSft + (viewSize.Height / 2) * scale
+        minCornerWgs.Lat = converter.latwgs(minCorner.eOqH9hyeLV, minCorner.eHiHOULSft)
+        minCornerWgs.Lng = converter.lonwgs(minCorner.eOqH9hyeLV, minCorner.eHiHOULSft)
+        Dim maxCornerWgs As GMap.NET.PointLatLng
+        maxCornerWgs.Lat = converter.latwgs(maxCorner.eOqH9hyeLV, maxCorner.eHiHOULSft)
+        maxCornerWgs.Lng = converter.lonwgs(maxCorner.eOqH9hyeLV, maxCorner.eHiHOULSft)
+        Dim imageSize As System.Drawing.Size = GetImageSize(viewSize)
+
+        ' BOX lists longitude before latitude for each corner, min corner first. W and H come from
+        ' GetImageSize, not from viewSize.
+        Return "&BOX=" + minCornerWgs.Lng.ToString + "," + minCornerWgs.Lat.ToString + "," + maxCornerWgs.Lng.ToString + "," + maxCornerWgs.Lat.ToString + "&W=" + imageSize.Width.ToString + "&H=" + imageSize.Height.ToString + "&DPI=304.8"
+    End Function
+    ''' <summary>
+    ''' The longer side becomes MaxImageSize and the other keeps the aspect ratio: 1200x600 gives
+    ''' 800x400, and 600x900 gives 533x800. A square takes the height branch. A 0x0 view divides
+    ''' zero by zero, and converting NaN to Integer throws.
+    ''' </summary>
+    Public Function GetImageSize(ByVal viewSize As System.Drawing.Size) As System.Drawing.Size
+        Dim result As System.Drawing.Size
+        If viewSize.Width > viewSize.Height Then
+            result.Width = MaxImageSize
+            result.Height = MaxImageSize * viewSize.Height / viewSize.Width
+            Return result
+        End If
+        result.Height = MaxImageSize
+        result.Width = MaxImageSize * viewSize.Width / viewSize.Height
+        Return result
+    End Function
+    Public Function DownloadImage(ByRef url As System.String) As System.Drawing.Image
+        ' The request is cast to HttpWebRequest, so a URL that is not HTTP or HTTPS throws
+        ' InvalidCastException here.
+        Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(url)
+        Dim response As System.Net.HttpWebResponse = request.GetResponse
+        Dim image As System.Drawing.Image = System.Drawing.Image.FromStream(response.GetResponseStream)
+        response.Close()
+        Return image
+    End Function
+End Module
+End Namespace

@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no code of its own; only the multiline TB_debug box.
+''' </summary>
+Public Class Form_debug
+
+End Class

@@ -1,0 +1,436 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Linq;
+using System.Runtime.CompilerServices;
+using System.Security.Cryptography.X509Certificates;
+using System.Threading;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace bricscad_2023 {
+    public partial class bricscad_2023 {
+
+        public partial class Class_CadCommands {
+
+            private BricscadApp.AcadApplication CadApplication;
+            private object cadmiss;
+            private object uMissing;
+            private string LayerNameString;
+            private string LayerColorString;
+
+            private List<mylayer> list1 = new List<mylayer>();
+            private List<mylayer> list2 = new List<mylayer>();
+            private List<mylwPoliline> LinesArrayList = new List<mylwPoliline>();
+            private List<myPoint> PointsArrayList = new List<myPoint>();
+            private List<my3dPolyline> Lines3dArrayList = new List<my3dPolyline>();
+            private List<myLine> LinesArrayList2 = new List<myLine>();
+            private List<myText> TextsArrayList = new List<myText>();
+            private List<myMText> MTextsArrayList = new List<myMText>();
+            private List<myCircle> CirclesArrayList = new List<myCircle>();
+            private List<my3dFace> Face3DArrayList = new List<my3dFace>();
+            private BricscadApp.AcadSelectionSet NewPointTextSelectionSet;
+
+            public Class_CadCommands() {
+                this.cadmiss = "";
+                this.uMissing = "";
+                this.LayerNameString = "";
+                this.LayerColorString = "";
+            }
+
+            public bool connect2Cad() {
+                try {
+                    // GetObject with a null path attaches to a CAD session that is already
+                    // running; when none is running it throws, and the method returns false
+                    // instead of starting one.
+                    this.CadApplication = (BricscadApp.AcadApplication)Interaction.GetObject(null, "BricscadApp.AcadApplication");
+                    this.CadApplication.Visible = true;
+                    // Visibility is set both on the returned object and on its Application
+                    // property; if either call throws, the connection is reported as failed.
+                    this.CadApplication.Application.Visible = true;
+                } catch (Exception ex) {
+                    bool result = false;
+                    return result;
+                }
+                // Activating the window is best effort. A failure here is swallowed, so a
+                // connection that succeeded still returns true.
+                try {
+                    this.myAppActivate();
+                } catch (Exception ex2) {}
+                return true;
+            }
+
+            public void LoadDxfTodWG_File(string Docfilepath) {
+                double[] array = new double[3];
+                array[0] = 0.0;
+                array[1] = 0.0;
+                array[2] = 0.0;
+                // The DXF is inserted at the origin (0,0,0) with scale 1.0, so its coordinates
+                // land in the drawing unchanged.
+                this.CadApplication.ActiveDocument.Import(Docfilepath, array, 1.0);
+            }
+
+            public void exportDwgToDxf(string filepath) {
+                // Selection set names must be unique in the document. If "Select_Export" is left
+                // over from an earlier run, Add throws, so the stale set is deleted and added
+                // again. The pauses give the CAD session time to finish each COM call.
+                try {
+                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
+                } catch (Exception ex) {
+                    Thread.Sleep(500);
+                    CadApplication.ActiveDocument.SelectionSets.Item("Select_Export").Delete();
+                    Thread.Sleep(500);
+                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
+                }
+                ((BricscadApp.IAcadSelectionSet)NewPointTextSelectionSet).Select(BricscadDb.AcSelect.acSelectionSetAll, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+                // The last four characters are assumed to be the extension, such as ".dxf",
+                // because Export appends the extension itself. A path shorter than four characters
+                // makes Substring throw.
+                int num = filepath.Length - 4;
+                string file_name = filepath.Substring(0, num);
+                CadApplication.ActiveDocument.Export(file_name, "dxf", NewPointTextSelectionSet);
+            }
+
+            public void exportSelectionDwgToDxf(string filePath, int timeToWaitCad) {
+                DateTime now = DateTime.Now;
+                // The set name is built from the current time down to milliseconds plus six
+                // characters drawn from a 36-character pool. This makes each name unique, so Add
+                // does not collide with a set left by an earlier call. The set is never deleted
+                // afterwards.
+                string text = now.ToString("ddMMMyyy@HH-mm-ss~~fff");
+                Random random = new Random();
+                // Random.Next(0, 35) excludes its upper bound, so indexes 0..34 are used and the
+                // last character of the pool is never picked. VBMath.Randomize seeds only the VB
+                // Rnd generator and has no effect on this Random instance.
+                int num = random.Next(0, 35);
+                string text2 = "AVHICXOZGSB5RE3034M26LQW79NFKTUDPJ18";
+                string text3 = text2.Substring(num, 1);
+                Microsoft.VisualBasic.VBMath.Randomize();
+                int num2 = random.Next(0, 35);
+                string text4 = text2.Substring(num2, 1);
+                Microsoft.VisualBasic.VBMath.Randomize();
+                int num3 = random.Next(0, 35);
+                string text5 = text2.Substring(num3, 1);
+                Microsoft.VisualBasic.VBMath.Randomize();
+                int num4 = random.Next(0, 35);
+                string text6 = text2.Substring(num4, 1);
+                Microsoft.VisualBasic.VBMath.Randomize();
+                int num5 = random.Next(0, 35);
+                string text7 = text2.Substring(num5, 1);
+                int num6 = random.Next(0, 35);
+                string text8 = text2.Substring(num6, 1);
+                string longSelectString = text + text3 + text4 + text5 + text6 + text7 + text8;
+                BricscadApp.AcadSelectionSet selectionSet = CadApplication.ActiveDocument.SelectionSets.Add(longSelectString);
+                // The wait gives the user time to switch to the CAD window before the on-screen
+                // pick starts.
+                Thread.Sleep(timeToWaitCad);
+                ((BricscadApp.IAcadSelectionSet)selectionSet).SelectOnScreen(System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+                int num7 = filePath.Length - 4;
+                string file_name = filePath.Substring(0, num7);
+                // The number of picked entities is shown to the user before export.
+                Interaction.MsgBox(selectionSet.Count, MsgBoxStyle.OkOnly, null);
+                CadApplication.ActiveDocument.Export(file_name, "dxf", selectionSet);
+            }
+
+            public void GetActiveDrawingName(ref string ActiveDrawingName) {
+                try {
+                    ActiveDrawingName = CadApplication.ActiveDocument.Name;
+                } catch (Exception ex) {}
+            }
+
+            public void AddText2(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0) {
+                BricscadDb.AcadText acadText = CadApplication.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight);
+                string key = alignment;
+                // Comparisons are ordinal and case-sensitive. Any key not matched below, including
+                // "default", leaves the text at the alignment AddText created it with.
+                if (Operators.CompareString(key, "default", false) != 0) {
+                    if (Operators.CompareString(key, "baseline_left", false) == 0) {
+                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentCenter;
+                        // TextAlignmentPoint is set after Alignment on purpose. Once the text is
+                        // no longer left-aligned, it is placed by this point rather than by the
+                        // insertion point.
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "baseline_center", false) == 0) {
+                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleCenter;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "baseline_right", false) == 0) {
+                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleRight;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "baseline_left", false) == 0) {
+                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleLeft;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "bottom_right", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "bottom_center", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "bottom_left", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentLeft;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "middle_right", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight;
+                        acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "top_center", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
+                        acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentTop;
+                        acadText.TextAlignmentPoint = inpoint;
+                    } else if (Operators.CompareString(key, "middle_center", false) == 0) {
+                        acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
+                        acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle;
+                        acadText.TextAlignmentPoint = inpoint;
+                    }
+                }
+                // Rotation sets the text's own angle. Rotate then turns the whole text about
+                // RotateBasePoint. Both are skipped when zero, so RotateBasePoint may be null only
+                // while RotateAngle is 0.
+                if (rotation != 0.0) {
+                    acadText.Rotation = rotation;
+                }
+                if (RotateAngle != 0.0) {
+                    acadText.Rotate(RotateBasePoint, RotateAngle);
+                }
+                this.myCadUpdate();
+            }
+
+            /// <summary>
+            /// Returns a two-item ArrayList: a status string ("não selecionou", "erro" or
+            /// "selecionou") and a List&lt;string&gt; with one "x,y,z,x,y,z" start/end line per
+            /// accepted entity.
+            /// </summary>
+            public ArrayList SelectBreakLinesForDtm2() {
+                IEnumerator enumerator = null;
+                try {
+                    // Clears a leftover set with that name before adding a new one. The set
+                    // cleared here is "SelectPointsToChangeTextHeight", not "SelectBreakLines", so
+                    // a leftover "SelectBreakLines" set makes the Add below throw.
+                    enumerator = this.CadApplication.ActiveDocument.SelectionSets.GetEnumerator();
+                    while (enumerator.MoveNext()) {
+                        BricscadApp.AcadSelectionSet acadSelectionSet = (BricscadApp.AcadSelectionSet)enumerator.Current;
+                        if (Operators.CompareString(acadSelectionSet.Name, "SelectPointsToChangeTextHeight", false) == 0) {
+                            this.CadApplication.ActiveDocument.SelectionSets.Item("SelectPointsToChangeTextHeight").Delete();
+                            break;
+                        }
+                    }
+                } finally {
+                    if (enumerator is IDisposable) {
+                        (enumerator as IDisposable).Dispose();
+                    }
+                }
+                BricscadApp.AcadSelectionSet acadSelectionSet2 = this.CadApplication.ActiveDocument.SelectionSets.Add("SelectBreakLines");
+                this.Prompt("Selecione 3dPolylines para Break Lines:");
+                ((BricscadApp.IAcadSelectionSet)acadSelectionSet2).SelectOnScreen(System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+                // Short pause after the on-screen pick before reading Count.
+                Thread.Sleep(200);
+                ArrayList arrayList = new ArrayList();
+                List<string> list = new List<string>();
+                string value;
+                if (acadSelectionSet2.Count == 0) {
+                    acadSelectionSet2.Clear();
+                    value = "não selecionou";
+                    arrayList.Add(value);
+                    arrayList.Add(list);
+                    return arrayList;
+                }
+                int num = acadSelectionSet2.Count - 1;
+                int j;
+                int i = 0;
+                while (i <= num) {
+                    // ElementAtOrDefault walks the set from the start on each call, so the whole
+                    // loop grows quadratically with the selection size.
+                    BricscadDb.AcadEntity acadEntity = (BricscadDb.AcadEntity)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
+                    if (Operators.CompareString(acadEntity.EntityName, "AcDb3dPolyline", false) == 0) {
+                        // A 3D polyline is cast to AcadLine to read StartPoint and EndPoint.
+                        BricscadDb.AcadLine acadLine = (BricscadDb.AcadLine)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
+                        double[] array = (double[])acadLine.StartPoint;
+                        double[] array2 = (double[])acadLine.EndPoint;
+                        string item = string.Concat(new string[]{
+                            Conversions.ToString(array[0]),
+                            ",",
+                            Conversions.ToString(array[1]),
+                            ",",
+                            Conversions.ToString(array[2]),
+                            ",",
+                            Conversions.ToString(array2[0]),
+                            ",",
+                            Conversions.ToString(array2[1]),
+                            ",",
+                            Conversions.ToString(array2[2])
+                        });
+                        list.Add(item);
+                        j = checked(i + 1);
+                        i = j;
+                        continue;
+                    } else {
+                        this.Prompt("Objeto selecionado incompativel:");
+                        this.myCadUpdate();
+                        value = "erro";
+                        arrayList.Add(value);
+                        arrayList.Add(list);
+                        return arrayList;
+                    }
+                }
+                value = "selecionou";
+                arrayList.Add(value);
+                arrayList.Add(list);
+                return arrayList;
+            }
+
+            public void PurgeDrawing() {
+                this.CadApplication.ActiveDocument.PurgeAll();
+            }
+
+            public string changeLorlefenPointsTextHeight2(bool changePointsTextHeightWait, int timeWaitOrderExecute) {
+                IEnumerator enumerator = null;
+                try{
+                    enumerator = this.CadApplication.ActiveDocument.SelectionSets.GetEnumerator();
+                    while (enumerator.MoveNext()) {
+                        BricscadApp.AcadSelectionSet acadSelectionSet = (BricscadApp.AcadSelectionSet)enumerator.Current;
+                        if (Operators.CompareString(acadSelectionSet.Name, "SelectPointsToChangeTextHeight", false) == 0) {
+                            this.CadApplication.ActiveDocument.SelectionSets.Item("SelectPointsToChangeTextHeight").Delete();
+                            break;
+                        }
+                    }
+                } finally {
+                    if (enumerator is IDisposable) {
+                        (enumerator as IDisposable).Dispose();
+                    }
+                }
+                BricscadApp.AcadSelectionSet acadSelectionSet2 = this.CadApplication.ActiveDocument.SelectionSets.Add("SelectPointsToChangeTextHeight");
+                // DXF group code 2 is the block name, so this picks every block reference named
+                // "POINT", with no window or user pick.
+                short[] FilterType = new short[]{
+                    2
+                };
+                object[] FilterData = new object[]{
+                    "POINT"
+                };
+                ((BricscadApp.IAcadSelectionSet)acadSelectionSet2).Select(BricscadDb.AcSelect.acSelectionSetAll, System.Reflection.Missing.Value, System.Reflection.Missing.Value, FilterType, FilterData);
+                Thread.Sleep(timeWaitOrderExecute);
+                if (acadSelectionSet2.Count == 0) {
+                    return "nao selecionou pontos";
+                }
+                if (acadSelectionSet2.Count > 0) {
+                    double real;
+                    try {
+                        // GetReal throws when the user cancels. Both a cancel and an entered 0
+                        // stop the method before any entity is scaled.
+                        real = this.GetReal("Entre com a nova altura:");
+                        if (real == 0.0) {
+                            return "nao selecionou altura de texto";
+                        }
+                    } catch (Exception ex) {
+                        return "nao selecionou altura de texto";
+                    }
+                    int num = 0;
+                    int num2 = acadSelectionSet2.Count - 1;
+                    int i = num;
+                    while (i <= num2) {
+                        BricscadDb.AcadBlockReference acadBlockReference = (BricscadDb.AcadBlockReference)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
+                        // Each POINT block is assumed to have at least one attribute. Its first
+                        // attribute's height is the reference for the scale.
+                        BricscadDb.AcadAttributeReference acadAttributeReference = (BricscadDb.AcadAttributeReference)NewLateBinding.LateIndexGet(acadBlockReference.GetAttributes(), new object[]{
+                            0
+                            }, null);
+                        double height = acadAttributeReference.Height;
+                        if (changePointsTextHeightWait) {
+                            Thread.Sleep(timeWaitOrderExecute);
+                        }
+                        // Scaling by real / height about the insertion point brings the first
+                        // attribute to the new height. For example, height 2.5 and an input of 1.0
+                        // give a factor of 0.4. An attribute height of 0 makes the factor
+                        // infinite.
+                        acadBlockReference.ScaleEntity(acadBlockReference.InsertionPoint, real / height);
+                        i = checked(i + 1);
+                		}
+                	}
+                this.myCadUpdate();
+                return "changedPointsTextHeight";
+            }
+
+            /// <summary>
+            /// Returns 1 when coordinates were appended, 2 for any other entity type, and 3 when
+            /// the pick fails or is cancelled. LineCoords is appended to, not cleared.
+            /// </summary>
+            public int GetLineCoordinates3(ref List<double> LineCoords) {
+                BricscadDb.AcadEntity acadEntity = null;
+                object uMissing;
+                int result;
+                try {
+                    // GetEntity writes the pick point into this out parameter, and that value is
+                    // not used.
+                    uMissing = RuntimeHelpers.GetObjectValue(Activator.CreateInstance(typeof(object)));
+                    BricscadApp.AcadUtility utility = this.CadApplication.ActiveDocument.Utility;
+                    object obj = acadEntity;
+                    utility.GetEntity(out obj, out uMissing, "\nchoose a lwpolyline or a line: ");
+                    acadEntity = (BricscadDb.AcadEntity)obj;
+                    if (Operators.CompareString(acadEntity.EntityName, "AcDbPolyline", false) == 0) {
+                        BricscadDb.AcadLWPolyline acadLWPolyline = (BricscadDb.AcadLWPolyline)acadEntity;
+                        // LWPolyline coordinates are flat 2D pairs x0,y0,x1,y1,... with no Z. The
+                        // LINE branch below keeps the same 2D layout by dropping Z.
+                        object objectValue = RuntimeHelpers.GetObjectValue(acadLWPolyline.Coordinates);
+                        double[] array = (double[])objectValue;
+                        int num = 0;
+                        int num2 = Information.UBound(array, 1);
+                        int i = num;
+                        while (i <= num2) {
+                            LineCoords.Add(array[i]);
+                            i = checked(i + 1);
+                        }
+                        result = 1;
+                    } else if (Operators.CompareString(acadEntity.EntityName, "AcDbLine", false) == 0) {
+                        BricscadDb.AcadLine acadLine = (BricscadDb.AcadLine)acadEntity;
+                        double[] array = (double[])acadLine.StartPoint;
+                        double[] array2 = (double[])acadLine.EndPoint;
+                        LineCoords.Add(array[0]);
+                        LineCoords.Add(array[1]);
+                        LineCoords.Add(array2[0]);
+                        LineCoords.Add(array2[1]);
+                        result = 1;
+                    } else {
+                        result = 2;
+                    }
+                } catch (Exception ex2) {
+                    result = 3;
+                }
+                return result;
+            }
+
+            public void selectEntitiesToExportToKml() {
+                this.Prompt("V\u00e1 para o cad, selecione as entidades que deseja converter para kml e pressione enter:");
+                this.Prompt("\n");
+                // list1 is rebuilt on every call. Each layer's name, color index, on/freeze state
+                // and lineweight are captured before the user picks the entities.
+                list1.Clear();
+                IEnumerator enumerator = null;
+                try {
+                    enumerator = CadApplication.ActiveDocument.Layers.GetEnumerator();
+                    while (enumerator.MoveNext()) {
+                        BricscadDb.AcadLayer l = (BricscadDb.AcadLayer)enumerator.Current;
+                        mylayer mylayer = new mylayer();
+                        mylayer.LayerName = l.Name;
+                        mylayer.LayerColor = l.TrueColor.ColorIndex.ToString();
+                        mylayer.LayerOn = l.LayerOn;
+                        mylayer.layerFreeze = l.Freeze;
+                        mylayer.Layerlineweight = Conversions.ToString((int)l.Lineweight);
+                        list1.Add(mylayer);
+                    }
+                } finally {
+                    if (enumerator is IDisposable) {
+                        (enumerator as IDisposable).Dispose();
+                    }
+                }
+                try {
+                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
+                } catch (Exception ex) {
+                    // When a leftover "SIS_BricsCad-PAR" set makes Add throw, it is deleted and
+                    // recreated. The selection stays in NewPointTextSelectionSet for later use.
+                    CadApplication.ActiveDocument.SelectionSets.Item("SIS_BricsCad-PAR").Delete();
+                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
+                }
+                ((BricscadApp.IAcadSelectionSet)NewPointTextSelectionSet).SelectOnScreen(System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+            }
+        }
+    }
+}
