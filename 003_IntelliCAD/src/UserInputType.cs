@@ -4,7 +4,6 @@ namespace IntelliCAD
 	/// <summary>
 	/// Values are distinct powers of two, so several restrictions can be combined with bitwise OR.
 	/// </summary>
-	[TypeIdentifier("77e49e57-976b-11cf-8ccb-00a0245b09eb", "IntelliCAD.UserInputType")]
 	public enum UserInputType
 	{
 		vicNoNull = 1,

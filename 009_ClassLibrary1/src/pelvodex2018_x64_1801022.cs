@@ -7,16 +7,16 @@ using Microsoft.Win32;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
-namespace ClassLibrary1
+namespace pelvodex2019
 {
     [System.ComponentModel.LicenseProvider(typeof(ClassLibrary1.Licensing.CadLicenseProvider))]
-    public partial class pelvodex2018_x64_1801022
+    public partial class pelvodex2019_x64
     {
-        public pelvodex2018_x64_1801022()
+        public pelvodex2019_x64()
         {
         }
 
-        static pelvodex2018_x64_1801022()
+        static pelvodex2019_x64()
         {
             // The static constructor validates the licence once, before the type is first used. If
             // validation fails, the LicenseException is wrapped in a TypeInitializationException,

@@ -1,6 +1,5 @@
 using Dorteren2000_2025;
 using System.Collections.Generic;
-using GRASP2000_R6;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 
@@ -28,7 +27,7 @@ namespace pelvodex2025
             {
                 public KmlWriter()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static KmlWriter()
@@ -212,7 +211,7 @@ namespace pelvodex2025
                 /// </summary>
                 public folder()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                     locName = "";
                     myPlacemarkColl = new List<Placemark>();
                     myPathColl = new List<Path>();
@@ -311,7 +310,7 @@ namespace pelvodex2025
                 public string description;
                 public Placemark()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static Placemark()
@@ -336,7 +335,7 @@ namespace pelvodex2025
 
                 public Path()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static Path()
@@ -355,7 +354,7 @@ namespace pelvodex2025
                 public double textHeight;
                 public placemarkStyle()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static placemarkStyle()
@@ -373,7 +372,7 @@ namespace pelvodex2025
 
                 public pathStyle()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static pathStyle()
@@ -387,7 +386,7 @@ namespace pelvodex2025
             {
                 public Class_SelectEntitesForKmlExport2()
                 {
-                    Dorteren.InitializeStaticVariables();
+                    e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
                 }
 
                 static Class_SelectEntitesForKmlExport2()

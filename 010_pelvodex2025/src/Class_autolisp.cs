@@ -20,7 +20,7 @@ namespace pelvodex2025
 
         public Class_autolisp()
         {
-            Dorteren.InitializeStaticVariables();
+            e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
         }
 
         static Class_autolisp()

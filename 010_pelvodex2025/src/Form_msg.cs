@@ -25,7 +25,7 @@ namespace pelvodex2025
 
         public Form_msg()
         {
-            Dorteren.InitializeStaticVariables();
+            e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
             InitializeComponent();
         }
 

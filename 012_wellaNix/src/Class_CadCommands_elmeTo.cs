@@ -8,6 +8,7 @@ using System.Runtime.InteropServices;
 using System.Threading;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
+using RuntimeHelper = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk;
 
 namespace wellaNix
 {
@@ -49,10 +50,10 @@ namespace wellaNix
             /// </summary>
             public Class_CadCommands_elmeTo()
             {
-                missing = RuntimeHelper.GetString(194);
-                NoneValue = RuntimeHelper.GetString(212);
-                mycademo = RuntimeHelper.GetString(230);
-                methodDescriptionHash = RuntimeHelper.GetString(248);
+                missing = RuntimeHelper.ekyHrWWdEQ(194);
+                NoneValue = RuntimeHelper.ekyHrWWdEQ(212);
+                mycademo = RuntimeHelper.ekyHrWWdEQ(230);
+                methodDescriptionHash = RuntimeHelper.ekyHrWWdEQ(248);
                 layerlist = new List<mylayer>();
                 unusedLayerlist = new List<mylayer>();
                 myLWPolilinelist = new List<mylwPoliline>();
@@ -73,7 +74,7 @@ namespace wellaNix
                 bool result;
                 try
                 {
-                    this.pCAD = (IntelliCAD.Application)Interaction.GetObject(null, RuntimeHelper.GetString(266));
+                    this.pCAD = (IntelliCAD.Application)Interaction.GetObject(null, RuntimeHelper.ekyHrWWdEQ(266));
                     this.pCAD.Visible = true;
                 }
                 catch (Exception ex)
@@ -87,7 +88,7 @@ namespace wellaNix
                 }
                 try
                 {
-                    Interaction.AppActivate(RuntimeHelper.GetString(302));
+                    Interaction.AppActivate(RuntimeHelper.ekyHrWWdEQ(302));
                     // The short pause lets the activated window come forward before later prompts
                     // and picks.
                     Thread.Sleep(500);
@@ -103,7 +104,7 @@ namespace wellaNix
             public void LoadDxfTodWG_File(string Docfilepath)
             {
                 // When CheckTimer returns true, the method returns without touching the drawing.
-                if (RuntimeHelper.CheckTimer(4))
+                if (RuntimeHelper.eWVHxdvdya(4))
                 {
                     return;
                 }
@@ -117,7 +118,7 @@ namespace wellaNix
                 {
                     '.'
                 })[0];
-                IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.GetString(318))));
+                IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(318))));
                 point.x = 0.0;
                 point.y = 0.0;
                 point.z = 0.0;
@@ -131,7 +132,7 @@ namespace wellaNix
                     {
                         object obj = enumerator.Current;
                         IntelliCAD.SelectionSet selectionSet = (IntelliCAD.SelectionSet)obj;
-                        if (Operators.CompareString(selectionSet.Name, RuntimeHelper.GetString(394), false) == 0)
+                        if (Operators.CompareString(selectionSet.Name, RuntimeHelper.ekyHrWWdEQ(394), false) == 0)
                         {
                             selectionSet.Delete();
                             break;
@@ -146,7 +147,7 @@ namespace wellaNix
                         disposable.Dispose();
                     }
                 }
-                IntelliCAD.SelectionSet loadedSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(412));
+                IntelliCAD.SelectionSet loadedSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(412));
                 IntelliCAD.IIcadSelectionSet icadSelectionSet = loadedSet;
                 IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
                 object obj2 = null;
@@ -173,7 +174,7 @@ namespace wellaNix
             }
             public void exportDwgToDxf(string filepath)
             {
-                if (RuntimeHelper.CheckTimer(8))
+                if (RuntimeHelper.eWVHxdvdya(8))
                 {
                     return;
                 }
@@ -182,9 +183,9 @@ namespace wellaNix
                 {
                     while (enumerator.MoveNext())
                     {
-                        if (Operators.CompareString(((IntelliCAD.SelectionSet)enumerator.Current).Name, RuntimeHelper.GetString(430), false) == 0)
+                        if (Operators.CompareString(((IntelliCAD.SelectionSet)enumerator.Current).Name, RuntimeHelper.ekyHrWWdEQ(430), false) == 0)
                         {
-                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.GetString(472)).Delete();
+                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.ekyHrWWdEQ(472)).Delete();
                             break;
                         }
                     }
@@ -199,18 +200,18 @@ namespace wellaNix
                 }
                 // Selection set names must be unique within a document, so the old set of this
                 // name is deleted by the loop above before it is added again.
-                this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(514)).Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, Missing.Value, Missing.Value);
+                this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(514)).Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, Missing.Value, Missing.Value);
                 int num = filepath.Length;
                 // This drops the last four characters, which assumes a dot plus a three-letter
                 // extension. For example, "D:\out\plan.dwg" becomes "D:\out\plan". A path shorter
                 // than four characters makes Substring throw.
                 num = checked(num - 4);
                 string fileName = filepath.Substring(0, num);
-                this.pCAD.ActiveDocument.Export(fileName, RuntimeHelper.GetString(556), this.pSelectionset);
+                this.pCAD.ActiveDocument.Export(fileName, RuntimeHelper.ekyHrWWdEQ(556), this.pSelectionset);
             }
             public void exportSelectionDwgToDxf(string filePath, int timeToWaitCad)
             {
-                if (RuntimeHelper.CheckTimer(12))
+                if (RuntimeHelper.eWVHxdvdya(12))
                 {
                     return;
                 }
@@ -219,30 +220,30 @@ namespace wellaNix
                 // Two user picks, a point and then the opposite corner, define the crossing
                 // window. A crossing window selects entities that lie inside it or touch its
                 // border.
-                inPt = this.GetPoint(RuntimeHelper.GetString(566));
+                inPt = this.GetPoint(RuntimeHelper.ekyHrWWdEQ(566));
                 // timeToWaitCad is in milliseconds and is reused for every pause in this method. A
                 // value of 0 removes the pauses.
                 Thread.Sleep(timeToWaitCad);
-                basePoint = this.GetCorner(inPt, RuntimeHelper.GetString(620));
+                basePoint = this.GetCorner(inPt, RuntimeHelper.ekyHrWWdEQ(620));
                 try
                 {
                     // Add throws when a set of this name already exists. The catch deletes that
                     // set and adds it again, with pauses so the CAD application settles between
                     // the COM calls.
-                    this.pSelectionset = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(672));
+                    this.pSelectionset = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(672));
                 }
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
                     Thread.Sleep(timeToWaitCad);
-                    this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.GetString(712)).Delete();
+                    this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.ekyHrWWdEQ(712)).Delete();
                     Thread.Sleep(timeToWaitCad);
-                    this.pSelectionset = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(752));
+                    this.pSelectionset = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(752));
                     ProjectData.ClearProjectError();
                 }
                 Thread.Sleep(timeToWaitCad);
                 this.pSelectionset.Select(IntelliCAD.SelectionSetType.vicSelectionSetCrossingWindow, this.pCAD.Library.ConvertArrayToPoint(inPt, true), this.pCAD.Library.ConvertArrayToPoint(basePoint, true), Missing.Value, Missing.Value);
-                this.pCAD.ActiveDocument.Export(filePath, RuntimeHelper.GetString(792), this.pSelectionset);
+                this.pCAD.ActiveDocument.Export(filePath, RuntimeHelper.ekyHrWWdEQ(792), this.pSelectionset);
             }
             public void GetActiveDrawingName(ref string ActiveDrawingName)
             {
@@ -264,69 +265,69 @@ namespace wellaNix
             /// </summary>
             public void AddText2(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0)
             {
-                if (RuntimeHelper.CheckTimer(16))
+                if (RuntimeHelper.eWVHxdvdya(16))
                 {
                     return;
                 }
-                IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.GetString(802))));
+                IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(802))));
                 point.x = inpoint[0];
                 point.y = inpoint[1];
                 point.z = inpoint[2];
                 IntelliCAD.Text text = (IntelliCAD.Text)this.pCAD.ActiveDocument.ModelSpace.AddText(TextString, point, textHeight);
                 string text2 = alignment;
-                if (Operators.CompareString(text2, RuntimeHelper.GetString(896), false) == 0)
+                if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(896), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     // Setting the alignment point to the insertion point keeps the text anchored
                     // where the caller asked once the alignment changes from the default.
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(912), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(912), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(940), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(940), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(966), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(966), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(990), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(990), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(1024), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1024), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(1060), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1060), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(1092), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1092), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(1152), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1152), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.GetString(1210), false) == 0)
+                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1210), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
@@ -343,7 +344,7 @@ namespace wellaNix
                 {
                     // RotateBasePoint must have three elements whenever RotateAngle is not zero,
                     // or indexing fails.
-                    IntelliCAD.Point point2 = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.GetString(1274))));
+                    IntelliCAD.Point point2 = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(1274))));
                     point2.x = RotateBasePoint[0];
                     point2.y = RotateBasePoint[1];
                     point2.z = RotateBasePoint[2];
@@ -364,9 +365,9 @@ namespace wellaNix
                     while (enumerator.MoveNext())
                     {
                         selectionSet = (IntelliCAD.SelectionSet)enumerator.Current;
-                        if (Operators.CompareString(selectionSet.Name, RuntimeHelper.GetString(1350), false) == 0)
+                        if (Operators.CompareString(selectionSet.Name, RuntimeHelper.ekyHrWWdEQ(1350), false) == 0)
                         {
-                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.GetString(1374)).Delete();
+                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.ekyHrWWdEQ(1374)).Delete();
                             break;
                         }
                     }
@@ -379,8 +380,8 @@ namespace wellaNix
                         disposable.Dispose();
                     }
                 }
-                selectionSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(1398));
-                this.Prompt(RuntimeHelper.GetString(1422));
+                selectionSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(1398));
+                this.Prompt(RuntimeHelper.ekyHrWWdEQ(1422));
                 // SelectOnScreen waits for the user to finish picking before the count is read.
                 selectionSet.SelectOnScreen(Missing.Value, Missing.Value);
                 ArrayList result2;
@@ -389,7 +390,7 @@ namespace wellaNix
                 if (selectionSet.Count == 0)
                 {
                     selectionSet.Clear();
-                    item = RuntimeHelper.GetString(1482);
+                    item = RuntimeHelper.ekyHrWWdEQ(1482);
                     result.Add(item);
                     result.Add(list);
                     result2 = result;
@@ -402,7 +403,7 @@ namespace wellaNix
                     // ends the method at once, returning the status and the lines gathered so far.
                     while ((long)num <= (long)checked(checked(selectionSet.Count - 1)))
                     {
-                        if (Operators.CompareString(((IntelliCAD.Entity)Enumerable.ElementAtOrDefault<object>(Enumerable.Cast<object>(selectionSet), num)).EntityName, RuntimeHelper.GetString(1494), false) == 0)
+                        if (Operators.CompareString(((IntelliCAD.Entity)Enumerable.ElementAtOrDefault<object>(Enumerable.Cast<object>(selectionSet), num)).EntityName, RuntimeHelper.ekyHrWWdEQ(1494), false) == 0)
                         {
                             line = (IntelliCAD.Line)Enumerable.ElementAtOrDefault<object>(Enumerable.Cast<object>(selectionSet), num);
                             IntelliCAD.Point startPoint = line.StartPoint;
@@ -411,22 +412,22 @@ namespace wellaNix
                             // y, z, joined by the separator strings. They are formatted with the
                             // current culture's conversions, so readers of the list must parse
                             // them the same way.
-                            string item2 = Conversions.ToString(startPoint.x) + RuntimeHelper.GetString(1506) + Conversions.ToString(startPoint.y) + RuntimeHelper.GetString(1512) + Conversions.ToString(startPoint.z) + RuntimeHelper.GetString(1518) + Conversions.ToString(endPoint.x) + RuntimeHelper.GetString(1524) + Conversions.ToString(endPoint.y) + RuntimeHelper.GetString(1530) + Conversions.ToString(endPoint.z);
+                            string item2 = Conversions.ToString(startPoint.x) + RuntimeHelper.ekyHrWWdEQ(1506) + Conversions.ToString(startPoint.y) + RuntimeHelper.ekyHrWWdEQ(1512) + Conversions.ToString(startPoint.z) + RuntimeHelper.ekyHrWWdEQ(1518) + Conversions.ToString(endPoint.x) + RuntimeHelper.ekyHrWWdEQ(1524) + Conversions.ToString(endPoint.y) + RuntimeHelper.ekyHrWWdEQ(1530) + Conversions.ToString(endPoint.z);
                             list.Add(item2);
                             num = checked(num + 1);
                         }
                         else
                         {
-                            this.Prompt(RuntimeHelper.GetString(1536));
+                            this.Prompt(RuntimeHelper.ekyHrWWdEQ(1536));
                             this.Update();
-                            item = RuntimeHelper.GetString(1544);
+                            item = RuntimeHelper.ekyHrWWdEQ(1544);
                             result.Add(item);
                             result.Add(list);
                             result2 = result;
                             return result2;
                         }
                     }
-                    item = RuntimeHelper.GetString(1562);
+                    item = RuntimeHelper.ekyHrWWdEQ(1562);
                     result.Add(item);
                     result.Add(list);
                     result2 = result;
@@ -450,9 +451,9 @@ namespace wellaNix
                 {
                     while (enumerator.MoveNext())
                     {
-                        if (Operators.CompareString(((IntelliCAD.SelectionSet)enumerator.Current).Name, RuntimeHelper.GetString(1574), false) == 0)
+                        if (Operators.CompareString(((IntelliCAD.SelectionSet)enumerator.Current).Name, RuntimeHelper.ekyHrWWdEQ(1574), false) == 0)
                         {
-                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.GetString(1592)).Delete();
+                            this.pCAD.ActiveDocument.SelectionSets.Item(RuntimeHelper.ekyHrWWdEQ(1592)).Delete();
                             break;
                         }
                     }
@@ -465,7 +466,7 @@ namespace wellaNix
                         disposable.Dispose();
                     }
                 }
-                IntelliCAD.SelectionSet selectionSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.GetString(1610));
+                IntelliCAD.SelectionSet selectionSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(1610));
                 IntelliCAD.IIcadSelectionSet icadSelectionSet = selectionSet;
                 IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
                 object obj = null;
@@ -475,12 +476,12 @@ namespace wellaNix
                 // Filter group code 2 is the DXF block name, so only inserts of that one block
                 // name are collected.
                 array[0] = 2;
-                array2[0] = RuntimeHelper.GetString(1628);
+                array2[0] = RuntimeHelper.ekyHrWWdEQ(1628);
                 icadSelectionSet.Select(type_, obj, obj2, array, array2);
                 string result;
                 if (selectionSet.Count == 0)
                 {
-                    result = RuntimeHelper.GetString(1650);
+                    result = RuntimeHelper.ekyHrWWdEQ(1650);
                 }
                 else
                 {
@@ -492,17 +493,17 @@ namespace wellaNix
                             // A zero answer or an exception from the prompt, such as a cancelled
                             // input, ends the method before any block is scaled, so the drawing is
                             // left untouched.
-                            real = this.GetReal(RuntimeHelper.GetString(1732));
+                            real = this.GetReal(RuntimeHelper.ekyHrWWdEQ(1732));
                             if (real == 0.0)
                             {
-                                result = RuntimeHelper.GetString(1806);
+                                result = RuntimeHelper.ekyHrWWdEQ(1806);
                                 return result;
                             }
                         }
                         catch (Exception ex)
                         {
                             ProjectData.SetProjectError(ex);
-                            result = RuntimeHelper.GetString(1850);
+                            result = RuntimeHelper.ekyHrWWdEQ(1850);
                             ProjectData.ClearProjectError();
                             return result;
                         }
@@ -529,7 +530,7 @@ namespace wellaNix
                             num = checked(num + 1);
                         }
                     }
-                    result = RuntimeHelper.GetString(1894);
+                    result = RuntimeHelper.ekyHrWWdEQ(1894);
                 }
                 return result;
             }
@@ -543,12 +544,12 @@ namespace wellaNix
                 int result;
                 try
                 {
-                    IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.GetString(1988))));
+                    IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(1988))));
                     IntelliCAD.Utility utility = this.pCAD.ActiveDocument.Utility;
                     object entity = null;
-                    utility.GetEntity(ref entity, ref point, RuntimeHelper.GetString(2064));
+                    utility.GetEntity(ref entity, ref point, RuntimeHelper.ekyHrWWdEQ(2064));
                     IntelliCAD.Entity entity2 = (IntelliCAD.Entity)entity;
-                    if (Operators.CompareString(entity2.EntityName, RuntimeHelper.GetString(2100), false) == 0)
+                    if (Operators.CompareString(entity2.EntityName, RuntimeHelper.ekyHrWWdEQ(2100), false) == 0)
                     {
                         IntelliCAD.LWPolyline lwpolyline = (IntelliCAD.LWPolyline)entity2;
                         // The vertex array is appended as it comes, in order. The caller must know
@@ -563,7 +564,7 @@ namespace wellaNix
                         }
                         result = 1;
                     }
-                    else if (Operators.CompareString(entity2.EntityName, RuntimeHelper.GetString(2142), false) == 0)
+                    else if (Operators.CompareString(entity2.EntityName, RuntimeHelper.ekyHrWWdEQ(2142), false) == 0)
                     {
                         IntelliCAD.Line line = (IntelliCAD.Line)entity2;
                         IntelliCAD.Point startPoint = line.StartPoint;

@@ -19,8 +19,8 @@ Public Module CertPicker
 
         ' A certificate present in both locations is added twice, because nothing removes
         ' duplicates.
-        For Each loc In locations
-            Dim store As New X509Store(StoreName.My, loc)
+        For Each storeLoc In locations
+            Dim store As New X509Store(StoreName.My, storeLoc)
             Try
                 ' OpenExistingOnly never creates a missing store. A location that fails to open is
                 ' skipped and the search goes on.

@@ -23,9 +23,9 @@ Module createZipForTORVONO
         Dim allCerts As New X509Certificates.X509Certificate2Collection()
         Using store As New X509Certificates.X509Store(X509Certificates.StoreName.My, X509Certificates.StoreLocation.CurrentUser)
             store.Open(X509Certificates.OpenFlags.OpenExistingOnly)
-            ' The store is closed when the Using block ends, so the certificates are read here
+            ' The store is closed when the Using block ends, so the certificates are copied here
             ' while it is still open.
-            allCerts = store.Certificates
+            allCerts = New X509Certificates.X509Certificate2Collection(store.Certificates)
         End Using
 
         Dim withPrivate As New X509Certificates.X509Certificate2Collection()

@@ -22,31 +22,31 @@ namespace pelvodex2022 {
 				/// </summary>
 				public string getPlacemarkKml(Placemark placemark) {
 					string text = "";
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13516);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13546) + placemark.name + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13562);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13516);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13546) + placemark.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13562);
 					// Operators.CompareString treats null and "" as equal, so a null or empty
 					// description leaves out the description element entirely.
 					if (Operators.CompareString(placemark.description, "", false) != 0)
 					{
-						text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13584) + placemark.description + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13614);
+						text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13584) + placemark.description + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13614);
 					}
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13650) + placemark.styleName + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13676);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13706);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13728) + placemark.altitudeMode + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13760);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13650) + placemark.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13676);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13706);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13728) + placemark.altitudeMode + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13760);
 					string[] array = new string[]
 					{
 						text,
-						e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13798),
+						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13798),
 						eXjgPlmat(placemark.lng),
-						e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13830),
+						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13830),
 						eXjgPlmat(placemark.lat),
-						e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13836),
+						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13836),
 						eXjgPlmat(placemark.z),
-						e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13842)
+						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13842)
 					};
 					text = string.Concat(array);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13880);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13904);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13880);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13904);
 					return text;
 				}
 
@@ -57,13 +57,13 @@ namespace pelvodex2022 {
 				/// </summary>
 				public string getPathKml(Path path) {
 					string text = "";
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13936);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13966) + path.name + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(13982);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14004) + path.styleName + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14030);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14060);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14092) + path.tessellate + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14120);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14154) + path.altitudeMode + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14186);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14224);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13936);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13966) + path.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13982);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14004) + path.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14030);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14060);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14092) + path.tessellate + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14120);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14154) + path.altitudeMode + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14186);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14224);
 					int num = 0;
 					int num2 = checked(path.coordinates.Count - 1);
 					// coordinates is a flat list read in groups of three, each group written in
@@ -80,17 +80,17 @@ namespace pelvodex2022 {
 						{
 							text,
 							text2,
-							e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14258),
+							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14258),
 							text3,
-							e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14264),
+							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14264),
 							text4,
-							e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14270)
+							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14270)
 						};
 						text = string.Concat(array);
 					}
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14278);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14314);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14348);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14278);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14314);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14348);
 					return text;
 				}
 
@@ -101,18 +101,18 @@ namespace pelvodex2022 {
 				public string getPlacemarkStyleKml(placemarkStyle style) {
 					string text;
 					text = "";
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14380) + style.styleName + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14406);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14418);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14448) + eXjgPlmat(style.iconScale) + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14466);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14490);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14510) + style.iconPath + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14526);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14548);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14570);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14602);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14634) + style.color + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14652);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14676) + eXjgPlmat(style.textHeight) + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14694);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14718);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14752);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14380) + style.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14406);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14418);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14448) + eXjgPlmat(style.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14466);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14490);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14510) + style.iconPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14526);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14548);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14570);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14602);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14634) + style.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14652);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14676) + eXjgPlmat(style.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14694);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14718);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14752);
 					return text;
 				}
 
@@ -122,12 +122,12 @@ namespace pelvodex2022 {
 				/// </summary>
 				public string getPathStyleKml(pathStyle style) {
 					string text = "";
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14776) + style.styleName + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14802);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14814);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14844) + style.color + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14862);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14886) + eXjgPlmat(style.lineWidth) + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14904);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14928);
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14960);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14776) + style.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14802);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14814);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14844) + style.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14862);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14886) + eXjgPlmat(style.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14904);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14928);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14960);
 					return text;
 				}
 
@@ -142,8 +142,8 @@ namespace pelvodex2022 {
 					List<Path> myPaths = kmlFolder.getMyPaths;
 					List<placemarkStyle> myPlacemarkStyles = kmlFolder.getMyPlacemarkStyles;
 					List<pathStyle> myPathStyles = kmlFolder.getMyPathStyles;
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(14984);
-					text = text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15008) + kmlFolder.getName + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15024);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14984);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15008) + kmlFolder.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15024);
 					if (myPlacemarkStyles.Count > 0)
 					{
 						int num = 0;
@@ -184,7 +184,7 @@ namespace pelvodex2022 {
 							text += writer4.getPathKml(myPaths[i]);
 						}
 					}
-					text += e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15046);
+					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15046);
 					return text;
 				}
 
@@ -223,7 +223,7 @@ namespace pelvodex2022 {
 				/// </summary>
 				public folder()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 					myName = "";
 					myPlacemarks = new List<Placemark>();
 					myPaths = new List<Path>();
@@ -334,7 +334,7 @@ namespace pelvodex2022 {
 
 				public Placemark()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 				}
 
 				static Placemark()
@@ -365,7 +365,7 @@ namespace pelvodex2022 {
 
 				public Path()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 				}
 
 				static Path()
@@ -390,7 +390,7 @@ namespace pelvodex2022 {
 
 				public placemarkStyle()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 				}
 
 				static placemarkStyle()
@@ -411,7 +411,7 @@ namespace pelvodex2022 {
 
 				public pathStyle()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 				}
 
 				static pathStyle()
@@ -426,7 +426,7 @@ namespace pelvodex2022 {
 
 				public Class_SelectEntitesForKmlExport2()
 				{
-					ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+					e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 				}
 
 				static Class_SelectEntitesForKmlExport2()
@@ -451,7 +451,7 @@ namespace pelvodex2022 {
 
 		public Class_autolisp()
 		{
-			ed9EFpYCYbFfDUkn8Y.ea6CG95G8wZ9BBSLlF.SLV0fFIsptsZtjvFft17();
+			e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.Initialize();
 		}
 
 		/// <summary>
@@ -474,23 +474,23 @@ namespace pelvodex2022 {
 			{
 				// lispFolderPath starts as null, and string concatenation treats null as empty, so
 				// the first segment is not prefixed.
-				lispFolderPath = lispFolderPath + array[i] + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15072);
+				lispFolderPath = lispFolderPath + array[i] + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15072);
 			}
 			// Must run before the two names below are built, since they read lispNameWithoutLSP.
 			createLispName();
-			lispNameWithLSP = lispNameWithoutLSP + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15078);
+			lispNameWithLSP = lispNameWithoutLSP + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15078);
 			lispPathWithLispNameWithLSP = lispFolderPath + lispNameWithLSP;
-			string text = dxfFilePathWithDxfName.Replace(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15090), e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15096));
+			string text = dxfFilePathWithDxfName.Replace(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15090), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15096));
 			// The false argument overwrites an existing file. Two calls that produce the same
 			// timestamp text therefore replace the earlier script.
 			using (StreamWriter streamWriter = new StreamWriter(lispPathWithLispNameWithLSP, false))
 			{
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15104) + lispNameWithoutLSP + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15122));
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15132) + text + e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15174));
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15222));
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15324));
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15380));
-				streamWriter.WriteLine(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15398));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15104) + lispNameWithoutLSP + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15122));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15132) + text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15174));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15222));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15324));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15380));
+				streamWriter.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15398));
 				streamWriter.Close();
 				streamWriter.Dispose();
 			}
@@ -502,7 +502,7 @@ namespace pelvodex2022 {
 		/// </summary>
 		public void createLispName()
 		{
-			lispNameWithoutLSP = e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15404) + DateAndTime.Now.ToString(e6PXbmlXPHgeTJZUTr.eQQipnFBLGuhfXwnxE.eDQQ5m6YjC(15412));
+			lispNameWithoutLSP = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15404) + DateAndTime.Now.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15412));
 		}
 
 		static Class_autolisp()

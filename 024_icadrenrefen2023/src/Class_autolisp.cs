@@ -21,7 +21,7 @@ namespace icad_renrefen_2023
         /// </summary>
         public void createLispFile(string dxfFilePathWithDxfName)
         {
-            if(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNyAX1t3L5(0)) {
+            if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(0)) {
             } else {
                 // Takes the folder by dropping the last backslash-separated segment and re-adding
                 // a separator after each remaining part. A path with no backslash gives an empty
@@ -31,25 +31,25 @@ namespace icad_renrefen_2023
                 lispFolderPath = "";
                 for (int i = 0; i < pathParts.Length - 1; i++)
                 {
-                    lispFolderPath = lispFolderPath + pathParts[i] + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(80);
+                    lispFolderPath = lispFolderPath + pathParts[i] + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(80);
                 }
                 // Must run before lispFileName and the full path are built, since both read
                 // lispNameWithoutLSP.
                 createLispName();
-                lispFileName = lispNameWithoutLSP + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(86);
+                lispFileName = lispNameWithoutLSP + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(86);
                 lispPathWithLispNameWithLSP = lispFolderPath + lispFileName;
                 // The drawing path is rewritten before it is embedded in the script text, so that
                 // it survives being placed inside a quoted string there.
-                lispDxfPath = dxfFilePathWithDxfName.Replace(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(98), eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(104));
+                lispDxfPath = dxfFilePathWithDxfName.Replace(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(98), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(104));
                 // Passing false for append means an existing file of the same name is truncated.
                 using (StreamWriter writer = new StreamWriter(lispPathWithLispNameWithLSP, false))
                 {
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(112) + lispNameWithoutLSP + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(130));
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(140) + lispDxfPath + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(182));
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(230));
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(332));
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(388));
-                    writer.WriteLine(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(406));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(112) + lispNameWithoutLSP + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(130));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(140) + lispDxfPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(230));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(332));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(388));
+                    writer.WriteLine(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(406));
                     writer.Close();
                     writer.Dispose();
                 }
@@ -62,7 +62,7 @@ namespace icad_renrefen_2023
         /// </summary>
         public void createLispName()
         {
-            lispNameWithoutLSP = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(412) + DateTime.Now.ToString(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(420));
+            lispNameWithoutLSP = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(412) + DateTime.Now.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(420));
         }
     }
 }

@@ -47,7 +47,7 @@ namespace icad_renrefen_2023
         [System.Diagnostics.DebuggerStepThrough]
         private void InitializeComponent()
         {
-            if(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNyAX1t3L5(4)) {
+            if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(4)) {
             } else {
                 Label2 = new Label();
                 Label1 = new Label();
@@ -55,21 +55,21 @@ namespace icad_renrefen_2023
                 SuspendLayout();
                 Label2.AutoSize = true;
                 Label2.Location = new System.Drawing.Point(19, 44);
-                Label2.Name = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(448);
+                Label2.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(448);
                 Label2.Size = new System.Drawing.Size(16, 13);
                 Label2.TabIndex = 5;
-                Label2.Text = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(464);
+                Label2.Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(464);
                 Label1.AutoSize = true;
                 Label1.Location = new System.Drawing.Point(19, 18);
-                Label1.Name = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(474);
+                Label1.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(474);
                 Label1.Size = new System.Drawing.Size(16, 13);
                 Label1.TabIndex = 4;
-                Label1.Text = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(490);
+                Label1.Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(490);
                 Button1.Location = new System.Drawing.Point(254, 62);
-                Button1.Name = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(500);
+                Button1.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(500);
                 Button1.Size = new System.Drawing.Size(84, 31);
                 Button1.TabIndex = 3;
-                Button1.Text = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(518);
+                Button1.Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(518);
                 Button1.UseVisualStyleBackColor = true;
                 AutoScaleDimensions = new System.Drawing.SizeF(6f, 13f);
                 AutoScaleMode = AutoScaleMode.Font;
@@ -78,9 +78,9 @@ namespace icad_renrefen_2023
                 Controls.Add(Label1);
                 Controls.Add(Button1);
                 FormBorderStyle = FormBorderStyle.FixedToolWindow;
-                Name = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(526);
+                Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(526);
                 StartPosition = FormStartPosition.CenterScreen;
-                Text = eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(546);
+                Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(546);
                 ResumeLayout(false);
                 PerformLayout();
             }

@@ -20,28 +20,28 @@ namespace icad_renrefen_2023
                 public string eoJA4EGce9(icad_renrefen_2023.Class_CadCommands_icad.Placemark e)
                 {
                     string kml = default;
-                    if(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNyAX1t3L5(132)) {
+                    if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(132)) {
                     } else {
                         kml = "";
-                        kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14084);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14114) + e.name + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14130);
+                        kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14084);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14114) + e.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14130);
                         // The VB string comparison treats a null description as equal to the empty
                         // string, so a null description is skipped rather than written as an empty
                         // element.
                         if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(e.description, "", false) != 0)
                         {
-                            kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14152) + e.description + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14182);
+                            kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14152) + e.description + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14182);
                         }
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14218) + e.styleName + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14244);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14218) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14244);
                     }
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14274);
-                    kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14296) + e.altitudeMode + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14328);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14274);
+                    kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14296) + e.altitudeMode + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14328);
                     // Coordinates are written longitude first, then latitude, then height, which
                     // is the order the coordinate element expects. Swapping lat and lng would put
                     // every marker in the wrong place.
-                    kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14366) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lng) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14398) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lat) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14404) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.z) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14410);
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14448);
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14472);
+                    kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14366) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lng) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14398) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lat) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14404) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.z) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14410);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14448);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14472);
                     return kml;
                 }
                 /// <summary>
@@ -52,16 +52,16 @@ namespace icad_renrefen_2023
                 {
                     string kml = default;
                     int index = default, lastIndex = default;
-                    if(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNyAX1t3L5(136)) {
+                    if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(136)) {
                     } else {
                         kml = "";
-                        kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14504);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14534) + e.name + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14550);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14572) + e.styleName + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14598);
-                        kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14628);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14660) + e.tessellate + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14688);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14722) + e.altitudeMode + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14754);
-                        kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14792);
+                        kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14504);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14534) + e.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14550);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14572) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14598);
+                        kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14628);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14660) + e.tessellate + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14688);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14722) + e.altitudeMode + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14754);
+                        kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14792);
                         // The list length must be a multiple of three. With a remainder of one or
                         // two, the index+1 or index+2 lookup runs past the end and throws. An
                         // empty list gives lastIndex -1, so the loop body never runs and only the
@@ -78,11 +78,11 @@ namespace icad_renrefen_2023
                         string height = icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.coordinates[checked(index + 2)]);
                         // Each vertex is closed by its trailing separator, so consecutive triples
                         // stay apart inside one coordinates element.
-                        kml = kml + x + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14826) + y + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14832) + height + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14838);
+                        kml = kml + x + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14826) + y + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14832) + height + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14838);
                     }
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14846);
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14882);
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14916);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14846);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14882);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14916);
                     return kml;
                 }
                 /// <summary>
@@ -91,7 +91,7 @@ namespace icad_renrefen_2023
                 /// </summary>
                 public string ehtA56EasN(icad_renrefen_2023.Class_CadCommands_icad.placemarkStyle e)
                 {
-                    return "" + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14948) + e.styleName + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14974) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(14986) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15016) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.iconScale) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15034) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15058) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15078) + e.iconPath + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15094) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15116) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15138) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15170) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15202) + e.color + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15220) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15244) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.textHeight) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15262) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15286) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15320);
+                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14948) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14974) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14986) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15016) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15034) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15058) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15078) + e.iconPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15094) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15116) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15138) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15170) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15202) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15220) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15244) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15262) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15286) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15320);
                 }
                 /// <summary>
                 /// Emits one shared line style from colour and width. Paths refer to it through
@@ -99,7 +99,7 @@ namespace icad_renrefen_2023
                 /// </summary>
                 public string eHVAtrTuQ8(icad_renrefen_2023.Class_CadCommands_icad.pathStyle e)
                 {
-                    return "" + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15344) + e.styleName + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15370) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15382) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15412) + e.color + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15430) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15454) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lineWidth) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15472) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15496) + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15528);
+                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15344) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15370) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15382) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15412) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15430) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15454) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15472) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15496) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15528);
                 }
                 /// <summary>
                 /// Writes one folder. All styles come first, then markers, then paths. Styles
@@ -110,15 +110,15 @@ namespace icad_renrefen_2023
                     string kml = default;
                     System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.Placemark> placemarks = default;
                     System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.Path> paths = default;
-                    if(eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNyAX1t3L5(140)) {
+                    if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(140)) {
                     } else {
                         kml = "";
                         placemarks = e.getMyPlacemarks;
                         paths = e.getMyPaths;
                         System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.placemarkStyle> placemarkStyles = e.getMyPlacemarkStyles;
                         System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.pathStyle> pathStyles = e.getMyPathStyles;
-                        kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15552);
-                        kml = kml + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15576) + e.getName + eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15592);
+                        kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15552);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15576) + e.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15592);
                         for (int i = 0; i < placemarkStyles.Count; i++)
                         {
                             icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
@@ -141,7 +141,7 @@ namespace icad_renrefen_2023
                         icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
                         kml += builder.efNAkUlQva(paths[i]);
                     }
-                    kml += eRAA9LeTB9NemKqfix.eu1eKul68jBVs7oW3T.eNnAfUpxnR(15614);
+                    kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15614);
                     return kml;
                 }
             }

@@ -94,7 +94,7 @@ Partial Public Class Class_DxfToCad
                 ' back to the first.
                 For ix = 0 To syntetagmenesFinal.Count - 2 Step 1
 
-                    dieuthynsi = Topografia.Ypologismoi.YpologismosDieuthynsis(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
+                    dieuthynsi = GeometryMath.Distance(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
                     ' Directions on the drawing are rounded to 2 places and then printed with one
                     ' decimal (F1). The table at 384 prints two decimals.
                     dieuthynsi = Math.Round(dieuthynsi, 2)
@@ -102,14 +102,14 @@ Partial Public Class Class_DxfToCad
                     vCenter.X = (syntetagmenesFinal(ix).x + syntetagmenesFinal(ix + 1).x) / 2
                     vCenter.Y = (syntetagmenesFinal(ix).y + syntetagmenesFinal(ix + 1).y) / 2
                     vCenter.Z = 0
-                    Dim esdy0AbsisaAntikeimenouLlin As New Geometria.Vasika.Shmeio2D
-                    Dim esdy1AbsisaAntikeimenouLlin As New Geometria.Vasika.Shmeio2D
+                    Dim esdy0AbsisaAntikeimenouLlin As New DrawingCache.Data.Vertex
+                    Dim esdy1AbsisaAntikeimenouLlin As New DrawingCache.Data.Vertex
                     esdy0AbsisaAntikeimenouLlin.X = syntetagmenesFinal(ix).x
                     esdy0AbsisaAntikeimenouLlin.Y = syntetagmenesFinal(ix).y
                     esdy1AbsisaAntikeimenouLlin.X = syntetagmenesFinal(ix + 1).x
                     esdy1AbsisaAntikeimenouLlin.Y = syntetagmenesFinal(ix + 1).y
                     Dim esdyAPHAntikeimenouLlin As Double =
-                        Trigwnometria.Gonies.GoniaEutheias(esdy0AbsisaAntikeimenouLlin, esdy1AbsisaAntikeimenouLlin)
+                        Class_Mikotomi.mathMikotomi.goniaDieuthinis(esdy0AbsisaAntikeimenouLlin.X, esdy0AbsisaAntikeimenouLlin.Y, esdy1AbsisaAntikeimenouLlin.X, esdy1AbsisaAntikeimenouLlin.Y)
                     'the index represents diffeent styles of the text
                     Select Case morfiDieuthynsis
                         ' Style 1 and any unknown value print the bare value. Style 2 puts the two
@@ -200,7 +200,7 @@ Partial Public Class Class_DxfToCad
             ' it.
             Dim platosStilisKeimenoDiefthinsis As Integer = 12
             For ix = 0 To syntetagmenesFinal.Count - 2 Step 2
-                Dim dieuthynsi As Double = Topografia.Ypologismoi.YpologismosDieuthynsis(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
+                Dim dieuthynsi As Double = GeometryMath.Distance(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
                 dieuthynsi = Math.Round(dieuthynsi, 2)
                 Dim diefthinsiNoumerikoStoixeio As Integer = dieuthynsi.ToString.Length
                 If diefthinsiNoumerikoStoixeio > platosStilisKeimenoDiefthinsis Then
@@ -208,7 +208,7 @@ Partial Public Class Class_DxfToCad
                 End If
 
             Next
-            Dim platosStilisKeimenoShmeiou As Integer = megistoMikosOnomatos(syntetagmenesFinal)
+            Dim platosStilisKeimenoShmeiou As Integer = maxArithmosXaraktirwnAA(syntetagmenesFinal)
             ' The name column is never narrower than 3 characters.
             If platosStilisKeimenoShmeiou < 3 Then
                 platosStilisKeimenoShmeiou = 3
@@ -445,7 +445,7 @@ Partial Public Class Class_DxfToCad
                         Dim ax0 = ""
                         ' Table directions are rounded and printed with two decimals, unlike the
                         ' one decimal used on the drawing.
-                        Dim diefthinsi = Topografia.Ypologismoi.YpologismosDieuthynsis(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
+                        Dim diefthinsi = GeometryMath.Distance(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
                         ax0 = syntetagmenesFinal(ix).aa & "-" & syntetagmenesFinal(ix + 1).aa &
                               "-" & Math.Round(diefthinsi, 2).ToString("F2")
                         Dim txt0 As New netDxf.Entities.Text
@@ -615,7 +615,7 @@ Partial Public Class Class_DxfToCad
 
                         ' For the last row, ix + 1 is the appended copy of the first point, so the
                         ' closing side is listed.
-                        Dim diefthinsi = Topografia.Ypologismoi.YpologismosDieuthynsis(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
+                        Dim diefthinsi = GeometryMath.Distance(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
                         Dim keimenoDiefthinsis = syntetagmenesFinal(ix).aa & "-" & syntetagmenesFinal(ix + 1).aa &
                                    "-" & Math.Round(diefthinsi, 2).ToString("F2")
 
@@ -945,9 +945,9 @@ Partial Public Class Class_DxfToCad
                 Next
                 optV &= syntetagmenesFinal(0).aa & "    ΪΣΟΥΤΑΙ ΜΕ " & embadonStoxeidwmenisApotmisis.ToString("F2") & " ΜΕΤΡΑ"
                 Dim vCenter As New netDxf.Vector3
-                ' This note is placed at the point returned by kentroShmeiwn, not relative to the
+                ' This note is placed at the point returned by mesosOrosSimeiwn, not relative to the
                 ' table. It does not move with X0parameter and Y0parameter.
-                vCenter = kentroShmeiwn(syntetagmenesFinal)
+                vCenter = mesosOrosSimeiwn(syntetagmenesFinal)
                 txt.Value = optV
                 txt.Height = ypsosKeimenou
                 txt.Alignment = TextAlignment.MiddleCenter

@@ -38,7 +38,7 @@ Partial Public Class Class_DxfToCad
 
             'create layer for circles
             If dimiourgiaSimeionDiktiou Then
-                Dim layerSimeiaDiktiou As New Layer(StringStore.Table.GetString(50118))
+                Dim layerSimeiaDiktiou As New Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50118))
 
                 ' These points are read before the first point is appended to close the polygon,
                 ' so the first point gets only one circle and one label.
@@ -58,7 +58,7 @@ Partial Public Class Class_DxfToCad
 
             'create layer for labels - aa kombwn
             If dimiourgiaOnomatonOriwn Then
-                Dim layerLabels As New Layer(StringStore.Table.GetString(50184))
+                Dim layerLabels As New Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50184))
                 For Each simeio In listWithData
                     'See if label is already used
                     Dim label_is_used As Boolean = False
@@ -97,12 +97,12 @@ Partial Public Class Class_DxfToCad
 
             'create layer for distances
             If diafores Then
-                Dim layerApostaseis As New Layer(StringStore.Table.GetString(50252))
+                Dim layerApostaseis As New Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50252))
                 ' The list now ends with a copy of its first point. So Count - 2 is the last real
                 ' side, and the final pass draws the closing side back to the first point. With
                 ' four corners, Count is 5 and i runs 0 to 3.
                 For i = 0 To listWithData.Count - 2
-                    Dim distance As Double = DistanceTools.Planar.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
+                    Dim distance As Double = GeometryMath.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
                     ' The length is rounded to 2 decimals before formatting, so the drawn text and
                     ' the stored length agree.
                     distance = Math.Round(distance, 2)
@@ -118,7 +118,7 @@ Partial Public Class Class_DxfToCad
                     vertex_a.y = listWithData(i).y
                     vertex_b.x = listWithData(i + 1).x
                     vertex_b.y = listWithData(i + 1).y
-                    Dim orientationAngle As Double = GeometryTools.Angles.Orientation(vertex_a, vertex_b)
+                    Dim orientationAngle As Double = Class_Mikotomi.mathMikotomi.goniaDieuthinis(vertex_a.x, vertex_a.y, vertex_b.x, vertex_b.y)
 
                     Dim apo_str As String
                     Dim ap As DrawingCache.Data.Distance
@@ -126,22 +126,22 @@ Partial Public Class Class_DxfToCad
                     ' the duplicate check below does not depend on the chosen style.
                     Select Case diaforesOrientation
                         Case 1
-                            apo_str = distance.ToString(StringStore.Table.GetString(50326))
+                            apo_str = distance.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50326))
                             ap.fromLabel = listWithData(i).aa
                             ap.toLabel = listWithData(i + 1).aa
                             ap.length = distance
                         Case 2
-                            apo_str = listWithData(i).aa & StringStore.Table.GetString(50338) & listWithData(i + 1).aa & StringStore.Table.GetString(50344) & distance.ToString(StringStore.Table.GetString(50350))
+                            apo_str = listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50338) & listWithData(i + 1).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50344) & distance.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50350))
                             ap.fromLabel = listWithData(i).aa
                             ap.toLabel = listWithData(i + 1).aa
                             ap.length = distance
                         Case 3
-                            apo_str = StringStore.Table.GetString(50362) & listWithData(i).aa & StringStore.Table.GetString(50368) & listWithData(i + 1).aa & StringStore.Table.GetString(50374) & distance.ToString(StringStore.Table.GetString(50380)) & StringStore.Table.GetString(50392)
+                            apo_str = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50362) & listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50368) & listWithData(i + 1).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50374) & distance.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50380)) & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50392)
                             ap.fromLabel = listWithData(i).aa
                             ap.toLabel = listWithData(i + 1).aa
                             ap.length = distance
                         Case Else
-                            apo_str = distance.ToString(StringStore.Table.GetString(50398))
+                            apo_str = distance.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50398))
                             ap.fromLabel = listWithData(i).aa
                             ap.toLabel = listWithData(i + 1).aa
                             ap.length = distance
@@ -216,7 +216,7 @@ Partial Public Class Class_DxfToCad
                 Return True
             End If
 
-            Dim layerSxediasis As New Layer(StringStore.Table.GetString(50410))
+            Dim layerSxediasis As New Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50410))
             Dim xMax As Double = listWithData(0).x
             Dim yMax As Double = listWithData(0).y
 
@@ -251,7 +251,7 @@ Partial Public Class Class_DxfToCad
             ' side length it sees.
             Dim emvadonMax As Integer = 12
             For i As Integer = 0 To listWithData.Count - 2 Step 2
-                Dim tempDis As Double = DistanceTools.Planar.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
+                Dim tempDis As Double = GeometryMath.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
                 tempDis = Math.Round(tempDis, 2)
                 ' ToString without a format drops trailing zeros, so 12.50 counts as "12.5", which
                 ' is 4 characters.
@@ -261,7 +261,7 @@ Partial Public Class Class_DxfToCad
                 End If
             Next
 
-            Dim rowLabelLength As Integer = MaxLabelLength(listWithData)
+            Dim rowLabelLength As Integer = maxArithmosXaraktirwnAA(listWithData)
 
             ' The label column is never narrower than 3.
             If rowLabelLength < 3 Then
@@ -317,7 +317,7 @@ Partial Public Class Class_DxfToCad
                     ' originY - scaleText.
                     simeioText_aa.Y = simeioStart.Y + scaleText
                     simeioText_aa.Z = 0
-                    text_aa.Value = StringStore.Table.GetString(50466)
+                    text_aa.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50466)
                     text_aa.Height = scaleText
                     text_aa.Position = simeioText_aa
                     text_aa.Layer = layerSxediasis
@@ -330,7 +330,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_syn.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_syn.Y = simeioText_aa.Y
                     simeioText_syn.Z = 0
-                    text_syn.Value = StringStore.Table.GetString(50476)
+                    text_syn.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50476)
                     text_syn.Height = scaleText
                     text_syn.Position = simeioText_syn
                     text_syn.Layer = layerSxediasis
@@ -343,7 +343,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_em.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_em.Y = simeioText_aa.Y
                     simeioText_em.Z = 0
-                    text_em.Value = StringStore.Table.GetString(50482)
+                    text_em.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50482)
                     text_em.Height = scaleText
                     text_em.Position = simeioText_em
                     text_em.Layer = layerSxediasis
@@ -356,7 +356,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_dia.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 + emvadonMax * scaleFactor * 2 / 2
                     simeioText_dia.Y = simeioText_aa.Y
                     simeioText_dia.Z = 0
-                    text_dia.Value = StringStore.Table.GetString(50488)
+                    text_dia.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50488)
                     text_dia.Height = scaleText
                     text_dia.Position = simeioText_dia
                     text_dia.Layer = layerSxediasis
@@ -383,11 +383,11 @@ Partial Public Class Class_DxfToCad
                         ' Any value other than 2 prints 3 decimals here. The column width above
                         ' still uses numberOfDecimals as given.
                         If numberOfDecimals = 2 Then
-                            x_key = Math.Round(listWithData(i).x, 2).ToString(StringStore.Table.GetString(50518))
-                            y_key = Math.Round(listWithData(i).y, 2).ToString(StringStore.Table.GetString(50530))
+                            x_key = Math.Round(listWithData(i).x, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50518))
+                            y_key = Math.Round(listWithData(i).y, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50530))
                         Else
-                            x_key = Math.Round(listWithData(i).x, 3).ToString(StringStore.Table.GetString(50542))
-                            y_key = Math.Round(listWithData(i).y, 3).ToString(StringStore.Table.GetString(50556))
+                            x_key = Math.Round(listWithData(i).x, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50542))
+                            y_key = Math.Round(listWithData(i).y, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50556))
                         End If
 
                         'aa stiles kombou
@@ -521,9 +521,9 @@ Partial Public Class Class_DxfToCad
                         Dim dwsimoApostasewn As String
                         dwsimoApostasewn = ""
 
-                        Dim apostasi As Double = DistanceTools.Planar.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
+                        Dim apostasi As Double = GeometryMath.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
 
-                        dwsimoApostasewn = listWithData(i).aa & StringStore.Table.GetString(50570) & listWithData(i + 1).aa & StringStore.Table.GetString(50576) & Math.Round(apostasi, 2).ToString(StringStore.Table.GetString(50582))
+                        dwsimoApostasewn = listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50570) & listWithData(i + 1).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50576) & Math.Round(apostasi, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50582))
                         Dim text_apos As New netDxf.Entities.Text
                         Dim simeioText_apos As New Vector3
                         simeioText_apos.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 + emvadonMax * scaleFactor * 2 / 2
@@ -601,7 +601,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_aa.X = simeioStart.X + rowLabelLength * scaleFactor * 3 / 2
                     simeioText_aa.Y = simeioStart.Y + scaleText
                     simeioText_aa.Z = 0
-                    text_aa.Value = StringStore.Table.GetString(50594)
+                    text_aa.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50594)
                     text_aa.Height = scaleText
                     text_aa.Position = simeioText_aa
                     text_aa.Layer = layerSxediasis
@@ -614,7 +614,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_syn.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_syn.Y = simeioText_aa.Y
                     simeioText_syn.Z = 0
-                    text_syn.Value = StringStore.Table.GetString(50604)
+                    text_syn.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50604)
                     text_syn.Height = scaleText
                     text_syn.Position = simeioText_syn
                     text_syn.Layer = layerSxediasis
@@ -627,7 +627,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_em.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_em.Y = simeioText_aa.Y
                     simeioText_em.Z = 0
-                    text_em.Value = StringStore.Table.GetString(50610)
+                    text_em.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50610)
                     text_em.Height = scaleText
                     text_em.Position = simeioText_em
                     text_em.Layer = layerSxediasis
@@ -640,7 +640,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_dia.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 + emvadonMax * scaleFactor * 2 / 2
                     simeioText_dia.Y = simeioText_aa.Y
                     simeioText_dia.Z = 0
-                    text_dia.Value = StringStore.Table.GetString(50616)
+                    text_dia.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50616)
                     text_dia.Height = scaleText
                     text_dia.Position = simeioText_dia
                     text_dia.Layer = layerSxediasis
@@ -664,11 +664,11 @@ Partial Public Class Class_DxfToCad
                         Dim y_key As String
 
                         If numberOfDecimals = 2 Then
-                            x_key = Math.Round(listWithData(i).x, 2).ToString(StringStore.Table.GetString(50646))
-                            y_key = Math.Round(listWithData(i).y, 2).ToString(StringStore.Table.GetString(50658))
+                            x_key = Math.Round(listWithData(i).x, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50646))
+                            y_key = Math.Round(listWithData(i).y, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50658))
                         Else
-                            x_key = Math.Round(listWithData(i).x, 3).ToString(StringStore.Table.GetString(50670))
-                            y_key = Math.Round(listWithData(i).y, 3).ToString(StringStore.Table.GetString(50684))
+                            x_key = Math.Round(listWithData(i).x, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50670))
+                            y_key = Math.Round(listWithData(i).y, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50684))
                         End If
 
 
@@ -705,8 +705,8 @@ Partial Public Class Class_DxfToCad
                         simeioText_y.Alignment = TextAlignment.MiddleCenter
                         dxfDocument.AddEntity(simeioText_y)
 
-                        Dim order = Math.Round(DistanceTools.Planar.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y), 2)
-                        Dim dif_str As String = listWithData(i).aa & StringStore.Table.GetString(50698) & listWithData(i + 1).aa & StringStore.Table.GetString(50704) & order.ToString(StringStore.Table.GetString(50710))
+                        Dim order = Math.Round(GeometryMath.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y), 2)
+                        Dim dif_str As String = listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50698) & listWithData(i + 1).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50704) & order.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50710))
                         Dim text_dif As New netDxf.Entities.Text
                         Dim simeioText_dif As New Vector3
                         simeioText_dif.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 + emvadonMax * scaleFactor * 2 / 2
@@ -839,7 +839,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_aa.X = simeioStart.X + rowLabelLength * scaleFactor * 3 / 2
                     simeioText_aa.Y = simeioStart.Y + scaleText
                     simeioText_aa.Z = 0
-                    text_aa.Value = StringStore.Table.GetString(50722)
+                    text_aa.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50722)
                     text_aa.Height = scaleText
                     text_aa.Position = simeioText_aa
                     text_aa.Layer = layerSxediasis
@@ -852,7 +852,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_syn.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_syn.Y = simeioText_aa.Y
                     simeioText_syn.Z = 0
-                    text_syn.Value = StringStore.Table.GetString(50732)
+                    text_syn.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50732)
                     text_syn.Height = scaleText
                     text_syn.Position = simeioText_syn
                     text_syn.Layer = layerSxediasis
@@ -865,7 +865,7 @@ Partial Public Class Class_DxfToCad
                     simeioText_em.X = simeioStart.X + rowLabelLength * scaleFactor * 3 + length_of_teteragonisi * scaleFactor * 2 + length_of_teteragonisi * scaleFactor * 2 / 2
                     simeioText_em.Y = simeioText_aa.Y
                     simeioText_em.Z = 0
-                    text_em.Value = StringStore.Table.GetString(50738)
+                    text_em.Value = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50738)
                     text_em.Height = scaleText
                     text_em.Position = simeioText_em
                     text_em.Layer = layerSxediasis
@@ -887,11 +887,11 @@ Partial Public Class Class_DxfToCad
                         Dim y_key As String
 
                         If numberOfDecimals = 2 Then
-                            x_key = Math.Round(listWithData(i).x, 2).ToString(StringStore.Table.GetString(50744))
-                            y_key = Math.Round(listWithData(i).y, 2).ToString(StringStore.Table.GetString(50756))
+                            x_key = Math.Round(listWithData(i).x, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50744))
+                            y_key = Math.Round(listWithData(i).y, 2).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50756))
                         Else
-                            x_key = Math.Round(listWithData(i).x, 3).ToString(StringStore.Table.GetString(50768))
-                            y_key = Math.Round(listWithData(i).y, 3).ToString(StringStore.Table.GetString(50782))
+                            x_key = Math.Round(listWithData(i).x, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50768))
+                            y_key = Math.Round(listWithData(i).y, 3).ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50782))
                         End If
 
 
@@ -1040,14 +1040,14 @@ Partial Public Class Class_DxfToCad
                 simeioTextEmvadou.Z = 0
                 '---------------------------------------------------------------------
                 Dim stoixeia As String
-                stoixeia = StringStore.Table.GetString(50796)
+                stoixeia = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50796)
                 ' Labels are listed in order, and the first one is added again after the loop to
                 ' close the ring. The closing copy at the end of the list is left out of the loop.
                 For i As Integer = 0 To listWithData.Count - 2
-                    stoixeia = stoixeia & listWithData(i).aa & StringStore.Table.GetString(50818)
+                    stoixeia = stoixeia & listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50818)
                 Next
 
-                stoixeia = stoixeia & listWithData(0).aa & StringStore.Table.GetString(50824) & emvado.ToString(StringStore.Table.GetString(50832)) & StringStore.Table.GetString(50844)
+                stoixeia = stoixeia & listWithData(0).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50824) & emvado.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50832)) & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50844)
 
                 Dim textEmvado As New netDxf.Entities.Text
 
@@ -1064,15 +1064,15 @@ Partial Public Class Class_DxfToCad
                 Dim peri As Double = Math.Abs(embadonIdioktisias(listWithData))
                 Dim stoixeia2 As String
 
-                stoixeia2 = StringStore.Table.GetString(50858)
+                stoixeia2 = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50858)
 
                 For i As Integer = 0 To listWithData.Count - 2
-                    stoixeia2 = stoixeia2 & listWithData(i).aa & StringStore.Table.GetString(50880)
+                    stoixeia2 = stoixeia2 & listWithData(i).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50880)
                 Next
-                stoixeia2 = stoixeia2 & listWithData(0).aa & StringStore.Table.GetString(50886) & peri.ToString(StringStore.Table.GetString(50894)) & StringStore.Table.GetString(50906)
-                ' The text is centred on what PolygonCentroid returns for the closed list, which
+                stoixeia2 = stoixeia2 & listWithData(0).aa & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50886) & peri.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50894)) & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(50906)
+                ' The text is centred on what mesosOrosSimeiwn returns for the closed list, which
                 ' includes the repeated first point.
-                simeioTextperim = PolygonCentroid(listWithData)
+                simeioTextperim = mesosOrosSimeiwn(listWithData)
 
                 Dim textEmvado As New netDxf.Entities.Text
                 textEmvado.Value = stoixeia2

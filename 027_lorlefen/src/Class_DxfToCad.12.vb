@@ -63,7 +63,7 @@ Partial Public Class Class_DxfToCad
             Dim maxsideLengtTemp As Integer
             For i = 0 To listOfPoints.Count - 2 Step 2
                 Dim sideLength As Double
-                sideLength = GeometryHelpers.Geometry.Apostasi(listOfPoints.Item(i).x, listOfPoints.Item(i).y, listOfPoints.Item(i + 1).x, listOfPoints.Item(i + 1).y)
+                sideLength = GeometryMath.Distance(listOfPoints.Item(i).x, listOfPoints.Item(i).y, listOfPoints.Item(i + 1).x, listOfPoints.Item(i + 1).y)
                 sideLength = Math.Round(sideLength, 2)
                 maxsideLengtTemp = sideLength.ToString().Length
                 If maxsideLengtTemp > maxSideLenght Then

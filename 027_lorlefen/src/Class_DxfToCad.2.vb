@@ -16,7 +16,7 @@ Partial Public Class Class_DxfToCad
     Public Shared Sub addLwPolineToDxfDoc(ByRef dxfDoc As DxfDocument, plVertices() As Double, plinelayer As Tables.Layer, isClosed As Boolean)
         If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(164) Then
 
-            Dim pl As New LwPolyline
+            Dim pl As New Entities.LwPolyline
             ' plVertices holds flat X,Y pairs. For example, {0,0,10,5} gives vertices (0,0) and
             ' (10,5). An odd length throws on the final i + 1. An empty array skips the loop and
             ' still adds an empty polyline.
@@ -36,7 +36,7 @@ Partial Public Class Class_DxfToCad
 
     Public Shared Sub addLwPolineToDxfDoc(ByRef dxfDoc As DxfDocument, plVertices As List(Of Class_Mikotomi.mikPoint), plinelayer As Tables.Layer, isClosed As Boolean)
         If Not e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(168) Then
-            Dim pl As New LwPolyline
+            Dim pl As New Entities.LwPolyline
             For Each Pnt As Class_Mikotomi.mikPoint In plVertices
                 Dim lwpverti As New LwPolylineVertex
                 Dim pt As New netDxf.Vector2
@@ -288,13 +288,13 @@ Partial Public Class Class_DxfToCad
                 ' and 60 put it 40 past the label column.
                 Dim tcx As Double = insertX + 30 * txtHeight + Mpoints(i).apostasiApoArxiAksona + (Mpoints(i + 1).apostasiApoArxiAksona - Mpoints(i).apostasiApoArxiAksona) / 2
                 Dim tcy As Double = insertY + hy / 2
-                addTextToDxfDoc(mDxfDoc, tcx, tcy, klimaX, txtHeight, layerg, 0,, 4)
+                addTextToDxfDoc(mDxfDoc, tcx, tcy, klimaX, txtHeight, layerg, 0, True, 4)
             Next
 
             '#4A
             Dim klx As Double = insertX + 3 * txtHeight
             Dim kly As Double = insertY + hy / 2
-            addTextToDxfDoc(mDxfDoc, klx, kly, Class_Localization.getValue("klisi"), txtHeight, layerg, 0,, 3)
+            addTextToDxfDoc(mDxfDoc, klx, kly, Class_Localization.getValue("klisi"), txtHeight, layerg, 0, True, 3)
 
 
             '#1B
@@ -307,7 +307,7 @@ Partial Public Class Class_DxfToCad
             '#4B
             Dim edmx As Double = admx + 3 * txtHeight
             Dim edmy As Double = admy + hy / 2
-            addTextToDxfDoc(mDxfDoc, edmx, edmy, Class_Localization.getValue("aa"), txtHeight, layerg, 0,, 3)
+            addTextToDxfDoc(mDxfDoc, edmx, edmy, Class_Localization.getValue("aa"), txtHeight, layerg, 0, True, 3)
 
             '#2B
             For i = 0 To Mpoints.Count - 1

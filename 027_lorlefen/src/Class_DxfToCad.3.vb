@@ -251,7 +251,7 @@ Partial Public Class Class_DxfToCad
                 For i = 5 To maxLoopY Step 5
 
 
-                    Dim lwpolyLineY1 As New LwPolyline
+                    Dim lwpolyLineY1 As New Entities.LwPolyline
 
                     Dim yy1 As New LwPolylineVertex()
                     Dim yy2 As New LwPolylineVertex()
@@ -457,7 +457,7 @@ Partial Public Class Class_DxfToCad
                 arxikiEpikefalidisLista = dia.pointsArxikisEpifaneiasModified
                 For i = 0 To arxikiEpikefalidisLista.Count - 1
 
-                    Dim RisiPoint As New LwPolyline
+                    Dim RisiPoint As New Entities.LwPolyline
                     Dim rp1 As New LwPolylineVertex()
                     Dim rp2 As New LwPolylineVertex
                     Dim rp1vec As New Vector2()
@@ -525,7 +525,7 @@ Partial Public Class Class_DxfToCad
                 telikiEpikefalidisLista.Reverse()
                 For i = 0 To telikiEpikefalidisLista.Count - 1
 
-                    Dim RisiPoint As New LwPolyline
+                    Dim RisiPoint As New Entities.LwPolyline
                     Dim rp1 As New LwPolylineVertex()
                     Dim rp2 As New LwPolylineVertex
                     Dim rp1vec As New Vector2()

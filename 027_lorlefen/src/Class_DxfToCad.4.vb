@@ -21,7 +21,7 @@ Partial Public Class Class_DxfToCad
       ' plus two texts that share textRotation.
       For Each _diatom As Class_XomatismoiLorlefen.GrammiDiatomis In grammesDiatomon
 
-        Dim LWinesOfDiatom As New LwPolyline
+        Dim LWinesOfDiatom As New Entities.LwPolyline
         Dim TextAriTomis As New Text
         Dim TextXiliometrikiThesi As New Text
 
@@ -86,7 +86,7 @@ Partial Public Class Class_DxfToCad
     Try
 
       Dim doc As New netDxf.DxfDocument
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       ' The polyline is left open, and vertices keep the list order, including duplicates.
       For Each p As Class_XomatismoiLorlefen.xPoint In xPoints
@@ -115,7 +115,7 @@ Partial Public Class Class_DxfToCad
     Try
 
       Dim doc As New netDxf.DxfDocument
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       For Each p As Class_Mikotomi.mikPoint In mPoints
 
@@ -257,7 +257,7 @@ Partial Public Class Class_DxfToCad
   End Function
 
   Public Shared Function Count3dFacesFromDxfDoc(DxfFilePath) As Integer
-    Dim doc As netDxf.DxfDocument = DxfLoader.LoadDXF(DxfFilePath)
+    Dim doc As netDxf.DxfDocument = DxfDocument.Load(DxfFilePath)
     Return doc.Faces3d.Count
   End Function
 
@@ -393,7 +393,7 @@ Partial Public Class Class_DxfToCad
       Dim doc As New netDxf.DxfDocument
       Dim dxfLayer As New Layer(layerName)
       dxfLayer.Color = AciColor.Cyan
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       For Each p As Class_DxfToCad.EgsaPoint In PinakasKorifonPolygonoy
 
@@ -458,7 +458,7 @@ Partial Public Class Class_DxfToCad
         doc.AddEntity(txtKaek)
       End If
 
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       For Each p As Class_DxfToCad.EgsaPoint In PinakasKorifonPolygonoy
 
@@ -489,7 +489,7 @@ Partial Public Class Class_DxfToCad
       Dim doc As New netDxf.DxfDocument
       Dim dxfLayer As New Layer("")
       dxfLayer.Color = AciColor.Magenta
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       For Each p As Class_DxfToCad.EgsaPoint In kPolygon.points_egsa
 
@@ -526,7 +526,7 @@ Partial Public Class Class_DxfToCad
       Dim layerKaek As New Layer("")
       layerKaek.Color = AciColor.Magenta
 
-      Dim dxfPolyline As New LwPolyline
+      Dim dxfPolyline As New Entities.LwPolyline
 
       For Each p As Class_DxfToCad.EgsaPoint In kPolygon.points_egsa
 
@@ -570,7 +570,7 @@ Partial Public Class Class_DxfToCad
     Try
 
       Dim blockSuffix As String = ""
-      Class_Utilities.CreateUniqueName(blockSuffix)
+      GET_KAEK(blockSuffix)
       ' All polygons and labels go into this one block, named with a generated suffix so that
       ' repeated exports get distinct block names.
       Dim dxfBlock As New netDxf.Blocks.Block("" & blockSuffix)
@@ -616,7 +616,7 @@ Partial Public Class Class_DxfToCad
             dxfBlock.Entities.Add(txtKaek)
           End If
 
-          Dim dxfPolyline As New LwPolyline
+          Dim dxfPolyline As New Entities.LwPolyline
 
           For Each p As Class_DxfToCad.EgsaPoint In kPolygon.points_egsa
 
@@ -681,7 +681,7 @@ Partial Public Class Class_DxfToCad
             doc.AddEntity(txtKaek)
           End If
 
-          Dim dxfPolyline As New LwPolyline
+          Dim dxfPolyline As New Entities.LwPolyline
 
           For Each p As Class_DxfToCad.EgsaPoint In kPolygon.points_egsa
 

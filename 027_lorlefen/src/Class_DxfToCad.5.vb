@@ -275,7 +275,7 @@ Partial Public Class Class_DxfToCad
                         End If
 
 
-                        Dim dxf_polyline As New LwPolyline
+                        Dim dxf_polyline As New Entities.LwPolyline
                         For Each point_i In polygon_i.points_egsa
 
                             Dim lwp_vertex As New LwPolylineVertex
@@ -350,7 +350,7 @@ Partial Public Class Class_DxfToCad
                     End If
 
 
-                    Dim dxf_polyline As New LwPolyline
+                    Dim dxf_polyline As New Entities.LwPolyline
                     For Each point_i In polygon_i.points_egsa
 
                         Dim lwp_vertex As New LwPolylineVertex
@@ -451,7 +451,7 @@ Partial Public Class Class_DxfToCad
 
             End If
 
-            Dim dxf_polyline As New LwPolyline
+            Dim dxf_polyline As New Entities.LwPolyline
             For Each point_i In polygon_i.points_egsa
 
                 Dim lwp_vertex As New LwPolylineVertex

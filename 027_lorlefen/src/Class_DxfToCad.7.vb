@@ -250,7 +250,7 @@ Partial Public Class Class_DxfToCad
 
             If drawPenPolyline = True Then ' kterizomeno polygono
 
-                Dim lwpolyline As New LwPolyline
+                Dim lwpolyline As New Entities.LwPolyline
 
                 Dim pointPolline As Vector2
 

@@ -374,7 +374,7 @@ Partial Public Class Class_DxfToCad
                 ' become 5 items, so i runs 0..3 and gives 4 sides, including the closing one.
                 For i = 0 To listOfPoints.Count - 2
 
-                    Dim distance As Double = EuclidianDistance(listOfPoints.Item(i).x, listOfPoints.Item(i).y, listOfPoints.Item(i + 1).x, listOfPoints.Item(i + 1).y)
+                    Dim distance As Double = GeometryMath.Distance(listOfPoints.Item(i).x, listOfPoints.Item(i).y, listOfPoints.Item(i + 1).x, listOfPoints.Item(i + 1).y)
                     ' Rounded to centimetres before formatting. N2 then adds the current culture's
                     ' group and decimal separators; for example, 1234.5 shows as "1,234.50" under
                     ' en-US.
@@ -386,13 +386,13 @@ Partial Public Class Class_DxfToCad
                     diastTextPos.Z = 0.0#
 
                     Dim angle As Double
-                    Dim lineStart As PointXY = New PointXY
-                    Dim lineEnd As PointXY = New PointXY
+                    Dim lineStart As DrawingCache.Data.Vertex = New DrawingCache.Data.Vertex
+                    Dim lineEnd As DrawingCache.Data.Vertex = New DrawingCache.Data.Vertex
                     lineStart.X = listOfPoints(i).x
                     lineStart.Y = listOfPoints(i).y
                     lineEnd.X = listOfPoints(i + 1).x
                     lineEnd.Y = listOfPoints(i + 1).y
-                    angle = LineAngle(lineStart, lineEnd)
+                    angle = Class_Mikotomi.mathMikotomi.goniaDieuthinis(lineStart.X, lineStart.Y, lineEnd.X, lineEnd.Y)
 
                     Dim diastText As String
                     Select Case typosDiastasis

@@ -51,7 +51,7 @@ Partial Public Class Class_DxfToCad
 
             For i = 0 To listOfPoints.Count - 2 Step 2
                 Dim olistOfPointsLinearLenght As Double
-                olistOfPointsLinearLenght = PointsClass.getDistance(listOfPoints(i).x, listOfPoints(i).y, listOfPoints(i + 1).x, listOfPoints(i + 1).y)
+                olistOfPointsLinearLenght = GeometryMath.Distance(listOfPoints(i).x, listOfPoints(i).y, listOfPoints(i + 1).x, listOfPoints(i + 1).y)
 
                 'Round to decimals
                 olistOfPointsLinearLenght = Math.Round(olistOfPointsLinearLenght, 2)
@@ -67,7 +67,7 @@ Partial Public Class Class_DxfToCad
                 End If
             Next
 
-            Dim pointsNumberBig3 As Integer = maxArithmosSimeiwnApolysis(listOfPoints)
+            Dim pointsNumberBig3 As Integer = maxArithmosXaraktirwnAA(listOfPoints)
 
             ' The number column is at least 3 character cells wide, the length of the "Α/Α"
             ' header.
@@ -351,7 +351,7 @@ Partial Public Class Class_DxfToCad
                         Dim sDistToNext As String = ""
                         ' Unlike the sizing loop, the length is rounded here only when it is
                         ' formatted.
-                        Dim olistOfPointsLinearLenght = PointsClass.getDistance(listOfPoints(i).x, listOfPoints(i).y, listOfPoints(i + 1).x, listOfPoints(i + 1).y)
+                        Dim olistOfPointsLinearLenght = GeometryMath.Distance(listOfPoints(i).x, listOfPoints(i).y, listOfPoints(i + 1).x, listOfPoints(i + 1).y)
 
                         ' GlobalVar_basikoAp selects the label: 1 is the length alone, 2 is "a - b
                         ' length", 3 is the same in parentheses. Any other value leaves the text

@@ -19,7 +19,7 @@ Partial Public Class Class_DxfToCad
         Dim ximin(2), ximax(2) As Double
 
         ' One layer object is shared by every face.
-        newLayer = New Tables.Layer(AppData.Store.GetText(45468))
+        newLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45468))
         newLayer.Color = AciColor.Red
 
         Try
@@ -108,7 +108,7 @@ Partial Public Class Class_DxfToCad
             If TopoPropPoints.Count > 0 Then
                 Dim lwp As New Entities.LwPolyline
                 Dim newLayer As Tables.Layer
-                newLayer = New Tables.Layer(AppData.Store.GetText(45496))
+                newLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45496))
                 newLayer.Color = AciColor.FromCadIndex(30)
 
                 For i As Integer = 0 To TopoPropPoints.Count - 1 Step 2
@@ -131,7 +131,7 @@ Partial Public Class Class_DxfToCad
             If BoundImplPoints.Count > 0 Then
                 Dim lwp As New Entities.LwPolyline
                 Dim newLayer As Tables.Layer
-                newLayer = New Tables.Layer(AppData.Store.GetText(45518))
+                newLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45518))
                 newLayer.Color = AciColor.FromCadIndex(42)
 
                 For i As Integer = 0 To BoundImplPoints.Count - 1 Step 2
@@ -150,7 +150,7 @@ Partial Public Class Class_DxfToCad
             If BoundUnIplementpoints.Count > 0 Then
                 Dim lwp As New Entities.LwPolyline
                 Dim newLayer As Tables.Layer
-                newLayer = New Tables.Layer(AppData.Store.GetText(45542))
+                newLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45542))
                 newLayer.Color = AciColor.FromCadIndex(61)
 
                 For i As Integer = 0 To BoundUnIplementpoints.Count - 1 Step 2
@@ -169,22 +169,22 @@ Partial Public Class Class_DxfToCad
             ' These layers get no entities here; they are added so the saved file already contains
             ' them. mainPolyLayer and extraPolyLayer share colour 80.
             Dim mainPolyLayer As Tables.Layer
-            mainPolyLayer = New Tables.Layer(AppData.Store.GetText(45570))
+            mainPolyLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45570))
             mainPolyLayer.Color = AciColor.FromCadIndex(80)
             dxfDoc.Layers.Add(mainPolyLayer)
             Dim SecondaryPolyLayer As Tables.Layer
-            SecondaryPolyLayer = New Tables.Layer(AppData.Store.GetText(45594))
+            SecondaryPolyLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45594))
             SecondaryPolyLayer.Color = AciColor.FromCadIndex(163)
 
             dxfDoc.Layers.Add(SecondaryPolyLayer)
 
             Dim extraPolyLayer As Tables.Layer
-            extraPolyLayer = New Tables.Layer(AppData.Store.GetText(45604))
+            extraPolyLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45604))
             extraPolyLayer.Color = AciColor.FromCadIndex(80)
             dxfDoc.Layers.Add(extraPolyLayer)
 
             Dim triLayer As Tables.Layer
-            triLayer = New Tables.Layer(AppData.Store.GetText(45612))
+            triLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45612))
             triLayer.Color = AciColor.FromCadIndex(2)
             dxfDoc.Layers.Add(triLayer)
 
@@ -211,7 +211,7 @@ Partial Public Class Class_DxfToCad
                 Dim li As Entities.Text
                 li = New Entities.Text
 
-                Dim txtLayer As New Tables.Layer(AppData.Store.GetText(45624))
+                Dim txtLayer As New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45624))
 
 
                 li.Value = strText(s)
@@ -252,7 +252,7 @@ Partial Public Class Class_DxfToCad
             Dim li As Entities.Text
             li = New Entities.Text
 
-            Dim txtLayer As New Tables.Layer(AppData.Store.GetText(45664))
+            Dim txtLayer As New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45664))
 
 
             li.Value = strText
@@ -319,8 +319,8 @@ Partial Public Class Class_DxfToCad
             dxfDoc = New DxfDocument
             Dim newLayer As netDxf.Tables.Layer
             Dim newLayer2 As netDxf.Tables.Layer
-            newLayer = New Tables.Layer(AppData.Store.GetText(45704))
-            newLayer2 = New Tables.Layer(AppData.Store.GetText(45738))
+            newLayer = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45704))
+            newLayer2 = New Tables.Layer(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45738))
 
             If anagrafiMikousPleuron = True Then
                 ' Fewer than two vertices give no side labels.
@@ -328,7 +328,7 @@ Partial Public Class Class_DxfToCad
 
                     Dim strDisStr As String = ""
                     Dim textPos(2) As Double
-                    Dim dist = Math.Round(GeoCalc.Distances.Distance2D(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia)
+                    Dim dist = Math.Round(GeometryMath.Distance(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia)
 
                     ' Sides that round to zero at dekadikaPsifia get no label.
                     If dist <> 0 Then
@@ -337,7 +337,7 @@ Partial Public Class Class_DxfToCad
                         textPos(1) = (KorifesPolyline.Item(j).y + KorifesPolyline.Item(j + 1).y) / 2
                         textPos(2) = 0  'an einai shmeia polilinis den prepei na exoun Z theseis diaforetiki apo ayto glitonei poly logiko
 
-                        Dim alpha = GeoCalc.Angles.Azimuth(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y)
+                        Dim alpha = Class_Mikotomi.mathMikotomi.goniaDieuthinis(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y)
                         Dim a1 As Double
                         ' This is π/2 minus the azimuth. For an azimuth measured clockwise from
                         ' north, that is the counter-clockwise angle from the X axis used for text
@@ -375,13 +375,13 @@ Partial Public Class Class_DxfToCad
                         ' Math.Round throws for digits below 0 or above 15, which ends in the
                         ' catch and returns False.
                         If dekadikaPsifia = 0 Then
-                            strDisStr = dist.ToString(AppData.Store.GetText(45776))
+                            strDisStr = dist.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45776))
                         ElseIf dekadikaPsifia = 1 Then
-                            strDisStr = dist.ToString(AppData.Store.GetText(45782))
+                            strDisStr = dist.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45782))
                         ElseIf dekadikaPsifia = 2 Then
-                            strDisStr = dist.ToString(AppData.Store.GetText(45792))
+                            strDisStr = dist.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45792))
                         ElseIf dekadikaPsifia = 3 Then
-                            strDisStr = dist.ToString(AppData.Store.GetText(45804))
+                            strDisStr = dist.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45804))
 
                         End If
                         Dim txt0 As New netDxf.Entities.Text
@@ -412,18 +412,18 @@ Partial Public Class Class_DxfToCad
 
                     ' The running total adds the rounded side lengths, so each node label equals
                     ' the sum of the side labels rather than the unrounded length.
-                    dis2 = dis2 + Math.Round(GeoCalc.Distances.Distance2D(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia)
+                    dis2 = dis2 + Math.Round(GeometryMath.Distance(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia)
 
-                    If Math.Round(GeoCalc.Distances.Distance2D(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia) <> 0 Then
+                    If Math.Round(GeometryMath.Distance(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y), dekadikaPsifia) <> 0 Then
                         Dim strDisStr As String = ""
                         If dekadikaPsifia = 0 Then
-                            strDisStr = dis2.ToString(AppData.Store.GetText(45818))
+                            strDisStr = dis2.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45818))
                         ElseIf dekadikaPsifia = 1 Then
-                            strDisStr = dis2.ToString(AppData.Store.GetText(45824))
+                            strDisStr = dis2.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45824))
                         ElseIf dekadikaPsifia = 2 Then
-                            strDisStr = dis2.ToString(AppData.Store.GetText(45834))
+                            strDisStr = dis2.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45834))
                         ElseIf dekadikaPsifia = 3 Then
-                            strDisStr = dis2.ToString(AppData.Store.GetText(45846))
+                            strDisStr = dis2.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45846))
 
                         End If
 
@@ -433,7 +433,7 @@ Partial Public Class Class_DxfToCad
 
                         ' Subtracting a full turn does not change the direction, so the text is
                         ' rotated by the azimuth negated.
-                        Dim alpha = (-1 * (Math.PI * 2)) - GeoCalc.Angles.Azimuth(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y)
+                        Dim alpha = (-1 * (Math.PI * 2)) - Class_Mikotomi.mathMikotomi.goniaDieuthinis(KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y, KorifesPolyline.Item(j + 1).x, KorifesPolyline.Item(j + 1).y)
                         textPos(0) = KorifesPolyline.Item(j + 1).x
                         textPos(1) = KorifesPolyline.Item(j + 1).y
                         textPos(2) = 0
@@ -478,7 +478,7 @@ Partial Public Class Class_DxfToCad
                 ' Starting at j = 0 measures vertex 0 against itself, so the first pass adds zero.
                 For j As Integer = 0 To KorifesPolyline.Count - 1
 
-                    dist = GeoCalc.Distances.Distance2D(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
+                    dist = GeometryMath.Distance(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
                     distSum = distSum + dist
 
                     If distSum < distouPbsndwsis Then
@@ -497,14 +497,15 @@ Partial Public Class Class_DxfToCad
                         Dim shmeioT(2) As Double
 
                         Dim a As Double
-                        a = GeoCalc.Angles.Azimuth(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
-                        shmeioT = GeoCalc.Angles.PolarPoint(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, distLast, a)
+                        a = Class_Mikotomi.mathMikotomi.goniaDieuthinis(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
+                        Dim polar = Class_Mikotomi.mathMikotomi.CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis2(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, distLast, a)
+                        shmeioT = New Double() {polar.x, polar.y, 0}
                         'kanoume to shmeio nea arxh
                         shmeioxekiniseosXkarta0.x = shmeioT(0)
                         shmeioxekiniseosXkarta0.y = shmeioT(1)
                         'e3iskosh a me afto pou ta dwsa
                         Dim f As Double
-                        f = GeoCalc.Angles.Azimuth(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
+                        f = Class_Mikotomi.mathMikotomi.goniaDieuthinis(shmeioxekiniseosXkarta0.x, shmeioxekiniseosXkarta0.y, KorifesPolyline.Item(j).x, KorifesPolyline.Item(j).y)
 
                         Dim a2 = -f + Math.PI / 2
                         If a2 > Math.PI * 2 Then
@@ -594,7 +595,7 @@ Partial Public Class Class_DxfToCad
             dxfDoc = netDxf.DxfDocument.Load(dxfFilePath)
             For Each pline In dxfDoc.LwPolylines
                 ' Only polylines on one of the two named layers are kept.
-                If Not pline.Layer.Name = AppData.Store.GetText(45860) AndAlso Not pline.Layer.Name = AppData.Store.GetText(45882) Then
+                If Not pline.Layer.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45860) AndAlso Not pline.Layer.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(45882) Then
                     Continue For
                 End If
                 Dim lwp As New LWPolyline
@@ -641,7 +642,7 @@ Partial Public Class Class_DxfToCad
     Public Shared Sub addTextToDxfDoc(ByRef dxfDoc As DxfDocument, textPosision As Double(), textString As String, textHeight As Double, textLayer As Tables.Layer, rotation As Double, hasAligin As Boolean, Optional textAlign As TextAlignment = TextAlignment.Aligned)
 
         ' This overload writes nothing when ShowTool(156) is False.
-        If AppData.Store.ShowTool(156) = False Then
+        If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(156) = False Then
             Return
         End If
 
@@ -676,7 +677,7 @@ Partial Public Class Class_DxfToCad
     Public Shared Sub addTextToDxfDoc(ByRef dxfDoc As DxfDocument, textPosisionX As Double, textPosisionY As Double, textString As String, textHeight As Double, textLayer As Tables.Layer, rotation As Double, hasAligin As Boolean, Optional textAlign As TextAlignment = TextAlignment.Aligned)
 
         ' This overload writes nothing when ShowTool(160) is True.
-        If AppData.Store.ShowTool(160) Then
+        If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(160) Then
             Return
         End If
 

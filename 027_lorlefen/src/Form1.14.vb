@@ -36,7 +36,7 @@ Partial Public Class Form1
     Private Sub ΧωματισμοίΕπιφανειώνTINSurfacetoSurfaceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΧωματισμοίΕπιφανειώνTINSurfacetoSurfaceToolStripMenuItem.Click
 
 
-        If Class_installation_files_loading.check_form_name_Debug(776) Then
+        If Class_installation_files_loading.eWVHxdvdya(776) Then
             Return
         End If
 
@@ -44,7 +44,7 @@ Partial Public Class Form1
         ' Only one instance of this tool is kept; if one is already open it is restored and
         ' brought forward instead of opening another.
         For Each f As Form In System.Windows.Forms.Application.OpenForms
-            If f.Name = Class_dhmiourgiaTINFromDrive.findnamebycode(160228) Then
+            If f.Name = Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(160228) Then
                 f.Activate()
 
                 ' Άμεσα μπροστά και σε επίπεδο παραθύρου
@@ -69,14 +69,14 @@ Partial Public Class Form1
 
     End Sub
     Private Sub ΔημιουργείαZIPΑρχείουΓιαΚΗΔToolStripMenuItem_Click(a As Object, b As EventArgs) Handles ΔημιουργείαZIPΑρχείουΓιαΚΗΔToolStripMenuItem.Click
-        Dim userappdata As String = Path.Combine(My.Application.Info.DirectoryPath, Class_dhmiourgiaTINFromDrive.findnamebycode(160268), Class_dhmiourgiaTINFromDrive.findnamebycode(160290))
+        Dim userappdata As String = Path.Combine(My.Application.Info.DirectoryPath, Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(160268), Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(160290))
 
         If File.Exists(userappdata) Then
             ' The file is opened through the shell with its associated program. When it is
             ' missing, the message shows the full path that was checked.
             System.Diagnostics.Process.Start(userappdata)
         Else
-            MessageBox.Show(Class_dhmiourgiaTINFromDrive.findnamebycode(160320) & userappdata)
+            MessageBox.Show(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(160320) & userappdata)
         End If
 
 
@@ -94,19 +94,19 @@ Partial Public Class Form1
     ''' separators; then the version list, saved settings, machine-code check and licence, and
     ''' finally the server tasks.
     ''' </summary>
-    Private Async Sub Form1_Load(sender As Object, e As EventArgs)
+    Private Async Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
 
-        If Class_installation_files_loading.check_form_name_Debug(2540) Then
+        If Class_installation_files_loading.eWVHxdvdya(2540) Then
             Return
         End If
 
         If My.Settings.time_wait_order_execute_value_2 = 1537 Then AddOnToolStripMenuItem.Visible = True
-        Me.Text = Class_dhmiourgiaTINFromDrive.findnamebycode(330662) & Module_global.programVersion
+        Me.Text = Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330662) & Module_global.programVersion
 
         ' The current culture can be read-only, so a clone is changed instead.
         Dim culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        culture.NumberFormat.NumberGroupSeparator = Class_dhmiourgiaTINFromDrive.findnamebycode(330676)
-        culture.NumberFormat.NumberDecimalSeparator = Class_dhmiourgiaTINFromDrive.findnamebycode(330682)
+        culture.NumberFormat.NumberGroupSeparator = Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330676)
+        culture.NumberFormat.NumberDecimalSeparator = Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330682)
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
         CultureInfo.CurrentCulture = culture
@@ -117,72 +117,72 @@ Partial Public Class Form1
         CultureInfo.DefaultThreadCurrentUICulture = culture
         System.Windows.Forms.Application.CurrentCulture = culture
 
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330688))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330734))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330780))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330826))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330862))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330898))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330934))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(330970))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331006))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331042))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331078))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331114))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331150))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330688))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330734))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330780))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330826))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330862))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330898))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330934))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(330970))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331006))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331042))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331078))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331114))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331150))
         ' Empty entries separate groups in the list, so code reading the selection can get an
         ' empty string.
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331186))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331220))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331254))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331288))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331334))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331368))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331402))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331436))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331478))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331186))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331220))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331254))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331288))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331334))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331368))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331402))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331436))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331478))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331520))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331568))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331616))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331664))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331712))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331756))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331520))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331568))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331616))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331664))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331712))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331756))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331800))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331800))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331838))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331878))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331838))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331878))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331918))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(331974))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332030))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332086))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332142))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332198))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332254))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332310))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332366))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331918))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(331974))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332030))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332086))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332142))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332198))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332254))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332310))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332366))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332422))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332486))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332550))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332612))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332674))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332736))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332796))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332858))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332422))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332486))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332550))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332612))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332674))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332736))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332796))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332858))
         ComboBox1.Items.Add("")
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332920))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(332978))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333036))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333094))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333152))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333210))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333268))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333300))
-        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.findnamebycode(333332))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332920))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(332978))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333036))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333094))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333152))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333210))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333268))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333300))
+        ComboBox1.Items.Add(Class_dhmiourgiaTINFromDrive.ekyHrWWdEQ(333332))
         ComboBox1.Items.Add("")
 
         Module_global.timeWaitOrderExecute = My.Settings.time_wait_order_execute_value
@@ -241,6 +241,7 @@ Partial Public Class Form1
         ' A valid serial unlocks the toolbar straight away. Otherwise the splash is shown modally
         ' first, and the buttons unlock only while usedDays is below trialDays; for example, 29 of
         ' 30 enables them but 30 of 30 does not.
+        LicenceState.Registered = Module_global.isValidSerial(My.Settings.Scode)
         If Module_global.isValidSerial(My.Settings.Scode) Then
             ToolStripButton1.Enabled = True
             ToolStripDropDownButton1.Enabled = True

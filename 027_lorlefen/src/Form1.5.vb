@@ -92,7 +92,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs)
+    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Label1.Focus()
         exitFlag = False
         ' The AddOn menu appears only when this setting holds exactly this value.
@@ -136,7 +136,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Form1_Activated(sender As Object, e As EventArgs)
+    Private Sub Form1_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         Me.BringToFront()
         Me.Focus()
     End Sub

@@ -221,7 +221,7 @@ Partial Public Class Form1
     ''' Each cleanup step has its own Try, so a failure in one folder does not skip the rest. All
     ''' errors are ignored during closing.
     ''' </summary>
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Protector.IsActive(668) Then  'activation of this function
 
             Try

@@ -123,7 +123,7 @@ Partial Public Class Form_GoogleMap_2
                 ' same three calls.
                 Me.Hide()
                 Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180988) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQg10K07v7, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181034))
-                Dim woWgsCalculator As New Class1
+                Dim woWgsCalculator As New gs2wg.Class1
                 Try
                     ' The first point is read back from secondPointArgs(0) after the second call,
                     ' so whatever that call leaves in the array element is what gets stored.

@@ -69,8 +69,8 @@ Partial Public Class Form_GoogleMap_2
 
             ' Kept in lat_pointmarker and lng_pointmarker so that unticking the hide checkbox can
             ' redraw the marker later.
-            lat_pointmarker = eaYZs5ADt6.latwgs(x, y)
-            lng_pointmarker = eaYZs5ADt6.lonwgs(x, y)
+            lat_pointmarker = _gs2wg.latwgs(x, y)
+            lng_pointmarker = _gs2wg.lonwgs(x, y)
 
             If Not CheckBox_Hide_Point_Marker.Checked Then
                 esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)

@@ -36,12 +36,12 @@ Partial Public Class Form_GoogleMap_2
             Dim dx1 As XYZ '左下角经纬度转屏幕坐标
             Dim dy1 As XYZ '右上角经纬度转屏幕坐标
             Dim dx2 As XYZ '左上角经纬度转屏幕坐标
-            dx1.X = coordConverter.xegsa(bottomLeft.X, bottomLeft.Y)
-            dx1.Y = coordConverter.yegsa(bottomLeft.X, bottomLeft.Y)
-            dy1.X = coordConverter.xegsa(topRight.X, topRight.Y)
-            dy1.Y = coordConverter.yegsa(topRight.X, topRight.Y)
-            dx2.X = coordConverter.xegsa(topLeft.X, topLeft.Y)
-            dx2.Y = coordConverter.yegsa(topLeft.X, topLeft.Y)
+            dx1.X = _wg2gs.xegsa(bottomLeft.X, bottomLeft.Y)
+            dx1.Y = _wg2gs.yegsa(bottomLeft.X, bottomLeft.Y)
+            dy1.X = _wg2gs.xegsa(topRight.X, topRight.Y)
+            dy1.Y = _wg2gs.yegsa(topRight.X, topRight.Y)
+            dx2.X = _wg2gs.xegsa(topLeft.X, topLeft.Y)
+            dx2.Y = _wg2gs.yegsa(topLeft.X, topLeft.Y)
 
             Dim btn As Boolean
             btn = doCad.isSave
@@ -156,12 +156,12 @@ Partial Public Class Form_GoogleMap_2
             Dim dx1 As XYZ '左下角经纬度转屏幕坐标
             Dim dy1 As XYZ '右上角经纬度转屏幕坐标
             Dim dx2 As XYZ '左上角经纬度转屏幕坐标
-            dx1.X = coordConverter.xegsa(bottomLeft.X, bottomLeft.Y)
-            dx1.Y = coordConverter.yegsa(bottomLeft.X, bottomLeft.Y)
-            dy1.X = coordConverter.xegsa(topRight.X, topRight.Y)
-            dy1.Y = coordConverter.yegsa(topRight.X, topRight.Y)
-            dx2.X = coordConverter.xegsa(topLeft.X, topLeft.Y)
-            dx2.Y = coordConverter.yegsa(topLeft.X, topLeft.Y)
+            dx1.X = _wg2gs.xegsa(bottomLeft.X, bottomLeft.Y)
+            dx1.Y = _wg2gs.yegsa(bottomLeft.X, bottomLeft.Y)
+            dy1.X = _wg2gs.xegsa(topRight.X, topRight.Y)
+            dy1.Y = _wg2gs.yegsa(topRight.X, topRight.Y)
+            dx2.X = _wg2gs.xegsa(topLeft.X, topLeft.Y)
+            dx2.Y = _wg2gs.yegsa(topLeft.X, topLeft.Y)
 
             ' These use the same spans as the import: horizontal along the top edge, vertical
             ' along the left edge.

@@ -19,8 +19,8 @@ Partial Public Class Form_GoogleMap_2
                 ' With no tiles, nothing is shown or started and the toolbar stays enabled.
                 If mapTilesAddress.Count = 0 Then Return
 
-                Dim topleft_1_lat As Double = center_BR.latwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
-                Dim topleft_1_lon As Double = center_BR.lonwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
+                Dim topleft_1_lat As Double = _gs2wg.latwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
+                Dim topleft_1_lon As Double = _gs2wg.lonwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
                 ' The browser moves to the first tile now; each tick imports the view shown, then
                 ' moves on to the next tile.
                 mapFunctions.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
@@ -88,8 +88,8 @@ Partial Public Class Form_GoogleMap_2
 
             End If
 
-            Dim topleft_1_lat As Double = center_BR.latwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
-            Dim topleft_1_lon As Double = center_BR.lonwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
+            Dim topleft_1_lat As Double = _gs2wg.latwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
+            Dim topleft_1_lon As Double = _gs2wg.lonwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
             Label_countMapTiles.Text = "Import map tiles ..." & " Tile " & count_tile_to_draw + 1 & " of Total " & Me.TotalImageCount
             mapFunctions.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
         Catch ex As Exception

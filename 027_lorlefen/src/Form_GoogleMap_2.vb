@@ -73,8 +73,8 @@ Partial Public Class Form_GoogleMap_2
     Public MapBrowser As CefSharp.WinForms.ChromiumWebBrowser
     Private _webCommands As Class_WebControlCommands_
     Private _isMapLoaded As Boolean
-    Private _gs2wg As gs2wg.Class1
-    Private _wg2gs As wg2gs.Classwg2gs
+    Private _gs2wg As New gs2wg.Class1
+    Private _wg2gs As New wg2gs.Classwg2gs
     Public XimageCount As Integer
     Public YimageCount As Integer
     Public TotalImageCount As Integer

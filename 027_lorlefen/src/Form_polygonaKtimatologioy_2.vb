@@ -13,10 +13,10 @@ Public Class Form_polygonaKtimatologioy_2
         Private Shared _ctFactory As ProjNet.CoordinateSystems.CoordinateSystemFactory
         Private Shared _transFactory As ProjNet.CoordinateSystems.Transformations.CoordinateTransformationFactory
 
-        Private Shared _egsa87 As GeoAPI.CoordinateSystems.IGeographicCoordinateSystem
-        Private Shared _etrs89 As GeoAPI.CoordinateSystems.IProjectedCoordinateSystem
-        Private Shared _ctEgsaToEtrs As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation
-        Private Shared _ctEtrsToEgsa As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation
+        Private Shared _egsa87 As ProjNet.CoordinateSystems.GeographicCoordinateSystem
+        Private Shared _etrs89 As ProjNet.CoordinateSystems.ProjectedCoordinateSystem
+        Private Shared _ctEgsaToEtrs As ProjNet.CoordinateSystems.Transformations.ICoordinateTransformation
+        Private Shared _ctEtrsToEgsa As ProjNet.CoordinateSystems.Transformations.ICoordinateTransformation
 
         Private Shared _initialized As Boolean = False
 
@@ -35,8 +35,8 @@ Public Class Form_polygonaKtimatologioy_2
             Dim etrsWkt As String = EncodedStrings.GetString(334240)
 
             ' Δημιουργία CoordinateSystem αντικειμένων από WKT
-            _egsa87 = DirectCast(_ctFactory.CreateFromWkt(egsaWkt), GeoAPI.CoordinateSystems.IGeographicCoordinateSystem)
-            _etrs89 = DirectCast(_ctFactory.CreateFromWkt(etrsWkt), GeoAPI.CoordinateSystems.IProjectedCoordinateSystem)
+            _egsa87 = DirectCast(_ctFactory.CreateFromWkt(egsaWkt), ProjNet.CoordinateSystems.GeographicCoordinateSystem)
+            _etrs89 = DirectCast(_ctFactory.CreateFromWkt(etrsWkt), ProjNet.CoordinateSystems.ProjectedCoordinateSystem)
 
             ' Δημιουργία CoordinateTransformation και προς τις δύο κατευθύνσεις
             _ctEgsaToEtrs = _transFactory.CreateFromCoordinateSystems(_etrs89, _egsa87)

@@ -22,7 +22,7 @@ Namespace Global.MapImages
         Public ShowCopyright As Boolean = True
 
         Function BuildStaticMapUrl(ByVal mapSize As Size, ByVal mapCenter As Point3D, ByVal unitsPerPixel As Double) As String
-            Dim converter As New WgsConverter
+            Dim converter As New gs2wg.Class1
             Dim lowerLeft As Point3D
             Dim upperRight As Point3D
             ' Each corner sits half the image size from the centre, scaled by ground units per

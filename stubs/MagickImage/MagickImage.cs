@@ -1,0 +1,15 @@
+// Replacement for Magick.NET's MagickImage (the served package aborts Mono once System.Drawing is loaded). Only the
+// member the program calls: the constructor reads the image through System.Drawing and fails as the original
+// does when the file is not a readable image.
+using System.Drawing;
+
+namespace ImageMagick
+{
+    public class MagickImage
+    {
+        public MagickImage(string fileName)
+        {
+            using (Image.FromFile(fileName)) { }
+        }
+    }
+}

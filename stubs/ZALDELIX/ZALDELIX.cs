@@ -1,0 +1,54 @@
+// Type library stand-in for the ZWCAD automation interfaces (namespace ZALDELIX, plus the two ZwCad names that
+// 023 spells), with the stand-in application for the ProgId "ZWCAD.Application". Only the names the connectors
+// use; the enums the first commit holds come from 029_ZALDELIX/src/ZcEnums.cs. The work is done in
+// stubs/AcadStyle over CadCore's one drawing.
+using System;
+using System.Runtime.InteropServices;
+using CadStandIn.AcadStyle;
+
+namespace ZALDELIX
+{
+    [ProgId("ZWCAD.Application")]
+    public class ZcadApplication : App
+    {
+        protected override Type Kind(string kind) => kind == "AcCmColor" ? typeof(ZwCad.ZcadZcCmColor) : base.Kind(kind);
+    }
+
+    public class ZcadDocument : Doc { }
+    public class ZcadLayers : Layers { }
+    public class ZcadLayer : Layer { }
+    public class ZcadBlock : Block { }
+    public class ZcadAttribute : AttDefObj { }
+    public class ZcadSelectionSet : SelSet { }
+    public class ZcadUtility : Util, IZcadUtility { }
+
+    public interface IZcadUtility
+    {
+        object GetPoint(object Point = null, object Prompt = null);
+        object GetCorner(object Point, object Prompt = null);
+        double GetAngle(object Point = null, object Prompt = null);
+        void GetEntity(out object Object, out object PickedPoint, object Prompt = null);
+        void Prompt(string Message);
+    }
+
+    public class ZcadEntity : Ent { }
+    public class ZcadLine : ZcadEntity { }
+    public class ZcadLWPolyline : ZcadEntity { }
+    public class Zcad3DPolyline : ZcadEntity { }
+    public class Zcad3DFace : ZcadEntity { }
+    public class ZcadPoint : ZcadEntity { }
+    public class ZcadCircle : ZcadEntity { }
+    public class ZcadText : ZcadEntity { }
+    public class ZcadMText : ZcadEntity { }
+    public class ZcadBlockReference : ZcadEntity { }
+    public class ZcadRasterImage : ZcadEntity { }
+    public class ZcadAttributeReference : AttRef { }
+
+    public enum ZCAD_LWEIGHT { zcLnWtByLayer = -1, zcLnWt030 = 30 }
+}
+
+namespace ZwCad
+{
+    public class ZcadZcCmColor : CmColor { }
+    public enum ZcRegenType { zcActiveViewport = 0, zcAllViewports = 1 }
+}
