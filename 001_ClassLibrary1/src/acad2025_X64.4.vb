@@ -11,7 +11,7 @@ Partial Public Class acad2025_x64
     Partial Public Class Class_CadCommands
 
         Public Sub createLorlefenReferencePointAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
-            If myCoreFunctions.VerifyAccess(56) Then Exit Sub
+            If myCoreFunctions.eWVHxdvdya(56) Then Exit Sub
 
             Dim Counter1 As Integer
             Dim Counter As Integer
@@ -417,7 +417,7 @@ Partial Public Class acad2025_x64
         ''' method.
         ''' </summary>
         Public Sub createLorlefenPointBlockAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
-            If myCoreFunctions.VerifyAccess(60) Then Exit Sub
+            If myCoreFunctions.eWVHxdvdya(60) Then Exit Sub
 
             Dim Counter As Integer
 
@@ -599,7 +599,7 @@ Partial Public Class acad2025_x64
         ''' item is a three-element Double array holding X, Y and Z.
         ''' </summary>
         Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList, Optional ByVal time_wait_order_execute As Integer = 100)
-            If (myCoreFunctions.VerifyAccess(64)) Then
+            If (myCoreFunctions.eWVHxdvdya(64)) Then
                 Dim selSet As AutoCAD.AcadSelectionSet
                 Dim FilterType(0) As Short
                 Dim FilterData(0) As Object

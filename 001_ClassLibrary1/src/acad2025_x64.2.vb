@@ -9,7 +9,11 @@ Partial Public Class acad2025_x64
         ''' Every method goes through CadApp and its ActiveDocument, so it must reference a running
         ''' session before any call.
         ''' </summary>
-        Private CadApp As AutoCAD.AcadApplication
+        Private ReadOnly Property CadApp As AutoCAD.AcadApplication
+            Get
+                Return myAcadApp
+            End Get
+        End Property
 
 #Region "Layers"
         Public Sub AddElevationStringToContourLine2(LayerNameToAddElevationString As String, TextHeight As Double)

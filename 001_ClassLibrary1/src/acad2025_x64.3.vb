@@ -12,7 +12,11 @@ Partial Public Class acad2025_x64
 
     Partial Public Class Class_CadCommands
 
-        Private acadApp As AutoCAD.AcadApplication
+        Private ReadOnly Property acadApp As AutoCAD.AcadApplication
+            Get
+                Return myAcadApp
+            End Get
+        End Property
 
 
         ''' <summary>
@@ -250,7 +254,7 @@ Partial Public Class acad2025_x64
                         ' Each pass checks the segment ending at vertex iCount/2. Three vertices
                         ' give UBound 5, so iCount is 2 and 4, testing two segments.
                         For iCount = 2 To UBound(coords) Step 2
-                            d = Spogi(coords(iCount - 2), coords(iCount - 1), coords(iCount), coords(iCount + 1), pickPoint(0), pickPoint(1))
+                            d = Pythagorio(coords(iCount - 2), coords(iCount - 1), coords(iCount), coords(iCount + 1), pickPoint(0), pickPoint(1))
                             If d < asfalis Then
                                 asfalis = d
                                 tmp_XI = coords(iCount - 2)
@@ -261,7 +265,7 @@ Partial Public Class acad2025_x64
                         Next iCount
 
                         ' The label is rotated to follow the segment nearest the pick point.
-                        FinalAngle = OxAngle(tmp_XI, tmp_YI, tmp_XF, tmp_YF)
+                        FinalAngle = GetAngleBetwen2Points(tmp_XI, tmp_YI, tmp_XF, tmp_YF)
                         Me.AddText(CStr(elevation), pickPoint, TextHeight, "AbbE26", FinalAngle, Nothing, 0)
 
                     End If

@@ -13,7 +13,11 @@ Imports System.Drawing.Imaging
 Partial Public Class acad2025_x64
 
     Partial Public Class Class_CadCommands
-        Private acad As AutoCAD.AcadApplication
+        Private ReadOnly Property acad As AutoCAD.AcadApplication
+            Get
+                Return myAcadApp
+            End Get
+        End Property
 
 #Region "lorlefen point methods"
         ''' <summary>
@@ -21,7 +25,7 @@ Partial Public Class acad2025_x64
         ''' passes existing lists. A failed License check returns with them untouched.
         ''' </summary>
         Public Sub getListOfLorlefenPoints(ByRef ListofTaximetrikon As List(Of String), ByRef listofStaseon As List(Of String), Optional ByVal time_wait_order_execute As Integer = 100)
-            If Not License(8204) Then Exit Sub
+            If Not eWVHxdvdya(8204) Then Exit Sub
 
             Dim No1 As String
             Dim Tomos As String
@@ -88,7 +92,7 @@ Partial Public Class acad2025_x64
             End If
         End Sub
         Public Sub changeLorlefenPointsTextHeight()
-            If Not License(6876) Then Exit Sub
+            If Not eWVHxdvdya(6876) Then Exit Sub
 
             For Each NewSel As AutoCAD.AcadSelectionSet In acad.ActiveDocument.SelectionSets
                 If NewSel.Name = "lorlefenPointsSelection" Then
@@ -339,7 +343,7 @@ Partial Public Class acad2025_x64
 
         End Property
         Public Sub selectAllEntitiesWindow()
-            If Not License(8332) Then Exit Sub
+            If Not eWVHxdvdya(8332) Then Exit Sub
 
             ' A failure to bring the application forward is ignored, and the pick still goes
             ' ahead.

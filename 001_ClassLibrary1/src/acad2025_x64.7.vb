@@ -138,7 +138,7 @@ Partial Public Class acad2025_x64
                                 pointStylename = "" & pointCount.ToString
                                 pointCount = pointCount + 1
                                 AcadPointStyle.styleName = pointStylename
-                                AcadPointStyle.color = GetLayerKmlColor(currentPoint.LayerName, currentPoint.Color)
+                                AcadPointStyle.color = rgbkmlcolor(currentPoint.LayerName, currentPoint.Color)
                                 AcadPointStyle.iconScale = IconSize
                                 AcadPointStyle.iconPath = KmlIconPath
                                 KmlFolder.addPlacemarkStyle(AcadPointStyle)
@@ -163,7 +163,7 @@ Partial Public Class acad2025_x64
                                 Dim lineStyleName As String = "" & pathCount.ToString
                                 pathCount = pathCount + 1
                                 AcadLineStyle.styleName = lineStyleName
-                                AcadLineStyle.color = GetLayerKmlColor(mylines.LayerName, mylines.Color)
+                                AcadLineStyle.color = rgbkmlcolor(mylines.LayerName, mylines.Color)
                                 AcadLineStyle.lineWidth = LineWidth
                                 KmlFolder.addPathStyle(AcadLineStyle)
                                 Dim KmlLine As New Path
@@ -195,7 +195,7 @@ Partial Public Class acad2025_x64
                                 Dim TextStyleName As String = "" & textCount
                                 textCount = textCount + 1
                                 AcadTextStyle.styleName = TextStyleName
-                                AcadTextStyle.color = GetLayerKmlColor(myTexts.LayerName, myTexts.Color)
+                                AcadTextStyle.color = rgbkmlcolor(myTexts.LayerName, myTexts.Color)
                                 ' A zero icon scale and an empty icon path leave only the label
                                 ' visible, so the placemark shows as text.
                                 AcadTextStyle.iconScale = 0
@@ -229,7 +229,7 @@ Partial Public Class acad2025_x64
                                 Dim TextStyleName As String = "" & textCount
                                 textCount = textCount + 1
                                 AcadTextStyle.styleName = TextStyleName
-                                AcadTextStyle.color = GetLayerKmlColor(myMTexts.LayerName, myMTexts.Color)
+                                AcadTextStyle.color = rgbkmlcolor(myMTexts.LayerName, myMTexts.Color)
                                 AcadTextStyle.iconScale = 0
                                 AcadTextStyle.iconPath = ""
                                 If KeepDwgHeight = True Then
@@ -257,7 +257,7 @@ Partial Public Class acad2025_x64
                                 Dim PolyStyleName As String = "" & pathCount
                                 pathCount = pathCount + 1
                                 AcadPolyStyle.styleName = PolyStyleName
-                                AcadPolyStyle.color = GetLayerKmlColor(mypolyline.LayerName, mypolyline.Color)
+                                AcadPolyStyle.color = rgbkmlcolor(mypolyline.LayerName, mypolyline.Color)
                                 AcadPolyStyle.lineWidth = LineWidth
                                 KmlFolder.addPathStyle(AcadPolyStyle)
                                 Dim PolyKml As New Path
@@ -283,7 +283,7 @@ Partial Public Class acad2025_x64
                                 Dim PolyStyleName As String = "" & pathCount
                                 pathCount = pathCount + 1
                                 AcadPolyStyle.styleName = PolyStyleName
-                                AcadPolyStyle.color = GetLayerKmlColor(mylwpolyline.LayerName, mylwpolyline.Color)
+                                AcadPolyStyle.color = rgbkmlcolor(mylwpolyline.LayerName, mylwpolyline.Color)
                                 AcadPolyStyle.lineWidth = LineWidth
                                 KmlFolder.addPathStyle(AcadPolyStyle)
                                 Dim PolyKml As New Path
@@ -320,7 +320,7 @@ Partial Public Class acad2025_x64
                                 Dim facetyleName As String = "" & pathCount
                                 pathCount = pathCount + 1
                                 Acad3dfaceStyle.styleName = facetyleName
-                                Acad3dfaceStyle.color = GetLayerKmlColor(current3dFace.LayerName, current3dFace.Color)
+                                Acad3dfaceStyle.color = rgbkmlcolor(current3dFace.LayerName, current3dFace.Color)
                                 Acad3dfaceStyle.lineWidth = LineWidth
                                 KmlFolder.addPathStyle(Acad3dfaceStyle)
                                 Dim faceKml As New Path
@@ -348,7 +348,7 @@ Partial Public Class acad2025_x64
                                 Dim CirclesStyleName As String = "" & pathCount
                                 pathCount = pathCount + 1
                                 AcadCirclesStyle.styleName = CirclesStyleName
-                                AcadCirclesStyle.color = GetLayerKmlColor(mycircles.LayerName, mycircles.Color)
+                                AcadCirclesStyle.color = rgbkmlcolor(mycircles.LayerName, mycircles.Color)
                                 AcadCirclesStyle.lineWidth = LineWidth
                                 KmlFolder.addPathStyle(AcadCirclesStyle)
                                 Dim CirclesKml As New Path

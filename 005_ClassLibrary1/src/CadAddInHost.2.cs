@@ -6,6 +6,7 @@ using System;
 using System.Collections.Generic;
 using System.Reflection;
 using ZALDELIX;
+using StringResources = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk;
 
 namespace ClassLibrary1
 {
@@ -13,16 +14,13 @@ namespace ClassLibrary1
     {
         public partial class Class_CadCommands_Zwcad
         {
-            private ZcadApplication application;
-            private List<mylayer> layerList;
-            private ZcadSelectionSet activeSelection;
             /// <summary>
             /// Records every layer's state, then builds a crossing selection from two picked
             /// corners. Does nothing when feature 48 is enabled.
             /// </summary>
             public void selectAllEntitiesWindow()
             {
-                if (StringResources.IsFeatureEnabled(48)) { }
+                if (StringResources.eWVHxdvdya(48)) { }
                 else
                 {
                     // Failing to bring the CAD window forward does not stop the command; the error
@@ -36,9 +34,9 @@ namespace ClassLibrary1
                         ProjectData.SetProjectError(ex);
                         ProjectData.ClearProjectError();
                     }
-                    Prompt(StringResources.GetResourceString(4502));
+                    Prompt(StringResources.ekyHrWWdEQ(4502));
                     Prompt(
-                        StringResources.GetResourceString(4604));
+                        StringResources.ekyHrWWdEQ(4604));
                     double[] startpt;
                     double[] endpt;
                     // Cleared first so that the list holds only the layers of the current drawing,
@@ -60,23 +58,23 @@ namespace ClassLibrary1
                     // Both arrays hold X, Y and Z. The zero values are replaced by the points the
                     // user picks.
                     startpt = (double[])application.ActiveDocument.Utility.GetPoint(Missing.Value,
-                        StringResources.GetResourceString(4612));
+                        StringResources.ekyHrWWdEQ(4612));
                     // GetCorner takes the first point as its base, so the second corner is picked
                     // relative to it.
                     endpt = (double[])application.ActiveDocument.Utility.GetCorner(startpt,
-                        StringResources.GetResourceString(4688));
+                        StringResources.ekyHrWWdEQ(4688));
                     try
                     {
                         activeSelection = application.ActiveDocument.SelectionSets
-                            .Add(StringResources.GetResourceString(4764));
+                            .Add(StringResources.ekyHrWWdEQ(4764));
                     }
                     catch (Exception ex)
                     {
                         ProjectData.SetProjectError(ex);
                         application.ActiveDocument.SelectionSets
-                            .Item(StringResources.GetResourceString(4804)).Delete();
+                            .Item(StringResources.ekyHrWWdEQ(4804)).Delete();
                         activeSelection = application.ActiveDocument.SelectionSets.Add(
-                            StringResources.GetResourceString(4844));
+                            StringResources.ekyHrWWdEQ(4844));
                         ProjectData.ClearProjectError();
                     }
 

@@ -2,7 +2,7 @@ using System;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System.Collections.Generic;
-using eEaaRjKj7B6yjYrraU;
+using StringResources = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk;
 
 namespace ClassLibrary1
 {
@@ -50,10 +50,10 @@ namespace ClassLibrary1
 
 			public Class_CadCommands_Zwcad()
 			{
-				textResourceFirst = StringResources.GetResourceString(0);
-				textResourceSecond = StringResources.GetResourceString(18);
-				textResourceThird = StringResources.GetResourceString(36);
-				textResourceFourth = StringResources.GetResourceString(54);
+				textResourceFirst = StringResources.ekyHrWWdEQ(0);
+				textResourceSecond = StringResources.ekyHrWWdEQ(18);
+				textResourceThird = StringResources.ekyHrWWdEQ(36);
+				textResourceFourth = StringResources.ekyHrWWdEQ(54);
 				layerList = new List<mylayer>();
 				layerBackupList = new List<mylayer>();
 				polylineList = new List<mylwPoliline>();
@@ -74,7 +74,7 @@ namespace ClassLibrary1
 			{
 				try
 				{
-					application = (ZALDELIX.ZcadApplication)Interaction.GetObject(null, StringResources.GetResourceString(72));
+					application = (ZALDELIX.ZcadApplication)Interaction.GetObject(null, StringResources.ekyHrWWdEQ(72));
 					application.Visible = true;
 				}
 				catch (Exception ex)
@@ -87,7 +87,7 @@ namespace ClassLibrary1
 				}
 				try
 				{
-					Interaction.AppActivate(StringResources.GetResourceString(110));
+					Interaction.AppActivate(StringResources.ekyHrWWdEQ(110));
 					// The pause gives the activated window time to take focus before any prompts
 					// are sent.
 					System.Threading.Thread.Sleep(500);

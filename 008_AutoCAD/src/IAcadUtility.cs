@@ -3,10 +3,9 @@ using System.Runtime.InteropServices;
 namespace AutoCAD
 {
 	/// <summary>
-	/// Embedded COM type identifier: the GUID, and the DispIds below, must match the host's type
+	/// COM interface: the GUID, and the DispIds below, must match the host's type
 	/// library, since calls are bound by those values rather than by member names.
 	/// </summary>
-	[TypeIdentifier]
 	[ComImport()]
 	[Guid("E089152B-8F17-4894-BE58-BD370EFC9182")]
 	public interface IAcadUtility

@@ -59,7 +59,7 @@ namespace pelvodex2020
                     // GetObject with a null path attaches to an already running instance. It
                     // throws when none is running, in which case false is returned and the other
                     // methods have no application to use.
-                    _cadApp_pelvodex = (IntelliCAD.Application)Microsoft.VisualBasic.Interaction.GetObject(null, "pelvoDex.Application");
+                    _cadApp_pelvodex = (IntelliCAD.Application)global::Interaction.GetObject(null, "pelvoDex.Application");
                    
                     _cadApp_pelvodex.Visible = true;
                 }

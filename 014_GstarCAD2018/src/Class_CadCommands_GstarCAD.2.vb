@@ -6,7 +6,12 @@ Imports GstarCAD_2018.GstarCAD_2018x64_180626
 Partial Public Class GstarCAD_2018x64_180626
 Partial Public Class Class_CadCommands_GstarCAD
 
-    Private GcadApp As GcadVbaLib.GcadApplication
+    ' The CAD application that connect2Cad attaches to (thisDrawing).
+    Private ReadOnly Property GcadApp As GcadVbaLib.GcadApplication
+        Get
+            Return thisDrawing
+        End Get
+    End Property
 
     ''' <summary>
     ''' Builds a block definition holding a point and three attributes, then inserts one reference
@@ -17,7 +22,7 @@ Partial Public Class Class_CadCommands_GstarCAD
     Public Sub createLorlefenPointBlockAndAddPoints(textHeight As Double, hasElevation As Boolean, pinakas_Simion As List(Of String), time_wait_order_execute As Integer)
 
 
-        If EncodedStrings.Store.IsEnabled(48) Then
+        If EncodedStrings.eWVHxdvdya(48) Then
 
 
             Dim UCS_Coords(2) As Double
@@ -30,10 +35,10 @@ Partial Public Class Class_CadCommands_GstarCAD
             ' Every automation call is preceded by the same optional pause; zero or a negative
             ' value skips all pauses.
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Call LayerActive(EncodedStrings.Store.GetString(4698))
+            Call LayerActive(EncodedStrings.ekyHrWWdEQ(4698))
 
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Dim _blockObj = GcadApp.ActiveDocument.Blocks.Add(UCS_Coords, EncodedStrings.Store.GetString(4724))
+            Dim _blockObj = GcadApp.ActiveDocument.Blocks.Add(UCS_Coords, EncodedStrings.ekyHrWWdEQ(4724))
 
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
             _blockObj.AddPoint(UCS_Coords)
@@ -46,31 +51,31 @@ Partial Public Class Class_CadCommands_GstarCAD
             TextInsertionPoint(1) = UCS_Coords(0) + 1.3 * textHeight
             TextInsertionPoint(2) = UCS_Coords(0)
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Call LayerActive(EncodedStrings.Store.GetString(4746))
+            Call LayerActive(EncodedStrings.ekyHrWWdEQ(4746))
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Dim _nameAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.Store.GetString(4792), EncodedStrings.Store.GetString(4800)) 'name attribute - probably it is ok!
+            Dim _nameAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.ekyHrWWdEQ(4792), EncodedStrings.ekyHrWWdEQ(4800)) 'name attribute - probably it is ok!
 
             TextInsertionPoint(0) = UCS_Coords(0) + (textHeight / 2)
             TextInsertionPoint(1) = UCS_Coords(0)
             TextInsertionPoint(2) = UCS_Coords(0)
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Call LayerActive(EncodedStrings.Store.GetString(4806))
+            Call LayerActive(EncodedStrings.ekyHrWWdEQ(4806))
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Dim _elevationAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.Store.GetString(4852), EncodedStrings.Store.GetString(4874))
+            Dim _elevationAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.ekyHrWWdEQ(4852), EncodedStrings.ekyHrWWdEQ(4874))
 
 
             TextInsertionPoint(0) = UCS_Coords(0) + (textHeight / 2)
             TextInsertionPoint(1) = UCS_Coords(0) - 1.3 * textHeight
             TextInsertionPoint(2) = UCS_Coords(0)
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Call LayerActive(EncodedStrings.Store.GetString(4880))
+            Call LayerActive(EncodedStrings.ekyHrWWdEQ(4880))
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Dim _codeAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.Store.GetString(4924), EncodedStrings.Store.GetString(4942)) 'code attribute - probably it is ok!
+            Dim _codeAtt As GcadAttribute = _blockObj.AddAttribute(1, GcAttributeMode.gcAttributeModeNormal, "", TextInsertionPoint, EncodedStrings.ekyHrWWdEQ(4924), EncodedStrings.ekyHrWWdEQ(4942)) 'code attribute - probably it is ok!
 
 
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
-            Call LayerActive(EncodedStrings.Store.GetString(4948))
+            Call LayerActive(EncodedStrings.ekyHrWWdEQ(4948))
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
             For indexOfPoint As Integer = 0 To pinakas_Simion.Count - 1
 
@@ -109,19 +114,19 @@ Partial Public Class Class_CadCommands_GstarCAD
 
                 If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
                 ' Inserted at scale 1 and rotation 0, which the attribute offsets above assume.
-                GcadApp.ActiveDocument.ModelSpace.InsertBlock(UCS_Coords, EncodedStrings.Store.GetString(4972), 1, 1, 1, 0) 'block with attributes is inserted!
+                GcadApp.ActiveDocument.ModelSpace.InsertBlock(UCS_Coords, EncodedStrings.ekyHrWWdEQ(4972), 1, 1, 1, 0) 'block with attributes is inserted!
 
                 If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
                 ' The progress count is 1-based.
-                GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.Store.GetString(4994) & (indexOfPoint + 1) & EncodedStrings.Store.GetString(5022))
+                GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.ekyHrWWdEQ(4994) & (indexOfPoint + 1) & EncodedStrings.ekyHrWWdEQ(5022))
 
                 If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
                 myCadUpdate()
 
                 If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
             Next
-            GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.Store.GetString(5042))
-            GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.Store.GetString(5120))
+            GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.ekyHrWWdEQ(5042))
+            GcadApp.ActiveDocument.Utility.Prompt(EncodedStrings.ekyHrWWdEQ(5120))
             ' A failure to activate the window is ignored so the final update still runs.
             Try
                 myAppActivate()
@@ -140,7 +145,7 @@ Partial Public Class Class_CadCommands_GstarCAD
     ''' first.
     ''' </summary>
     Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList, Optional time_wait_order_execute As Integer = 100)
-        If EncodedStrings.Store.IsEnabled(52) Then
+        If EncodedStrings.eWVHxdvdya(52) Then
             Dim cadSelectionSets As GcadSelectionSets
             Dim cadSelectionSet As GcadSelectionSet
             Dim PointXYZ As Double()
@@ -148,16 +153,16 @@ Partial Public Class Class_CadCommands_GstarCAD
 
             ' Add throws when a set with this name already exists, so the error is swallowed here.
             Try
-                cadSelectionSets = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5128)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
+                cadSelectionSets = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5128)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
             Catch ex As Exception
             End Try
 
             ' The set is deleted whether or not Add succeeded, then created again below, so the
             ' selection always starts empty.
-            GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.Store.GetString(5146)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
+            GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.ekyHrWWdEQ(5146)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
 
-            cadSelectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5164)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
+            cadSelectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5164)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
 
             ' Group code 0 filters by entity type. The filter has to match only point entities, or
@@ -165,7 +170,7 @@ Partial Public Class Class_CadCommands_GstarCAD
             Dim GroupCodes(0) As Short
             GroupCodes(0) = 0 'sto GroupCodes krataw oti onoma tou typou tou selection set
             Dim DataValues(0) As Object
-            DataValues(0) = EncodedStrings.Store.GetString(5182) 'sto selection set perilambanetai to blocks kai oi makrografies! EDW!!!
+            DataValues(0) = EncodedStrings.ekyHrWWdEQ(5182) 'sto selection set perilambanetai to blocks kai oi makrografies! EDW!!!
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
 
 
@@ -190,16 +195,16 @@ Partial Public Class Class_CadCommands_GstarCAD
     Public Sub getListOfLorlefenPoints(ByRef ListofTaximetrikon As List(Of String), ByRef listofStaseon As List(Of String), Optional time_wait_order_execute As Integer = 100)
 
 
-        If EncodedStrings.Store.IsEnabled(56) Then
+        If EncodedStrings.eWVHxdvdya(56) Then
 
             Dim selectionSet As GcadSelectionSet
             Try
                 ' If a set with this name already exists, it is deleted and recreated so the
                 ' selection starts empty.
-                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5196)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
+                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5196)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
             Catch ex As Exception
-                GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.Store.GetString(5214)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
-                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5232)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
+                GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.ekyHrWWdEQ(5214)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
+                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5232)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
             End Try
 
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
@@ -208,7 +213,7 @@ Partial Public Class Class_CadCommands_GstarCAD
             ' Group code 2 filters by block name.
             GroupCodes(0) = 2
             Dim DataValues(0) As Object
-            DataValues(0) = EncodedStrings.Store.GetString(5250)
+            DataValues(0) = EncodedStrings.ekyHrWWdEQ(5250)
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
 
             selectionSet.Select(GcSelect.gcSelectionSetAll, , , GroupCodes, DataValues) 'dimiourgoume selection se oles tis leyer
@@ -238,11 +243,11 @@ Partial Public Class Class_CadCommands_GstarCAD
 
                             ' Tags are compared exactly as stored, so a tag differing only in case
                             ' is not matched.
-                            If att.TagString = EncodedStrings.Store.GetString(5272) Then
+                            If att.TagString = EncodedStrings.ekyHrWWdEQ(5272) Then
                                 descriptionOfPoint = att.TextString
-                            ElseIf att.TagString = EncodedStrings.Store.GetString(5280) Then
+                            ElseIf att.TagString = EncodedStrings.ekyHrWWdEQ(5280) Then
                                 yCoordinateOfPoint = att.TextString
-                            ElseIf att.TagString = EncodedStrings.Store.GetString(5302) Then
+                            ElseIf att.TagString = EncodedStrings.ekyHrWWdEQ(5302) Then
                                 codeOfPoint = att.TextString
                             End If
                         Next
@@ -251,10 +256,10 @@ Partial Public Class Class_CadCommands_GstarCAD
                         If IsNumeric(descriptionOfPoint) Then
                             ' Each entry is built as description, insertion X, insertion Y, the
                             ' second tag's text, then code, joined by separators from the store.
-                            dontekse = descriptionOfPoint & EncodedStrings.Store.GetString(5320) & Insert_x_point(0) & EncodedStrings.Store.GetString(5326) & Insert_x_point(1) & EncodedStrings.Store.GetString(5332) & yCoordinateOfPoint & EncodedStrings.Store.GetString(5338) & codeOfPoint
+                            dontekse = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5320) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5326) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5332) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5338) & codeOfPoint
                             ListofTaximetrikon.Add(dontekse)
                         Else
-                            kathetos = descriptionOfPoint & EncodedStrings.Store.GetString(5344) & Insert_x_point(0) & EncodedStrings.Store.GetString(5350) & Insert_x_point(1) & EncodedStrings.Store.GetString(5356) & yCoordinateOfPoint & EncodedStrings.Store.GetString(5362) & codeOfPoint
+                            kathetos = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5344) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5350) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5356) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5362) & codeOfPoint
                             listofStaseon.Add(kathetos)
                         End If
                     Catch ex As Exception
@@ -274,32 +279,32 @@ Partial Public Class Class_CadCommands_GstarCAD
     ''' as creation, and resets their rotation to 0.
     ''' </summary>
     Public Sub changeLorlefenPointsTextHeight()
-        If EncodedStrings.Store.IsEnabled(60) Then
+        If EncodedStrings.eWVHxdvdya(60) Then
 
 
             Dim selectionSet As GcadSelectionSet
             Try
-                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5368)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
+                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5368)) 'CAD function prepei na einai mesa "Try" giati an uparxei hdh "S" tote petaei error pou mporei na stamatisei to programma
             Catch ex As Exception
-                GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.Store.GetString(5386)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
-                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.Store.GetString(5404)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
+                GcadApp.ActiveDocument.SelectionSets.Item(EncodedStrings.ekyHrWWdEQ(5386)).Delete() 'prepei na adiasete to parapano selection set wste na kataskeuastei apo pano o pinakas gia to AllList
+                selectionSet = GcadApp.ActiveDocument.SelectionSets.Add(EncodedStrings.ekyHrWWdEQ(5404)) 'sto parapano selection set perilambanontai ola ta simeia kai blocks sto sxedio
             End Try
 
             Dim GroupCodes(0) As Short
             GroupCodes(0) = 2
             Dim DataValues(0) As Object
-            DataValues(0) = EncodedStrings.Store.GetString(5422) ' sto selection set perilambanetai to blocks kai oi makrografies! EDW!!!
+            DataValues(0) = EncodedStrings.ekyHrWWdEQ(5422) ' sto selection set perilambanetai to blocks kai oi makrografies! EDW!!!
 
             selectionSet.Select(GcSelect.gcSelectionSetAll, , , GroupCodes, DataValues)
 
             ' With no matching blocks, a message is shown and nothing is changed.
             If selectionSet.Count = 0 Then
-                lorlefen_message(EncodedStrings.Store.GetString(5444), "")
+                lorlefen_message(EncodedStrings.ekyHrWWdEQ(5444), "")
                 Return
             End If
             If selectionSet.Count > 0 Then
                 ' One height is asked for once and applied to every block.
-                Dim text_height As Double = GetReal(EncodedStrings.Store.GetString(5526))
+                Dim text_height As Double = GetReal(EncodedStrings.ekyHrWWdEQ(5526))
 
                 For Each blockReference As GcadBlockReference In selectionSet
                     Dim nameTextTargetPoint(2) As Double
@@ -313,7 +318,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                     attribs = blockReference.GetAttributes 'dose per arxh dimiourgoume to name tou block , an anhkei ontws sta dexidesia taksinomimeno as pw a mas do8ei mesw tou attribute "NAME" h "ONOMA"
                     For x As Integer = 0 To UBound(attribs)
                         att = attribs(x)
-                        If att.TagString = EncodedStrings.Store.GetString(5600) Then
+                        If att.TagString = EncodedStrings.ekyHrWWdEQ(5600) Then
                             ' Offsets are added to the world insertion point, ignoring block scale
                             ' and rotation. For h = 2.5 at (100, 200, 5): name (101.25, 203.25,
                             ' 5), elevation (101.25, 200, 5), code (101.25, 196.75, 5).
@@ -323,14 +328,14 @@ Partial Public Class Class_CadCommands_GstarCAD
                             att.InsertionPoint = nameTextTargetPoint
                             att.Height = text_height
                             att.Rotation = 0
-                        ElseIf att.TagString = EncodedStrings.Store.GetString(5608) Then
+                        ElseIf att.TagString = EncodedStrings.ekyHrWWdEQ(5608) Then
                             elevationTextTargetPoint(0) = Insert_x_point(0) + (text_height / 2)
                             elevationTextTargetPoint(1) = Insert_x_point(1)
                             elevationTextTargetPoint(2) = Insert_x_point(2)
                             att.InsertionPoint = elevationTextTargetPoint
                             att.Height = text_height
                             att.Rotation = 0
-                        ElseIf att.TagString = EncodedStrings.Store.GetString(5630) Then
+                        ElseIf att.TagString = EncodedStrings.ekyHrWWdEQ(5630) Then
                             codeTextTargetPoint(0) = Insert_x_point(0) + (text_height / 2)
                             codeTextTargetPoint(1) = Insert_x_point(1) - 1.3 * text_height
                             codeTextTargetPoint(2) = Insert_x_point(2)
@@ -357,7 +362,7 @@ Partial Public Class Class_CadCommands_GstarCAD
     ''' </summary>
     Function checkIfdcadPointBlockExist() As Boolean
 
-        Dim targetLorlefenBlock As String = EncodedStrings.Store.GetString(5648)
+        Dim targetLorlefenBlock As String = EncodedStrings.ekyHrWWdEQ(5648)
 
         For index = 0 To GcadApp.ActiveDocument.Blocks.Count - 1
 

@@ -10,7 +10,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public Sub IndexAllEntities()
             ' When IsReady fails, nothing is cleared or read, and every list keeps the contents of
             ' the previous run.
-            If Protector.Strings.IsReady(68) Then
+            If Protector.eWVHxdvdya(68) Then
                 ' Every list is emptied first so that repeated indexing does not pile up
                 ' duplicates.
                 Face3dList.Clear()
@@ -31,7 +31,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     ' Dispatch is on ObjectName, and entity kinds not listed here are silently
                     ' ignored.
                     Select Case name
-                        Case Protector.Strings.Decode(6726)
+                        Case Protector.ekyHrWWdEQ(6726)
                             Dim lwp As New mylwPoliline
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim lw As GcadVbaLib.GcadLWPolyline = obj
@@ -46,7 +46,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' to whatever ColorIndex reports.
                             lwp.Color = lw.TrueColor.ColorIndex.ToString
                             LwPolylineList.Add(lwp)
-                        Case Protector.Strings.Decode(6754)
+                        Case Protector.ekyHrWWdEQ(6754)
                             Dim point As New myPoint
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim po As GcadVbaLib.GcadPoint = obj
@@ -56,7 +56,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             point.Color = po.TrueColor.ColorIndex.ToString
                             point.LayerName = po.Layer
                             PointList.Add(point)
-                        Case Protector.Strings.Decode(6776)
+                        Case Protector.ekyHrWWdEQ(6776)
                             Dim _3dPolyline As New my3dPolyline
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim lw As GcadVbaLib.Gcad3DPolyline = obj
@@ -68,7 +68,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             _3dPolyline.lineweight = lw.Lineweight
                             _3dPolyline.Color = lw.TrueColor.ColorIndex.ToString
                             Polyline3dList.Add(_3dPolyline)
-                        Case Protector.Strings.Decode(6808)
+                        Case Protector.ekyHrWWdEQ(6808)
                             Dim lin As New myLine
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim li As GcadVbaLib.GcadLine = obj
@@ -81,7 +81,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             lin.LayerName = li.Layer
                             lin.Color = li.TrueColor.ColorIndex.ToString
                             LineList.Add(lin)
-                        Case Protector.Strings.Decode(6828)
+                        Case Protector.ekyHrWWdEQ(6828)
                             Dim te As New myText
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim t As GcadVbaLib.GcadText = obj
@@ -93,9 +93,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             te.LayerName = t.Layer
                             ' Text strings are run through CleanTextString before storing, the
                             ' same as attribute values below.
-                            te.TextString = CleanTextString(t.TextString)
+                            te.TextString = CLEAN_TEXT(t.TextString)
                             TextList.Add(te)
-                        Case Protector.Strings.Decode(6848)
+                        Case Protector.ekyHrWWdEQ(6848)
                             Dim mte As New myMText
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim mt As GcadVbaLib.GcadMText = obj
@@ -106,9 +106,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             mte.Color = mt.TrueColor.ColorIndex.ToString
 
                             mte.LayerName = mt.Layer
-                            mte.TextString = CleanTextString(mt.TextString)
+                            mte.TextString = CLEAN_TEXT(mt.TextString)
                             MTextList.Add(mte)
-                        Case Protector.Strings.Decode(6870)
+                        Case Protector.ekyHrWWdEQ(6870)
                             Dim cir As New myCircle
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim c As GcadVbaLib.GcadCircle = obj
@@ -120,7 +120,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             cir.LayerName = c.Layer
                             cir.lineweight = c.Lineweight
                             CircleList.Add(cir)
-                        Case Protector.Strings.Decode(6894)
+                        Case Protector.ekyHrWWdEQ(6894)
                             Dim _3f As New my3dFace
                             Dim obj As Object = EntityCollection.Item(i)
                             Dim _face As GcadVbaLib.Gcad3DFace = obj
@@ -144,7 +144,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             _3f.LayerName = _face.Layer
                             _3f.lineweight = _face.Lineweight
                             Face3dList.Add(_3f)
-                        Case Protector.Strings.Decode(6914)
+                        Case Protector.ekyHrWWdEQ(6914)
                             Dim inspoint(2) As Double
                             Dim b As GcadVbaLib.GcadBlockReference
                             b = EntityCollection.Item(i)
@@ -165,11 +165,11 @@ Partial Public Class GstarCAD_2018x64_180626
                             For j = 0 To UBound(attr)
                                 Dim at As GcadVbaLib.GcadAttributeReference
                                 at = attr(j)
-                                If at.TagString = Protector.Strings.Decode(6954) Then
+                                If at.TagString = Protector.ekyHrWWdEQ(6954) Then
                                     atr = at : flag = True
-                                ElseIf at.TagString = Protector.Strings.Decode(6962) Then
+                                ElseIf at.TagString = Protector.ekyHrWWdEQ(6962) Then
                                     ca = at : flag = True
-                                ElseIf at.TagString = Protector.Strings.Decode(6984) Then
+                                ElseIf at.TagString = Protector.ekyHrWWdEQ(6984) Then
                                     ja = at : flag = True
                                 End If
                             Next
@@ -182,11 +182,11 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' Settings are reloaded for each tagged block, so PointColor and the
                             ' attribute text colours always reflect the current settings rather
                             ' than values cached before the loop.
-                            LoadColorSettings()
-                            p.Color = CStr(PointColor)
+                            checkIfLayersLocked()
+                            p.Color = CStr(f3One)
                             ' The synthesized point goes on a fixed layer with the configured
                             ' colour. The block's own layer and colour are not used.
-                            p.LayerName = Protector.Strings.Decode(7002)
+                            p.LayerName = Protector.ekyHrWWdEQ(7002)
                             PointList.Add(p)
 
 
@@ -196,11 +196,11 @@ Partial Public Class GstarCAD_2018x64_180626
                             te.y = inspoint1(1)
                             te.z = inspoint1(2)
                             te.Height = atr.Height
-                            te.Color = CStr(Attribute1TextColor)
+                            te.Color = CStr(fvDim33)
                             ' Each of the three tags gets its own fixed layer and colour setting,
                             ' so the labels can be filtered apart by layer.
-                            te.LayerName = Protector.Strings.Decode(7018)
-                            te.TextString = CleanTextString(atr.TextString)
+                            te.LayerName = Protector.ekyHrWWdEQ(7018)
+                            te.TextString = CLEAN_TEXT(atr.TextString)
                             TextList.Add(te)
 
                             Dim te2 As New myText
@@ -209,9 +209,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             te2.y = inspoint2(1)
                             te2.z = inspoint2(2)
                             te2.Height = ca.Height
-                            te2.Color = Attribute2TextColor
-                            te2.LayerName = Protector.Strings.Decode(7054)
-                            te2.TextString = CleanTextString(ca.TextString)
+                            te2.Color = flwPoly
+                            te2.LayerName = Protector.ekyHrWWdEQ(7054)
+                            te2.TextString = CLEAN_TEXT(ca.TextString)
                             TextList.Add(te2)
 
 
@@ -221,9 +221,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             te3.y = inspoint3(1)
                             te3.z = inspoint3(2)
                             te3.Height = ja.Height
-                            te3.Color = Attribute3TextColor
-                            te3.LayerName = Protector.Strings.Decode(7090)
-                            te3.TextString = CleanTextString(ja.TextString)
+                            te3.Color = fModels
+                            te3.LayerName = Protector.ekyHrWWdEQ(7090)
+                            te3.TextString = CLEAN_TEXT(ja.TextString)
                             TextList.Add(te3)
                     End Select
 

@@ -26,7 +26,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 kml = kml & "" & myPlacemark.altitudeMode & ""
                 ' The order is lng, then lat, then z. The field comments call lat X and lng Y,
                 ' so check that the fields are filled to match this order.
-                kml = kml & "" & DoubleToString(myPlacemark.lng) & "" & DoubleToString(myPlacemark.lat) & "" & DoubleToString(myPlacemark.z) & ""
+                kml = kml & "" & ToDotDecimalString(myPlacemark.lng) & "" & ToDotDecimalString(myPlacemark.lat) & "" & ToDotDecimalString(myPlacemark.z) & ""
                 kml &= ""
                 kml &= ""
                 Return kml
@@ -48,9 +48,9 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' of 3 or the reads of i + 1 and i + 2 throw. For example, 6 values give i = 0
                 ' and 3, which is two vertices.
                 For i As Integer = 0 To myPath.coordinates.Count - 1 Step 3
-                    x = DoubleToString(myPath.coordinates(i))
-                    y = DoubleToString(myPath.coordinates(i + 1))
-                    z = DoubleToString(myPath.coordinates(i + 2))
+                    x = ToDotDecimalString(myPath.coordinates(i))
+                    y = ToDotDecimalString(myPath.coordinates(i + 1))
+                    z = ToDotDecimalString(myPath.coordinates(i + 2))
                     ' Each vertex is written in the order the triple is stored, with no
                     ' reordering.
                     kml = kml & x & "" & y & "" & z & ""
@@ -66,14 +66,14 @@ Partial Public Class GstarCAD_2018x64_180626
                 kml = ""
                 kml = kml & "" & myStyle.styleName & ""
                 kml &= ""
-                kml = kml & "" & DoubleToString(myStyle.iconScale) & ""
+                kml = kml & "" & ToDotDecimalString(myStyle.iconScale) & ""
                 kml &= ""
                 kml = kml & "" & myStyle.iconPath & ""
                 kml &= ""
                 kml &= ""
                 kml &= ""
                 kml = kml & "" & myStyle.color & ""
-                kml = kml & "" & DoubleToString(myStyle.textHeight) & ""
+                kml = kml & "" & ToDotDecimalString(myStyle.textHeight) & ""
                 kml &= ""
                 kml &= ""
                 Return kml
@@ -84,7 +84,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 kml = kml & "" & myStyle.styleName & ""
                 kml &= ""
                 kml = kml & "" & myStyle.color & ""
-                kml = kml & "" & DoubleToString(myStyle.lineWidth) & ""
+                kml = kml & "" & ToDotDecimalString(myStyle.lineWidth) & ""
                 kml &= ""
                 kml &= ""
                 Return kml

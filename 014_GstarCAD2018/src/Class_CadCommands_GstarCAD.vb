@@ -15,7 +15,12 @@ Partial Public Class GstarCAD_2018x64_180626
         ''' <summary>
         ''' Every member reads this field, so it must be assigned before any member is called.
         ''' </summary>
-        Dim acadApp As GcadVbaLib.GcadApplication
+        ' The CAD application that connect2Cad attaches to (thisDrawing).
+        Private ReadOnly Property acadApp As GcadVbaLib.GcadApplication
+            Get
+                Return thisDrawing
+            End Get
+        End Property
 
         Sub getImageProperties(ByRef minPoint() As Double, ByRef maxPoint() As Double, ByRef InsertionPoint() As Double, _
                                ByRef imageWidth As Double, ByRef imageHeight As Double, _

@@ -23,7 +23,15 @@ Partial Public Class GstarCAD_2018x64_180626
 
         Private eGFf8W4PB As List(Of myCircle)
         Private ebY9pLgQO As List(Of my3dFace)
-        Private eEgEaoukA As GcadVbaLib.GcadSelectionSet
+        ' The pieces' selection: one set, thisSelection1, whichever piece selects.
+        Private Property eEgEaoukA As GcadVbaLib.GcadSelectionSet
+            Get
+                Return thisSelection1
+            End Get
+            Set(value As GcadVbaLib.GcadSelectionSet)
+                thisSelection1 = value
+            End Set
+        End Property
 
         ''' <summary>
         ''' Returns one text row per point found in the picked window: first blocks matching the
@@ -40,8 +48,8 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' A set with this name left by an earlier run is removed first. Errors here are
                 ' ignored so the new set can still be added.
                 For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
-                    If selection.Name = eSk2jp4UEx(5670) Then
-                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(5722)).Delete()
+                    If selection.Name = ekyHrWWdEQ(5670) Then
+                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(5722)).Delete()
                         Exit For
                     End If
 
@@ -52,24 +60,24 @@ Partial Public Class GstarCAD_2018x64_180626
             End Try
 
             System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim ss As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(5774))
+            Dim ss As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(5774))
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim myfilterType(0) As Int16
             ' DXF group code 2 filters by block name.
             myfilterType(0) = 2
             Dim myfilterData(0) As Object
-            myfilterData(0) = eSk2jp4UEx(5826)
+            myfilterData(0) = ekyHrWWdEQ(5826)
 
             ' The same two corners are reused for the point-entity selection below, so the user
             ' picks the window only once.
-            Dim LLcorner() As Double = GetPoint(eSk2jp4UEx(5848))
-            Dim URcorner() As Double = GetCorner(LLcorner, eSk2jp4UEx(5904))
+            Dim LLcorner() As Double = GetPoint(ekyHrWWdEQ(5848))
+            Dim URcorner() As Double = GetCorner(LLcorner, ekyHrWWdEQ(5904))
             System.Threading.Thread.Sleep(time_wait_order_execute)
             ss.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner, myfilterType, myfilterData)
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
-            Prompt(eSk2jp4UEx(5958))
+            Prompt(ekyHrWWdEQ(5958))
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
             ' Counts across both loops, so prompt numbering carries on from blocks into point
@@ -83,7 +91,7 @@ Partial Public Class GstarCAD_2018x64_180626
             ' other entity types out of this loop.
             For Each entity_gr As GcadVbaLib.GcadBlockReference In ss
                 System.Threading.Thread.Sleep(time_wait_order_execute)
-                Prompt(eSk2jp4UEx(6010) & CType(pointName + 1, Int32))
+                Prompt(ekyHrWWdEQ(6010) & CType(pointName + 1, Int32))
                 System.Threading.Thread.Sleep(time_wait_order_execute)
 
                 point_coor_list = entity_gr.InsertionPoint
@@ -94,7 +102,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 For i = 0 To UBound(attribs)
                     Dim attr As GcadVbaLib.GcadAttributeReference = attribs(i)
 
-                    If attr.TagString = eSk2jp4UEx(6066) Then
+                    If attr.TagString = ekyHrWWdEQ(6066) Then
                         Try
                             ' Text that does not convert to Double gives an elevation of 0.
                             myZpoint = attr.TextString
@@ -109,7 +117,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                 ' The & operator formats each Double with the current culture. In a comma-decimal
                 ' culture, 12.5 becomes "12,5".
-                Dim displayPolilineRow As String = point_coor_list(0) & eSk2jp4UEx(6088) & point_coor_list(1) & eSk2jp4UEx(6094) & myZpoint
+                Dim displayPolilineRow As String = point_coor_list(0) & ekyHrWWdEQ(6088) & point_coor_list(1) & ekyHrWWdEQ(6094) & myZpoint
 
                 ListOfLorlefenPoints.Add(displayPolilineRow)
 
@@ -120,8 +128,8 @@ Partial Public Class GstarCAD_2018x64_180626
 
             Try
                 For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
-                    If selection.Name = eSk2jp4UEx(6100) Then
-                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(6154)).Delete()
+                    If selection.Name = ekyHrWWdEQ(6100) Then
+                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6154)).Delete()
                         Exit For
                     End If
 
@@ -132,14 +140,14 @@ Partial Public Class GstarCAD_2018x64_180626
             End Try
 
             System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim ss_p As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6208))
+            Dim ss_p As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6208))
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim myfilterType_p(0) As Int16
             ' DXF group code 0 filters by entity type.
             myfilterType_p(0) = 0
             Dim myfilterData_p(0) As Object
-            myfilterData_p(0) = eSk2jp4UEx(6262)
+            myfilterData_p(0) = ekyHrWWdEQ(6262)
 
             System.Threading.Thread.Sleep(time_wait_order_execute)
             ss_p.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner, myfilterType_p, myfilterData_p)
@@ -148,14 +156,14 @@ Partial Public Class GstarCAD_2018x64_180626
             For Each entity_p As GcadVbaLib.GcadPoint In ss_p
 
                 System.Threading.Thread.Sleep(time_wait_order_execute)
-                Prompt(eSk2jp4UEx(6276) & CType(pointName + 1, Int32))
+                Prompt(ekyHrWWdEQ(6276) & CType(pointName + 1, Int32))
                 System.Threading.Thread.Sleep(time_wait_order_execute)
 
                 Dim coor_p(2) As Double
                 coor_p = entity_p.Coordinates
 
                 ' Point entities carry their own Z, so no attribute lookup is needed here.
-                Dim displayPolilineRow As String = coor_p(0) & eSk2jp4UEx(6332) & coor_p(1) & eSk2jp4UEx(6338) & coor_p(2)
+                Dim displayPolilineRow As String = coor_p(0) & ekyHrWWdEQ(6332) & coor_p(1) & ekyHrWWdEQ(6338) & coor_p(2)
 
                 ListOfLorlefenPoints.Add(displayPolilineRow)
 
@@ -272,7 +280,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public Sub selectAllEntitiesWindow()
 
             ' Nothing runs, not even the layer refresh, unless this returns True.
-            If e5Z20uqKgH(64) Then
+            If eWVHxdvdya(64) Then
 
                 Try
 
@@ -283,9 +291,9 @@ Partial Public Class GstarCAD_2018x64_180626
 
                 End Try
 
-                Prompt(eSk2jp4UEx(6344))
+                Prompt(ekyHrWWdEQ(6344))
 
-                Prompt(eSk2jp4UEx(6446))
+                Prompt(ekyHrWWdEQ(6446))
 
                 ' Cleared before refilling, so repeated calls do not duplicate layers.
                 eITX5aKe6.Clear()
@@ -312,17 +320,17 @@ Partial Public Class GstarCAD_2018x64_180626
                 Dim LLcorner(2) As Double
                 Dim URcorner(2) As Double
 
-                LLcorner = eo6ttpbsl.ActiveDocument.Utility.GetPoint(, eSk2jp4UEx(6454))
-                URcorner = eo6ttpbsl.ActiveDocument.Utility.GetCorner(LLcorner, eSk2jp4UEx(6530))
+                LLcorner = eo6ttpbsl.ActiveDocument.Utility.GetPoint(, ekyHrWWdEQ(6454))
+                URcorner = eo6ttpbsl.ActiveDocument.Utility.GetCorner(LLcorner, ekyHrWWdEQ(6530))
 
 
                 Try
                     ' If Add throws, the existing set is deleted and Add is retried. A second
                     ' failure is not caught.
-                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6606))
+                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6606))
                 Catch ex As Exception
-                    eo6ttpbsl.ActiveDocument.SelectionSets.Item(eSk2jp4UEx(6646)).Delete()
-                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(eSk2jp4UEx(6686))
+                    eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6646)).Delete()
+                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6686))
                 End Try
 
                 ' No filter is given, so every entity type crossing the window is selected.

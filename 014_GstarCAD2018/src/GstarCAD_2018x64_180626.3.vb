@@ -6,7 +6,12 @@ Imports System.Text
 Partial Public Class GstarCAD_2018x64_180626
     Partial Public Class Class_CadCommands_GstarCAD
 
-        Private gca As GcadVbaLib.GcadApplication
+        ' The CAD application that connect2Cad attaches to (thisDrawing).
+        Private ReadOnly Property gca As GcadVbaLib.GcadApplication
+            Get
+                Return thisDrawing
+            End Get
+        End Property
         Private f3One As Object 'this is the First 3 charachters {BOQ}
         Private fvDim33 As Object 'this is the First 3 charachters {Dim}
         Private flwPoly As String

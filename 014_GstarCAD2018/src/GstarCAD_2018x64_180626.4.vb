@@ -52,7 +52,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
             ' When this check returns True the method leaves before building anything, so no file
             ' is written.
-            If e5Z20uqKgH(80) Then
+            If eWVHxdvdya(80) Then
                 Exit Sub
             End If
 
@@ -83,7 +83,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             If p.LayerName = li.LayerName Then
                                 Dim s As String = ""
                                 Dim st As New placemarkStyle
-                                s = eSk2jp4UEx(7324) & placemarkStyleCounter.ToString
+                                s = ekyHrWWdEQ(7324) & placemarkStyleCounter.ToString
                                 placemarkStyleCounter += 1
                                 st.styleName = s
                                 st.color = getMylayerColor(p.LayerName, p.Color)
@@ -110,7 +110,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             If l.LayerName = li.LayerName Then
 
                                 Dim ps As New pathStyle
-                                Dim s As String = eSk2jp4UEx(7348) & linestylecounter.ToString
+                                Dim s As String = ekyHrWWdEQ(7348) & linestylecounter.ToString
                                 linestylecounter += 1
                                 ps.styleName = s
                                 ps.color = getMylayerColor(l.LayerName, l.Color)
@@ -141,14 +141,14 @@ Partial Public Class GstarCAD_2018x64_180626
                         For Each t In ListOfSelectedTexts
                             If t.LayerName = li.LayerName Then
                                 Dim st As New placemarkStyle
-                                Dim s As String = eSk2jp4UEx(7370) & CStr(textstylecounter)
+                                Dim s As String = ekyHrWWdEQ(7370) & CStr(textstylecounter)
                                 textstylecounter += 1
                                 st.styleName = s
                                 st.color = getMylayerColor(t.LayerName, t.Color)
                                 ' Icon scale 0 hides the icon and leaves only the label, which
                                 ' shows TextString.
                                 st.iconScale = 0
-                                st.iconPath = eSk2jp4UEx(7392)
+                                st.iconPath = ekyHrWWdEQ(7392)
                                 ' With KeepDwgHeight the drawing text height is used; otherwise
                                 ' KmlTextHeight is used, which defaults to 1.0.
                                 If KeepDwgHeight Then
@@ -175,12 +175,12 @@ Partial Public Class GstarCAD_2018x64_180626
                         For Each t In ListOfSelectedMTexts
                             If t.LayerName = li.LayerName Then
                                 Dim st As New placemarkStyle
-                                Dim s As String = eSk2jp4UEx(7502) & CStr(textstylecounter)
+                                Dim s As String = ekyHrWWdEQ(7502) & CStr(textstylecounter)
                                 textstylecounter += 1
                                 st.styleName = s
                                 st.color = getMylayerColor(t.LayerName, t.Color)
                                 st.iconScale = 0
-                                st.iconPath = eSk2jp4UEx(7524)
+                                st.iconPath = ekyHrWWdEQ(7524)
                                 If KeepDwgHeight Then
                                     st.textHeight = t.Height
                                 Else
@@ -206,7 +206,7 @@ Partial Public Class GstarCAD_2018x64_180626
                         For Each pl In ListOfSelected3dPolylines
                             If pl.LayerName = li.LayerName Then
                                 Dim ps As New pathStyle
-                                Dim s As String = eSk2jp4UEx(7634) & CStr(linestylecounter)
+                                Dim s As String = ekyHrWWdEQ(7634) & CStr(linestylecounter)
                                 linestylecounter += 1
                                 ps.styleName = s
                                 ps.color = getMylayerColor(pl.LayerName, pl.Color)
@@ -236,7 +236,7 @@ Partial Public Class GstarCAD_2018x64_180626
                         For Each pll In ListOfSelectedLwPolylines
                             If pll.LayerName = li.LayerName Then
                                 Dim ps As New pathStyle
-                                Dim s As String = eSk2jp4UEx(7656) & CStr(linestylecounter)
+                                Dim s As String = ekyHrWWdEQ(7656) & CStr(linestylecounter)
                                 linestylecounter += 1
                                 ps.styleName = s
                                 ps.color = getMylayerColor(pll.LayerName, pll.Color)
@@ -275,7 +275,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                             If pl.LayerName = li.LayerName Then
                                 Dim ps As New pathStyle
-                                Dim s As String = eSk2jp4UEx(7678) & CStr(linestylecounter)
+                                Dim s As String = ekyHrWWdEQ(7678) & CStr(linestylecounter)
                                 linestylecounter += 1
                                 ps.styleName = s
                                 ps.color = getMylayerColor(pl.LayerName, pl.Color)
@@ -310,7 +310,7 @@ Partial Public Class GstarCAD_2018x64_180626
                         For Each cir In ListOfSelectedCircles
                             If cir.LayerName = li.LayerName Then
                                 Dim ps As New pathStyle
-                                Dim s As String = eSk2jp4UEx(7700) & CStr(linestylecounter)
+                                Dim s As String = ekyHrWWdEQ(7700) & CStr(linestylecounter)
                                 linestylecounter += 1
                                 ps.styleName = s
                                 ps.color = getMylayerColor(cir.LayerName, cir.Color)
@@ -352,45 +352,45 @@ Partial Public Class GstarCAD_2018x64_180626
         ''' </summary>
         Private Function getMylayerColor(ByVal LayerName As String, ByVal colore As String) As String
             'Restituisce il colore in formato AABBGGRR
-            Dim colorHEX As String = eSk2jp4UEx(7722)
+            Dim colorHEX As String = ekyHrWWdEQ(7722)
             Dim colorSource As String
             Select Case colore
-                Case eSk2jp4UEx(7728)
+                Case ekyHrWWdEQ(7728)
                     colorSource = findMylayerColor(LayerName)
-                    If colorSource = eSk2jp4UEx(7750) Then
+                    If colorSource = ekyHrWWdEQ(7750) Then
                         colorHEX = 7
-                    ElseIf colorSource = eSk2jp4UEx(7772) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7772) Then
                         colorHEX = 1
-                    ElseIf colorSource = eSk2jp4UEx(7786) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7786) Then
                         colorHEX = 2
-                    ElseIf colorSource = eSk2jp4UEx(7806) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7806) Then
                         colorHEX = 3
-                    ElseIf colorSource = eSk2jp4UEx(7824) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7824) Then
                         colorHEX = 4
-                    ElseIf colorSource = eSk2jp4UEx(7840) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7840) Then
                         colorHEX = 5
-                    ElseIf colorSource = eSk2jp4UEx(7856) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7856) Then
                         colorHEX = 6
-                    ElseIf colorSource = eSk2jp4UEx(7878) Then
+                    ElseIf colorSource = ekyHrWWdEQ(7878) Then
                         colorHEX = 7
                     Else
                         colorHEX = colorSource
                     End If
-                Case eSk2jp4UEx(7896)
+                Case ekyHrWWdEQ(7896)
                     colorHEX = 7
-                Case eSk2jp4UEx(7918)
+                Case ekyHrWWdEQ(7918)
                     colorHEX = 1
-                Case eSk2jp4UEx(7932)
+                Case ekyHrWWdEQ(7932)
                     colorHEX = 2
-                Case eSk2jp4UEx(7952)
+                Case ekyHrWWdEQ(7952)
                     colorHEX = 3
-                Case eSk2jp4UEx(7970)
+                Case ekyHrWWdEQ(7970)
                     colorHEX = 4
-                Case eSk2jp4UEx(7986)
+                Case ekyHrWWdEQ(7986)
                     colorHEX = 5
-                Case eSk2jp4UEx(8002)
+                Case ekyHrWWdEQ(8002)
                     colorHEX = 6
-                Case eSk2jp4UEx(8024)
+                Case ekyHrWWdEQ(8024)
                     colorHEX = 7
                 Case Else
                     colorHEX = colore
@@ -427,10 +427,10 @@ Partial Public Class GstarCAD_2018x64_180626
             Dim separator As String
             separator = Globalization.CultureInfo.CurrentCulture().NumberFormat.NumberDecimalSeparator
             Dim result As String
-            If separator = eSk2jp4UEx(8042) Then
+            If separator = ekyHrWWdEQ(8042) Then
                 result = value.ToString()
             Else
-                result = value.ToString().Replace(separator, eSk2jp4UEx(8048))
+                result = value.ToString().Replace(separator, ekyHrWWdEQ(8048))
             End If
             Return result
         End Function

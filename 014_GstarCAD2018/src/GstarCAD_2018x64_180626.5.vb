@@ -365,20 +365,20 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' that follow.
                 If myStyles.Count > 0 Then
                     For i = 0 To myStyles.Count - 1
-                        Dim myCad_Styles As New KmlFormatter
-                        sw.Write(myCad_Styles.StyleKml(myStyles(i)))
+                        Dim myCad_Styles As New KmlWriter
+                        sw.Write(myCad_Styles.PlacemarkStyleToKml(myStyles(i)))
                     Next
                 End If
                 If myClasses.Count > 0 Then
                     For i = 0 To myClasses.Count - 1
-                        Dim myCad_Placemark As New KmlFormatter
-                        sw.Write(myCad_Placemark.PlacemarkKml(myClasses(i)))
+                        Dim myCad_Placemark As New KmlWriter
+                        sw.Write(myCad_Placemark.PlacemarkToKml(myClasses(i)))
                     Next
                 End If
                 If myFolder.Count > 0 Then
                     For Each items As folder In myFolder
-                        Dim myFolder1 As New KmlFormatter
-                        sw.Write(myFolder1.FolderKml(items))
+                        Dim myFolder1 As New KmlWriter
+                        sw.Write(myFolder1.FolderToKml(items))
                     Next
                 End If
                 sw.WriteLine("</Document>")

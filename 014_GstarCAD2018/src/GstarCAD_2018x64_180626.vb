@@ -2,7 +2,12 @@ Partial Public Class GstarCAD_2018x64_180626
 
     Partial Public Class Class_CadCommands_GstarCAD
 
-        Private eo6ttpbsl As GcadVbaLib.GcadApplication
+        ' The CAD application that connect2Cad attaches to (thisDrawing).
+        Private ReadOnly Property eo6ttpbsl As GcadVbaLib.GcadApplication
+            Get
+                Return thisDrawing
+            End Get
+        End Property
 
 
 #Region "TRIGWNIKA"
@@ -22,12 +27,12 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' then left unchanged and only the message is set.
                 eo6ttpbsl.ActiveDocument.Utility.GetEntity(eGcadEntity, varPoint, myPrompt) 'Select LWPolyline
             Catch ex As Exception
-                returnedMessage = PA.TrEx(2954)
+                returnedMessage = PA.ekyHrWWdEQ(2954)
                 Exit Sub
             End Try
 
-            If eGcadEntity.ObjectName <> PA.TrEx(2968) Then
-                returnedMessage = PA.TrEx(2996) 'Entity is not LWPOLYLINE
+            If eGcadEntity.ObjectName <> PA.ekyHrWWdEQ(2968) Then
+                returnedMessage = PA.ekyHrWWdEQ(2996) 'Entity is not LWPOLYLINE
                 Exit Sub
             End If
 
@@ -38,7 +43,7 @@ Partial Public Class GstarCAD_2018x64_180626
             pinakasSyntetagmenon = eGcadLWPolyline.Coordinates
 
 
-            returnedMessage = PA.TrEx(3024)
+            returnedMessage = PA.ekyHrWWdEQ(3024)
 
         End Sub
 
@@ -56,13 +61,13 @@ Partial Public Class GstarCAD_2018x64_180626
             ' Add fails when a set of this name is left from an earlier run. The handler
             ' deletes that set and adds it again; a second failure is not caught.
             Try
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.TrEx(3032))
+                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3032))
             Catch ex As Exception
-                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.TrEx(3056)).Delete()
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.TrEx(3080))
+                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3056)).Delete()
+                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3080))
             End Try
 
-            Prompt(PA.TrEx(3104))
+            Prompt(PA.ekyHrWWdEQ(3104))
             axrlSelectionSet.SelectOnScreen()
 
             ' An empty selection returns an empty list.
@@ -73,7 +78,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
             For lthrd = 0 To axrlSelectionSet.Count - 1
                 xrlEntity = axrlSelectionSet(lthrd)
-                If xrlEntity.ObjectName.ToString = PA.TrEx(3164) Then
+                If xrlEntity.ObjectName.ToString = PA.ekyHrWWdEQ(3164) Then
                     im_line_endx = axrlSelectionSet(lthrd)
                     pSt = im_line_endx.StartPoint
                     pEnd = im_line_endx.EndPoint
@@ -81,16 +86,16 @@ Partial Public Class GstarCAD_2018x64_180626
                     ' The doubles are joined with & and so are formatted in the current
                     ' culture. Any reader of these strings must parse them with the same
                     ' culture.
-                    coord_start_str = pSt(0) & PA.TrEx(3184) & pSt(1) & PA.TrEx(3190) & pSt(2) & PA.TrEx(3196) & pEnd(0) & PA.TrEx(3202) & pEnd(1) & PA.TrEx(3208) & pEnd(2)
+                    coord_start_str = pSt(0) & PA.ekyHrWWdEQ(3184) & pSt(1) & PA.ekyHrWWdEQ(3190) & pSt(2) & PA.ekyHrWWdEQ(3196) & pEnd(0) & PA.ekyHrWWdEQ(3202) & pEnd(1) & PA.ekyHrWWdEQ(3208) & pEnd(2)
                     coord_strings_Simion.Add(coord_start_str)
                 Else 'diasketses den mas endiaferoun
 
                     ' Any non-line entity stops the scan. Lines before it in the selection are
                     ' returned and the rest are dropped.
-                    lorlefen_message(PA.TrEx(3214), "")
+                    lorlefen_message(PA.ekyHrWWdEQ(3214), "")
 
-                    Prompt(PA.TrEx(3350))
-                    Prompt(PA.TrEx(3410))
+                    Prompt(PA.ekyHrWWdEQ(3350))
+                    Prompt(PA.ekyHrWWdEQ(3410))
                     myCadUpdate()
 
                     Return coord_strings_Simion
@@ -137,8 +142,8 @@ Partial Public Class GstarCAD_2018x64_180626
             'get elevation
             'append text to entity
 
-            Prompt(PA.TrEx(3418))
-            Prompt(PA.TrEx(3552))
+            Prompt(PA.ekyHrWWdEQ(3418))
+            Prompt(PA.ekyHrWWdEQ(3552))
             myCadUpdate()
 
 
@@ -148,12 +153,12 @@ Partial Public Class GstarCAD_2018x64_180626
                 For i = 0 To 100000
                     ' The pick point comes back in currentElevationCoord. It is both the text
                     ' position and the point measured against each segment.
-                    eo6ttpbsl.ActiveDocument.Utility.GetEntity(eGcadEntity, currentElevationCoord, PA.TrEx(3560))
+                    eo6ttpbsl.ActiveDocument.Utility.GetEntity(eGcadEntity, currentElevationCoord, PA.ekyHrWWdEQ(3560))
 
                     ' Entities on other layers or of another type are ignored, and the next
                     ' pick is requested.
-                    If eGcadEntity.Layer = PA.TrEx(3688) Or eGcadEntity.Layer = PA.TrEx(3702) Then
-                        If eGcadEntity.ObjectName.ToString = PA.TrEx(3716) Then
+                    If eGcadEntity.Layer = PA.ekyHrWWdEQ(3688) Or eGcadEntity.Layer = PA.ekyHrWWdEQ(3702) Then
+                        If eGcadEntity.ObjectName.ToString = PA.ekyHrWWdEQ(3716) Then
                             'ELEVATION linePoliline
 
                             eGcadLWPolyline = eGcadEntity
@@ -177,7 +182,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' back to the first is never tested.
                             For ind = 2 To UBound(lw_Polyline_index) Step 2
 
-                                Dimx = p_via_deiknunei_se_eleuthero_eukl_tm(lw_Polyline_index(ind - 2), lw_Polyline_index(ind - 1), lw_Polyline_index(ind), lw_Polyline_index(ind + 1), currentElevationCoord(0), currentElevationCoord(1))
+                                Dimx = CollinearDeviation(lw_Polyline_index(ind - 2), lw_Polyline_index(ind - 1), lw_Polyline_index(ind), lw_Polyline_index(ind + 1), currentElevationCoord(0), currentElevationCoord(1))
                                 ' Strict less-than keeps the earlier segment on a tie.
                                 If Dimx < codeLine4smallestDist Then
                                     codeLine4smallestDist = Dimx
@@ -194,10 +199,10 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' The rotation is derived only from the nearest segment's
                             ' endpoints, passed in stored vertex order, so the order of the
                             ' polyline's vertices affects it.
-                            RotAngle = gwnia_apo_staros_se_coord_tm(LwPolyCurrentElevationX, LwPolyCurrentElevationY, lw_Polyline_int_m4XeiLifa, lw_Polyline_ine4XeiLifa)
+                            RotAngle = Azimuth(LwPolyCurrentElevationX, LwPolyCurrentElevationY, lw_Polyline_int_m4XeiLifa, lw_Polyline_ine4XeiLifa)
                             ' The label is placed at the pick point, not snapped onto the
                             ' polyline.
-                            AddText(currentElevation, currentElevationCoord, TextHeight, PA.TrEx(3744), RotAngle, Nothing, 0)
+                            AddText(currentElevation, currentElevationCoord, TextHeight, PA.ekyHrWWdEQ(3744), RotAngle, Nothing, 0)
 
                         End If
                     End If
@@ -205,7 +210,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Catch ex As Exception
             End Try
 
-            Prompt(PA.TrEx(3772))
+            Prompt(PA.ekyHrWWdEQ(3772))
             MyCadUpdate()
 
         End Sub
@@ -254,10 +259,10 @@ Partial Public Class GstarCAD_2018x64_180626
 
             Try
                 ' This uses the same recovery as the break-line selection set.
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.TrEx(3780))
+                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3780))
             Catch ex As Exception
-                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.TrEx(3798)).Delete()
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.TrEx(3816))
+                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3798)).Delete()
+                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3816))
             End Try
 
             ' Group code 2 filters on block name, so the select below gathers every reference
@@ -265,7 +270,7 @@ Partial Public Class GstarCAD_2018x64_180626
             asd_rar2_tca = New Short(0) {}
             asd_rar2_tca(0) = CType(2, Short)
             ppsa_tso_tca = New Object(0) {}
-            ppsa_tso_tca(0) = PA.TrEx(3834)
+            ppsa_tso_tca(0) = PA.ekyHrWWdEQ(3834)
 
             ' These pauses block the calling thread.
             If time_wait_order_execute > 0 Then
@@ -283,7 +288,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                 For i_ythrl = 0 To eo6ttpbsl.ActiveDocument.Blocks.Count - 1
                     epipldTrBl = eo6ttpbsl.ActiveDocument.Blocks.Item(i_ythrl)
-                    If epipldTrBl.Name = PA.TrEx(3856) Then
+                    If epipldTrBl.Name = PA.ekyHrWWdEQ(3856) Then
                         eyth_index_synolou_ydessewn_blocks = i_ythrl
                         Exit For
                     End If
@@ -300,7 +305,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' Each layer is created in its own Try, so an existing layer does not stop the
                 ' rebuild.
                 Try
-                    LayerAdd(PA.TrEx(3878))
+                    LayerAdd(PA.ekyHrWWdEQ(3878))
                 Catch ex As Exception
 
                 End Try
@@ -309,7 +314,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(PA.TrEx(3904))
+                    LayerAdd(PA.ekyHrWWdEQ(3904))
                 Catch ex As Exception
 
                 End Try
@@ -317,7 +322,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(PA.TrEx(3950))
+                    LayerAdd(PA.ekyHrWWdEQ(3950))
                 Catch ex As Exception
 
                 End Try
@@ -325,7 +330,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(PA.TrEx(3996))
+                    LayerAdd(PA.ekyHrWWdEQ(3996))
                 Catch ex As Exception
 
                 End Try
@@ -340,13 +345,13 @@ Partial Public Class GstarCAD_2018x64_180626
                 o_pr_p_p(1) = 0
                 o_pr_p_p(2) = 0
 
-                LayerActive(PA.TrEx(4040))
+                LayerActive(PA.ekyHrWWdEQ(4040))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 ' The block's base point is the origin, so the attribute offsets below are
                 ' relative to the inserted point.
-                lorlefenReferencePointBlock = eo6ttpbsl.ActiveDocument.Blocks.Add(o_pr_p_p, PA.TrEx(4066))
+                lorlefenReferencePointBlock = eo6ttpbsl.ActiveDocument.Blocks.Add(o_pr_p_p, PA.ekyHrWWdEQ(4066))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -362,20 +367,20 @@ Partial Public Class GstarCAD_2018x64_180626
                 attPnt(0) = o_pr_p_p(0) + textHeight / 2
                 attPnt(1) = o_pr_p_p(1) + textHeight * 1.3
                 attPnt(2) = o_pr_p_p(2)
-                LayerActive(PA.TrEx(4088))
+                LayerActive(PA.ekyHrWWdEQ(4088))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                attr_dist = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.TrEx(4134), PA.TrEx(4142))
+                attr_dist = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.ekyHrWWdEQ(4134), PA.ekyHrWWdEQ(4142))
 
                 attPnt(0) = o_pr_p_p(0) + textHeight / 2
                 attPnt(1) = o_pr_p_p(1)
                 attPnt(2) = o_pr_p_p(2)
-                LayerActive(PA.TrEx(4148))
+                LayerActive(PA.ekyHrWWdEQ(4148))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                attr_elevat = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.TrEx(4194), PA.TrEx(4216))
+                attr_elevat = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.ekyHrWWdEQ(4194), PA.ekyHrWWdEQ(4216))
 
 
                 attPnt(0) = o_pr_p_p(0) + textHeight / 2
@@ -384,11 +389,11 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                eo6ttpbsl.ActiveDocument.ActiveLayer = eo6ttpbsl.ActiveDocument.Layers.Item(PA.TrEx(4222))
+                eo6ttpbsl.ActiveDocument.ActiveLayer = eo6ttpbsl.ActiveDocument.Layers.Item(PA.ekyHrWWdEQ(4222))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                attr_lorlefenCode = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.TrEx(4266), PA.TrEx(4284)) '<---LORLEFEN CODe
+                attr_lorlefenCode = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.ekyHrWWdEQ(4266), PA.ekyHrWWdEQ(4284)) '<---LORLEFEN CODe
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -396,7 +401,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                LayerActive(PA.TrEx(4290))
+                LayerActive(PA.ekyHrWWdEQ(4290))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -436,19 +441,19 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(o_pr_p_p, PA.TrEx(4314), 1, 1, 1, 0)
+                    eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(o_pr_p_p, PA.ekyHrWWdEQ(4314), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4336) & (lth + 1) & PA.TrEx(4364))
+                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4336) & (lth + 1) & PA.ekyHrWWdEQ(4364))
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
                     myCadUpdate()
 
                 Next lth
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4384))
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4462))
+                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4384))
+                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4462))
 
                 Try
                     ' A failure to bring the application forward is ignored.
@@ -470,7 +475,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                LayerActive(PA.TrEx(4470))
+                LayerActive(PA.ekyHrWWdEQ(4470))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -500,7 +505,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    tempBlockRef = eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(attPnt2, PA.TrEx(4494), 1, 1, 1, 0)
+                    tempBlockRef = eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(attPnt2, PA.ekyHrWWdEQ(4494), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
@@ -512,11 +517,11 @@ Partial Public Class GstarCAD_2018x64_180626
                     For i_en_en_ppsa_attr_tso_tca = 0 To UBound(ppsa_attr_tso_tca)
                         textblockAttribute = ppsa_attr_tso_tca(i_en_en_ppsa_attr_tso_tca)
                         Select Case textblockAttribute.TagString
-                            Case PA.TrEx(4516)
+                            Case PA.ekyHrWWdEQ(4516)
                                 codeLORLEFEN_ATT = textblockAttribute
-                            Case PA.TrEx(4524)
+                            Case PA.ekyHrWWdEQ(4524)
                                 Att_elevatValStr = textblockAttribute
-                            Case PA.TrEx(4546)
+                            Case PA.ekyHrWWdEQ(4546)
                                 AttDesriptionVal = textblockAttribute
                         End Select
                     Next i_en_en_ppsa_attr_tso_tca
@@ -528,7 +533,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4564) & (i_en_en_ares + 1) & PA.TrEx(4592))
+                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4564) & (i_en_en_ares + 1) & PA.ekyHrWWdEQ(4592))
 
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -538,8 +543,8 @@ Partial Public Class GstarCAD_2018x64_180626
                 Next i_en_en_ares
 
 
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4612))
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.TrEx(4690))
+                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4612))
+                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4690))
 
                 Try
                     myAppActivate()

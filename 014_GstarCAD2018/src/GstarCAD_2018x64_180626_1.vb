@@ -30,6 +30,17 @@ Partial Public Class GstarCAD_2018x64_180626
         ''' must succeed before any other method is used.
         ''' </summary>
         Public Sub New()
+            ' The pieces name the entity lists in several ways: they are these same lists.
+            eITX5aKe6 = myLayer1 : LayerList = myLayer1
+            e1OeGEwZP = myLayer2 : UsedLayerList = myLayer2
+            eWbCxbx8C = myLw : LwPolylineList = myLw : lstLWPolyline = myLw
+            e6Mqd9caP = myPoint1 : PointList = myPoint1 : lstPoint = myPoint1
+            eXo47dBt9 = myPolylineLw1 : Polyline3dList = myPolylineLw1 : lst3dPolyline = myPolylineLw1
+            eFxTa3dSS = myLine1 : LineList = myLine1 : lstLine = myLine1
+            eHVPpGUoj = myText1 : TextList = myText1 : lstText = myText1
+            eYs7h3xee = myMtext1 : MTextList = myMtext1 : lstMText = myMtext1
+            eGFf8W4PB = myCircle1 : CircleList = myCircle1 : lstCircle = myCircle1
+            ebY9pLgQO = myfaces1 : Face3dList = myfaces1 : lst3dFace = myfaces1
         End Sub
         Public Function connect2Cad() As Boolean
 
@@ -448,7 +459,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' segments. For 3 vertices, UBound is 5, tt takes 2 and 4, and the
                             ' segments are 0-1 to 2-3 and 2-3 to 4-5. The closing segment of a
                             ' closed polyline is not tested.
-                            Dim tmpDist As Double = gcDist_Point_Segment(plLWCoords(tt - 2), plLWCoords(tt - 1), plLWCoords(tt), plLWCoords(tt + 1), selPT(0), selPT(1))
+                            Dim tmpDist As Double = CollinearDeviation(plLWCoords(tt - 2), plLWCoords(tt - 1), plLWCoords(tt), plLWCoords(tt + 1), selPT(0), selPT(1))
                             If tmpDist < dist Then
                                 dist = tmpDist
                                 p1x = plLWCoords(tt - 2)
@@ -460,7 +471,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                         ' The label is rotated to follow the segment nearest the pick point,
                         ' so it lies along the contour where the user clicked.
-                        Dim angle As Double = linedirection(p1x, p1y, p2x, p2y)
+                        Dim angle As Double = Azimuth(p1x, p1y, p2x, p2y)
 
                         AddText(plelevation, selPT, TextHeight, Chr(97) & ChrW(108) & ChrW(108) & ChrW(105) & ChrW(110) & ChrW(101) & ChrW(97) & ChrW(116) & ChrW(111) & ChrW(67) & ChrW(101) & ChrW(110) & ChrW(116) & ChrW(114) & ChrW(111) & ChrW(67) & ChrW(101) & ChrW(110) & ChrW(116) & ChrW(114) & ChrW(111), angle, Nothing, 0)
                     End If

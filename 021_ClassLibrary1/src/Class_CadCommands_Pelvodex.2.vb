@@ -18,30 +18,30 @@ Partial Public Class pelvodex2020_build_200617
                 ' 2042, leaving every other output as the caller passed it.
                 _cadApplication.ActiveDocument.Utility.GetEntity(myent, objTemp, myPrompt)
             Catch ex As Exception
-                returnedMessage = StringResources.StringTable.enm_getMsgStr(2042)
+                returnedMessage = StringTable.ekyHrWWdEQ(2042)
                 Exit Sub
             End Try
             Try
                 ' Only a matching ObjectName goes on. Any other entity leaves every output
                 ' unchanged, including returnedMessage.
-                If myent.ObjectName = StringResources.StringTable.enm_getMsgStr(2056) Then
+                If myent.ObjectName = StringTable.ekyHrWWdEQ(2056) Then
                     ' returnedMessage is set before any read, so an exception below replaces it
                     ' with entry 2352, but outputs already written stay written. If GetBoundingBox
                     ' throws, for example, width, height, path and insertion point are filled
                     ' while minPoint and maxPoint keep the caller's values.
-                    returnedMessage = StringResources.StringTable.enm_getMsgStr(2090)
+                    returnedMessage = StringTable.ekyHrWWdEQ(2090)
                     Dim MyImage As IntelliCAD.Image
 
                     MyImage = myent
                     imageWidth = MyImage.Width
                     imageHeight = MyImage.Height
                     imagePath = MyImage.ImageFile
-                    imageScale = CallByName(MyImage, StringResources.StringTable.enm_getMsgStr(2098), CallType.Get)
+                    imageScale = CallByName(MyImage, StringTable.ekyHrWWdEQ(2098), CallType.Get)
 
                     'imageScale 1=100%, 2=200%, 0,5=50% etc
                     imageScale = 1
 
-                    Dim myGuid11 As New Guid(StringResources.StringTable.enm_getMsgStr(2124))
+                    Dim myGuid11 As New Guid(StringTable.ekyHrWWdEQ(2124))
                     Dim InsertionPoint11 As IntelliCAD.Point
                     InsertionPoint11 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid11))
 
@@ -52,11 +52,11 @@ Partial Public Class pelvodex2020_build_200617
                     InsertionPoint(2) = InsertionPoint11.z
 
                     'returns xmin,ymin,0 and xmax,ymax,0 of image
-                    Dim myguid13 As New Guid(StringResources.StringTable.enm_getMsgStr(2200))
+                    Dim myguid13 As New Guid(StringTable.ekyHrWWdEQ(2200))
                     Dim minPoint2 As IntelliCAD.Point
                     minPoint2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myguid13))
 
-                    Dim myguid12 As New Guid(StringResources.StringTable.enm_getMsgStr(2276))
+                    Dim myguid12 As New Guid(StringTable.ekyHrWWdEQ(2276))
                     Dim maxPoint2 As IntelliCAD.Point
                     maxPoint2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myguid12))
 
@@ -71,7 +71,7 @@ Partial Public Class pelvodex2020_build_200617
                     maxPoint(2) = maxPoint2.z
                 End If
             Catch ex As Exception
-                returnedMessage = StringResources.StringTable.enm_getMsgStr(2352)
+                returnedMessage = StringTable.ekyHrWWdEQ(2352)
                 Exit Sub
             End Try
 
@@ -199,16 +199,14 @@ Partial Public Class pelvodex2020_build_200617
         ''' </summary>
         Public Function GetPoint(ByVal myPromt As String) As Double()
             GetPoint = New Double(2) {}
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(2366))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(2366))
             Dim edw As IntelliCAD.Point
             edw = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
 
             edw = _cadApplication.ActiveDocument.Utility.GetPoint(Nothing, myPromt)
             ' This prompt runs after the pick and before the coordinates are copied out.
-            Prompt(StringResources.StringTable.enm_getMsgStr(2442))
-            GetPoint(0) = edw.x
-            GetPoint(1) = edw.y
-            GetPoint(2) = edw.z
+            Prompt(StringTable.ekyHrWWdEQ(2442))
+            GetPoint = New Double() {edw.x, edw.y, edw.z}
         End Function
 
 
@@ -218,11 +216,11 @@ Partial Public Class pelvodex2020_build_200617
         ''' </summary>
         Public Function GetPoint2(ByVal myPromt As String, ByVal StartPoint() As Double) As Double()
             GetPoint2 = New Double(2) {}
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(2450))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(2450))
             Dim edw As IntelliCAD.Point
             edw = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
 
-            Dim myGuid As New Guid(StringResources.StringTable.enm_getMsgStr(2526))
+            Dim myGuid As New Guid(StringTable.ekyHrWWdEQ(2526))
             Dim StartPt As IntelliCAD.Point
             StartPt = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid))
 
@@ -230,10 +228,8 @@ Partial Public Class pelvodex2020_build_200617
             StartPt.y = StartPoint(1)
             StartPt.z = StartPoint(2)
             edw = _cadApplication.ActiveDocument.Utility.GetPoint(StartPt, myPromt)
-            Prompt(StringResources.StringTable.enm_getMsgStr(2602))
-            GetPoint2(0) = edw.x
-            GetPoint2(1) = edw.y
-            GetPoint2(2) = edw.z
+            Prompt(StringTable.ekyHrWWdEQ(2602))
+            GetPoint2 = New Double() {edw.x, edw.y, edw.z}
         End Function
 
         ''' <summary>
@@ -242,11 +238,11 @@ Partial Public Class pelvodex2020_build_200617
         ''' </summary>
         Public Function GetCorner(ByVal FirstPoint() As Double, ByVal myPromt As String) As Double()
             GetCorner = New Double(2) {}
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(2610))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(2610))
             Dim edw As IntelliCAD.Point
             edw = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
 
-            Dim myGuid As New Guid(StringResources.StringTable.enm_getMsgStr(2686))
+            Dim myGuid As New Guid(StringTable.ekyHrWWdEQ(2686))
             Dim FirstPt As IntelliCAD.Point
             FirstPt = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid))
             FirstPt.x = FirstPoint(0)
@@ -254,10 +250,8 @@ Partial Public Class pelvodex2020_build_200617
             FirstPt.z = FirstPoint(2)
 
             edw = _cadApplication.ActiveDocument.Utility.GetCorner(FirstPt, myPromt)
-            Prompt(StringResources.StringTable.enm_getMsgStr(2762))
-            GetCorner(0) = edw.x
-            GetCorner(1) = edw.y
-            GetCorner(2) = edw.z
+            Prompt(StringTable.ekyHrWWdEQ(2762))
+            GetCorner = New Double() {edw.x, edw.y, edw.z}
         End Function
 
         ''' <summary>
@@ -267,7 +261,7 @@ Partial Public Class pelvodex2020_build_200617
         ''' </summary>
         Public Sub AddText(ByVal TextString As String, ByVal inpoint() As Double, ByVal textHeight As Double, Optional ByVal alignment As String = "default",
                            Optional ByVal rotation As Double = 0, Optional RotateBasePoint() As Double = Nothing, Optional ByVal RotateAngle As Double = 0)
-            Dim myGuid As New Guid(StringResources.StringTable.enm_getMsgStr(2770))
+            Dim myGuid As New Guid(StringTable.ekyHrWWdEQ(2770))
             Dim InsertionPoint As IntelliCAD.Point
             InsertionPoint = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid))
             InsertionPoint.x = inpoint(0)
@@ -279,47 +273,47 @@ Partial Public Class pelvodex2020_build_200617
 
             Select Case alignment
 
-                Case StringResources.StringTable.enm_getMsgStr(2846)
+                Case StringTable.ekyHrWWdEQ(2846)
 
-                Case StringResources.StringTable.enm_getMsgStr(2864)
+                Case StringTable.ekyHrWWdEQ(2864)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
                     ' In every aligned case the alignment point is the same Point object as the
                     ' insertion point, so the chosen alignment is anchored on inpoint.
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(2880)
+                Case StringTable.ekyHrWWdEQ(2880)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(2908)
+                Case StringTable.ekyHrWWdEQ(2908)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
                     MyText.TextAlignmentPoint = InsertionPoint
-                Case StringResources.StringTable.enm_getMsgStr(2934)
+                Case StringTable.ekyHrWWdEQ(2934)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(2958)
+                Case StringTable.ekyHrWWdEQ(2958)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(2992)
+                Case StringTable.ekyHrWWdEQ(2992)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(3028)
+                Case StringTable.ekyHrWWdEQ(3028)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(3088)
+                Case StringTable.ekyHrWWdEQ(3088)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
                     MyText.TextAlignmentPoint = InsertionPoint
 
-                Case StringResources.StringTable.enm_getMsgStr(3146)
+                Case StringTable.ekyHrWWdEQ(3146)
                     MyText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
                     MyText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
                     MyText.TextAlignmentPoint = InsertionPoint
@@ -333,7 +327,7 @@ Partial Public Class pelvodex2020_build_200617
             ' RotateBasePoint is read only when RotateAngle is nonzero. It then needs three
             ' elements, and leaving it as Nothing throws NullReferenceException.
             If RotateAngle <> 0 Then
-                Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(3210))
+                Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(3210))
                 Dim InsertionPoint1 As IntelliCAD.Point
                 InsertionPoint1 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
                 InsertionPoint1.x = RotateBasePoint(0)
@@ -349,7 +343,7 @@ Partial Public Class pelvodex2020_build_200617
         ''' InsertionPoint needs three elements. TextWidth is passed to AddMText as given.
         ''' </summary>
         Public Sub AddMtext(ByVal InsertionPoint() As Double, ByVal TextWidth As Double, ByVal TextString As String, ByVal TextHeight As Double)
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(3286))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(3286))
             Dim InsertionPoint2 As IntelliCAD.Point
             InsertionPoint2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
             InsertionPoint2.x = InsertionPoint(0)
@@ -368,7 +362,7 @@ Partial Public Class pelvodex2020_build_200617
         ''' InsertionPoint needs three elements.
         ''' </summary>
         Public Sub AddPoint(ByVal InsertionPoint() As Double)
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(3362))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(3362))
             Dim InsertionPoint2 As IntelliCAD.Point
             InsertionPoint2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
             InsertionPoint2.x = InsertionPoint(0)
@@ -383,11 +377,11 @@ Partial Public Class pelvodex2020_build_200617
         ''' Both arrays need three elements. The line runs from StartPoint to EndPoint.
         ''' </summary>
         Public Sub AddLine(ByVal StartPoint() As Double, ByVal EndPoint() As Double)
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(3438))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(3438))
 
             Dim MyPoint2 As IntelliCAD.Point
             MyPoint2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
-            Dim myGuid2 As New Guid(StringResources.StringTable.enm_getMsgStr(3514))
+            Dim myGuid2 As New Guid(StringTable.ekyHrWWdEQ(3514))
             Dim MyPoint3 As IntelliCAD.Point
             MyPoint3 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid2))
             Dim oline As IntelliCAD.Line
@@ -408,7 +402,7 @@ Partial Public Class pelvodex2020_build_200617
         ''' </summary>
         Public Sub AddCircle(ByVal simio_isagogis_kuklou() As Double, ByVal aktina As Double)
 
-            Dim myGuid As New Guid(StringResources.StringTable.enm_getMsgStr(3590))
+            Dim myGuid As New Guid(StringTable.ekyHrWWdEQ(3590))
             Dim pt2 As IntelliCAD.Point
             pt2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid))
             pt2.x = simio_isagogis_kuklou(0)
@@ -420,7 +414,7 @@ Partial Public Class pelvodex2020_build_200617
             circ.Update()
         End Sub
         Public Sub AddLightWeightPolyline(ByVal PinakasSyntetagmenon() As Double, Optional ByVal closed As Boolean = False, Optional ByVal elevation As Double = 0, Optional ByVal zoomToLine As Boolean = False)
-            Dim myGuid2 As New Guid(StringResources.StringTable.enm_getMsgStr(3666))
+            Dim myGuid2 As New Guid(StringTable.ekyHrWWdEQ(3666))
             Dim pointDimInput As IntelliCAD.Points
             pointDimInput = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid2))
             pointDimInput = _cadApplication.Library.ConvertArrayToPoints(PinakasSyntetagmenon)
@@ -432,11 +426,11 @@ Partial Public Class pelvodex2020_build_200617
             ' The zoom comes after Update, once the polyline and its Closed flag have been
             ' written.
             If zoomToLine Then
-                Dim myGuid4 As New Guid(StringResources.StringTable.enm_getMsgStr(3742))
+                Dim myGuid4 As New Guid(StringTable.ekyHrWWdEQ(3742))
                 Dim minPoint As IntelliCAD.Point
                 minPoint = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid4))
 
-                Dim myGuid5 As New Guid(StringResources.StringTable.enm_getMsgStr(3818))
+                Dim myGuid5 As New Guid(StringTable.ekyHrWWdEQ(3818))
                 Dim maxPoint As IntelliCAD.Point
                 maxPoint = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid5))
 
@@ -449,7 +443,7 @@ Partial Public Class pelvodex2020_build_200617
             End If
         End Sub
         Public Sub AddContourLine(ByVal PinakasSyntetagmenon() As Double, ByVal Elevation As Double)
-            Dim myGuid2 As New Guid(StringResources.StringTable.enm_getMsgStr(3894))
+            Dim myGuid2 As New Guid(StringTable.ekyHrWWdEQ(3894))
 
             Dim pointDimInput As IntelliCAD.Points
             pointDimInput = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid2))
@@ -471,19 +465,19 @@ Partial Public Class pelvodex2020_build_200617
         ''' p2, p3, p4.
         ''' </summary>
         Public Sub Add3DFace(ByVal p1() As Double, ByVal p2() As Double, ByVal p3() As Double, ByVal p4() As Double)
-            Dim myGuid As New Guid(StringResources.StringTable.enm_getMsgStr(3970))
+            Dim myGuid As New Guid(StringTable.ekyHrWWdEQ(3970))
             Dim pt1 As IntelliCAD.Point
             pt1 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid))
 
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(4046))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(4046))
             Dim pt2 As IntelliCAD.Point
             pt2 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
 
-            Dim myGuid2 As New Guid(StringResources.StringTable.enm_getMsgStr(4122))
+            Dim myGuid2 As New Guid(StringTable.ekyHrWWdEQ(4122))
             Dim pt3 As IntelliCAD.Point
             pt3 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid2))
 
-            Dim myGuid3 As New Guid(StringResources.StringTable.enm_getMsgStr(4198))
+            Dim myGuid3 As New Guid(StringTable.ekyHrWWdEQ(4198))
             Dim pt4 As IntelliCAD.Point
             pt4 = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid3))
 
@@ -509,11 +503,11 @@ Partial Public Class pelvodex2020_build_200617
         ''' Each needs three elements.
         ''' </summary>
         Public Sub zoomWindow(ByVal p1() As Double, ByVal p2() As Double)
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(4274))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(4274))
             Dim minPoint As IntelliCAD.Point
             minPoint = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
 
-            Dim myGuid2 As New Guid(StringResources.StringTable.enm_getMsgStr(4350))
+            Dim myGuid2 As New Guid(StringTable.ekyHrWWdEQ(4350))
             Dim maxPoint As IntelliCAD.Point
             maxPoint = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid2))
 
@@ -531,7 +525,7 @@ Partial Public Class pelvodex2020_build_200617
 
         Public Sub myAppActivate()
             ' The window to activate is found by the title held in string-table entry 4426.
-            AppActivate(StringResources.StringTable.enm_getMsgStr(4426))
+            AppActivate(StringTable.ekyHrWWdEQ(4426))
         End Sub
         ''''''''''Cad Update''''''''''
         Public Sub Update()
@@ -546,19 +540,19 @@ Partial Public Class pelvodex2020_build_200617
         ''' Any other entity gets a prompt, the list comes back empty and LineLength is unchanged.
         ''' </summary>
         Public Function GetLineCoordinates(Optional ByRef LineLength As Double = 0) As List(Of String)
-            Dim myGuid1 As New Guid(StringResources.StringTable.enm_getMsgStr(4446))
+            Dim myGuid1 As New Guid(StringTable.ekyHrWWdEQ(4446))
             Dim ptx As IntelliCAD.Point
             Dim myent As IntelliCAD.Entity
 
             ptx = Activator.CreateInstance(Type.GetTypeFromCLSID(myGuid1))
             Dim oline As IntelliCAD.Line
             Dim PL As IntelliCAD.LWPolyline
-            _cadApplication.ActiveDocument.Utility.GetEntity(myent, ptx, StringResources.StringTable.enm_getMsgStr(4522))
+            _cadApplication.ActiveDocument.Utility.GetEntity(myent, ptx, StringTable.ekyHrWWdEQ(4522))
 
-            Prompt(StringResources.StringTable.enm_getMsgStr(4558))
+            Prompt(StringTable.ekyHrWWdEQ(4558))
             GetLineCoordinates = New List(Of String)
             Dim coords As Double()
-            If myent.EntityName = StringResources.StringTable.enm_getMsgStr(4566) Then
+            If myent.EntityName = StringTable.ekyHrWWdEQ(4566) Then
                 PL = myent
                 coords = _cadApplication.Library.ConvertPointsToArray(PL.Coordinates)
                 ' The array is read as x,y pairs. An odd length throws IndexOutOfRangeException at
@@ -568,23 +562,23 @@ Partial Public Class pelvodex2020_build_200617
                     ' Joining a Double with & uses the current culture, so under a comma-decimal
                     ' culture 12.346 is written as "12,346". Math.Round defaults to
                     ' round-half-to-even, not away from zero.
-                    Dim cs As String = Math.Round(coords(i), 3) & StringResources.StringTable.enm_getMsgStr(4608) & Math.Round(coords(i + 1), 3)
+                    Dim cs As String = Math.Round(coords(i), 3) & StringTable.ekyHrWWdEQ(4608) & Math.Round(coords(i + 1), 3)
                     GetLineCoordinates.Add(cs)
 
                 Next
                 LineLength = PL.Length
             Else
-                If myent.EntityName = StringResources.StringTable.enm_getMsgStr(4614) Then
+                If myent.EntityName = StringTable.ekyHrWWdEQ(4614) Then
                     oline = myent
                     Dim PointEnd As IntelliCAD.Point
                     Dim PointStart As IntelliCAD.Point
                     PointStart = oline.StartPoint
                     PointEnd = oline.EndPoint
-                    GetLineCoordinates.Add(Math.Round(PointStart.x, 3) & StringResources.StringTable.enm_getMsgStr(4626) & Math.Round(PointStart.y, 3))
-                    GetLineCoordinates.Add(Math.Round(PointEnd.x, 3) & StringResources.StringTable.enm_getMsgStr(4632) & Math.Round(PointEnd.y, 3))
+                    GetLineCoordinates.Add(Math.Round(PointStart.x, 3) & StringTable.ekyHrWWdEQ(4626) & Math.Round(PointStart.y, 3))
+                    GetLineCoordinates.Add(Math.Round(PointEnd.x, 3) & StringTable.ekyHrWWdEQ(4632) & Math.Round(PointEnd.y, 3))
                     LineLength = oline.Length
                 Else
-                    _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enm_getMsgStr(4638))
+                    _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(4638))
                     Exit Function
                 End If
             End If

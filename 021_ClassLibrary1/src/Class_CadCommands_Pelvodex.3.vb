@@ -7,14 +7,14 @@ Partial Public Class pelvodex2020_build_200617
         ''' attributes: name, elevation and description. When the selection below finds no matching
         ''' references, the layers and block definition are built here. Otherwise the existing
         ''' definition is reused and each insert's attributes are filled by tag. Nothing is drawn
-        ''' when e9uF2Fv5M8(72) returns False.
+        ''' when eWVHxdvdya(72) returns False.
         ''' </summary>
         Public Sub createLorlefenReferencePointAndAddPoints(ByVal textHeight As Double,
                                                    ByVal hasElevation As Boolean,
                                                    ByVal pinakas_Simion As List(Of String),
                                                    ByVal time_wait_order_execute As Integer)
             Dim lorlefenBlockIndex As Integer
-            If Not StringResources.StringTable.e9uF2Fv5M8(72) Then
+            If Not StringTable.eWVHxdvdya(72) Then
                 Exit Sub
             End If
 
@@ -22,8 +22,8 @@ Partial Public Class pelvodex2020_build_200617
             ' A named selection set can stay in the document between runs. A matching one is
             ' removed before a new set is added below.
             For Each lorlefenSelset As IntelliCAD.SelectionSet In _cadApplication.ActiveDocument.SelectionSets
-                If lorlefenSelset.Name = StringResources.StringTable.enXFQUkUZO(6398) Then
-                    _cadApplication.ActiveDocument.SelectionSets.Item(StringResources.StringTable.enXFQUkUZO(6416)).Delete()
+                If lorlefenSelset.Name = StringTable.ekyHrWWdEQ(6398) Then
+                    _cadApplication.ActiveDocument.SelectionSets.Item(StringTable.ekyHrWWdEQ(6416)).Delete()
                     Exit For
                 End If
             Next
@@ -34,7 +34,7 @@ Partial Public Class pelvodex2020_build_200617
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
 
-            lorlefenSelsetBlkRef = _cadApplication.ActiveDocument.SelectionSets.Add(StringResources.StringTable.enXFQUkUZO(6434))
+            lorlefenSelsetBlkRef = _cadApplication.ActiveDocument.SelectionSets.Add(StringTable.ekyHrWWdEQ(6434))
 
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -45,7 +45,7 @@ Partial Public Class pelvodex2020_build_200617
             Dim dcadfiltertypes(0) As Short
             dcadfiltertypes(0) = 2
             Dim dcadfilterdata(0) As Object
-            dcadfilterdata(0) = StringResources.StringTable.enXFQUkUZO(6452)
+            dcadfilterdata(0) = StringTable.ekyHrWWdEQ(6452)
             lorlefenSelsetBlkRef.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, Nothing, Nothing, dcadfiltertypes, dcadfilterdata)
 
             If time_wait_order_execute > 0 Then
@@ -65,7 +65,7 @@ Partial Public Class pelvodex2020_build_200617
             If lorlefenSelsetBlkRef.Count = 0 Then
                 For i As Integer = 0 To _cadApplication.ActiveDocument.Blocks.Count - 1
                     Dim lorlefenTempBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Item(i)
-                    If lorlefenTempBlock.Name = StringResources.StringTable.enXFQUkUZO(6474) Then
+                    If lorlefenTempBlock.Name = StringTable.ekyHrWWdEQ(6474) Then
                         lorlefenBlockIndex = i
                         Exit For
                     End If
@@ -81,7 +81,7 @@ Partial Public Class pelvodex2020_build_200617
                 Try
                     ' Each attribute definition below is created after its own layer is made
                     ' current, so the labels can sit on separate layers.
-                    LayerAdd(StringResources.StringTable.enXFQUkUZO(6496))
+                    LayerAdd(StringTable.ekyHrWWdEQ(6496))
                 Catch ex As Exception
                     'layer uparxei hdh
                 End Try
@@ -89,7 +89,7 @@ Partial Public Class pelvodex2020_build_200617
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(StringResources.StringTable.enXFQUkUZO(6522))
+                    LayerAdd(StringTable.ekyHrWWdEQ(6522))
                 Catch ex As Exception
                     'layer uparxei hdh
                 End Try
@@ -97,7 +97,7 @@ Partial Public Class pelvodex2020_build_200617
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(StringResources.StringTable.enXFQUkUZO(6568))
+                    LayerAdd(StringTable.ekyHrWWdEQ(6568))
                 Catch ex As Exception
                     'layer uparxei hdh
                 End Try
@@ -105,7 +105,7 @@ Partial Public Class pelvodex2020_build_200617
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 Try
-                    LayerAdd(StringResources.StringTable.enXFQUkUZO(6614))
+                    LayerAdd(StringTable.ekyHrWWdEQ(6614))
                 Catch ex As Exception
                     'layer uparxei hdh
                 End Try
@@ -121,7 +121,7 @@ Partial Public Class pelvodex2020_build_200617
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                LayerActive(StringResources.StringTable.enXFQUkUZO(6658))
+                LayerActive(StringTable.ekyHrWWdEQ(6658))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -132,7 +132,7 @@ Partial Public Class pelvodex2020_build_200617
                 ' The block's base point is the origin. At insert scale 1 and rotation 0, the
                 ' point symbol lands exactly on the survey coordinate, and the attribute offsets
                 ' below are in drawing units.
-                lorlefenBlock = _cadApplication.ActiveDocument.Blocks.Add(cadOrigin, StringResources.StringTable.enXFQUkUZO(6684))
+                lorlefenBlock = _cadApplication.ActiveDocument.Blocks.Add(cadOrigin, StringTable.ekyHrWWdEQ(6684))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -148,42 +148,42 @@ Partial Public Class pelvodex2020_build_200617
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                LayerActive(StringResources.StringTable.enXFQUkUZO(6706))
+                LayerActive(StringTable.ekyHrWWdEQ(6706))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
                 lorlefenAttdefSimio = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                                cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(6752), StringResources.StringTable.enXFQUkUZO(6760))
+                                                                cadOrizontioPoint, StringTable.ekyHrWWdEQ(6752), StringTable.ekyHrWWdEQ(6760))
 
 
                 arrayCadOrizontio(0) = dArrayInsertionPoint(0) + textHeight / 2
                 arrayCadOrizontio(1) = dArrayInsertionPoint(0)
                 arrayCadOrizontio(2) = dArrayInsertionPoint(0)
 
-                LayerActive(StringResources.StringTable.enXFQUkUZO(6766))
+                LayerActive(StringTable.ekyHrWWdEQ(6766))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
                 lorlefenAttdefTopothetisi = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                                cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(6812), StringResources.StringTable.enXFQUkUZO(6834))
+                                                                cadOrizontioPoint, StringTable.ekyHrWWdEQ(6812), StringTable.ekyHrWWdEQ(6834))
 
                 arrayCadOrizontio(0) = dArrayInsertionPoint(0) + textHeight / 2
                 arrayCadOrizontio(1) = dArrayInsertionPoint(0) - (textHeight * 1.3)
                 arrayCadOrizontio(2) = dArrayInsertionPoint(0)
 
-                LayerActive(StringResources.StringTable.enXFQUkUZO(6840))
+                LayerActive(StringTable.ekyHrWWdEQ(6840))
                 cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
                 lorlefenAttdefAra = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                                cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(6884), StringResources.StringTable.enXFQUkUZO(6902))
+                                                                cadOrizontioPoint, StringTable.ekyHrWWdEQ(6884), StringTable.ekyHrWWdEQ(6902))
 
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 ' New entities go on the current layer, so this layer receives the block
                 ' references inserted in the loop.
-                LayerActive(StringResources.StringTable.enXFQUkUZO(6908))
+                LayerActive(StringTable.ekyHrWWdEQ(6908))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -223,19 +223,19 @@ Partial Public Class pelvodex2020_build_200617
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    _cadApplication.ActiveDocument.ModelSpace.InsertBlock(cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(6932), 1, 1, 1, 0)
+                    _cadApplication.ActiveDocument.ModelSpace.InsertBlock(cadOrizontioPoint, StringTable.ekyHrWWdEQ(6932), 1, 1, 1, 0)
 
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
                     ' The count shown is 1-based.
-                    _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(6954) & CStr(i + 1) & StringResources.StringTable.enXFQUkUZO(6982))
+                    _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(6954) & CStr(i + 1) & StringTable.ekyHrWWdEQ(6982))
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
                 Next
-                _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7002))
-                _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7080))
+                _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7002))
+                _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7080))
 
             Else
                 ' At least one reference exists, so the existing definition is reused unchanged.
@@ -266,28 +266,28 @@ Partial Public Class pelvodex2020_build_200617
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    lorlefenBlockRef = _cadApplication.ActiveDocument.ModelSpace.InsertBlock(coords, StringResources.StringTable.enXFQUkUZO(7164), 1, 1, 1, 0)
+                    lorlefenBlockRef = _cadApplication.ActiveDocument.ModelSpace.InsertBlock(coords, StringTable.ekyHrWWdEQ(7164), 1, 1, 1, 0)
                     Dim lorlefenAttributes As IntelliCAD.Attributes = lorlefenBlockRef.GetAttributes()
                     ' Attributes are matched by tag rather than by position, so their order in the
                     ' definition does not matter. A tag that matches none of the three is left as
                     ' inserted.
                     For j As Integer = 0 To lorlefenAttributes.Count - 1
                         Dim attrib As IntelliCAD.Attribute = lorlefenAttributes.Item(j)
-                        If attrib.TagString = StringResources.StringTable.enXFQUkUZO(7186) Then
+                        If attrib.TagString = StringTable.ekyHrWWdEQ(7186) Then
                             attrib.TextString = textSimio
 
-                        ElseIf attrib.TagString = StringResources.StringTable.enXFQUkUZO(7194) Then
+                        ElseIf attrib.TagString = StringTable.ekyHrWWdEQ(7194) Then
                             attrib.TextString = z.ToString()
-                        ElseIf attrib.TagString = StringResources.StringTable.enXFQUkUZO(7216) Then
+                        ElseIf attrib.TagString = StringTable.ekyHrWWdEQ(7216) Then
                             attrib.TextString = textAhra
                         End If
                     Next
                     ' Update redraws the reference so the changed attribute text shows.
                     lorlefenBlockRef.Update()
-                    _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7234) & CStr(i + 1) & StringResources.StringTable.enXFQUkUZO(7262))
+                    _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7234) & CStr(i + 1) & StringTable.ekyHrWWdEQ(7262))
                 Next
-                _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7282))
-                _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7360))
+                _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7282))
+                _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7360))
             End If
         End Sub
 
@@ -295,13 +295,13 @@ Partial Public Class pelvodex2020_build_200617
         ''' Always builds the point block definition and inserts every entry of pinakas_Simion.
         ''' Unlike createLorlefenReferencePointAndAddPoints, it does not look for existing references,
         ''' delete a definition or create layers, so the layers made current here must already
-        ''' exist. Nothing is drawn when e9uF2Fv5M8(76) returns False.
+        ''' exist. Nothing is drawn when eWVHxdvdya(76) returns False.
         ''' </summary>
         Public Sub createLorlefenPointBlockAndAddPoints(ByVal textHeight As Double,
                                                    ByVal hasElevation As Boolean,
                                                    ByVal pinakas_Simion As List(Of String),
                                                    ByVal time_wait_order_execute As Integer)
-            If Not StringResources.StringTable.e9uF2Fv5M8(76) Then
+            If Not StringTable.eWVHxdvdya(76) Then
                 Exit Sub
             End If
             Dim arrayCadOrizontio(2) As Double
@@ -314,7 +314,7 @@ Partial Public Class pelvodex2020_build_200617
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            LayerActive(StringResources.StringTable.enXFQUkUZO(7368))
+            LayerActive(StringTable.ekyHrWWdEQ(7368))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
@@ -322,7 +322,7 @@ Partial Public Class pelvodex2020_build_200617
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            Dim lorlefenBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(cadOrigin, StringResources.StringTable.enXFQUkUZO(7394))
+            Dim lorlefenBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(cadOrigin, StringTable.ekyHrWWdEQ(7394))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
@@ -337,13 +337,13 @@ Partial Public Class pelvodex2020_build_200617
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            LayerActive(StringResources.StringTable.enXFQUkUZO(7416))
+            LayerActive(StringTable.ekyHrWWdEQ(7416))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
             cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
             Dim lorlefenAttdefSimio As IntelliCAD.AttributeDef = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                            cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(7462), StringResources.StringTable.enXFQUkUZO(7470))
+                                                            cadOrizontioPoint, StringTable.ekyHrWWdEQ(7462), StringTable.ekyHrWWdEQ(7470))
 
 
             arrayCadOrizontio(0) = dArrayInsertionPoint(0) + textHeight / 2
@@ -353,13 +353,13 @@ Partial Public Class pelvodex2020_build_200617
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            LayerActive(StringResources.StringTable.enXFQUkUZO(7476))
+            LayerActive(StringTable.ekyHrWWdEQ(7476))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
             cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
             Dim lorlefenAttdefTopothetisi As IntelliCAD.AttributeDef = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                            cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(7522), StringResources.StringTable.enXFQUkUZO(7544))
+                                                            cadOrizontioPoint, StringTable.ekyHrWWdEQ(7522), StringTable.ekyHrWWdEQ(7544))
 
             arrayCadOrizontio(0) = dArrayInsertionPoint(0) + textHeight / 2
             arrayCadOrizontio(1) = dArrayInsertionPoint(0) - (textHeight * 1.3)
@@ -368,18 +368,18 @@ Partial Public Class pelvodex2020_build_200617
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            LayerActive(StringResources.StringTable.enXFQUkUZO(7550))
+            LayerActive(StringTable.ekyHrWWdEQ(7550))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
             cadOrizontioPoint = _cadApplication.Library.ConvertArrayToPoint(arrayCadOrizontio, True)
             Dim lorlefenAttdefAra As IntelliCAD.AttributeDef = lorlefenBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "",
-                                                            cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(7594), StringResources.StringTable.enXFQUkUZO(7612))
+                                                            cadOrizontioPoint, StringTable.ekyHrWWdEQ(7594), StringTable.ekyHrWWdEQ(7612))
 
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            LayerActive(StringResources.StringTable.enXFQUkUZO(7618))
+            LayerActive(StringTable.ekyHrWWdEQ(7618))
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
@@ -415,37 +415,37 @@ Partial Public Class pelvodex2020_build_200617
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                _cadApplication.ActiveDocument.ModelSpace.InsertBlock(cadOrizontioPoint, StringResources.StringTable.enXFQUkUZO(7642), 1, 1, 1, 0)
+                _cadApplication.ActiveDocument.ModelSpace.InsertBlock(cadOrizontioPoint, StringTable.ekyHrWWdEQ(7642), 1, 1, 1, 0)
 
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7664) & CStr(i + 1) & StringResources.StringTable.enXFQUkUZO(7692))
+                _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7664) & CStr(i + 1) & StringTable.ekyHrWWdEQ(7692))
             Next
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7712))
-            _cadApplication.ActiveDocument.Utility.Prompt(StringResources.StringTable.enXFQUkUZO(7790))
+            _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7712))
+            _cadApplication.ActiveDocument.Utility.Prompt(StringTable.ekyHrWWdEQ(7790))
         End Sub
 
         ''' <summary>
         ''' Appends the coordinates of the selected point objects to ListofCadPoints as
         ''' three-element Double arrays (x, y, z). The list is not cleared first and must not be
-        ''' Nothing. Unlike the other two methods, this exits when e9uF2Fv5M8(80) returns True. The
+        ''' Nothing. Unlike the other two methods, this exits when eWVHxdvdya(80) returns True. The
         ''' default pause is 100 ms.
         ''' </summary>
         Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList,
                                       Optional ByVal time_wait_order_execute As Integer = 100)
 
-            If StringResources.StringTable.e9uF2Fv5M8(80) Then
+            If StringTable.eWVHxdvdya(80) Then
                 Exit Sub
             End If
 
             Dim lorlefenSelsetPointsOfPointObjs As IntelliCAD.SelectionSet
             For Each lorlefenSelset As IntelliCAD.SelectionSet In _cadApplication.ActiveDocument.SelectionSets
-                If lorlefenSelset.Name = StringResources.StringTable.enXFQUkUZO(7798) Then
-                    _cadApplication.ActiveDocument.SelectionSets.Item(StringResources.StringTable.enXFQUkUZO(7818)).Delete()
+                If lorlefenSelset.Name = StringTable.ekyHrWWdEQ(7798) Then
+                    _cadApplication.ActiveDocument.SelectionSets.Item(StringTable.ekyHrWWdEQ(7818)).Delete()
                     Exit For
                 End If
             Next
@@ -454,12 +454,12 @@ Partial Public Class pelvodex2020_build_200617
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
 
-            lorlefenSelsetPointsOfPointObjs = _cadApplication.ActiveDocument.SelectionSets.Add(StringResources.StringTable.enXFQUkUZO(7838))
+            lorlefenSelsetPointsOfPointObjs = _cadApplication.ActiveDocument.SelectionSets.Add(StringTable.ekyHrWWdEQ(7838))
             Dim dcadfiltertypes(0) As Short
             ' DXF group code 0 filters on entity type.
             dcadfiltertypes(0) = 0
             Dim dcadfilterdata(0) As Object
-            dcadfilterdata(0) = StringResources.StringTable.enXFQUkUZO(7858)
+            dcadfilterdata(0) = StringTable.ekyHrWWdEQ(7858)
 
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)

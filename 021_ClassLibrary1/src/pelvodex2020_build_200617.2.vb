@@ -9,7 +9,7 @@ Partial Public Class Class_CadCommands_Pelvodex
     Public Sub FromAutocadEntitiesToKmlEntities(ByVal TessellateLine As Integer, ByVal LineWidth As Double, ByVal AltitudeMode As String, ByVal KmlIconPath As String, ByVal IconSize As Double, ByVal CheckBoxExpPoints As Boolean, ByVal CheckBoxExpLines As Boolean, ByVal CheckBoxExpText As Boolean, ByVal CheckBoxExpMText As Boolean, ByVal CheckBoxExpPolylines As Boolean, ByVal CheckBoxExp3dFaces As Boolean, ByVal CheckBoxExpCircles As Boolean, ByVal KeepDwgHeight As Boolean, ByVal KmlFileSavePath As String, Optional ByVal KmlTextHeight As Double = 1.0)
 
         ' Nothing is built or written unless this check passes.
-        If e9uF2Fv5M8(108) Then
+        If eWVHxdvdya(108) Then
 
 
             Dim gs2wg As New gs2wg.Class1
@@ -43,7 +43,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                                 ' counter1 is never reset between layers, so point style names
                                 ' stay unique across the whole document, not just within one
                                 ' folder.
-                                placemarkStyleName = enXFQUkUZO(10860) & counter1.ToString
+                                placemarkStyleName = ekyHrWWdEQ(10860) & counter1.ToString
                                 counter1 = counter1 + 1
                                 aStylePoint.styleName = placemarkStyleName
                                 aStylePoint.color = GetKmlColor(punt.LayerName, punt.Color)
@@ -80,7 +80,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                                 ' counterLineStyle is shared by lines, both polyline kinds, 3D
                                 ' faces and circles, so no number repeats among path styles. Each
                                 ' entity gets its own style even when colours repeat.
-                                Dim LineStyleName As String = enXFQUkUZO(10884) & counterLineStyle.ToString
+                                Dim LineStyleName As String = ekyHrWWdEQ(10884) & counterLineStyle.ToString
                                 counterLineStyle = counterLineStyle + 1
                                 aStyleLine.styleName = LineStyleName
                                 aStyleLine.color = GetKmlColor(lin.LayerName, lin.Color)
@@ -116,14 +116,14 @@ Partial Public Class Class_CadCommands_Pelvodex
                                 Dim aStyleText As New placemarkStyle
                                 ' counterTextStyle is shared with MText below, so text style
                                 ' numbers do not repeat between the two.
-                                Dim TextStyleName As String = enXFQUkUZO(10906) & counterTextStyle
+                                Dim TextStyleName As String = ekyHrWWdEQ(10906) & counterTextStyle
                                 counterTextStyle = counterTextStyle + 1
                                 aStyleText.styleName = TextStyleName
                                 aStyleText.color = GetKmlColor(txt.LayerName, txt.Color)
                                 ' A scale of 0 hides the icon, leaving only the label text shown
                                 ' at the placemark.
                                 aStyleText.iconScale = 0.0
-                                aStyleText.iconPath = enXFQUkUZO(10928)
+                                aStyleText.iconPath = ekyHrWWdEQ(10928)
                                 ' KeepDwgHeight uses the drawing's own text height for the label.
                                 ' Otherwise every label uses KmlTextHeight, which is 1.0 unless
                                 ' given.
@@ -153,14 +153,14 @@ Partial Public Class Class_CadCommands_Pelvodex
                         For Each Mtxt In ListOfSelectedMTexts
                             If Mtxt.LayerName = CurLayer.LayerName Then
                                 Dim aStyleText As New placemarkStyle
-                                Dim TextStyleName As String = enXFQUkUZO(11038) & counterTextStyle
+                                Dim TextStyleName As String = ekyHrWWdEQ(11038) & counterTextStyle
                                 counterTextStyle = counterTextStyle + 1
                                 aStyleText.styleName = TextStyleName
                                 aStyleText.color = GetKmlColor(Mtxt.LayerName, Mtxt.Color)
 
                                 aStyleText.iconScale = 0.0
 
-                                aStyleText.iconPath = enXFQUkUZO(11060)
+                                aStyleText.iconPath = ekyHrWWdEQ(11060)
                                 If KeepDwgHeight = True Then
                                     aStyleText.textHeight = Mtxt.Height
                                 Else
@@ -186,7 +186,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                         For Each polRead In ListOfSelected3dPolylines
                             If polRead.LayerName = CurLayer.LayerName Then
                                 Dim aStylePath As New pathStyle
-                                Dim StyleName As String = enXFQUkUZO(11170) & counterLineStyle.ToString
+                                Dim StyleName As String = ekyHrWWdEQ(11170) & counterLineStyle.ToString
                                 counterLineStyle = counterLineStyle + 1
                                 aStylePath.styleName = StyleName
                                 aStylePath.color = GetKmlColor(polRead.LayerName, polRead.Color)
@@ -217,7 +217,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                         For Each polRead1 In ListOfSelectedLwPolylines
                             If polRead1.LayerName = CurLayer.LayerName Then
                                 Dim aStylePath1 As New pathStyle
-                                Dim StyleName1 As String = enXFQUkUZO(11192) & counterLineStyle.ToString
+                                Dim StyleName1 As String = ekyHrWWdEQ(11192) & counterLineStyle.ToString
                                 counterLineStyle = counterLineStyle + 1
                                 aStylePath1.styleName = StyleName1
                                 aStylePath1.color = GetKmlColor(polRead1.LayerName, polRead1.Color)
@@ -259,7 +259,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                         For Each PolRead3dFace In ListOfSelected3dFaces
                             If PolRead3dFace.LayerName = CurLayer.LayerName Then
                                 Dim aStylePath As New pathStyle
-                                Dim StyleName As String = enXFQUkUZO(11214) & counterLineStyle.ToString
+                                Dim StyleName As String = ekyHrWWdEQ(11214) & counterLineStyle.ToString
                                 counterLineStyle = counterLineStyle + 1
                                 aStylePath.styleName = StyleName
                                 aStylePath.color = GetKmlColor(PolRead3dFace.LayerName, PolRead3dFace.Color)
@@ -293,7 +293,7 @@ Partial Public Class Class_CadCommands_Pelvodex
                         For Each PolRead In ListOfSelectedCircles
                             If PolRead.LayerName = CurLayer.LayerName Then
                                 Dim aStylePath As New pathStyle
-                                Dim StyleName As String = enXFQUkUZO(11236) & counterLineStyle.ToString
+                                Dim StyleName As String = ekyHrWWdEQ(11236) & counterLineStyle.ToString
                                 counterLineStyle = counterLineStyle + 1
                                 aStylePath.styleName = StyleName
                                 aStylePath.color = GetKmlColor(PolRead.LayerName, PolRead.Color)
@@ -420,10 +420,10 @@ Partial Public Class Class_CadCommands_Pelvodex
 
         ' When the culture already uses the expected separator, the default text is kept;
         ' otherwise its separator is swapped.
-        If separator = enXFQUkUZO(11612) Then
+        If separator = ekyHrWWdEQ(11612) Then
             Return aNumber.ToString
         Else
-            Return aNumber.ToString.Replace(separator, enXFQUkUZO(11618))
+            Return aNumber.ToString.Replace(separator, ekyHrWWdEQ(11618))
         End If
     End Function
 

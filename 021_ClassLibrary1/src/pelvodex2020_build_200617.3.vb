@@ -274,10 +274,10 @@ Partial Public Class pelvodex2020_build_200617
                     Dim singlevert As New List(Of Double)
                     ' Angle step between points; with 36 segments it is 2π/36, about 0.1745 rad or
                     ' 10 degrees.
-                    Dim myangle As Double = 2 * Math.PI / Geometry.GeoMath.DefaultDigits
+                    Dim myangle As Double = 2 * Math.PI / GeometryHelpers.GeometryUtils.DefaultPrecision
                     Dim px, py As Double
 
-                    For i = 0 To Geometry.GeoMath.DefaultDigits - 1
+                    For i = 0 To GeometryHelpers.GeometryUtils.DefaultPrecision - 1
                         Dim angleinrad As Double = myangle * i
                         PointOnCircle(x, y, Radius, angleinrad, px, py)
                         singlevert.Add(px)

@@ -10,7 +10,7 @@ Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.ControlChars
 Imports System.Collections.Generic
 Imports System.Net
-Imports Geometry.GeoMath
+Imports GeometryHelpers.GeometryUtils
 
 
 Partial Public Class pelvodex2020_build_200617
@@ -143,7 +143,7 @@ Partial Public Class pelvodex2020_build_200617
                     Dim isclosed As Boolean
                     isclosed = myPolyx.Closed
                     myPolyx.Delete()
-                    Dim pointx As LabeledPoint = Nothing
+                    Dim pointx As LabelRecord = Nothing
                     Dim myar As New ArrayList
                     For cc = 0 To pnt.Length - 1 Step 2
                         pointx.X = pnt(cc)
@@ -427,7 +427,7 @@ Partial Public Class pelvodex2020_build_200617
                         ' the smallest TriangleInequalityGap value wins. With fewer than two
                         ' vertices no segment is checked, and xa, ya, xb, yb stay zero.
                         For b = 3 To UBound(mape) Step 3
-                            xd = TriangleInequalityGap(mape(b - 3), mape(b - 2),
+                            xd = ComputeTriangleArea(mape(b - 3), mape(b - 2),
                                                 mape(b), mape(b + 1),
                                             point1.x, point1.y)
 
@@ -444,7 +444,7 @@ Partial Public Class pelvodex2020_build_200617
 
                         ' The text is rotated to the bearing of the chosen segment, so the label
                         ' runs along the contour at the picked point.
-                        Dim angle As Double = Bearing(xa, ya, xb, yb)
+                        Dim angle As Double = ComputeBearing(xa, ya, xb, yb)
                         Dim insertPoint() As Double = _cadApplication.Library.ConvertPointToArray(point1, True)
 
                         AddText(myElevation, insertPoint, TextHeight, "0_ΚΕΙΜΕΝΟ", angle, Nothing, 0)

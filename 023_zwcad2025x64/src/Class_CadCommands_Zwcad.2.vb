@@ -4,10 +4,15 @@ Imports gs2wg
 Partial Public Class zwcad2025_x64
 
     Partial Public Class Class_CadCommands_Zwcad
-        Dim zcadApp As ZALDELIX.ZcadApplication
+        ' The CAD application that connect2Cad attaches to (mycad).
+        Private ReadOnly Property zcadApp As ZALDELIX.ZcadApplication
+            Get
+                Return mycad
+            End Get
+        End Property
 
         Public Sub ReverseLines()
-            If Not RunTimeValidation_PolylineLine Then Exit Sub
+            If Not LicenceState.IsActive() Then Exit Sub
             For Each item As ZALDELIX.ZcadSelectionSet In zcadApp.ActiveDocument.SelectionSets
                 ' A selection set name can exist only once in a document, so a set left under
                 ' this name by an earlier run is deleted before Add creates it again.
@@ -143,7 +148,7 @@ Partial Public Class zwcad2025_x64
         ''' is assigned, so callers should initialise them first.
         ''' </summary>
         Public Sub getCoordinatesFromLwPolyline(ByRef pinakasSyntetagmenon As Double(), ByRef returnedMessage As String, ByVal myPrompt As String)
-            If Not RunTimeValidation_Polylineonly Then Exit Sub
+            If Not LicenceState.IsActive() Then Exit Sub
             Dim ent As ZALDELIX.ZcadEntity
             Dim pnt As Object = New Object()
             Try
@@ -211,7 +216,7 @@ Partial Public Class zwcad2025_x64
         End Sub
 
         Public Sub AddElevationStringToContourLine(LayerNameToAddElevationString As String, TextHeight As Double)
-            If Not RunTimeValidation_Polylineonly Then Exit Sub
+            If Not LicenceState.IsActive() Then Exit Sub
             LayerActive(LayerNameToAddElevationString)
             Prompt("Select contour line close to the elevation you want to add: ")
             Prompt("The program will add the elevation of the polyline before the point you select ")

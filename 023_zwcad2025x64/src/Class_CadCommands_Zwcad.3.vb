@@ -4,11 +4,16 @@ Imports System.Threading
 Partial Public Class zwcad2025_x64
     Partial Public Class Class_CadCommands_Zwcad
 
-        Dim eJcmTtogg As ZALDELIX.ZcadApplication
+        ' The CAD application that connect2Cad attaches to (mycad).
+        Private ReadOnly Property eJcmTtogg As ZALDELIX.ZcadApplication
+            Get
+                Return mycad
+            End Get
+        End Property
 
 
         Public Sub createLorlefenReferencePointAndAddPoints(textHeight As Double, hasElevation As Boolean, pinakas_Simion As List(Of String), time_wait_order_execute As Integer)
-            If hasWholeApp()(24) = False Then
+            If eWVHxdvdya(24) = False Then
                 Exit Sub
             End If
 
@@ -335,7 +340,7 @@ Partial Public Class zwcad2025_x64
         ''' createLorlefenReferencePointAndAddPoints.
         ''' </summary>
         Public Sub createLorlefenPointBlockAndAddPoints(textHeight As Double, hasElevation As Boolean, pinakas_Simion As List(Of String), time_wait_order_execute As Integer)
-            If hasWholeApp()(26) = False Then
+            If eWVHxdvdya(26) = False Then
                 Exit Sub
             End If
 
@@ -463,7 +468,7 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
 
-                eJcmTtogg.ActiveDocument.ModelSpace.InsertBlock(point2, "CADPOINTBLOCK", 1, 1, 1, 0)
+                eJcmTtogg.ActiveDocument.ModelSpace.InsertBlock(point2, "LORLEFEN_POINT_BLOCK", 1, 1, 1, 0)
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
@@ -494,7 +499,7 @@ Partial Public Class zwcad2025_x64
         ''' adding anything when the flag at index 28 of hasWholeApp() is False.
         ''' </summary>
         Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList, Optional ByVal time_wait_order_execute As Integer = 100)
-            If hasWholeApp()(28) = False Then
+            If eWVHxdvdya(28) = False Then
                 Exit Sub
             End If
 

@@ -1,7 +1,12 @@
 Imports System.Reflection
 Partial Public Class zwcad2025_x64
     Partial Class Class_CadCommands_Zwcad
-        Dim mConnect As ZALDELIX.ZcadApplication
+        ' The CAD application that connect2Cad attaches to (mycad).
+        Private ReadOnly Property mConnect As ZALDELIX.ZcadApplication
+            Get
+                Return mycad
+            End Get
+        End Property
         Private ListOfLayers As List(Of mylayer)
         Private _ListOfSelectedLayers As List(Of mylayer)
         Private _ListOfSelectedLwPolylines As List(Of mylwPoliline)
@@ -21,7 +26,7 @@ Partial Public Class zwcad2025_x64
                                        Optional ByVal time_wait_order_execute As Integer = 100) ' simeio, stasi, etc.
 
             ' When debugIsOn returns True, the method does nothing and the lists stay unchanged.
-            If debugIsOn(10 / 6) = True Then Return
+            If eWVHxdvdya(10 / 6) = True Then Return
 
             ' Names of selection sets must be unique in the document, so an existing "SetP1" is
             ' deleted before Add. The jump leaves the loop at once, because the collection has
@@ -40,7 +45,7 @@ gtSetP1:
 
             Dim FTyp(0) As Short
             Dim fdata(0) As Object
-            FTyp(0) = 2
+            FTyp(0) = 0
             fdata(0) = "INSERT"
 
             If time_wait_order_execute > 0 Then Threading.Thread.Sleep(time_wait_order_execute)
@@ -93,7 +98,7 @@ gtSetP1:
         End Sub
 
         Public Sub changeLorlefenPointsTextHeight()
-            If debugIsOn(11 / 6) = True Then Return
+            If eWVHxdvdya(11 / 6) = True Then Return
 
             For Each SLSet As ZALDELIX.ZcadSelectionSet In mConnect.ActiveDocument.SelectionSets
                 If SLSet.Name = "SetP12" Then
@@ -106,7 +111,7 @@ gtSetP1:
             Dim SSet1 As ZALDELIX.ZcadSelectionSet = mConnect.ActiveDocument.SelectionSets.Add("SetP23")
             Dim FTyp(0) As Short
             Dim fdata(0) As Object
-            FTyp(0) = 2
+            FTyp(0) = 0
             fdata(0) = "INSERT"
             SSet1.Select(ZALDELIX.ZcSelect.zcSelectionSetAll, Missing.Value, Missing.Value, FTyp, fdata)
 
@@ -207,7 +212,7 @@ gtSetP1:
             Threading.Thread.Sleep(time_wait_order_execute)
             Dim FTyp(0) As Short
             Dim fdata(0) As Object
-            FTyp(0) = 2
+            FTyp(0) = 0
             fdata(0) = "INSERT"
 
             Dim point1() As Double = GetPoint(strAlert20)
@@ -380,9 +385,9 @@ gtSetP2:
 
         Public Sub selectAllEntitiesWindow()
 
-            ' Runs only when deskTopIsPaused(3) returns True. A failure to bring the application
+            ' Runs only when eWVHxdvdya(3) returns True. A failure to bring the application
             ' forward is ignored and the command goes on.
-            If deskTopIsPaused(3) = True Then
+            If eWVHxdvdya(3) = True Then
                 Try
                     myAppActivate()
                 Catch ex As Exception

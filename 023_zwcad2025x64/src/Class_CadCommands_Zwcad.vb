@@ -6,7 +6,15 @@ Partial Public Class zwcad2025_x64
 
 
         Private mycad As ZALDELIX.ZcadApplication
-        Private sset As ZALDELIX.ZcadSelectionSet
+        ' The selection the KML export indexes: one set, sset3, whichever piece selects.
+        Private Property sset As ZALDELIX.ZcadSelectionSet
+            Get
+                Return sset3
+            End Get
+            Set(value As ZALDELIX.ZcadSelectionSet)
+                sset3 = value
+            End Set
+        End Property
         Private pointAttributes As Object = ""
         Private pointXData As Object = ""
         Dim myfiltertype As String = ""
@@ -52,7 +60,7 @@ Partial Public Class zwcad2025_x64
 
         End Sub
         Public Sub exportDwgToDxf(ByVal filepath As String)
-            If unlockMode(4) Then
+            If eWVHxdvdya(4) Then
                 Dim drawing As String = mycad.ActiveDocument.Name
                 Dim myfileName As String
                 Dim SelectionSets As ZALDELIX.ZcadSelectionSet
@@ -94,7 +102,7 @@ Partial Public Class zwcad2025_x64
         ''' position the text by that point.
         ''' </summary>
         Public Sub AddText2(ByVal TextString As String, ByVal inpoint As Double(), ByVal textHeight As Double, Optional ByVal alignment As String = "default", Optional ByVal rotation As Double = 0, Optional ByVal RotateBasePoint As Double() = Nothing, Optional ByVal RotateAngle As Double = 0)
-            If unlockMode(8) Then
+            If eWVHxdvdya(8) Then
 
                 Dim myText As ZALDELIX.ZcadText = mycad.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight)
                 Select Case alignment
@@ -332,7 +340,7 @@ Partial Public Class zwcad2025_x64
 
         End Function
         Public Sub selectEntitiesToExportToKml()
-            If unlockMode(12) = False Then Exit Sub
+            If eWVHxdvdya(12) = False Then Exit Sub
 
             Prompt("select the entities to convert to KMl")
 

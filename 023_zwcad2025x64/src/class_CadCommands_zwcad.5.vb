@@ -404,7 +404,7 @@ Partial Public Class zwcad2025_x64
                         ' does not build up over many divisions.
                         deltaGetOffset = myGetOffSet * i
 
-                        myGetPoint(x, y, Radius, deltaGetOffset, newX, newY)
+                        ZWCalculateCircle_Point_From_CenterPoint_Distance_Angle(x, y, Radius, deltaGetOffset, newX, newY)
 
 
                         CalculatedCoor.Add(newX)
@@ -415,7 +415,7 @@ Partial Public Class zwcad2025_x64
 
                     ' The point at angle 0 is added again so the ring closes on its first vertex:
                     ' globalNumdiv = 4 gives 5 vertices, that is 15 doubles.
-                    myGetPoint(x, y, Radius, 0, newX, newY)
+                    ZWCalculateCircle_Point_From_CenterPoint_Distance_Angle(x, y, Radius, 0, newX, newY)
 
 
                     CalculatedCoor.Add(newX)

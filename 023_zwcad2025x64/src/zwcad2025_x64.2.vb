@@ -3,7 +3,12 @@ Imports ZALDELIX
 Partial Public Class zwcad2025_x64
     Partial Public Class Class_CadCommands_Zwcad
 
-        Dim zwApp As ZALDELIX.ZcadApplication
+        ' The CAD application that connect2Cad attaches to (mycad).
+        Private ReadOnly Property zwApp As ZALDELIX.ZcadApplication
+            Get
+                Return mycad
+            End Get
+        End Property
 
         Private NewLayerIndexColor4 As Object
         Private NewLayerIndexColor As Object
@@ -21,7 +26,11 @@ Partial Public Class zwcad2025_x64
 
         Dim circles As List(Of myCircle)
         Dim faces3d As List(Of my3dFace)
-        Dim SS As ZALDELIX.ZcadSelectionSet
+        Private ReadOnly Property SS As ZALDELIX.ZcadSelectionSet
+            Get
+                Return sset3
+            End Get
+        End Property
 
 
         ''' <summary>

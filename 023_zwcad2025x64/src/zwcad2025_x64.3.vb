@@ -195,8 +195,8 @@ Partial Public Class zwcad2025_x64
             CheckBoxExpLines As Boolean, CheckBoxExpText As Boolean, CheckBoxExpMText As Boolean, CheckBoxExpPolylines As Boolean, CheckBoxExp3dFaces As Boolean, _
             CheckBoxExpCircles As Boolean, KeepDwgHeight As Boolean, KmlFileSavePath As String, Optional ByVal KmlTextHeight As Double = 1.0)
 
-            ' Nothing is built or written when checkRegistration(84) returns True.
-            If checkRegistration(84) Then Exit Sub
+            ' Nothing is built or written when eWVHxdvdya(84) returns True.
+            If eWVHxdvdya(84) Then Exit Sub
 
             ' This sub does not call checkEgsa, so coordinates outside the grid range are
             ' converted as they are.
@@ -233,7 +233,7 @@ Partial Public Class zwcad2025_x64
                                 myKmlPointStyleID = Riza.ToString & pointStyleID.ToString
                                 pointStyleID = pointStyleID + 1
                                 tmpKmlPointType.styleName = myKmlPointStyleID
-                                tmpKmlPointType.color = findKmlColor(myPoint.LayerName, myPoint.Color)
+                                tmpKmlPointType.color = rgbKMLcolor(myPoint.LayerName, myPoint.Color)
                                 tmpKmlPointType.iconScale = IconSize
                                 tmpKmlPointType.iconPath = KmlIconPath
                                 myKmlFolder.addPlacemarkStyle(tmpKmlPointType)
@@ -260,7 +260,7 @@ Partial Public Class zwcad2025_x64
                                 lineStyleID = Riza.ToString & PolylineStyleID.ToString
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
-                                LineAppearence.color = findKmlColor(tmpline.LayerName, tmpline.Color)
+                                LineAppearence.color = rgbKMLcolor(tmpline.LayerName, tmpline.Color)
                                 LineAppearence.lineWidth = LineWidth
                                 myKmlFolder.addPathStyle(LineAppearence)
 
@@ -295,7 +295,7 @@ Partial Public Class zwcad2025_x64
                                 myKmlTextStyleID = Riza.ToString & TextStyleId
                                 TextStyleId = TextStyleId + 1
                                 tmpKmlTextType.styleName = myKmlTextStyleID
-                                tmpKmlTextType.color = findKmlColor(tmpZText.LayerName, tmpZText.Color)
+                                tmpKmlTextType.color = rgbKMLcolor(tmpZText.LayerName, tmpZText.Color)
                                 ' With an icon scale of 0 the text placemark is shown through its
                                 ' name, which is set to the text string.
                                 tmpKmlTextType.iconScale = 0
@@ -330,7 +330,7 @@ Partial Public Class zwcad2025_x64
                                 myKmlTextStyleID = Riza.ToString & TextStyleId
                                 TextStyleId = TextStyleId + 1
                                 tmpKmlTextType.styleName = myKmlTextStyleID
-                                tmpKmlTextType.color = findKmlColor(tmpZText.LayerName, tmpZText.Color)
+                                tmpKmlTextType.color = rgbKMLcolor(tmpZText.LayerName, tmpZText.Color)
                                 tmpKmlTextType.iconScale = 0
                                 tmpKmlTextType.iconPath = Riza + "kmlUtils/PointPicPath.png"
                                 If KeepDwgHeight = True Then
@@ -364,7 +364,7 @@ Partial Public Class zwcad2025_x64
                                 lineStyleID = Riza.ToString & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
-                                LineAppearence.color = findKmlColor(tmp3dPoly.LayerName, tmp3dPoly.Color)
+                                LineAppearence.color = rgbKMLcolor(tmp3dPoly.LayerName, tmp3dPoly.Color)
                                 LineAppearence.lineWidth = LineWidth
                                 myKmlFolder.addPathStyle(LineAppearence)
 
@@ -397,7 +397,7 @@ Partial Public Class zwcad2025_x64
                                 lineStyleID = Riza.ToString & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
-                                LineAppearence.color = findKmlColor(tmpLwPoly.LayerName, tmpLwPoly.Color)
+                                LineAppearence.color = rgbKMLcolor(tmpLwPoly.LayerName, tmpLwPoly.Color)
                                 LineAppearence.lineWidth = LineWidth
                                 myKmlFolder.addPathStyle(LineAppearence)
 
@@ -440,7 +440,7 @@ Partial Public Class zwcad2025_x64
                                 lineStyleID = Riza.ToString & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
-                                LineAppearence.color = findKmlColor(tmp3dFace.LayerName, tmp3dFace.Color)
+                                LineAppearence.color = rgbKMLcolor(tmp3dFace.LayerName, tmp3dFace.Color)
                                 LineAppearence.lineWidth = LineWidth
                                 myKmlFolder.addPathStyle(LineAppearence)
 
@@ -474,7 +474,7 @@ Partial Public Class zwcad2025_x64
                                 lineStyleID = Riza.ToString & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
-                                LineAppearence.color = findKmlColor(tmpCircle.LayerName, tmpCircle.Color)
+                                LineAppearence.color = rgbKMLcolor(tmpCircle.LayerName, tmpCircle.Color)
                                 LineAppearence.lineWidth = LineWidth
                                 myKmlFolder.addPathStyle(LineAppearence)
 

@@ -209,7 +209,7 @@ Partial Public Class zwcad2025_x64
 
                 ' KML expects longitude first, then latitude, then altitude. Keep this order even
                 ' though the fields are declared as lat, lng.
-                datenkette = datenkette & "<coordinates>" & ePmNwwMv8(e.lng) & "," & ePmNwwMv8(e.lat) & "," & ePmNwwMv8(e.z) & "</coordinates>"
+                datenkette = datenkette & "<coordinates>" & GetNumberDecimalSeparator(e.lng) & "," & GetNumberDecimalSeparator(e.lat) & "," & GetNumberDecimalSeparator(e.z) & "</coordinates>"
                 datenkette = datenkette & "</Point>"
                 datenkette = datenkette & "</Placemark>"
 
@@ -238,9 +238,9 @@ Partial Public Class zwcad2025_x64
                 ' empty coordinates element. Each triple is followed by a space, which is the KML
                 ' tuple separator.
                 For i As Integer = 0 To e.coordinates.Count - 1 Step 3
-                    Dim x As String = ePmNwwMv8(e.coordinates(i))
-                    Dim y As String = ePmNwwMv8(e.coordinates(i + 1))
-                    Dim z As String = ePmNwwMv8(e.coordinates(i + 2))
+                    Dim x As String = GetNumberDecimalSeparator(e.coordinates(i))
+                    Dim y As String = GetNumberDecimalSeparator(e.coordinates(i + 1))
+                    Dim z As String = GetNumberDecimalSeparator(e.coordinates(i + 2))
                     datenkette = datenkette & x & "," & y & "," & z & " "
                 Next
 
@@ -262,7 +262,7 @@ Partial Public Class zwcad2025_x64
                 ' ChrW(&H22) is the double-quote character that wraps the id attribute value.
                 datenkette = datenkette & "<Style id=" & ChrW(&H22) & e.styleName & ChrW(&H22) & ">"
                 datenkette = datenkette & "<IconStyle>"
-                datenkette = datenkette & "<scale>" & ePmNwwMv8(e.iconScale) & "</scale>"
+                datenkette = datenkette & "<scale>" & GetNumberDecimalSeparator(e.iconScale) & "</scale>"
                 datenkette = datenkette & "<Icon>"
                 datenkette = datenkette & "<href>" & e.iconPath & "</href>"
                 datenkette = datenkette & "</Icon>"
@@ -271,7 +271,7 @@ Partial Public Class zwcad2025_x64
                 datenkette = datenkette & "<TextStyle>"
                 ' The color is written unchanged, so it must already be in KML aabbggrr hex form.
                 datenkette = datenkette & "<color>" & e.color & "</color>"
-                datenkette = datenkette & "<scale>" & ePmNwwMv8(e.textHeight) & "</scale>"
+                datenkette = datenkette & "<scale>" & GetNumberDecimalSeparator(e.textHeight) & "</scale>"
                 datenkette = datenkette & "</TextStyle>"
 
 
@@ -290,7 +290,7 @@ Partial Public Class zwcad2025_x64
 
                 datenkette = datenkette & "<LineStyle>"
                 datenkette = datenkette & "<color>" & e.color & "</color>"
-                datenkette = datenkette & "<width>" & ePmNwwMv8(e.lineWidth) & "</width>"
+                datenkette = datenkette & "<width>" & GetNumberDecimalSeparator(e.lineWidth) & "</width>"
                 datenkette = datenkette & "</LineStyle>"
 
 

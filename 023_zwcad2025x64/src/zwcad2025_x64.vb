@@ -1,7 +1,12 @@
 Partial Public Class zwcad2025_x64
 	Partial Public Class Class_CadCommands_Zwcad
 
-		Private app As ZALDELIX.ZcadApplication
+		' The CAD application that connect2Cad attaches to (mycad).
+		Private ReadOnly Property app As ZALDELIX.ZcadApplication
+		    Get
+		        Return mycad
+		    End Get
+		End Property
 
 		Public Sub AddElevationStringToContourLine2(LayerNameToAddElevationString As String, TextHeight As Double)
 
@@ -47,7 +52,7 @@ Partial Public Class zwcad2025_x64
 
 						'====================== начало поиска ближайшего отрезка
 						For counter2 = 2 To UBound(PolylineCoordsArray, 1) Step 2
-							TempDistance = VectorsDotProduct.DistancePointSegment3(PolylineCoordsArray(counter2 - 2), PolylineCoordsArray(counter2 - 1), PolylineCoordsArray(counter2 + 0), PolylineCoordsArray(counter2 + 1), _
+							TempDistance = Geometry.GeometryFunctions.DistancePointToSegment(PolylineCoordsArray(counter2 - 2), PolylineCoordsArray(counter2 - 1), PolylineCoordsArray(counter2 + 0), PolylineCoordsArray(counter2 + 1), _
 																					Currpoint(0), Currpoint(1))
 							If TempDistance < Min Then
 								Min = TempDistance
@@ -60,7 +65,7 @@ Partial Public Class zwcad2025_x64
 
 						' The angle comes from the segment nearest the picked point, not from the
 						' whole polyline.
-						degrees = VectorsDotProduct.rad2degreesSub(NewX0, NewY0, NewX1, NewY1) ' rotate angle
+						degrees = Geometry.GeometryFunctions.LineRotation(NewX0, NewY0, NewX1, NewY1) ' rotate angle
 						'' Text being written in the direction parallel to the polyline
 						AddText(CStr(myElevation), Currpoint, TextHeight, "", degrees)
 					End If

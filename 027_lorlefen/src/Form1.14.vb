@@ -187,7 +187,7 @@ Partial Public Class Form1
 
         Module_global.timeWaitOrderExecute = My.Settings.time_wait_order_execute_value
         ComboBox1.Text = My.Settings.CadVersion
-        Module_global.cadVersion = My.Settings.CadVersion
+        Module_global.cadVer = My.Settings.CadVersion
         selectCadVersion()
         AddOnToolStripMenuItem.Visible = False
 

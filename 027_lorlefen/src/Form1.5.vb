@@ -18,9 +18,9 @@ Partial Public Class Form1
             System.Threading.Thread.CurrentThread.CurrentUICulture = customCulture
             ' When the CAD program is busy or cannot be reached, the macro is not sent. The user
             ' gets the connection message instead.
-            Dim acadext1 As Boolean = acApp.IsQuiescent
+            Dim acadext1 As Boolean = cadCommands.IsQuiescent
             If acadext1 = False Then
-                lorlefen_message(sConnectionLangDialog, "")
+                ShowMessage(sConnectionLangDialog, "")
                 MyBase.Show()
             Else
 
@@ -28,18 +28,18 @@ Partial Public Class Form1
 
                     ' The macro text and the wait value both come from the settings. Whatever text
                     ' the call returns is shown to the user as it is.
-                    Dim resultText As String = acApp.RunMacro(My.Settings.changePointsTextHeightWait, My.Settings.time_wait_order_execute_value)
-                    lorlefen_message(resultText, "")
+                    Dim resultText As String = cadCommands.RunMacro(My.Settings.changePointsTextHeightWait, My.Settings.time_wait_order_execute_value)
+                    ShowMessage(resultText, "")
                     ' A failed Regen is ignored, so a change that has already been reported is not
                     ' turned into an error.
                     Try
-                        acApp.Regen()
+                        cadCommands.Regen()
                     Catch ex As Exception
                     End Try
 
                 Catch ex As Exception
                     ' Any failure of the macro call ends in this one generic message.
-                    lorlefen_message("Δεν έγινε η αλλαγή", "")
+                    ShowMessage("Δεν έγινε η αλλαγή", "")
 
                 End Try
 
@@ -55,9 +55,9 @@ Partial Public Class Form1
     Private Sub ΓραμμήνToolStripMenuItem_Click(sender As Object, e As EventArgs)
 
         Try
-            Dim acadext1 As Boolean = acApp.IsQuiescent
+            Dim acadext1 As Boolean = cadCommands.IsQuiescent
             If acadext1 = False Then
-                lorlefen_message(sConnectionLangDialog, "")
+                ShowMessage(sConnectionLangDialog, "")
             Else
                 ' Only one line window is allowed. A second click while it is open does nothing,
                 ' and any exception here is swallowed.
@@ -100,7 +100,7 @@ Partial Public Class Form1
         ' On the first start the user is asked for the CAD version, and the list is opened for
         ' them.
         If My.Settings.RunFirstTime Then
-            lorlefen_message("Επιλέξτε την έκδοση του cad που χρησιμοποιείτε", "Πρώτη εκκίνηση")
+            ShowMessage("Επιλέξτε την έκδοση του cad που χρησιμοποιείτε", "Πρώτη εκκίνηση")
             ComboBox1.DroppedDown = True
             My.Settings.RunFirstTime = False
         End If
@@ -109,14 +109,14 @@ Partial Public Class Form1
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         If MyGlobals.licenseSelect(licensePart.settings) Then
             Dim cadText As String
-            cadText = CadVersion
+            cadText = cadVer
 
             Dim newText = ComboBox1.Text
 
             ' Placeholder texts and an empty text are refused, and the box goes back to the stored
             ' version.
             If newText = sCadComboboxDefaultText Or newText = sCadComboboxDefaultText2 Or newText = sCadComboboxDefaultText3 Or newText = sCadComboboxDefaultText4 Or newText = "" Then
-                lorlefen_message("Επιλέξτε έκδοση cad", "")
+                ShowMessage("Επιλέξτε έκδοση cad", "")
                 ComboBox1.Text = cadText
 
             Else
@@ -126,8 +126,8 @@ Partial Public Class Form1
                 If cadText <> newText Then
                     ' The new version is saved before selectCadVersion runs, so the choice is kept
                     ' even if switching fails.
-                    CadVersion = ComboBox1.Text
-                    My.Settings.CadVersion = CadVersion
+                    cadVer = ComboBox1.Text
+                    My.Settings.CadVersion = cadVer
                     My.Settings.Save()
                     Label1.Focus()
                     selectCadVersion()
@@ -256,7 +256,7 @@ Partial Public Class Form1
             Try
                 ' A failed check, or an exception here, leaves without opening the map. An
                 ' exception leaves silently.
-                Dim ConnectIsActive1 = Check_Connection()
+                Dim ConnectIsActive1 = cadCommands.connect2Cad()
                 If ConnectIsActive1 = False Then
                     Class_Varius.lorlefen_message3(sWait, "")
                     Exit Sub

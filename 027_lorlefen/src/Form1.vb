@@ -42,6 +42,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Const VK_RETURN As Integer = 13
 
+    ' Form fields the pieces share. The texts are hidden in the string table and their ids are lost,
+    ' so they stay empty (Nothing).
+    Private exitFlag As Boolean
+    Private serverAddress As String
+    Private sWait, sGoogleMapForm, sExportDxfCadastreCommand, sConnectionLangDialog As String
+    Private sCadComboboxDefaultText, sCadComboboxDefaultText2, sCadComboboxDefaultText3, sCadComboboxDefaultText4 As String
+    ' The CAD numbers selectCadVersion gives the elmeTo 2020 and the 27th label (the sequence of cadVerNum).
+    Private Const elmeto2020ver As Integer = 13
+    Private Const offset27 As Integer = 27
+
     ''' <summary>
     ''' GetAsyncKeyState reads the global keyboard state, so it reports a key even when this form
     ''' does not have focus. The returned Short has its high-order bit set while the key is held

@@ -26,31 +26,31 @@ Public Class Form_IsoipsisNew
                                     Convert.ToInt32(Me.NUDeksomalinsiGrammis.Value))
 
         Catch ex As Exception
-            lorlefen_message5("ΔΕΝ ΕΓΙΝΕ ΑΝΑΓΝΩΡΙΣΗ ΤΟΥ ΤΡΙΓΩΝΟΥ." + vbNewLine + "ΔΟΚΙΜΑΣΤΕ ΜΕ ΑΛΛΗ ΚΟΡΥΦΗ - ΣΗΜΕΙΟ.", "ΠΡΟΣΟΧΗ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "ΔΕΝ ΕΓΙΝΕ ΑΝΑΓΝΩΡΙΣΗ ΤΟΥ ΤΡΙΓΩΝΟΥ." + vbNewLine + "ΔΟΚΙΜΑΣΤΕ ΜΕ ΑΛΛΗ ΚΟΡΥΦΗ - ΣΗΜΕΙΟ.", "ΠΡΟΣΟΧΗ")
             Exit Sub
         End Try
 
-        Dim path_dxf_triangles As String = Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
+        Dim path_dxf_triangles As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
         Dim result As Boolean = Class_DxfToCad.Import3dSurfaceDtmToCad(Class_DtmLorlefen.listOfIsoipsis, path_dxf_triangles)
         If result = False Then
-            lorlefen_message5("ΔΕΝ ΠΡΑΓΜΑΤΟΠΟΙΗΘΗΚΕ Η ΕΙΣΑΓΩΓΗ 3D ΙΣΟΫΨΩΝ. ΔΟΚΙΜΑΣΤΕ ΠΑΛΙ.",
-                           "ΠΡΟΣΟΧΗ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "ΔΕΝ ΠΡΑΓΜΑΤΟΠΟΙΗΘΗΚΕ Η ΕΙΣΑΓΩΓΗ 3D ΙΣΟΫΨΩΝ. ΔΟΚΙΜΑΣΤΕ ΠΑΛΙ.",
+                           "ΠΡΟΣΟΧΗ")
 
             Exit Sub
         End If
         ' Blocks the UI thread for the configured wait before the import command is sent.
         System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
         Try
-            ThisDrawing.SendCommand(path_dxf_triangles)
+            cadCommands.LoadDxfTodWG_File(path_dxf_triangles)
         Catch ex As Exception
-            lorlefen_message5("ΔΕΝ ΠΡΑΓΜΑΤΟΠΟΙΗΘΗΚΕ Η ΕΙΣΑΓΩΓΗ ΤΩΝ 3D ΙΣΟΫΨΩΝ. ΔΟΚΙΜΑΣΤΕ ΠΑΛΙ.",
-                           "ΠΡΟΣΟΧΗ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "ΔΕΝ ΠΡΑΓΜΑΤΟΠΟΙΗΘΗΚΕ Η ΕΙΣΑΓΩΓΗ ΤΩΝ 3D ΙΣΟΫΨΩΝ. ΔΟΚΙΜΑΣΤΕ ΠΑΛΙ.",
+                           "ΠΡΟΣΟΧΗ")
 
             Exit Sub
         End Try
 
-        lorlefen_message5("Η ΚΑΤΑΣΚΕΥΗ ΤΩΝ ΙΣΟΫΨΩΝ ΟΛΟΚΛΗΡΩΘΗΚΕ.",
-                           "ΠΡΟΣΟΧΗ", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Η ΚΑΤΑΣΚΕΥΗ ΤΩΝ ΙΣΟΫΨΩΝ ΟΛΟΚΛΗΡΩΘΗΚΕ.",
+                           "ΠΡΟΣΟΧΗ")
         ' Closes only after success; every failure path above exits with the dialog still open for
         ' another try.
         Me.Close()

@@ -279,7 +279,7 @@ Public Class Form_KtimaWMS
         newimageSize.Height = neoheight
         newimageSize.Width = width
 
-        Dim imageNew As Image = FormsEx.FormsEx.ResizeImage(i, newimageSize)
+        Dim imageNew As Image = CadastralTools.CadastralHelpers.ResizeImage(i, newimageSize)
         ' Image.FromFile keeps the file locked until the image is disposed, so this must come
         ' before saving over the same path.
         i.Dispose()
@@ -288,7 +288,7 @@ Public Class Form_KtimaWMS
         imageNew.Dispose()
         ' The fc to sc edge length is passed together with fc as insertion point and the angle
         ' below.
-        Dim HC As Double = GeometricalCalculations.GeometricalCalculations.Distance_Sqrt(sc.X, sc.Y, fc.X, fc.Y)
+        Dim HC As Double = GeometryMath.Distance(sc.X, sc.Y, fc.X, fc.Y)
         Dim pointFC(2) As Double
         pointFC(0) = fc.X
         pointFC(1) = fc.Y

@@ -326,13 +326,13 @@ Public Class Form_anagrafi_ispometron_NEW
 
 
             Dim testo_dinamico_autocad_save_path As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
-            Dim openedDrawing As Boolean = LorlefenEngine.CadObject.Open
+            Dim openedDrawing As Boolean = LorlefenEngine.cadCommands.connect2Cad()
             If Not openedDrawing Then
-                LorlefenEngine.ShowMessage(LorlefenEngine.NoSessionMessage, "")
+                LorlefenEngine.ShowMessage(LorlefenEngine.NoCadConnectionMessage, "")
                 Me.Show()
             Else
                 Try
-                    LorlefenEngine.CadObject.SaveAsDXF(testo_dinamico_autocad_save_path)
+                    LorlefenEngine.cadCommands.exportDwgToDxf(testo_dinamico_autocad_save_path)
 
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(msgCancel, "non è possibile ricevere il path del documento in apertura in risposta al comando path_active_doc", "")
@@ -367,7 +367,7 @@ Public Class Form_anagrafi_ispometron_NEW
                                 Dim crossPointer() As Double = New Double(2) {}
                                 Dim elevString As String = ""
                                 Try
-                                    crossPointer = LorlefenEngine.CadObject.GetVariable("UCSXAXIS")
+                                    crossPointer = LorlefenEngine.cadCommands.GetPoint("UCSXAXIS")
                                 Catch ex As Exception
                                     Continue While
                                 End Try
@@ -377,7 +377,7 @@ Public Class Form_anagrafi_ispometron_NEW
                                 Dim isDraw As Boolean = Class_DxfToCad.DrawTextIsoipsis(testDinamicoAutocadDxfSavePath, elevString, AngleKorife_rad, crossPointer(0), crossPointer(1), NudTextHeight.Value)
 
                                 Try
-                                    LorlefenEngine.CadObject.RebuildFromAutocadSharedMemory(testDinamicoAutocadDxfSavePath)
+                                    LorlefenEngine.cadCommands.LoadDxfTodWG_File(testDinamicoAutocadDxfSavePath)
                                 Catch ex As Exception
                                 End Try
                             Catch ex As Exception
@@ -415,10 +415,10 @@ Public Class Form_anagrafi_ispometron_NEW
 
             Try
                 Me.Hide()
-                Dim openedDrawing As Boolean = LorlefenEngine.CadObject.Open
+                Dim openedDrawing As Boolean = LorlefenEngine.cadCommands.connect2Cad()
 
                 If Not openedDrawing Then
-                    LorlefenEngine.ShowMessage(LorlefenEngine.NoSessionMessage, "")
+                    LorlefenEngine.ShowMessage(LorlefenEngine.NoCadConnectionMessage, "")
                     Me.Show()
                     Exit Sub
                 End If
@@ -426,7 +426,7 @@ Public Class Form_anagrafi_ispometron_NEW
 
                 Dim testo_dinamico_autocad_save_path As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
                 Try
-                    LorlefenEngine.CadObject.SaveAsDXF(testo_dinamico_autocad_save_path)
+                    LorlefenEngine.cadCommands.exportDwgToDxf(testo_dinamico_autocad_save_path)
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(msgCancel, "sessione di disegno autocad non attiva", "")
                     Me.Show()
@@ -448,8 +448,8 @@ Public Class Form_anagrafi_ispometron_NEW
                 Dim infoReadVerify As String = ""
                 ' crossPointer comes back as the flat x,y vertex list expected by
                 ' getIsoipsisLabels. infoReadVerify carries the status strings checked below.
-                LorlefenEngine.CadObject.GetVariable(crossPointer, infoReadVerify, "infos")
-                Thread.Sleep(LorlefenEngine.GVal2)
+                LorlefenEngine.cadCommands.getCoordinatesFromLwPolyline(crossPointer, infoReadVerify, "infos")
+                Thread.Sleep(LorlefenEngine.timeWaitOrderExecute)
 
                 ' An empty status, "no_selection" or "insufficient_selection" each stop here
                 ' before any label is built.
@@ -493,7 +493,7 @@ Public Class Form_anagrafi_ispometron_NEW
                 Dim isDraw As Boolean = Class_DxfToCad.DrawTextIsoipson(testDinamicoAutocadDxfSavePath, arr_label, arr_rot, arr_x, arr_y, NudTextHeight.Value)
 
                 Try
-                    LorlefenEngine.CadObject.RebuildFromAutocadSharedMemory(testDinamicoAutocadDxfSavePath)
+                    LorlefenEngine.cadCommands.LoadDxfTodWG_File(testDinamicoAutocadDxfSavePath)
 
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(msgCancel, "non è possibile ricevere il path del documento in apertura in risposta al comando path_active_doc", "")

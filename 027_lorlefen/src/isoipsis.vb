@@ -66,7 +66,7 @@ Public Class isoipsis
                 TB_zmax.Text = System.Math.Round(tElikohMeioToritiko, 3)
                 TB_arithmos_simion.Text = polyic_ktimatologiou1.Count
             Else
-                Textbox_print_General1("Αδύνατη η κατασκευή Επιφάνειας", "για Ισοϋψείς Καμπύλες")
+                ShowMessage("Αδύνατη η κατασκευή Επιφάνειας", "για Ισοϋψείς Καμπύλες")
                 Me.Close()
             End If
         End If
@@ -81,9 +81,9 @@ Public Class isoipsis
             ' The dialog is hidden while the user selects in the CAD program. It is shown again if
             ' selection is not active.
             Me.Hide()
-            Dim cselect_activation As Boolean = cadApplication.CadSelectEntities
+            Dim cselect_activation As Boolean = cadCommands.connect2Cad()
             If cselect_activation = False Then
-                Textbox_print_General1(textbox_print_minimenu_general, "")
+                ShowMessage(textbox_print_minimenu_general, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -185,19 +185,19 @@ Public Class isoipsis
             Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
             Try
                 ' If opening fails, the dialog closes without further notice.
-                cadApplication.CADOpenLispPlotFileWait(DxfFilePath)
+                cadCommands.LoadDxfTodWG_File(DxfFilePath)
             Catch ex As Exception
-                Textbox_print_General1(textbox_print_minimenu_general, "")
+                ShowMessage(textbox_print_minimenu_general, "")
                 Me.Close()
                 Exit Sub
             End Try
 
-            Textbox_print_General1(textbox_print_minimenu_general, "")
+            ShowMessage(textbox_print_minimenu_general, "")
             Me.Close()
 
 
         Catch ex As Exception
-            Textbox_print_General1(textbox_print_minimenu_general, "")
+            ShowMessage(textbox_print_minimenu_general, "")
             Me.Close()
         End Try
 
@@ -205,7 +205,7 @@ Public Class isoipsis
     Private Sub Button4_Click(sender As Object, e As EventArgs)
         Try
             Me.Close()
-            cadApplication.unloadCadApp()
+            cadCommands.unloadCadApp()
         Catch ex As Exception
             Exit Sub
         End Try

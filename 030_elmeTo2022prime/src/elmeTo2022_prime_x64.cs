@@ -73,7 +73,7 @@ namespace elmeTo2022_prime
                 bool flag;
                 try
                 {
-                    object cadObject = Microsoft.VisualBasic.Interaction.GetObject(null, "IcadApplication");
+                    object cadObject = global::Interaction.GetObject(null, "IcadApplication");
                     cadApp = (global::IntelliCAD.Application)cadObject;
                     cadApp.Visible = true;
                 }

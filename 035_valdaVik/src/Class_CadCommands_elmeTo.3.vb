@@ -16,7 +16,7 @@ Partial Public Class ixneNex
         Public Sub AddElevationStringToContourLine(ByVal LayerNameToAddElevationString As String, ByVal TextHeight As System.Double)
             ' Proceeds only when flag 68 is set; otherwise the method returns before touching the
             ' active layer or prompting.
-            If Not ResourceStrings.GetFlag(68) Then Exit Sub
+            If Not ResourceStrings.eWVHxdvdya(68) Then Exit Sub
 
             Dim oCadElement As IntelliCAD.Entity
             oCadElement = Nothing
@@ -50,8 +50,8 @@ Partial Public Class ixneNex
 
             LayerActive(LayerNameToAddElevationString)
 
-            Prompt(ResourceStrings.GetString(6794))
-            Prompt(ResourceStrings.GetString(6928))
+            Prompt(ResourceStrings.ekyHrWWdEQ(6794))
+            Prompt(ResourceStrings.ekyHrWWdEQ(6928))
 
             Try
                 ' The upper bound only caps the number of picks. In practice the loop ends when
@@ -59,13 +59,13 @@ Partial Public Class ixneNex
                 ' empty Catch below turns any such exception into the end of the picking session,
                 ' and the closing prompt still runs.
                 For ii = 0 To 100000
-                    _cadApplication.ActiveDocument.Utility.GetEntity(oCadElement, Cad3Point, ResourceStrings.GetString(6936))
+                    _cadApplication.ActiveDocument.Utility.GetEntity(oCadElement, Cad3Point, ResourceStrings.ekyHrWWdEQ(6936))
 
 
                     ' A picked entity on any other layer, or of another entity type, is skipped
                     ' silently and the next pick is requested.
-                    If oCadElement.Layer = ResourceStrings.GetString(7064) Or oCadElement.Layer = ResourceStrings.GetString(7078) Then
-                        If oCadElement.EntityName = ResourceStrings.GetString(7092) Then
+                    If oCadElement.Layer = ResourceStrings.ekyHrWWdEQ(7064) Or oCadElement.Layer = ResourceStrings.ekyHrWWdEQ(7078) Then
+                        If oCadElement.EntityName = ResourceStrings.ekyHrWWdEQ(7092) Then
                             ' Option Strict Off allows this implicit narrowing from Entity. If the
                             ' object is not a Polyline3D, it throws and ends the whole loop
                             ' through the outer Catch.
@@ -119,7 +119,7 @@ Partial Public Class ixneNex
 
                             ' The text is anchored at the picked point itself, not snapped onto
                             ' the segment.
-                            AddText(CStr(ft), Coord_Of_Point_for_text_alignment, TextHeight, ResourceStrings.GetString(7108), alignment_angle_text, Nothing, 0)
+                            AddText(CStr(ft), Coord_Of_Point_for_text_alignment, TextHeight, ResourceStrings.ekyHrWWdEQ(7108), alignment_angle_text, Nothing, 0)
 
                         End If
                     End If
@@ -129,32 +129,32 @@ Partial Public Class ixneNex
 
 
             ' Reached both when the loop runs out and after any exception inside it.
-            Prompt(ResourceStrings.GetString(7136))
+            Prompt(ResourceStrings.ekyHrWWdEQ(7136))
         End Sub
 
 
         Public Sub createLorlefenReferencePointAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
             ' Unlike the other methods here, this one exits when flag 72 is set.
-            If ResourceStrings.GetFlag(72) Then Exit Sub
+            If ResourceStrings.eWVHxdvdya(72) Then Exit Sub
             Dim sel As IntelliCAD.SelectionSet
             ' An existing selection set with this name is removed before Add, so that the Add
             ' below does not collide with one left over from an earlier run.
             For Each sel In _cadApplication.ActiveDocument.SelectionSets
-                If sel.Name = ResourceStrings.GetString(7144) Then
-                    _cadApplication.ActiveDocument.SelectionSets.Item(ResourceStrings.GetString(7162)).Delete()
+                If sel.Name = ResourceStrings.ekyHrWWdEQ(7144) Then
+                    _cadApplication.ActiveDocument.SelectionSets.Item(ResourceStrings.ekyHrWWdEQ(7162)).Delete()
                     Exit For
                 End If
             Next sel
             ' Every pause is skipped when time_wait_order_execute is zero or negative. A positive
             ' value spaces out consecutive CAD calls by that many milliseconds.
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim select_Blocks As IntelliCAD.SelectionSet = _cadApplication.ActiveDocument.SelectionSets.Add(ResourceStrings.GetString(7180))
+            Dim select_Blocks As IntelliCAD.SelectionSet = _cadApplication.ActiveDocument.SelectionSets.Add(ResourceStrings.ekyHrWWdEQ(7180))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Dim FilterDataTypes(0) As Short, FilterData(0) As Object
             ' DXF group code 2 filters on block name, so the set holds every insert of the named
             ' block across the drawing.
             FilterDataTypes(0) = 2
-            FilterData(0) = ResourceStrings.GetString(7198)
+            FilterData(0) = ResourceStrings.ekyHrWWdEQ(7198)
             select_Blocks.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, Nothing, Nothing, FilterDataTypes, FilterData)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
@@ -170,7 +170,7 @@ Partial Public Class ixneNex
                 ' deleted so that the Add below builds a fresh definition with the current text
                 ' height.
                 For k = 0 To _cadApplication.ActiveDocument.Blocks.Count - 1
-                    If _cadApplication.ActiveDocument.Blocks.Item(k).Name = ResourceStrings.GetString(7220) Then
+                    If _cadApplication.ActiveDocument.Blocks.Item(k).Name = ResourceStrings.ekyHrWWdEQ(7220) Then
                         ksel = k
                         Exit For
                     End If
@@ -183,22 +183,22 @@ Partial Public Class ixneNex
                 ' Each layer is added on its own Try, so a layer that already exists or fails to
                 ' be created does not stop the others.
                 Try
-                    LayerAdd(ResourceStrings.GetString(7242))
+                    LayerAdd(ResourceStrings.ekyHrWWdEQ(7242))
                 Catch ex As Exception
                 End Try
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Try
-                    LayerAdd(ResourceStrings.GetString(7268))
+                    LayerAdd(ResourceStrings.ekyHrWWdEQ(7268))
                 Catch ex As Exception
                 End Try
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Try
-                    LayerAdd(ResourceStrings.GetString(7314))
+                    LayerAdd(ResourceStrings.ekyHrWWdEQ(7314))
                 Catch ex As Exception
                 End Try
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Try
-                    LayerAdd(ResourceStrings.GetString(7360))
+                    LayerAdd(ResourceStrings.ekyHrWWdEQ(7360))
                 Catch ex As Exception
                 End Try
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -210,7 +210,7 @@ Partial Public Class ixneNex
                 coord_0_0_0(2) = 0
 
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                LayerActive(ResourceStrings.GetString(7404))
+                LayerActive(ResourceStrings.ekyHrWWdEQ(7404))
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
                 Dim Cadcoord_0_0_0 As IntelliCAD.Point
@@ -219,7 +219,7 @@ Partial Public Class ixneNex
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 ' The block base point and its point entity both sit at 0,0,0. That makes each
                 ' insertion point coincide with the survey point.
-                Dim myBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(Cadcoord_0_0_0, ResourceStrings.GetString(7430))
+                Dim myBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(Cadcoord_0_0_0, ResourceStrings.ekyHrWWdEQ(7430))
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 myBlock.AddPointEntity(Cadcoord_0_0_0)
 
@@ -234,29 +234,29 @@ Partial Public Class ixneNex
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0) + textHeight * 1.3
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                LayerActive(ResourceStrings.GetString(7452))
+                LayerActive(ResourceStrings.ekyHrWWdEQ(7452))
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Dim Point_CadText_Message As IntelliCAD.Point
                 Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
                 ' Created with height 1; the loop below sets the real height and text before every
                 ' insert.
-                Dim Icad_AttributeDef_point_number As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(7498), ResourceStrings.GetString(7506))
+                Dim Icad_AttributeDef_point_number As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(7498), ResourceStrings.ekyHrWWdEQ(7506))
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(0) = coord_0_0_0(0) + textHeight / 2
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0)
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
-                LayerActive(ResourceStrings.GetString(7512))
+                LayerActive(ResourceStrings.ekyHrWWdEQ(7512))
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
-                Dim Icad_AttributeDef_point_elevation As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(7558), ResourceStrings.GetString(7580))
+                Dim Icad_AttributeDef_point_elevation As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(7558), ResourceStrings.ekyHrWWdEQ(7580))
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(0) = coord_0_0_0(0) + textHeight / 2
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0) - textHeight * 1.3
                 MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
-                LayerActive(ResourceStrings.GetString(7586))
+                LayerActive(ResourceStrings.ekyHrWWdEQ(7586))
                 Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
-                Dim Icad_AttributeDef_point_code As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(7630), ResourceStrings.GetString(7648))
+                Dim Icad_AttributeDef_point_code As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(7630), ResourceStrings.ekyHrWWdEQ(7648))
 
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                LayerActive(ResourceStrings.GetString(7654))
+                LayerActive(ResourceStrings.ekyHrWWdEQ(7654))
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
                 Dim Name_of_the_Point As String, X_EASTING As Double, Y_NORHTING As Double, vel As Double, donothing_dez_Old_code As String
@@ -301,16 +301,16 @@ Partial Public Class ixneNex
                     Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(coord_0_0_0)
 
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    _cadApplication.ActiveDocument.ModelSpace.InsertBlock(Point_CadText_Message, ResourceStrings.GetString(7678), 1, 1, 1, 0)
+                    _cadApplication.ActiveDocument.ModelSpace.InsertBlock(Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(7678), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
                     ' The progress message uses a 1-based count.
-                    _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(7700) & k + 1 & ResourceStrings.GetString(7728))
+                    _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(7700) & k + 1 & ResourceStrings.ekyHrWWdEQ(7728))
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Next
 
-                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(7748))
-                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(7826))
+                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(7748))
+                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(7826))
             Else
 
                 Dim myBlock As IntelliCAD.BlockInsert
@@ -351,7 +351,7 @@ Partial Public Class ixneNex
                     End If
 
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    myBlock = _cadApplication.ActiveDocument.ModelSpace.InsertBlock(myBLockPointCoordinates, ResourceStrings.GetString(7910), 1, 1, 1, 0)
+                    myBlock = _cadApplication.ActiveDocument.ModelSpace.InsertBlock(myBLockPointCoordinates, ResourceStrings.ekyHrWWdEQ(7910), 1, 1, 1, 0)
 
                     Dim qq As Integer
                     Dim attributes As IntelliCAD.Attributes = myBlock.GetAttributes
@@ -360,31 +360,31 @@ Partial Public Class ixneNex
 
                         ' Attributes are matched by tag. Any attribute whose tag matches none of
                         ' the three keeps its default text.
-                        If myAtt.TagString = ResourceStrings.GetString(7932) Then
+                        If myAtt.TagString = ResourceStrings.ekyHrWWdEQ(7932) Then
                             myAtt.TextString = Name_of_the_Point
-                        ElseIf myAtt.TagString = ResourceStrings.GetString(7940) Then
+                        ElseIf myAtt.TagString = ResourceStrings.ekyHrWWdEQ(7940) Then
                             ' The listed elevation is written even when the insert itself is
                             ' placed at Z = 0.
                             myAtt.TextString = Height.ToString
-                        ElseIf myAtt.TagString = ResourceStrings.GetString(7962) Then
+                        ElseIf myAtt.TagString = ResourceStrings.ekyHrWWdEQ(7962) Then
                             myAtt.TextString = donothing_dez_Old_code
                         End If
                     Next
                     ' Update makes the changed attribute values show on the new insert.
                     myBlock.Update()
 
-                    _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(7980) & k + 1 & ResourceStrings.GetString(8008))
+                    _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(7980) & k + 1 & ResourceStrings.ekyHrWWdEQ(8008))
                 Next
 
-                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(8028))
-                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(8106))
+                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(8028))
+                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(8106))
             End If
         End Sub
 
         Public Sub createLorlefenPointBlockAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
             ' Runs only when flag 76 is set. Unlike the reference-point method, it neither looks
             ' for existing inserts nor deletes an existing definition before calling Blocks.Add.
-            If Not ResourceStrings.GetFlag(76) Then Exit Sub
+            If Not ResourceStrings.eWVHxdvdya(76) Then Exit Sub
 
             Dim MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) As Double
             Dim coord_0_0_0(2) As Double
@@ -394,14 +394,14 @@ Partial Public Class ixneNex
             coord_0_0_0(2) = 0
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(ResourceStrings.GetString(8114))
+            LayerActive(ResourceStrings.ekyHrWWdEQ(8114))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim Cadcoord_0_0_0 As IntelliCAD.Point
             Cadcoord_0_0_0 = _cadApplication.Library.ConvertArrayToPoint(coord_0_0_0)
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim myBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(Cadcoord_0_0_0, ResourceStrings.GetString(8140))
+            Dim myBlock As IntelliCAD.Block = _cadApplication.ActiveDocument.Blocks.Add(Cadcoord_0_0_0, ResourceStrings.ekyHrWWdEQ(8140))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             myBlock.AddPointEntity(Cadcoord_0_0_0)
 
@@ -412,33 +412,33 @@ Partial Public Class ixneNex
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0) + textHeight * 1.3
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(ResourceStrings.GetString(8162))
+            LayerActive(ResourceStrings.ekyHrWWdEQ(8162))
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim Point_CadText_Message As IntelliCAD.Point
             Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
 
-            Dim Icad_AttributeDef_point_number As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(8208), ResourceStrings.GetString(8216))
+            Dim Icad_AttributeDef_point_number As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(8208), ResourceStrings.ekyHrWWdEQ(8216))
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(0) = coord_0_0_0(0) + textHeight / 2
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0)
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(ResourceStrings.GetString(8222))
+            LayerActive(ResourceStrings.ekyHrWWdEQ(8222))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
-            Dim Icad_AttributeDef_point_elevation As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(8268), ResourceStrings.GetString(8290))
+            Dim Icad_AttributeDef_point_elevation As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(8268), ResourceStrings.ekyHrWWdEQ(8290))
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(0) = coord_0_0_0(0) + textHeight / 2
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(1) = coord_0_0_0(0) - textHeight * 1.3
             MyBlock_coordinate_point_0_0_0_For_Lorlefen_message(2) = coord_0_0_0(0)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(ResourceStrings.GetString(8296))
+            LayerActive(ResourceStrings.ekyHrWWdEQ(8296))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(MyBlock_coordinate_point_0_0_0_For_Lorlefen_message)
-            Dim Icad_AttributeDef_point_code As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.GetString(8340), ResourceStrings.GetString(8358))
+            Dim Icad_AttributeDef_point_code As IntelliCAD.AttributeDef = myBlock.AddAttributeDef(1, IntelliCAD.AttributeMode.vicAttributeModeNormal, "", Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(8340), ResourceStrings.ekyHrWWdEQ(8358))
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(ResourceStrings.GetString(8364))
+            LayerActive(ResourceStrings.ekyHrWWdEQ(8364))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim k As Integer
@@ -479,34 +479,34 @@ Partial Public Class ixneNex
                 Point_CadText_Message = _cadApplication.Library.ConvertArrayToPoint(coord_0_0_0)
 
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                _cadApplication.ActiveDocument.ModelSpace.InsertBlock(Point_CadText_Message, ResourceStrings.GetString(8388), 1, 1, 1, 0)
+                _cadApplication.ActiveDocument.ModelSpace.InsertBlock(Point_CadText_Message, ResourceStrings.ekyHrWWdEQ(8388), 1, 1, 1, 0)
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(8410) & k + 1 & ResourceStrings.GetString(8438))
+                _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(8410) & k + 1 & ResourceStrings.ekyHrWWdEQ(8438))
             Next
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(8458))
-            _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.GetString(8536))
+            _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(8458))
+            _cadApplication.ActiveDocument.Utility.Prompt(ResourceStrings.ekyHrWWdEQ(8536))
         End Sub
 
         Sub getListOfCadPoints(ByRef ListofCadPoints As System.Collections.ArrayList, Optional ByVal time_wait_order_execute As Integer = 100)
             ' Returns without adding anything when flag 80 is set.
-            If ResourceStrings.GetFlag(80) Then Exit Sub
+            If ResourceStrings.eWVHxdvdya(80) Then Exit Sub
 
 
             Dim sel As IntelliCAD.SelectionSet
             For Each sel In _cadApplication.ActiveDocument.SelectionSets
-                If sel.Name = ResourceStrings.GetString(8544) Then
-                    _cadApplication.ActiveDocument.SelectionSets.Item(ResourceStrings.GetString(8564)).Delete()
+                If sel.Name = ResourceStrings.ekyHrWWdEQ(8544) Then
+                    _cadApplication.ActiveDocument.SelectionSets.Item(ResourceStrings.ekyHrWWdEQ(8564)).Delete()
                     Exit For
                 End If
             Next sel
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim select_Points As IntelliCAD.SelectionSet = _cadApplication.ActiveDocument.SelectionSets.Add(ResourceStrings.GetString(8584))
+            Dim select_Points As IntelliCAD.SelectionSet = _cadApplication.ActiveDocument.SelectionSets.Add(ResourceStrings.ekyHrWWdEQ(8584))
             Dim FilterDataTypes(0) As Short, FilterData(0) As Object
             ' DXF group code 0 filters on entity type, so only entities of that type are selected.
             ' Every item must be a PointEntity for the loop variable below.
             FilterDataTypes(0) = 0
-            FilterData(0) = ResourceStrings.GetString(8604)
+            FilterData(0) = ResourceStrings.ekyHrWWdEQ(8604)
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             select_Points.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, Nothing, Nothing, FilterDataTypes, FilterData)

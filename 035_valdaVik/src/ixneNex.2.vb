@@ -9,7 +9,7 @@ Partial Public Class ixneNex
 
             ' When this flag is set, nothing is read and every list keeps whatever the previous
             ' call left in it.
-            If Localization.ResourceStrings.CheckFlag(96) Then
+            If ResourceStrings.eWVHxdvdya(96) Then
 
             Else
                 ' Every list is emptied first, so after a run they hold only the current
@@ -31,7 +31,7 @@ Partial Public Class ixneNex
                     ' case is skipped without any record.
                     Select Case _entitySelection.Item(i).EntityName
 
-                        Case Localization.ResourceStrings.GetString(10756)
+                        Case ResourceStrings.ekyHrWWdEQ(10756)
                             Dim mylwp As New mylwPoliline
                             Dim item1 As IntelliCAD.LWPolyline
                             item1 = _entitySelection.Item(i)
@@ -54,7 +54,7 @@ Partial Public Class ixneNex
                             _lightweightPolylines.Add(mylwp)
 
 
-                        Case Localization.ResourceStrings.GetString(10798)
+                        Case ResourceStrings.ekyHrWWdEQ(10798)
                             Dim MyPt As New myPoint
                             Dim item2 As IntelliCAD.PointEntity
                             item2 = _entitySelection.Item(i)
@@ -66,7 +66,7 @@ Partial Public Class ixneNex
                             MyPt.LayerName = item2.Layer
                             _points.Add(MyPt)
 
-                        Case Localization.ResourceStrings.GetString(10812)
+                        Case ResourceStrings.ekyHrWWdEQ(10812)
                             Dim my3dplne As New my3dPolyline
                             Dim p3dplne As IntelliCAD.Polyline3D
                             p3dplne = _entitySelection.Item(i)
@@ -80,7 +80,7 @@ Partial Public Class ixneNex
                             _polyline3Ds.Add(my3dplne)
 
 
-                        Case Localization.ResourceStrings.GetString(10828)
+                        Case ResourceStrings.ekyHrWWdEQ(10828)
                             Dim mylne As New myLine
                             Dim item4 As IntelliCAD.Line
                             item4 = _entitySelection.Item(i)
@@ -94,7 +94,7 @@ Partial Public Class ixneNex
                             mylne.Color = item4.color.ColorIndex.ToString
                             _lines.Add(mylne)
 
-                        Case Localization.ResourceStrings.GetString(10840)
+                        Case ResourceStrings.ekyHrWWdEQ(10840)
                             Dim mytxt As New myText
                             Dim item5 As IntelliCAD.Text
                             item5 = _entitySelection.Item(i)
@@ -107,7 +107,7 @@ Partial Public Class ixneNex
                             mytxt.TextString = FilterTextString(item5.TextString)
                             _texts.Add(mytxt)
 
-                        Case Localization.ResourceStrings.GetString(10852)
+                        Case ResourceStrings.ekyHrWWdEQ(10852)
                             Dim mymtxt As New myMText
                             Dim item6 As IntelliCAD.MText
                             item6 = _entitySelection.Item(i)
@@ -120,7 +120,7 @@ Partial Public Class ixneNex
                             mymtxt.TextString = FilterTextString(item6.TextString)
                             _mTexts.Add(mymtxt)
 
-                        Case Localization.ResourceStrings.GetString(10866)
+                        Case ResourceStrings.ekyHrWWdEQ(10866)
                             Dim mycrl As New myCircle
                             Dim item7 As IntelliCAD.Circle
                             item7 = _entitySelection.Item(i)
@@ -133,7 +133,7 @@ Partial Public Class ixneNex
                             mycrl.lineweight = CInt(item7.Lineweight)
                             _circles.Add(mycrl)
 
-                        Case Localization.ResourceStrings.GetString(10882)
+                        Case ResourceStrings.ekyHrWWdEQ(10882)
                             Dim myf3dface As New my3dFace
                             Dim f3dface As IntelliCAD.Face3D
                             f3dface = _entitySelection.Item(i)
@@ -158,7 +158,7 @@ Partial Public Class ixneNex
 
                         ' This block branch stores one point and three texts on fixed resource
                         ' layers. It ignores the layer the block itself sits on.
-                        Case Localization.ResourceStrings.GetString(10898)
+                        Case ResourceStrings.ekyHrWWdEQ(10898)
                             Dim inspnt As New IntelliCAD.Point
                             Dim txtpnt As New IntelliCAD.Point
                             Dim j3pnt1 As New IntelliCAD.Point
@@ -178,17 +178,17 @@ Partial Public Class ixneNex
                                 Dim ttt As IntelliCAD.Attribute = CType(attArr.Item(j3), IntelliCAD.Attribute)
                                 ' If a tag appears more than once, the last attribute with that
                                 ' tag wins.
-                                If ttt.TagString = Localization.ResourceStrings.GetString(11228) Then
+                                If ttt.TagString = ResourceStrings.ekyHrWWdEQ(11228) Then
                                     t1 = ttt.TextString
                                     hr1 = ttt.Height
                                     txtpnt = ttt.InsertionPoint
                                     holdflag = True
-                                ElseIf ttt.TagString = Localization.ResourceStrings.GetString(11236) Then
+                                ElseIf ttt.TagString = ResourceStrings.ekyHrWWdEQ(11236) Then
                                     t2 = ttt.TextString
                                     j3pnt1 = ttt.InsertionPoint
                                     hr2 = ttt.Height
                                     holdflag = True
-                                ElseIf ttt.TagString = Localization.ResourceStrings.GetString(11258) Then
+                                ElseIf ttt.TagString = ResourceStrings.ekyHrWWdEQ(11258) Then
                                     t3 = ttt.TextString
                                     hr3 = ttt.Height
                                     j3pnt2 = ttt.InsertionPoint
@@ -209,7 +209,7 @@ Partial Public Class ixneNex
                                 ' The point takes the colour of a named layer, not the colour of
                                 ' the block.
                                 dotp.Color = CStr(_pointLayerColor)
-                                dotp.LayerName = Localization.ResourceStrings.GetString(11276)
+                                dotp.LayerName = ResourceStrings.ekyHrWWdEQ(11276)
                                 _points.Add(dotp)
 
                                 Dim mytxt1 As New myText
@@ -218,7 +218,7 @@ Partial Public Class ixneNex
                                 mytxt1.z = txtpnt.z
                                 mytxt1.Height = hr1
                                 mytxt1.Color = CStr(_polylineLayerName)
-                                mytxt1.LayerName = Localization.ResourceStrings.GetString(11292)
+                                mytxt1.LayerName = ResourceStrings.ekyHrWWdEQ(11292)
                                 mytxt1.TextString = FilterTextString(t1)
                                 _texts.Add(mytxt1)
 
@@ -228,7 +228,7 @@ Partial Public Class ixneNex
                                 mytxt2.z = j3pnt1.z
                                 mytxt2.Height = hr2
                                 mytxt2.Color = _textLayerColor2
-                                mytxt2.LayerName = Localization.ResourceStrings.GetString(11328)
+                                mytxt2.LayerName = ResourceStrings.ekyHrWWdEQ(11328)
                                 mytxt2.TextString = FilterTextString(t2)
                                 _texts.Add(mytxt2)
 
@@ -238,7 +238,7 @@ Partial Public Class ixneNex
                                 mytxt3.z = j3pnt2.z
                                 mytxt3.Height = hr3
                                 mytxt3.Color = _circleLayerName
-                                mytxt3.LayerName = Localization.ResourceStrings.GetString(11364)
+                                mytxt3.LayerName = ResourceStrings.ekyHrWWdEQ(11364)
                                 mytxt3.TextString = FilterTextString(t3)
                                 _texts.Add(mytxt3)
 
@@ -336,7 +336,7 @@ Partial Public Class ixneNex
         ''' </summary>
         Private Function FilterTextString(TextToConvert As String) As String
 
-            If Localization.ResourceStrings.CheckFlag(100) Then
+            If ResourceStrings.eWVHxdvdya(100) Then
             Else
                 Dim TextBuilder As New StringBuilder
                 For Each c As Char In TextToConvert
@@ -354,7 +354,7 @@ Partial Public Class ixneNex
         ''' Reads the colour index of four named layers from the active document.
         ''' </summary>
         Private Sub LoadLayerColors()
-            If Localization.ResourceStrings.CheckFlag(104) Then
+            If ResourceStrings.eWVHxdvdya(104) Then
             Else
                 Try
                     ' Connects first so that _cadApplication refers to the running application
@@ -362,17 +362,17 @@ Partial Public Class ixneNex
                     connect2Cad()
                     ' Each value is a colour index in text form, even though two of the fields
                     ' carry layer-like names.
-                    _pointLayerColor = _cadApplication.ActiveDocument.Layers.Item(Localization.ResourceStrings.GetString(11398)).TrueColor.ColorIndex.ToString
-                    _polylineLayerName = _cadApplication.ActiveDocument.Layers.Item(Localization.ResourceStrings.GetString(11414)).TrueColor.ColorIndex.ToString
-                    _textLayerColor2 = _cadApplication.ActiveDocument.Layers.Item(Localization.ResourceStrings.GetString(11450)).TrueColor.ColorIndex.ToString
-                    _circleLayerName = _cadApplication.ActiveDocument.Layers.Item(Localization.ResourceStrings.GetString(11486)).TrueColor.ColorIndex.ToString
+                    _pointLayerColor = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11398)).TrueColor.ColorIndex.ToString
+                    _polylineLayerName = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11414)).TrueColor.ColorIndex.ToString
+                    _textLayerColor2 = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11450)).TrueColor.ColorIndex.ToString
+                    _circleLayerName = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11486)).TrueColor.ColorIndex.ToString
 
                 Catch ex As Exception
 
-                    _pointLayerColor = Localization.ResourceStrings.GetString(11520)
-                    _polylineLayerName = Localization.ResourceStrings.GetString(11540)
-                    _textLayerColor2 = Localization.ResourceStrings.GetString(11560)
-                    _circleLayerName = Localization.ResourceStrings.GetString(11580)
+                    _pointLayerColor = ResourceStrings.ekyHrWWdEQ(11520)
+                    _polylineLayerName = ResourceStrings.ekyHrWWdEQ(11540)
+                    _textLayerColor2 = ResourceStrings.ekyHrWWdEQ(11560)
+                    _circleLayerName = ResourceStrings.ekyHrWWdEQ(11580)
 
                 End Try
             End If
@@ -545,7 +545,7 @@ Partial Public Class ixneNex
         ''' returns the resource default set below.
         ''' </summary>
         Public Function findMylayerColor(ByVal layerName As String) As String
-            Dim poies As String = Localization.ResourceStrings.GetString(11600)
+            Dim poies As String = ResourceStrings.ekyHrWWdEQ(11600)
             Dim mytempclr As New mylayer
             For Each clr In XTempListOfLayers
                 mytempclr = clr

@@ -45,7 +45,7 @@ namespace CadStandIn.AcadStyle
         internal static COMException Cancel() => new COMException("User cancelled the input (Esc)", unchecked((int)0x80020009));
     }
 
-    /// <summary>The application object of each ProgId (subclassed by the family's application class).</summary>
+    /// <summary>The application: the family's application class derives from it, and the host of each ProgId from that.</summary>
     public abstract class App : Node
     {
         // one drawing per process: its selection sets and block definitions are shared by every instance
@@ -59,6 +59,7 @@ namespace CadStandIn.AcadStyle
         protected internal virtual Type Kind(string kind)
         {
             var t = GetType();
+            while (t.BaseType != typeof(App)) t = t.BaseType;
             var prefix = t.Name.EndsWith("Application") ? t.Name.Substring(0, t.Name.Length - 11) : "";
             return t.Assembly.GetType(t.Namespace + "." + prefix + kind);
         }
@@ -299,7 +300,26 @@ namespace CadStandIn.AcadStyle
         public int Red { get; private set; }
         public int Green { get; private set; }
         public int Blue { get; private set; }
-        public void SetRGB(int Red, int Green, int Blue) { this.Red = Red; this.Green = Green; this.Blue = Blue; }
+        /// <summary>A true colour; the drawing keeps the nearest colour index (the record is index-coloured).</summary>
+        public void SetRGB(int Red, int Green, int Blue)
+        {
+            this.Red = Red; this.Green = Green; this.Blue = Blue;
+            ColorIndex = Enumerable.Range(1, 255).OrderBy(i => { var c = Aci(i); return Sq(c[0] - Red) + Sq(c[1] - Green) + Sq(c[2] - Blue); }).First();
+        }
+
+        static int Sq(int v) => v * v;
+
+        /// <summary>The RGB of a colour index (the standard palette).</summary>
+        static int[] Aci(int i)
+        {
+            if (i < 10) return new[] { new[] { 0, 0, 0 }, new[] { 255, 0, 0 }, new[] { 255, 255, 0 }, new[] { 0, 255, 0 }, new[] { 0, 255, 255 },
+                new[] { 0, 0, 255 }, new[] { 255, 0, 255 }, new[] { 255, 255, 255 }, new[] { 128, 128, 128 }, new[] { 192, 192, 192 } }[i];
+            if (i >= 250) { var g = new[] { 51, 80, 105, 130, 190, 255 }[i - 250]; return new[] { g, g, g }; }
+            double h = (i - 10) / 10 * 15 / 60.0, v = new[] { 1, 0.8, 0.6, 0.5, 0.3 }[(i - 10) % 10 / 2], s = (i - 10) % 2 == 0 ? 1 : 0.5;
+            int k = (int)h; double f = h - k, p = v * (1 - s), q = v * (1 - s * f), t = v * (1 - s * (1 - f));
+            var rgb = new[] { new[] { v, t, p }, new[] { q, v, p }, new[] { p, v, t }, new[] { p, q, v }, new[] { t, p, v }, new[] { v, p, q } }[k % 6];
+            return rgb.Select(c => (int)(c * 255)).ToArray();
+        }
 
         /// <summary>0xC2RRGGBB = true colour, 0xC3000000 | index = ACI colour.</summary>
         public int EntityColor

@@ -14,14 +14,14 @@ namespace CadStandIn
     {
         public string Name;
         public int Color = 7;
-        public int Lineweight = -3;
+        public int Lineweight = -3, Rgb = -1;
         public bool On = true, Frozen, Locked;
     }
 
     public class CadEntity
     {
         public string Handle, Type, Layer = "0", Text = "", BlockName = "", ImagePath = "";
-        public int Color = 256, Lineweight = -1, Alignment;
+        public int Color = 256, Lineweight = -1, Alignment, Rgb = -1;
         public double[] Coords = new double[0];
         public bool Closed, Visible = true;
         public double Elevation, Height, Rotation, Radius, Scale = 1, Width;
@@ -35,6 +35,10 @@ namespace CadStandIn
         public static string ActiveLayer = "0";
         public static Dictionary<string, object> Variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public static List<string> Commands = new List<string>();
+        /// <summary>Block definitions: name → the entities of the block (ATTDEF: Attributes holds tag → default value).</summary>
+        public static Dictionary<string, List<CadEntity>> Blocks = new Dictionary<string, List<CadEntity>>(StringComparer.OrdinalIgnoreCase);
+        /// <summary>Named selection sets of the drawing.</summary>
+        public static Dictionary<string, List<CadEntity>> SelectionSets = new Dictionary<string, List<CadEntity>>(StringComparer.OrdinalIgnoreCase);
         public static string FullName = "";
         static int nextHandle = 0x100;
 
@@ -47,7 +51,7 @@ namespace CadStandIn
 
         public static void Reset()
         {
-            Entities.Clear(); Layers = NewLayers(); ActiveLayer = "0"; Variables.Clear(); Commands.Clear(); FullName = "";
+            Entities.Clear(); Layers = NewLayers(); ActiveLayer = "0"; Variables.Clear(); Commands.Clear(); FullName = ""; Blocks.Clear(); SelectionSets.Clear();
         }
 
         public static CadEntity Add(string type, params double[] coords)
@@ -90,21 +94,33 @@ namespace CadStandIn
             g(0, "SECTION"); g(2, "TABLES"); g(0, "TABLE"); g(2, "LAYER"); g(70, Layers.Count);
             foreach (var l in Layers.Values)
             {
-                g(0, "LAYER"); g(2, l.Name); g(70, (l.Frozen ? 1 : 0) | (l.Locked ? 4 : 0)); g(62, l.On ? l.Color : -l.Color); g(6, "CONTINUOUS"); g(370, l.Lineweight);
+                g(0, "LAYER"); g(2, l.Name); g(70, (l.Frozen ? 1 : 0) | (l.Locked ? 4 : 0)); g(62, l.On ? l.Color : -l.Color); g(6, "CONTINUOUS"); g(370, l.Lineweight); if (l.Rgb >= 0) g(420, l.Rgb);
             }
             g(0, "ENDTAB"); g(0, "ENDSEC");
             g(0, "SECTION"); g(2, "BLOCKS");
-            foreach (var b in list.Where(e => e.Type == "INSERT").Select(e => e.BlockName).Distinct(StringComparer.OrdinalIgnoreCase))
+            foreach (var b in list.Where(e => e.Type == "INSERT").Select(e => e.BlockName).Concat(Blocks.Keys).Distinct(StringComparer.OrdinalIgnoreCase))
             {
-                g(0, "BLOCK"); g(8, "0"); g(2, b); g(70, 0); g(10, 0.0); g(20, 0.0); g(30, 0.0); g(0, "ENDBLK"); g(8, "0");
+                List<CadEntity> def;
+                g(0, "BLOCK"); g(8, "0"); g(2, b); g(70, 0); g(10, 0.0); g(20, 0.0); g(30, 0.0);
+                if (Blocks.TryGetValue(b, out def)) WriteEntities(g, def);
+                g(0, "ENDBLK"); g(8, "0");
             }
             g(0, "ENDSEC");
             g(0, "SECTION"); g(2, "ENTITIES");
+            WriteEntities(g, list);
+            g(0, "ENDSEC"); g(0, "EOF");
+            var dir = Path.GetDirectoryName(Path.GetFullPath(path));
+            if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
+            File.WriteAllText(path, w.ToString(), Encoding.UTF8);
+        }
+
+        static void WriteEntities(Action<int, object> g, IEnumerable<CadEntity> list)
+        {
             foreach (var e in list)
             {
                 var c = e.Coords;
                 Action<int, int> pt = (code, i) => { g(code, i < c.Length ? c[i] : 0.0); g(code + 10, i + 1 < c.Length ? c[i + 1] : 0.0); g(code + 20, i + 2 < c.Length ? c[i + 2] : 0.0); };
-                Action<string> head = t => { g(0, t); g(5, e.Handle); g(8, e.Layer); if (e.Color != 256) g(62, e.Color); if (e.Lineweight != -1) g(370, e.Lineweight); if (!e.Visible) g(60, 1); };
+                Action<string> head = t => { g(0, t); g(5, e.Handle); g(8, e.Layer); if (e.Color != 256) g(62, e.Color); if (e.Lineweight != -1) g(370, e.Lineweight); if (e.Rgb >= 0) g(420, e.Rgb); if (!e.Visible) g(60, 1); };
                 switch (e.Type)
                 {
                     case "LWPOLYLINE":
@@ -145,14 +161,13 @@ namespace CadStandIn
                         break;
                     case "IMAGE":
                         head("IMAGE"); pt(10, 0); g(1, e.ImagePath); g(41, e.Scale); g(42, e.Width); g(43, e.Height); g(50, e.Rotation * 180 / Math.PI); break;
+                    case "ATTDEF":
+                        foreach (var a in e.Attributes) { head("ATTDEF"); pt(10, 0); g(40, e.Height); g(1, a.Value); g(3, e.Text); g(2, a.Key); g(70, 0); }
+                        break;
                     default:
                         head(e.Type); pt(10, 0); break;
                 }
             }
-            g(0, "ENDSEC"); g(0, "EOF");
-            var dir = Path.GetDirectoryName(Path.GetFullPath(path));
-            if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
-            File.WriteAllText(path, w.ToString(), Encoding.UTF8);
         }
 
         // ---- DXF reading ----
@@ -166,14 +181,14 @@ namespace CadStandIn
                 if (!int.TryParse(lines[i].Trim(), out code)) throw new InvalidDataException("Not a DXF file: " + path);
                 pairs.Add(new KeyValuePair<int, string>(code, lines[i + 1].Trim()));
             }
-            string section = null;
+            string section = null, block = null;
             CadEntity poly = null, insert = null;
             var vals = new List<KeyValuePair<int, string>>();
             foreach (var p in pairs)
             {
                 if (p.Key == 0)
                 {
-                    if (vals.Count > 0) Build(vals, ref poly, ref insert, section);
+                    if (vals.Count > 0) Build(vals, ref poly, ref insert, section, ref block);
                     vals.Clear();
                     if (p.Value == "ENDSEC") section = null;
                     if (p.Value == "SECTION" || p.Value == "ENDSEC" || p.Value == "EOF" || p.Value == "TABLE" || p.Value == "ENDTAB") continue;
@@ -182,7 +197,7 @@ namespace CadStandIn
                 else if (vals.Count > 0) vals.Add(p);
                 else if (p.Key == 2 && section == null) section = p.Value;
             }
-            if (vals.Count > 0) Build(vals, ref poly, ref insert, section);
+            if (vals.Count > 0) Build(vals, ref poly, ref insert, section, ref block);
             Record();
         }
 
@@ -200,7 +215,7 @@ namespace CadStandIn
 
         static double[] P(List<KeyValuePair<int, string>> v, int code) { return new[] { D(v, code), D(v, code + 10), D(v, code + 20) }; }
 
-        static CadEntity Build(List<KeyValuePair<int, string>> v, ref CadEntity poly, ref CadEntity insert, string section)
+        static void Build(List<KeyValuePair<int, string>> v, ref CadEntity poly, ref CadEntity insert, string section, ref string block)
         {
             string type = v[0].Value;
             if (section == "TABLES")
@@ -209,26 +224,26 @@ namespace CadStandIn
                 {
                     var l = AddLayer(S(v, 2, "0"));
                     int col = (int)D(v, 62, 7), fl = (int)D(v, 70);
-                    l.Color = Math.Abs(col); l.On = col >= 0; l.Frozen = (fl & 1) != 0; l.Locked = (fl & 4) != 0; l.Lineweight = (int)D(v, 370, -3);
+                    l.Color = Math.Abs(col); l.On = col >= 0; l.Frozen = (fl & 1) != 0; l.Locked = (fl & 4) != 0; l.Lineweight = (int)D(v, 370, -3); l.Rgb = (int)D(v, 420, -1);
                 }
-                return null;
+                return;
             }
-            if (section != "ENTITIES") return null;
+            if (section == "BLOCKS" && type == "BLOCK") { block = S(v, 2, ""); Blocks[block] = new List<CadEntity>(); return; }
+            if (type == "ENDBLK") { block = null; return; }
+            if (section != "ENTITIES" && block == null) return;
             if (type == "VERTEX" && poly != null)
             {
                 var q = P(v, 10);
                 if (poly.Type == "LWPOLYLINE") q[2] = poly.Elevation;
                 poly.Coords = poly.Coords.Concat(q).ToArray();
-                return poly;
+                return;
             }
-            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); return insert; }
-            if (type == "SEQEND") { poly = null; insert = null; return null; }
-            var saved = ActiveLayer;
-            ActiveLayer = S(v, 8, "0");
-            AddLayer(ActiveLayer);
-            CadEntity e;
-            try { e = Add(type); } finally { ActiveLayer = saved; }
-            e.Color = (int)D(v, 62, 256); e.Lineweight = (int)D(v, 370, -1); e.Visible = D(v, 60) == 0;
+            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); return; }
+            if (type == "SEQEND") { poly = null; insert = null; return; }
+            var e = new CadEntity { Handle = (nextHandle++).ToString("X"), Type = type, Layer = S(v, 8, "0") };
+            AddLayer(e.Layer);
+            if (block != null) Blocks[block].Add(e); else Entities.Add(e);
+            e.Color = (int)D(v, 62, 256); e.Rgb = (int)D(v, 420, -1); e.Lineweight = (int)D(v, 370, -1); e.Visible = D(v, 60) == 0;
             e.Rotation = D(v, 50) * Math.PI / 180; e.Height = D(v, 40);
             switch (type)
             {
@@ -257,10 +272,10 @@ namespace CadStandIn
                 case "INSERT":
                     e.Coords = P(v, 10); e.BlockName = S(v, 2, ""); e.Scale = D(v, 41, 1);
                     if (D(v, 66) == 1) insert = e; break;
+                case "ATTDEF": e.Coords = P(v, 10); e.Attributes[S(v, 2, "")] = S(v, 1, ""); e.Text = S(v, 3, ""); break;
                 case "IMAGE": e.Coords = P(v, 10); e.ImagePath = S(v, 1, ""); e.Scale = D(v, 41, 1); e.Width = D(v, 42); e.Height = D(v, 43); break;
                 default: e.Coords = P(v, 10); break;
             }
-            return e;
         }
     }
 }

@@ -12,6 +12,9 @@ namespace CadStandIn
         static string[] lines;
         static int pos;
 
+        /// <summary>The point of the last "pick x,y" answer read by NextEntityHandle (null after a handle).</summary>
+        public static double[] LastPick;
+
         /// <summary>Rereads the file and starts again at its first line.</summary>
         public static void Reset()
         {
@@ -26,6 +29,9 @@ namespace CadStandIn
             if (lines == null) Reset();
             return pos < lines.Length ? lines[pos++] : null;
         }
+
+        /// <summary>Puts the last answer back (a prompt that reads it again in another form).</summary>
+        public static void Back() { if (pos > 0) pos--; }
 
         /// <summary>The next answer read as "x,y[,z]", or null (Esc).</summary>
         public static double[] NextPoint()
@@ -44,8 +50,10 @@ namespace CadStandIn
             var s = Next();
             if (s == null) return null;
             s = s.Trim();
+            LastPick = null;
             if (!s.StartsWith("pick ", StringComparison.OrdinalIgnoreCase)) return s;
             var xy = s.Substring(5).Split(',').Select(t => double.Parse(t.Trim(), CultureInfo.InvariantCulture)).ToArray();
+            LastPick = new[] { xy[0], xy[1], xy.Length > 2 ? xy[2] : 0 };
             var best = Drawing.Entities.Where(e => e.Visible).OrderBy(e => Distance(e, xy[0], xy[1])).FirstOrDefault();
             return best == null ? null : best.Handle;
         }

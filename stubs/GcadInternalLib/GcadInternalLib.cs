@@ -1,14 +1,13 @@
-// Type library stand-in for the GstarCAD automation interfaces of namespace GcadInternalLib (032), with the
-// stand-in application for the ProgId "gcad.application". Only the names the connector uses; the work is done
-// in stubs/AcadStyle over CadCore's one drawing.
+// Type library stand-in for the GstarCAD automation interfaces of namespace GcadInternalLib (032). Only the names
+// the connector uses. The work is done in stubs/AcadStyle over CadCore's one drawing; the running CAD behind the
+// ProgId "gcad.application" is stubs/CadHosts.
 using System;
 using System.Runtime.InteropServices;
 using CadStandIn.AcadStyle;
 
 namespace GcadInternalLib
 {
-    [ProgId("gcad.application")]
-    public class GcadApplication : App { }
+    public abstract class GcadApplication : App { }
 
     public class GcadLayers : Layers { }
     public class GcadLayer : Layer { }

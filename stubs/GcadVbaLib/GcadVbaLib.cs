@@ -1,7 +1,7 @@
-// Type library stand-in for the GstarCAD automation interfaces of namespace GcadVbaLib (014, 019), with the
-// stand-in application for the ProgId "GstarCAD.Application". Only the names the connectors use; the
-// interfaces IGcadUtility and IGcadSelectionSet are the first commit's (031_GcadVbaLib/src). The work is done in
-// stubs/AcadStyle over CadCore's one drawing.
+// Type library stand-in for the GstarCAD automation interfaces of namespace GcadVbaLib (014, 019). Only the names
+// the connectors use; the interfaces IGcadUtility and IGcadSelectionSet are the first commit's (031_GcadVbaLib/src).
+// The work is done in stubs/AcadStyle over CadCore's one drawing; the running CAD behind the ProgId
+// "GstarCAD.Application" is stubs/CadHosts.
 using System;
 using System.Collections;
 using System.Runtime.InteropServices;
@@ -9,8 +9,7 @@ using CadStandIn.AcadStyle;
 
 namespace GcadVbaLib
 {
-    [ProgId("GstarCAD.Application")]
-    public class GcadApplication : App { }
+    public abstract class GcadApplication : App { }
 
     public class GcadLayers : Layers { }
     public class GcadLayer : Layer { }

@@ -60,7 +60,7 @@ Namespace GemBox.Pdf
             reader.Close()
         End Sub
 
-        ' Writes a new document: each page at its crop box, each drawn text in lines going down from its first line.
+        ' Writes a new document: each page at its crop box with its drawn texts, line by line.
         Private Function Render() As Byte()
             Using ms As New MemoryStream()
                 Dim document As New iTextSharp.text.Document()

@@ -30,7 +30,10 @@ Namespace e2vtg3P6cIKKZX1wD5
             "lorlefen:82", "lorlefen:86", "lorlefen:87", "lorlefen:156", "lorlefen:164", "lorlefen:620", "lorlefen:628",
             "lorlefen:632", "lorlefen:664", "lorlefen:668", "lorlefen:672", "lorlefen:720", "lorlefen:724", "lorlefen:732",
             "lorlefen:976", "lorlefen:980", "lorlefen:988", "lorlefen:1068", "lorlefen:1416", "lorlefen:1420", "lorlefen:1424",
-            "lorlefen:2280", "lorlefen:2284", "lorlefen:2296", "lorlefen:2300", "lorlefen:2308", "lorlefen:2324"
+            "lorlefen:2280", "lorlefen:2284", "lorlefen:2296", "lorlefen:2300", "lorlefen:2308", "lorlefen:2324",
+            "zwcad2025_x64:3", "zwcad2025_x64:4", "zwcad2025_x64:8", "zwcad2025_x64:12", "zwcad2025_x64:24", "zwcad2025_x64:26", "zwcad2025_x64:28",
+            "GstarCAD_2018:48", "GstarCAD_2018:52", "GstarCAD_2018:56", "GstarCAD_2018:60", "GstarCAD_2018:64", "GstarCAD_2018:68",
+            "pelvodex2020_build_200617:72", "pelvodex2020_build_200617:76", "pelvodex2020_build_200617:108", "valdaVik:68", "valdaVik:76"
         }
 
     End Class

@@ -1,15 +1,14 @@
 // Type library stand-in for the ZWCAD automation interfaces (namespace ZALDELIX, plus the two ZwCad names that
-// 023 spells), with the stand-in application for the ProgId "ZWCAD.Application". Only the names the connectors
-// use; the enums the first commit holds come from 029_ZALDELIX/src/ZcEnums.cs. The work is done in
-// stubs/AcadStyle over CadCore's one drawing.
+// 023 spells). Only the names the connectors use; the enums the first commit holds come from
+// 029_ZALDELIX/src/ZcEnums.cs. The work is done in stubs/AcadStyle over CadCore's one drawing; the running
+// CAD behind the ProgId "ZWCAD.Application" is stubs/CadHosts.
 using System;
 using System.Runtime.InteropServices;
 using CadStandIn.AcadStyle;
 
 namespace ZALDELIX
 {
-    [ProgId("ZWCAD.Application")]
-    public class ZcadApplication : App
+    public abstract class ZcadApplication : App
     {
         protected override Type Kind(string kind) => kind == "AcCmColor" ? typeof(ZwCad.ZcadZcCmColor) : base.Kind(kind);
     }
@@ -35,7 +34,7 @@ namespace ZALDELIX
     public class ZcadLine : ZcadEntity { }
     public class ZcadLWPolyline : ZcadEntity { }
     public class Zcad3DPolyline : ZcadEntity { }
-    public class Zcad3DFace : ZcadEntity { }
+    public class Zcad3DFace : ZcadEntity { protected override string ClassName => "AcDb3dFace"; }
     public class ZcadPoint : ZcadEntity { }
     public class ZcadCircle : ZcadEntity { }
     public class ZcadText : ZcadEntity { }

@@ -1,14 +1,13 @@
-// Type library stand-in for the nanoCAD automation interfaces (namespaces nanoCAD and OdaX, as 004 names them),
-// with the stand-in application for the ProgId "nanoCAD.Application". Only the names the connector uses; the
-// work is done in stubs/AcadStyle over CadCore's one drawing.
+// Type library stand-in for the nanoCAD automation interfaces (namespaces nanoCAD and OdaX, as 004 names them).
+// Only the names the connector uses. The work is done in stubs/AcadStyle over CadCore's one drawing; the running
+// CAD behind the ProgId "nanoCAD.Application" is stubs/CadHosts.
 using System;
 using System.Runtime.InteropServices;
 using CadStandIn.AcadStyle;
 
 namespace nanoCAD
 {
-    [ProgId("nanoCAD.Application")]
-    public class Application : App
+    public abstract class Application : App
     {
         protected override Type Kind(string kind) =>
             kind == "SelectionSet" ? typeof(SelectionSet) : typeof(Application).Assembly.GetType("OdaX.Acad" + kind);

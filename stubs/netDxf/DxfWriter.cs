@@ -36,6 +36,9 @@ namespace netDxf
         void V(int code, Vector3 v) { P(code, v.X); P(code + 10, v.Y); P(code + 20, v.Z); }
         void V(int code, double x, double y) { P(code, x); P(code + 10, y); }
 
+        // A layer without a name is written on layer 0, the one every drawing has.
+        static string LayerName(Layer l) => string.IsNullOrEmpty(l?.Name) ? "0" : l.Name;
+
         static string Str(object value) =>
             value is IFormattable f ? f.ToString(null, CultureInfo.InvariantCulture) : Convert.ToString(value, CultureInfo.InvariantCulture);
 
@@ -43,6 +46,7 @@ namespace netDxf
         {
             // Everything a drawing holds: its layers and the blocks its inserts use, each name once.
             var layers = new Collections.Layers();
+            layers.Add(new Layer("0"));
             foreach (Layer l in doc.Layers) layers.Add(l);
             var blocks = new List<Block>();
             foreach (Block b in doc.Blocks.Concat(entities.OfType<Insert>().Select(i => i.Block)))
@@ -80,10 +84,11 @@ namespace netDxf
                     P(3, name == "Continuous" ? "Solid line" : ""); P(72, 65); P(73, 0); P(40, 0.0);
                 }
             });
-            Table("LAYER", layers.Count, h =>
+            Table("LAYER", layers.Count(l => LayerName(l) == l.Name), h =>
             {
                 foreach (Layer l in layers)
                 {
+                    if (LayerName(l) != l.Name) continue;
                     Record("LAYER", h, "AcDbLayerTableRecord", l.Name);
                     P(62, (int)(l.Color ?? AciColor.Default).Index); P(6, "Continuous"); P(370, -3);
                 }
@@ -110,7 +115,7 @@ namespace netDxf
             BlockBegin("*Paper_Space", paperSpace, "0", new Vector3(), 0, true); BlockEnd(paperSpace, "0", true);
             foreach (Block b in blocks)
             {
-                BlockBegin(b.Name, records[b], b.Layer.Name, b.Origin, b.AttributeDefinitions.Count > 0 ? 2 : 0, false);
+                BlockBegin(b.Name, records[b], LayerName(b.Layer), b.Origin, b.AttributeDefinitions.Count > 0 ? 2 : 0, false);
                 foreach (EntityObject e in b.Entities) Entity(e, records[b]);
                 foreach (AttributeDefinition d in b.AttributeDefinitions)
                 {
@@ -118,7 +123,7 @@ namespace netDxf
                     TextBody(d.Position, d.Height, Str(d.Value), 0, TextAlignment.BaselineLeft, "AcDbAttributeDefinition");
                     P(3, d.Tag); P(2, d.Tag); P(70, 0); P(74, 0);
                 }
-                BlockEnd(records[b], b.Layer.Name, false);
+                BlockEnd(records[b], LayerName(b.Layer), false);
             }
             P(0, "ENDSEC");
 
@@ -179,7 +184,7 @@ namespace netDxf
         string Head(string type, EntityObject e, string owner, string subclass = null)
         {
             string h = Handle();
-            P(0, type); P(5, h); P(330, owner); P(100, "AcDbEntity"); P(8, e.Layer.Name);
+            P(0, type); P(5, h); P(330, owner); P(100, "AcDbEntity"); P(8, LayerName(e.Layer));
             if (e is LwPolyline p && p.Lineweight != Lineweight.ByLayer) P(370, (int)p.Lineweight);
             if (subclass != null) P(100, subclass);
             return h;
@@ -213,6 +218,7 @@ namespace netDxf
                     Head("LINE", l, owner, "AcDbLine"); V(10, l.StartPoint); V(11, l.EndPoint);
                     break;
                 case LwPolyline p:
+                    if (p.Vertexes.Count == 0) break; // a drawing holds no polyline without vertices
                     Head("LWPOLYLINE", p, owner, "AcDbPolyline");
                     P(90, p.Vertexes.Count); P(70, p.IsClosed ? 1 : 0); P(43, 0.0);
                     if (p.Elevation != 0) P(38, p.Elevation);
@@ -245,7 +251,7 @@ namespace netDxf
                         TextBody(a.Position, a.Height, Str(a.Value), 0, TextAlignment.BaselineLeft, "AcDbAttribute");
                         P(2, a.Tag); P(70, 0); P(74, 0);
                     }
-                    P(0, "SEQEND"); P(5, Handle()); P(330, h); P(100, "AcDbEntity"); P(8, i.Layer.Name);
+                    P(0, "SEQEND"); P(5, Handle()); P(330, h); P(100, "AcDbEntity"); P(8, LayerName(i.Layer));
                     break;
                 default:
                     throw new NotSupportedException(e.GetType().Name + " entities are only read, not written.");

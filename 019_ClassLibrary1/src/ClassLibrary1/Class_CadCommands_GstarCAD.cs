@@ -67,7 +67,7 @@ namespace ClassLibrary1
                     // GetObject with a null path attaches to a GstarCAD instance that is already
                     // running; it does not start one, and it throws when none is running, which is
                     // reported as false.
-                    cad = (GcadApplication)Microsoft.VisualBasic.Interaction.GetObject(null, "GstarCAD.Application");
+                    cad = (GcadApplication)Interaction.GetObject(null, "GstarCAD.Application");
                     cad.Visible = true;
                 }
                 catch (Exception ex)

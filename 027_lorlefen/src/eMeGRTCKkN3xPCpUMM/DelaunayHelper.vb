@@ -1,5 +1,5 @@
 Imports lorlefen
-Imports eUIVtVlgrPQRY70rTx
+Imports lorlefen.eUIVtVlgrPQRY70rTx
 
 Namespace Global.eMeGRTCKkN3xPCpUMM
 Module DelaunayHelper

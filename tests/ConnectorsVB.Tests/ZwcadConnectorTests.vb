@@ -1,0 +1,116 @@
+' ZWCAD connector 023 ("ZwCad 2025 64-bit") against the ZWCAD stand-in.
+Imports Zw = zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
+
+Public Class ZwcadConnectorTests
+
+    Private Function Connected() As Zw
+        Dim c As New Zw
+        Assert.True(c.connect2Cad())
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub Connects_to_the_standin_and_not_without_it()
+        Fresh()
+        Connected()
+        Assert.False(ConnectsWithout("CadHosts.dll", GetType(Zw)))
+    End Sub
+
+    <Fact>
+    Public Sub Layers_are_added_made_current_and_switched_off()
+        Fresh()
+        Dim c = Connected()
+        c.LayerAddWithColorAndLineWeight("ROADS", "", "255,0,0", "", 30)
+        c.LayerActive("ROADS")
+        c.layerOnOff("ROADS", False)
+        Assert.Equal(30, Drawing.Layers("ROADS").Lineweight)
+        Assert.Equal("ROADS", c.GetActiveLayerName())
+        Assert.False(c.IsLayerOn("ROADS"))
+        Assert.True(c.LayerExists("ROADS"))
+        Assert.Contains("ROADS", c.GetListOfAllLayersName())
+    End Sub
+
+    <Fact>
+    Public Sub Draws_entities_on_the_current_layer()
+        Fresh()
+        Dim c = Connected()
+        c.LayerAdd("TXT")
+        c.LayerActive("TXT")
+        c.AddText("A1", {10.0, 20.0, 0.0}, 2.5, "centertop", 0.5)
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, True)
+        c.AddContourLine({0.0, 0.0, 5.0, 5.0}, 120.0)
+        c.Add3DFace({0.0, 0.0, 1.0}, {1.0, 0.0, 1.0}, {1.0, 1.0, 2.0}, {0.0, 1.0, 2.0})
+        Dim t = Only("TEXT")
+        Assert.Equal({"A1", "TXT"}, {t.Text, t.Layer})
+        Assert.Equal(7, t.Alignment)
+        Assert.Equal(0.5, t.Rotation)
+        Dim p = Drawing.Entities.First(Function(e) e.Type = "LWPOLYLINE")
+        Assert.True(p.Closed)
+        Assert.Equal(New Double() {10, 5, 0}, p.Coords.Skip(6).ToArray())
+        Assert.Equal(120.0, Drawing.Entities.Last(Function(e) e.Type = "LWPOLYLINE").Elevation)
+        Assert.Equal(12, Only("3DFACE").Coords.Length)
+    End Sub
+
+    <Fact>
+    Public Sub Reads_the_vertices_of_a_picked_polyline()
+        Fresh("pick 5,0")
+        Dim c = Connected()
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0})
+        Dim length As Double
+        Assert.Equal({"0 : 0", "10 : 0", "10 : 5"}, c.GetLineCoordinates(length).ToArray())
+        Assert.Equal(15.0, length)
+    End Sub
+
+    <Fact>
+    Public Sub Prompts_take_the_queued_answers_and_Esc_takes_the_cancel_path()
+        Fresh("3,4", "2.5", "Yes")
+        Dim c = Connected()
+        Assert.Equal(New Double() {3, 4, 0}, c.GetPoint("p"))
+        Assert.Equal(2.5, c.GetReal("h"))
+        Assert.Equal("Yes", c.GetKeyWord("Yes No", "?"))
+        Assert.Equal("Cancelled", c.GetKeyWord("Yes No", "?"))
+        Dim msg As String = ""
+        c.getImageProperties(Nothing, Nothing, Nothing, 0, 0, "", 0, msg, "image")
+        Assert.Equal("User Input is Invalid", msg)
+    End Sub
+
+    <Fact>
+    Public Sub Exports_the_drawing_to_dxf_and_imports_it_back()
+        Fresh()
+        Dim c = Connected()
+        c.AddLine({1.0, 2.0, 0.0}, {3.0, 4.0, 0.0})
+        Dim dxf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        c.exportDwgToDxf(dxf)
+        Drawing.Reset()
+        c.LoadDxfTodWG_File(dxf)
+        Assert.Equal(New Double() {1, 2, 0, 3, 4, 0}, Only("LINE").Coords)
+    End Sub
+
+    <Fact>
+    Public Sub Point_blocks_carry_the_point_rows_as_attributes()
+        Fresh()
+        Dim c = Connected()
+        For Each l In {"LORLEFEN_POINT_BLOCK", "CADPOINTNAME", "CADPOINTALT", "CADPOINTTEXT"}
+            c.LayerAdd(l)
+        Next
+        c.createLorlefenPointBlockAndAddPoints(2.0, True, New List(Of String) From {"P7@480000@4200000@35.5@well"}, 0)
+        Dim b = Only("INSERT")
+        Assert.Equal(New Double() {480000, 4200000, 35.5}, b.Coords)
+        Assert.Equal({"P7", "35.5", "well"}, b.Attributes.Values.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Exports_the_window_selection_to_kml()
+        Fresh("479000,4199000", "481000,4201000")
+        Dim c = Connected()
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480100.0, 4200100.0, 0.0})
+        c.selectAllEntitiesWindow()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Dim text As String = File.ReadAllText(kml)
+        Assert.Contains("<LineString>", text)
+        Assert.Matches("<coordinates>\s*23\.\d+,37\.\d+", text)
+    End Sub
+
+End Class
