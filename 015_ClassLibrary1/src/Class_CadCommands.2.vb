@@ -1,6 +1,5 @@
-Imports AutoCAD = Autodesk.AutoCAD.Interop
 Imports System.Collections.Generic
-Imports AcadApplication = Autodesk.AutoCAD.Interop.AcadApplication
+Imports AcadApplication = AutoCAD.AcadApplication
 Imports System.Threading
 
 

@@ -13,13 +13,12 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports System.Windows.Forms
 Imports Microsoft.Win32
 
-Imports ComApp = Autodesk.AutoCAD.Interop.AcadApplication
+Imports ComApp = AutoCAD.AcadApplication
 Imports System.Runtime.InteropServices.Marshal
 Imports Autodesk.AutoCAD.Internal
 Imports System.Text
 
-Imports Autodesk.AutoCAD.Interop
-Imports Autodesk.AutoCAD.Interop.Common
+Imports AutoCAD
 Imports Autodesk.AutoCAD.ApplicationServices.Application
 Imports System.IO
 
@@ -27,7 +26,11 @@ Partial Public Class acad2021_x64_300
     Partial Public Class Class_CadCommands
 
 
-        Private acad As AutoCAD.AcadApplication
+        Private ReadOnly Property acad As AutoCAD.AcadApplication
+            Get
+                Return acadApp
+            End Get
+        End Property
 
         ''' <summary>
         ''' These hold either a layer's colour index as text or, after a failed lookup, a fallback
@@ -290,7 +293,7 @@ Partial Public Class acad2021_x64_300
                                 stylename = "Placemark" + i.ToString
                                 i = i + 1
                                 sty.styleName = stylename
-                                sty.color = findEntityColor(opoint.LayerName, opoint.Color)
+                                sty.color = layerHexColor(opoint.LayerName, opoint.Color)
                                 sty.iconScale = IconSize
                                 sty.iconPath = KmlIconPath
                                 hflayer.addPlacemarkStyle(sty)
@@ -317,7 +320,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stName As String = "Line_Style" + k.ToString
                                 k = k + 1
                                 st.styleName = stName
-                                st.color = findEntityColor(ln.LayerName, ln.Color)
+                                st.color = layerHexColor(ln.LayerName, ln.Color)
                                 st.lineWidth = LineWidth
                                 hflayer.addPathStyle(st)
 
@@ -352,7 +355,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stylename As String = "Text_Style" & t
                                 t = t + 1
                                 sty.styleName = stylename
-                                sty.color = findEntityColor(oxt.LayerName, oxt.Color)
+                                sty.color = layerHexColor(oxt.LayerName, oxt.Color)
                                 ' With icon scale 0 only the label is visible; the text itself
                                 ' goes in as the placemark name.
                                 sty.iconScale = 0
@@ -387,7 +390,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stylename As String = "MText_Style" & t
                                 t = t + 1
                                 sty.styleName = stylename
-                                sty.color = findEntityColor(oxt.LayerName, oxt.Color)
+                                sty.color = layerHexColor(oxt.LayerName, oxt.Color)
                                 sty.iconScale = 0
                                 sty.iconPath = "res://"
                                 If KeepDwgHeight = True Then
@@ -417,7 +420,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stName As String = "3dPolyline_Style" & k
                                 k = k + 1
                                 st.styleName = stName
-                                st.color = findEntityColor(ln.LayerName, ln.Color)
+                                st.color = layerHexColor(ln.LayerName, ln.Color)
                                 st.lineWidth = LineWidth
                                 hflayer.addPathStyle(st)
 
@@ -446,7 +449,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stName As String = "lwPolyline_Style" & k
                                 k = k + 1
                                 st.styleName = stName
-                                st.color = findEntityColor(cln.LayerName, cln.Color)
+                                st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
                                 hflayer.addPathStyle(st)
 
@@ -486,7 +489,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stName As String = "3dFace_Style" & k
                                 k = k + 1
                                 st.styleName = stName
-                                st.color = findEntityColor(cln.LayerName, cln.Color)
+                                st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
                                 hflayer.addPathStyle(st)
 
@@ -517,7 +520,7 @@ Partial Public Class acad2021_x64_300
                                 Dim stName As String = "Circles_Style" & k
                                 k = k + 1
                                 st.styleName = stName
-                                st.color = findEntityColor(cln.LayerName, cln.Color)
+                                st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
                                 hflayer.addPathStyle(st)
 

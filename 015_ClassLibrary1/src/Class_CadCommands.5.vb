@@ -93,7 +93,7 @@ Partial Public Class acad2021_x64_300
                 kmlPlacemark += "<Data name=""altitudeMode""><value>" & e.altitudeMode & "</value></Data>"
                 ' KML coordinate order is longitude, latitude, altitude, so lng is written before
                 ' lat.
-                kmlPlacemark += "</ExtendedData><Point><coordinates>" & eeffTMCyU(e.lng) & "," & eeffTMCyU(e.lat) & "," & eeffTMCyU(e.z) & "</coordinates>"
+                kmlPlacemark += "</ExtendedData><Point><coordinates>" & dotDecimal(e.lng) & "," & dotDecimal(e.lat) & "," & dotDecimal(e.z) & "</coordinates>"
                 kmlPlacemark += "</Point>"
                 kmlPlacemark += "</Placemark>"
                 Return kmlPlacemark
@@ -120,9 +120,9 @@ Partial Public Class acad2021_x64_300
                 ' An empty list writes an empty coordinates element.
                 For n = 0 To e.coordinates.Count - 1 Step 3
 
-                    Dim posX As String = eeffTMCyU(e.coordinates.Item(n))
-                    Dim posY As String = eeffTMCyU(e.coordinates.Item(n + 1))
-                    Dim posZ As String = eeffTMCyU(e.coordinates.Item(n + 2))
+                    Dim posX As String = dotDecimal(e.coordinates.Item(n))
+                    Dim posY As String = dotDecimal(e.coordinates.Item(n + 1))
+                    Dim posZ As String = dotDecimal(e.coordinates.Item(n + 2))
 
                     ' KML separates vertex tuples with whitespace, so each triple ends with a
                     ' space.
@@ -141,7 +141,7 @@ Partial Public Class acad2021_x64_300
                 ' the two must match exactly.
                 kmlPlacemarkStyle += "<Style id=""" & e.styleName & """>"
                 kmlPlacemarkStyle += "<IconStyle>"
-                kmlPlacemarkStyle += "<scale>" & eeffTMCyU(e.iconScale) & "</scale>"
+                kmlPlacemarkStyle += "<scale>" & dotDecimal(e.iconScale) & "</scale>"
                 kmlPlacemarkStyle += "<Icon>"
                 kmlPlacemarkStyle += "<href>" & e.iconPath & "</href>"
                 kmlPlacemarkStyle += "</Icon>"
@@ -151,7 +151,7 @@ Partial Public Class acad2021_x64_300
                 ' that form.
                 kmlPlacemarkStyle += "<color>" & e.color & "</color>"
                 ' textHeight is written as the label scale factor.
-                kmlPlacemarkStyle += "<scale>" & eeffTMCyU(e.textHeight) & "</scale>"
+                kmlPlacemarkStyle += "<scale>" & dotDecimal(e.textHeight) & "</scale>"
                 kmlPlacemarkStyle += "</LabelStyle>"
                 kmlPlacemarkStyle += "</Style>"
                 Return kmlPlacemarkStyle
@@ -162,7 +162,7 @@ Partial Public Class acad2021_x64_300
                 kmlPathStyle += "<Style id=""" & e.styleName & """>"
                 kmlPathStyle += "<LineStyle>"
                 kmlPathStyle += "<color>" & e.color & "</color>"
-                kmlPathStyle += "<width>" & eeffTMCyU(e.lineWidth) & "</width>"
+                kmlPathStyle += "<width>" & dotDecimal(e.lineWidth) & "</width>"
                 kmlPathStyle += "</LineStyle>"
                 kmlPathStyle += "</Style>"
                 Return kmlPathStyle

@@ -2,10 +2,14 @@ Partial Public Class acad2021_x64_300
 
     Partial Public Class Class_CadCommands
 
-        Dim my_acadApp As AutoCAD.AcadApplication
+        Private ReadOnly Property my_acadApp As AutoCAD.AcadApplication
+            Get
+                Return acadApp
+            End Get
+        End Property
 
         Public Sub AddElevationStringToContourLine2(LayerNameToAddElevationString As String, TextHeight As Double)
-            If Not LicenseCheck(16) Then
+            If Not eWVHxdvdya(16) Then
                 Exit Sub
             End If
             Dim ekseresi As Integer, vector() As Double, keimeno As String, kalziedes As AutoCAD.AcadLWPolyline
@@ -73,7 +77,7 @@ Partial Public Class acad2021_x64_300
    ByRef imageScale As Double, _
    ByRef returnedMessage As String, _
    myPrompt As String)
-            If LicenseCheck(20) Then
+            If eWVHxdvdya(20) Then
                 Exit Sub
             End If
             Dim my_image_entity As AutoCAD.AcadEntity
@@ -115,7 +119,7 @@ Partial Public Class acad2021_x64_300
         End Sub
 
         Public Sub LayerAddWithColorAndLineWeight(layerName As String, CadVersion As String, Optional RGB_color As String = "", Optional AC_color As String = "", Optional Lineweight As Integer = 0)
-            If LicenseCheck(24) Then
+            If eWVHxdvdya(24) Then
                 Exit Sub
             End If
             Dim RGB() As String, colour As AutoCAD.AcadAcCmColor, AddedLayer As AutoCAD.AcadLayer
@@ -213,7 +217,7 @@ Partial Public Class acad2021_x64_300
         Sub AddText(TextString As String, inpoint() As Double, textHeight As Double, _
               Optional alignment As String = "default", Optional rotation As Double = 0, _
               Optional RotateBasePoint() As Double = Nothing, Optional RotateAngle As Double = 0)
-            If LicenseCheck(28) Then
+            If eWVHxdvdya(28) Then
                 Exit Sub
             End If
             Dim Text As AutoCAD.AcadText
@@ -349,7 +353,7 @@ Partial Public Class acad2021_x64_300
             Dim simeio As Object
             Dim coord() As Double
             Dim PliThos As String
-            If Not LicenseCheck(32) Then
+            If Not eWVHxdvdya(32) Then
                 every_point = New List(Of String)
                 my_acadApp.ActiveDocument.Utility.GetEntity(kalzes, simeio, "Select a line")
                 If kalzes.ObjectName = "AcDbPolyline" Then 'εχει την παρακατω λειτουργια
@@ -391,7 +395,7 @@ Partial Public Class acad2021_x64_300
             Dim simeio As Object
             Dim coord() As Double
             Dim PliThos As String
-            If Not LicenseCheck(36) Then
+            If Not eWVHxdvdya(36) Then
                 every_point = New List(Of String)
                 my_acadApp.ActiveDocument.Utility.GetEntity(kalzes, simeio, "Select a line")
                 If kalzes.ObjectName = "AcDbPolyline" Then 'εχει την παρακατω λειτουργια
@@ -431,7 +435,7 @@ Partial Public Class acad2021_x64_300
         End Function
 
         Public Sub ReverseLines()
-            If Not LicenseCheck(40) Then
+            If Not eWVHxdvdya(40) Then
                 Exit Sub
             End If
             Dim selectionset As AutoCAD.AcadSelectionSet

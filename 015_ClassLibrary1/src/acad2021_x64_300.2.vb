@@ -14,7 +14,11 @@ Imports System.Management
 
 Partial Public Class acad2021_x64_300
 	Partial Public Class Class_CadCommands
-        Private edqpykxBM As AutoCAD.AcadApplication
+        Private ReadOnly Property edqpykxBM As AutoCAD.AcadApplication
+            Get
+                Return acadApp
+            End Get
+        End Property
 		Sub AddRaster(ByVal ImagePath As String, ByVal InsertionPoint As Double(), ByVal klimaka As Double, ByVal rotation As Double)
 			Dim imageObj As AutoCAD.AcadRasterImage
 
@@ -211,7 +215,7 @@ Partial Public Class acad2021_x64_300
                             ' Coordinates is a flat list of x,y pairs, so 3 vertices give UBound 5
                             ' and passes at i=2 and i=4.
                             For i = 2 To UBound(coordin) Step 2
-                                Dim VarDistTEMP As Double = eOFeFON6eR(coordin(i - 2), coordin(i - 1), coordin(i), coordin(i + 1), pointNewSelection(0), pointNewSelection(1))
+                                Dim VarDistTEMP As Double = Geometry.distancetoline(coordin(i - 2), coordin(i - 1), coordin(i), coordin(i + 1), pointNewSelection(0), pointNewSelection(1))
                                 If VarDistTEMP < VarDist Then
                                     VarDist = VarDistTEMP
                                     CoordNearestX = coordin(i - 2)
@@ -222,7 +226,7 @@ Partial Public Class acad2021_x64_300
                             Next
                             ' The label goes at the pick point, turned by the angle of the nearest
                             ' segment.
-                            Psi_radians = eZ5ehv8iVn(CoordNearestX, CoordNearestY, CoordNearestNextX, CoordNearestNextY)
+                            Psi_radians = Geometry.deftheafi_apo_ena_shmeio_pros_ena_allo(CoordNearestX, CoordNearestY, CoordNearestNextX, CoordNearestNextY)
                             AddText(myElevation, pointNewSelection, TextHeight, "TEXT", Psi_radians, Nothing, 0)
                         End If
                         counter = counter + 1

@@ -6,11 +6,15 @@ Partial Public Class acad2021_x64_300
 
     Public Partial Class Class_CadCommands
 
-        Private mAcadApp As AutoCAD.AcadApplication
+        Private ReadOnly Property mAcadApp As AutoCAD.AcadApplication
+            Get
+                Return acadApp
+            End Get
+        End Property
 
         Public Sub createLorlefenPointBlockAndAddPoints(textHeight As Double, hasElevation As Boolean, pinakas_Simion As List(Of String), time_wait_order_execute As Integer)
 
-            If Module1.Guard.Check(56) Then
+            If eWVHxdvdya(56) Then
 
                 Dim pointLorlefen(2), insBase(2) As Double
 
@@ -22,9 +26,9 @@ Partial Public Class acad2021_x64_300
                 ' Every step can be preceded by a pause of time_wait_order_execute milliseconds.
                 ' Zero or a negative value skips all pauses.
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                LayerActive(Module1._myTextInfo.Item(986))
+                LayerActive(ekyHrWWdEQ(986))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                pintLorlefenBlock = mAcadApp.ActiveDocument.Blocks.Add(pointLorlefen, Module1._myTextInfo.Item(1010))
+                pintLorlefenBlock = mAcadApp.ActiveDocument.Blocks.Add(pointLorlefen, ekyHrWWdEQ(1010))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 pintLorlefenBlock.AddPoint(pointLorlefen)
 
@@ -42,20 +46,20 @@ Partial Public Class acad2021_x64_300
                 insBase(1) = pointLorlefen(0) + textHeight * 1.3
                 insBase(2) = pointLorlefen(0)
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                LayerActive(Module1._myTextInfo.Item(1040))
+                LayerActive(ekyHrWWdEQ(1040))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 ' A height of 1 is a placeholder, because each point sets its own height before it
                 ' is inserted.
-                Dim att_SN As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, Module1._myTextInfo.Item(1060), Module1._myTextInfo.Item(1064))
+                Dim att_SN As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, ekyHrWWdEQ(1060), ekyHrWWdEQ(1064))
 
                 ' INSERTION POINT X
                 insBase(0) = pointLorlefen(0) + textHeight / 2
                 insBase(1) = pointLorlefen(0)
                 insBase(2) = pointLorlefen(0)
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                LayerActive(Module1._myTextInfo.Item(1068))
+                LayerActive(ekyHrWWdEQ(1068))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                Dim att_X As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, Module1._myTextInfo.Item(1096), Module1._myTextInfo.Item(1104))
+                Dim att_X As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, ekyHrWWdEQ(1096), ekyHrWWdEQ(1104))
 
 
                 ' INSERTION POINT Y
@@ -63,12 +67,12 @@ Partial Public Class acad2021_x64_300
                 insBase(1) = pointLorlefen(0) - textHeight * 1.3
                 insBase(2) = pointLorlefen(0)
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                LayerActive(Module1._myTextInfo.Item(1108))
+                LayerActive(ekyHrWWdEQ(1108))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                Dim att_Y As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, Module1._myTextInfo.Item(1148), Module1._myTextInfo.Item(1170))
+                Dim att_Y As AcadAttribute = pintLorlefenBlock.AddAttribute(1, AcAttributeMode.acAttributeModeNormal, "", insBase, ekyHrWWdEQ(1148), ekyHrWWdEQ(1170))
 
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                LayerActive(Module1._myTextInfo.Item(1176))
+                LayerActive(ekyHrWWdEQ(1176))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
 
                 For i As Integer = 0 To pinakas_Simion.Count - 1
@@ -113,17 +117,17 @@ Partial Public Class acad2021_x64_300
 
 
                     If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                    mAcadApp.ActiveDocument.ModelSpace.InsertBlock(pointLorlefen, Module1._myText.Item(22), 1, 1, 1, 0)
+                    mAcadApp.ActiveDocument.ModelSpace.InsertBlock(pointLorlefen, ekyHrWWdEQ(22), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                    mAcadApp.ActiveDocument.Utility.Prompt(Module1._myTextInfo.Item(1198) & i + 1 & Module1._myText.Item(14))
+                    mAcadApp.ActiveDocument.Utility.Prompt(ekyHrWWdEQ(1198) & i + 1 & ekyHrWWdEQ(14))
                     If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                     myCadUpdate()
                     If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 Next
 
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                mAcadApp.ActiveDocument.Utility.Prompt(Module1._myTextInfo.Item(1226))
-                mAcadApp.ActiveDocument.Utility.Prompt(Module1._myText.Item(94))
+                mAcadApp.ActiveDocument.Utility.Prompt(ekyHrWWdEQ(1226))
+                mAcadApp.ActiveDocument.Utility.Prompt(ekyHrWWdEQ(94))
 
                 ' Activation failures are ignored so that the final update still runs.
                 Try
@@ -143,25 +147,25 @@ Partial Public Class acad2021_x64_300
         Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList, Optional ByVal time_wait_order_execute As Integer = 100)
 
             ' Unlike the other commands, this one runs only when the check returns False.
-            If Not Module1.Guard.Check(60) Then
+            If Not eWVHxdvdya(60) Then
 
                 ' Exit For is required, because deleting a set changes the collection being
                 ' enumerated.
                 For Each item As AcadSelectionSet In mAcadApp.ActiveDocument.SelectionSets
-                    If item.Name = Module1._myTextInfo.Item(1380) Then
-                        mAcadApp.ActiveDocument.SelectionSets.Item(Module1._myTextInfo.Item(1384)).Delete()
+                    If item.Name = ekyHrWWdEQ(1380) Then
+                        mAcadApp.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(1384)).Delete()
                         Exit For
                     End If
                 Next
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(Module1._myTextInfo.Item(1386))
+                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(1386))
                 ' DXF group code 0 filters by entity type, and the match text comes from the
                 ' table. The whole drawing is searched.
                 Dim group(0) As Short
                 group(0) = 0
 
                 Dim code(0) As Object
-                code(0) = Module1._myText.Item(204)
+                code(0) = ekyHrWWdEQ(204)
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 newSelectionSet.Select(AcSelect.acSelectionSetAll, , , group, code)
 
@@ -181,22 +185,22 @@ Partial Public Class acad2021_x64_300
 
         Public Sub getListOfLorlefenPoints(ByRef ListofTaximetrikon As List(Of String), ByRef listofStaseon As List(Of String), Optional ByVal time_wait_order_execute As Integer = 100)
 
-            If Not Module1.Guard.Check(64) Then
+            If Not eWVHxdvdya(64) Then
 
                 For Each item As AcadSelectionSet In mAcadApp.ActiveDocument.SelectionSets
-                    If item.Name = Module1._myTextInfo.Item(1408) Then
-                        mAcadApp.ActiveDocument.SelectionSets.Item(Module1._myTextInfo.Item(1432)).Delete()
+                    If item.Name = ekyHrWWdEQ(1408) Then
+                        mAcadApp.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(1432)).Delete()
                         Exit For
                     End If
                 Next
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
-                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(Module1._myTextInfo.Item(1444))
+                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(1444))
 
                 ' DXF group code 2 filters block references by block name.
                 Dim group(0) As Short
                 group(0) = 2
                 Dim code(0) As Object
-                code(0) = Module1._myText.Item(22)
+                code(0) = ekyHrWWdEQ(22)
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 newSelectionSet.Select(AcSelect.acSelectionSetAll, , , group, code)
 
@@ -212,11 +216,11 @@ Partial Public Class acad2021_x64_300
 
                         For u As Integer = 0 To UBound(atts)
                             Dim ctra As AcadAttributeReference = atts(u)
-                            If ctra.TagString = Module1._myTextInfo.Item(1504) Then
+                            If ctra.TagString = ekyHrWWdEQ(1504) Then
                                 SN = ctra.TextString
-                            ElseIf ctra.TagString = Module1._myTextInfo.Item(1520) Then
+                            ElseIf ctra.TagString = ekyHrWWdEQ(1520) Then
                                 X = ctra.TextString
-                            ElseIf ctra.TagString = Module1._myTextInfo.Item(1540) Then
+                            ElseIf ctra.TagString = ekyHrWWdEQ(1540) Then
                                 Y = ctra.TextString
                             End If
                         Next
@@ -228,17 +232,17 @@ Partial Public Class acad2021_x64_300
                             ' Fields are number, insertion x, insertion y, then the second and
                             ' third tag texts. The x and y come from the drawing, not from the
                             ' label text.
-                            Dim str As String = SN & Module1._myText.Item(5)
-                            str = str & pointAutoCAD(0) & Module1._myText.Item(5)
-                            str = str & pointAutoCAD(1) & Module1._myText.Item(5)
-                            str = str & X & Module1._myText.Item(5)
+                            Dim str As String = SN & ekyHrWWdEQ(5)
+                            str = str & pointAutoCAD(0) & ekyHrWWdEQ(5)
+                            str = str & pointAutoCAD(1) & ekyHrWWdEQ(5)
+                            str = str & X & ekyHrWWdEQ(5)
                             str = str & Y
                             ListofTaximetrikon.Add(str)
                         Else
-                            Dim str As String = SN & Module1._myTextInfo.Item(1550)
-                            str = str & pointAutoCAD(0) & Module1._myTextInfo.Item(1560)
-                            str = str & pointAutoCAD(1) & Module1._myTextInfo.Item(1572)
-                            str = str & X & Module1._myTextInfo.Item(1584)
+                            Dim str As String = SN & ekyHrWWdEQ(1550)
+                            str = str & pointAutoCAD(0) & ekyHrWWdEQ(1560)
+                            str = str & pointAutoCAD(1) & ekyHrWWdEQ(1572)
+                            str = str & X & ekyHrWWdEQ(1584)
                             str = str & Y
                             listofStaseon.Add(str)
                         End If
@@ -252,29 +256,29 @@ Partial Public Class acad2021_x64_300
 
         Public Sub changeLorlefenPointsTextHeight()
 
-            If Module1.Guard.Check(68) Then
+            If eWVHxdvdya(68) Then
 
                 For Each item As AcadSelectionSet In mAcadApp.ActiveDocument.SelectionSets
-                    If item.Name = Module1._myTextInfo.Item(1634) Then
-                        mAcadApp.ActiveDocument.SelectionSets.Item(Module1._myTextInfo.Item(1658)).Delete()
+                    If item.Name = ekyHrWWdEQ(1634) Then
+                        mAcadApp.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(1658)).Delete()
                         Exit For
                     End If
                 Next
-                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(Module1._myTextInfo.Item(1660))
+                Dim newSelectionSet As AcadSelectionSet = mAcadApp.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(1660))
 
                 Dim group(0) As Short
                 group(0) = 2
                 Dim code(0) As Object
-                code(0) = Module1._myTextInfo.Item(1670)
+                code(0) = ekyHrWWdEQ(1670)
                 newSelectionSet.Select(AcSelect.acSelectionSetAll, , , group, code)
 
                 ' With no matching references, the message is shown and the method leaves before
                 ' any redraw.
                 If (newSelectionSet.Count = 0) Then
-                    lorlefen_message(Module1._myTextInfo.Item(1672), "")
+                    lorlefen_message(ekyHrWWdEQ(1672), "")
                     Exit Sub
                 ElseIf newSelectionSet.Count > 0 Then
-                    Dim textHight As Double = GetReal(Module1._myTextInfo.Item(1722))
+                    Dim textHight As Double = GetReal(ekyHrWWdEQ(1722))
 
                     For Each item As AcadBlockReference In newSelectionSet
 
@@ -294,7 +298,7 @@ Partial Public Class acad2021_x64_300
                             ' (100,200,5) and height 0.5, the first label goes to
                             ' (100.25,200.65,5), the second to (100.25,200,5) and the third to
                             ' (100.25,199.35,5).
-                            If ctrap.TagString = Module1._myTextInfo.Item(1796) Then
+                            If ctrap.TagString = ekyHrWWdEQ(1796) Then
 
                                 attPoint_SN(0) = cadPoint(0) + textHight / 2
                                 attPoint_SN(1) = cadPoint(1) + textHight * 1.3
@@ -305,14 +309,14 @@ Partial Public Class acad2021_x64_300
                                 ' Rotation is reset so every label reads horizontally, whatever it
                                 ' was before.
                                 ctrap.Rotation = 0
-                            ElseIf ctrap.TagString = Module1._myTextInfo.Item(1804) Then
+                            ElseIf ctrap.TagString = ekyHrWWdEQ(1804) Then
                                 attPoint_X(0) = cadPoint(0) + textHight / 2
                                 attPoint_X(1) = cadPoint(1)
                                 attPoint_X(2) = cadPoint(2)
                                 ctrap.InsertionPoint = attPoint_X
                                 ctrap.Height = textHight
                                 ctrap.Rotation = 0
-                            ElseIf ctrap.TagString = Module1._myTextInfo.Item(1826) Then
+                            ElseIf ctrap.TagString = ekyHrWWdEQ(1826) Then
                                 attPoint_Y(0) = cadPoint(0) + textHight / 2
                                 attPoint_Y(1) = cadPoint(1) - textHight * 1.3
                                 attPoint_Y(2) = cadPoint(2)
@@ -337,7 +341,7 @@ Partial Public Class acad2021_x64_300
         ''' </summary>
         Public Function checkIfdcadPointBlockExist() As Boolean
 
-            Dim blocksName As String = Module1._myTextInfo.Item(1844)
+            Dim blocksName As String = ekyHrWWdEQ(1844)
             Dim pintLorlefenBlock As AutoCAD.AcadBlock
 
             For it As Integer = 0 To (mAcadApp.ActiveDocument.Blocks.Count - 1)

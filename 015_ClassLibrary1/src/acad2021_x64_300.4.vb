@@ -1,5 +1,4 @@
-Imports AutoCAD = Autodesk.AutoCAD.Interop
-Imports AcCoreDb = Autodesk.AutoCAD.Interop.Common
+Imports AcCoreDb = AutoCAD
 
 Imports System.Windows.Forms
 Imports System.Web
@@ -52,7 +51,7 @@ Partial Public Class acad2021_x64_300
         ''' in them.
         ''' </summary>
         Public Sub IndexAllEntities()
-            If StringProtection.ProtectedStrings.Check(76) Then
+            If eWVHxdvdya(76) Then
                 ' Clearing first stops repeated calls from piling up objects from earlier
                 ' selections.
                 Me.all_3dface_List.Clear()
@@ -71,7 +70,7 @@ Partial Public Class acad2021_x64_300
                     ' Objects whose name matches no case are skipped silently and never reach any
                     ' list.
                     Select Case objectName
-                        Case StringProtection.ProtectedStrings.GetString(6882)
+                        Case ekyHrWWdEQ(6882)
                             Dim thislwPolylineStruct As New mylwPoliline
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisPolyline As AutoCAD.AcadLWPolyline = CType(thisEntity, AutoCAD.AcadLWPolyline)
@@ -90,7 +89,7 @@ Partial Public Class acad2021_x64_300
                             ' member stays numeric, e.g. 30 becomes "30".
                             thislwPolylineStruct.Color = CType(thisPolyline.TrueColor.ColorIndex, AcCoreDb.AcColor).ToString
                             Me.all_mylwPoliline_List.Add(thislwPolylineStruct)
-                        Case StringProtection.ProtectedStrings.GetString(6910)
+                        Case ekyHrWWdEQ(6910)
                             Dim thisPoint As New myPoint
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcadPoint As AutoCAD.AcadPoint = CType(thisEntity, AutoCAD.AcadPoint)
@@ -102,7 +101,7 @@ Partial Public Class acad2021_x64_300
                             thisPoint.Color = CType(thisAcadPoint.TrueColor.ColorIndex, AcCoreDb.AcColor).ToString
                             thisPoint.LayerName = thisAcadPoint.Layer
                             Me.all_myPoint_List.Add(thisPoint)
-                        Case StringProtection.ProtectedStrings.GetString(6932)
+                        Case ekyHrWWdEQ(6932)
                             Dim this3dPolylineStruct As New my3dPolyline
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisPolyline As AutoCAD.Acad3DPolyline = CType(thisEntity, AutoCAD.Acad3DPolyline)
@@ -114,7 +113,7 @@ Partial Public Class acad2021_x64_300
                             this3dPolylineStruct.lineweight = CStr(thisPolyline.Lineweight)
                             this3dPolylineStruct.Color = CType(thisPolyline.TrueColor.ColorIndex, AcCoreDb.AcColor).ToString
                             Me.all_3dPolyline_List.Add(this3dPolylineStruct)
-                        Case StringProtection.ProtectedStrings.GetString(6964)
+                        Case ekyHrWWdEQ(6964)
                             Dim thisLine As New myLine
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcadLine As AutoCAD.AcadLine = CType(thisEntity, AutoCAD.AcadLine)
@@ -127,7 +126,7 @@ Partial Public Class acad2021_x64_300
                             thisLine.LayerName = thisAcadLine.Layer
                             thisLine.Color = CType(thisAcadLine.TrueColor.ColorIndex, AcCoreDb.AcColor).ToString
                             Me.all_Line_List.Add(thisLine)
-                        Case StringProtection.ProtectedStrings.GetString(6984)
+                        Case ekyHrWWdEQ(6984)
                             Dim thistext As New myText
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcadText As AutoCAD.AcadText = CType(thisEntity, AutoCAD.AcadText)
@@ -139,7 +138,7 @@ Partial Public Class acad2021_x64_300
                             thistext.LayerName = thisAcadText.Layer
                             thistext.TextString = FixTextString(thisAcadText.TextString)
                             Me.all_Text_List.Add(thistext)
-                        Case StringProtection.ProtectedStrings.GetString(7004)
+                        Case ekyHrWWdEQ(7004)
                             Dim thisMText As New myMText
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcadMText As AutoCAD.AcadMText = CType(thisEntity, AutoCAD.AcadMText)
@@ -151,7 +150,7 @@ Partial Public Class acad2021_x64_300
                             thisMText.LayerName = thisAcadMText.Layer
                             thisMText.TextString = FixTextString(thisAcadMText.TextString)
                             Me.all_MText_List.Add(thisMText)
-                        Case StringProtection.ProtectedStrings.GetString(7026)
+                        Case ekyHrWWdEQ(7026)
                             Dim thisCircle As New myCircle
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcadCircle As AutoCAD.AcadCircle = CType(thisEntity, AutoCAD.AcadCircle)
@@ -163,7 +162,7 @@ Partial Public Class acad2021_x64_300
                             thisCircle.LayerName = thisAcadCircle.Layer
                             thisCircle.lineweight = CStr(thisAcadCircle.Lineweight)
                             Me.all_Circle_List.Add(thisCircle)
-                        Case StringProtection.ProtectedStrings.GetString(7050)
+                        Case ekyHrWWdEQ(7050)
                             Dim this3dface As New my3dFace
                             Dim thisEntity As AutoCAD.AcadEntity = Me.ss.Item(i)
                             Dim thisAcad3dFace As AutoCAD.Acad3DFace = CType(thisEntity, AutoCAD.Acad3DFace)
@@ -185,7 +184,7 @@ Partial Public Class acad2021_x64_300
                             this3dface.LayerName = thisAcad3dFace.Layer
                             this3dface.lineweight = CStr(thisAcad3dFace.Lineweight)
                             Me.all_3dface_List.Add(this3dface)
-                        Case StringProtection.ProtectedStrings.GetString(7070)
+                        Case ekyHrWWdEQ(7070)
                             ' Block references produce output only when they carry at least one of
                             ' the three tags below. The block's own colour and layer are ignored.
                             Dim insertionPoint(2) As Double
@@ -206,13 +205,13 @@ Partial Public Class acad2021_x64_300
                                 ' If a block repeats a tag, the later attribute overwrites the
                                 ' earlier one, so the last match wins.
                                 Select Case thisAttribute.TagString
-                                    Case StringProtection.ProtectedStrings.GetString(7110)
+                                    Case ekyHrWWdEQ(7110)
                                         attributeTEXT = thisAttribute
                                         hasAttributes = True
-                                    Case StringProtection.ProtectedStrings.GetString(7118)
+                                    Case ekyHrWWdEQ(7118)
                                         attributeLINEOWNER = thisAttribute
                                         hasAttributes = True
-                                    Case StringProtection.ProtectedStrings.GetString(7140)
+                                    Case ekyHrWWdEQ(7140)
                                         attributeDC = thisAttribute
                                         hasAttributes = True
 
@@ -234,7 +233,7 @@ Partial Public Class acad2021_x64_300
                                 symbolPoint.Color = Me.symbolColor
                                 ' The point goes on a fixed layer, so all device symbols share one
                                 ' layer whatever layer the block was inserted on.
-                                symbolPoint.LayerName = StringProtection.ProtectedStrings.GetString(7158)
+                                symbolPoint.LayerName = ekyHrWWdEQ(7158)
                                 Me.all_myPoint_List.Add(symbolPoint)
 
                                 Dim thistext As New myText
@@ -247,7 +246,7 @@ Partial Public Class acad2021_x64_300
 
                                 thistext.Height = attributeTEXT.Height
                                 thistext.Color = Me.TextColor
-                                thistext.LayerName = StringProtection.ProtectedStrings.GetString(7174)
+                                thistext.LayerName = ekyHrWWdEQ(7174)
                                 thistext.TextString = FixTextString(attributeTEXT.TextString)
                                 Me.all_Text_List.Add(thistext)
 
@@ -259,7 +258,7 @@ Partial Public Class acad2021_x64_300
                                 thistext2.z = insertionPointLINEOWNER(2)
                                 thistext2.Height = attributeLINEOWNER.Height
                                 thistext2.Color = Me.LineOwnerColor
-                                thistext2.LayerName = StringProtection.ProtectedStrings.GetString(7210)
+                                thistext2.LayerName = ekyHrWWdEQ(7210)
                                 thistext2.TextString = FixTextString(attributeLINEOWNER.TextString)
                                 Me.all_Text_List.Add(thistext2)
 
@@ -270,7 +269,7 @@ Partial Public Class acad2021_x64_300
                                 thistext3.z = insertionPointDC(2)
                                 thistext3.Height = attributeDC.Height
                                 thistext3.Color = Me.NumberColor
-                                thistext3.LayerName = StringProtection.ProtectedStrings.GetString(7246)
+                                thistext3.LayerName = ekyHrWWdEQ(7246)
                                 thistext3.TextString = FixTextString(attributeDC.TextString)
                                 Me.all_Text_List.Add(thistext3)
 

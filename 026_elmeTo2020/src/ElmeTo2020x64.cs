@@ -140,7 +140,7 @@ namespace elmeTo2020
                 // throw.
                 num = checked(num - 4);
                 string name = filepath.Substring(0, num);
-                ((IIcadDocument)this.cadApp.ActiveDocument).Export(name, "DXF", this.tempSelectionSet);
+                ((IIcadDocument)this.cadApp.ActiveDocument).Export(name, "DXF", selectionSet2);
             }
 
             /// <summary>

@@ -62,7 +62,7 @@ Partial Public Class norreNor
 
 
             'SPAW AS SAME DOCUMET TOO
-            Dim iPoint As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
+            Dim iPoint As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
             iPoint.x = 0
             iPoint.y = 0
             iPoint.z = 0
@@ -182,7 +182,7 @@ Partial Public Class norreNor
         Public Sub AddText2(ByVal TextString As String, ByVal inpoint As Double(), ByVal textHeight As Double, Optional ByVal alignment As String = "default", Optional ByVal rotation As Double = 0, Optional ByVal RotateBasePoint As Double() = Nothing, Optional ByVal RotateAngle As Double = Nothing)
 
             'SPAW AS SAME DOCUMET TOO
-            Dim iPoint As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
+            Dim iPoint As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
             iPoint.x = inpoint(0)
             iPoint.y = inpoint(1)
             iPoint.z = inpoint(2)
@@ -249,7 +249,7 @@ Partial Public Class norreNor
             ' if rotation angle need to be specified around an extra point
             If RotateAngle <> 0 Then
 
-                Dim rotPoint As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
+                Dim rotPoint As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
 
                 rotPoint.x = RotateBasePoint(0)
                 rotPoint.y = RotateBasePoint(1)
@@ -408,7 +408,7 @@ Partial Public Class norreNor
 
                 Dim etyCAD As IntelliCAD.Entity
                 Dim lineCad As IntelliCAD.Line
-                Dim linePoints As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
+                Dim linePoints As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
                 my_autocad.ActiveDocument.Utility.GetEntity(etyCAD, linePoints, "Επιλέξτε γραμμή:")
                 If etyCAD.EntityName = "LightWeightPolyline" Then
                     Dim LwLine As IntelliCAD.LWPolyline = CType(etyCAD, IntelliCAD.LWPolyline)
@@ -481,7 +481,7 @@ Partial Public Class norreNor
         Public Sub AddElevationStringToContourLine2(ByVal LayerNameToAddElevationString As String, ByVal TextHeight As Double)
 
             Dim myEntity As IntelliCAD.Entity = Nothing
-            Dim addPoint As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
+            Dim addPoint As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("8011C117-7E36-11D1-BC5A-0060089608A4"))), IntelliCAD.Point)
             Dim myLwLine As IntelliCAD.LWPolyline
 
             ' we find the segment that is closest to the selected point

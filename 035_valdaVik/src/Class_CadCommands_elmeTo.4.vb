@@ -62,7 +62,7 @@ Partial Public Class ixneNex
 
                 For xloop = 0 To readValueSelectionSets.Count - 1 Step 1
                     Dim bm_block As BlockInsert = readValueSelectionSets.Item(xloop)
-                    Point_ = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                    Point_ = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
                     Point_ = bm_block.InsertionPoint
 
                     Dim Attribs As Attributes = bm_block.GetAttributes()    'get all attributes
@@ -137,10 +137,10 @@ Partial Public Class ixneNex
 
                 For xloop = 0 To textHeightStations.Count - 1 Step 1
                     Dim b_block As BlockInsert
-                    Dim oPnt As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
-                    Dim oPnt_Name As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
-                    Dim oPnt_value As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
-                    Dim oPnt_incert As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                    Dim oPnt As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                    Dim oPnt_Name As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                    Dim oPnt_value As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                    Dim oPnt_incert As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
 
                     b_block = textHeightStations.Item(xloop)
                     oPnt_incert = b_block.InsertionPoint
@@ -260,8 +260,8 @@ Partial Public Class ixneNex
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            Dim oFirstCorner As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
-            Dim oSecondCorner As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+            Dim oFirstCorner As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+            Dim oSecondCorner As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
             oFirstCorner = _cadApplication.Library.ConvertArrayToPoint(oFirstCorner_X, True)
             oSecondCorner = _cadApplication.Library.ConvertArrayToPoint(oSecondCorner_X, True)
 
@@ -287,7 +287,7 @@ Partial Public Class ixneNex
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                Dim oPnt_incert As IntelliCAD.Point = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
+                Dim oPnt_incert As IntelliCAD.Point = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"))), IntelliCAD.Point)
 
                 oPnt_incert = b_block.InsertionPoint
                 'loop through all attributes

@@ -340,11 +340,20 @@ namespace CadStandIn.AcadStyle
             return App.Sets[Name] = s;
         }
 
+        /// <summary>The set as this CAD's selection set type (a set made through another family's library is the same set).</summary>
+        SelSet Of(SelSet s)
+        {
+            if (s.GetType() == (A.Kind("SelectionSet") ?? typeof(SelSet))) return s;
+            var r = Make<SelSet>("SelectionSet");
+            r.SetName = s.SetName; r.Items = s.Items;
+            return App.Sets[s.SetName] = r;
+        }
+
         public int Count => App.Sets.Count;
         public dynamic Item(object Index) =>
-            Index is string s ? (App.Sets.TryGetValue(s, out var r) ? r : throw new COMException("Key not found", unchecked((int)0x80020006)))
-                              : App.Sets.Values.ElementAt(Convert.ToInt32(Index));
-        public IEnumerator GetEnumerator() => App.Sets.Values.ToList().GetEnumerator();
+            Of(Index is string s ? (App.Sets.TryGetValue(s, out var r) ? r : throw new COMException("Key not found", unchecked((int)0x80020006)))
+                                 : App.Sets.Values.ElementAt(Convert.ToInt32(Index)));
+        public IEnumerator GetEnumerator() => App.Sets.Values.ToList().Select(Of).GetEnumerator();
     }
 
     /// <summary>A named selection set. Modes: 0 window, 1 crossing, 5 all; filters by group 0 (type), 2 (block), 8 (layer).</summary>
@@ -352,7 +361,7 @@ namespace CadStandIn.AcadStyle
     public class SelSet : Node, IEnumerable
     {
         internal string SetName;
-        internal readonly List<CadEntity> Items = new List<CadEntity>();
+        internal List<CadEntity> Items = new List<CadEntity>();
 
         public string Name => SetName;
         public int Count => Items.Count;

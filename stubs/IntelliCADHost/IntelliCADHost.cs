@@ -551,7 +551,7 @@ namespace IntelliCADStandIn
         private void Align()
         {
             int g72 = Group72[(int)h], g73 = (int)v;
-            E.Alignment = g73 == 0 ? g72 : 6 + (3 - g73) * 3 + Math.Min(g72, 2);
+            E.Alignment = g73 == 0 ? g72 : 6 + (3 - g73) * 3 + (g72 == 4 ? 1 : Math.Min(g72, 2));
             Cad.Changed();
         }
 

@@ -1,0 +1,103 @@
+' GstarCAD connectors 032 ("gcad 2026 64-bit") and 014 ("gcad 2018 64-bit") against the GstarCAD stand-ins.
+Imports Gc = GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
+Imports Gc2018 = GstarCAD_2018.GstarCAD_2018x64_180626.Class_CadCommands_GstarCAD
+
+Public Class GstarcadConnectorTests
+
+    Private Function Connected() As Gc
+        Dim c As New Gc
+        Assert.True(c.connect2Cad())
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub Connects_to_the_standin_and_not_without_it()
+        Fresh()
+        Connected()
+        Assert.False(ConnectsWithout("CadHosts.dll", GetType(Gc)))
+    End Sub
+
+    <Fact>
+    Public Sub The_2018_connector_attaches_through_its_own_type_library()
+        Fresh()
+        Dim c As New Gc2018
+        Assert.True(c.connect2Cad())
+        c.AddLine({0.0, 0.0, 0.0}, {5.0, 5.0, 0.0})
+        Assert.Equal(New Double() {0, 0, 0, 5, 5, 0}, Only("LINE").Coords)
+    End Sub
+
+    <Fact>
+    Public Sub Layers_are_added_made_current_and_switched_off()
+        Fresh()
+        Dim c = Connected()
+        c.LayerAddWithColorAndLineWeight("ROADS", "", "0,0,255", "", 30)
+        c.LayerActive("ROADS")
+        c.layerOnOff("ROADS", False)
+        Assert.Equal(30, Drawing.Layers("ROADS").Lineweight)
+        Assert.Equal("ROADS", c.GetActiveLayerName())
+        Assert.False(c.IsLayerOn("ROADS"))
+        Assert.Contains("ROADS", c.GetListOfAllLayersName())
+    End Sub
+
+    <Fact>
+    Public Sub Draws_entities()
+        Fresh()
+        Dim c = Connected()
+        c.AddText("A1", {10.0, 20.0, 0.0}, 2.5, "center")
+        c.AddCircle({1.0, 1.0, 0.0}, 4.0)
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, True)
+        Assert.Equal({"A1", "0"}, {Only("TEXT").Text, Only("TEXT").Layer})
+        Assert.Equal(4.0, Only("CIRCLE").Radius)
+        Assert.True(Only("LWPOLYLINE").Closed)
+    End Sub
+
+    <Fact>
+    Public Sub Point_blocks_are_written_and_read_back()
+        Fresh()
+        Dim c = Connected()
+        For Each l In {"Lorlefen_ΣΗΜΕΙΟ", "Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ", "Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ", "Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ", "Lorlefen_Point"}
+            c.LayerAdd(l)
+        Next
+        c.createLorlefenPointBlockAndAddPoints(2.0, True, New List(Of String) From {"12@480000@4200000@35.5@well", "S1@480010@4200010@36@base"}, 0)
+        Dim points As New List(Of String), stations As New List(Of String)
+        c.getListOfLorlefenPoints(points, stations, 0)
+        Assert.Equal({"12@480000@4200000@35.5@well"}, points.ToArray())
+        Assert.Equal({"S1@480010@4200010@36@base"}, stations.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Prompts_take_the_queued_answers_and_Esc_takes_the_cancel_path()
+        Fresh("3,4", "1,1", "pick 5,0")
+        Dim c = Connected()
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0})
+        Assert.Equal(New Double() {3, 4, 0}, c.GetPoint("p"))
+        Assert.Equal(New Double() {1, 1, 0}, c.GetCorner({0.0, 0.0, 0.0}, "c"))
+        Assert.Equal({"0,0", "10,0"}, c.GetLineCoordinates().ToArray())
+        Assert.Throws(Of Runtime.InteropServices.COMException)(Function() c.GetLineCoordinates())
+    End Sub
+
+    <Fact>
+    Public Sub Exports_the_drawing_to_dxf_and_imports_it_back()
+        Fresh()
+        Dim c = Connected()
+        c.Add3DFace({0.0, 0.0, 1.0}, {1.0, 0.0, 1.0}, {1.0, 1.0, 2.0}, {0.0, 1.0, 2.0})
+        Dim dxf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        c.exportDwgToDxf(dxf)
+        Drawing.Reset()
+        c.LoadDxfTodWG_File(dxf)
+        Assert.Equal(New Double() {0, 0, 1, 1, 0, 1, 1, 1, 2, 0, 1, 2}, Only("3DFACE").Coords)
+    End Sub
+
+    <Fact>
+    Public Sub Exports_the_picked_entities_to_kml()
+        Fresh("pick 480050,4200050", "")
+        Dim c = Connected()
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480100.0, 4200100.0, 0.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Assert.Matches("<coordinates>\s*23\.\d+,37\.\d+", File.ReadAllText(kml))
+    End Sub
+
+End Class
