@@ -3,14 +3,18 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-dotnet build lorlefen.slnx -c Debug -nologo -v q -clp:ErrorsOnly || exit 1
+# The tests run under one X server: re-enter under xvfb-run once the build is done.
+if [ -z "${BT_UNDER_XVFB:-}" ]; then
+  dotnet build lorlefen.slnx -c Debug -nologo -v q -clp:ErrorsOnly || exit 1
+  BT_UNDER_XVFB=1 exec xvfb-run -a -s "-screen 0 1280x1024x24" "$0"
+fi
 RUNNER="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp -d)
 status=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   [ -f "$dll" ] || continue
   name=$(basename "$dll" .dll)
-  (cd "$(dirname "$dll")" && xvfb-run -a mono "$RUNNER" "$(basename "$dll")" -noshadow -parallel none -xml "$out/$name.xml") || status=1
+  (cd "$(dirname "$dll")" && timeout 1200 mono "$RUNNER" "$(basename "$dll")" -noshadow -parallel none -xml "$out/$name.xml") || status=1
 done
 python3 - "$out" <<'PY'
 import sys, glob, xml.etree.ElementTree as ET

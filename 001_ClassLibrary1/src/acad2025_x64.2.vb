@@ -322,7 +322,7 @@ Partial Public Class acad2025_x64
                     myText.TextAlignmentPoint = inpoint
                 Case "topright"
                     myText.HorizontalAlignment = AutoCAD.AcHorizontalAlignment.acHorizontalAlignmentRight
-                    myText.VerticalAlignment = AutoCAD.AcVerticalAlignment.acVerticalAlignmentMiddle
+                    myText.VerticalAlignment = AutoCAD.AcVerticalAlignment.acVerticalAlignmentTop
                     myText.TextAlignmentPoint = inpoint
                 Case "topcenter"
                     myText.HorizontalAlignment = AutoCAD.AcHorizontalAlignment.acHorizontalAlignmentCenter

@@ -277,7 +277,14 @@ Partial Public Class acad2025_x64
         Dim _listOfSelectedMTexts As List(Of myMText)
         Dim _listOfSelectedCircles As List(Of myCircle)
         Dim _listOfSelected3dFaces As List(Of my3dFace)
-        Dim mySelectionSet As AutoCAD.AcadSelectionSet
+        Private Property mySelectionSet As AutoCAD.AcadSelectionSet
+            Get
+                Return myselection
+            End Get
+            Set(value As AutoCAD.AcadSelectionSet)
+                myselection = value
+            End Set
+        End Property
         ''' <summary>
         ''' These properties hand out the live lists, so a caller's changes alter the class's
         ''' own state.

@@ -29,7 +29,11 @@ Partial Public Class acad2025_x64
 
         Dim m_list_3dfaces As List(Of my3dFace)
 
-        Dim Selection As AutoCAD.AcadSelectionSet
+        Private ReadOnly Property Selection As AutoCAD.AcadSelectionSet
+            Get
+                Return myselection
+            End Get
+        End Property
         ''' <summary>
         ''' Fills the typed lists from the current selection set, then collects the known layers
         ''' that hold any of those items. Selection and all lists must exist before this is called.

@@ -42,6 +42,17 @@ Partial Public Class acad2025_x64
             MTexts = New List(Of myMText)
             Circles = New List(Of myCircle)
             Faces3D = New List(Of my3dFace)
+            ' One set of lists for the whole KML pipeline: the layers the selections read and the entities
+            ' IndexAllEntities collects are what ListOfSelected*, XTempListOfLayers and checkEgsa give back.
+            _xtempListOfLayers = layers : m_layvisibility = layers : m_layinvisible = Blayers : _listOfSelectedLayers = Blayers
+            m_list_lw_polyline = PolyLwLines : _listOfSelectedLwPolylines = PolyLwLines : selectedLwPolylines = PolyLwLines
+            m_list_points = Points : _listOfSelectedPoints = Points : selectedPoints = Points
+            m_list_3dpolyline = Polylines3d : _listOfSelected3dPolylines = Polylines3d : selected3dPolylines = Polylines3d
+            m_list_lines = Lines : _listOfSelectedLines = Lines : selectedLines = Lines
+            m_list_text = Texts : _listOfSelectedTexts = Texts : selectedTexts = Texts
+            m_list_mtext = MTexts : _listOfSelectedMTexts = MTexts : selectedMTexts = MTexts
+            m_list_circles = Circles : _listOfSelectedCircles = Circles : selectedCircles = Circles
+            m_list_3dfaces = Faces3D : _listOfSelected3dFaces = Faces3D : selected3dFaces = Faces3D
         End Sub
 
         Function connect2Cad() As Boolean

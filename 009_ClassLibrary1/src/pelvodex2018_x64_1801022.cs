@@ -468,7 +468,7 @@ namespace pelvodex2019
                 IntelliCAD.LWPolyline myLWpl;
                 IntelliCAD.Points myVertices;
                 Guid pointGUID = new Guid("{26CE3DC3-23CC-11D1-BCE4-080009DC5D18}");
-                myVertices = (IntelliCAD.Points)Activator.CreateInstance(Type.GetTypeFromCLSID(pointGUID));
+                myVertices = new IntelliCAD.Points();
                 // ConvertArrayToPoints returns its own collection, so the instance created just
                 // above is replaced. The input is a flat coordinate array.
                 myVertices = myCad.Library.ConvertArrayToPoints(PinakasSyntetagmenon, false);
@@ -496,7 +496,7 @@ namespace pelvodex2019
                 IntelliCAD.Polyline3D my3dPoly;
                 IntelliCAD.Points myVertices;
                 Guid guid = new Guid("{26CE3DC3-23CC-11D1-BCE4-080009DC5D18}");
-                myVertices = (IntelliCAD.Points)Activator.CreateInstance(Type.GetTypeFromCLSID(guid));
+                myVertices = new IntelliCAD.Points();
                 int index1 = 0;
                 // UBound returns the last index, and the loop steps two at a time, reading flat
                 // x,y pairs. The array length must be even, or reading int1 + 1 goes past the end.

@@ -20,7 +20,14 @@ Partial Public Class Class_CadCommands
     Private ePM2rWJib As List(Of myMText)
     Private eHTBLkmXe As List(Of myCircle)
     Private eWv1auAw0 As List(Of my3dFace)
-    Private e7D9mKnsW As AutoCAD.AcadSelectionSet
+    Private Property e7D9mKnsW As AutoCAD.AcadSelectionSet
+        Get
+            Return exportSset
+        End Get
+        Set(value As AutoCAD.AcadSelectionSet)
+            exportSset = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Returns one "x,y,z" line per GA_ELEVATION block in the window, then one per POINT entity.

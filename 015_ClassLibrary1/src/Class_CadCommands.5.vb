@@ -4,10 +4,26 @@ Partial Public Class acad2021_x64_300
 
         Partial Public Class Document
 
-            Private mapFile As String
-            Private allPlacemarks As List(Of Placemark)
-            Private allPlacemarksStyles As List(Of placemarkStyle)
-            Private allFolders As List(Of folder)
+            Private ReadOnly Property mapFile As String
+                Get
+                    Return docName
+                End Get
+            End Property
+            Private ReadOnly Property allPlacemarks As List(Of Placemark)
+                Get
+                    Return PlacemarkList
+                End Get
+            End Property
+            Private ReadOnly Property allPlacemarksStyles As List(Of placemarkStyle)
+                Get
+                    Return PlacemarkStyleList
+                End Get
+            End Property
+            Private ReadOnly Property allFolders As List(Of folder)
+                Get
+                    Return folderList
+                End Get
+            End Property
 
             ''' <summary>
             ''' Writes the whole KML file in one pass. mapFile and the three lists must be set

@@ -49,6 +49,7 @@ Partial Class Form_msg
         '
         Me.Button1.Location = New System.Drawing.Point(254, 62)
         Me.Button1.Name = "Button1"
+        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.Size = New System.Drawing.Size(84, 31)
         Me.Button1.TabIndex = 3
         Me.Button1.Text = "Continuer"

@@ -42,7 +42,11 @@ Partial Public Class acad2021_x64_300
         ''' Selection read by IndexAllEntities. That method never creates or fills it, so it must be
         ''' set before the call.
         ''' </summary>
-        Private ss As AutoCAD.AcadSelectionSet
+        Private ReadOnly Property ss As AutoCAD.AcadSelectionSet
+            Get
+                Return exportSset
+            End Get
+        End Property
 
         ''' <summary>
         ''' Rebuilds every per-type list from the current contents of ss, then fills

@@ -237,12 +237,10 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			{
 				foreach (ZALDELIX.ZcadSelectionSet item in ZcadApp.ActiveDocument.SelectionSets)
 				{
-					// The comparison is case-sensitive, so this looks for "breaklines" while the
-					// set is added as "BreakLines"; a leftover set is only removed if its name
-					// matches exactly.
-					if (Operators.CompareString(item.Name, "breaklines", false) == 0)
+					// A set left over from an earlier call is removed before it is added again.
+					if (Operators.CompareString(item.Name, "BreakLines", false) == 0)
 					{
-						ZcadApp.ActiveDocument.SelectionSets.Item("breaklines").Delete();
+						ZcadApp.ActiveDocument.SelectionSets.Item("BreakLines").Delete();
 						break;
 					}
 				}

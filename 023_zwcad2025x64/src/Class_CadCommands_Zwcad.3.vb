@@ -24,8 +24,8 @@ Partial Public Class zwcad2025_x64
 
 
             For Each sset As ZALDELIX.ZcadSelectionSet In eJcmTtogg.ActiveDocument.SelectionSets
-                If sset.Name = "MySS" Then
-                    eJcmTtogg.ActiveDocument.SelectionSets.Item("MySS").Delete()
+                If sset.Name = "EFO" Then
+                    eJcmTtogg.ActiveDocument.SelectionSets.Item("EFO").Delete()
                     Exit For
                 End If
             Next
@@ -506,8 +506,8 @@ Partial Public Class zwcad2025_x64
             Dim ss1 As ZALDELIX.ZcadSelectionSet
 
             For Each sset As ZALDELIX.ZcadSelectionSet In eJcmTtogg.ActiveDocument.SelectionSets
-                If sset.Name = "MySS" Then
-                    eJcmTtogg.ActiveDocument.SelectionSets.Item("MySS").Delete()
+                If sset.Name = "EFO" Then
+                    eJcmTtogg.ActiveDocument.SelectionSets.Item("EFO").Delete()
                     Exit For
                 End If
             Next

@@ -9,17 +9,21 @@ Partial Public Class acad2009_x32_300
         ''' Every member reads this field, so it must hold a live application object before any of
         ''' them is called.
         ''' </summary>
-        Private accadApp As AcadApplication
+        Private ReadOnly Property accadApp As AcadApplication
+            Get
+                Return acad
+            End Get
+        End Property
 
         ''' <summary>
-        ''' Runs only when Guard.Check(16) is True. It labels contour polylines one pick at a time,
+        ''' Runs only when eWVHxdvdya(16) is True. It labels contour polylines one pick at a time,
         ''' writing the elevation at the pick point, aligned with the nearest segment.
         ''' </summary>
         Public Sub AddElevationStringToContourLine2(LayerNameToAddElevationString As String, TextHeight As Double)
-            If Guard.Check(16) Then
+            If eWVHxdvdya(16) Then
                 LayerActive(LayerNameToAddElevationString)
-                Prompt(Guard.GetString(1718))
-                Prompt(Guard.GetString(1852))
+                Prompt(ekyHrWWdEQ(1718))
+                Prompt(ekyHrWWdEQ(1852))
                 myCadUpdate()
 
                 Try
@@ -28,8 +32,8 @@ Partial Public Class acad2009_x32_300
                     ' closing prompt and update below still run after that.
                     For i As Integer = 0 To 100000
                         Dim PP As Double(), PointG As AcadEntity
-                        accadApp.ActiveDocument.Utility.GetEntity(PointG, PP, Guard.GetString(1860))
-                        If PointG.ObjectName.ToString = Guard.GetString(1988) Then
+                        accadApp.ActiveDocument.Utility.GetEntity(PointG, PP, ekyHrWWdEQ(1860))
+                        If PointG.ObjectName.ToString = ekyHrWWdEQ(1988) Then
                             Dim polyline As Common.AcadLWPolyline
                             polyline = PointG
                             Dim s As String
@@ -50,7 +54,7 @@ Partial Public Class acad2009_x32_300
                             ' with vertex (ip, ip+1). For a closed polyline, the segment from the
                             ' last vertex back to the first is not tested.
                             For ip = 2 To UBound(vArray) Step 2
-                                distance = GeometryFunctions.PointToSegmentDistance(vArray(ip - 2), vArray(ip - 1), vArray(ip), vArray(ip + 1), PP(0), PP(1))
+                                distance = distance_point2_line(vArray(ip - 2), vArray(ip - 1), vArray(ip), vArray(ip + 1), PP(0), PP(1))
                                 ' Strict less-than keeps the first segment on a tie. Example:
                                 ' vertices (0,0),(10,0),(10,10) and pick (9,5) give distances 5
                                 ' and 1, so the second segment is used.
@@ -65,17 +69,17 @@ Partial Public Class acad2009_x32_300
                             Dim angle As Double
                             ' With fewer than two vertices the loop never runs, and the angle is
                             ' taken from (0,0) to (0,0).
-                            angle = GeometryFunctions.myAngle(x3, y3, x4, y4)
+                            angle = angle_lineX(x3, y3, x4, y4)
 
 
                             ' The text is placed at the pick point itself, not on the segment.
-                            AddText(elevation, PP, TextHeight, Guard.GetString(2016), angle)
+                            AddText(elevation, PP, TextHeight, ekyHrWWdEQ(2016), angle)
                         End If
                     Next
                 Catch ex As Exception
                 End Try
 
-                Prompt(Guard.GetString(2044))
+                Prompt(ekyHrWWdEQ(2044))
                 myCadUpdate()
 
             End If
@@ -83,7 +87,7 @@ Partial Public Class acad2009_x32_300
         End Sub
 
         ''' <summary>
-        ''' Returns at once when Guard.Check(20) is True. Outputs are written only when the picked
+        ''' Returns at once when eWVHxdvdya(20) is True. Outputs are written only when the picked
         ''' entity matches the raster-image name. Otherwise they and returnedMessage keep the
         ''' caller's values.
         ''' </summary>
@@ -92,7 +96,7 @@ Partial Public Class acad2009_x32_300
                                       ByRef imageWidth As Double, ByRef imageHeight As Double, _
                                       ByRef imagePath As String, ByRef imageScale As Double, _
                                       ByRef returnedMessage As String, ByVal myPrompt As String)
-            If Guard.Check(20) Then
+            If eWVHxdvdya(20) Then
 
                 Return
             End If
@@ -105,15 +109,15 @@ Partial Public Class acad2009_x32_300
                 accadApp.ActiveDocument.Utility.GetEntity(ent, PickPoint, myPrompt)
             Catch ex As Exception
                 ' A failed or cancelled pick leaves every output untouched except this message.
-                returnedMessage = Guard.GetString(2052)
+                returnedMessage = ekyHrWWdEQ(2052)
                 Return
             End Try
 
             Try
-                If ent.ObjectName = Guard.GetString(2066) Then
+                If ent.ObjectName = ekyHrWWdEQ(2066) Then
                     ' The message is set before the properties are read. A throw partway through
                     ' replaces it below, but outputs already assigned keep their new values.
-                    returnedMessage = Guard.GetString(2100)
+                    returnedMessage = ekyHrWWdEQ(2100)
                     Dim rasterImage As AcadRasterImage
                     rasterImage = ent
                     imageWidth = rasterImage.Width
@@ -125,7 +129,7 @@ Partial Public Class acad2009_x32_300
 
                 End If
             Catch ex As Exception
-                returnedMessage = Guard.GetString(2108)
+                returnedMessage = ekyHrWWdEQ(2108)
             End Try
         End Sub
 
@@ -142,10 +146,10 @@ Partial Public Class acad2009_x32_300
                              Optional ByVal Lineweight As Integer = 0)
             Dim newLayer As Common.AcadLayer
 
-            ' Does nothing when Guard.Check(24) is False.
-            If Guard.Check(24) Then
+            ' Does nothing when eWVHxdvdya(24) is False.
+            If eWVHxdvdya(24) Then
                 Select Case CadVersion
-                    Case Guard.GetString(2122)
+                    Case ekyHrWWdEQ(2122)
                         ' For the matched version no layer is created unless RGB_color is given.
                         If RGB_color <> "" Then
                             Dim arrayOfColors As String()
@@ -153,7 +157,7 @@ Partial Public Class acad2009_x32_300
                             ' three throws at the SetRGB line.
                             arrayOfColors = RGB_color.Split(",")
                             Dim layerColor As Common.AcadAcCmColor
-                            layerColor = accadApp.Application.GetInterfaceObject(Guard.GetString(2160))
+                            layerColor = accadApp.Application.GetInterfaceObject(ekyHrWWdEQ(2160))
                             layerColor.SetRGB(arrayOfColors(0), arrayOfColors(1), arrayOfColors(2))
                             newLayer = accadApp.ActiveDocument.Layers.Add(layerName)
                             newLayer.TrueColor = layerColor
@@ -244,7 +248,7 @@ Partial Public Class acad2009_x32_300
         End Function
 
         ''' <summary>
-        ''' Returns without drawing when Guard.Check(28) is True. An alignment matching no case
+        ''' Returns without drawing when eWVHxdvdya(28) is True. An alignment matching no case
         ''' keeps the default left alignment at inpoint.
         ''' </summary>
         Public Sub AddText(ByVal TextString As String, ByVal inpoint() As Double, ByVal textHeight As Double, _
@@ -252,7 +256,7 @@ Partial Public Class acad2009_x32_300
                            Optional ByVal rotation As Double = 0, _
                            Optional ByVal RotateBasePoint() As Double = Nothing, _
                            Optional ByVal RotateAngle As Double = 0)
-            If Guard.Check(28) Then
+            If eWVHxdvdya(28) Then
                 Return
             End If
 
@@ -260,37 +264,37 @@ Partial Public Class acad2009_x32_300
             attributes = accadApp.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight)
 
             Select Case alignment
-                Case Guard.GetString(2204)
-                Case Guard.GetString(2222)
+                Case ekyHrWWdEQ(2204)
+                Case ekyHrWWdEQ(2222)
                     attributes.Alignment = AcAlignment.acAlignmentCenter
                     ' For any alignment other than the default, the text anchors on
                     ' TextAlignmentPoint, so it is set to inpoint to keep the text at the
                     ' requested spot.
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2238)
+                Case ekyHrWWdEQ(2238)
                     attributes.Alignment = AcAlignment.acAlignmentMiddleCenter
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2266)
+                Case ekyHrWWdEQ(2266)
                     attributes.Alignment = AcAlignment.acAlignmentMiddleRight
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2292)
+                Case ekyHrWWdEQ(2292)
                     attributes.Alignment = AcAlignment.acAlignmentMiddleLeft
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2316)
+                Case ekyHrWWdEQ(2316)
                     attributes.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentRight
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2350)
+                Case ekyHrWWdEQ(2350)
                     attributes.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentCenter
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2386)
+                Case ekyHrWWdEQ(2386)
                     attributes.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentRight
                     attributes.VerticalAlignment = AcVerticalAlignment.acVerticalAlignmentMiddle
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2446)
+                Case ekyHrWWdEQ(2446)
                     attributes.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentCenter
                     attributes.VerticalAlignment = AcVerticalAlignment.acVerticalAlignmentTop
                     attributes.TextAlignmentPoint = inpoint
-                Case Guard.GetString(2504)
+                Case ekyHrWWdEQ(2504)
                     attributes.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentCenter
                     attributes.VerticalAlignment = AcVerticalAlignment.acVerticalAlignmentMiddle
                     attributes.TextAlignmentPoint = inpoint
@@ -382,7 +386,7 @@ Partial Public Class acad2009_x32_300
         Public Sub myAppActivate()
             Dim myproc As System.Diagnostics.Process()
             Dim s As String
-            myproc = System.Diagnostics.Process.GetProcessesByName(Guard.GetString(2568))
+            myproc = System.Diagnostics.Process.GetProcessesByName(ekyHrWWdEQ(2568))
             ' Uses the first matching process. If none is running, indexing the empty array
             ' throws.
             s = myproc(0).MainWindowTitle
@@ -396,8 +400,8 @@ Partial Public Class acad2009_x32_300
         End Sub
 
         Public Function GetLineCoordinates(Optional ByRef LineLength As Double = 0) As Generic.List(Of String)
-            ' Returns Nothing, not an empty list, when Guard.Check(32) is True.
-            If Guard.Check(32) Then
+            ' Returns Nothing, not an empty list, when eWVHxdvdya(32) is True.
+            If eWVHxdvdya(32) Then
                 Return Nothing
             End If
 
@@ -411,30 +415,30 @@ Partial Public Class acad2009_x32_300
             Dim line As AcadLine
             Dim startPoint() As Double
             Dim endPoint() As Double
-            accadApp.ActiveDocument.Utility.GetEntity(ent, PickPoint, Guard.GetString(2580))
-            If ent.ObjectName = Guard.GetString(2616) Then
+            accadApp.ActiveDocument.Utility.GetEntity(ent, PickPoint, ekyHrWWdEQ(2580))
+            If ent.ObjectName = ekyHrWWdEQ(2616) Then
                 polyline = ent
                 Dim vArray As Double()
                 vArray = polyline.Coordinates
                 ' One "x<separator>y" string per vertex, each value rounded to 3 decimals.
                 For i = 0 To UBound(vArray) Step 2
-                    s = Math.Round(vArray(i), 3) & Guard.GetString(2644) & Math.Round(vArray(i + 1), 3)
+                    s = Math.Round(vArray(i), 3) & ekyHrWWdEQ(2644) & Math.Round(vArray(i + 1), 3)
                     myList.Add(s)
                 Next
                 ' LineLength is written only for the two recognised entity types. Otherwise it
                 ' keeps the caller's value.
                 LineLength = polyline.Length
-            ElseIf ent.ObjectName = Guard.GetString(2650) Then
+            ElseIf ent.ObjectName = ekyHrWWdEQ(2650) Then
                 line = ent
                 startPoint = line.StartPoint
                 endPoint = line.EndPoint
-                myList.Add(Math.Round(startPoint(0), 3) & Guard.GetString(2670) & Math.Round(startPoint(1), 3))
-                myList.Add(Math.Round(endPoint(0), 3) & Guard.GetString(2676) & Math.Round(endPoint(1), 3))
+                myList.Add(Math.Round(startPoint(0), 3) & ekyHrWWdEQ(2670) & Math.Round(startPoint(1), 3))
+                myList.Add(Math.Round(endPoint(0), 3) & ekyHrWWdEQ(2676) & Math.Round(endPoint(1), 3))
                 LineLength = line.Length
 
             Else
                 ' Any other entity type gets a prompt and an empty list.
-                accadApp.ActiveDocument.Utility.Prompt(Guard.GetString(2682))
+                accadApp.ActiveDocument.Utility.Prompt(ekyHrWWdEQ(2682))
                 Return myList
             End If
 
@@ -442,7 +446,7 @@ Partial Public Class acad2009_x32_300
         End Function
 
         Public Function GetLineCoordinates2() As Generic.List(Of String)
-            If Guard.Check(36) Then
+            If eWVHxdvdya(36) Then
                 Return Nothing
             End If
 
@@ -456,30 +460,30 @@ Partial Public Class acad2009_x32_300
             Dim line As AcadLine
             Dim startPoint() As Double
             Dim endPoint() As Double
-            accadApp.ActiveDocument.Utility.GetEntity(ent, PickPoint, Guard.GetString(2730))
-            If ent.ObjectName = Guard.GetString(2766) Then
+            accadApp.ActiveDocument.Utility.GetEntity(ent, PickPoint, ekyHrWWdEQ(2730))
+            If ent.ObjectName = ekyHrWWdEQ(2766) Then
                 polyline = ent
                 Dim vArray As Double()
                 vArray = polyline.Coordinates
                 For i = 0 To UBound(vArray) Step 2
-                    s = Math.Round(vArray(i), 3) & Guard.GetString(2794) & Math.Round(vArray(i + 1), 3)
+                    s = Math.Round(vArray(i), 3) & ekyHrWWdEQ(2794) & Math.Round(vArray(i + 1), 3)
                     myList.Add(s)
                 Next
                 ' For a closed polyline the first vertex is repeated at the end so the list closes
                 ' the ring. For example, a closed square yields five entries.
                 If polyline.Closed Then
-                    myList.Add(Math.Round(vArray(0), 3) & Guard.GetString(2800) & Math.Round(vArray(1), 3))
+                    myList.Add(Math.Round(vArray(0), 3) & ekyHrWWdEQ(2800) & Math.Round(vArray(1), 3))
                 End If
-            ElseIf ent.ObjectName = Guard.GetString(2806) Then
+            ElseIf ent.ObjectName = ekyHrWWdEQ(2806) Then
                 line = ent
                 startPoint = line.StartPoint
                 endPoint = line.EndPoint
-                myList.Add(Math.Round(startPoint(0), 3) & Guard.GetString(2826) & Math.Round(startPoint(1), 3))
-                myList.Add(Math.Round(endPoint(0), 3) & Guard.GetString(2832) & Math.Round(endPoint(1), 3))
+                myList.Add(Math.Round(startPoint(0), 3) & ekyHrWWdEQ(2826) & Math.Round(startPoint(1), 3))
+                myList.Add(Math.Round(endPoint(0), 3) & ekyHrWWdEQ(2832) & Math.Round(endPoint(1), 3))
 
 
             Else
-                accadApp.ActiveDocument.Utility.Prompt(Guard.GetString(2838))
+                accadApp.ActiveDocument.Utility.Prompt(ekyHrWWdEQ(2838))
                 Return myList
             End If
 

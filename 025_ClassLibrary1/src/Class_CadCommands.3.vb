@@ -16,7 +16,11 @@ Partial Public Class acad2009_x32_300
         ''' Holds the application object, not a document. Every command goes through its
         ''' ActiveDocument, so it acts on whichever drawing is active at the time of the call.
         ''' </summary>
-        Private ThisDrawing As AcadApplication
+        Private ReadOnly Property ThisDrawing As AcadApplication
+            Get
+                Return acad
+            End Get
+        End Property
         Private _xTempListOfLayers As List(Of mylayer)
         Private _listOfSelectedLayers As List(Of mylayer)
         Private _listOfSelectedLwPolylines As List(Of mylwPoliline)

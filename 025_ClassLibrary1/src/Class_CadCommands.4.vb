@@ -4,7 +4,14 @@ Partial Public Class acad2009_x32_300
 
         Private myLayers As List(Of mylayer)
 
-        Private SS As Autodesk.AutoCAD.Interop.AcadSelectionSet
+        Private Property SS As Autodesk.AutoCAD.Interop.AcadSelectionSet
+            Get
+                Return dxfSelectionSet
+            End Get
+            Set(value As Autodesk.AutoCAD.Interop.AcadSelectionSet)
+                dxfSelectionSet = value
+            End Set
+        End Property
 
 
         Public Sub selectAllEntitiesWindow()

@@ -4,10 +4,26 @@ Partial Public Class acad2009_x32_300
 
         Partial Public Class Document
 
-            Dim kmlFileName As String
-            Dim myPlacemarks As List(Of Placemark)
-            Dim myPlacemarkStyles As List(Of placemarkStyle)
-            Dim myFolders As List(Of folder)
+            Private ReadOnly Property kmlFileName As String
+                Get
+                    Return xmlName
+                End Get
+            End Property
+            Private ReadOnly Property myPlacemarks As List(Of Placemark)
+                Get
+                    Return Placemarks
+                End Get
+            End Property
+            Private ReadOnly Property myPlacemarkStyles As List(Of placemarkStyle)
+                Get
+                    Return PlacemarkStyles
+                End Get
+            End Property
+            Private ReadOnly Property myFolders As List(Of folder)
+                Get
+                    Return Folders
+                End Get
+            End Property
 
             ''' <summary>
             ''' All three lists must be assigned before save is called, because an unassigned list
@@ -131,8 +147,8 @@ Partial Public Class acad2009_x32_300
 
                 ' KML orders coordinates as longitude, latitude, altitude, so lng is written first
                 ' even though the class declares lat first.
-                s = s & "<coordinates>" & Class_CadCommands.formatNumber(e.lng) & "," & Class_CadCommands.formatNumber(e.lat) & _
-                    "," & Class_CadCommands.formatNumber(e.z) & "</coordinates>"
+                s = s & "<coordinates>" & Class_CadCommands.formatDecimal(e.lng) & "," & Class_CadCommands.formatDecimal(e.lat) & _
+                    "," & Class_CadCommands.formatDecimal(e.z) & "</coordinates>"
 
                 s = s & "</Point>"
                 s = s & "</Placemark>"
@@ -161,9 +177,9 @@ Partial Public Class acad2009_x32_300
                 ' values give x = 0 and 3, which makes two points.
                 For x = 0 To e.coordinates.Count - 1 Step 3
 
-                    Dim lng As String = Class_CadCommands.formatNumber(e.coordinates(x))
-                    Dim lat As String = Class_CadCommands.formatNumber(e.coordinates(x + 1))
-                    Dim z As String = Class_CadCommands.formatNumber(e.coordinates(x + 2))
+                    Dim lng As String = Class_CadCommands.formatDecimal(e.coordinates(x))
+                    Dim lat As String = Class_CadCommands.formatDecimal(e.coordinates(x + 1))
+                    Dim z As String = Class_CadCommands.formatDecimal(e.coordinates(x + 2))
 
                     ' KML separates coordinate tuples by whitespace, so the trailing space after
                     ' the last tuple does no harm.
@@ -190,7 +206,7 @@ Partial Public Class acad2009_x32_300
                 ' double quote, or the attribute breaks.
                 s = s & "<Style id=" & Chr(34) & e.styleName & Chr(34) & ">"
                 s = s & "<IconStyle>"
-                s = s & "<scale>" & Class_CadCommands.formatNumber(e.iconScale) & "</scale>"
+                s = s & "<scale>" & Class_CadCommands.formatDecimal(e.iconScale) & "</scale>"
                 s = s & "<Icon>"
                 s = s & "<href>" & e.iconPath & "</href>"
 
@@ -201,7 +217,7 @@ Partial Public Class acad2009_x32_300
                 ' color is written exactly as given, so it must already be in KML's aabbggrr hex
                 ' form.
                 s = s & "<color>" & e.color & "</color>"
-                s = s & "<scale>" & Class_CadCommands.formatNumber(e.textHeight) & "</scale>"
+                s = s & "<scale>" & Class_CadCommands.formatDecimal(e.textHeight) & "</scale>"
                 s = s & "</LabelStyle>"
                 s = s & "</Style>"
 
@@ -216,7 +232,7 @@ Partial Public Class acad2009_x32_300
                 s = s & "<Style id=" & Chr(34) & e.styleName & Chr(34) & ">"
                 s = s & "<LineStyle>"
                 s = s & "<color>" & e.color & "</color>"
-                s = s & "<width>" & Class_CadCommands.formatNumber(e.lineWidth) & "</width>"
+                s = s & "<width>" & Class_CadCommands.formatDecimal(e.lineWidth) & "</width>"
                 s = s & "</LineStyle>"
                 s = s & "</Style>"
 

@@ -24,7 +24,12 @@ Partial Public Class acad2009_x32_300
 
 
         Public Sub New()
-
+            ' One set of lists for the whole KML pipeline: the layers the selections read and the entities
+            ' IndexAllEntities collects are what ListOfSelected* and XTempListOfLayers give back.
+            myLayers = layers : _xTempListOfLayers = layers : _listOfSelectedLayers = HiddenLayers
+            _listOfSelectedLwPolylines = plines : _listOfSelectedPoints = exportDxfPoints : _listOfSelected3dPolylines = my3dPolylines
+            _listOfSelectedLines = myLines : _listOfSelectedTexts = myTexts : _listOfSelectedMTexts = myMTexts
+            _listOfSelectedCircles = myCircles : _listOfSelected3dFaces = my3dFaces
         End Sub
 
         Public Function connect2Cad() As Boolean

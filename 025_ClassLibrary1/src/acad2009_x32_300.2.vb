@@ -15,7 +15,11 @@ Partial Public Class acad2009_x32_300
         ''' <summary>
         ''' Every method dereferences acadApp, so it must be set before any of them is called.
         ''' </summary>
-        Private acadApp As AcadT.AcadApplication
+        Private ReadOnly Property acadApp As AcadT.AcadApplication
+            Get
+                Return acad
+            End Get
+        End Property
 
 #Region "gia dokimes"
 

@@ -16,28 +16,28 @@ Partial Public Class acad2009_x32_300
 		''' <summary>
 		''' Rebuilds every in-memory list from the current selection set, so each call replaces the
 		''' previous import rather than adding to it. An empty selection leaves all lists empty and
-		''' alllayers empty.
+		''' HiddenLayers empty.
 		''' </summary>
 		Public Sub IndexAllEntities()
 			'Import data into memory
 
-			alllayers.Clear()
-			allPolilines.Clear()
-			All3dpolylines.Clear()
-			allPoints.Clear()
-			allLines.Clear()
-			allTexts.Clear()
-			allmtexts.Clear()
-			allcircles.Clear()
-			allfaces.Clear()
+			HiddenLayers.Clear()
+			plines.Clear()
+			my3dPolylines.Clear()
+			exportDxfPoints.Clear()
+			myLines.Clear()
+			myTexts.Clear()
+			myMTexts.Clear()
+			myCircles.Clear()
+			my3dFaces.Clear()
 
-			For i = 0 To _AcadSSetSortable.Count - 1
+			For i = 0 To dxfSelectionSet.Count - 1
 				' ObjectName decides the branch. Any type not listed here, and any block reference
 				' without a recognised tag, is skipped.
-				Select Case _AcadSSetSortable.Item(i).ObjectName
+				Select Case dxfSelectionSet.Item(i).ObjectName
 					Case "AcDbPolyline"
 						Dim newpoly As New mylwPoliline
-						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						' The typed assignment only works because ObjectName has already confirmed
 						' the entity is a lightweight polyline.
 						Dim oldpolycstyped As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline = oldpoly
@@ -52,21 +52,21 @@ Partial Public Class acad2009_x32_300
 						' Colour is stored as the AutoCAD colour index turned into a string, not
 						' as RGB.
 						newpoly.Color = oldpolycstyped.TrueColor.ColorIndex.ToString
-						allPolilines.Add(newpoly)
+						plines.Add(newpoly)
 					Case "AcDbPoint"
 						Dim newpoint As New myPoint
-						Dim oldpoint As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldpoint As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldpointcstyped As Autodesk.AutoCAD.Interop.Common.AcadPoint = oldpoint
 						newpoint.x = oldpointcstyped.Coordinates(0)
 						newpoint.y = oldpointcstyped.Coordinates(1)
 						newpoint.z = oldpointcstyped.Coordinates(2)
 						newpoint.Color = oldpointcstyped.TrueColor.ColorIndex.ToString
 						newpoint.LayerName = oldpointcstyped.Layer
-						allPoints.Add(newpoint)
+						exportDxfPoints.Add(newpoint)
 
 					Case "AcDb3dPolyline"
 						Dim newpoly As New my3dPolyline
-						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldpoly As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldpolycstyped As Autodesk.AutoCAD.Interop.Common.Acad3DPolyline = oldpoly
 						newpoly.Closed = oldpolycstyped.Closed
 						' 3D polyline coordinates are flat x,y,z triples and carry no separate
@@ -75,10 +75,10 @@ Partial Public Class acad2009_x32_300
 						newpoly.LayerName = oldpolycstyped.Layer
 						newpoly.lineweight = oldpolycstyped.Lineweight
 						newpoly.Color = oldpolycstyped.TrueColor.ColorIndex.ToString
-						All3dpolylines.Add(newpoly)
+						my3dPolylines.Add(newpoly)
 					Case "AcDbLine"
 						Dim newline As New myLine
-						Dim oldline As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldline As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldlinecstyped As Autodesk.AutoCAD.Interop.Common.AcadLine = oldline
 						newline.x1 = oldlinecstyped.StartPoint(0)
 						newline.y1 = oldlinecstyped.StartPoint(1)
@@ -88,11 +88,11 @@ Partial Public Class acad2009_x32_300
 						newline.z2 = oldlinecstyped.EndPoint(2)
 						newline.LayerName = oldlinecstyped.Layer
 						newline.Color = oldlinecstyped.TrueColor.ColorIndex.ToString
-						allLines.Add(newline)
+						myLines.Add(newline)
 
 					Case "AcDbText"
 						Dim newtext As New myText
-						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldtextcstyped As Autodesk.AutoCAD.Interop.Common.AcadText = oldtext
 						newtext.x = oldtextcstyped.InsertionPoint(0)
 						newtext.y = oldtextcstyped.InsertionPoint(1)
@@ -100,12 +100,12 @@ Partial Public Class acad2009_x32_300
 						newtext.Height = oldtextcstyped.Height
 						newtext.Color = oldtextcstyped.TrueColor.ColorIndex.ToString
 						newtext.LayerName = oldtextcstyped.Layer
-						newtext.TextString = ParseVsExtendedChars2(oldtextcstyped.TextString)
-						allTexts.Add(newtext)
+						newtext.TextString = Filter(oldtextcstyped.TextString)
+						myTexts.Add(newtext)
 
 					Case "AcDbMText"
 						Dim newtext As New myMText
-						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldtext As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldmtextcstyped As Autodesk.AutoCAD.Interop.Common.AcadMText = oldtext
 						newtext.x = oldmtextcstyped.InsertionPoint(0)
 						newtext.y = oldmtextcstyped.InsertionPoint(1)
@@ -113,12 +113,12 @@ Partial Public Class acad2009_x32_300
 						newtext.Height = oldmtextcstyped.Height
 						newtext.Color = oldmtextcstyped.TrueColor.ColorIndex.ToString
 						newtext.LayerName = oldmtextcstyped.Layer
-						newtext.TextString = ParseVsExtendedChars2(oldmtextcstyped.TextString)
-						allmtexts.Add(newtext)
+						newtext.TextString = Filter(oldmtextcstyped.TextString)
+						myMTexts.Add(newtext)
 
 					Case "AcDbCircle"
 						Dim newcircle As New myCircle
-						Dim oldcircle As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldcircle As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldcirclecstyped As Autodesk.AutoCAD.Interop.Common.AcadCircle = oldcircle
 						newcircle.x = oldcirclecstyped.Center(0)
 						newcircle.y = oldcirclecstyped.Center(1)
@@ -127,10 +127,10 @@ Partial Public Class acad2009_x32_300
 						newcircle.Color = oldcirclecstyped.TrueColor.ColorIndex.ToString
 						newcircle.LayerName = oldcirclecstyped.Layer
 						newcircle.lineweight = oldcirclecstyped.Lineweight
-						allcircles.Add(newcircle)
+						myCircles.Add(newcircle)
 					Case "AcDbFace"
 						Dim newface As New my3dFace
-						Dim oldface As Autodesk.AutoCAD.Interop.Common.AcadEntity = _AcadSSetSortable.Item(i)
+						Dim oldface As Autodesk.AutoCAD.Interop.Common.AcadEntity = dxfSelectionSet.Item(i)
 						Dim oldfacecstyped As Autodesk.AutoCAD.Interop.Common.Acad3DFace = oldface
 						' A 3D face always returns 12 values, four vertices of x,y,z. Vertex n
 						' starts at index 3*(n-1), e.g. vertex 3 uses indices 6, 7 and 8.
@@ -153,7 +153,7 @@ Partial Public Class acad2009_x32_300
 						newface.Color = oldfacecstyped.TrueColor.ColorIndex.ToString
 						newface.LayerName = oldfacecstyped.Layer
 						newface.lineweight = oldfacecstyped.Lineweight
-						allfaces.Add(newface)
+						my3dFaces.Add(newface)
 
 
 					Case "AcDbBlockReference"
@@ -162,7 +162,7 @@ Partial Public Class acad2009_x32_300
 						Dim Repositioning As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
 						Dim SPO As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
 						Dim insPoint(2) As Double
-						Dim bl As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = _AcadSSetSortable.Item(i)
+						Dim bl As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = dxfSelectionSet.Item(i)
 						insPoint = bl.InsertionPoint
 						Dim attributes As Object = bl.GetAttributes
 						Dim bChangeExists As Boolean = False
@@ -197,15 +197,15 @@ Partial Public Class acad2009_x32_300
 						newpoint.x = insPoint(0)
 						newpoint.y = insPoint(1)
 						newpoint.z = insPoint(2)
-						' findHCorTM runs before acadcolors is read, so the marker point takes
+						' ColorIndxers runs before envX_StylosXon_gr is read, so the marker point takes
 						' whatever colour that call leaves there.
-						Call findHCorTM()
-						newpoint.Color = acadcolors
+						Call ColorIndxers()
+						newpoint.Color = envX_StylosXon_gr
 						' The marker point and its three labels share this fixed layer. It only
-						' reaches alllayers if AcadLayers has a layer with exactly this name.
+						' reaches HiddenLayers if layers has a layer with exactly this name.
 						newpoint.LayerName = "全局变更"
 
-						allPoints.Add(newpoint)
+						exportDxfPoints.Add(newpoint)
 
 						' Each label is placed at its attribute's own insertion point, not at the
 						' block's. Each of the three gets its own fixed colour variable.
@@ -220,11 +220,11 @@ Partial Public Class acad2009_x32_300
 						newtext1.z = oldtext1ip(2)
 						newtext1.Height = oldtext1.Height
 
-						newtext1.Color = hscg4tmcolor
+						newtext1.Color = envX_SxediaseisOnomata_gr
 						newtext1.LayerName = "全局变更"
-						newtext1.TextString = ParseVsExtendedChars2(oldtext1.TextString)
+						newtext1.TextString = Filter(oldtext1.TextString)
 
-						allTexts.Add(newtext1)
+						myTexts.Add(newtext1)
 
 						Dim newtext2 As New myText
 						Dim oldtext2ip As Object = oldtext2.InsertionPoint
@@ -233,11 +233,11 @@ Partial Public Class acad2009_x32_300
 						newtext2.z = oldtext2ip(2)
 						newtext2.Height = oldtext2.Height
 
-						newtext2.Color = gldConstrcolor
+						newtext2.Color = envX_topothetikaSimia_gr
 						newtext2.LayerName = "全局变更"
-						newtext2.TextString = ParseVsExtendedChars2(oldtext2.TextString)
+						newtext2.TextString = Filter(oldtext2.TextString)
 
-						allTexts.Add(newtext2)
+						myTexts.Add(newtext2)
 
 						Dim newtext3 As New myText
 						Dim oldtext3ip As Object = oldtext3.InsertionPoint
@@ -246,108 +246,108 @@ Partial Public Class acad2009_x32_300
 						newtext3.z = oldtext3ip(2)
 						newtext3.Height = oldtext3.Height
 
-						newtext3.Color = SPOcolor
+						newtext3.Color = envX_perigrammiStoixeioy
 						newtext3.LayerName = "全局变更"
-						newtext3.TextString = ParseVsExtendedChars2(oldtext3.TextString)
+						newtext3.TextString = Filter(oldtext3.TextString)
 
-						allTexts.Add(newtext3)
+						myTexts.Add(newtext3)
 				End Select
 
 			Next
 
 			' Only layers that hold at least one imported object are kept. They are added in
-			' AcadLayers order.
-			alllayers.Clear()
+			' layers order.
+			HiddenLayers.Clear()
 
 			' Each inner loop stops at the first object found on the current layer. The Contains
 			' check keeps a layer that several object types share from being added more than once.
-			For Each ly In AcadLayers
+			For Each ly In layers
 
-				For d = 0 To allPolilines.Count - 1
+				For d = 0 To plines.Count - 1
 					Dim tpolyline As New mylwPoliline
-					tpolyline = allPolilines(d)
+					tpolyline = plines(d)
 					If tpolyline.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If
 				Next
 
-				' Marker points and labels from change blocks are in allPoints and allTexts at
+				' Marker points and labels from change blocks are in exportDxfPoints and myTexts at
 				' this stage, so their layer is counted like any other.
-				For e As Integer = 0 To allPoints.Count - 1
+				For e As Integer = 0 To exportDxfPoints.Count - 1
 					Dim tpoint As New myPoint
-					tpoint = allPoints(e)
+					tpoint = exportDxfPoints(e)
 					If tpoint.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If
 				Next
 
-				For f = 0 To All3dpolylines.Count - 1
+				For f = 0 To my3dPolylines.Count - 1
 					Dim tpoly3d As New my3dPolyline
-					tpoly3d = All3dpolylines(f)
+					tpoly3d = my3dPolylines(f)
 					If tpoly3d.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 
 					End If
 				Next
 
-				For g = 0 To allLines.Count - 1
+				For g = 0 To myLines.Count - 1
 
 					Dim tline As New myLine
-					tline = allLines(g)
+					tline = myLines(g)
 					If tline.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 
 					End If
 				Next
 
-				For h = 0 To allTexts.Count - 1
+				For h = 0 To myTexts.Count - 1
 					Dim ttext As New myText
-					ttext = allTexts(h)
+					ttext = myTexts(h)
 					If ttext.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If
 				Next
-				For i = 0 To allmtexts.Count - 1
+				For i = 0 To myMTexts.Count - 1
 					Dim ttext As New myMText
-					ttext = allmtexts(i)
+					ttext = myMTexts(i)
 					If ttext.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If
 				Next
-				For j = 0 To allcircles.Count - 1
+				For j = 0 To myCircles.Count - 1
 					Dim tc As New myCircle
-					tc = allcircles(j)
+					tc = myCircles(j)
 					If tc.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If
 				Next
-				For k = 0 To allfaces.Count - 1
+				For k = 0 To my3dFaces.Count - 1
 					Dim tface As New my3dFace
-					tface = allfaces(k)
+					tface = my3dFaces(k)
 					If tface.LayerName = ly.LayerName Then
-						If Not (alllayers.Contains(ly)) Then
-							alllayers.Add(ly)
+						If Not (HiddenLayers.Contains(ly)) Then
+							HiddenLayers.Add(ly)
 							Exit For
 						End If
 					End If

@@ -21,7 +21,11 @@ Partial Public Class acad2009_x32_300
         ''' This must be set before any method is called, since every method works on its
         ''' ActiveDocument.
         ''' </summary>
-        Dim acaApplication As AcadApplication
+        Private ReadOnly Property acaApplication As AcadApplication
+            Get
+                Return acad
+            End Get
+        End Property
 
         ''' <summary>
         ''' Each selected polyline or line is deleted and redrawn in reverse vertex order; other

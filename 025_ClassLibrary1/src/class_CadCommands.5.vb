@@ -50,17 +50,17 @@ Partial Public Class acad2009_x32_300
         ''' coordinate passes, including when all lists are empty. Heights are never checked.
         ''' </summary>
         Function checkEgsa() As Boolean
-            For Each point As myPoint In listOfPoints
+            For Each point As myPoint In exportDxfPoints
                 If IsXegsaNumber(point.x) = False Then Return False
                 If IsYegsaNumber(point.y) = False Then Return False
             Next
-            For Each line As myLine In listOfLines
+            For Each line As myLine In myLines
                 If IsXegsaNumber(line.x1) = False Then Return False
                 If IsYegsaNumber(line.y1) = False Then Return False
                 If IsXegsaNumber(line.x2) = False Then Return False
                 If IsYegsaNumber(line.y2) = False Then Return False
             Next
-            For Each poly3d As my3dPolyline In listOf3dPolylines
+            For Each poly3d As my3dPolyline In my3dPolylines
                 Dim i As Integer
                 ' 3d polyline coordinates are flat x, y, z triples, so x sits at i and y at i + 1.
                 For i = 0 To UBound(poly3d.Coordinates) Step 3
@@ -68,7 +68,7 @@ Partial Public Class acad2009_x32_300
                     If IsYegsaNumber(poly3d.Coordinates(i + 1)) = False Then Return False
                 Next
             Next
-            For Each lwPoly As mylwPoliline In listOfLwPolylines
+            For Each lwPoly As mylwPoliline In plines
                 Dim i As Integer
                 ' Lightweight polyline coordinates are flat x, y pairs, hence the step of 2.
                 For i = 0 To UBound(lwPoly.Coordinates) Step 2
@@ -76,17 +76,17 @@ Partial Public Class acad2009_x32_300
                     If IsYegsaNumber(lwPoly.Coordinates(i + 1)) = False Then Return False
                 Next
             Next
-            For Each text As myText In listOfTexts
+            For Each text As myText In myTexts
                 If IsXegsaNumber(text.x) = False Then Return False
                 If IsYegsaNumber(text.y) = False Then Return False
             Next
-            For Each Mtext As myMText In listOfMTexts
+            For Each Mtext As myMText In myMTexts
                 If IsXegsaNumber(Mtext.x) = False Then Return False
                 If IsYegsaNumber(Mtext.y) = False Then Return False
 
             Next
             ' All four corners are checked; a face fails if any one of them is out of range.
-            For Each face3d As my3dFace In listOf3dFaces
+            For Each face3d As my3dFace In my3dFaces
                 If IsXegsaNumber(face3d.x1) = False Then Return False
                 If IsYegsaNumber(face3d.y1) = False Then Return False
                 If IsXegsaNumber(face3d.x2) = False Then Return False
@@ -96,7 +96,7 @@ Partial Public Class acad2009_x32_300
                 If IsXegsaNumber(face3d.x4) = False Then Return False
                 If IsYegsaNumber(face3d.y4) = False Then Return False
             Next
-            For Each circ As myCircle In listOfCircles
+            For Each circ As myCircle In myCircles
                 If IsXegsaNumber(circ.x) = False Then Return False
                 If IsYegsaNumber(circ.y) = False Then Return False
 
@@ -203,7 +203,7 @@ Partial Public Class acad2009_x32_300
                                 CurrPlacemarkStyle_name = "style_point" & count_pointStyles.ToString
                                 count_pointStyles = count_pointStyles + 1
                                 CurrPlacemarkStyle.styleName = CurrPlacemarkStyle_name
-                                CurrPlacemarkStyle.color = gethexColor(currPoint.LayerName, currPoint.Color)
+                                CurrPlacemarkStyle.color = EvalLayerColor(currPoint.LayerName, currPoint.Color)
 
                                 CurrPlacemarkStyle.iconScale = IconSize
                                 CurrPlacemarkStyle.iconPath = KmlIconPath
@@ -239,7 +239,7 @@ Partial Public Class acad2009_x32_300
                                 currPathStyleName = "style_line" & count_lineStyles.ToString
                                 count_lineStyles = count_lineStyles + 1
                                 currPathStyle.styleName = currPathStyleName
-                                currPathStyle.color = gethexColor(CurrLine.LayerName, CurrLine.Color)
+                                currPathStyle.color = EvalLayerColor(CurrLine.LayerName, CurrLine.Color)
                                 currPathStyle.lineWidth = LineWidth
                                 currFolder.addPathStyle(currPathStyle)
                                 CurrPath = New Path
@@ -272,7 +272,7 @@ Partial Public Class acad2009_x32_300
                                 textPlacemarkStyleName = "stylePoiText" & count_textStyles
                                 count_textStyles = count_textStyles + 1
                                 textPlacemarkStyle.styleName = textPlacemarkStyleName
-                                textPlacemarkStyle.color = gethexColor(CurrText.LayerName, CurrText.Color)
+                                textPlacemarkStyle.color = EvalLayerColor(CurrText.LayerName, CurrText.Color)
                                 ' An icon scale of 0 hides the icon, so only the label text shows
                                 ' on the map.
                                 textPlacemarkStyle.iconScale = 0
@@ -310,7 +310,7 @@ Partial Public Class acad2009_x32_300
                                 textPlacemarkStyleName = "stylePoiText" & count_textStyles
                                 count_textStyles += 1
                                 textPlacemarkStyle.styleName = textPlacemarkStyleName
-                                textPlacemarkStyle.color = gethexColor(currMText.LayerName, currMText.Color)
+                                textPlacemarkStyle.color = EvalLayerColor(currMText.LayerName, currMText.Color)
                                 textPlacemarkStyle.iconScale = 0
                                 textPlacemarkStyle.iconPath = "root://icons/palette-3.png"
                                 If KeepDwgHeight Then
@@ -344,7 +344,7 @@ Partial Public Class acad2009_x32_300
                                 currPathStyleName = "style_line" & count_lineStyles
                                 count_lineStyles = count_lineStyles + 1
                                 currPathStyle.styleName = currPathStyleName
-                                currPathStyle.color = gethexColor(CurrPolyLine3d.LayerName, CurrPolyLine3d.Color)
+                                currPathStyle.color = EvalLayerColor(CurrPolyLine3d.LayerName, CurrPolyLine3d.Color)
                                 currPathStyle.lineWidth = LineWidth
                                 currFolder.addPathStyle(currPathStyle)
                                 CurrPath = New Path
@@ -376,7 +376,7 @@ Partial Public Class acad2009_x32_300
                                 currPathStyleName = "style_line" & count_lineStyles
                                 count_lineStyles = count_lineStyles + 1
                                 currPathStyle.styleName = currPathStyleName
-                                currPathStyle.color = gethexColor(CurrLwPolyLine.LayerName, CurrLwPolyLine.Color)
+                                currPathStyle.color = EvalLayerColor(CurrLwPolyLine.LayerName, CurrLwPolyLine.Color)
                                 currPathStyle.lineWidth = LineWidth
                                 currFolder.addPathStyle(currPathStyle)
                                 CurrPath = New Path
@@ -420,7 +420,7 @@ Partial Public Class acad2009_x32_300
                                 currPathStyleName = "style_line" & count_lineStyles
                                 count_lineStyles = count_lineStyles + 1
                                 currPathStyle.styleName = currPathStyleName
-                                currPathStyle.color = gethexColor(CurrFace3d.LayerName, CurrFace3d.Color)
+                                currPathStyle.color = EvalLayerColor(CurrFace3d.LayerName, CurrFace3d.Color)
                                 currPathStyle.lineWidth = LineWidth
                                 currFolder.addPathStyle(currPathStyle)
                                 CurrPath = New Path
@@ -455,7 +455,7 @@ Partial Public Class acad2009_x32_300
                                 currPathStyleName = "style_line" & count_lineStyles
                                 count_lineStyles = count_lineStyles + 1
                                 currPathStyle.styleName = currPathStyleName
-                                currPathStyle.color = gethexColor(CurrCircle.LayerName, CurrCircle.Color)
+                                currPathStyle.color = EvalLayerColor(CurrCircle.LayerName, CurrCircle.Color)
                                 currPathStyle.lineWidth = LineWidth
                                 currFolder.addPathStyle(currPathStyle)
                                 CurrPath = New Path

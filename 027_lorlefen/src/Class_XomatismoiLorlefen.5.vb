@@ -20,14 +20,14 @@ Partial Public Class Class_XomatismoiLorlefen
         ' input.
         If arxikiEpifaneia Is Nothing OrElse arxikiEpifaneia.Count = 0 Then
             For Each grami As GrammiDiatomis In listaGrammonDiatomon
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
             Next
             Return resList
         End If
 
         If telikiEpifaneia Is Nothing OrElse telikiEpifaneia.Count = 0 Then
             For Each grami As GrammiDiatomis In listaGrammonDiatomon
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
             Next
             Return resList
         End If
@@ -35,7 +35,7 @@ Partial Public Class Class_XomatismoiLorlefen
         ' Fewer than 3 points cannot enclose an area.
         If koinoOrioEpifaneion Is Nothing OrElse koinoOrioEpifaneion.Count < 3 Then
             For Each grami As GrammiDiatomis In listaGrammonDiatomon
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
             Next
             Return resList
         End If
@@ -45,6 +45,7 @@ Partial Public Class Class_XomatismoiLorlefen
         ' within 1e-9 of either segment end out of the interior list.
         Dim eps_len As Double = 0.000000001
         Dim eps_param As Double = 0.000000001
+        Dim surfaceLookups As dc = SurfaceTools(eps_len)
 
         ' ------------------- Βήμα 1: ετοιμάζουμε polygon οριοθέτησης (closed polyline) -------------------
         ' Μορφή: closedPolyline = list of points; τελευταίο point ίσο με πρώτο
@@ -161,7 +162,7 @@ Partial Public Class Class_XomatismoiLorlefen
             ' A zero-length line has no direction to project onto.
             If origLen < eps_len Then
                 ' Πολύ μικρό segment → αγνόησέ το
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
                 Continue For
             End If
 
@@ -174,7 +175,7 @@ Partial Public Class Class_XomatismoiLorlefen
             ' A line that does not cross the common boundary gets an empty section. Everything
             ' after this works on the clipped segment, not on the original end points.
             If Not ClipSegmentRespectingEndpoints(grami.leftPoint, grami.rightPoint, closedPolyline, pIntersection1, pIntersection2) Then
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
                 Continue For
             End If
 
@@ -182,7 +183,7 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim segDy As Double = pIntersection2.Y - pIntersection1.Y
             Dim segLen As Double = Math.Sqrt(segDx * segDx + segDy * segDy)
             If segLen < eps_len Then
-                resList.Add(EmptyDiatomi(grami))
+                resList.Add(LoganDiatomis(grami))
                 Continue For
             End If
 
@@ -192,10 +193,10 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim paxisXarxikisModified As Double
 
             ' ---------------------------- Εντοπισμός I1 pIntersection1
-            Yep_arxikis_epifaneias = xsegmentVsOrizoIntersection(arxikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXarxikis)
+            Yep_arxikis_epifaneias = surfaceLookups.ago(arxikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXarxikis)
             ' The existing profile starts at pIntersection1. If no elevation is found there, the
             ' point gets Z = 0.0 rather than being left out.
-            xappendPointsAxis(coordListArxikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_arxikis_epifaneias, paxisXarxikis, 0.0))
+            surfaceLookups.agk(coordListArxikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_arxikis_epifaneias, paxisXarxikis, 0.0))
 
             ' Each entry is (s, X, Y, Z), so the hits can be ordered along the segment before
             ' being appended.
@@ -256,14 +257,14 @@ Partial Public Class Class_XomatismoiLorlefen
             outOfmerosIntList.Sort(Function(a, b) a.Item1.CompareTo(b.Item1))
             ' Προσθήκη τομών (χωρίς s)
             For Each pt In outOfmerosIntList
-                xappendPointsAxis(coordListArxikisOffsetZ, pt.Item2, pt.Item3, pt.Item4)
+                surfaceLookups.agk(coordListArxikisOffsetZ, pt.Item2, pt.Item3, pt.Item4)
             Next
 
             ' ---------------------------- Εντοπισμός I2 pIntersection2
-            Yep_arxikis_epifaneias = xsegmentVsOrizoIntersection(arxikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXarxikisModified)
+            Yep_arxikis_epifaneias = surfaceLookups.ago(arxikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXarxikisModified)
             ' The end point is looked up with the direction reversed, pointing back into the
             ' segment.
-            xappendPointsAxis(coordListArxikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_arxikis_epifaneias, paxisXarxikisModified, 0.0))
+            surfaceLookups.agk(coordListArxikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_arxikis_epifaneias, paxisXarxikisModified, 0.0))
 
             ' ========================== Τελική επιφάνεια ===========================================
             Dim coordListTelikisOffsetZ As New List(Of xPoint)
@@ -272,10 +273,10 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim paxisXtelikisModified As Double
 
             ' ---------------------------- Εντοπισμός I2 pIntersection2
-            Yep_telikis_epifaneias = xsegmentVsOrizoIntersection(telikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXtelikis)
+            Yep_telikis_epifaneias = surfaceLookups.ago(telikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXtelikis)
             ' If no design elevation is found at pIntersection2, this point also falls back to Z =
             ' 0.0.
-            xappendPointsAxis(coordListTelikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_telikis_epifaneias, paxisXtelikis, 0.0))
+            surfaceLookups.agk(coordListTelikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_telikis_epifaneias, paxisXtelikis, 0.0))
 
 
             Dim outOfmerosIntListArxikis As New List(Of Tuple(Of Double, Double, Double, Double))
@@ -328,12 +329,12 @@ Partial Public Class Class_XomatismoiLorlefen
             ' 3. Προσθήκη με αντίστροφη σειρά (από I2 προς I1)
             For i As Integer = outOfmerosIntListArxikis.Count - 1 To 0 Step -1
                 Dim ptArxikis = outOfmerosIntListArxikis(i)
-                xappendPointsAxis(coordListTelikisOffsetZ, ptArxikis.Item2, ptArxikis.Item3, ptArxikis.Item4)
+                surfaceLookups.agk(coordListTelikisOffsetZ, ptArxikis.Item2, ptArxikis.Item3, ptArxikis.Item4)
             Next
 
             ' --- Εντοπισμός I1 pIntersection1
-            Yep_telikis_epifaneias = xsegmentVsOrizoIntersection(telikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXtelikisModified)
-            xappendPointsAxis(coordListTelikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_telikis_epifaneias, paxisXtelikisModified, 0.0))
+            Yep_telikis_epifaneias = surfaceLookups.ago(telikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXtelikisModified)
+            surfaceLookups.agk(coordListTelikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_telikis_epifaneias, paxisXtelikisModified, 0.0))
 
             ' Προβολή των σημείων στο επίπεδο της διατομής και σχηματισμός περιγράμματος
             Dim PerigrammaDiatomis As New List(Of xPoint)

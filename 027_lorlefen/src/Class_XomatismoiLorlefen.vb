@@ -77,7 +77,7 @@ Partial Public Class Class_XomatismoiLorlefen
 
         If Clipper.Area(largestPath) < 0 Then largestPath.Reverse()
         For Each pt In largestPath
-            resultPoints.Add(New xPoint() With {.typos = "", .X = pt.x, .Y = pt.y, .Z = 0})
+            resultPoints.Add(New xPoint() With {.aa = "", .X = pt.x, .Y = pt.y, .Z = 0})
         Next
 
         If (resultPoints.Count > 0) Then
@@ -379,8 +379,8 @@ Partial Public Class Class_XomatismoiLorlefen
         Next
         If Math.Abs(sForRun.Max - dxfTotalLength) > 0.0000001 Then sForRun.Add(dxfTotalLength)
         Dim runDistancesList As New List(Of Tuple(Of Double, Boolean))
-        For Each val In sForRun
-            runDistancesList.Add(Tuple.Create(val, False))
+        For Each v As Double In sForRun
+            runDistancesList.Add(Tuple.Create(v, False))
         Next
 
         If sxediasiDiatomonStousKomvousTouAksona Then

@@ -2,7 +2,6 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports System.Globalization
-Imports autocad = Autodesk.AutoCAD.ApplicationServices.Application
 Imports System.Runtime.InteropServices
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Security.Principal

@@ -14,13 +14,13 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ΕπιλογήΠεριοχήςΚαιΠροβολήΣτοΧάρτηToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠεριοχήςΚαιΠροβολήΣτοΧάρτηToolStripMenuItem.Click
 
-        If Protector.IsActive(664) Then  'activation of this function
+        If Protector.eWVHxdvdya(664) Then  'activation of this function
 
             ' The current culture may be read-only, so a clone is changed instead. Setting
             ' separators on a read-only instance throws.
             Dim aCI As CultureInfo = DirectCast(System.Globalization.CultureInfo.CurrentCulture.Clone(), CultureInfo)
-            aCI.NumberFormat.NumberGroupSeparator = Protector.GetText(144546)
-            aCI.NumberFormat.NumberDecimalSeparator = Protector.GetText(144552)
+            aCI.NumberFormat.NumberGroupSeparator = Protector.ekyHrWWdEQ(144546)
+            aCI.NumberFormat.NumberDecimalSeparator = Protector.ekyHrWWdEQ(144552)
 
             ' This replaces the culture of the UI thread itself. It stays in effect for all later
             ' parsing and formatting after this method returns.
@@ -30,7 +30,7 @@ Partial Public Class Form1
             Try
                 Dim cs_exist_model As Boolean = GlobalData.exist_any_model_in_form()
                 If Not cs_exist_model Then
-                    Class_Varius.lorlefen_message3(Protector.GetText(144558), "")
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(144558), "")
                     Exit Sub
                 End If
 
@@ -51,7 +51,7 @@ Partial Public Class Form1
                 ' are ignored.
                 If Application.OpenForms.OfType(Of Form_GoogleMap_2)().Any Then
                     For Each f As Form In My.Application.OpenForms
-                        If f.Name = Protector.GetText(144664) Then
+                        If f.Name = Protector.ekyHrWWdEQ(144664) Then
                             f.Close()
                         End If
                     Next
@@ -63,7 +63,7 @@ Partial Public Class Form1
 
             Try
                 If Not My.Settings.DontShowGoToCad Then
-                    Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.GetText(144700) & GlobalData.titlename, Protector.GetText(144746))
+                    Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(144700) & GlobalData.titlename, Protector.ekyHrWWdEQ(144746))
 
                 End If
 
@@ -77,15 +77,15 @@ Partial Public Class Form1
                     Thread.Sleep(GlobalData.waiting_time)
                     ' Index 0 is x and index 1 is y. The second point is derived from the first by
                     ' the CAD model.
-                    GlobalData.Form_xy = CType(GlobalData.ModelInCad.GetXY(Protector.GetText(144812)), Double())
+                    GlobalData.Form_xy = CType(GlobalData.ModelInCad.GetXY(Protector.ekyHrWWdEQ(144812)), Double())
 
                     Thread.Sleep(GlobalData.waiting_time)
-                    GlobalData.CorrespondenceXY = CType(GlobalData.ModelInCad.getCorrespondenceCoords(GlobalData.Form_xy, Protector.GetText(144916)), Double())
+                    GlobalData.CorrespondenceXY = CType(GlobalData.ModelInCad.getCorrespondenceCoords(GlobalData.Form_xy, Protector.ekyHrWWdEQ(144916)), Double())
 
                     Thread.Sleep(GlobalData.waiting_time)
 
                 Catch ex As Exception
-                    Class_Varius.lorlefen_message3(Protector.GetText(145002), "")
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145002), "")
                     Exit Sub
                 End Try
 
@@ -104,12 +104,12 @@ Partial Public Class Form1
                 ' Each bound is inclusive, so 80000 and 1050000 pass. The first failing check
                 ' shows its own message and stops before any conversion or map work.
                 If x_min_grgs87 < 80000.0 Or x_min_grgs87 > 1050000.0 Then
-                    Class_Varius.lorlefen_message3(Protector.GetText(145052), Protector.GetText(145142))
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145052), Protector.ekyHrWWdEQ(145142))
                     Exit Sub
                 End If
 
                 If x_max_grgs87 < 80000.0 Or x_max_grgs87 > 1050000.0 Then
-                    Class_Varius.lorlefen_message3(Protector.GetText(145216), Protector.GetText(145306))
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145216), Protector.ekyHrWWdEQ(145306))
                     Exit Sub
                 End If
 
@@ -117,12 +117,12 @@ Partial Public Class Form1
                 ' The y bounds, 3760000 to 4660000, are likewise inclusive. Both points must pass
                 ' for both axes.
                 If y_min_grgs87 < 3760000.0 Or (y_min_grgs87 > 4660000.0) Then
-                    Class_Varius.lorlefen_message3(Protector.GetText(145380), Protector.GetText(145470))
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145380), Protector.ekyHrWWdEQ(145470))
                     Exit Sub
                 End If
 
                 If y_max_grgs87 < 3760000.0 Or y_max_grgs87 > 4660000.0 Then
-                    Class_Varius.lorlefen_message3(Protector.GetText(145544), Protector.GetText(145634))
+                    Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145544), Protector.ekyHrWWdEQ(145634))
                     Exit Sub
                 End If
 
@@ -184,7 +184,7 @@ Partial Public Class Form1
 
             Catch ex As Exception
                 GlobalData.FormLoadedSuccessfully = False
-                Class_Varius.lorlefen_message3(Protector.GetText(145708), "")
+                Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145708), "")
                 Exit Sub
             End Try
 
@@ -197,9 +197,9 @@ Partial Public Class Form1
     Private Sub ΓεωαναφοράΕικόναςToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΓεωαναφοράΕικόναςToolStripMenuItem.Click
 
 
-        OpenFileDialog1.Title = Protector.GetText(145764)
+        OpenFileDialog1.Title = Protector.ekyHrWWdEQ(145764)
         OpenFileDialog1.FileName = ""
-        OpenFileDialog1.Filter = Protector.GetText(145814)
+        OpenFileDialog1.Filter = Protector.ekyHrWWdEQ(145814)
 
 
         OpenFileDialog1.ShowDialog(Me)
@@ -222,17 +222,17 @@ Partial Public Class Form1
     ''' errors are ignored during closing.
     ''' </summary>
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If Protector.IsActive(668) Then  'activation of this function
+        If Protector.eWVHxdvdya(668) Then  'activation of this function
 
             Try
                 Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
 
-                folder = Path.Combine(folder, Protector.GetText(146056))
-                folder = Path.Combine(folder, Protector.GetText(146068))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146056))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146068))
                 ' The text is appended straight onto the folder, not joined with Path.Combine.
                 ' Kill accepts wildcards and throws when nothing matches, which the empty Catch
                 ' absorbs.
-                Kill(folder & Protector.GetText(146078))
+                Kill(folder & Protector.ekyHrWWdEQ(146078))
 
 
             Catch ex As Exception
@@ -241,9 +241,9 @@ Partial Public Class Form1
             Try
                 Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
-                folder = Path.Combine(folder, Protector.GetText(146094))
-                folder = Path.Combine(folder, Protector.GetText(146106))
-                Kill(folder & Protector.GetText(146116))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146094))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146106))
+                Kill(folder & Protector.ekyHrWWdEQ(146116))
 
 
             Catch ex As Exception
@@ -253,8 +253,8 @@ Partial Public Class Form1
             Try
                 Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
 
-                folder = Path.Combine(folder, Protector.GetText(146132))
-                Kill(folder & Protector.GetText(146144))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146132))
+                Kill(folder & Protector.ekyHrWWdEQ(146144))
 
 
             Catch ex As Exception
@@ -263,8 +263,8 @@ Partial Public Class Form1
             Try
                 Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
-                folder = Path.Combine(folder, Protector.GetText(146168))
-                Kill(folder & Protector.GetText(146180))
+                folder = Path.Combine(folder, Protector.ekyHrWWdEQ(146168))
+                Kill(folder & Protector.ekyHrWWdEQ(146180))
 
 
             Catch ex As Exception
@@ -272,11 +272,11 @@ Partial Public Class Form1
 
             Try
                 Dim appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-                Dim filesFolderPath As String = IO.Path.Combine(appDataPath, Protector.GetText(146204))
+                Dim filesFolderPath As String = IO.Path.Combine(appDataPath, Protector.ekyHrWWdEQ(146204))
 
                 If IO.Directory.Exists(filesFolderPath) Then
                     ' Get all files in the folder and its subfolders
-                    Dim allFiles = IO.Directory.GetFiles(filesFolderPath, Protector.GetText(146232), IO.SearchOption.AllDirectories)
+                    Dim allFiles = IO.Directory.GetFiles(filesFolderPath, Protector.ekyHrWWdEQ(146232), IO.SearchOption.AllDirectories)
 
                     ' Delete each file
                     For Each filePath In allFiles
@@ -289,7 +289,7 @@ Partial Public Class Form1
                     Next
 
                     ' Delete empty directories
-                    Dim allDirectories = IO.Directory.GetDirectories(filesFolderPath, Protector.GetText(146242), IO.SearchOption.AllDirectories)
+                    Dim allDirectories = IO.Directory.GetDirectories(filesFolderPath, Protector.ekyHrWWdEQ(146242), IO.SearchOption.AllDirectories)
                     ' Non-recursive delete throws on any directory that still holds files, so such
                     ' directories stay. The top folder itself is never deleted, since
                     ' GetDirectories lists only subfolders.
@@ -308,7 +308,7 @@ Partial Public Class Form1
 
                     ' The property is read by name at run time and converted with CBool. The purge
                     ' runs only when that value is True.
-                    If CBool(CallByName(GlobalData.ModelInCad, Protector.GetText(146248), CallType.Get)) Then
+                    If CBool(CallByName(GlobalData.ModelInCad, Protector.ekyHrWWdEQ(146248), CallType.Get)) Then
                         GlobalData.ModelInCad.purgeDrawing()
                     End If
 
@@ -343,10 +343,10 @@ Partial Public Class Form1
     Private Sub Lpol2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
 
 
-        If Protector.IsActive(672) Then  'activation of this function
+        If Protector.eWVHxdvdya(672) Then  'activation of this function
             Dim aCI As CultureInfo = DirectCast(System.Globalization.CultureInfo.CurrentCulture.Clone(), CultureInfo)
-            aCI.NumberFormat.NumberGroupSeparator = Protector.GetText(146302)
-            aCI.NumberFormat.NumberDecimalSeparator = Protector.GetText(146308)
+            aCI.NumberFormat.NumberGroupSeparator = Protector.ekyHrWWdEQ(146302)
+            aCI.NumberFormat.NumberDecimalSeparator = Protector.ekyHrWWdEQ(146308)
 
             System.Threading.Thread.CurrentThread.CurrentCulture = aCI
             System.Threading.Thread.CurrentThread.CurrentUICulture = aCI
@@ -363,14 +363,14 @@ Partial Public Class Form1
 
 
             If Not open_points_model Then
-                Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.GetText(146314), "")
+                Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(146314), "")
                 Exit Sub
             End If
 
 
-            SaveFileDialog1.Title = Protector.GetText(146400)
+            SaveFileDialog1.Title = Protector.ekyHrWWdEQ(146400)
             SaveFileDialog1.FileName = ""
-            SaveFileDialog1.Filter = Protector.GetText(146452)
+            SaveFileDialog1.Filter = Protector.ekyHrWWdEQ(146452)
 
             SaveFileDialog1.ShowDialog(Me)
             If SaveFileDialog1.FileName = "" Then Exit Sub
@@ -380,10 +380,10 @@ Partial Public Class Form1
             ' The same triangles are written twice: here to the user's chosen file, and below to a
             ' separate path that is inserted into the drawing.
             Dim result As Boolean = Class_DxfToCad.createDxfFileTrianglesForDtm(Class_DtmLorlefen.TrianglesFromselectedPointsForDtm, filegestitly)
-            If result = False Then Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.GetText(146544), "")
+            If result = False Then Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(146544), "")
             If result = True Then
-                Dim message3 = Protector.GetText(146630)
-                Dim caption3 = Protector.GetText(146822)
+                Dim message3 = Protector.ekyHrWWdEQ(146630)
+                Dim caption3 = Protector.ekyHrWWdEQ(146822)
                 Dim answer3 As DialogResult = MessageBox.Show(message3, caption3, MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk)
 
 
@@ -399,7 +399,7 @@ Partial Public Class Form1
                     exPointsPath = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
                     Dim result_2 As Boolean = Class_DxfToCad.createDxfFileTrianglesForDtm(Class_DtmLorlefen.TrianglesFromselectedPointsForDtm, exPointsPath)
                     If result_2 = False Then
-                        Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.GetText(146860), "")
+                        Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(146860), "")
                         Exit Sub
                     End If
 
@@ -409,7 +409,7 @@ Partial Public Class Form1
                     Try
                         GlobalData.ModelInCad.insertDxf(exPointsPath)
                     Catch ex As Exception
-                        Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.GetText(146984), "")
+                        Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(146984), "")
                         Exit Sub
                     End Try
                     System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)

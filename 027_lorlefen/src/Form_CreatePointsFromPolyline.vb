@@ -10,9 +10,9 @@ Public Class Form_CreatePointsFromPolyline
         Dim response As Boolean
         Dim my_catch_result As Integer
 
-        response = bricsCAD_order.CreateConnection
+        response = cadCommands.connect2Cad()
         If Not response Then
-            ShowMessageBarAndLog(const_err_connection_refusedOrError, "")
+            ShowMessage(const_err_connection_refusedOrError, "")
             Return
         End If
 
@@ -21,13 +21,13 @@ Public Class Form_CreatePointsFromPolyline
         Dim my_points_dxf_list As New List(Of Class_DxfToCad.dxfLorlefenPoint)
 
         Threading.Thread.Sleep(const_delay_light)
-        my_catch_result = bricsCAD_order.Catch_Point_From_Polyline_Return_PointList_AsString(my_points_catch_list)
+        my_catch_result = cadCommands.GetLineCoordinates3(my_points_catch_list)
 
         Threading.Thread.Sleep(const_delay_light)
         ' Results 2 and 3 stop the run here; any other result goes on to build points.
         Select Case my_catch_result
             Case 2
-                ShowMessageBarAndLog(const_utenteDiagnosis_PolylineNotSelected, "")
+                ShowMessage(const_utenteDiagnosis_PolylineNotSelected, "")
                 Me.Show()
                 Exit Sub
             Case 3
@@ -57,7 +57,7 @@ Public Class Form_CreatePointsFromPolyline
 
         response = Class_DxfToCad.ImportLorlefenPointsBlockToCad(my_points_dxf_list, NUDTextHeight.Value, True, False, my_dxf_file_path)
         If Not response Then
-            ShowMessageBarAndLog(const_err_file_internal, "")
+            ShowMessage(const_err_file_internal, "")
             Return
         End If
 
@@ -65,15 +65,15 @@ Public Class Form_CreatePointsFromPolyline
 
         Try
 
-            bricsCAD_order.File_Delete(my_dxf_file_path)
+            cadCommands.LoadDxfTodWG_File(my_dxf_file_path)
 
         Catch ex As Exception
 
-            ShowMessageBarAndLog(const_err_file_internal, "")
+            ShowMessage(const_err_file_internal, "")
             Exit Sub
         End Try
 
-        ShowMessageBarAndLog(const_user_message_completed_without_error, "")
+        ShowMessage(const_user_message_completed_without_error, "")
 
         Me.Show()
     End Sub
@@ -93,7 +93,7 @@ Public Class Form_CreatePointsFromPolyline
         Try
             Dim response As Boolean
 
-            response = bricsCAD_order.CreateConnection
+            response = cadCommands.connect2Cad()
 
             Dim my_Points_dxf_list As New List(Of Class_DxfToCad.dxfLorlefenPoint)
             Dim my_polylines_dxf_list As New List(Of Class_DxfToCad.dxfLorlefenPoint)
@@ -106,7 +106,7 @@ Public Class Form_CreatePointsFromPolyline
 
             Try
 
-                Call bricsCAD_order.Link_To_Import_Dxf_File(my_dxf_file_path)
+                Call cadCommands.exportDwgToDxf(my_dxf_file_path)
             Catch ex As Exception
 
             End Try

@@ -92,7 +92,7 @@ Public Class Form_ImportShpFileDasikouxarti
 
 
         Catch ex As Exception
-            ACADAPI.CAD_COMMANDS.Show2("Σφάλμα στο alc_polyline_xarti.txt ", "")
+            ShowMessage("Σφάλμα στο alc_polyline_xarti.txt ", "")
         End Try
 
 
@@ -234,12 +234,12 @@ Public Class Form_ImportShpFileDasikouxarti
 
 
             '-----Import Dxf arxeiou --------
-            Dim import_result As Boolean = ACADAPI.CAD_COMMANDS.cad_object.Import_DXF_File()
+            Dim import_result As Boolean = cadCommands.Import_DXF_File()
 
             ' A False result is reported as CAD not being found, and the form is shown again so
             ' the user can retry.
             If import_result = False Then
-                ACADAPI.CAD_COMMANDS.Show2(ACADAPI.CAD_COMMANDS.message_cad_not_found, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Exit Sub
             End If
@@ -263,9 +263,9 @@ Public Class Form_ImportShpFileDasikouxarti
                 Try
                     ' Pauses give the CAD program time to process commands; a failed zoom is
                     ' ignored and the import continues.
-                    Threading.Thread.Sleep(ACADAPI.CAD_COMMANDS.time_sleep_short)
-                    ACADAPI.CAD_COMMANDS.cad_object.command_zoom_window(point1, point2)
-                    Threading.Thread.Sleep(ACADAPI.CAD_COMMANDS.time_sleep_short * 5)
+                    Threading.Thread.Sleep(timeWaitOrderExecute)
+                    cadCommands.command_zoom_window(point1, point2)
+                    Threading.Thread.Sleep(timeWaitOrderExecute * 5)
                 Catch ex As Exception
 
                 End Try
@@ -276,17 +276,17 @@ Public Class Form_ImportShpFileDasikouxarti
 
             Try
                 ' If this call fails, a message is shown and the form stays open.
-                ACADAPI.CAD_COMMANDS.cad_object.Cad_string_systemvariable_echo(filePath_gia_save)
+                cadCommands.Cad_string_systemvariable_echo(filePath_gia_save)
             Catch ex As Exception
                 lorlefen.Class_Varius.lorlefen_message5(comand, "Πρόβλημα στην εισαγωγή του .dxf αρχείου στο Cad.", "")
                 Exit Sub
             End Try
 
 
-            Threading.Thread.Sleep(ACADAPI.CAD_COMMANDS.time_sleep_short)
+            Threading.Thread.Sleep(timeWaitOrderExecute)
 
             Try
-                ACADAPI.CAD_COMMANDS.cad_object.command_zoom_center()
+                cadCommands.command_zoom_center()
             Catch ex As Exception
                 Me.Close()
             End Try

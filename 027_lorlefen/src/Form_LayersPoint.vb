@@ -4,21 +4,21 @@ Imports Microsoft.Win32
 Public Class Form_LayersPoint
 
     ''' <summary>
-    ''' When the add-in is not running it is started and the form is shown with all four boxes left
+    ''' When no CAD answers, a message says so and the form is shown with all four boxes left
     ''' disabled and unticked as the designer set them; no variable is read in that case.
     ''' </summary>
     Private Sub Form_LayerManage_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim result As Boolean = acedasd._IsRunningPluginState()
+        Dim result As Boolean = cadCommands.connect2Cad()
         If result = False Then
-            StartPlugin(PluginName, "")
+            ShowMessage(NoCadConnectionMessage)
             MyBase.Show()
         Else
             Try
                 ' Each variable is read in its own Try, so a failed read leaves only that box
                 ' disabled and unticked while the others still load.
-                If acedasd._GetSystemVariable("ZDPLAYERS") = True Then
+                If cadCommands._GetSystemVariable("ZDPLAYERS") = True Then
                     Me.CheckBox1.Enabled = True
-                    If acedasd._GetSystemVariable("ZDPLAYERS") = True Then
+                    If cadCommands._GetSystemVariable("ZDPLAYERS") = True Then
                         ' Ticking here raises CheckBox1_CheckedChanged, which writes True back to
                         ' ZDPLAYERS while the form is loading.
                         Me.CheckBox1.Checked = True
@@ -27,27 +27,27 @@ Public Class Form_LayersPoint
             Catch ex As Exception
             End Try
             Try
-                If acedasd._GetSystemVariable("ZSCPLAYER") = True Then
+                If cadCommands._GetSystemVariable("ZSCPLAYER") = True Then
                     Me.CheckBox2.Enabled = True
-                    If acedasd._GetSystemVariable("ZSCPLAYER") = True Then
+                    If cadCommands._GetSystemVariable("ZSCPLAYER") = True Then
                         Me.CheckBox2.Checked = True
                     End If
                 End If
             Catch ex As Exception
             End Try
             Try
-                If acedasd._GetSystemVariable("GZFZPLAYER") = True Then
+                If cadCommands._GetSystemVariable("GZFZPLAYER") = True Then
                     Me.CheckBox3.Enabled = True
-                    If acedasd._GetSystemVariable("GZFZPLAYER") = True Then
+                    If cadCommands._GetSystemVariable("GZFZPLAYER") = True Then
                         Me.CheckBox3.Checked = True
                     End If
                 End If
             Catch ex As Exception
             End Try
             Try
-                If acedasd._GetSystemVariable("UGZPLAYER") = True Then
+                If cadCommands._GetSystemVariable("UGZPLAYER") = True Then
                     Me.CheckBox4.Enabled = True
-                    If acedasd._GetSystemVariable("UGZPLAYER") = True Then
+                    If cadCommands._GetSystemVariable("UGZPLAYER") = True Then
                         Me.CheckBox4.Checked = True
                     End If
                 End If
@@ -65,9 +65,9 @@ Public Class Form_LayersPoint
         ' A failed write is ignored and the box keeps its new tick state.
         Try
             If CheckBox1.Checked = True Then
-                acedasd._SetSystemVariable("ZDPLAYERS", True)
+                cadCommands._SetSystemVariable("ZDPLAYERS", True)
             Else
-                acedasd._SetSystemVariable("ZDPLAYERS", False)
+                cadCommands._SetSystemVariable("ZDPLAYERS", False)
             End If
         Catch ex As Exception
         End Try
@@ -76,9 +76,9 @@ Public Class Form_LayersPoint
     Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         Try
             If CheckBox2.Checked = True Then
-                acedasd._SetSystemVariable("ZSCPLAYER", True)
+                cadCommands._SetSystemVariable("ZSCPLAYER", True)
             Else
-                acedasd._SetSystemVariable("ZSCPLAYER", False)
+                cadCommands._SetSystemVariable("ZSCPLAYER", False)
             End If
         Catch ex As Exception
         End Try
@@ -87,9 +87,9 @@ Public Class Form_LayersPoint
     Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         Try
             If CheckBox3.Checked = True Then
-                acedasd._SetSystemVariable("GZFZPLAYER", True)
+                cadCommands._SetSystemVariable("GZFZPLAYER", True)
             Else
-                acedasd._SetSystemVariable("GZFZPLAYER", False)
+                cadCommands._SetSystemVariable("GZFZPLAYER", False)
             End If
         Catch ex As Exception
         End Try
@@ -98,9 +98,9 @@ Public Class Form_LayersPoint
     Private Sub CheckBox4_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox4.CheckedChanged
         Try
             If CheckBox4.Checked = True Then
-                acedasd._SetSystemVariable("UGZPLAYER", True)
+                cadCommands._SetSystemVariable("UGZPLAYER", True)
             Else
-                acedasd._SetSystemVariable("UGZPLAYER", False)
+                cadCommands._SetSystemVariable("UGZPLAYER", False)
             End If
         Catch ex As Exception
         End Try
@@ -114,42 +114,42 @@ Public Class Form_LayersPoint
     ''' </summary>
     Private Sub SwitchButton2_Load(sender As Object, e As EventArgs)
         Try
-            acedasd._SetSystemVariable("ZDPLAYERS", True)
+            cadCommands._SetSystemVariable("ZDPLAYERS", True)
             CheckBox1.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZDPLAYERS", True)
+            cadCommands._SetSystemVariable("ZDPLAYERS", True)
             CheckBox1.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZSCPLAYER", True)
+            cadCommands._SetSystemVariable("ZSCPLAYER", True)
             CheckBox2.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZSCPLAYER", True)
+            cadCommands._SetSystemVariable("ZSCPLAYER", True)
             CheckBox2.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("GZFZPLAYER", True)
+            cadCommands._SetSystemVariable("GZFZPLAYER", True)
             CheckBox3.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("GZFZPLAYER", True)
+            cadCommands._SetSystemVariable("GZFZPLAYER", True)
             CheckBox3.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("UGZPLAYER", True)
+            cadCommands._SetSystemVariable("UGZPLAYER", True)
             CheckBox4.Checked = True
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("UGZPLAYER", True)
+            cadCommands._SetSystemVariable("UGZPLAYER", True)
             CheckBox4.Checked = True
         Catch ex As Exception
         End Try
@@ -160,42 +160,42 @@ Public Class Form_LayersPoint
     ''' </summary>
     Private Sub SwitchButton_Load(sender As Object, e As EventArgs)
         Try
-            acedasd._SetSystemVariable("ZDPLAYERS", False)
+            cadCommands._SetSystemVariable("ZDPLAYERS", False)
             CheckBox1.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZDPLAYERS", False)
+            cadCommands._SetSystemVariable("ZDPLAYERS", False)
             CheckBox1.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZSCPLAYER", False)
+            cadCommands._SetSystemVariable("ZSCPLAYER", False)
             CheckBox2.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("ZSCPLAYER", False)
+            cadCommands._SetSystemVariable("ZSCPLAYER", False)
             CheckBox2.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("GZFZPLAYER", False)
+            cadCommands._SetSystemVariable("GZFZPLAYER", False)
             CheckBox3.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("GZFZPLAYER", False)
+            cadCommands._SetSystemVariable("GZFZPLAYER", False)
             CheckBox3.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("UGZPLAYER", False)
+            cadCommands._SetSystemVariable("UGZPLAYER", False)
             CheckBox4.Checked = False
         Catch ex As Exception
         End Try
         Try
-            acedasd._SetSystemVariable("UGZPLAYER", False)
+            cadCommands._SetSystemVariable("UGZPLAYER", False)
             CheckBox4.Checked = False
         Catch ex As Exception
         End Try

@@ -36,7 +36,7 @@ Public Class Form_ListPoints
         End Try
 
         ' Without activation the form opens with empty grids and no CAD command is sent.
-        Dim act_freeze As Boolean = Module_Global.CadObject.ObjSend_ActFreeze
+        Dim act_freeze As Boolean = LicenceState.IsActive()
 
         If act_freeze = False Then
             Module_Global.ShowMessage(Module_Global.MessageNotActivated, "")
@@ -53,7 +53,7 @@ Public Class Form_ListPoints
             Try
                 ' An exception here is taken to mean that the CAD program is still busy with
                 ' another command. The form then stays open with empty grids.
-                Module_Global.CadObject.Open_Command_GetXmlUnusePoints(exportFile)
+                Module_Global.cadCommands.exportDwgToDxf(exportFile)
             Catch ex As Exception
                 Module_Global.ShowMessage("Previous command is active", "")
                 Exit Sub
@@ -142,7 +142,9 @@ Public Class Form_ListPoints
 
             End If
             If listunnecessarycoordinatespoints.Count > 0 Then
-                DataGridView1.Rows.Add(listunnecessarycoordinatespoints.Count - 1)
+                ' The trailing row is the grid's new-record row, which keeps no value, so one row is
+                ' added per surplus point.
+                DataGridView1.Rows.Add(listunnecessarycoordinatespoints.Count)
 
                 Dim j As Integer
                 ' Surplus points start right after the last listed point. They are numbered
@@ -237,7 +239,7 @@ Public Class Form_ListPoints
 
                     Module_Global.ShowMessage("List exported", "")
                     Try
-                        Threading.Thread.Sleep(Module_Global.WaitTime)
+                        Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
                         ' The saved file is opened with whatever program the shell links to
                         ' .lorlefen. If no program is linked, the error is ignored.
                         Process.Start(savefile)
@@ -290,7 +292,7 @@ Public Class Form_ListPoints
 
                     Module_Global.ShowMessage("List exported", "")
                     Try
-                        Threading.Thread.Sleep(Module_Global.WaitTime)
+                        Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
                         Process.Start(savefile)
                     Catch ex As Exception
                     End Try
@@ -346,7 +348,7 @@ Public Class Form_ListPoints
 
                     Module_Global.ShowMessage("List exported", "")
                     Try
-                        Threading.Thread.Sleep(Module_Global.WaitTime)
+                        Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
                         Process.Start(savefile)
                     Catch ex As Exception
                     End Try
@@ -366,7 +368,7 @@ Public Class Form_ListPoints
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         Try
             ' The activation state is checked again on every double-click, not only at load.
-            Dim act_freeze As Boolean = Module_Global.CadObject.ObjSend_ActFreeze
+            Dim act_freeze As Boolean = LicenceState.IsActive()
             If act_freeze = False Then
                 Module_Global.ShowMessage(Module_Global.MessageNotActivated, "")
                 Exit Sub
@@ -392,9 +394,9 @@ Public Class Form_ListPoints
             Try
                 ' The pauses space out the calls to the CAD program. The zoom command is sent
                 ' without waiting for a result.
-                Threading.Thread.Sleep(Module_Global.WaitTime)
-                Module_Global.CadObject.Open_Command_AttachObjectToNewWindow(pointFirst, pointSecond)
-                Threading.Thread.Sleep(Module_Global.WaitTime * 4)
+                Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
+                Module_Global.cadCommands.zoomWindow(pointFirst, pointSecond)
+                Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute * 4)
             Catch ex As Exception
             End Try
         Catch ex As Exception
@@ -403,7 +405,7 @@ Public Class Form_ListPoints
 
     Private Sub DataGridView2_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
         Try
-            Dim act_freeze As Boolean = Module_Global.CadObject.ObjSend_ActFreeze
+            Dim act_freeze As Boolean = LicenceState.IsActive()
             If act_freeze = False Then
                 Module_Global.ShowMessage(Module_Global.MessageNotActivated, "")
                 Exit Sub
@@ -423,9 +425,9 @@ Public Class Form_ListPoints
             pointSecond(1) = DataGridView2(2, e.RowIndex).Value + 10
 
             Try
-                Threading.Thread.Sleep(Module_Global.WaitTime)
-                Module_Global.CadObject.Open_Command_AttachObjectToNewWindow(pointFirst, pointSecond)
-                Threading.Thread.Sleep(Module_Global.WaitTime * 4)
+                Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
+                Module_Global.cadCommands.zoomWindow(pointFirst, pointSecond)
+                Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute * 4)
             Catch ex As Exception
             End Try
         Catch ex As Exception

@@ -5,7 +5,7 @@ Public Class Form_SelectAnotherOrio
 
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Module_Globals.Button66Pressed = True
+        Form_stixia_idioktisias.brokewhile = True
         Me.Close()
     End Sub
 
@@ -15,9 +15,9 @@ Public Class Form_SelectAnotherOrio
             Me.Hide()
 
             ' Each CSV point is appended to orio, carrying arith over as aa.
-            For Each p In Module_Globals.pointFromCsv
+            For Each p In Form_stixia_idioktisias.adParcelPointList
                 Dim dp As New Class_DxfToCad.dxfLorlefenPoint
-                dp.aa = p.arith
+                dp.aa = p.aa
                 dp.x = p.x
                 dp.y = p.y
                 Module_Globals.orio.Add(dp)
@@ -25,10 +25,10 @@ Public Class Form_SelectAnotherOrio
 
 
             ' False marks the neighbouring-office path; Button1 sets True.
-            Module_Globals.Button66Pressed = False
-            Dim isAllowed As Boolean = Module_Globals.Form_Draw1.Is_query_allowed_to_executed()
+            Form_stixia_idioktisias.brokewhile = False
+            Dim isAllowed As Boolean = cadCommands.connect2Cad()
             If isAllowed = False Then
-                Module_Globals.writeErrorMessage(Module_Globals.errCodeLabel70, "")
+                Module_Globals.ShowMessage(Module_Globals.CommandFailedText, "")
                 Module_Globals.stDrawBlock70Pressed = True
                 Me.Show()
                 Exit Sub
@@ -37,32 +37,32 @@ Public Class Form_SelectAnotherOrio
                 ' Waits the configured time so the CAD command can finish before and after the
                 ' coordinate query.
                 Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
-                ar = Module_Globals.Form_Draw1.GetCoordPanayotatos("")
+                ar = cadCommands.GetPoint("")
                 Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
                 Dim DxfFileSavePath As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
 
 
                 ' Only ar(0) and ar(1) are used as the origin X and Y.
-                Dim check = Class_DxfToCad.pinakasSyntetagmenonPolaplonIdioktision(ar(0), ar(1), DxfFileSavePath, Module_Globals.orio, Module_Globals.orioEcadCoordinates, Module_Globals.orio_Trigon_Xorafiou_KTIMATOLOGIO)
+                Dim check = Class_DxfToCad.pinakasSyntetagmenonPolaplonIdioktision(ar(0), ar(1), DxfFileSavePath, Module_Globals.orio, Form_stixia_idioktisias.egram1, Form_stixia_idioktisias.egram2)
                 If check = False Then
-                    Module_Globals.writeErrorMessage(Module_Globals.errCode_001, "")
+                    Module_Globals.ShowMessage(Module_Globals.CommandFailedText, "")
                     Exit Sub
                 End If
 
 
                 Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
                 Try
-                    Module_Globals.Form_Draw1.ImportDxfToActiveCadWithDefaultConfigurationWithinTime_Without_Message(DxfFileSavePath)
+                    cadCommands.LoadDxfTodWG_File(DxfFileSavePath)
                 Catch ex As Exception
-                    Module_Globals.writeErrorMessage(Module_Globals.errCode020, "")
+                    Module_Globals.ShowMessage(Module_Globals.CommandFailedText, "")
                     Exit Sub
                 End Try
 
-                Threading.Thread.Sleep(Module_Globals.timewait)
+                Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
                 ' Errors here are ignored so the form still closes after a successful import.
                 Try
-                    Module_Globals.Form_Draw1.artiosQuick()
+                    cadCommands.myCadUpdate()
                 Catch ex As Exception
 
                 End Try

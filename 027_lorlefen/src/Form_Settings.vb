@@ -4,7 +4,7 @@ Public Class Form_Settings
     End Sub
 
     Private Sub Form_Settings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.NumericUpDown_time.Value = m.time_wait_order_execute_value
+        Me.NumericUpDown_time.Value = m.timeWaitOrderExecute
         ' Setting Value throws ArgumentOutOfRangeException when a stored value lies outside the
         ' control's range (e.g. below 500 or above 5000 here), so saved settings must stay within
         ' the designer limits.
@@ -24,7 +24,7 @@ Public Class Form_Settings
         My.Settings.time_wait_order_execute_value = CInt(NumericUpDown_time.Value)
         ' Load reads this field rather than the setting, so both are written to keep the running
         ' session in step with the saved preference.
-        m.time_wait_order_execute_value = CInt(NumericUpDown_time.Value)
+        m.timeWaitOrderExecute = CInt(NumericUpDown_time.Value)
 
         My.Settings.time_wait_order_execute_value_2 = CInt(NumericUpDown_time2.Value)
 

@@ -126,7 +126,7 @@ Public Class Form_Tools
     Private Sub BtnKtimatologio_Click(sender As Object, e As EventArgs) Handles BtnKtimatologio.Click
 
         Try
-            Dim connected As Boolean = ConnectionToOpenCadOrCreateNew()
+            Dim connected As Boolean = cadCommands.connect2Cad()
             If connected = False Then
                 ShowMessage("lorlefen Message", "Σφάλμα! Δεν υπάρχει docked για κλήση σταθερής εικόνας!")
                 Exit Sub
@@ -135,10 +135,10 @@ Public Class Form_Tools
             Exit Sub
         End Try
 
-        xartesScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
-        xartesScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
-        xartesScriptSettings.coordX = Math.Round(coords.X, 3)
-        xartesScriptSettings.coordY = Math.Round(coords.Y, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
+        CadastralTools.CadastralHelpers.ScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
+        CadastralTools.CadastralHelpers.ScriptSettings.coordX = Math.Round(coords.X, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.coordY = Math.Round(coords.Y, 3)
 
         '--
         Try
@@ -168,7 +168,7 @@ Public Class Form_Tools
     Private Sub BtnDasikoiXartes_Click(sender As Object, e As EventArgs) Handles BtnDasikoiXartes.Click
 
         Try
-            Dim connected As Boolean = ConnectionToOpenCadOrCreateNew()
+            Dim connected As Boolean = cadCommands.connect2Cad()
             If connected = False Then
                 ShowMessage("lorlefen Message", "Σφάλμα! Δεν υπάρχει docked για κλήση σταθερής εικόνας!")
                 Exit Sub
@@ -255,11 +255,11 @@ Public Class Form_Tools
             Exit Sub
         End Try
 
-        xartesScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
-        xartesScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.dasikoiXartes
-        xartesScriptSettings.coordX = Math.Round(coords.X, 3)
-        xartesScriptSettings.coordY = Math.Round(coords.Y, 3)
-        xartesScriptSettings.CrossHairPath = filePath
+        CadastralTools.CadastralHelpers.ScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
+        CadastralTools.CadastralHelpers.ScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.dasikoiXartes
+        CadastralTools.CadastralHelpers.ScriptSettings.coordX = Math.Round(coords.X, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.coordY = Math.Round(coords.Y, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.CrossHairPath = filePath
 
         '--
         Try
@@ -299,12 +299,12 @@ Public Class Form_Tools
         Dim LatLon As Double() = New Double(1) {}
         LatLon = transform.transform_EGSA87_to_WGS84(coords.X, coords.Y)
 
-        lorlefen_InputMouseDataStrings(0) = 1
-        lorlefen_InputMouseDataStrings(1) = Math.Round(LatLon(0), 9).ToString()
-        lorlefen_InputMouseDataStrings(2) = Math.Round(LatLon(1), 9).ToString
+        SelectedPointData(0) = 1
+        SelectedPointData(1) = Math.Round(LatLon(0), 9).ToString()
+        SelectedPointData(2) = Math.Round(LatLon(1), 9).ToString
 
         Try
-            Dim connected As Boolean = ConnectionToOpenCadOrCreateNew()
+            Dim connected As Boolean = cadCommands.connect2Cad()
             If connected = False Then
                 ShowMessage("lorlefen Message", "Σφάλμα! Δεν υπάρχει docked για κλήση google maps")
                 Exit Sub
@@ -427,7 +427,7 @@ Public Class Form_Tools
     Public Function GetDrawingName() As String
         Dim drawingName As String = ""
 
-        Dim connekted As Boolean = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+        Dim connekted As Boolean = cadCommands.connect2Cad()
         If connekted = False Then
             ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
@@ -435,8 +435,8 @@ Public Class Form_Tools
         End If
 
         Try
-            Thread.Sleep(lorlefen_INPUTdataWaitTime)
-            LORLEFEN_Bricscad.GetPathOfWorkingDrawing(drawingName)
+            Thread.Sleep(timeWaitOrderExecute)
+            cadCommands.GetActiveDrawingName(drawingName)
         Catch ex As Exception
             Return ""
         End Try
@@ -492,7 +492,7 @@ Public Class Form_Tools
         Catch ex As Exception
         End Try
 
-        Dim connekted As Boolean = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+        Dim connekted As Boolean = cadCommands.connect2Cad()
         If connekted = False Then
             ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
@@ -502,7 +502,7 @@ Public Class Form_Tools
         Dim cadFileName As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
 
         Try '-Δημιουργεί ενα temp dxf file-
-            LORLEFEN_Bricscad.SaveAsDxf(cadFileName)
+            cadCommands.exportDwgToDxf(cadFileName)
         Catch ex As Exception
             ShowMessage("Λάθος Άνοιγμα Dxf!", "")
             Me.Close()
@@ -554,7 +554,7 @@ Public Class Form_Tools
         If cadSoftware = CadSoftwareType.DxfImportCad Then
 
             '-Άμα έχεις ανοίξει το παράθυρο τότε για να σχεδιάσει το polyline πρέπει να είναι ανοιχτό το Cad-
-            connekted = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+            connekted = cadCommands.connect2Cad()
             If connekted = False Then
                 ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
@@ -586,7 +586,7 @@ Public Class Form_Tools
                         ' The match is exact and case-sensitive on the whole token, and tokens are
                         ' not trimmed. With ";" as the delimiter, "12; 15" looks up " 15" and
                         ' stops with the not-found message.
-                        If String.Equals(pointId, pnt.pointName) Then
+                        If String.Equals(pointId, pnt.aa) Then
                             coordsList.Add(pnt.x)
                             coordsList.Add(pnt.y)
                             found = True
@@ -614,8 +614,8 @@ Public Class Form_Tools
                 Dim layerName As String = ""
                 Dim trexonLayer_1 As String = ""
 
-                System.Threading.Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                Dim layerBeforeDraw1 As String = LORLEFEN_Bricscad.GetCurrentLayer
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
+                Dim layerBeforeDraw1 As String = cadCommands.GetActiveLayerName()
 
                 ' In the import branch the chosen layer name is written into the ghost dxf. The
                 ' CAD's current layer is never switched here.
@@ -649,13 +649,13 @@ Public Class Form_Tools
                     Try
                         ' An import failure closes the whole form, while a zoom failure is
                         ' ignored.
-                        LORLEFEN_Bricscad.ImportDxfFile(GhostCadFileName13)
+                        cadCommands.LoadDxfTodWG_File(GhostCadFileName13)
 
                         ' Here ZoomExtents runs whatever the zoom check box says.
                         Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
                         Try
-                            LORLEFEN_Bricscad.ZoomExtents()
+                            cadCommands.ZoomExtents()
                         Catch ex As Exception
                         End Try
 
@@ -707,7 +707,7 @@ Public Class Form_Tools
                     ' named "007" is not found for 7. Numbers in the range with no point are
                     ' skipped without a message.
                     For Each pnt As Class_DxfToCad.dxfLorlefenPoint In searchPoints
-                        If String.Equals(pointNumber.ToString(), pnt.pointName) Then
+                        If String.Equals(pointNumber.ToString(), pnt.aa) Then
                             rangeCoords.Add(pnt.x)
                             rangeCoords.Add(pnt.y)
                             Exit For
@@ -722,8 +722,8 @@ Public Class Form_Tools
                 Dim layerBeforeDraw1 As String
                 Dim trexonLay1 As String
 
-                Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                layerBeforeDraw1 = LORLEFEN_Bricscad.GetCurrentLayer
+                Thread.Sleep(timeWaitOrderExecute)
+                layerBeforeDraw1 = cadCommands.GetActiveLayerName()
 
                 trexonLay1 = CBLayers.SelectedItem
 
@@ -744,10 +744,10 @@ Public Class Form_Tools
                 Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
                 Try
-                    LORLEFEN_Bricscad.ImportDxfFile(ghostFileName)
+                    cadCommands.LoadDxfTodWG_File(ghostFileName)
                     Thread.Sleep(My.Settings.time_wait_order_execute_value)
                     Try
-                        LORLEFEN_Bricscad.ZoomExtents()
+                        cadCommands.ZoomExtents()
                     Catch ex As Exception
                     End Try
                 Catch ex As Exception
@@ -768,7 +768,7 @@ Public Class Form_Tools
         End If
 
         '-Άμα έχεις ανοίξει το παράθυρο τότε για να σχεδιάσει το polyline πρέπει να είναι ανοιχτό το Cad-
-        connekted = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+        connekted = cadCommands.connect2Cad()
         If connekted = False Then
             ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
@@ -799,7 +799,7 @@ Public Class Form_Tools
                     Dim found As Boolean = False
 
                     For Each pnt As Class_DxfToCad.dxfLorlefenPoint In searchPoints
-                        If String.Equals(pointId, pnt.pointName) Then
+                        If String.Equals(pointId, pnt.aa) Then
                             coordsList.Add(pnt.x)
                             coordsList.Add(pnt.y)
                             found = True
@@ -822,9 +822,9 @@ Public Class Form_Tools
 
                     Dim changeLayer As Boolean = False
 
-                    System.Threading.Thread.Sleep(lorlefen_INPUTdataWaitTime)
+                    System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
-                    Dim layerBeforeDraw1 As String = LORLEFEN_Bricscad.GetCurrentLayer
+                    Dim layerBeforeDraw1 As String = cadCommands.GetActiveLayerName()
                     Dim trexonLayer_1 As String = CBLayers.SelectedItem
 
                     ' Same sentinel rule as the import branch: anything other than that item
@@ -844,8 +844,8 @@ Public Class Form_Tools
 
                     If changeLayer = True Then
                         Try
-                            Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                            LORLEFEN_Bricscad.SetActiveLayer(trexonLayer_1)
+                            Thread.Sleep(timeWaitOrderExecute)
+                            cadCommands.LayerActive(trexonLayer_1)
                         Catch ex As Exception
                         End Try
                     End If
@@ -857,13 +857,13 @@ Public Class Form_Tools
                         zoomCad = False
                     End If
 
-                    Thread.Sleep(lorlefen_INPUTdataWaitTime)
+                    Thread.Sleep(timeWaitOrderExecute)
                     If coordsList.Count > 2 Then
                         Dim koord As Double() = coordsList.ToArray()
 
                         ' The two omitted arguments keep their defaults. zoomCad comes from the
                         ' "Zoom Στη Γραμμή" box, which only this branch reads.
-                        LORLEFEN_Bricscad.Insert_Multiline_Polyline(koord, , , zoomCad)
+                        cadCommands.AddLightWeightPolyline(koord, , , zoomCad)
 
                         TextBoxPoints.Clear()
                     End If
@@ -871,8 +871,8 @@ Public Class Form_Tools
                     ' Puts back the layer that was current before drawing.
                     If changeLayer = True Then
                         Try
-                            Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                            LORLEFEN_Bricscad.SetActiveLayer(layerBeforeDraw1)
+                            Thread.Sleep(timeWaitOrderExecute)
+                            cadCommands.LayerActive(layerBeforeDraw1)
                         Catch ex As Exception
                         End Try
                     End If
@@ -903,7 +903,7 @@ Public Class Form_Tools
 
                 For pointNumber As Integer = min To max
                     For Each pnt As Class_DxfToCad.dxfLorlefenPoint In searchPoints
-                        If String.Equals(pointNumber.ToString(), pnt.pointName) Then
+                        If String.Equals(pointNumber.ToString(), pnt.aa) Then
                             rangeCoords.Add(pnt.x)
                             rangeCoords.Add(pnt.y)
                             Exit For
@@ -922,8 +922,8 @@ Public Class Form_Tools
                 End If
 
                 Dim changeLayer As Boolean = False
-                Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                Dim layerBeforeDraw1 As String = LORLEFEN_Bricscad.GetCurrentLayer
+                Thread.Sleep(timeWaitOrderExecute)
+                Dim layerBeforeDraw1 As String = cadCommands.GetActiveLayerName()
                 Dim trexonLayer_1 As String = CBLayers.SelectedItem
 
                 If trexonLayer_1 <> "Το Ίδιο με το Εντός ΤΕΕ" Then
@@ -938,19 +938,19 @@ Public Class Form_Tools
 
                 If changeLayer = True Then
                     Try
-                        Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                        LORLEFEN_Bricscad.SetActiveLayer(trexonLayer_1)
+                        Thread.Sleep(timeWaitOrderExecute)
+                        cadCommands.LayerActive(trexonLayer_1)
                     Catch ex As Exception
                     End Try
                 End If
 
-                Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                LORLEFEN_Bricscad.Insert_Multiline_Polyline(rangeArray, , , zoomCad)
+                Thread.Sleep(timeWaitOrderExecute)
+                cadCommands.AddLightWeightPolyline(rangeArray, , , zoomCad)
 
                 If changeLayer = True Then
                     Try
-                        Thread.Sleep(lorlefen_INPUTdataWaitTime)
-                        LORLEFEN_Bricscad.SetActiveLayer(layerBeforeDraw1)
+                        Thread.Sleep(timeWaitOrderExecute)
+                        cadCommands.LayerActive(layerBeforeDraw1)
                     Catch ex As Exception
                     End Try
                 End If
@@ -1022,19 +1022,19 @@ Public Class Form_Tools
 
         listOflayers.Clear()
 
-        Dim connekted As Boolean = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+        Dim connekted As Boolean = cadCommands.connect2Cad()
         If connekted = False Then
             ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
 
-        Thread.Sleep(lorlefen_INPUTdataWaitTime)
+        Thread.Sleep(timeWaitOrderExecute)
         ' The ByRef parameter is replaced by the list get_Layers returns, so the caller's variable
         ' ends up pointing at that new list. The Clear above empties only the old list, and that
         ' empty list is what the caller keeps when there is no CAD connection.
-        listOflayers = LORLEFEN_Bricscad.get_Layers()
-        Thread.Sleep(lorlefen_INPUTdataWaitTime)
+        listOflayers = cadCommands.GetListOfAllLayersName()
+        Thread.Sleep(timeWaitOrderExecute)
 
     End Sub
 
@@ -1054,7 +1054,7 @@ Public Class Form_Tools
             coords.X = 0
             coords.Y = 0
 
-            Dim connekted As Boolean = LORLEFEN_Bricscad.ConnectionToExistingCadOpenedDrawing
+            Dim connekted As Boolean = cadCommands.connect2Cad()
             If connekted = False Then
                 Class_Varius.lorlefen_message5("lorlefen Message", NoCadConnectionMessage, "")
                 Me.Show()
@@ -1062,7 +1062,7 @@ Public Class Form_Tools
             End If
 
             If Not My.Settings.DontShowGoToCad Then
-                Class_Varius.lorlefen_message5("lorlefen Message", "Επιλέξτε σημείο στο σχέδιο του " & cadProgramName, "DontShowGoToCad")
+                Class_Varius.lorlefen_message5("lorlefen Message", "Επιλέξτε σημείο στο σχέδιο του " & cadVer, "DontShowGoToCad")
             End If
 
             Try
@@ -1074,10 +1074,10 @@ Public Class Form_Tools
             End Try
 
             Dim pickedCoords As Double() = New Double(2) {}
-            Thread.Sleep(lorlefen_INPUTdataWaitTime)
+            Thread.Sleep(timeWaitOrderExecute)
 
             Try
-                pickedCoords = LORLEFEN_Bricscad.ImportCoordinatesFromCad("Επιλέξτε σημείο:")
+                pickedCoords = cadCommands.GetPoint("Επιλέξτε σημείο:")
             Catch ex As Exception
                 Class_Varius.lorlefen_message5("lorlefen Message", "Σφάλμα! Δεν επιλέχθηκε σημείο!", "")
                 BtnKtimatologio.Enabled = False
@@ -1090,7 +1090,7 @@ Public Class Form_Tools
                 Exit Sub
             End Try
 
-            Thread.Sleep(lorlefen_INPUTdataWaitTime)
+            Thread.Sleep(timeWaitOrderExecute)
 
             coords.X = pickedCoords(0)
             coords.Y = pickedCoords(1)

@@ -4,16 +4,16 @@ Public Class Form_errorPoints
     End Sub
 
     ''' <summary>
-    ''' ERROR_TEXTS needs at least two entries: the first follows "TOL Missed", and each later entry
+    ''' The import's log (ImportLog) needs at least two entries: the first follows "TOL Missed", and each later entry
     ''' gets a blank line after it.
     ''' </summary>
     Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        TextBox1.AppendText("TOL Missed : " & ERROR_TEXTS(0) & Environment.NewLine)
+        TextBox1.AppendText("TOL Missed : " & ImportLog(0) & Environment.NewLine)
         TextBox1.AppendText(Environment.NewLine)
-        TextBox1.AppendText(ERROR_TEXTS(1) & Environment.NewLine)
+        TextBox1.AppendText(ImportLog(1) & Environment.NewLine)
         TextBox1.AppendText(Environment.NewLine)
-        For i As Integer = 2 To ERROR_TEXTS.Count - 1
-            TextBox1.AppendText(ERROR_TEXTS(i) & Environment.NewLine)
+        For i As Integer = 2 To ImportLog.Count - 1
+            TextBox1.AppendText(ImportLog(i) & Environment.NewLine)
             TextBox1.AppendText(Environment.NewLine)
         Next
     End Sub

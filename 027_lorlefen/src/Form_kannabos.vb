@@ -83,11 +83,11 @@ Public Class Form_kannabos
             End If
 
 
-            ' When this is false, the form is shown again and nothing is drawn.
-            Dim red As Boolean = CadCommon.acaddoc.HasSelection
+            ' When no CAD answers, the form is shown again and nothing is drawn.
+            Dim red As Boolean = cadCommands.connect2Cad()
 
             If red = False Then
-                CadCommon.Eddt(CadCommon.reddt, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Exit Sub
             End If
@@ -95,12 +95,12 @@ Public Class Form_kannabos
             Dim point1(2) As Double
             Dim point2(2) As Double
 
-            point1 = CadCommon.acaddoc.GetPoint("最初の点を選択")
-            point2 = CadCommon.acaddoc.GetPoint(point1, "2番目の点を選択")
+            point1 = cadCommands.GetPoint("最初の点を選択")
+            point2 = cadCommands.GetPoint2("2番目の点を選択", point1)
 
             ' Equal x or y coordinates give a zero-width area with no grid to draw.
             If point1(0) = point2(0) Or point1(1) = point2(1) Then
-                CadCommon.Eddt("2つの点をを選択してください", "")
+                ShowMessage("2つの点をを選択してください", "")
                 Exit Sub
             End If
 
@@ -134,21 +134,21 @@ Public Class Form_kannabos
 
             If CheckBox1.Checked = True Then
                 ' The pauses give each sent command time to take effect before the next call.
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
                 ' A failed layer or linetype command is ignored, and drawing goes on.
                 Try
-                    CadCommon.acaddoc.SendCommand("-Layer N " & """" & "H.ササ" & """" & vbCr)
+                    cadCommands.SendCommand("-Layer N " & """" & "H.ササ" & """" & vbCr)
                 Catch
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Try
-                    CadCommon.acaddoc.SendCommand("-Linetype L CONTINUOUS "">竹（ササ用）""" & vbCr)
+                    cadCommands.SendCommand("-Linetype L CONTINUOUS "">竹（ササ用）""" & vbCr)
                 Catch
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Dim a0(2) As Double
                 Dim b0(2) As Double
@@ -165,11 +165,11 @@ Public Class Form_kannabos
                         b0(1) = j0
                         b0(2) = 0
 
-                        If CadCommon.waittime > 0 Then
-                            Threading.Thread.Sleep(CadCommon.waittime)
+                        If timeWaitOrderExecute > 0 Then
+                            Threading.Thread.Sleep(timeWaitOrderExecute)
                         End If
 
-                        CadCommon.acaddoc.addline(a0, b0)
+                        cadCommands.addline(a0, b0)
 
                     Next
                 Next
@@ -184,11 +184,11 @@ Public Class Form_kannabos
                         b0(2) = 0
 
 
-                        If CadCommon.waittime > 0 Then
-                            Threading.Thread.Sleep(CadCommon.waittime)
+                        If timeWaitOrderExecute > 0 Then
+                            Threading.Thread.Sleep(timeWaitOrderExecute)
                         End If
 
-                        CadCommon.acaddoc.addline(a0, b0)
+                        cadCommands.addline(a0, b0)
 
                     Next
                 Next
@@ -196,20 +196,20 @@ Public Class Form_kannabos
             End If
 
             If CheckBox2.Checked = True Then
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
                 Try
-                    CadCommon.acaddoc.SendCommand("-Layer N " & """" & "H.ヤダケ他" & """" & vbCr)
+                    cadCommands.SendCommand("-Layer N " & """" & "H.ヤダケ他" & """" & vbCr)
                 Catch
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Try
-                    CadCommon.acaddoc.SendCommand("-Linetype L CONTINUOUS "">特殊な竹（ヤダケ用）""" & vbCr)
+                    cadCommands.SendCommand("-Linetype L CONTINUOUS "">特殊な竹（ヤダケ用）""" & vbCr)
                 Catch ex As System.Exception
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Dim list(7) As Double
 
@@ -224,27 +224,27 @@ Public Class Form_kannabos
                 list(6) = point1(0)
                 list(7) = point2(1)
 
-                If CadCommon.waittime > 0 Then
-                    Threading.Thread.Sleep(CadCommon.waittime)
+                If timeWaitOrderExecute > 0 Then
+                    Threading.Thread.Sleep(timeWaitOrderExecute)
                 End If
 
-                CadCommon.acaddoc.AddLightWeightPolyline(list, True)
+                cadCommands.AddLightWeightPolyline(list, True)
             End If
 
             If CheckBox3.Checked = True Then
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
                 Try
-                    CadCommon.acaddoc.SendCommand("-Layer N " & """" & "H.モウソウチクマダケ他" & """" & vbCr)
+                    cadCommands.SendCommand("-Layer N " & """" & "H.モウソウチクマダケ他" & """" & vbCr)
                 Catch
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
                 Try
-                    CadCommon.acaddoc.SendCommand("-Linetype L CONTINUOUS "">竹（細竹）""" & vbCr)
+                    cadCommands.SendCommand("-Linetype L CONTINUOUS "">竹（細竹）""" & vbCr)
                 Catch
 
                 End Try
-                Threading.Thread.Sleep(CadCommon.waittime)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Dim a0(2) As Double
                 Dim b0(2) As Double
@@ -257,12 +257,12 @@ Public Class Form_kannabos
                     b0(0) = i
                     b0(1) = x0 + (L / 10)
                     b0(2) = 0
-                    If CadCommon.waittime > 0 Then
-                        Threading.Thread.Sleep(CadCommon.waittime)
+                    If timeWaitOrderExecute > 0 Then
+                        Threading.Thread.Sleep(timeWaitOrderExecute)
                     End If
 
 
-                    CadCommon.acaddoc.addline(a0, b0)
+                    cadCommands.addline(a0, b0)
                 Next
 
                 For i As Integer = xstart1 To xend1 Step L
@@ -271,14 +271,14 @@ Public Class Form_kannabos
                     ' when L=10.
                     a0(1) = x0 + (L / 10) + (L / 10 * 0.125)
                     a0(2) = 0
-                    If CadCommon.waittime > 0 Then
-                        Threading.Thread.Sleep(CadCommon.waittime)
+                    If timeWaitOrderExecute > 0 Then
+                        Threading.Thread.Sleep(timeWaitOrderExecute)
                     End If
 
 
                     ' 1.5707963267948966 is π/2, a quarter turn, so the bottom-edge labels run
                     ' upright.
-                    CadCommon.acaddoc.AddText(i, a0, r, , 1.5707963267948966)
+                    cadCommands.AddText(i, a0, r, , 1.5707963267948966)
                 Next
 
                 x0 = Math.Min(point1(0), point2(0))
@@ -290,11 +290,11 @@ Public Class Form_kannabos
                     b0(0) = x0 + (L / 10)
                     b0(1) = j
                     b0(2) = 0
-                    If CadCommon.waittime > 0 Then
-                        Threading.Thread.Sleep(CadCommon.waittime)
+                    If timeWaitOrderExecute > 0 Then
+                        Threading.Thread.Sleep(timeWaitOrderExecute)
                     End If
 
-                    CadCommon.acaddoc.addline(a0, b0)
+                    cadCommands.addline(a0, b0)
                 Next
 
                 For j As Integer = ystart1 To yend1 Step L
@@ -302,11 +302,11 @@ Public Class Form_kannabos
                     a0(1) = j - bibun / 2
                     a0(2) = 0
 
-                    If CadCommon.waittime > 0 Then
-                        Threading.Thread.Sleep(CadCommon.waittime)
+                    If timeWaitOrderExecute > 0 Then
+                        Threading.Thread.Sleep(timeWaitOrderExecute)
                     End If
 
-                    CadCommon.acaddoc.AddText(j, a0, r)
+                    cadCommands.AddText(j, a0, r)
 
                 Next
 
@@ -314,7 +314,7 @@ Public Class Form_kannabos
             End If
 
             Try
-                CadCommon.acaddoc.ClearSelection()
+                cadCommands.ClearSelection()
             Catch ex As System.Exception
 
             End Try
@@ -322,7 +322,7 @@ Public Class Form_kannabos
 
         Catch ex As System.Exception
             Form1.TopMost = True
-            CadCommon.Eddt("作図できません", "")
+            ShowMessage("作図できません", "")
             Me.Close()
 
         End Try

@@ -108,9 +108,9 @@ Public Class Form_kannabos2
 
         ' The form was hidden for picking, so each early return that expects a retry shows it
         ' again.
-        Dim statusConnection As Boolean = autocadCOM.openConnection()
+        Dim statusConnection As Boolean = cadCommands.connect2Cad()
         If statusConnection = False Then
-            logActions(logFreeText, "Η σύνδεση με το АutoCAD απέτυχε.Κλείστε και ανοίξτε το AutoCAD. Αποτυχημένη σύνδεση")
+            ShowMessage("Η σύνδεση με το АutoCAD απέτυχε.Κλείστε και ανοίξτε το AutoCAD. Αποτυχημένη σύνδεση")
             Me.Show()
             Exit Sub
         End If
@@ -121,11 +121,11 @@ Public Class Form_kannabos2
         ' An error from either pick, such as a cancelled selection, returns to the dialog.
         Try
             ' The pause between COM calls comes from the delay setting.
-            System.Threading.Thread.Sleep(time_wait_order_execute_value_2)
-            point1 = CType(autocadCOM.getInput("CAD grid τρέχει.Διαλέξτε πρώτο σημείο"), Double())
-            System.Threading.Thread.Sleep(time_wait_order_execute_value_2)
-            point2 = CType(autocadCOM.getInput_withCorner(point1, "Διαλέξτε δεύτερο σημείο"), Double())
-            System.Threading.Thread.Sleep(time_wait_order_execute_value_2)
+            System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
+            point1 = CType(cadCommands.GetPoint("CAD grid τρέχει.Διαλέξτε πρώτο σημείο"), Double())
+            System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
+            point2 = CType(cadCommands.GetCorner(point1, "Διαλέξτε δεύτερο σημείο"), Double())
+            System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
         Catch ex As Exception
             Me.Show()
             Exit Sub
@@ -133,7 +133,7 @@ Public Class Form_kannabos2
         ' A pick with zero width or zero height gives no rectangle to grid, so it stops here
         ' before any spacing arithmetic.
         If point1(0) = point2(0) Or point1(1) = point2(1) Then
-            logActions("Free text", "Ορίστε δύο διαφορετικά CAD συντεταγμένες και δοκιμάστε ξανά")
+            ShowMessage("Ορίστε δύο διαφορετικά CAD συντεταγμένες και δοκιμάστε ξανά")
             Exit Sub
         End If
 
@@ -257,23 +257,23 @@ Public Class Form_kannabos2
         arraylist_input.Add(gap)
         Dim DllPathfound As Boolean = Class_DxfToCad.DrawKannabos(arraylist_input)
         If DllPathfound = False Then
-            logActions("Free text", "Πρόβλημα στον σχεδίαση του κάνναβου. Απέτυχε η σχεδίαση του κάνναβου")
+            ShowMessage("Πρόβλημα στον σχεδίαση του κάνναβου. Απέτυχε η σχεδίαση του κάνναβου")
             Exit Sub
         End If
 
         System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
         Try
-            autocadCOM.insertDxfToAutocad(filename)
+            cadCommands.LoadDxfTodWG_File(filename)
         Catch ex As Exception
-            logActions("Free text", "Πρόβλημα στον εισαγωγή dxf σε AutoCAD. Δοκιμάστε ξανά")
+            ShowMessage("Πρόβλημα στον εισαγωγή dxf σε AutoCAD. Δοκιμάστε ξανά")
             Exit Sub
         End Try
 
         'Update dimension αν χρειαστεί
-        System.Threading.Thread.Sleep(time_wait_order_execute_value_2)
+        System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
         Try
-            autocadCOM.updateDimension_ifNeeded()
+            cadCommands.myCadUpdate()
         Catch ex As Exception
         End Try
 

@@ -55,6 +55,9 @@ Public Class Form_mikotomi
 
         End Try
 
+        ' The handlers write their temporary files to TempOBJECTs under the user's application data.
+        IO.Directory.CreateDirectory(IO.Path.Combine(System.Windows.Forms.Application.UserAppDataPath, "TempOBJECTs"))
+
         '---------------------- CB_klimaka 
         CB_klimaka.Text = "1"
 
@@ -74,9 +77,9 @@ Public Class Form_mikotomi
         Hide()
 
         'first of all check for the CAD software on the system
-        Dim excecute_without_error As Boolean = ModuleGuiForms.CadApplication.CheckDxfCreateSoftware()
+        Dim excecute_without_error As Boolean = ModuleGuiForms.cadCommands.connect2Cad()
         If excecute_without_error = False Then
-            ModuleGuiForms.ShowMessage(ModuleGuiForms.EntoliError_default, "")
+            ModuleGuiForms.ShowMessage(ModuleGuiForms.NoCadConnectionMessage, "")
             Show()
             Exit Sub
         End If
@@ -84,8 +87,8 @@ Public Class Form_mikotomi
 
         Dim returnCadCommand As Integer
         Dim paramsToCadCommand As New List(Of Double)
-        returnCadCommand = ModuleGuiForms.CadApplication.CreatePolyline_and_getCoordinatesPoints(paramsToCadCommand)
-        ModuleGuiForms.CadApplication.RunCadCommand(vbCrLf)
+        returnCadCommand = ModuleGuiForms.cadCommands.GetLineCoordinates3(paramsToCadCommand)
+        ModuleGuiForms.cadCommands.myCadUpdate()
 
         ' Code 3 returns without a message. Code 2 reports that no points were found.
         If returnCadCommand = 3 Then
@@ -195,9 +198,9 @@ Public Class Form_mikotomi
 
         Hide()
 
-        no_problem = ModuleGuiForms.CadApplication.CheckDxfCreateSoftware()
+        no_problem = ModuleGuiForms.cadCommands.connect2Cad()
         If no_problem = False Then
-            ModuleGuiForms.ShowMessage(ModuleGuiForms.EntoliError_default, "")
+            ModuleGuiForms.ShowMessage(ModuleGuiForms.NoCadConnectionMessage, "")
             Show()
 
             Exit Sub
@@ -271,7 +274,7 @@ Public Class Form_mikotomi
                 ' The same configured pause comes before every script run in this handler.
                 Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
                 Try
-                    ModuleGuiForms.CadApplication.runScriptFromCAD(filePath)
+                    ModuleGuiForms.cadCommands.LoadDxfTodWG_File(filePath)
                 Catch ex As Exception
                     ModuleGuiForms.ShowMessage("Πρόβλημα !!!", "")
                     Exit Sub
@@ -310,7 +313,7 @@ Public Class Form_mikotomi
             Try
                 ' The CAD run must produce this txt file before GetPointsFromDxf reads it. The
                 ' configured pause separates the two steps.
-                ModuleGuiForms.CadApplication.runScriptFromCAD(txtFilepath)
+                ModuleGuiForms.cadCommands.exportDwgToDxf(txtFilepath)
             Catch ex As Exception
 
                 ModuleGuiForms.ShowMessage("Δεν δημιουργήθηκε το συγκεκριμένο αρχείο.", "")
@@ -477,7 +480,7 @@ Public Class Form_mikotomi
                 Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
                 Try
-                    ModuleGuiForms.CadApplication.runScriptFromCAD(PolylineFilePath)
+                    ModuleGuiForms.cadCommands.LoadDxfTodWG_File(PolylineFilePath)
 
                 Catch ex As Exception
                     ModuleGuiForms.ShowMessage("Πρόβλημα !!!", "")
@@ -502,12 +505,12 @@ Public Class Form_mikotomi
         Try
             ' Any failure here, including a result that is not a Double(), ends the run without a
             ' message. Items 0 and 1 are the table insertion x and y.
-            temp_ara = CType(ModuleGuiForms.CadApplication.CreateBlockPinaka("CreateBlock_PinakaMikotomis"), Double())
+            temp_ara = CType(ModuleGuiForms.cadCommands.GetPoint("CreateBlock_PinakaMikotomis"), Double())
         Catch ex As Exception
             Exit Sub
         End Try
 
-        ModuleGuiForms.CadApplication.RunCadCommand(vbCrLf)
+        ModuleGuiForms.cadCommands.myCadUpdate()
 
 
         'Draw PinakaMikotomis
@@ -527,7 +530,7 @@ Public Class Form_mikotomi
 
 
         Try
-            ModuleGuiForms.CadApplication.runScriptFromCAD(DynamicBlockfilePath)
+            ModuleGuiForms.cadCommands.LoadDxfTodWG_File(DynamicBlockfilePath)
         Catch ex As Exception
             ModuleGuiForms.ShowMessage("Πρόβαλμα!!!", "")
             Exit Sub

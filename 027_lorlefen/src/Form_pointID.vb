@@ -17,7 +17,7 @@ Public Class Form_pointID
         If RibbonAndMenuStrip.coordinatesValidationNumber = 0 Then Return
         ' The accepted window is X 80000 to 1050000 and Y 3760000 to 4660000. A point outside it
         ' still has its coordinates listed below, but no WGS84 values are shown.
-        If (Form1.mapCoordX < 80000 Or Form1.mapCoordX > 1050000) Or (Form1.mapCoordY < 3760000 Or Form1.mapCoordY > 4660000) Then
+        If (Form1.SelectedPoint.X < 80000 Or Form1.SelectedPoint.X > 1050000) Or (Form1.SelectedPoint.Y < 3760000 Or Form1.SelectedPoint.Y > 4660000) Then
             rtb_1.AppendText("Λάθος επιλογή σημείου " & vbNewLine)
         Else
             rtb_1.AppendText("Επιλεχθηκε το Σημειο " & vbNewLine)
@@ -25,10 +25,10 @@ Public Class Form_pointID
 
         ' Coordinates are rounded to 3 decimals. The two X,Y lines differ only by the space after
         ' the comma.
-        Dim X As String = "Cartesian_Coords_X = " & Math.Round(Form1.mapCoordX, 3)
-        Dim y As String = "Cartesian_Coords_Y = " & Math.Round(Form1.mapCoordY, 3)
-        Dim pointxy As String = "X,Y = " & Math.Round(Form1.mapCoordX, 3) & "," & Math.Round(Form1.mapCoordY, 3)
-        Dim pointxy2 As String = "X, Y = " & Math.Round(Form1.mapCoordX, 3) & ", " & Math.Round(Form1.mapCoordY, 3)
+        Dim X As String = "Cartesian_Coords_X = " & Math.Round(Form1.SelectedPoint.X, 3)
+        Dim y As String = "Cartesian_Coords_Y = " & Math.Round(Form1.SelectedPoint.Y, 3)
+        Dim pointxy As String = "X,Y = " & Math.Round(Form1.SelectedPoint.X, 3) & "," & Math.Round(Form1.SelectedPoint.Y, 3)
+        Dim pointxy2 As String = "X, Y = " & Math.Round(Form1.SelectedPoint.X, 3) & ", " & Math.Round(Form1.SelectedPoint.Y, 3)
 
         rtb_1.AppendText(X & Environment.NewLine)
         rtb_1.AppendText(y & Environment.NewLine)
@@ -38,13 +38,13 @@ Public Class Form_pointID
         ' Returning here leaves every link button disabled, as set in the designer.
         ' stringTransformedX/Y are therefore only read by the button handlers after they have been
         ' filled.
-        If (Form1.mapCoordX < 80000 Or Form1.mapCoordX > 1050000) Then Return
-        If (Form1.mapCoordY < 3760000 Or Form1.mapCoordY > 4660000) Then Return
+        If (Form1.SelectedPoint.X < 80000 Or Form1.SelectedPoint.X > 1050000) Then Return
+        If (Form1.SelectedPoint.Y < 3760000 Or Form1.SelectedPoint.Y > 4660000) Then Return
 
         Dim transf As New Class_coordinatesTransformation_GpsToolkit
         Dim transferedCoords(1) As Double
 
-        transferedCoords = transf.transform_EGSA87_to_WGS84(Form1.mapCoordX, Form1.mapCoordY)
+        transferedCoords = transf.transform_EGSA87_to_WGS84(Form1.SelectedPoint.X, Form1.SelectedPoint.Y)
         ' ToString uses the thread culture that Load set to a "." decimal separator. The URLs then
         ' get "37.9, 23.7" style numbers and not a comma decimal. Load runs before Shown, so this
         ' order must be kept.
@@ -108,8 +108,8 @@ Public Class Form_pointID
         Try
             ' An exception from the connection check is treated like no connection, but without a
             ' message.
-            If Form1.IsKtimatologioConnected() = False Then
-                Form1.ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
+            If CadastralTools.CadastralHelpers.CheckInternetByOpenRead() = False Then
+                ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
                 Return
             End If
 
@@ -120,11 +120,11 @@ Public Class Form_pointID
 
         ' The target point is written to the shared settings before the viewer window is activated
         ' or created.
-        Form1.XartesKtimatologiouSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
-        Form1.XartesKtimatologiouSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
-        Form1.XartesKtimatologiouSettings.coordX = Math.Round(Form1.mapCoordX, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
+        CadastralTools.CadastralHelpers.ScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
+        CadastralTools.CadastralHelpers.ScriptSettings.coordX = Math.Round(Form1.SelectedPoint.X, 3)
 
-        Form1.XartesKtimatologiouSettings.coordY = Math.Round(Form1.mapCoordY, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.coordY = Math.Round(Form1.SelectedPoint.Y, 3)
 
         Try
             ' An already open viewer is maximized and activated instead of opening a second one.
@@ -162,17 +162,17 @@ Public Class Form_pointID
         Dim transf As New Class_coordinatesTransformation_GpsToolkit
         Dim transferedCoords(1) As Double
 
-        transferedCoords = transf.transform_EGSA87_to_WGS84(Form1.mapCoordX, Form1.mapCoordY)
+        transferedCoords = transf.transform_EGSA87_to_WGS84(Form1.SelectedPoint.X, Form1.SelectedPoint.Y)
 
         ' These values are stored before the connection check, so they remain set even when the
         ' check fails and no map opens.
-        Form1.googleMaps_TempCoord(0) = 1
-        Form1.googleMaps_TempCoord(1) = Math.Round(transferedCoords(0), 9).ToString
-        Form1.googleMaps_TempCoord(2) = Math.Round(transferedCoords(1), 9).ToString
+        SelectedPointData(0) = 1
+        SelectedPointData(1) = Math.Round(transferedCoords(0), 9).ToString
+        SelectedPointData(2) = Math.Round(transferedCoords(1), 9).ToString
 
         Try
-            If Form1.IsKtimatologioConnected() = False Then
-                Form1.ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
+            If CadastralTools.CadastralHelpers.CheckInternetByOpenRead() = False Then
+                ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
                 Return
             End If
 
@@ -228,8 +228,8 @@ Public Class Form_pointID
         If RibbonAndMenuStrip.coordinatesValidationNumber = 0 Then Return
 
         Try
-            If Form1.IsKtimatologioConnected() = False Then
-                Form1.ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
+            If CadastralTools.CadastralHelpers.CheckInternetByOpenRead() = False Then
+                ShowMessage("Δεν υπάρχει σύνδεση με το Ηλεκτρονικό Κτηματολόγιο", "Σύνδεση")
                 Return
             End If
 
@@ -248,9 +248,9 @@ Public Class Form_pointID
         ' False overwrites any earlier file, so it always holds just the current point.
         Dim sw As New StreamWriter(fileName, False)
         Try
-            Dim mapCoordX_Round As Double = Math.Round(Form1.mapCoordX, 3)
+            Dim mapCoordX_Round As Double = Math.Round(Form1.SelectedPoint.X, 3)
 
-            Dim mapCoordY_Round As Double = Math.Round(Form1.mapCoordY, 3)
+            Dim mapCoordY_Round As Double = Math.Round(Form1.SelectedPoint.Y, 3)
             Dim coord_Point_Str As String
             Dim coord_Str1 As String
             Dim coord_Str2 As String
@@ -301,13 +301,13 @@ Public Class Form_pointID
             Return
         End Try
         ' open in colaboration with dasikos xartis
-        Form1.XartesKtimatologiouSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
-        Form1.XartesKtimatologiouSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.dasikoiXartes
-        Form1.XartesKtimatologiouSettings.coordX = Math.Round(Form1.mapCoordX, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.actionType = Class_XartesKtimatologiouScriptSettings_.actionType_.goToPoint
+        CadastralTools.CadastralHelpers.ScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.dasikoiXartes
+        CadastralTools.CadastralHelpers.ScriptSettings.coordX = Math.Round(Form1.SelectedPoint.X, 3)
 
-        Form1.XartesKtimatologiouSettings.coordY = Math.Round(Form1.mapCoordY, 3)
+        CadastralTools.CadastralHelpers.ScriptSettings.coordY = Math.Round(Form1.SelectedPoint.Y, 3)
         ' The viewer is given the path of the cross file just written.
-        Form1.XartesKtimatologiouSettings.CrossHairPath = fileName
+        CadastralTools.CadastralHelpers.ScriptSettings.CrossHairPath = fileName
         Try
             If Application.OpenForms.OfType(Of Form_Xartes_Ktimatologiou).Any Then
                 Dim form As Form

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports Lorlefen.common_Functions
+Imports lorlefen.CadastralTools.CadastralHelpers
 Imports Lorlefen.Class_DxfToCad
 
 Public Class Form_stixia_idioktisias
@@ -36,11 +36,11 @@ Public Class Form_stixia_idioktisias
             Me.Hide()
 
             ' A False result ends the pass before anything is selected.
-            Dim openForm As Boolean = sxedio_ok.CallFormMainShow_Userl0gin()
+            Dim openForm As Boolean = cadCommands.connect2Cad()
 
             If openForm = False Then
 
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 BrakeTheProgram = True
                 MyBase.Show()
                 Exit Sub
@@ -54,8 +54,8 @@ Public Class Form_stixia_idioktisias
             ' These fixed sleeps block the UI thread, so their total adds to every pass.
             System.Threading.Thread.Sleep(500)
 
-            sxedio_ok.get_polygons_and_Orio_Points(oria, errMsg, "False")
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            cadCommands.getCoordinatesFromLwPolyline(oria, errMsg, "False")
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             ' Processing goes on only when errMsg holds some value other than "",
             ' "operation_cancelled" or "no_polygons_selected". An empty message ends the pass the
@@ -75,7 +75,7 @@ Public Class Form_stixia_idioktisias
                 Exit Sub
             ElseIf errMsg = "no_polygons_selected" Then
 
-                userlogin("Δεν επιλέξατε οριογραμμή", "")
+                ShowMessageDialog("Δεν επιλέξατε οριογραμμή", "")
                 brokewhile = False
                 BrakeTheProgram = True
                 MyBase.Show()
@@ -104,7 +104,7 @@ Public Class Form_stixia_idioktisias
 
             ' At least three distinct points are needed to form a boundary.
             If oriaList.Count <= 2 Then
-                userlogin(Userlogin_timirio_entoles_xrisis, "Δεν κατασκευάστηκε το όριο")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Δεν κατασκευάστηκε το όριο")
                 brokewhile = False
                 MyBase.Show()
                 Exit Sub
@@ -125,7 +125,7 @@ Public Class Form_stixia_idioktisias
             ' With RadioButton4 the order is kept only when is_clockwisePolygon returns True, and
             ' reversed otherwise. RadioButton3 keeps it only when the function returns False. So
             ' the two options always end in opposite directions.
-            Dim orientation = is_clockwisePolygon(oriaList)
+            Dim orientation = IsPolygonClockwise(oriaList)
 
             If RadioButton4.Checked = True Then
                 If orientation = False Then
@@ -146,15 +146,15 @@ Public Class Form_stixia_idioktisias
                 ' vertex.
                 Dim pointEnarxisArithisis(2) As Double
 
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
-                pointEnarxisArithisis = sxedio_ok.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                pointEnarxisArithisis = cadCommands.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
                 Dim pointEnarxis As New clsPointModel
                 Dim StartIndex As Integer = -1
                 pointEnarxis.x = pointEnarxisArithisis(0)
                 pointEnarxis.y = pointEnarxisArithisis(1)
-                StartIndex = findIndexOfPoint(oriaList, pointEnarxis)
+                StartIndex = FindNearestPointIndex(oriaList, pointEnarxis)
 
                 Dim oriaListTemp = New List(Of clsPointModel)
                 For i = StartIndex To oriaList.Count - 1
@@ -180,7 +180,7 @@ Public Class Form_stixia_idioktisias
                 ' name, so a shared boundary point gets one label across all tables. A new vertex
                 ' gets TextBox1.Text plus iarithmisi and is added to adParcelPointList so later
                 ' parcels find it. iarithmisi is not reset between passes.
-                If get_adParcelPointIfExist(pointOria, adParcelPointList, textA) Then
+                If TryFindLabel(pointOria, adParcelPointList, textA) Then
                     newPoint.aa = textA
                 Else
                     'this is for the case of the point is a line from where adParcelPoint is consisted - bug fix
@@ -209,7 +209,7 @@ Public Class Form_stixia_idioktisias
             If CheckBox4.Checked Then
                 System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
-                pointCenter = sxedio_ok.GetPoint("Επιλέξτε το Σημείο Ταυτόχρονου Ορίου (ΣσΤΟ) ή Οριοθετικό σημείο \n Αν αυτό δεν υπάρχει, προσαρμόστε ελαφρά την οριοθετική γραμμή και τραβήξτε κάθετα μία νέα πολυγραμμής που να τέμνει την ιδιοκτησία και επιλέξτε το σημείο τομής της με την ιδιοκτησία ως «Οριζικό Σημείο»")
+                pointCenter = cadCommands.GetPoint("Επιλέξτε το Σημείο Ταυτόχρονου Ορίου (ΣσΤΟ) ή Οριοθετικό σημείο \n Αν αυτό δεν υπάρχει, προσαρμόστε ελαφρά την οριοθετική γραμμή και τραβήξτε κάθετα μία νέα πολυγραμμής που να τέμνει την ιδιοκτησία και επιλέξτε το σημείο τομής της με την ιδιοκτησία ως «Οριζικό Σημείο»")
 
             End If
 
@@ -242,21 +242,21 @@ Public Class Form_stixia_idioktisias
             Dim isdone = stoixiaIdioktiasPolaplonIdioktision(parametersList)
 
             If isdone = False Then
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 Exit Sub
             End If
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
             Try
-                sxedio_ok.pelvoDex_open_Dxf_file(dxfFileSavePath)
+                cadCommands.LoadDxfTodWG_File(dxfFileSavePath)
             Catch ex As Exception
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
             Try
-                sxedio_ok.Regen()
+                cadCommands.myCadUpdate()
             Catch ex As Exception
 
             End Try
@@ -291,7 +291,7 @@ Public Class Form_stixia_idioktisias
                     ' Distances always round to 2 digits, while coordinates use
                     ' NUD_dekadika_psifia (2 or 3). Math.Round rounds halves to even, so 0.125
                     ' becomes 0.12.
-                    Dim text_ As String = oriaListDxfLorlefenPoints(i).aa & " - " & oriaListDxfLorlefenPoints(i + 1).aa & " " & System.Math.Round(measure_distance(oriaListDxfLorlefenPoints(i).x, oriaListDxfLorlefenPoints(i).y, oriaListDxfLorlefenPoints(i + 1).x, oriaListDxfLorlefenPoints(i + 1).y), 2)
+                    Dim text_ As String = oriaListDxfLorlefenPoints(i).aa & " - " & oriaListDxfLorlefenPoints(i + 1).aa & " " & System.Math.Round(GeometryMath.Distance(oriaListDxfLorlefenPoints(i).x, oriaListDxfLorlefenPoints(i).y, oriaListDxfLorlefenPoints(i + 1).x, oriaListDxfLorlefenPoints(i + 1).y), 2)
                     ' A pinakasSyntType outside 1 to 3 leaves line empty and writes a blank row.
                     Select Case My.Settings.pinakasSyntType
                         Case 1
@@ -307,7 +307,7 @@ Public Class Form_stixia_idioktisias
                 output.Close()
                 output.Dispose()
                 Try
-                    System.Threading.Thread.Sleep(time_wait_order_execute)
+                    System.Threading.Thread.Sleep(timeWaitOrderExecute)
                     ' Opens the file with its associated program. A failure here is ignored
                     ' because the file is already written.
                     System.Diagnostics.Process.Start(pathanagnOrioy)
@@ -315,7 +315,7 @@ Public Class Form_stixia_idioktisias
                 End Try
 
             Catch ex As Exception
-                userlogin("Ενα σφαλμα παρουσιαστηκε. Δεν εξαγαγη το αρχειο txt", "")
+                ShowMessageDialog("Ενα σφαλμα παρουσιαστηκε. Δεν εξαγαγη το αρχειο txt", "")
                 output.Close()
                 output.Dispose()
                 Me.Close()
@@ -323,7 +323,7 @@ Public Class Form_stixia_idioktisias
 
             Me.Close()
         Catch ex As Exception
-            userlogin(Userlogin_timirio_entoles_xrisis, "")
+            ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
             BrakeTheProgram = True
         End Try
     End Sub
@@ -459,7 +459,7 @@ Public Class Form_stixia_idioktisias
                 Exit Sub
             Catch ex As Exception
 
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 Exit Sub
             End Try
 
@@ -480,11 +480,11 @@ Public Class Form_stixia_idioktisias
             Form1.TopMost = True
             Me.Hide()
 
-            Dim openForm As Boolean = sxedio_ok.CallFormMainShow_Userl0gin()
+            Dim openForm As Boolean = cadCommands.connect2Cad()
 
             If openForm = False Then
 
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 MyBase.Show()
                 Exit Sub
 
@@ -496,20 +496,20 @@ Public Class Form_stixia_idioktisias
 
             System.Threading.Thread.Sleep(500)
 
-            sxedio_ok.get_polygons_and_Orio_Points(oria, errMsg, "False")
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            cadCommands.getCoordinatesFromLwPolyline(oria, errMsg, "False")
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             If errMsg = "" Then
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 MyBase.Show()
                 Exit Sub
             ElseIf errMsg = "operation_cancelled" Then
-                userlogin("Η εντολή ακυρώθηκε", "")
+                ShowMessageDialog("Η εντολή ακυρώθηκε", "")
                 MyBase.Show()
                 Exit Sub
             ElseIf errMsg = "no_polygons_selected" Then
 
-                userlogin("Δεν επιλέξατε οριογραμμή", "")
+                ShowMessageDialog("Δεν επιλέξατε οριογραμμή", "")
                 MyBase.Show()
                 Exit Sub
             End If
@@ -563,7 +563,7 @@ Public Class Form_stixia_idioktisias
             ' Fewer than three distinct points cannot form a boundary, so the dialog comes back
             ' without output.
             If oriaList.Count <= 2 Then
-                userlogin(Userlogin_timirio_entoles_xrisis, "Δεν κατασκευάστηκε το όριο")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Δεν κατασκευάστηκε το όριο")
                 MyBase.Show()
                 Exit Sub
             End If
@@ -583,14 +583,14 @@ Public Class Form_stixia_idioktisias
             ' below within 0 to 23.
             If RadioButton1.Checked Then
                 If oriaList.Count > 24 Then
-                    userlogin(Userlogin_timirio_entoles_xrisis, "Το σχέδιο περιέχει περισσότερα από 24 σημεία " & vbCrLf & "οπότε το υπόμνημα του πίνακα δεν μπορεί να συμπληρωθεί στο παράθυρο του Πινάκα Συντεταγμένων")
+                    ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Το σχέδιο περιέχει περισσότερα από 24 σημεία " & vbCrLf & "οπότε το υπόμνημα του πίνακα δεν μπορεί να συμπληρωθεί στο παράθυρο του Πινάκα Συντεταγμένων")
 
-                    userlogin(Userlogin_timirio_entoles_xrisis, "Αποκόψτε το όριο -χωρίς να το αμυνθείτε- στο προτεινόμενο καρέ και επαναλάβετε την εξαγωγή του íδιου χωρίου")
+                    ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Αποκόψτε το όριο -χωρίς να το αμυνθείτε- στο προτεινόμενο καρέ και επαναλάβετε την εξαγωγή του íδιου χωρίου")
 
                     Form1.TopMost = True
 
                     Try
-                        sxedio_ok.Regen()
+                        cadCommands.myCadUpdate()
                     Catch ex As Exception
 
                     End Try
@@ -599,7 +599,7 @@ Public Class Form_stixia_idioktisias
                 End If
             End If
 
-            Dim orientation = is_clockwisePolygon(oriaList)
+            Dim orientation = IsPolygonClockwise(oriaList)
 
             If RadioButton4.Checked = True Then
                 If orientation = False Then
@@ -617,15 +617,15 @@ Public Class Form_stixia_idioktisias
             If CheckBox5.Checked = True Then
                 Dim pointEnarxisArithisis(2) As Double
 
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
-                pointEnarxisArithisis = sxedio_ok.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                pointEnarxisArithisis = cadCommands.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
                 Dim pointEnarxis As New clsPointModel
                 Dim StartIndex As Integer = -1
                 pointEnarxis.x = pointEnarxisArithisis(0)
                 pointEnarxis.y = pointEnarxisArithisis(1)
-                StartIndex = findIndexOfPoint(oriaList, pointEnarxis)
+                StartIndex = FindNearestPointIndex(oriaList, pointEnarxis)
 
                 Dim oriaListTemp = New List(Of clsPointModel)
                 For i = StartIndex To oriaList.Count - 1
@@ -667,24 +667,24 @@ Public Class Form_stixia_idioktisias
                 Try
                     While BrakeTheProgram = False
 
-                        If time_wait_order_execute > 0 Then
-                            System.Threading.Thread.Sleep(time_wait_order_execute)
+                        If timeWaitOrderExecute > 0 Then
+                            System.Threading.Thread.Sleep(timeWaitOrderExecute)
                         End If
-                        pointEnarxisArithisis = sxedio_ok.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
-                        If time_wait_order_execute > 0 Then
-                            System.Threading.Thread.Sleep(time_wait_order_execute)
+                        pointEnarxisArithisis = cadCommands.GetPoint("Πηγαίνοντας με φορά Ανθωρολοιακή, επιλέξτε το σημείο απο το οποίο θέλετε να ξεκινήσει αρίθμηση")
+                        If timeWaitOrderExecute > 0 Then
+                            System.Threading.Thread.Sleep(timeWaitOrderExecute)
                         End If
 
                         indexArxisOriou = -1
                         Dim pointEnarxisa = New clsPointModel
                         pointEnarxisa.x = pointEnarxisArithisis(0)
                         pointEnarxisa.y = pointEnarxisArithisis(1)
-                        Dim indexOfPointArxisOriou As Integer = findIndexOfPoint(oriaList, pointEnarxisa)
+                        Dim indexOfPointArxisOriou As Integer = FindNearestPointIndex(oriaList, pointEnarxisa)
 
                         pointToTag_GLOBAL = oriaList(indexOfPointArxisOriou)
-                        Dim PointName As String = sxedio_ok.GetString("Αντικαταστάστε τον αριθμό του Σημείου με το 'Όνομα Ιδιοκτησίας.'")
+                        Dim PointName As String = cadCommands.GetString("Αντικαταστάστε τον αριθμό του Σημείου με το 'Όνομα Ιδιοκτησίας.'")
                         pointToTag_GLOBAL.aa = PointName
-                        Dim STYLE As String = sxedio_ok.GetString("Επιλέξτε τύπο σημείου", "1 2 3 4 5")
+                        Dim STYLE As String = cadCommands.GetKeyWord("1 2 3 4 5", "Επιλέξτε τύπο σημείου")
                         ' Only answers 1 to 5 record the point. Types 1 and 2 both clear code, and
                         ' any other answer records nothing for this pick.
                         Select Case STYLE
@@ -705,7 +705,7 @@ Public Class Form_stixia_idioktisias
                                 adParcelPointListTempEpilogiPolaplonIdioktision.Add(pointToTag_GLOBAL)
                         End Select
 
-                        Dim synexeia As String = sxedio_ok.GetString("Σχεδιάστε ξανά το ίδιο όριο από το ΒΗΜΑ 04 και επισημάνετε με την ίδια διαδικασία άλλο ένα σημείο τομής που θέλετε να εφαρμόσετε ταυτόχρονη αρίθμηση." & vbCrLf & " Αν δε θέλετε να σημάνετε άλλο σημείο πατήστε το 2", "1 2")
+                        Dim synexeia As String = cadCommands.GetKeyWord("1 2", "Σχεδιάστε ξανά το ίδιο όριο από το ΒΗΜΑ 04 και επισημάνετε με την ίδια διαδικασία άλλο ένα σημείο τομής που θέλετε να εφαρμόσετε ταυτόχρονη αρίθμηση." & vbCrLf & " Αν δε θέλετε να σημάνετε άλλο σημείο πατήστε το 2")
                         ' The point is added a second time here. The lookup below stops at the
                         ' first match on x and y, so the duplicate does not change the result.
                         Select Case synexeia
@@ -790,14 +790,14 @@ Public Class Form_stixia_idioktisias
             Next
             If RadioButton1.Checked Then
                 If oriaList.Count > 24 Then
-                    userlogin(Userlogin_timirio_entoles_xrisis, "Το σχέδιο περιέχει περισσότερα από 24 σημεία " & vbCrLf & "οπότε το υπόμνημα του πίνακα δεν μπορεί να συμπληρωθεί στο παράθυρο του Πινάκα Συντεταγμένων")
+                    ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Το σχέδιο περιέχει περισσότερα από 24 σημεία " & vbCrLf & "οπότε το υπόμνημα του πίνακα δεν μπορεί να συμπληρωθεί στο παράθυρο του Πινάκα Συντεταγμένων")
 
-                    userlogin(Userlogin_timirio_entoles_xrisis, "Αποκόψτε το όριο -χωρίς να το αμυνθείτε- στο προτεινόμενο καρέ και επαναλάβετε την εξαγωγή του íδιου χωρίου")
+                    ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "Αποκόψτε το όριο -χωρίς να το αμυνθείτε- στο προτεινόμενο καρέ και επαναλάβετε την εξαγωγή του íδιου χωρίου")
 
                     Form1.TopMost = True
 
                     Try
-                        sxedio_ok.Regen()
+                        cadCommands.myCadUpdate()
                     Catch ex As Exception
 
                     End Try
@@ -811,7 +811,7 @@ Public Class Form_stixia_idioktisias
             If CheckBox4.Checked Then
                 System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
-                pointCenter = sxedio_ok.GetPoint("Επιλέξτε το Σημείο Ταυτόχρονου Ορίου (ΣσΤΟ) ή Οριοθετικό σημείο \n Αν αυτό δεν υπάρχει, προσαρμόστε ελαφρά την οριοθετική γραμμή και τραβήξτε κάθετα μία νέα πολυγραμμής που να τέμνει την ιδιοκτησία και επιλέξτε το σημείο τομής της με την ιδιοκτησία ως «Οριζικό Σημείο»")
+                pointCenter = cadCommands.GetPoint("Επιλέξτε το Σημείο Ταυτόχρονου Ορίου (ΣσΤΟ) ή Οριοθετικό σημείο \n Αν αυτό δεν υπάρχει, προσαρμόστε ελαφρά την οριοθετική γραμμή και τραβήξτε κάθετα μία νέα πολυγραμμής που να τέμνει την ιδιοκτησία και επιλέξτε το σημείο τομής της με την ιδιοκτησία ως «Οριζικό Σημείο»")
 
             End If
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
@@ -840,21 +840,21 @@ Public Class Form_stixia_idioktisias
             Dim isdone = stoixiaIdioktias2(parametersList)
 
             If isdone = False Then
-                userlogin(Userlogin_timirio_entoles_xrisis, "")
+                ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 Exit Sub
             End If
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
             Try
-                sxedio_ok.pelvoDex_open_Dxf_file(dxfFileSavePath)
+                cadCommands.LoadDxfTodWG_File(dxfFileSavePath)
             Catch ex As Exception
-                userlogin("Κάτι δεν πήγε καλά. Αποτυχία προσθήκης dxf στο σχέδιο.", "")
+                ShowMessageDialog("Κάτι δεν πήγε καλά. Αποτυχία προσθήκης dxf στο σχέδιο.", "")
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
             Try
-                sxedio_ok.Regen()
+                cadCommands.myCadUpdate()
             Catch ex As Exception
 
             End Try
@@ -884,7 +884,7 @@ Public Class Form_stixia_idioktisias
                 ' Each row joins a point to the next one, so n points give n - 1 rows.
                 For i = 0 To oriaListDxfLorlefenPoints.Count - 2
                     Dim line As String = ""
-                    Dim text_ As String = oriaListDxfLorlefenPoints(i).aa & " - " & oriaListDxfLorlefenPoints(i + 1).aa & " " & System.Math.Round(measure_distance(oriaListDxfLorlefenPoints(i).x, oriaListDxfLorlefenPoints(i).y, oriaListDxfLorlefenPoints(i + 1).x, oriaListDxfLorlefenPoints(i + 1).y), 2)
+                    Dim text_ As String = oriaListDxfLorlefenPoints(i).aa & " - " & oriaListDxfLorlefenPoints(i + 1).aa & " " & System.Math.Round(GeometryMath.Distance(oriaListDxfLorlefenPoints(i).x, oriaListDxfLorlefenPoints(i).y, oriaListDxfLorlefenPoints(i + 1).x, oriaListDxfLorlefenPoints(i + 1).y), 2)
                     Select Case My.Settings.pinakasSyntType
                         Case 1
                             line = oriaListDxfLorlefenPoints(i).aa & vbTab & System.Math.Round(oriaListDxfLorlefenPoints(i).x, CInt(NUD_dekadika_psifia.Value)) & vbTab & System.Math.Round(oriaListDxfLorlefenPoints(i).y, CInt(NUD_dekadika_psifia.Value)) & vbTab & text_
@@ -899,13 +899,13 @@ Public Class Form_stixia_idioktisias
                 output.Close()
                 output.Dispose()
                 Try
-                    System.Threading.Thread.Sleep(time_wait_order_execute)
+                    System.Threading.Thread.Sleep(timeWaitOrderExecute)
                     System.Diagnostics.Process.Start(pathanagnOrioy)
 
                 Catch ex As Exception
                 End Try
             Catch ex As Exception
-                userlogin("Ενα σφαλμα παρουσιαστηκε. Δεν εξαγαγη το αρχειο txt", "")
+                ShowMessageDialog("Ενα σφαλμα παρουσιαστηκε. Δεν εξαγαγη το αρχειο txt", "")
                 output.Close()
                 output.Dispose()
                 Me.Close()
@@ -913,7 +913,7 @@ Public Class Form_stixia_idioktisias
 
             Me.Close()
         Catch ex As Exception
-            userlogin(Userlogin_timirio_entoles_xrisis, "")
+            ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
         End Try
 
     End Sub
@@ -1081,7 +1081,7 @@ Public Class Form_stixia_idioktisias
             Select Case CB_scale.Text
                 Case "1:100"
                     If NUD_aktina.Value = My.Settings.si_100_aktina And NUD_dekadika_psifia.Value = My.Settings.si_100_dek_psifia And NUD_Htxt.Value = My.Settings.si_100_Htxt And NUD_diastaseis.Value = My.Settings.si_100_HtxtDiastaseis And NUD_syntetagmenes.Value = My.Settings.si_100_HtxtSyntetagmenes Then
-                        userlogin(Userlogin_timirio_entoles_xrisis, "")
+                        ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
 
                         Exit Sub
                     End If
@@ -1091,10 +1091,10 @@ Public Class Form_stixia_idioktisias
                     My.Settings.si_100_HtxtDiastaseis = NUD_diastaseis.Value
                     My.Settings.si_100_HtxtSyntetagmenes = NUD_syntetagmenes.Value
                     My.Settings.Save()
-                    userlogin("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:200", "")
+                    ShowMessageDialog("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:200", "")
                 Case "1:200"
                     If NUD_aktina.Value = My.Settings.si_200_aktina And NUD_dekadika_psifia.Value = My.Settings.si_200_dek_psifia And NUD_Htxt.Value = My.Settings.si_200_Htxt And NUD_diastaseis.Value = My.Settings.si_200_HtxtDiastaseis And NUD_syntetagmenes.Value = My.Settings.si_200_HtxtSyntetagmenes Then
-                        userlogin(Userlogin_timirio_entoles_xrisis, "")
+                        ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                         Exit Sub
                     End If
                     My.Settings.si_200_aktina = NUD_aktina.Value
@@ -1103,10 +1103,10 @@ Public Class Form_stixia_idioktisias
                     My.Settings.si_200_HtxtDiastaseis = NUD_diastaseis.Value
                     My.Settings.si_200_HtxtSyntetagmenes = NUD_syntetagmenes.Value
                     My.Settings.Save()
-                    userlogin("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:100", "")
+                    ShowMessageDialog("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:100", "")
                 Case "1:500"
                     If NUD_aktina.Value = My.Settings.si_500_aktina And NUD_dekadika_psifia.Value = My.Settings.si_500_dek_psifia And NUD_Htxt.Value = My.Settings.si_500_Htxt And NUD_diastaseis.Value = My.Settings.si_500_HtxtDiastaseis And NUD_syntetagmenes.Value = My.Settings.si_500_HtxtSyntetagmenes Then
-                        userlogin(Userlogin_timirio_entoles_xrisis, "")
+                        ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                         Exit Sub
                     End If
                     My.Settings.si_500_aktina = NUD_aktina.Value
@@ -1115,10 +1115,10 @@ Public Class Form_stixia_idioktisias
                     My.Settings.si_500_HtxtDiastaseis = NUD_diastaseis.Value
                     My.Settings.si_500_HtxtSyntetagmenes = NUD_syntetagmenes.Value
                     My.Settings.Save()
-                    userlogin("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:200", "")
+                    ShowMessageDialog("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:200", "")
                 Case "1:1000"
                     If NUD_aktina.Value = My.Settings.si_1000_aktina And NUD_dekadika_psifia.Value = My.Settings.si_1000_dek_psifia And NUD_Htxt.Value = My.Settings.si_1000_Htxt And NUD_diastaseis.Value = My.Settings.si_1000_HtxtDiastaseis And NUD_syntetagmenes.Value = My.Settings.si_1000_HtxtSyntetagmenes Then
-                        userlogin(Userlogin_timirio_entoles_xrisis, "")
+                        ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                         Exit Sub
                     End If
                     My.Settings.si_1000_aktina = NUD_aktina.Value
@@ -1127,10 +1127,10 @@ Public Class Form_stixia_idioktisias
                     My.Settings.si_1000_HtxtDiastaseis = NUD_diastaseis.Value
                     My.Settings.si_1000_HtxtSyntetagmenes = NUD_syntetagmenes.Value
                     My.Settings.Save()
-                    userlogin("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:500", "")
+                    ShowMessageDialog("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα 1:500", "")
                 Case "Custom"
                     If NUD_aktina.Value = My.Settings.si_custom_aktina And NUD_dekadika_psifia.Value = My.Settings.si_custom_dek_psifia And NUD_Htxt.Value = My.Settings.si_custom_Htxt And NUD_diastaseis.Value = My.Settings.si_custom_HtxtDiastaseis And NUD_syntetagmenes.Value = My.Settings.si_custom_HtxtSyntetagmenes Then
-                        userlogin(Userlogin_timirio_entoles_xrisis, "")
+                        ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                         Exit Sub
                     End If
                     My.Settings.si_custom_aktina = NUD_aktina.Value
@@ -1139,10 +1139,10 @@ Public Class Form_stixia_idioktisias
                     My.Settings.si_custom_HtxtDiastaseis = NUD_diastaseis.Value
                     My.Settings.si_custom_HtxtSyntetagmenes = NUD_syntetagmenes.Value
                     My.Settings.Save()
-                    userlogin("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα Custom", "")
+                    ShowMessageDialog("Οι αλλαγές αποθηκεύτηκαν. - Κλίμακα Custom", "")
             End Select
         Catch ex As Exception
-            userlogin("Αποτυχια Αποθήκευσης!", "")
+            ShowMessageDialog("Αποτυχια Αποθήκευσης!", "")
         End Try
 
     End Sub
@@ -1152,7 +1152,7 @@ Public Class Form_stixia_idioktisias
         ' This list of defaults must match the values assigned below. When every stored value
         ' already equals its default, the reset does nothing.
         If My.Settings.si_100_aktina = 0.05 And My.Settings.si_100_Htxt = 0.25 And My.Settings.si_100_dek_psifia = 2 And My.Settings.si_100_HtxtDiastaseis = 0.25 And My.Settings.si_100_HtxtSyntetagmenes = 0.25 And My.Settings.si_200_aktina = 0.1 And My.Settings.si_200_Htxt = 0.5 And My.Settings.si_200_dek_psifia = 2 And My.Settings.si_200_HtxtDiastaseis = 0.5 And My.Settings.si_200_HtxtSyntetagmenes = 0.5 And My.Settings.si_500_aktina = 0.25 And My.Settings.si_500_Htxt = 1.2 And My.Settings.si_500_dek_psifia = 2 And My.Settings.si_500_HtxtDiastaseis = 1.2 And My.Settings.si_500_HtxtSyntetagmenes = 1.2 And My.Settings.si_1000_aktina = 0.5 And My.Settings.si_1000_Htxt = 2.4 And My.Settings.si_1000_dek_psifia = 2 And My.Settings.si_1000_HtxtDiastaseis = 2.4 And My.Settings.si_1000_HtxtSyntetagmenes = 2.4 And My.Settings.si_custom_aktina = 0.1 And My.Settings.si_custom_Htxt = 0.5 And My.Settings.si_custom_dek_psifia = 3 And My.Settings.si_custom_HtxtDiastaseis = 0.5 And My.Settings.si_custom_HtxtSyntetagmenes = 0.5 Then
-            userlogin(Userlogin_timirio_entoles_xrisis, "")
+            ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
             Exit Sub
         End If
 
@@ -1231,7 +1231,7 @@ Public Class Form_stixia_idioktisias
             End Select
 
         Catch ex As Exception
-            userlogin("Προέκυψε σφάλμα κατά την επαναφορά των αρχικών Ρυθμίσεων", "")
+            ShowMessageDialog("Προέκυψε σφάλμα κατά την επαναφορά των αρχικών Ρυθμίσεων", "")
         End Try
     End Sub
 

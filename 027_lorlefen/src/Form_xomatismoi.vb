@@ -2,8 +2,14 @@ Imports netDxf
 Imports netDxf.Entities
 Imports netDxf.Tables
 Imports System.Threading
+Imports edvsIxE9aMNBoSaqOW
+Imports Shmeio = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+Imports SectionLine = edvsIxE9aMNBoSaqOW.CrossSections.CrossSectionLine
 
 Public Class Form_xomatismoi
+    ' The axis vertices, the two surfaces and the per-section points and profiles of one run.
+    Private Axonas_shmeia, Epifaneia_Yo, Epifaneia_Ypo, Shmeia_tomis_Yo, Shmeia_tomis_Ypo, Profil_Yo, Profil_Ypo, Plegmata, Perimeter2 As New ArrayList
+    Private Mhkos_axona As Double
     Private Sub Form_xomatismoi_Deactivate(sender As Object, e As EventArgs) Handles Me.Deactivate
         Form1.TopMost = True
     End Sub
@@ -51,13 +57,13 @@ Public Class Form_xomatismoi
 
         ' A freshly loaded form has no axis and no surfaces. The Start button stays disabled
         ' until Button4, Button3 and Button1 have each set their flag.
-        CHECKBOX_Egxarag9ike = False
-        CHECKBOX_Edafosgrammi_Y10_egxarag9ike = False
-        CHECKBOX_Edafosgrammi_Ypo_egxarag9ike = False
+        Flag1 = False
+        Flag2 = False
+        Flag3 = False
         Epifaneia_Yo.Clear()
         Epifaneia_Ypo.Clear()
         Perimeter2.Clear()
-        Tomes.Clear()
+        SectionLines.Clear()
         Plegmata.Clear()
         Profil_Yo.Clear()
         Profil_Ypo.Clear()
@@ -76,16 +82,16 @@ Public Class Form_xomatismoi
 
             ' If the CAD program cannot be reached from the add-in, nothing is computed and
             ' the form is shown again.
-            Dim answer As Boolean = CBool(iCAD1.HasFacilityToBeReachedFromAddin)
+            Dim answer As Boolean = CBool(cadCommands.connect2Cad())
 
             If Not answer Then
-                ShowMessage(Cad_message, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Exit Sub
             End If
 
             Try
-                iCAD1.ActivateCadWindow()
+                cadCommands.myAppActivate()
             Catch ex As Exception
 
             End Try
@@ -132,10 +138,10 @@ Public Class Form_xomatismoi
                 Return
             End Try
 
-            ' Tomes and the two intersection lists are rebuilt on every run. From here on,
-            ' index n in Tomes, Shmeia_tomis_Yo, Shmeia_tomis_Ypo, Profil_Yo and Profil_Ypo
+            ' SectionLines and the two intersection lists are rebuilt on every run. From here on,
+            ' index n in SectionLines, Shmeia_tomis_Yo, Shmeia_tomis_Ypo, Profil_Yo and Profil_Ypo
             ' must all refer to the same section.
-            Tomes.Clear()
+            SectionLines.Clear()
             Shmeia_tomis_Yo.Clear()
             Shmeia_tomis_Ypo.Clear()
 
@@ -210,11 +216,11 @@ Public Class Form_xomatismoi
             ' below would otherwise throw. That exception is caught by the outer handler.
             polo1 = CType(Axonas_shmeia.Item(0), Shmeio)
             polo2 = CType(Axonas_shmeia.Item(1), Shmeio)
-            Dim gwniaAksona As Double = calculateAngle(polo1, polo2)
+            Dim gwniaAksona As Double = Azimuth(polo1, polo2)
 
             ' πρώτη τομή στην αρχή του άξονα
-            segment(0) = polo1.X
-            segment(1) = polo1.Y
+            segment(0) = polo1.eOqH9hyeLV
+            segment(1) = polo1.eHiHOULSft
 
             ' Offsets use Sin for X and Cos for Y, so the angle is treated as measured from
             ' the +Y axis. Turning it by -π/2 gives the left side and by +π/2 the right side,
@@ -238,13 +244,13 @@ Public Class Form_xomatismoi
             h = h + 1
 
             Dim protiTomi As New SectionLine
-            protiTomi.LeftPoint.X = polyline1(0)
-            protiTomi.LeftPoint.Y = polyline1(1)
-            protiTomi.AxisPoint.X = segment(0)
-            protiTomi.AxisPoint.Y = segment(1)
-            protiTomi.RightPoint.X = polo2edafi(0)
-            protiTomi.RightPoint.Y = polo2edafi(1)
-            Tomes.Add(protiTomi)
+            protiTomi.LeftPoint.eOqH9hyeLV = polyline1(0)
+            protiTomi.LeftPoint.eHiHOULSft = polyline1(1)
+            protiTomi.AxisPoint.eOqH9hyeLV = segment(0)
+            protiTomi.AxisPoint.eHiHOULSft = segment(1)
+            protiTomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
+            protiTomi.RightPoint.eHiHOULSft = polo2edafi(1)
+            SectionLines.Add(protiTomi)
 
             ' posotita holds the length walked along the axis since the last section.
             Dim posotita As Double = 0
@@ -256,7 +262,7 @@ Public Class Form_xomatismoi
                 polo1 = CType(Axonas_shmeia.Item(i), Shmeio)
                 polo2 = CType(Axonas_shmeia.Item(i + 1), Shmeio)
 
-                Dim distance As Double = Math.Sqrt((polo1.X - polo2.X) ^ 2 + (polo1.Y - polo2.Y) ^ 2)
+                Dim distance As Double = Math.Sqrt((polo1.eOqH9hyeLV - polo2.eOqH9hyeLV) ^ 2 + (polo1.eHiHOULSft - polo2.eHiHOULSft) ^ 2)
 
                 posotita = posotita + distance
 
@@ -267,11 +273,11 @@ Public Class Form_xomatismoi
                 ' into the segment.
                 If posotita > ApostasiTomis1 Then
 
-                    gwniaAksona = calculateAngle(polo1, polo2)
+                    gwniaAksona = Azimuth(polo1, polo2)
                     posotita = posotita - distance
 
-                    segment(0) = polo1.X + (ApostasiTomis1 - posotita) * Math.Sin(gwniaAksona)
-                    segment(1) = polo1.Y + (ApostasiTomis1 - posotita) * Math.Cos(gwniaAksona)
+                    segment(0) = polo1.eOqH9hyeLV + (ApostasiTomis1 - posotita) * Math.Sin(gwniaAksona)
+                    segment(1) = polo1.eHiHOULSft + (ApostasiTomis1 - posotita) * Math.Cos(gwniaAksona)
 
                     polyline1(0) = segment(0) + pl * Math.Sin(gwniaAksona - Math.PI / 2)
                     polyline1(1) = segment(1) + pl * Math.Cos(gwniaAksona - Math.PI / 2)
@@ -295,29 +301,29 @@ Public Class Form_xomatismoi
                     ' include the cut points, not only the polyline read in Button4.
                     posotita = 0
                     distance = 0
-                    polo1.X = segment(0)
-                    polo1.Y = segment(1)
+                    polo1.eOqH9hyeLV = segment(0)
+                    polo1.eHiHOULSft = segment(1)
                     Axonas_shmeia.Item(i) = polo1
                     ' Stepping back makes Next revisit index i, which now starts at the cut
                     ' point. Without it, the remaining part of the segment would be skipped.
                     i = i - 1
 
                     Dim tomi As New SectionLine
-                    tomi.LeftPoint.X = polyline1(0)
-                    tomi.LeftPoint.Y = polyline1(1)
-                    tomi.AxisPoint.X = segment(0)
-                    tomi.AxisPoint.Y = segment(1)
-                    tomi.RightPoint.X = polo2edafi(0)
-                    tomi.RightPoint.Y = polo2edafi(1)
-                    Tomes.Add(tomi)
+                    tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
+                    tomi.LeftPoint.eHiHOULSft = polyline1(1)
+                    tomi.AxisPoint.eOqH9hyeLV = segment(0)
+                    tomi.AxisPoint.eHiHOULSft = segment(1)
+                    tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
+                    tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                    SectionLines.Add(tomi)
 
                 ElseIf posotita = ApostasiTomis1 Then
                     ' This branch runs when the accumulated length lands exactly on the
                     ' spacing. It is an exact Double comparison, so it is reached only when
                     ' the sums match to the last bit.
-                    gwniaAksona = calculateAngle(polo1, polo2)
-                    segment(0) = polo1.X + ApostasiTomis1 * Math.Sin(gwniaAksona)
-                    segment(1) = polo1.Y + ApostasiTomis1 * Math.Cos(gwniaAksona)
+                    gwniaAksona = Azimuth(polo1, polo2)
+                    segment(0) = polo1.eOqH9hyeLV + ApostasiTomis1 * Math.Sin(gwniaAksona)
+                    segment(1) = polo1.eHiHOULSft + ApostasiTomis1 * Math.Cos(gwniaAksona)
 
                     polyline1(0) = segment(0) + pl * Math.Sin(gwniaAksona - Math.PI / 2)
                     polyline1(1) = segment(1) + pl * Math.Cos(gwniaAksona - Math.PI / 2)
@@ -339,19 +345,19 @@ Public Class Form_xomatismoi
 
                     posotita = 0
                     distance = 0
-                    polo1.X = segment(0)
-                    polo1.Y = segment(1)
+                    polo1.eOqH9hyeLV = segment(0)
+                    polo1.eHiHOULSft = segment(1)
                     Axonas_shmeia.Item(i) = polo1
                     i = i - 1
 
                     Dim tomi As New SectionLine
-                    tomi.LeftPoint.X = polyline1(0)
-                    tomi.LeftPoint.Y = polyline1(1)
-                    tomi.AxisPoint.X = segment(0)
-                    tomi.AxisPoint.Y = segment(1)
-                    tomi.RightPoint.X = polo2edafi(0)
-                    tomi.RightPoint.Y = polo2edafi(1)
-                    Tomes.Add(tomi)
+                    tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
+                    tomi.LeftPoint.eHiHOULSft = polyline1(1)
+                    tomi.AxisPoint.eOqH9hyeLV = segment(0)
+                    tomi.AxisPoint.eHiHOULSft = segment(1)
+                    tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
+                    tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                    SectionLines.Add(tomi)
                 End If
 
             Next
@@ -366,13 +372,13 @@ Public Class Form_xomatismoi
             ' A closing section at the axis end is added only if the last cut point differs
             ' from the end vertex when both are rounded to 3 decimals. This avoids two
             ' sections on the same spot when the spacing divides the axis length.
-            segmentAxonas(0) = poloB.X
-            segmentAxonas(1) = poloB.Y
+            segmentAxonas(0) = poloB.eOqH9hyeLV
+            segmentAxonas(1) = poloB.eHiHOULSft
 
             ' τελευταία τομή στο τέλος του άξονα
             If Math.Round(segment(0), 3) <> Math.Round(segmentAxonas(0), 3) Or Math.Round(segment(1), 3) <> Math.Round(segmentAxonas(1), 3) Then
 
-                Dim gwniaAxona As Double = calculateAngle(poloC, poloB)
+                Dim gwniaAxona As Double = Azimuth(poloC, poloB)
                 polyline1(0) = segmentAxonas(0) + pl * Math.Sin(gwniaAxona - Math.PI / 2)
                 polyline1(1) = segmentAxonas(1) + pl * Math.Cos(gwniaAxona - Math.PI / 2)
 
@@ -393,13 +399,13 @@ Public Class Form_xomatismoi
                 h = h + 1
 
                 Dim tomi As New SectionLine
-                tomi.LeftPoint.X = polyline1(0)
-                tomi.LeftPoint.Y = polyline1(1)
-                tomi.AxisPoint.X = segmentAxonas(0)
-                tomi.AxisPoint.Y = segmentAxonas(1)
-                tomi.RightPoint.X = polo2edafi(0)
-                tomi.RightPoint.Y = polo2edafi(1)
-                Tomes.Add(tomi)
+                tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
+                tomi.LeftPoint.eHiHOULSft = polyline1(1)
+                tomi.AxisPoint.eOqH9hyeLV = segmentAxonas(0)
+                tomi.AxisPoint.eHiHOULSft = segmentAxonas(1)
+                tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
+                tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                SectionLines.Add(tomi)
             End If
 
             ' χιλιομετρήσεις των τομών
@@ -409,10 +415,10 @@ Public Class Form_xomatismoi
             Dim total As Double = 0
             Dim counter As Integer = 0
 
-            For i As Integer = 0 To Tomes.Count - 1 Step 1
+            For i As Integer = 0 To SectionLines.Count - 1 Step 1
                 Dim obj As New SectionLine
-                obj = Tomes.Item(i)
-                Dim theAngle As Double = calculateAngle(obj.AxisPoint, obj.RightPoint)
+                obj = SectionLines.Item(i)
+                Dim theAngle As Double = Azimuth(obj.AxisPoint, obj.RightPoint)
 
                 ' Only one 1000 is subtracted per section, so one step is assumed not to cross
                 ' more than one kilometre.
@@ -432,15 +438,15 @@ Public Class Form_xomatismoi
                 End If
 
                 Dim Surface_points(2) As Double
-                Surface_points(0) = obj.RightPoint.X
-                Surface_points(1) = obj.RightPoint.Y
+                Surface_points(0) = obj.RightPoint.eOqH9hyeLV
+                Surface_points(1) = obj.RightPoint.eHiHOULSft
                 Surface_points(2) = 0
 
                 ' The chainage text is stored on the section. It is shown in the quantities
                 ' table, and the distances used for volumes are read from it.
                 Dim ypsomText = counter.ToString & "+" & ypsometriaforSurface
-                obj.Chainage = ypsomText
-                Tomes.Item(i) = obj
+                obj.Station = ypsomText
+                SectionLines.Item(i) = obj
 
                 Class_DxfToCad.addTextToDxfDoc(myDocument,
                     Surface_points, counter.ToString & "+" & ypsometriaforSurface,
@@ -451,7 +457,7 @@ Public Class Form_xomatismoi
                 ' in Button4, not one more spacing. This is because the closing section sits
                 ' at the axis end. Every value is rounded to 2 decimals so summing the spacing
                 ' does not drift into the labels.
-                If i = Tomes.Count - 2 Then
+                If i = SectionLines.Count - 2 Then
                     total = Math.Round(Mhkos_axona, 2)
                 Else
                     total = Math.Round(total + ApostasiTomis1, 2)
@@ -460,17 +466,17 @@ Public Class Form_xomatismoi
 
             ' This check runs after text has been added to myDocument. Returning here leaves
             ' the document unsaved, so none of it reaches a file.
-            If Tomes.Count < 2 Then
+            If SectionLines.Count < 2 Then
                 ShowMessage("Δεν δημιουργήθηκαν αρκετές τομές κατά μήκος του άξονα", "")
                 Form1.TopMost = True
                 Return
             End If
 
             ' Each section is cut against both surfaces. Every later loop reads
-            ' Shmeia_tomis_Ypo(i) with an index taken from Shmeia_tomis_Yo and Tomes, so all
+            ' Shmeia_tomis_Ypo(i) with an index taken from Shmeia_tomis_Yo and SectionLines, so all
             ' three lists must have the same length.
-            findSectionIntersectionsWithSurface(Tomes, Epifaneia_Yo, Shmeia_tomis_Yo)
-            findSectionIntersectionsWithSurface(Tomes, Epifaneia_Ypo, Shmeia_tomis_Ypo)
+            BuildSectionProfiles(SectionLines, Epifaneia_Yo, Shmeia_tomis_Yo)
+            BuildSectionProfiles(SectionLines, Epifaneia_Ypo, Shmeia_tomis_Ypo)
 
             ' The points of each section go through four steps in this order: ordering by the
             ' section's direction, duplicate removal, sorting, and finally merging with the
@@ -478,44 +484,44 @@ Public Class Form_xomatismoi
             For vy As Integer = 0 To Shmeia_tomis_Yo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Yo(vy), ArrayList)
-                Dim gwniaTomis As Double = getSectionAngle(Tomes(vy))
-                orderPointsOfSection(gwniaTomis, listaShmeiwn)
+                Dim gwniaTomis As Double = SectionRotationAngle(SectionLines(vy))
+                RotatePointsInPlace(gwniaTomis, listaShmeiwn)
                 Shmeia_tomis_Yo(vy) = listaShmeiwn
             Next
 
             For vy As Integer = 0 To Shmeia_tomis_Ypo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Ypo(vy), ArrayList)
-                Dim gwniaTomis As Double = getSectionAngle(Tomes(vy))
-                orderPointsOfSection(gwniaTomis, listaShmeiwn)
+                Dim gwniaTomis As Double = SectionRotationAngle(SectionLines(vy))
+                RotatePointsInPlace(gwniaTomis, listaShmeiwn)
                 Shmeia_tomis_Ypo(vy) = listaShmeiwn
             Next
 
             For wv As Integer = 0 To Shmeia_tomis_Yo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Yo(wv), ArrayList)
-                removeDuplicatePoints(listaShmeiwn)
+                UseZAsY(listaShmeiwn)
                 Shmeia_tomis_Yo(wv) = listaShmeiwn
             Next
 
             For wv As Integer = 0 To Shmeia_tomis_Ypo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Ypo(wv), ArrayList)
-                removeDuplicatePoints(listaShmeiwn)
+                UseZAsY(listaShmeiwn)
                 Shmeia_tomis_Ypo(wv) = listaShmeiwn
             Next
 
             For xq As Integer = 0 To Shmeia_tomis_Yo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Yo(xq), ArrayList)
-                sortSectionPoints(listaShmeiwn)
+                SortByX(listaShmeiwn)
                 Shmeia_tomis_Yo(xq) = listaShmeiwn
             Next
 
             For xq As Integer = 0 To Shmeia_tomis_Ypo.Count - 1
                 Dim listaShmeiwn As New ArrayList
                 listaShmeiwn = CType(Shmeia_tomis_Ypo(xq), ArrayList)
-                sortSectionPoints(listaShmeiwn)
+                SortByX(listaShmeiwn)
                 Shmeia_tomis_Ypo(xq) = listaShmeiwn
             Next
 
@@ -529,7 +535,7 @@ Public Class Form_xomatismoi
                 Dim koina As New ArrayList
                 listaYo = CType(Shmeia_tomis_Yo(adj), ArrayList)
                 listaYpo = CType(Shmeia_tomis_Ypo(adj), ArrayList)
-                findIntersectionsOfProfiles(listaYo, listaYpo, koina)
+                IntersectPolylines(listaYo, listaYpo, koina)
                 If koina.Count > 0 Then
                     Dim yparxei As Boolean = True
                     For k As Integer = 0 To koina.Count - 1
@@ -539,8 +545,8 @@ Public Class Form_xomatismoi
                         yparxei = containsPoint(listaYpo, shmeio)
                         If Not yparxei Then listaYpo.Add(shmeio)
                     Next
-                    sortSectionPoints(listaYo)
-                    sortSectionPoints(listaYpo)
+                    SortByX(listaYo)
+                    SortByX(listaYpo)
                     ' The lower list gets the first and last points of the upper list at its
                     ' ends, so the lower polyline starts and ends on the upper one.
                     listaYpo.Insert(0, listaYo(0))
@@ -566,20 +572,20 @@ Public Class Form_xomatismoi
                 End If
             Next
 
-            ' Wait_time is a pause in milliseconds before the CAD program is asked for a
+            ' timeWaitOrderExecute is a pause in milliseconds before the CAD program is asked for a
             ' point. No pause is made when it is 0 or less.
-            If Wait_time > 0 Then Thread.Sleep(Wait_time)
+            If timeWaitOrderExecute > 0 Then Thread.Sleep(timeWaitOrderExecute)
             ' The pick point is the lower-left anchor of the first row of section drawings.
             ' Only its X and Y are used.
-            Dim simeioEisagogis() As Double = CType(iCAD1.SelectPointInCad("Επιλέξτε σημείο τοποθέτησης των τομών"), Double())
+            Dim simeioEisagogis() As Double = CType(cadCommands.GetPoint("Επιλέξτε σημείο τοποθέτησης των τομών"), Double())
             Dim thesiTomis As New Shmeio
-            thesiTomis.X = simeioEisagogis(0)
-            thesiTomis.Y = simeioEisagogis(1)
+            thesiTomis.eOqH9hyeLV = simeioEisagogis(0)
+            thesiTomis.eHiHOULSft = simeioEisagogis(1)
             ' The frame width is each side width rounded up to a multiple of 5, plus 10. For
             ' example, pl = 2 and plat = 2 give 5 + 5 + 10 = 20.
             Dim platosPlaisiou As Double = Math.Ceiling(pl / 5) * 5 + Math.Ceiling(plat / 5) * 5 + 10
             Dim megistoYpsos As Integer = 0
-            Dim plithosTomwn As Integer = Tomes.Count
+            Dim plithosTomwn As Integer = SectionLines.Count
             ' Sections are laid out in rows of about √n. For example, 10 sections give 3 per
             ' row.
             Dim tomesAnaSeira As Integer = CInt(Math.Round(Math.Sqrt(plithosTomwn), 0))
@@ -599,9 +605,9 @@ Public Class Form_xomatismoi
                 Dim plaisio(7) As Double
                 ' The frame is drawn into plaisio as four corners, X then Y. This code uses
                 ' (0,1) and (6,7) as the bottom edge and (2,3) and (4,5) as the top edge.
-                Dim ypsosTomis As Double = sectionHeight(listaYo, listaYpo)
+                Dim ypsosTomis As Double = GetDrawingHeight(listaYo, listaYpo)
                 If ypsosTomis > megistoYpsos Then megistoYpsos = CInt(ypsosTomis)
-                makeSectionFrame(thesiTomis, ypsosTomis, platosPlaisiou, plaisio)
+                GetRectangle(thesiTomis, ypsosTomis, platosPlaisiou, plaisio)
                 Class_DxfToCad.addLwPolineToDxfDoc(myDocument, plaisio, layer_DistanceNumbers, True)
 
                 Dim thesiArithmou(2) As Double
@@ -612,7 +618,7 @@ Public Class Form_xomatismoi
                                                LayerHypsometria, 0, False, TextAlignment.Aligned)
 
                 ' This chainage counter runs separately from the one that filled
-                ' Tomes.Chainage above, using the same rules, so the frame title matches the
+                ' SectionLines.Station above, using the same rules, so the frame title matches the
                 ' label on the plan.
                 If xiliometrisi >= 1000 Then
                     xiliometra = xiliometra + 1
@@ -661,7 +667,7 @@ Public Class Form_xomatismoi
                 If listaYo.Count > 1 And listaYpo.Count > 2 Then
                     ' Elevation labels start 5 below the lowest point. This matches
                     ' metatopisiY, which places that point 5 units above the frame bottom.
-                    Dim ypsometro As Double = minElevation(listaYo, listaYpo) - 5
+                    Dim ypsometro As Double = GetMinimumElevation(listaYo, listaYpo) - 5
                     bima = 0
                     For k As Integer = 0 To CInt(ypsosTomis) Step 5
                         Dim thesi(2) As Double
@@ -710,15 +716,15 @@ Public Class Form_xomatismoi
                 Dim profilYo As New ArrayList
                 Dim profilYpo As New ArrayList
                 If listaYo.Count > 1 And listaYpo.Count > 2 Then
-                    Dim thesiAxonaStinTomi As Double = axisOffsetInSection(Tomes(arTomis))
+                    Dim thesiAxonaStinTomi As Double = GetRotatedAxisX(SectionLines(arTomis))
                     ' The horizontal shift puts the axis at ceil(pl/5)*5 + 5 from the frame
                     ' anchor, the same place the offset labels mark as 0.
-                    Dim metatopisiX As Double = thesiTomis.X + Math.Ceiling(pl / 5) * 5 + 5 - thesiAxonaStinTomi
-                    Dim elaxistoYpsometro As Double = minElevation(listaYo, listaYpo)
+                    Dim metatopisiX As Double = thesiTomis.eOqH9hyeLV + Math.Ceiling(pl / 5) * 5 + 5 - thesiAxonaStinTomi
+                    Dim elaxistoYpsometro As Double = GetMinimumElevation(listaYo, listaYpo)
                     ' The vertical shift maps the lowest elevation of both profiles to 5 units
                     ' above the anchor. Subtracting metatopisiY later gives back the real
                     ' elevation.
-                    Dim metatopisiY As Double = thesiTomis.Y + 5 - elaxistoYpsometro
+                    Dim metatopisiY As Double = thesiTomis.eHiHOULSft + 5 - elaxistoYpsometro
                     ' The coordinates are stored flat: X at even indexes and Y at odd ones, so
                     ' each array holds twice as many values as its list has points.
                     Dim syntYo(listaYo.Count * 2 - 1) As Double
@@ -728,15 +734,15 @@ Public Class Form_xomatismoi
                     For j As Double = 0 To listaYo.Count - 1
                         Dim shmeio As Shmeio = CType(listaYo(CInt(j)), Shmeio)
                         thesiPinaka = j * 2
-                        syntYo(CInt(thesiPinaka)) = shmeio.X + metatopisiX
-                        syntYo(CInt(thesiPinaka + 1)) = shmeio.Y + metatopisiY
+                        syntYo(CInt(thesiPinaka)) = shmeio.eOqH9hyeLV + metatopisiX
+                        syntYo(CInt(thesiPinaka + 1)) = shmeio.eHiHOULSft + metatopisiY
                     Next
 
                     For j As Double = 0 To listaYpo.Count - 1
                         Dim shmeio As Shmeio = CType(listaYpo(CInt(j)), Shmeio)
                         thesiPinaka = j * 2
-                        syntYpo(CInt(thesiPinaka)) = shmeio.X + metatopisiX
-                        syntYpo(CInt(thesiPinaka + 1)) = shmeio.Y + metatopisiY
+                        syntYpo(CInt(thesiPinaka)) = shmeio.eOqH9hyeLV + metatopisiX
+                        syntYpo(CInt(thesiPinaka + 1)) = shmeio.eHiHOULSft + metatopisiY
                     Next
 
                     Class_DxfToCad.addLwPolineToDxfDoc(myDocument, syntYo, LayerGkriza, False)
@@ -885,13 +891,13 @@ Public Class Form_xomatismoi
                     ' The drawing coordinates, not the surface coordinates, are kept as the
                     ' profiles. Both use the same shift, so the areas computed from them are
                     ' unchanged.
-                    coordsToPointList(syntYo, profilYo)
-                    coordsToPointList(syntYpo, profilYpo)
+                    ArrayToPoints(syntYo, profilYo)
+                    ArrayToPoints(syntYpo, profilYpo)
                     Profil_Yo.Add(profilYo)
                     Profil_Ypo.Add(profilYpo)
                 Else
                     ' An empty entry is still added, so Profil_Yo(n) and Profil_Ypo(n) keep
-                    ' matching Tomes(n). The quantities loop reads them by that index.
+                    ' matching SectionLines(n). The quantities loop reads them by that index.
                     Profil_Yo.Add(profilYo)
                     Profil_Ypo.Add(profilYpo)
                 End If
@@ -900,12 +906,12 @@ Public Class Form_xomatismoi
                 ' one, raised by the tallest frame in that row plus 40.
                 If arTomis = epomeniAllagiSeiras - 1 Then
                     epomeniAllagiSeiras = epomeniAllagiSeiras + tomesAnaSeira
-                    thesiTomis.Y = thesiTomis.Y + megistoYpsos + 40
+                    thesiTomis.eHiHOULSft = thesiTomis.eHiHOULSft + megistoYpsos + 40
                     megistoYpsos = 0
-                    thesiTomis.X = simeioEisagogis(0)
+                    thesiTomis.eOqH9hyeLV = simeioEisagogis(0)
                 Else
                     ' Within a row, each frame is followed by a gap as wide as itself.
-                    thesiTomis.X = thesiTomis.X + platosPlaisiou + platosPlaisiou
+                    thesiTomis.eOqH9hyeLV = thesiTomis.eOqH9hyeLV + platosPlaisiou + platosPlaisiou
                 End If
             Next
 
@@ -985,7 +991,7 @@ Public Class Form_xomatismoi
                 arxiGrammis(0) = simeioEisagogis(0) + (11 * ypsos / 2 + 10 * ypsos) * i
                 arxiGrammis(1) = simeioEisagogis(1) - 10 + ypsos * 1.5
                 telosGrammis(0) = simeioEisagogis(0) + (11 * ypsos / 2 + 10 * ypsos) * i
-                telosGrammis(1) = simeioEisagogis(1) - 10 - 2 * ypsos * Tomes.Count - ypsos * 0.5
+                telosGrammis(1) = simeioEisagogis(1) - 10 - 2 * ypsos * SectionLines.Count - ypsos * 0.5
                 Class_DxfToCad.addLineToDxfDoc(myDocument, arxiGrammis(0), arxiGrammis(1), 0,
                                                telosGrammis(0), telosGrammis(1), 0, layerKlima)
             Next
@@ -994,16 +1000,16 @@ Public Class Form_xomatismoi
                 arxiGrammis(0) = simeioEisagogis(0) + (11 * ypsos / 2 + 10 * ypsos) * i
                 arxiGrammis(1) = simeioEisagogis(1) - 10 + ypsos * 1.5
                 telosGrammis(0) = simeioEisagogis(0) + (11 * ypsos / 2 + 10 * ypsos) * i
-                telosGrammis(1) = simeioEisagogis(1) - 10 - 2 * ypsos * (Tomes.Count + 1) - ypsos * 0.5
+                telosGrammis(1) = simeioEisagogis(1) - 10 - 2 * ypsos * (SectionLines.Count + 1) - ypsos * 0.5
                 Class_DxfToCad.addLineToDxfDoc(myDocument, arxiGrammis(0), arxiGrammis(1), 0,
                                                telosGrammis(0), telosGrammis(1), 0, layerKlima)
             Next
 
             Dim embadoOrygmatos As Double
             Dim embadoEpixwsis As Double
-            For n As Integer = 0 To Tomes.Count - 1
+            For n As Integer = 0 To SectionLines.Count - 1
                 Dim tomi As New SectionLine
-                tomi = Tomes(n)
+                tomi = SectionLines(n)
                 Dim profilYo As New ArrayList
                 Dim profilYpo As New ArrayList
                 profilYo = CType(Profil_Yo(n), ArrayList)
@@ -1011,10 +1017,10 @@ Public Class Form_xomatismoi
                 ' A section without a profile counts as zero cut and zero fill.
                 If profilYo.Count > 0 Then
                     Dim embada(1) As Double
-                    embada = calculateCutFillAreas(profilYo, profilYpo)
+                    embada = ComputeCutFillAreas(profilYo, profilYpo)
                     embadoOrygmatos = embada(0)
                     ' The fill value is taken as an absolute value, so it is shown and summed
-                    ' as a positive number whatever sign calculateCutFillAreas gives it.
+                    ' as a positive number whatever sign ComputeCutFillAreas gives it.
                     embadoEpixwsis = Math.Abs(embada(1))
                 Else
                     embadoOrygmatos = 0
@@ -1030,7 +1036,7 @@ Public Class Form_xomatismoi
                 Class_DxfToCad.addTextToDxfDoc(myDocument, thesiKeimenou, keimeno, ypsos,
                                                layer_explosion_numeration, 0, False, TextAlignment.Aligned)
 
-                keimeno = tomi.Chainage
+                keimeno = tomi.Station
                 xiliometriseis.Add(keimeno)
                 thesiKeimenou(0) = simeioEisagogis(0) + (11 * ypsos / 2 + 10 * ypsos) * 1
                 thesiKeimenou(1) = simeioEisagogis(1) - 10 - 2 * ypsos * (n + 1)
@@ -1063,7 +1069,7 @@ Public Class Form_xomatismoi
             Dim ogkosEpixwsis As Double
             ' The first section has no volume before it, so 0 is added to keep both volume
             ' lists the same length as the area lists.
-            For n As Integer = 0 To Tomes.Count - 1
+            For n As Integer = 0 To SectionLines.Count - 1
                 If n = 0 Then
                     ogkosOrygmatos = 0
                     ogkosEpixwsis = 0
@@ -1072,11 +1078,11 @@ Public Class Form_xomatismoi
                 Else
                     Dim tomiA As New SectionLine
                     Dim tomiB As New SectionLine
-                    tomiA = Tomes(n - 1)
-                    tomiB = Tomes(n)
+                    tomiA = SectionLines(n - 1)
+                    tomiB = SectionLines(n)
                     ' The distance between sections comes from their chainage texts, so the
                     ' shorter last gap to the axis end is measured as such.
-                    Dim apostasiTomwn As Double = distanceBetweenChainages(tomiA.Chainage, tomiB.Chainage)
+                    Dim apostasiTomwn As Double = StationDistance(tomiA.Station, tomiB.Station)
                     ' Volume uses the average end area: (A1 + A2) / 2 × distance. For example,
                     ' areas of 4 and 6 that are 20 apart give 100. The areas were already
                     ' rounded to 2 decimals.
@@ -1142,7 +1148,7 @@ Public Class Form_xomatismoi
             Try
                 ' When the insert fails, the method returns, so no report is written and the
                 ' form is not closed.
-                iCAD1.InsertDxfFile(dxfFilePath)
+                cadCommands.LoadDxfTodWG_File(dxfFilePath)
             Catch ex As Exception
                 ShowMessage("Δεν επιλέξατε t. αποθήκευσης", "")
                 Return
@@ -1172,7 +1178,7 @@ Public Class Form_xomatismoi
 
                         writer2.Close()
                     End If
-                    Thread.Sleep(Wait_time)
+                    Thread.Sleep(timeWaitOrderExecute)
                     Try
                         ' This opens the saved report with the program Windows associates with
                         ' its extension.
@@ -1203,9 +1209,9 @@ Public Class Form_xomatismoi
             Me.Hide()
 
             Axonas_shmeia.Clear()
-            Dim answer As Boolean = CBool(iCAD1.HasFacilityToBeReachedFromAddin)
+            Dim answer As Boolean = CBool(cadCommands.connect2Cad())
             If Not answer Then
-                ShowMessage(Cad_message, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Return
             End If
@@ -1213,7 +1219,7 @@ Public Class Form_xomatismoi
             Dim korifes As New List(Of String)
             ' The value left in mhkos is kept as Mhkos_axona, the axis length used for the
             ' last chainage.
-            korifes = CType(iCAD1.GetPolylineVertices(mhkos), List(Of String))
+            korifes = CType(cadCommands.GetLineCoordinates(mhkos), List(Of String))
             Mhkos_axona = mhkos
 
             ' An empty vertex list means nothing was picked. In that case the axis flag is not
@@ -1229,15 +1235,15 @@ Public Class Form_xomatismoi
                 ' Each vertex comes as text with ',' between the coordinates. CDbl therefore
                 ' needs '.' as the decimal mark, which Load puts on the thread culture.
                 Dim syntetagmenes As String() = korifes(t).Split(","c)
-                shmeio.X = CDbl(syntetagmenes(0))
-                shmeio.Y = CDbl(syntetagmenes(1))
+                shmeio.eOqH9hyeLV = CDbl(syntetagmenes(0))
+                shmeio.eHiHOULSft = CDbl(syntetagmenes(1))
                 Axonas_shmeia.Add(shmeio)
             Next
 
             ' The Start button is enabled only after the axis, the Yo surface and the Ypo
             ' surface have each been loaded.
-            CHECKBOX_Egxarag9ike = True
-            If CHECKBOX_Egxarag9ike And CHECKBOX_Edafosgrammi_Y10_egxarag9ike And CHECKBOX_Edafosgrammi_Ypo_egxarag9ike Then
+            Flag1 = True
+            If Flag1 And Flag2 And Flag3 Then
                 Button5.Enabled = True
             End If
             MyBase.Show()
@@ -1267,7 +1273,7 @@ Public Class Form_xomatismoi
         Try
             ' An empty FileName after the dialog means it was cancelled.
             If OpenFileDialog1.FileName = "" Then
-                CHECKBOX_Edafosgrammi_Y10_egxarag9ike = False
+                Flag2 = False
                 Exit Sub
             End If
 
@@ -1297,8 +1303,8 @@ Public Class Form_xomatismoi
             Return
         End Try
 
-        CHECKBOX_Edafosgrammi_Y10_egxarag9ike = True
-        If CHECKBOX_Egxarag9ike And CHECKBOX_Edafosgrammi_Y10_egxarag9ike And CHECKBOX_Edafosgrammi_Ypo_egxarag9ike Then
+        Flag2 = True
+        If Flag1 And Flag2 And Flag3 Then
             Button5.Enabled = True
         End If
     End Sub
@@ -1316,7 +1322,7 @@ Public Class Form_xomatismoi
         Dim fileName As String
         Try
             If OpenFileDialog1.FileName = "" Then
-                CHECKBOX_Edafosgrammi_Ypo_egxarag9ike = False
+                Flag3 = False
                 Exit Sub
             End If
             fileName = OpenFileDialog1.FileName
@@ -1333,12 +1339,12 @@ Public Class Form_xomatismoi
         TextBox1.Text = Split_Last_Year_O_Prov1(UBound(Split_Last_Year_O_Prov1))
         Try
             Epifaneia_Ypo = Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfTrigono(fileName)
-            CHECKBOX_Edafosgrammi_Ypo_egxarag9ike = True
+            Flag3 = True
         Catch ex As Exception
             ShowMessage("_yandex_couldnt_open_file", "")
             Exit Sub
         End Try
-        If CHECKBOX_Egxarag9ike And CHECKBOX_Edafosgrammi_Y10_egxarag9ike And CHECKBOX_Edafosgrammi_Ypo_egxarag9ike Then
+        If Flag1 And Flag2 And Flag3 Then
             Button5.Enabled = True
         End If
     End Sub

@@ -73,10 +73,10 @@ Public Class Form_xomatismoiNEW
             ' The dialog is TopMost, so it is hidden while the user works in the CAD program.
             ' Every exit path below shows it again.
             Me.Hide()
-            Dim FoundAxis As Boolean = CBool(CadLink.CadSession.CadApplication.existFileWithName)
+            Dim FoundAxis As Boolean = CBool(cadCommands.connect2Cad())
             Dim ErrorMessage As String
             If Not FoundAxis Then
-                CadLink.CadSession.ShowCadMessage(CadLink.CadSession.CadNotRunningMessage, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -85,8 +85,8 @@ Public Class Form_xomatismoiNEW
             Thread.Sleep(500)
             ' A successful pick must set ErrorMessage to something other than "", "Error" or
             ' "NotPolyline". An empty result is treated as a failure.
-            CadLink.CadSession.CadApplication.Select_single_polyline_axis(akonasPoints, ErrorMessage, "Select Single Polyline Axis:")
-            Thread.Sleep(CadLink.CadSession.WaitTime)
+            cadCommands.getCoordinatesFromLwPolyline(akonasPoints, ErrorMessage, "Select Single Polyline Axis:")
+            Thread.Sleep(timeWaitOrderExecute)
 
             If ErrorMessage = "" Then
                 Class_Varius.lorlefen_message5(axisTitle, "Btn_SelectAkosna_Click.ErrorCheck134", "")
@@ -364,19 +364,19 @@ Public Class Form_xomatismoiNEW
             Try
                 ' CAD availability is checked again because the user may have closed it after
                 ' picking the axis.
-                Dim cadReady As Boolean = CBool(CadLink.CadSession.CadApplication.existFileWithName)
+                Dim cadReady As Boolean = CBool(cadCommands.connect2Cad())
                 If Not cadReady Then
-                    CadLink.CadSession.ShowCadMessage(CadLink.CadSession.CadNotRunningMessage, "")
+                    ShowMessage(NoCadConnectionMessage, "")
                     Me.Show()
                     Return
                 End If
                 Try
                     ' Errors from run are ignored, and the point pick is still attempted.
-                    CadLink.CadSession.CadApplication.run()
+                    cadCommands.myAppActivate()
                 Catch ex As Exception
 
                 End Try
-                userPoints = CadLink.CadSession.CadApplication.ZGetPoint0("Point_Start_dimension_line_and_Text_Over_dimension")
+                userPoints = cadCommands.GetPoint("Point_Start_dimension_line_and_Text_Over_dimension")
 
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(messageTitle, "Do_not_select_Start_dimension", "")
@@ -397,7 +397,7 @@ Public Class Form_xomatismoiNEW
 
 
             Try
-                CadLink.CadSession.CadApplication.IsertLorlefenLispFile4(Full_path_file_name_DxfFile)
+                cadCommands.LoadDxfTodWG_File(Full_path_file_name_DxfFile)
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(messageTitle, "error", "")
                 Me.Show()
@@ -408,7 +408,7 @@ Public Class Form_xomatismoiNEW
             ' the dialog still closes.
             Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
             Try
-                CadLink.CadSession.CadApplication.DeleteLorlefenLispFile5()
+                cadCommands.DeleteLorlefenLispFile5()
             Catch x As Exception
 
             End Try

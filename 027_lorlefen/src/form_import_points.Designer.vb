@@ -73,11 +73,11 @@ Partial Class Form_import_points
         Me.GroupBox3.Controls.Add(Me.TextBox2)
         Me.GroupBox3.Controls.Add(Me.Button3)
         Me.GroupBox3.Location = New System.Drawing.Point(27, 194)
-        Me.GroupBox3.Name = StringTable.Lookup(258928)
+        Me.GroupBox3.Name = StringTable.ekyHrWWdEQ(258928)
         Me.GroupBox3.Size = New System.Drawing.Size(633, 72)
         Me.GroupBox3.TabIndex = 13
         Me.GroupBox3.TabStop = False
-        Me.GroupBox3.Text = StringTable.Lookup(258950)
+        Me.GroupBox3.Text = StringTable.ekyHrWWdEQ(258950)
         '
         'TextBox2
         '
@@ -85,47 +85,47 @@ Partial Class Form_import_points
         Me.TextBox2.Enabled = False
         Me.TextBox2.Location = New System.Drawing.Point(146, 19)
         Me.TextBox2.Multiline = True
-        Me.TextBox2.Name = StringTable.Lookup(258996)
+        Me.TextBox2.Name = StringTable.ekyHrWWdEQ(258996)
         Me.TextBox2.Size = New System.Drawing.Size(478, 33)
         Me.TextBox2.TabIndex = 8
         '
         'Button3
         '
         Me.Button3.Location = New System.Drawing.Point(18, 19)
-        Me.Button3.Name = StringTable.Lookup(259016)
+        Me.Button3.Name = StringTable.ekyHrWWdEQ(259016)
         Me.Button3.Size = New System.Drawing.Size(112, 33)
         Me.Button3.TabIndex = 7
-        Me.Button3.Text = StringTable.Lookup(259034)
+        Me.Button3.Text = StringTable.ekyHrWWdEQ(259034)
         Me.Button3.UseVisualStyleBackColor = True
         '
         'Button2
         '
         Me.Button2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.Button2.Location = New System.Drawing.Point(542, 512)
-        Me.Button2.Name = StringTable.Lookup(259068)
+        Me.Button2.Name = StringTable.ekyHrWWdEQ(259068)
         Me.Button2.Size = New System.Drawing.Size(118, 33)
         Me.Button2.TabIndex = 12
-        Me.Button2.Text = StringTable.Lookup(259086)
+        Me.Button2.Text = StringTable.ekyHrWWdEQ(259086)
         Me.Button2.UseVisualStyleBackColor = True
         '
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.Button1.Location = New System.Drawing.Point(417, 512)
-        Me.Button1.Name = StringTable.Lookup(259104)
+        Me.Button1.Name = StringTable.ekyHrWWdEQ(259104)
         Me.Button1.Size = New System.Drawing.Size(118, 33)
         Me.Button1.TabIndex = 11
-        Me.Button1.Text = StringTable.Lookup(259122)
+        Me.Button1.Text = StringTable.ekyHrWWdEQ(259122)
         Me.Button1.UseVisualStyleBackColor = True
         '
         'Label5
         '
         Me.Label5.AutoSize = True
         Me.Label5.Location = New System.Drawing.Point(95, 20)
-        Me.Label5.Name = StringTable.Lookup(259158)
+        Me.Label5.Name = StringTable.ekyHrWWdEQ(259158)
         Me.Label5.Size = New System.Drawing.Size(105, 13)
         Me.Label5.TabIndex = 8
-        Me.Label5.Text = StringTable.Lookup(259174)
+        Me.Label5.Text = StringTable.ekyHrWWdEQ(259174)
         '
         'GroupBox1
         '
@@ -133,30 +133,30 @@ Partial Class Form_import_points
         Me.GroupBox1.Controls.Add(Me.RB_AAXYZ)
         Me.GroupBox1.Controls.Add(Me.RB_AAXYZCODE)
         Me.GroupBox1.Location = New System.Drawing.Point(27, 86)
-        Me.GroupBox1.Name = StringTable.Lookup(259210)
+        Me.GroupBox1.Name = StringTable.ekyHrWWdEQ(259210)
         Me.GroupBox1.Size = New System.Drawing.Size(310, 95)
         Me.GroupBox1.TabIndex = 9
         Me.GroupBox1.TabStop = False
-        Me.GroupBox1.Text = StringTable.Lookup(259232)
+        Me.GroupBox1.Text = StringTable.ekyHrWWdEQ(259232)
         '
         'RB_AAXY
         '
         Me.RB_AAXY.AutoSize = True
         Me.RB_AAXY.Location = New System.Drawing.Point(6, 72)
-        Me.RB_AAXY.Name = StringTable.Lookup(259292)
+        Me.RB_AAXY.Name = StringTable.ekyHrWWdEQ(259292)
         Me.RB_AAXY.Size = New System.Drawing.Size(65, 17)
         Me.RB_AAXY.TabIndex = 2
-        Me.RB_AAXY.Text = StringTable.Lookup(259310)
+        Me.RB_AAXY.Text = StringTable.ekyHrWWdEQ(259310)
         Me.RB_AAXY.UseVisualStyleBackColor = True
         '
         'RB_AAXYZ
         '
         Me.RB_AAXYZ.AutoSize = True
         Me.RB_AAXYZ.Location = New System.Drawing.Point(6, 47)
-        Me.RB_AAXYZ.Name = StringTable.Lookup(259328)
+        Me.RB_AAXYZ.Name = StringTable.ekyHrWWdEQ(259328)
         Me.RB_AAXYZ.Size = New System.Drawing.Size(74, 17)
         Me.RB_AAXYZ.TabIndex = 1
-        Me.RB_AAXYZ.Text = StringTable.Lookup(259348)
+        Me.RB_AAXYZ.Text = StringTable.ekyHrWWdEQ(259348)
         Me.RB_AAXYZ.UseVisualStyleBackColor = True
         '
         'RB_AAXYZCODE
@@ -164,11 +164,11 @@ Partial Class Form_import_points
         Me.RB_AAXYZCODE.AutoSize = True
         Me.RB_AAXYZCODE.Checked = True
         Me.RB_AAXYZCODE.Location = New System.Drawing.Point(6, 22)
-        Me.RB_AAXYZCODE.Name = StringTable.Lookup(259370)
+        Me.RB_AAXYZCODE.Name = StringTable.ekyHrWWdEQ(259370)
         Me.RB_AAXYZCODE.Size = New System.Drawing.Size(101, 17)
         Me.RB_AAXYZCODE.TabIndex = 0
         Me.RB_AAXYZCODE.TabStop = True
-        Me.RB_AAXYZCODE.Text = StringTable.Lookup(259398)
+        Me.RB_AAXYZCODE.Text = StringTable.ekyHrWWdEQ(259398)
         Me.RB_AAXYZCODE.UseVisualStyleBackColor = True
         '
         'CB_importPointsZeroHeight
@@ -177,15 +177,15 @@ Partial Class Form_import_points
         Me.CB_importPointsZeroHeight.Checked = True
         Me.CB_importPointsZeroHeight.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CB_importPointsZeroHeight.Location = New System.Drawing.Point(10, 47)
-        Me.CB_importPointsZeroHeight.Name = StringTable.Lookup(259430)
+        Me.CB_importPointsZeroHeight.Name = StringTable.ekyHrWWdEQ(259430)
         Me.CB_importPointsZeroHeight.Size = New System.Drawing.Size(288, 17)
         Me.CB_importPointsZeroHeight.TabIndex = 4
-        Me.CB_importPointsZeroHeight.Text = StringTable.Lookup(259484)
+        Me.CB_importPointsZeroHeight.Text = StringTable.ekyHrWWdEQ(259484)
         Me.CB_importPointsZeroHeight.UseVisualStyleBackColor = True
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.FileName = StringTable.Lookup(259582)
+        Me.OpenFileDialog1.FileName = StringTable.ekyHrWWdEQ(259582)
         '
         'GroupBox2
         '
@@ -195,11 +195,11 @@ Partial Class Form_import_points
         Me.GroupBox2.Controls.Add(Me.CB_importPointsZeroHeight)
         Me.GroupBox2.Controls.Add(Me.NUD_textHeight)
         Me.GroupBox2.Location = New System.Drawing.Point(350, 10)
-        Me.GroupBox2.Name = StringTable.Lookup(259616)
+        Me.GroupBox2.Name = StringTable.ekyHrWWdEQ(259616)
         Me.GroupBox2.Size = New System.Drawing.Size(310, 115)
         Me.GroupBox2.TabIndex = 17
         Me.GroupBox2.TabStop = False
-        Me.GroupBox2.Text = StringTable.Lookup(259638)
+        Me.GroupBox2.Text = StringTable.ekyHrWWdEQ(259638)
         '
         'CB_zommToPoints
         '
@@ -207,10 +207,10 @@ Partial Class Form_import_points
         Me.CB_zommToPoints.Checked = True
         Me.CB_zommToPoints.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CB_zommToPoints.Location = New System.Drawing.Point(10, 91)
-        Me.CB_zommToPoints.Name = StringTable.Lookup(259680)
+        Me.CB_zommToPoints.Name = StringTable.ekyHrWWdEQ(259680)
         Me.CB_zommToPoints.Size = New System.Drawing.Size(114, 17)
         Me.CB_zommToPoints.TabIndex = 12
-        Me.CB_zommToPoints.Text = StringTable.Lookup(259714)
+        Me.CB_zommToPoints.Text = StringTable.ekyHrWWdEQ(259714)
         Me.CB_zommToPoints.UseVisualStyleBackColor = True
         '
         'CB_ignoreErros
@@ -219,10 +219,10 @@ Partial Class Form_import_points
         Me.CB_ignoreErros.Checked = True
         Me.CB_ignoreErros.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CB_ignoreErros.Location = New System.Drawing.Point(10, 69)
-        Me.CB_ignoreErros.Name = StringTable.Lookup(259748)
+        Me.CB_ignoreErros.Name = StringTable.ekyHrWWdEQ(259748)
         Me.CB_ignoreErros.Size = New System.Drawing.Size(291, 17)
         Me.CB_ignoreErros.TabIndex = 11
-        Me.CB_ignoreErros.Text = StringTable.Lookup(259780)
+        Me.CB_ignoreErros.Text = StringTable.ekyHrWWdEQ(259780)
         Me.CB_ignoreErros.UseVisualStyleBackColor = True
         '
         'NUD_textHeight
@@ -230,7 +230,7 @@ Partial Class Form_import_points
         Me.NUD_textHeight.DecimalPlaces = 2
         Me.NUD_textHeight.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
         Me.NUD_textHeight.Location = New System.Drawing.Point(218, 19)
-        Me.NUD_textHeight.Name = StringTable.Lookup(259874)
+        Me.NUD_textHeight.Name = StringTable.ekyHrWWdEQ(259874)
         Me.NUD_textHeight.Size = New System.Drawing.Size(55, 20)
         Me.NUD_textHeight.TabIndex = 10
         Me.NUD_textHeight.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -244,26 +244,26 @@ Partial Class Form_import_points
         Me.GroupBox4.Controls.Add(Me.RB_komma)
         Me.GroupBox4.Controls.Add(Me.RB_space)
         Me.GroupBox4.Location = New System.Drawing.Point(27, 10)
-        Me.GroupBox4.Name = StringTable.Lookup(259906)
+        Me.GroupBox4.Name = StringTable.ekyHrWWdEQ(259906)
         Me.GroupBox4.Size = New System.Drawing.Size(310, 67)
         Me.GroupBox4.TabIndex = 18
         Me.GroupBox4.TabStop = False
-        Me.GroupBox4.Text = StringTable.Lookup(259928)
+        Me.GroupBox4.Text = StringTable.ekyHrWWdEQ(259928)
         '
         'RB_tab
         '
         Me.RB_tab.AutoSize = True
         Me.RB_tab.Location = New System.Drawing.Point(153, 29)
-        Me.RB_tab.Name = StringTable.Lookup(260000)
+        Me.RB_tab.Name = StringTable.ekyHrWWdEQ(260000)
         Me.RB_tab.Size = New System.Drawing.Size(44, 17)
         Me.RB_tab.TabIndex = 14
-        Me.RB_tab.Text = StringTable.Lookup(260016)
+        Me.RB_tab.Text = StringTable.ekyHrWWdEQ(260016)
         Me.RB_tab.UseVisualStyleBackColor = True
         '
         'TextBoxCoordsSpliter
         '
         Me.TextBoxCoordsSpliter.Location = New System.Drawing.Point(268, 27)
-        Me.TextBoxCoordsSpliter.Name = StringTable.Lookup(260026)
+        Me.TextBoxCoordsSpliter.Name = StringTable.ekyHrWWdEQ(260026)
         Me.TextBoxCoordsSpliter.Size = New System.Drawing.Size(34, 20)
         Me.TextBoxCoordsSpliter.TabIndex = 13
         '
@@ -271,10 +271,10 @@ Partial Class Form_import_points
         '
         Me.RB_other.AutoSize = True
         Me.RB_other.Location = New System.Drawing.Point(217, 29)
-        Me.RB_other.Name = StringTable.Lookup(260070)
+        Me.RB_other.Name = StringTable.ekyHrWWdEQ(260070)
         Me.RB_other.Size = New System.Drawing.Size(48, 17)
         Me.RB_other.TabIndex = 12
-        Me.RB_other.Text = StringTable.Lookup(260090)
+        Me.RB_other.Text = StringTable.ekyHrWWdEQ(260090)
         Me.RB_other.UseVisualStyleBackColor = True
         '
         'RB_komma
@@ -282,21 +282,21 @@ Partial Class Form_import_points
         Me.RB_komma.AutoSize = True
         Me.RB_komma.Checked = True
         Me.RB_komma.Location = New System.Drawing.Point(6, 29)
-        Me.RB_komma.Name = StringTable.Lookup(260102)
+        Me.RB_komma.Name = StringTable.ekyHrWWdEQ(260102)
         Me.RB_komma.Size = New System.Drawing.Size(56, 17)
         Me.RB_komma.TabIndex = 10
         Me.RB_komma.TabStop = True
-        Me.RB_komma.Text = StringTable.Lookup(260122)
+        Me.RB_komma.Text = StringTable.ekyHrWWdEQ(260122)
         Me.RB_komma.UseVisualStyleBackColor = True
         '
         'RB_space
         '
         Me.RB_space.AutoSize = True
         Me.RB_space.Location = New System.Drawing.Point(68, 29)
-        Me.RB_space.Name = StringTable.Lookup(260136)
+        Me.RB_space.Name = StringTable.ekyHrWWdEQ(260136)
         Me.RB_space.Size = New System.Drawing.Size(77, 17)
         Me.RB_space.TabIndex = 11
-        Me.RB_space.Text = StringTable.Lookup(260156)
+        Me.RB_space.Text = StringTable.ekyHrWWdEQ(260156)
         Me.RB_space.UseVisualStyleBackColor = True
         '
         'Panel1
@@ -306,7 +306,7 @@ Partial Class Form_import_points
         Me.Panel1.BackColor = System.Drawing.Color.White
         Me.Panel1.Controls.Add(Me.DataGridView1)
         Me.Panel1.Location = New System.Drawing.Point(27, 277)
-        Me.Panel1.Name = StringTable.Lookup(260178)
+        Me.Panel1.Name = StringTable.ekyHrWWdEQ(260178)
         Me.Panel1.Size = New System.Drawing.Size(633, 226)
         Me.Panel1.TabIndex = 19
         '
@@ -318,7 +318,7 @@ Partial Class Form_import_points
         Me.DataGridView1.BackgroundColor = System.Drawing.Color.White
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Control
-        DataGridViewCellStyle3.Font = New System.Drawing.Font(StringTable.Lookup(260194), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(161, Byte))
+        DataGridViewCellStyle3.Font = New System.Drawing.Font(StringTable.ekyHrWWdEQ(260194), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(161, Byte))
         DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.WindowText
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
@@ -327,14 +327,14 @@ Partial Class Form_import_points
         Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         DataGridViewCellStyle4.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         DataGridViewCellStyle4.BackColor = System.Drawing.SystemColors.Window
-        DataGridViewCellStyle4.Font = New System.Drawing.Font(StringTable.Lookup(260238), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(161, Byte))
+        DataGridViewCellStyle4.Font = New System.Drawing.Font(StringTable.ekyHrWWdEQ(260238), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(161, Byte))
         DataGridViewCellStyle4.ForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.DataGridView1.DefaultCellStyle = DataGridViewCellStyle4
         Me.DataGridView1.Location = New System.Drawing.Point(0, 0)
-        Me.DataGridView1.Name = StringTable.Lookup(260282)
+        Me.DataGridView1.Name = StringTable.ekyHrWWdEQ(260282)
         Me.DataGridView1.Size = New System.Drawing.Size(633, 226)
         Me.DataGridView1.TabIndex = 0
         '
@@ -342,10 +342,10 @@ Partial Class Form_import_points
         '
         Me.BtnCreateDxfFileWithPoints.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.BtnCreateDxfFileWithPoints.Location = New System.Drawing.Point(27, 512)
-        Me.BtnCreateDxfFileWithPoints.Name = StringTable.Lookup(260312)
+        Me.BtnCreateDxfFileWithPoints.Name = StringTable.ekyHrWWdEQ(260312)
         Me.BtnCreateDxfFileWithPoints.Size = New System.Drawing.Size(187, 33)
         Me.BtnCreateDxfFileWithPoints.TabIndex = 20
-        Me.BtnCreateDxfFileWithPoints.Text = StringTable.Lookup(260368)
+        Me.BtnCreateDxfFileWithPoints.Text = StringTable.ekyHrWWdEQ(260368)
         Me.BtnCreateDxfFileWithPoints.UseVisualStyleBackColor = True
         '
         'GroupBox5
@@ -354,22 +354,22 @@ Partial Class Form_import_points
         Me.GroupBox5.Controls.Add(Me.RB_lorlefenPointBlock)
         Me.GroupBox5.Location = New System.Drawing.Point(350, 133)
         Me.GroupBox5.Margin = New System.Windows.Forms.Padding(2)
-        Me.GroupBox5.Name = StringTable.Lookup(260432)
+        Me.GroupBox5.Name = StringTable.ekyHrWWdEQ(260432)
         Me.GroupBox5.Padding = New System.Windows.Forms.Padding(2)
         Me.GroupBox5.Size = New System.Drawing.Size(310, 48)
         Me.GroupBox5.TabIndex = 21
         Me.GroupBox5.TabStop = False
-        Me.GroupBox5.Text = StringTable.Lookup(260454)
+        Me.GroupBox5.Text = StringTable.ekyHrWWdEQ(260454)
         '
         'RB_cadPoint
         '
         Me.RB_cadPoint.AutoSize = True
         Me.RB_cadPoint.Location = New System.Drawing.Point(126, 25)
         Me.RB_cadPoint.Margin = New System.Windows.Forms.Padding(2)
-        Me.RB_cadPoint.Name = StringTable.Lookup(260484)
+        Me.RB_cadPoint.Name = StringTable.ekyHrWWdEQ(260484)
         Me.RB_cadPoint.Size = New System.Drawing.Size(71, 17)
         Me.RB_cadPoint.TabIndex = 1
-        Me.RB_cadPoint.Text = StringTable.Lookup(260510)
+        Me.RB_cadPoint.Text = StringTable.ekyHrWWdEQ(260510)
         Me.RB_cadPoint.UseVisualStyleBackColor = True
         '
         'RB_lorlefenPointBlock
@@ -378,11 +378,11 @@ Partial Class Form_import_points
         Me.RB_lorlefenPointBlock.Checked = True
         Me.RB_lorlefenPointBlock.Location = New System.Drawing.Point(10, 25)
         Me.RB_lorlefenPointBlock.Margin = New System.Windows.Forms.Padding(2)
-        Me.RB_lorlefenPointBlock.Name = StringTable.Lookup(260532)
+        Me.RB_lorlefenPointBlock.Name = StringTable.ekyHrWWdEQ(260532)
         Me.RB_lorlefenPointBlock.Size = New System.Drawing.Size(108, 17)
         Me.RB_lorlefenPointBlock.TabIndex = 0
         Me.RB_lorlefenPointBlock.TabStop = True
-        Me.RB_lorlefenPointBlock.Text = StringTable.Lookup(260570)
+        Me.RB_lorlefenPointBlock.Text = StringTable.ekyHrWWdEQ(260570)
         Me.RB_lorlefenPointBlock.UseVisualStyleBackColor = True
         '
         'Panel2
@@ -392,7 +392,7 @@ Partial Class Form_import_points
         Me.Panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel2.Controls.Add(Me.WebView21)
         Me.Panel2.Location = New System.Drawing.Point(679, 13)
-        Me.Panel2.Name = StringTable.Lookup(260606)
+        Me.Panel2.Name = StringTable.ekyHrWWdEQ(260606)
         Me.Panel2.Size = New System.Drawing.Size(463, 532)
         Me.Panel2.TabIndex = 22
         '
@@ -404,7 +404,7 @@ Partial Class Form_import_points
         Me.WebView21.CreationProperties = Nothing
         Me.WebView21.DefaultBackgroundColor = System.Drawing.Color.White
         Me.WebView21.Location = New System.Drawing.Point(0, 0)
-        Me.WebView21.Name = StringTable.Lookup(260622)
+        Me.WebView21.Name = StringTable.ekyHrWWdEQ(260622)
         Me.WebView21.Size = New System.Drawing.Size(461, 530)
         Me.WebView21.TabIndex = 0
         Me.WebView21.ZoomFactor = 1.0R
@@ -425,10 +425,10 @@ Partial Class Form_import_points
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.GroupBox1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.Icon = CType(resources.GetObject(StringTable.Lookup(260644)), System.Drawing.Icon)
-        Me.Name = StringTable.Lookup(260668)
+        Me.Icon = CType(resources.GetObject(StringTable.ekyHrWWdEQ(260644)), System.Drawing.Icon)
+        Me.Name = StringTable.ekyHrWWdEQ(260668)
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = StringTable.Lookup(260708)
+        Me.Text = StringTable.ekyHrWWdEQ(260708)
         Me.TopMost = True
         Me.GroupBox3.ResumeLayout(False)
         Me.GroupBox3.PerformLayout()

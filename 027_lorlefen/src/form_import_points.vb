@@ -31,17 +31,17 @@ Public Class Form_import_points
         Module_Globals.ImportLog.Add(OpenFileDialog1.FileName)
         Dim spliter As String
         If RB_komma.Checked Then
-            spliter = StringTable.Lookup(260744)
-            Module_Globals.ImportLog.Add(StringTable.Lookup(260750))
+            spliter = StringTable.ekyHrWWdEQ(260744)
+            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(260750))
         ElseIf RB_space.Checked Then
-            spliter = StringTable.Lookup(260836)
-            Module_Globals.ImportLog.Add(StringTable.Lookup(260842))
+            spliter = StringTable.ekyHrWWdEQ(260836)
+            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(260842))
         ElseIf RB_tab.Checked Then
-            spliter = StringTable.Lookup(260934)
-            Module_Globals.ImportLog.Add(StringTable.Lookup(260940))
+            spliter = StringTable.ekyHrWWdEQ(260934)
+            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(260940))
         Else
             spliter = TextBoxCoordsSpliter.Text
-            Module_Globals.ImportLog.Add(StringTable.Lookup(261022) & TextBoxCoordsSpliter.Text)
+            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(261022) & TextBoxCoordsSpliter.Text)
         End If
 
 
@@ -64,10 +64,10 @@ Public Class Form_import_points
             ' it.
             Dim column() = line.Split(spliter)
             If UBound(column) < 2 And CB_ignoreErros.Checked = True Then
-                Module_Globals.ImportLog.Add(StringTable.Lookup(261098) & i & StringTable.Lookup(261182) & line)
+                Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(261098) & i & StringTable.ekyHrWWdEQ(261182) & line)
                 Continue While
             ElseIf UBound(column) < 2 And CB_ignoreErros.Checked = False Then
-                Module_Globals.ShowMessage(StringTable.Lookup(261194) & i.ToString, line)
+                Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261194) & i.ToString, line)
                 ' Stopping here leaves the grid empty and skips the error list, while pointsList
                 ' keeps the rows read so far.
                 Exit Sub
@@ -89,10 +89,10 @@ Public Class Form_import_points
                     End If
                 Catch ex As Exception
                     If CB_ignoreErros.Checked = True Then
-                        Module_Globals.ImportLog.Add(StringTable.Lookup(261278) & i & StringTable.Lookup(261362) & line)
+                        Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(261278) & i & StringTable.ekyHrWWdEQ(261362) & line)
                         Continue While
                     Else
-                        Module_Globals.ShowMessage(StringTable.Lookup(261374) & i.ToString, line)
+                        Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261374) & i.ToString, line)
                         Exit Sub
                     End If
                 End Try
@@ -107,10 +107,10 @@ Public Class Form_import_points
                     End If
                 Catch ex As Exception
                     If CB_ignoreErros.Checked = True Then
-                        Module_Globals.ImportLog.Add(StringTable.Lookup(261458) & i & StringTable.Lookup(261542) & line)
+                        Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(261458) & i & StringTable.ekyHrWWdEQ(261542) & line)
                         Continue While
                     Else
-                        Module_Globals.ShowMessage(StringTable.Lookup(261554) & i.ToString, line)
+                        Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261554) & i.ToString, line)
                         Exit Sub
                     End If
                 End Try
@@ -126,10 +126,10 @@ Public Class Form_import_points
                     End If
                 Catch ex As Exception
                     If CB_ignoreErros.Checked = True Then
-                        Module_Globals.ImportLog.Add(StringTable.Lookup(261638) & i & StringTable.Lookup(261722) & line)
+                        Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(261638) & i & StringTable.ekyHrWWdEQ(261722) & line)
                         Continue While
                     Else
-                        Module_Globals.ShowMessage(StringTable.Lookup(261734) & i.ToString, line)
+                        Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261734) & i.ToString, line)
                         Exit Sub
                     End If
                 End Try
@@ -144,7 +144,7 @@ Public Class Form_import_points
         End If
 
         If pointsList.Count = 0 Then
-            Module_Globals.ShowMessage(StringTable.Lookup(261818), "")
+            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261818), "")
         Else
             'Import ta dedomena sto DataGridView1
             DataGridView1.Rows.Add(pointsList.Count)
@@ -172,8 +172,8 @@ Public Class Form_import_points
         ' CDbl in the import, the grid display and the cell validation all use these separators on
         ' this thread.
         Dim currentCulture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        currentCulture.NumberFormat.NumberGroupSeparator = StringTable.Lookup(261882)
-        currentCulture.NumberFormat.NumberDecimalSeparator = StringTable.Lookup(261888)
+        currentCulture.NumberFormat.NumberGroupSeparator = StringTable.ekyHrWWdEQ(261882)
+        currentCulture.NumberFormat.NumberDecimalSeparator = StringTable.ekyHrWWdEQ(261888)
         Thread.CurrentThread.CurrentCulture = currentCulture
         Thread.CurrentThread.CurrentUICulture = currentCulture
         Dim InitialStartPosision As Point
@@ -214,11 +214,11 @@ Public Class Form_import_points
         With DataGridView1
             .RowHeadersVisible = True
             .ColumnCount = 5
-            .Columns(0).HeaderCell.Value = StringTable.Lookup(261894)
-            .Columns(1).HeaderCell.Value = StringTable.Lookup(261904)
-            .Columns(2).HeaderCell.Value = StringTable.Lookup(261910)
-            .Columns(3).HeaderCell.Value = StringTable.Lookup(261916)
-            .Columns(4).HeaderCell.Value = StringTable.Lookup(261922)
+            .Columns(0).HeaderCell.Value = StringTable.ekyHrWWdEQ(261894)
+            .Columns(1).HeaderCell.Value = StringTable.ekyHrWWdEQ(261904)
+            .Columns(2).HeaderCell.Value = StringTable.ekyHrWWdEQ(261910)
+            .Columns(3).HeaderCell.Value = StringTable.ekyHrWWdEQ(261916)
+            .Columns(4).HeaderCell.Value = StringTable.ekyHrWWdEQ(261922)
         End With
 
     End Sub
@@ -232,7 +232,7 @@ Public Class Form_import_points
         Dim strResult As StreamReader = Nothing
         Dim outputstring As String = ""
         Try
-            Dim reponseAskfromWebsite As String = StringTable.Lookup(261940) & inputRegCode
+            Dim reponseAskfromWebsite As String = StringTable.ekyHrWWdEQ(261940) & inputRegCode
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(reponseAskfromWebsite)
             Dim response As System.Net.WebResponse = request.GetResponse()
             objStream = response.GetResponseStream()
@@ -242,7 +242,7 @@ Public Class Form_import_points
             objStream.Close()
             Return outputstring
         Catch ex As Exception
-            outputstring = StringTable.Lookup(262014)
+            outputstring = StringTable.ekyHrWWdEQ(262014)
             Return outputstring
         End Try
     End Function
@@ -259,7 +259,7 @@ Public Class Form_import_points
             ' The field order here is the contract with the indices read in
             ' Form_import_points_Load. A new setting has to be appended at the same position in
             ' both places.
-            Dim sep_long As String = CStr(RB_komma.Checked & StringTable.Lookup(262032) & RB_space.Checked & StringTable.Lookup(262038) & RB_tab.Checked & StringTable.Lookup(262044) & RB_other.Checked & StringTable.Lookup(262050) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262056) & RB_AAXYZCODE.Checked & StringTable.Lookup(262062) & RB_AAXYZ.Checked & StringTable.Lookup(262068) & RB_AAXY.Checked & StringTable.Lookup(262074) & NUD_textHeight.Value & StringTable.Lookup(262080) & CB_importPointsZeroHeight.Checked & StringTable.Lookup(262086) & CB_ignoreErros.Checked & StringTable.Lookup(262092) & CB_zommToPoints.Checked & StringTable.Lookup(262098) & RB_lorlefenPointBlock.Checked & StringTable.Lookup(262104) & RB_cadPoint.Checked)
+            Dim sep_long As String = CStr(RB_komma.Checked & StringTable.ekyHrWWdEQ(262032) & RB_space.Checked & StringTable.ekyHrWWdEQ(262038) & RB_tab.Checked & StringTable.ekyHrWWdEQ(262044) & RB_other.Checked & StringTable.ekyHrWWdEQ(262050) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262056) & RB_AAXYZCODE.Checked & StringTable.ekyHrWWdEQ(262062) & RB_AAXYZ.Checked & StringTable.ekyHrWWdEQ(262068) & RB_AAXY.Checked & StringTable.ekyHrWWdEQ(262074) & NUD_textHeight.Value & StringTable.ekyHrWWdEQ(262080) & CB_importPointsZeroHeight.Checked & StringTable.ekyHrWWdEQ(262086) & CB_ignoreErros.Checked & StringTable.ekyHrWWdEQ(262092) & CB_zommToPoints.Checked & StringTable.ekyHrWWdEQ(262098) & RB_lorlefenPointBlock.Checked & StringTable.ekyHrWWdEQ(262104) & RB_cadPoint.Checked)
             My.Settings.FormImportPointsSettings = sep_long
             My.Settings.Save()
         Catch ex As Exception
@@ -268,7 +268,7 @@ Public Class Form_import_points
         ' The form stays hidden while the drawing is updated and is shown again only when the
         ' property check returns False.
         Me.Hide()
-        Dim boolZ As Boolean = CBool(CallByName(Module_Globals.CadApp, StringTable.Lookup(262110), CallType.Get))
+        Dim boolZ As Boolean = CBool(CallByName(Module_Globals.cadCommands, StringTable.ekyHrWWdEQ(262110), CallType.Get))
         If boolZ = False Then
             Module_Globals.ShowMessage(Module_Globals.CommandFailedText, "")
             Me.Show()
@@ -281,7 +281,7 @@ Public Class Form_import_points
         ' With 3 points Rows.Count is 4 and the loop below runs from 0 to 2, skipping the
         ' placeholder.
         If DataGridView1.Rows.Count = 1 Then
-            Module_Globals.ShowMessage(StringTable.Lookup(262136), "")
+            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(262136), "")
 
         Else
             Dim SizeOfTextHeight As Double = CDbl(NUD_textHeight.Value)
@@ -296,7 +296,7 @@ Public Class Form_import_points
                 ' In Visual Basic, comparing a cell value of Nothing with "" gives True, so both
                 ' blank and never-set number cells get the default name.
                 If DataGridView1.Rows(z).Cells(0).Value = "" Then
-                    s3.aa = StringTable.Lookup(262226)
+                    s3.aa = StringTable.ekyHrWWdEQ(262226)
                 Else
                     s3.aa = CStr(DataGridView1.Rows(z).Cells(0).Value)
                 End If
@@ -332,9 +332,9 @@ Public Class Form_import_points
                     ' Fixed pauses, WaitTime before the zoom call and five times WaitTime after
                     ' it, block the UI thread. A failing zoom call is ignored and insertion goes
                     ' on.
-                    System.Threading.Thread.Sleep(Module_Globals.WaitTime)
-                    CallByName(Module_Globals.CadApp, StringTable.Lookup(262232), CallType.Method, basePointt, secondBasePoint)
-                    System.Threading.Thread.Sleep(Module_Globals.WaitTime * 5)
+                    System.Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
+                    CallByName(Module_Globals.cadCommands, StringTable.ekyHrWWdEQ(262232), CallType.Method, basePointt, secondBasePoint)
+                    System.Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute * 5)
                 Catch ex As System.Exception
 
                 End Try
@@ -349,20 +349,20 @@ Public Class Form_import_points
                     success = Class_DxfToCad.ImportCadPointsToCad(s4, SizeOfTextHeight, CB_importPointsZeroHeight.Checked, CB_zommToPoints.Checked, pathFile_dxf_path_)
             End Select
             If success = False Then
-                Module_Globals.ShowMessage(StringTable.Lookup(262256), "")
+                Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(262256), "")
                 Exit Sub
             End If
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
             Try
-                CallByName(Module_Globals.CadApp, StringTable.Lookup(262332), CallType.Method, pathFile_dxf_path_)
-                Module_Globals.ShowMessage(StringTable.Lookup(262370), "")
+                CallByName(Module_Globals.cadCommands, StringTable.ekyHrWWdEQ(262332), CallType.Method, pathFile_dxf_path_)
+                Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(262370), "")
             Catch ex As System.Exception
-                Module_Globals.ShowMessage(StringTable.Lookup(262446), "")
+                Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(262446), "")
                 Me.Close()
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(Module_Globals.WaitTime)
+            System.Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
             Me.Close()
         End If
 
@@ -386,7 +386,7 @@ Public Class Form_import_points
         ' mode until its value parses.
         If Not Double.TryParse(e.FormattedValue.ToString(), newDouble) Then
             e.Cancel = True
-            DataGridView1.Rows(e.RowIndex).ErrorText = StringTable.Lookup(262548)
+            DataGridView1.Rows(e.RowIndex).ErrorText = StringTable.ekyHrWWdEQ(262548)
         End If
     End Sub
 
@@ -396,9 +396,9 @@ Public Class Form_import_points
         ' This guard lets only the newly selected separator relabel the layouts and re-read the
         ' file.
         If RB_space.Checked = True Then
-            RB_AAXYZCODE.Text = StringTable.Lookup(262658)
-            RB_AAXYZ.Text = StringTable.Lookup(262690)
-            RB_AAXY.Text = StringTable.Lookup(262712)
+            RB_AAXYZCODE.Text = StringTable.ekyHrWWdEQ(262658)
+            RB_AAXYZ.Text = StringTable.ekyHrWWdEQ(262690)
+            RB_AAXY.Text = StringTable.ekyHrWWdEQ(262712)
             Try
                 ' The file is re-read only once one has been chosen. Any failure during the
                 ' re-read is swallowed.
@@ -413,9 +413,9 @@ Public Class Form_import_points
 
     Private Sub RB_komma_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RB_komma.CheckedChanged
         If RB_komma.Checked = True Then
-            RB_AAXYZCODE.Text = StringTable.Lookup(262730)
-            RB_AAXYZ.Text = StringTable.Lookup(262762)
-            RB_AAXY.Text = StringTable.Lookup(262784)
+            RB_AAXYZCODE.Text = StringTable.ekyHrWWdEQ(262730)
+            RB_AAXYZ.Text = StringTable.ekyHrWWdEQ(262762)
+            RB_AAXY.Text = StringTable.ekyHrWWdEQ(262784)
             Try
                 If OpenFileDialog1.FileName <> "" Then
                     importPointsToDataGridView()
@@ -428,9 +428,9 @@ Public Class Form_import_points
 
     Private Sub RB_tab_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RB_tab.CheckedChanged
         If RB_tab.Checked = True Then
-            RB_AAXYZCODE.Text = StringTable.Lookup(262802)
-            RB_AAXYZ.Text = StringTable.Lookup(262852)
-            RB_AAXY.Text = StringTable.Lookup(262888)
+            RB_AAXYZCODE.Text = StringTable.ekyHrWWdEQ(262802)
+            RB_AAXYZ.Text = StringTable.ekyHrWWdEQ(262852)
+            RB_AAXY.Text = StringTable.ekyHrWWdEQ(262888)
             Try
                 If OpenFileDialog1.FileName <> "" Then
                     importPointsToDataGridView()
@@ -451,9 +451,9 @@ Public Class Form_import_points
             ' The labels use the text box contents at the moment this button is checked. Later
             ' edits to the text box change neither the labels nor the parsed rows until the next
             ' import.
-            RB_AAXYZCODE.Text = StringTable.Lookup(262916) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262926) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262932) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262938) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262944)
-            RB_AAXYZ.Text = StringTable.Lookup(262956) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262966) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262972) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262978)
-            RB_AAXY.Text = StringTable.Lookup(262984) & TextBoxCoordsSpliter.Text & StringTable.Lookup(262994) & TextBoxCoordsSpliter.Text & StringTable.Lookup(263000)
+            RB_AAXYZCODE.Text = StringTable.ekyHrWWdEQ(262916) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262926) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262932) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262938) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262944)
+            RB_AAXYZ.Text = StringTable.ekyHrWWdEQ(262956) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262966) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262972) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262978)
+            RB_AAXY.Text = StringTable.ekyHrWWdEQ(262984) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(262994) & TextBoxCoordsSpliter.Text & StringTable.ekyHrWWdEQ(263000)
             Try
                 If OpenFileDialog1.FileName <> "" Then
                     importPointsToDataGridView()
@@ -474,13 +474,13 @@ Public Class Form_import_points
     Private Sub BtnCreateDxfFileWithPoints_Click(sender As System.Object, e As System.EventArgs) Handles BtnCreateDxfFileWithPoints.Click
         Dim success As Boolean = True
         If DataGridView1.Rows.Count = 1 Then
-            Module_Globals.ShowMessage(StringTable.Lookup(263006), "")
+            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(263006), "")
         Else
-            SaveFileDialog1.Title = StringTable.Lookup(263096)
+            SaveFileDialog1.Title = StringTable.ekyHrWWdEQ(263096)
             ' The name is cleared before the dialog opens, so a cancelled dialog leaves it empty
             ' and the method exits; the dialog result itself is not checked.
             SaveFileDialog1.FileName = ""
-            SaveFileDialog1.Filter = StringTable.Lookup(263144)
+            SaveFileDialog1.Filter = StringTable.ekyHrWWdEQ(263144)
             SaveFileDialog1.ShowDialog(Me)
             Dim pathFileSize As String
             Try
@@ -501,7 +501,7 @@ Public Class Form_import_points
                     Dim s3 As Class_DxfToCad.dxfLorlefenPoint
                     s3 = New Class_DxfToCad.dxfLorlefenPoint
                     If DataGridView1.Rows(z).Cells(0).Value = "" Then
-                        s3.aa = StringTable.Lookup(263236)
+                        s3.aa = StringTable.ekyHrWWdEQ(263236)
                     Else
                         s3.aa = CStr(DataGridView1.Rows(z).Cells(0).Value)
                     End If
@@ -518,12 +518,12 @@ Public Class Form_import_points
                         success = Class_DxfToCad.ImportCadPointsToCad(s4, SizeOfTextHeight, CB_importPointsZeroHeight.Checked, CB_zommToPoints.Checked, pathFileSize)
                 End Select
                 If success = False Then
-                    MessageBox.Show(StringTable.Lookup(263242), StringTable.Lookup(263324), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(StringTable.ekyHrWWdEQ(263242), StringTable.ekyHrWWdEQ(263324), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Exit Sub
                 End If
-                MessageBox.Show(StringTable.Lookup(263336), StringTable.Lookup(263396), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.ekyHrWWdEQ(263336), StringTable.ekyHrWWdEQ(263396), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As Exception
-                MessageBox.Show(StringTable.Lookup(263408), StringTable.Lookup(263490), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show(StringTable.ekyHrWWdEQ(263408), StringTable.ekyHrWWdEQ(263490), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
         End If
     End Sub
@@ -537,11 +537,11 @@ Public Class Form_import_points
         Try
             pointsList.Clear()
             Module_Globals.ImportLog.Clear()
-            OpenFileDialog1.Title = StringTable.Lookup(338594)
+            OpenFileDialog1.Title = StringTable.ekyHrWWdEQ(338594)
             ' The name is cleared before the dialog opens, so a cancelled dialog leaves it empty
             ' and the handler exits.
             OpenFileDialog1.FileName = ""
-            OpenFileDialog1.Filter = StringTable.Lookup(338628)
+            OpenFileDialog1.Filter = StringTable.ekyHrWWdEQ(338628)
             OpenFileDialog1.ShowDialog(Me)
             If OpenFileDialog1.FileName = "" Then
                 Exit Sub
@@ -555,17 +555,17 @@ Public Class Form_import_points
             Module_Globals.ImportLog.Add(manFileinfo.Name)
             Dim spliter As String
             If RB_komma.Checked Then
-                spliter = StringTable.Lookup(338720)
-                Module_Globals.ImportLog.Add(StringTable.Lookup(338726))
+                spliter = StringTable.ekyHrWWdEQ(338720)
+                Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(338726))
             ElseIf RB_space.Checked Then
-                spliter = StringTable.Lookup(338812)
-                Module_Globals.ImportLog.Add(StringTable.Lookup(338818))
+                spliter = StringTable.ekyHrWWdEQ(338812)
+                Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(338818))
             ElseIf RB_tab.Checked Then
-                spliter = StringTable.Lookup(338910)
-                Module_Globals.ImportLog.Add(StringTable.Lookup(338916))
+                spliter = StringTable.ekyHrWWdEQ(338910)
+                Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(338916))
             Else
                 spliter = TextBoxCoordsSpliter.Text
-                Module_Globals.ImportLog.Add(StringTable.Lookup(338998) & TextBoxCoordsSpliter.Text)
+                Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(338998) & TextBoxCoordsSpliter.Text)
             End If
 
             DataGridView1.Rows.Clear()
@@ -581,10 +581,10 @@ Public Class Form_import_points
                 If line = "" Then Continue While
                 Dim column() = line.Split(spliter)
                 If UBound(column) < 2 And CB_ignoreErros.Checked = True Then
-                    Module_Globals.ImportLog.Add(StringTable.Lookup(339074) & i & StringTable.Lookup(339158) & line)
+                    Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(339074) & i & StringTable.ekyHrWWdEQ(339158) & line)
                     Continue While
                 ElseIf UBound(column) < 2 And CB_ignoreErros.Checked = False Then
-                    Module_Globals.ShowMessage(StringTable.Lookup(339170) & i.ToString, line)
+                    Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339170) & i.ToString, line)
                     Exit Sub
                 Else
                     Try
@@ -597,10 +597,10 @@ Public Class Form_import_points
                         End If
                     Catch ex As Exception
                         If CB_ignoreErros.Checked = True Then
-                            Module_Globals.ImportLog.Add(StringTable.Lookup(339254) & i & StringTable.Lookup(339338) & line)
+                            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(339254) & i & StringTable.ekyHrWWdEQ(339338) & line)
                             Continue While
                         Else
-                            Module_Globals.ShowMessage(StringTable.Lookup(339350) & i.ToString, line)
+                            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339350) & i.ToString, line)
                             Exit Sub
                         End If
                     End Try
@@ -615,10 +615,10 @@ Public Class Form_import_points
                         End If
                     Catch ex As Exception
                         If CB_ignoreErros.Checked = True Then
-                            Module_Globals.ImportLog.Add(StringTable.Lookup(339434) & i & StringTable.Lookup(339518) & line)
+                            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(339434) & i & StringTable.ekyHrWWdEQ(339518) & line)
                             Continue While
                         Else
-                            Module_Globals.ShowMessage(StringTable.Lookup(339530) & i.ToString, line)
+                            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339530) & i.ToString, line)
                             Exit Sub
                         End If
                     End Try
@@ -634,10 +634,10 @@ Public Class Form_import_points
                         End If
                     Catch ex As Exception
                         If CB_ignoreErros.Checked = True Then
-                            Module_Globals.ImportLog.Add(StringTable.Lookup(339614) & i & StringTable.Lookup(339698) & line)
+                            Module_Globals.ImportLog.Add(StringTable.ekyHrWWdEQ(339614) & i & StringTable.ekyHrWWdEQ(339698) & line)
                             Continue While
                         Else
-                            Module_Globals.ShowMessage(StringTable.Lookup(339710) & i.ToString, line)
+                            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339710) & i.ToString, line)
                             Exit Sub
                         End If
                     End Try
@@ -650,7 +650,7 @@ Public Class Form_import_points
             End If
 
             If pointsList.Count = 0 Then
-                Module_Globals.ShowMessage(StringTable.Lookup(339794), "")
+                Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339794), "")
             Else
                 'Import ta dedomena sto DataGridView1
 
@@ -710,7 +710,7 @@ Public Class Form_import_points
                 End Try
             End If
         Catch ex As Exception
-            Module_Globals.ShowMessage(StringTable.Lookup(339858), "")
+            Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339858), "")
         End Try
 
     End Sub

@@ -4,7 +4,11 @@ Imports GeometryLib.GeometryFunctions
 Partial Public Class bricscad_2025
     Partial Public Class Class_CadCommands
 
-        Private ThisDrawing As BricscadApp.AcadApplication
+        Private ReadOnly Property ThisDrawing As BricscadApp.AcadApplication
+            Get
+                Return myBricsCad
+            End Get
+        End Property
 
 #Region "ReverseLines"
         Sub ReverseLines() 'REVERSELINES
@@ -182,7 +186,7 @@ Partial Public Class bricscad_2025
             Next
             mySelSet = ThisDrawing.ActiveDocument.SelectionSets.Add("SelectionSet3")
 
-            Prompt(EllinikoKeim(42))
+            Prompt(ekyHrWWdEQ(42))
             mySelSet.SelectOnScreen()
             ' An empty selection returns an empty list.
             If mySelSet.Count = 0 Then
@@ -204,8 +208,8 @@ Partial Public Class bricscad_2025
                     dialogCollection.Add(line0)
                 Else
                     lorlefen_message("No Line is selected, Type up if you want to cancel", "")
-                    Prompt(EllinikoKeim(67))
-                    Prompt(EllinikoKeim(51))
+                    Prompt(ekyHrWWdEQ(67))
+                    Prompt(ekyHrWWdEQ(51))
                     myCadUpdate()
                     ' The first entity that is not a line ends the scan. The list returned then
                     ' holds only the lines read before it.
@@ -218,8 +222,8 @@ Partial Public Class bricscad_2025
 #Region "AddElevationStringToContourLine"
         Sub AddElevationStringToContourLine(ByVal LayerNameToAddElevationString As String, ByVal TextHeight As Double)
             LayerActive(LayerNameToAddElevationString)
-            Prompt(EllinikoKeim(89))
-            Prompt(EllinikoKeim(90))
+            Prompt(ekyHrWWdEQ(89))
+            Prompt(ekyHrWWdEQ(90))
             myCadUpdate()
 
             Dim ent As AcadEntity
@@ -229,14 +233,14 @@ Partial Public Class bricscad_2025
                 ' Esc or picks empty space, and the empty Catch turns that into the normal way to
                 ' finish.
                 For i As Integer = 0 To 100000
-                    ThisDrawing.ActiveDocument.Utility.GetEntity(ent, point, EllinikoKeim(5))
+                    ThisDrawing.ActiveDocument.Utility.GetEntity(ent, point, ekyHrWWdEQ(5))
 
                     ' Only entities on one of the two contour layers, and of the given object
                     ' type, get a label; other picks are ignored and the next pick follows.
-                    If (ent.Layer = EllinikoKeim(72) Or
-                       ent.Layer = EllinikoKeim(80)) _
+                    If (ent.Layer = ekyHrWWdEQ(72) Or
+                       ent.Layer = ekyHrWWdEQ(80)) _
                         AndAlso
-                       ent.ObjectName.ToString = EllinikoKeim(112) Then
+                       ent.ObjectName.ToString = ekyHrWWdEQ(112) Then
 
                         Dim crPolyline As AcadLWPolyline = ent
                         ' The label is the polyline elevation rounded to 2 decimals, e.g. 123.456
@@ -271,12 +275,12 @@ Partial Public Class bricscad_2025
                         Dim strAngle As Double = GeometryLib.GeometryFunctions.SegmentAngle(x0Min, y0Min, x1Min, y1Min)
                         ' The text is placed at the pick point and turned to the angle of the
                         ' segment nearest that point.
-                        AddText(myElevationString, point, TextHeight, EllinikoKeim(122), strAngle, Nothing, 0)
+                        AddText(myElevationString, point, TextHeight, ekyHrWWdEQ(122), strAngle, Nothing, 0)
                     End If
                 Next i
             Catch ex As Exception
             End Try
-            Prompt(EllinikoKeim(102))
+            Prompt(ekyHrWWdEQ(102))
 
             myCadUpdate()
         End Sub

@@ -19,7 +19,14 @@ Partial Public Class bricscad_2025
         'end mod 5 06 04 2024
 
 
-        Private ssget_SelectionSet As AcadSelectionSet
+        Private Property ssget_SelectionSet As AcadSelectionSet
+            Get
+                Return Selset
+            End Get
+            Set(value As AcadSelectionSet)
+                Selset = value
+            End Set
+        End Property
         'bricscad version 2025 
         Public Sub getListOfLorlefenPoints(ByRef ListofTaximetrikon As List(Of String), ByRef listofStaseon As List(Of String), Optional time_wait_order_execute As Integer = 100)
             ' SelectionSets.Add fails when the name already exists, so any earlier "dcadset" is

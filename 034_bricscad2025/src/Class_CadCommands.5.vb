@@ -7,7 +7,11 @@ Imports System.IO.Compression
 
 Partial Public Class bricscad_2025
     Partial Public Class Class_CadCommands
-        Dim bApp As BricscadApp.AcadApplication
+        Private ReadOnly Property bApp As BricscadApp.AcadApplication
+            Get
+                Return myBricsCad
+            End Get
+        End Property
         Private structureColor As Object
         Private beamsColor As Object
         Private woodColor As String
@@ -23,7 +27,11 @@ Partial Public Class bricscad_2025
         Dim MTextList As List(Of myMText)
         Dim CircleList As List(Of myCircle)
         Dim FaceList As List(Of my3dFace)
-        Dim selection1 As BricscadApp.AcadSelectionSet
+        Private ReadOnly Property selection1 As BricscadApp.AcadSelectionSet
+            Get
+                Return Selset
+            End Get
+        End Property
 
         ''' <summary>
         ''' Rebuilds the per-type entity lists from selection1, then fills usedLayerList with the

@@ -222,8 +222,8 @@ Partial Public Class bricscad_2025
                 ' KML puts longitude before latitude, so lng is written first even though the
                 ' fields are declared lat, lng.
                 p1 +=
-                    "<coordinates>" + Class_CadCommands.doubleToString(e.lng) + "," + Class_CadCommands.doubleToString(e.lat) + "," +
-                    Class_CadCommands.doubleToString(e.z) + "</coordinates>"
+                    "<coordinates>" + Class_CadCommands.PointDecimal(e.lng) + "," + Class_CadCommands.PointDecimal(e.lat) + "," +
+                    Class_CadCommands.PointDecimal(e.z) + "</coordinates>"
                 p1 += "</Point>"
                 p1 += "</Placemark>"
                 Return p1
@@ -253,9 +253,9 @@ Partial Public Class bricscad_2025
                 ' x2,y2,z2 " with a trailing space. A Nothing list throws before anything is
                 ' returned.
                 For ic = 0 To e.coordinates.Count - 1 Step 3
-                    Dim ix As String = Class_CadCommands.doubleToString(e.coordinates(ic))
-                    Dim iy As String = Class_CadCommands.doubleToString(e.coordinates(ic + 1))
-                    Dim iz As String = Class_CadCommands.doubleToString(e.coordinates(ic + 2))
+                    Dim ix As String = Class_CadCommands.PointDecimal(e.coordinates(ic))
+                    Dim iy As String = Class_CadCommands.PointDecimal(e.coordinates(ic + 1))
+                    Dim iz As String = Class_CadCommands.PointDecimal(e.coordinates(ic + 2))
                     p1 += ix + "," + iy + "," + iz + " "
                 Next
 
@@ -272,14 +272,14 @@ Partial Public Class bricscad_2025
                 ' on a single line of the file.
                 Return "" + "      <Style id=""" + e.styleName + """>" +
                        "         <IconStyle>" +
-                       "            <scale>" + Class_CadCommands.doubleToString(e.iconScale) + "</scale>" +
+                       "            <scale>" + Class_CadCommands.PointDecimal(e.iconScale) + "</scale>" +
                        "            <Icon>" +
                        "               <href>" + e.iconPath + "</href>" +
                        "            </Icon>" +
                        "         </IconStyle>" +
                        "         <LabelStyle>" +
                        "            <color>" + e.color + "</color>" +
-                       "            <scale>" + Class_CadCommands.doubleToString(e.textHeight) + "</scale>" +
+                       "            <scale>" + Class_CadCommands.PointDecimal(e.textHeight) + "</scale>" +
                        "         </LabelStyle>" +
                        "      </Style>"
             End Function
@@ -288,7 +288,7 @@ Partial Public Class bricscad_2025
                 Return "" + "      <Style id=""" + e.styleName + """>" +
                        "         <LineStyle>" +
                        "            <color>ff" + e.color + "</color>" +
-                       "            <width>" + Class_CadCommands.doubleToString(e.lineWidth) + "</width>" +
+                       "            <width>" + Class_CadCommands.PointDecimal(e.lineWidth) + "</width>" +
                        "         </LineStyle>" +
                        "      </Style>"
             End Function

@@ -5,7 +5,11 @@ Partial Public Class bricscad_2025
         ''' Every member works through cadApp and its active document, so it must be assigned before
         ''' any call.
         ''' </summary>
-        Private cadApp As BricscadApp.AcadApplication
+        Private ReadOnly Property cadApp As BricscadApp.AcadApplication
+            Get
+                Return myBricsCad
+            End Get
+        End Property
 
         Sub AddElevationStringToContourLine2(ByVal LayerNameToAddElevationString As String, ByVal TextHeight As Double)
             Dim tmpObj As BricscadDb.AcadEntity
@@ -56,7 +60,7 @@ Partial Public Class bricscad_2025
                         For vertex0 = 2 To UBound(SelectedEntityPoints) Step 2
                             pointX = SelectedEntityPoints(vertex0 - 2)
                             pointY = SelectedEntityPoints(vertex0 - 1)
-                            Dim distance = GeometryHelper.DistancePointToSegment(pointX, pointY, SelectedEntityPoints(vertex0), SelectedEntityPoints(vertex0 + 1), BasePoint(0), BasePoint(1))
+                            Dim distance = GeometryLib.GeometryFunctions.DistancePointToSegment(pointX, pointY, SelectedEntityPoints(vertex0), SelectedEntityPoints(vertex0 + 1), BasePoint(0), BasePoint(1))
                             If distance < Mindistance Then
                                 Mindistance = distance
                                 mindistanceX0 = SelectedEntityPoints(vertex0 - 2)
@@ -65,7 +69,7 @@ Partial Public Class bricscad_2025
                                 mindistanceY1 = SelectedEntityPoints(vertex0 + 1)
                             End If
                         Next
-                        hi = GeometryHelper.SegmentAngle(mindistanceX0, mindistanceY0, mindistanceX1, mindistanceY1)
+                        hi = GeometryLib.GeometryFunctions.SegmentAngle(mindistanceX0, mindistanceY0, mindistanceX1, mindistanceY1)
                         ' "auto1" matches no case in AddText, so the label keeps the default left
                         ' baseline at the pick point. It is rotated to follow the nearest segment.
                         ' The Double becomes text through an implicit conversion that follows the

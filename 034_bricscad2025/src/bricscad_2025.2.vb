@@ -145,7 +145,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "pm1" & c.ToString
                                 c += 1
                                 placemarrrk.styleName = tempstyleId
-                                placemarrrk.color = eYHx34RuD(tempPoint.LayerName, tempPoint.Color)
+                                placemarrrk.color = GetKMLcolor(tempPoint.LayerName, tempPoint.Color)
                                 placemarrrk.iconScale = IconSize
                                 placemarrrk.iconPath = KmlIconPath
                                 FolderLayer.addPlacemarkStyle(placemarrrk)
@@ -173,7 +173,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "pathstyle1" & j.ToString
                                 j += 1
                                 styleOfLine.styleName = tempstyleId
-                                styleOfLine.color = eYHx34RuD(tempLine.LayerName, tempLine.Color)
+                                styleOfLine.color = GetKMLcolor(tempLine.LayerName, tempLine.Color)
                                 styleOfLine.lineWidth = LineWidth
                                 FolderLayer.addPathStyle(styleOfLine)
                                 pathOfLine = New Path
@@ -205,7 +205,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "placemarktext" & i
                                 i += 1
                                 placemarrrk.styleName = tempstyleId
-                                placemarrrk.color = eYHx34RuD(tempText.LayerName, tempText.Color)
+                                placemarrrk.color = GetKMLcolor(tempText.LayerName, tempText.Color)
                                 ' A KML icon scale of 0 hides the icon, so only the text label
                                 ' shows.
                                 placemarrrk.iconScale = 0
@@ -236,7 +236,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "placemarkMtext" & i
                                 i += 1
                                 placemarrrk.styleName = tempstyleId
-                                placemarrrk.color = eYHx34RuD(tempMText.LayerName, tempMText.Color)
+                                placemarrrk.color = GetKMLcolor(tempMText.LayerName, tempMText.Color)
                                 placemarrrk.iconScale = 0
                                 placemarrrk.iconPath = "root://icons/palette/2/0.png"
                                 If Not KeepDwgHeight Then placemarrrk.textHeight = KmlTextHeight Else placemarrrk.textHeight = tempMText.Height
@@ -264,7 +264,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "3dpolyline" & j
                                 j += 1
                                 styleOftemp3dpolyline.styleName = tempstyleId
-                                styleOftemp3dpolyline.color = eYHx34RuD(temp3dpolyline.LayerName, temp3dpolyline.Color)
+                                styleOftemp3dpolyline.color = GetKMLcolor(temp3dpolyline.LayerName, temp3dpolyline.Color)
                                 styleOftemp3dpolyline.lineWidth = LineWidth
                                 FolderLayer.addPathStyle(styleOftemp3dpolyline)
                                 pathOftemp3dpolyline = New Path
@@ -294,7 +294,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "lwpolyline" & j
                                 j += 1
                                 styleOftemplwPoliline.styleName = tempstyleId
-                                styleOftemplwPoliline.color = eYHx34RuD(templwPoliline.LayerName, templwPoliline.Color)
+                                styleOftemplwPoliline.color = GetKMLcolor(templwPoliline.LayerName, templwPoliline.Color)
                                 styleOftemplwPoliline.lineWidth = LineWidth
                                 FolderLayer.addPathStyle(styleOftemplwPoliline)
                                 pathOftemplwPoliline = New Path
@@ -334,7 +334,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "3dface" & j
                                 j += 1
                                 styleOftemp3dpolyline.styleName = tempstyleId
-                                styleOftemp3dpolyline.color = eYHx34RuD(temp3dface.LayerName, temp3dface.Color)
+                                styleOftemp3dpolyline.color = GetKMLcolor(temp3dface.LayerName, temp3dface.Color)
                                 styleOftemp3dpolyline.lineWidth = LineWidth
                                 FolderLayer.addPathStyle(styleOftemp3dpolyline)
                                 pathOftemp3dface = New Path
@@ -365,7 +365,7 @@ Partial Public Class bricscad_2025
                                 tempstyleId = "circle" & j
                                 j += 1
                                 styleOftemp3dpolyline.styleName = tempstyleId
-                                styleOftemp3dpolyline.color = eYHx34RuD(temp3dpolyline.LayerName, temp3dpolyline.Color)
+                                styleOftemp3dpolyline.color = GetKMLcolor(temp3dpolyline.LayerName, temp3dpolyline.Color)
                                 styleOftemp3dpolyline.lineWidth = LineWidth
                                 FolderLayer.addPathStyle(styleOftemp3dpolyline)
                                 Dim pathOftemp3dpolyline As New Path

@@ -73,7 +73,7 @@ Partial Public Class bricscad_2025
             If sSeparator = "" Then
                 sResult = dValue.ToString()
             Else
-                sResult = dValue.ToString().Replace(sSeparator, "")
+                sResult = dValue.ToString().Replace(sSeparator, ".")
             End If
             Return sResult
         End Function
@@ -371,7 +371,7 @@ Partial Public Class bricscad_2025
 
                         Dim angle As Double = dStepSize * i
 
-                        Call GetPolarPoint(x, y, Radius, angle, Px, Py)
+                        Call setCirclePoint(x, y, Radius, angle, Px, Py)
 
                         points.Add(Px)
                         points.Add(Py)
@@ -381,7 +381,7 @@ Partial Public Class bricscad_2025
 
                     Next
                     'Close the polyline
-                    Call GetPolarPoint(x, y, Radius, 0, Px, Py)
+                    Call setCirclePoint(x, y, Radius, 0, Px, Py)
                     ' The closing point is computed again at angle 0 rather than 2π. This
                     ' makes it match the first vertex exactly, with no floating-point drift.
                     points.Add(Px)

@@ -1,8 +1,12 @@
 Imports System.Threading
-Imports gs = Gs2Wg.gs
+Imports gs = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk
 Partial Public Class bricscad_2025
    Partial Public Class Class_CadCommands
-      Private cadApplication As BricscadApp.AcadApplication
+      Private ReadOnly Property cadApplication As BricscadApp.AcadApplication
+            Get
+                Return myBricsCad
+            End Get
+        End Property
 
       ''' <summary>
       ''' Places one block reference per entry in pinakas_Simion, each entry being "@"-separated
@@ -14,27 +18,27 @@ Partial Public Class bricscad_2025
       ''' </summary>
       Public Sub createLorlefenReferencePointAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
 
-         ' Nothing is done unless gs.licend(56) returns True.
-         If Not gs.licend(56) Then Exit Sub
+         ' Nothing is done unless gs.eWVHxdvdya(56) returns True.
+         If Not gs.eWVHxdvdya(56) Then Exit Sub
 
          Dim pointIndex As Integer
 
          'FIND  IF I HAVE selectionSet ONLY ONE 
          For Each objSet As BricscadApp.AcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
-            If objSet.Name = gs.gr(4066) Then cadApplication.ActiveDocument.SelectionSets.Item(gs.gr(4084)).Delete() : Exit For
+            If objSet.Name = gs.ekyHrWWdEQ(4066) Then cadApplication.ActiveDocument.SelectionSets.Item(gs.ekyHrWWdEQ(4084)).Delete() : Exit For
          Next
 
          ' Every pause is in milliseconds and is skipped when time_wait_order_execute is zero
          ' or negative.
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
-         Dim gSelectionSet As BricscadApp.AcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(gs.gr(4102))
+         Dim gSelectionSet As BricscadApp.AcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(gs.ekyHrWWdEQ(4102))
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
          ' DXF group code 2 filters by block name, so only references of that block are
          ' selected.
          Dim gFiltrQroup(0) As Short : gFiltrQroup(0) = 2
-         Dim gFiltrData(0) As Object : gFiltrData(0) = gs.gr(4120)
+         Dim gFiltrData(0) As Object : gFiltrData(0) = gs.ekyHrWWdEQ(4120)
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
          ' acSelectionSetAll with a filter searches the whole drawing without user picking.
@@ -44,12 +48,12 @@ Partial Public Class bricscad_2025
          '/////////// BEGIN NO POINT
          If gSelectionSet.Count = 0 Then
 
-            ' The index of the definition named gs.gr(4142) is kept for the delete below.
+            ' The index of the definition named gs.ekyHrWWdEQ(4142) is kept for the delete below.
             Dim blockIndex = 0
             Dim gBlock As BricscadDb.AcadBlock
             For pointIndex = 0 To cadApplication.ActiveDocument.Blocks.Count - 1
                gBlock = cadApplication.ActiveDocument.Blocks.Item(pointIndex)
-               If gBlock.Name = gs.gr(4142) Then blockIndex = pointIndex : Exit For
+               If gBlock.Name = gs.ekyHrWWdEQ(4142) Then blockIndex = pointIndex : Exit For
             Next
 
 
@@ -60,22 +64,22 @@ Partial Public Class bricscad_2025
 
             ' A failure in one LayerAdd is ignored so the remaining layers are still attempted.
             Try
-               LayerAdd(gs.gr(4164))
+               LayerAdd(gs.ekyHrWWdEQ(4164))
             Catch
             End Try
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Try
-               LayerAdd(gs.gr(4190))
+               LayerAdd(gs.ekyHrWWdEQ(4190))
             Catch
             End Try
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Try
-               LayerAdd(gs.gr(4236))
+               LayerAdd(gs.ekyHrWWdEQ(4236))
             Catch
             End Try
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Try
-               LayerAdd(gs.gr(4282))
+               LayerAdd(gs.ekyHrWWdEQ(4282))
             Catch
             End Try
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -89,8 +93,8 @@ Partial Public Class bricscad_2025
             gPoint(1) = 0.0
             gPoint(2) = 0.0
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(gs.gr(4326)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim gBlockActive As BricscadDb.AcadBlock = cadApplication.ActiveDocument.Blocks.Add(gPoint, gs.gr(4352))
+            LayerActive(gs.ekyHrWWdEQ(4326)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+            Dim gBlockActive As BricscadDb.AcadBlock = cadApplication.ActiveDocument.Blocks.Add(gPoint, gs.ekyHrWWdEQ(4352))
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             ' The point entity at the base marks the exact surveyed location in every
@@ -104,17 +108,17 @@ Partial Public Class bricscad_2025
             gPointFirst_INSERTION_BASE(1) = gPoint(1) + textHeight * 1.3
             gPointFirst_INSERTION_BASE(2) = gPoint(2)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(gs.gr(4374)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+            LayerActive(gs.ekyHrWWdEQ(4374)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             ' Height 1 is only a placeholder; the real height is set per point in the loop.
-            Dim AcadAttributeDescription As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(4400), gPointFirst_INSERTION_BASE, gs.gr(4420), gs.gr(4428))
+            Dim AcadAttributeDescription As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(4400), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(4420), gs.ekyHrWWdEQ(4428))
 
             gPointFirst_INSERTION_BASE(0) = gPoint(0) + textHeight / 2
             gPointFirst_INSERTION_BASE(1) = gPoint(1)
             gPointFirst_INSERTION_BASE(2) = gPoint(2)
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(gs.gr(4434)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim AcadAttributeNumber As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(4458), gPointFirst_INSERTION_BASE, gs.gr(4480), gs.gr(4502))
+            LayerActive(gs.ekyHrWWdEQ(4434)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+            Dim AcadAttributeNumber As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(4458), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(4480), gs.ekyHrWWdEQ(4502))
 
             gPointFirst_INSERTION_BASE(0) = gPoint(0) + textHeight / 2
             gPointFirst_INSERTION_BASE(1) = gPoint(1) - textHeight * 1.3
@@ -123,13 +127,13 @@ Partial Public Class bricscad_2025
 
             ' Layers.Item raises an error if the layer is not present, unlike the LayerAdd
             ' calls above whose failures are swallowed.
-            cadApplication.ActiveDocument.ActiveLayer = cadApplication.ActiveDocument.Layers.Item(gs.gr(4508))
+            cadApplication.ActiveDocument.ActiveLayer = cadApplication.ActiveDocument.Layers.Item(gs.ekyHrWWdEQ(4508))
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim AcadAttributeHEIGHT As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(4524), gPointFirst_INSERTION_BASE, gs.gr(4552), gs.gr(4570))
+            Dim AcadAttributeHEIGHT As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(4524), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(4552), gs.ekyHrWWdEQ(4570))
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
-            LayerActive(gs.gr(4576)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+            LayerActive(gs.ekyHrWWdEQ(4576)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             ' The definition's attribute values are changed before each InsertBlock, because a
             ' new reference takes its attribute text and height from the definition at insert
@@ -160,11 +164,11 @@ Partial Public Class bricscad_2025
                AcadAttributeHEIGHT.TextString = hposafat
                AcadAttributeHEIGHT.Height = textHeight
 
-               cadApplication.ActiveDocument.ModelSpace.InsertBlock(gPoint, gs.gr(4600), 1, 1, 1, 0)
+               cadApplication.ActiveDocument.ModelSpace.InsertBlock(gPoint, gs.ekyHrWWdEQ(4600), 1, 1, 1, 0)
 
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                ' The progress count is 1-based.
-               cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4622) & pointIndex + 1 & gs.gr(4650))
+               cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4622) & pointIndex + 1 & gs.ekyHrWWdEQ(4650))
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
                myCadUpdate()
@@ -172,8 +176,8 @@ Partial Public Class bricscad_2025
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Next
 
-            cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4670))
-            cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4748))
+            cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4670))
+            cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4748))
             ' A failure to activate the application is ignored; the points are already placed
             ' by then.
             Try
@@ -186,7 +190,7 @@ Partial Public Class bricscad_2025
             Dim anAcadBlockReference As BricscadDb.AcadBlockReference = gSelectionSet.Item(0)
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            LayerActive(gs.gr(4756)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+            LayerActive(gs.ekyHrWWdEQ(4756)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             For pointIndex = 0 To pinakas_Simion.Count - 1
                Dim pinAkaki() As String = pinakas_Simion(pointIndex).Split("@")
@@ -206,7 +210,7 @@ Partial Public Class bricscad_2025
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                ' Here the attributes are filled on each new reference rather than on the
                ' definition, so earlier references keep their values.
-               Dim ksanaThesiIns = cadApplication.ActiveDocument.ModelSpace.InsertBlock(pointarray, gs.gr(4780), 1, 1, 1, 0)
+               Dim ksanaThesiIns = cadApplication.ActiveDocument.ModelSpace.InsertBlock(pointarray, gs.ekyHrWWdEQ(4780), 1, 1, 1, 0)
                ' nea thesi
 
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -219,11 +223,11 @@ Partial Public Class bricscad_2025
                ' stays Nothing and the assignment below throws NullReferenceException.
                For i = 0 To UBound(varAcadBlockReference)
                   Select Case varAcadBlockReference(i).TagString
-                     Case gs.gr(4802)
+                     Case gs.ekyHrWWdEQ(4802)
                         AcadAttributeDescription = varAcadBlockReference(i)
-                     Case gs.gr(4810)
+                     Case gs.ekyHrWWdEQ(4810)
                         AcadAttributeNumber = varAcadBlockReference(i)
-                     Case gs.gr(4832)
+                     Case gs.ekyHrWWdEQ(4832)
                         AcadAttributeHEIGHT = varAcadBlockReference(i)
                   End Select
                Next
@@ -233,15 +237,15 @@ Partial Public Class bricscad_2025
                AcadAttributeNumber.TextString = upoint.ToString
                AcadAttributeHEIGHT.TextString = hposafat
 
-               cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4850) & pointIndex + 1 & gs.gr(4878))
+               cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4850) & pointIndex + 1 & gs.ekyHrWWdEQ(4878))
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                myCadUpdate()
 
                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             Next
 
-            cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4898))
-            cadApplication.ActiveDocument.Utility.Prompt(gs.gr(4976))
+            cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4898))
+            cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(4976))
             Try
                myAppActivate()
             Catch ex As Exception
@@ -256,8 +260,8 @@ Partial Public Class bricscad_2025
       ''' </summary>
       Public Sub createLorlefenPointBlockAndAddPoints(ByVal textHeight As Double, ByVal hasElevation As Boolean, ByVal pinakas_Simion As List(Of String), ByVal time_wait_order_execute As Integer)
 
-         ' Returns immediately when gs.licend(60) returns True.
-         If gs.licend(60) Then Exit Sub
+         ' Returns immediately when gs.eWVHxdvdya(60) returns True.
+         If gs.eWVHxdvdya(60) Then Exit Sub
 
          Dim gPointFirst_INSERTION_BASE(2) As Double
          Dim insertionPoint(2) As Double
@@ -267,8 +271,8 @@ Partial Public Class bricscad_2025
          insertionPoint(1) = 0.0
          insertionPoint(2) = 0.0
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         LayerActive(gs.gr(4984)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         Dim gBlockActive As BricscadDb.AcadBlock = cadApplication.ActiveDocument.Blocks.Add(insertionPoint, gs.gr(5010))
+         LayerActive(gs.ekyHrWWdEQ(4984)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+         Dim gBlockActive As BricscadDb.AcadBlock = cadApplication.ActiveDocument.Blocks.Add(insertionPoint, gs.ekyHrWWdEQ(5010))
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
          gBlockActive.AddPoint(insertionPoint)
@@ -281,28 +285,28 @@ Partial Public Class bricscad_2025
          gPointFirst_INSERTION_BASE(2) = insertionPoint(0)
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         LayerActive(gs.gr(5032)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         Dim AcadAttributeDescription As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(5056), gPointFirst_INSERTION_BASE, gs.gr(5078), gs.gr(5086))
+         LayerActive(gs.ekyHrWWdEQ(5032)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+         Dim AcadAttributeDescription As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(5056), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(5078), gs.ekyHrWWdEQ(5086))
 
          gPointFirst_INSERTION_BASE(0) = insertionPoint(0) + textHeight / 2
          gPointFirst_INSERTION_BASE(1) = insertionPoint(0)
          gPointFirst_INSERTION_BASE(2) = insertionPoint(0)
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         LayerActive(gs.gr(5092)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         Dim AcadAttributeNumber As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(5116), gPointFirst_INSERTION_BASE, gs.gr(5138), gs.gr(5160))
+         LayerActive(gs.ekyHrWWdEQ(5092)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+         Dim AcadAttributeNumber As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(5116), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(5138), gs.ekyHrWWdEQ(5160))
 
          gPointFirst_INSERTION_BASE(0) = insertionPoint(0) + textHeight / 2
          gPointFirst_INSERTION_BASE(1) = insertionPoint(0) - textHeight * 1.3
          gPointFirst_INSERTION_BASE(2) = insertionPoint(0)
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         LayerActive(gs.gr(5166)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         Dim AcadAttributeHEIGHT As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.gr(5188), gPointFirst_INSERTION_BASE, gs.gr(5210), gs.gr(5228))
+         LayerActive(gs.ekyHrWWdEQ(5166)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+         Dim AcadAttributeHEIGHT As BricscadDb.AcadAttribute = gBlockActive.AddAttribute(1, BricscadDb.AcAttributeMode.acAttributeModeNormal, gs.ekyHrWWdEQ(5188), gPointFirst_INSERTION_BASE, gs.ekyHrWWdEQ(5210), gs.ekyHrWWdEQ(5228))
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
-         LayerActive(gs.gr(5234)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
+         LayerActive(gs.ekyHrWWdEQ(5234)) : If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
          ' Attribute definitions are updated before each insert so the new reference copies
          ' this entry's text.
@@ -329,9 +333,9 @@ Partial Public Class bricscad_2025
             AcadAttributeHEIGHT.Height = textHeight
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            cadApplication.ActiveDocument.ModelSpace.InsertBlock(insertionPoint, gs.gr(5258), 1, 1, 1, 0)
+            cadApplication.ActiveDocument.ModelSpace.InsertBlock(insertionPoint, gs.ekyHrWWdEQ(5258), 1, 1, 1, 0)
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            cadApplication.ActiveDocument.Utility.Prompt(gs.gr(5280) & i + 1 & gs.gr(5308))
+            cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(5280) & i + 1 & gs.ekyHrWWdEQ(5308))
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             myCadUpdate()
@@ -340,8 +344,8 @@ Partial Public Class bricscad_2025
          Next
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-         cadApplication.ActiveDocument.Utility.Prompt(gs.gr(5328))
-         cadApplication.ActiveDocument.Utility.Prompt(gs.gr(5406))
+         cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(5328))
+         cadApplication.ActiveDocument.Utility.Prompt(gs.ekyHrWWdEQ(5406))
          Try
             myAppActivate()
          Catch ex As Exception
@@ -359,19 +363,19 @@ Partial Public Class bricscad_2025
       ''' </summary>
       Public Sub getListOfCadPoints(ByRef ListofCadPoints As ArrayList, Optional ByVal time_wait_order_execute As Integer = 100)
 
-         If gs.licend(64) Then Exit Sub
+         If gs.eWVHxdvdya(64) Then Exit Sub
 
          'FIND  IF I HAVE selectionSet ONLY ONE 
          For Each objSet As BricscadApp.AcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
-            If objSet.Name = gs.gr(5414) Then cadApplication.ActiveDocument.SelectionSets.Item(gs.gr(5434)).Delete() : Exit For
+            If objSet.Name = gs.ekyHrWWdEQ(5414) Then cadApplication.ActiveDocument.SelectionSets.Item(gs.ekyHrWWdEQ(5434)).Delete() : Exit For
          Next
 
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
-         Dim gSelectionSet As BricscadApp.AcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(gs.gr(5454))
+         Dim gSelectionSet As BricscadApp.AcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(gs.ekyHrWWdEQ(5454))
          ' DXF group code 0 filters by entity type.
          Dim gFiltrQroup(0) As Short : gFiltrQroup(0) = 0
-         Dim gFiltrData(0) As Object : gFiltrData(0) = gs.gr(5474)
+         Dim gFiltrData(0) As Object : gFiltrData(0) = gs.ekyHrWWdEQ(5474)
          If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
          gSelectionSet.Select(BricscadDb.AcSelect.acSelectionSetAll, , , gFiltrQroup, gFiltrData)

@@ -17,7 +17,7 @@ namespace AutoCAD
     public enum AcVerticalAlignment { acVerticalAlignmentBaseline, acVerticalAlignmentBottom, acVerticalAlignmentMiddle, acVerticalAlignmentTop }
     public enum AcAttributeMode { acAttributeModeNormal = 0, acAttributeModeInvisible = 1, acAttributeModeConstant = 2, acAttributeModeVerify = 4, acAttributeModePreset = 8 }
     public enum AcRegenType { acActiveViewport = 0, acAllViewports = 1 }
-    public enum AcColor { acByBlock = 0, acRed = 1, acYellow = 2, acGreen = 3, acCyan = 4, acBlue = 5, acMagenta = 6, acWhite = 7, acByLayer = 256 }
+    public enum AcColor { }
     public enum ACAD_LWEIGHT
     {
         acLnWtByLwDefault = -3, acLnWtByBlock = -2, acLnWtByLayer = -1, acLnWt000 = 0, acLnWt005 = 5, acLnWt009 = 9, acLnWt013 = 13, acLnWt015 = 15,

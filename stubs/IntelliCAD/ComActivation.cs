@@ -24,6 +24,11 @@ public static class Activator
         { new Guid("0F14348D-C56A-11D0-B01F-0060B04777E3"), typeof(IntelliCAD.Point) },
         { new Guid("a47e627b-b65b-4a4e-a71e-aee70e271db4"), typeof(IntelliCAD.Point) },
         { new Guid("a69fbcb4-84a9-11d1-8697-080009bec73b"), typeof(IntelliCAD.Point) },
+        { new Guid("180DA3EF-62CA-11d0-AA92-0060080030F2"), typeof(IntelliCAD.Point) },
+        { new Guid("DE9DE666-6C41-4dfd-8459-1370D4785A98"), typeof(IntelliCAD.Point) },
+        { new Guid("DE9DE666-6C41-4dfd-8459-1370D4786270"), typeof(IntelliCAD.Point) },
+        { new Guid("DE9DE666-6C41-4dfd-8459-1370D4786546"), typeof(IntelliCAD.Point) },
+        { new Guid("DE9DE666-6C41-4dfd-8459-1370D4786AA2"), typeof(IntelliCAD.Point) },
     };
 
     internal static Type Find(Guid clsid) => Classes.TryGetValue(clsid, out var t) ? t : null;

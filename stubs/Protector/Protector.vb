@@ -33,7 +33,9 @@ Namespace e2vtg3P6cIKKZX1wD5
             "lorlefen:2280", "lorlefen:2284", "lorlefen:2296", "lorlefen:2300", "lorlefen:2308", "lorlefen:2324",
             "zwcad2025_x64:3", "zwcad2025_x64:4", "zwcad2025_x64:8", "zwcad2025_x64:12", "zwcad2025_x64:24", "zwcad2025_x64:26", "zwcad2025_x64:28",
             "GstarCAD_2018:48", "GstarCAD_2018:52", "GstarCAD_2018:56", "GstarCAD_2018:60", "GstarCAD_2018:64", "GstarCAD_2018:68",
-            "pelvodex2020_build_200617:72", "pelvodex2020_build_200617:76", "pelvodex2020_build_200617:108", "valdaVik:68", "valdaVik:76"
+            "pelvodex2020_build_200617:72", "pelvodex2020_build_200617:76", "pelvodex2020_build_200617:108", "valdaVik:68", "valdaVik:76",
+            "acad2025_x64:8204", "acad2025_x64:6876", "acad2025_x64:8332", "acad2025_x64:64", "acad2021_x64_300:16", "acad2021_x64_300:40",
+            "acad2021_x64_300:56", "acad2021_x64_300:68", "acad2021_x64_300:76", "bricscad_2025:56", "acad2009_x32_300:16", "acad2009_x32_300:24"
         }
 
     End Class

@@ -33,6 +33,12 @@ public class IntelliCadConnectorTests
         Fresh();
         ElmeTo();
         Assert.False(ConnectsWithout("IntelliCADHost.dll", typeof(ElmeTo)));
+        Assert.True(new pelvodex2019.pelvodex2019_x64.Class_CadCommands_Pelvodex().connect2Cad());
+        Assert.True(new pelvodex2020.pelvodex2020_x64.Class_CadCommands_Pelvodex().connect2Cad());
+        Assert.True(new pelvodex2022.pelvodex2022_x64.Class_CadCommands_Pelvodex().connect2Cad());
+        Assert.True(new pelvodex2025.pelvodex2025_x64.Class_CadCommands_Pelvodex().connect2Cad());
+        Assert.True(new icad_renrefen_2023.icad_renrefen_2023.Class_CadCommands_icad().connect2Cad());
+        Assert.True(new elmeTo2022_prime.elmeTo2022_prime_x64.Class_CadCommands_elmeTo().connect2Cad());
         Assert.False(new wellaNix.wellaNix.Class_CadCommands_elmeTo().connect2Cad());
     }
 
@@ -63,6 +69,8 @@ public class IntelliCadConnectorTests
         c.AddLine(new[] { 0.0, 0.0, 0.0 }, new[] { 3.0, 4.0, 0.0 });
         c.AddCircle(new[] { 5.0, 5.0, 0.0 }, 2.0);
         c.Add3DFace(new[] { 0.0, 0.0, 1.0 }, new[] { 1.0, 0.0, 1.0 }, new[] { 1.0, 1.0, 2.0 }, new[] { 0.0, 1.0, 2.0 });
+        c.AddLightWeightPolyline(new[] { 0.0, 0.0, 10.0, 0.0, 10.0, 5.0 }, true);
+        c.AddContourLine(new[] { 0.0, 0.0, 5.0, 5.0 }, 120.0);
         var t = Only("TEXT");
         Assert.Equal(new[] { "A1", "SURVEY" }, new[] { t.Text, t.Layer });
         Assert.Equal(new[] { 10.0, 20.0, 0.0, 2.5, 0.5 }, t.Coords.Concat(new[] { t.Height, t.Rotation }));
@@ -70,6 +78,9 @@ public class IntelliCadConnectorTests
         Assert.Equal(new double[] { 0, 0, 0, 3, 4, 0 }, Only("LINE").Coords);
         Assert.Equal(2.0, Only("CIRCLE").Radius);
         Assert.Equal(12, Only("3DFACE").Coords.Length);
+        Assert.True(Only("LWPOLYLINE").Closed);
+        Assert.Equal(new double[] { 0, 0, 0, 10, 0, 0, 10, 5, 0 }, Only("LWPOLYLINE").Coords);
+        Assert.Equal(new double[] { 0, 0, 120, 5, 5, 120 }, Only("POLYLINE3D").Coords);
         Assert.All(Drawing.Entities, e => Assert.Equal("SURVEY", e.Layer));
     }
 

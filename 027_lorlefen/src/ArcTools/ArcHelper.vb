@@ -35,7 +35,7 @@ Module ArcHelper
 
         ' 计算视距差
 
-        distance = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(span.StartPoint.eOqH9hyeLV, span.StartPoint.eHiHOULSft, span.EndPoint.eOqH9hyeLV, span.EndPoint.eHiHOULSft)
+        distance = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(span.StartPoint.eOqH9hyeLV, span.StartPoint.eHiHOULSft, span.EndPoint.eOqH9hyeLV, span.EndPoint.eHiHOULSft)
         startZ = span.StartPoint.eGoHZapVwe
         endZ = span.EndPoint.eGoHZapVwe
         If startZ = designElevation Then

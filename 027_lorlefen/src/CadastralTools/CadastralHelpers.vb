@@ -3,10 +3,10 @@ Imports lorlefen.Class_DxfToCad
 Imports dt_dl4.scEntities
 
 
-Namespace Global.CadastralTools
+Namespace CadastralTools
 Partial Module CadastralHelpers
     Public SearchRadius As Double = 4
-    Public TitleText As String = ResourceStrings.StringTable.GetString(301088)
+    Public TitleText As String = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301088)
     Public PrintDpi As Integer = 400
     Public SourcePoints As New ArrayList
     Public TargetPoints As New ArrayList
@@ -25,7 +25,7 @@ Partial Module CadastralHelpers
         For Each p In myListOfPoints
             If p.X = a.X And p.Y = a.Y Then
                 TryFindLabel = True
-                b = p.Name
+                b = p.aa
 
 
                 Exit For
@@ -36,8 +36,8 @@ Partial Module CadastralHelpers
 
     Public Sub GenerateRandomCode(ByRef code As String)
         Dim datePart, c1, c2, c3, c4, c5, c6 As String
-        Dim chars As String = ResourceStrings.StringTable.GetString(301268)
-        datePart = DateTime.Now.ToString(ResourceStrings.StringTable.GetString(301344))
+        Dim chars As String = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301268)
+        datePart = DateTime.Now.ToString(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301344))
         Dim rnd As New Random
         ' Random.Next excludes the upper bound, so indices run 0 to 34 and the character table
         ' needs at least 35 characters.
@@ -365,14 +365,14 @@ Partial Module CadastralHelpers
         Try
 
             Dim aa As Boolean
-            If My.Computer.Registry.GetValue(ResourceStrings.StringTable.GetString(301376), ResourceStrings.StringTable.GetString(301430), Nothing) Is Nothing Then
+            If My.Computer.Registry.GetValue(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301376), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301430), Nothing) Is Nothing Then
                 aa = False
             Else
                 aa = True
             End If
             If aa = False Then
-                My.Computer.Registry.CurrentUser.CreateSubKey(ResourceStrings.StringTable.GetString(301438))
-                My.Computer.Registry.SetValue(ResourceStrings.StringTable.GetString(301456), ResourceStrings.StringTable.GetString(301510), ResourceStrings.StringTable.GetString(301518))
+                My.Computer.Registry.CurrentUser.CreateSubKey(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301438))
+                My.Computer.Registry.SetValue(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301456), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301510), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301518))
 
             End If
 
@@ -524,7 +524,7 @@ Partial Module CadastralHelpers
 
         Try
             ' Stored as the text "True" or "False".
-            My.Computer.Registry.SetValue(ResourceStrings.StringTable.GetString(301532), ResourceStrings.StringTable.GetString(301586), ee.ToString())
+            My.Computer.Registry.SetValue(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301532), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301586), ee.ToString())
 
         Catch e As Exception
 
@@ -734,7 +734,7 @@ Partial Module CadastralHelpers
                 Try
 
                     Dim myUrl As String
-                    myUrl = ResourceStrings.StringTable.GetString(301594) + ScodeLocal + ResourceStrings.StringTable.GetString(301670) + codelocal3 + ResourceStrings.StringTable.GetString(301684) + codelocal2
+                    myUrl = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301594) + ScodeLocal + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301670) + codelocal3 + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301684) + codelocal2
                     Dim myReq As System.Net.WebRequest
                     myReq = System.Net.WebRequest.Create(myUrl)
                     Dim myResponse As System.Net.WebResponse
@@ -755,7 +755,7 @@ Partial Module CadastralHelpers
 
             ' A matching reply erases all three stored codes, saves the settings and exits the
             ' application. Any other reply, including a failed request, leaves them as they are.
-            If satansvar = ResourceStrings.StringTable.GetString(301696) Then
+            If satansvar = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301696) Then
 
                 My.Settings.pccode1 = ""
                 My.Settings.regCode = ""
@@ -782,7 +782,7 @@ Partial Module CadastralHelpers
         End If
         Try
             Dim client As New System.Net.WebClient
-            Dim stream = client.OpenRead(ResourceStrings.StringTable.GetString(301706))
+            Dim stream = client.OpenRead(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301706))
             Return True
         Catch ex As Exception
             Return False
@@ -802,7 +802,7 @@ Partial Module CadastralHelpers
         End If
         Try
 
-            ab = My.Computer.Network.Ping(ResourceStrings.StringTable.GetString(301764))
+            ab = My.Computer.Network.Ping(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301764))
             Return ab
 
         Catch ex As Exception
@@ -935,7 +935,7 @@ Partial Module CadastralHelpers
     ''' </summary>
     Public Structure SurveyPoint
 
-        Dim Name As String
+        Dim aa As String
         Dim X As Double
         Dim Y As Double
 
@@ -1030,7 +1030,7 @@ Partial Module CadastralHelpers
     Public ParcelArea As Double
     Public PerimeterLength As Double
     Public IsInitialized As Boolean = False
-    Public DateFormat As String = ResourceStrings.StringTable.GetString(301098)
+    Public DateFormat As String = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301098)
     Public IsDirty As Boolean
     Public Notes As String = ""
     Public IsSaved As Boolean = False
@@ -1038,7 +1038,7 @@ Partial Module CadastralHelpers
 
     Public ExportPath As String
     Public ShowWarnings As Boolean = True
-    Public SignatureText As String = ResourceStrings.StringTable.GetString(301106)
+    Public SignatureText As String = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301106)
     Public LockObject As New Object
     Public AllPoints As New List(Of SurveyPoint)
     Public SelectedPoint As New SurveyPoint
@@ -1152,7 +1152,7 @@ Partial Module CadastralHelpers
 
     Public ScriptSettings As New lorlefen.Class_XartesKtimatologiouScriptSettings_
 
-    Public ScriptName As String = ResourceStrings.StringTable.GetString(301196)
+    Public ScriptName As String = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301196)
     Public ProjectionMatrix() As Double
     Public InverseMatrix() As Double
     Public HorizontalShift As Double

@@ -226,7 +226,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("100")>
+         Global.System.Configuration.DefaultSettingValueAttribute("50")>
         Public Property time_wait_order_execute_value() As Integer
             Get
                 Return CType(Me("time_wait_order_execute_value"), Integer)
@@ -237,7 +237,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+         Global.System.Configuration.DefaultSettingValueAttribute("1500")>
         Public Property time_wait_order_execute_value_2() As Integer
             Get
                 Return CType(Me("time_wait_order_execute_value_2"), Integer)
@@ -248,7 +248,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("1000")>
+         Global.System.Configuration.DefaultSettingValueAttribute("500")>
         Public Property KtimatologioMapsScriptDelay() As Integer
             Get
                 Return CType(Me("KtimatologioMapsScriptDelay"), Integer)
@@ -259,7 +259,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("1")>
+         Global.System.Configuration.DefaultSettingValueAttribute("5")>
         Public Property KtimatologioMapsScriptDelayTimes() As Integer
             Get
                 Return CType(Me("KtimatologioMapsScriptDelayTimes"), Integer)
@@ -270,7 +270,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("1000")>
+         Global.System.Configuration.DefaultSettingValueAttribute("4")>
         Public Property gmap_TransWait() As Integer
             Get
                 Return CType(Me("gmap_TransWait"), Integer)

@@ -38,18 +38,18 @@ Module CrossSections
     ''' x and y and eGoHZapVwe as z. The point need not lie inside the triangle. Example: vertices
     ''' (0,0,0), (1,0,0), (0,1,1) give the plane z = y, so (0.25, 0.5) returns 0.5.
     ''' </summary>
-    Function InterpolateZ(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv) As Double
-        Dim x1 As Double = triangle.eeNHm24KSZ.eOqH9hyeLV
-        Dim y1 As Double = triangle.eeNHm24KSZ.eHiHOULSft
-        Dim z1 As Double = triangle.eeNHm24KSZ.eGoHZapVwe
+    Function InterpolateZ(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As DelaunayHelper.Triangle) As Double
+        Dim x1 As Double = triangle.P1.eOqH9hyeLV
+        Dim y1 As Double = triangle.P1.eHiHOULSft
+        Dim z1 As Double = triangle.P1.eGoHZapVwe
 
-        Dim x2 As Double = triangle.e6nHJwgfax.eOqH9hyeLV
-        Dim y2 As Double = triangle.e6nHJwgfax.eHiHOULSft
-        Dim z2 As Double = triangle.e6nHJwgfax.eGoHZapVwe
+        Dim x2 As Double = triangle.P2.eOqH9hyeLV
+        Dim y2 As Double = triangle.P2.eHiHOULSft
+        Dim z2 As Double = triangle.P2.eGoHZapVwe
 
-        Dim x3 As Double = triangle.ec7HbZ98qu.eOqH9hyeLV
-        Dim y3 As Double = triangle.ec7HbZ98qu.eHiHOULSft
-        Dim z3 As Double = triangle.ec7HbZ98qu.eGoHZapVwe
+        Dim x3 As Double = triangle.P3.eOqH9hyeLV
+        Dim y3 As Double = triangle.P3.eHiHOULSft
+        Dim z3 As Double = triangle.P3.eGoHZapVwe
 
         Dim x As Double = point.eOqH9hyeLV
         Dim y As Double = point.eHiHOULSft
@@ -69,12 +69,12 @@ Module CrossSections
     ''' accepted if the rightward ray, the leftward ray or an exact plan-coordinate vertex match
     ''' accepts it.
     ''' </summary>
-    Function IsPointInTriangle(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv) As Boolean
+    Function IsPointInTriangle(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As DelaunayHelper.Triangle) As Boolean
         Dim triangle_list As New ArrayList()
-        triangle_list.Add(triangle.eeNHm24KSZ)
-        triangle_list.Add(triangle.e6nHJwgfax)
-        triangle_list.Add(triangle.ec7HbZ98qu)
-        triangle_list.Add(triangle.eeNHm24KSZ)
+        triangle_list.Add(triangle.P1)
+        triangle_list.Add(triangle.P2)
+        triangle_list.Add(triangle.P3)
+        triangle_list.Add(triangle.P1)
         If IsInsideByRightRay(triangle_list, point) = True Then Return True
         Dim insideLeft As Boolean = IsInsideByLeftRay(triangle_list, point)
         If insideLeft = True Then Return True
@@ -83,12 +83,12 @@ Module CrossSections
         Return False
     End Function
 
-    Function IsTriangleVertex(ByVal triangle As ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
-        If point.eOqH9hyeLV = triangle.eeNHm24KSZ.eOqH9hyeLV And point.eHiHOULSft = triangle.eeNHm24KSZ.eHiHOULSft Then
+    Function IsTriangleVertex(ByVal triangle As DelaunayHelper.Triangle, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
+        If point.eOqH9hyeLV = triangle.P1.eOqH9hyeLV And point.eHiHOULSft = triangle.P1.eHiHOULSft Then
             Return True
-        ElseIf point.eOqH9hyeLV = triangle.e6nHJwgfax.eOqH9hyeLV And point.eHiHOULSft = triangle.e6nHJwgfax.eHiHOULSft Then
+        ElseIf point.eOqH9hyeLV = triangle.P2.eOqH9hyeLV And point.eHiHOULSft = triangle.P2.eHiHOULSft Then
             Return True
-        ElseIf point.eOqH9hyeLV = triangle.ec7HbZ98qu.eOqH9hyeLV And point.eHiHOULSft = triangle.ec7HbZ98qu.eHiHOULSft Then
+        ElseIf point.eOqH9hyeLV = triangle.P3.eOqH9hyeLV And point.eHiHOULSft = triangle.P3.eHiHOULSft Then
             Return True
         Else
             Return False
@@ -321,11 +321,11 @@ Module CrossSections
     Function GetSectionPoints(ByVal triangles As ArrayList, ByVal section As CrossSectionLine) As ArrayList
         Dim inside As Boolean
         Dim triangle_list As New ArrayList()
-        Dim pol1 As New ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+        Dim pol1 As New DelaunayHelper.Triangle
         Dim tomi As erV7ets6y5wA8wFYhy
         Dim intersects As Boolean
         Dim exists As Boolean
-        Dim pol2 As ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+        Dim pol2 As DelaunayHelper.Triangle
         ' −999.999 marks an end or axis point that no triangle contains, and the marker stays in
         ' the result. When several triangles contain a point, the last one in the list sets its
         ' height.
@@ -351,13 +351,13 @@ Module CrossSections
         triangle_list.Add(section.AxisPoint)
         triangle_list.Add(section.RightPoint)
         tomi = New erV7ets6y5wA8wFYhy
-        pol2 = New ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+        pol2 = New DelaunayHelper.Triangle
         ' An edge shared by two triangles yields the same crossing twice. ContainsPoint drops the
         ' repeat at 3-decimal precision, so the height comes from the triangle that produced the
         ' first copy.
         For metritis = 0 To triangles.Count - 1
             pol2 = triangles.Item(metritis)
-            intersects = GetSegmentIntersection(pol2.eeNHm24KSZ.eOqH9hyeLV, pol2.eeNHm24KSZ.eHiHOULSft, pol2.e6nHJwgfax.eOqH9hyeLV, pol2.e6nHJwgfax.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
@@ -365,7 +365,7 @@ Module CrossSections
                     triangle_list.Add(tomi)
                 End If
             End If
-            intersects = GetSegmentIntersection(pol2.e6nHJwgfax.eOqH9hyeLV, pol2.e6nHJwgfax.eHiHOULSft, pol2.ec7HbZ98qu.eOqH9hyeLV, pol2.ec7HbZ98qu.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
@@ -373,7 +373,7 @@ Module CrossSections
                     triangle_list.Add(tomi)
                 End If
             End If
-            intersects = GetSegmentIntersection(pol2.eeNHm24KSZ.eOqH9hyeLV, pol2.eeNHm24KSZ.eHiHOULSft, pol2.ec7HbZ98qu.eOqH9hyeLV, pol2.ec7HbZ98qu.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
@@ -418,7 +418,7 @@ Module CrossSections
     Sub BuildSectionProfiles(ByVal pinakas_diatomon As List(Of CrossSectionLine), ByVal triangles As ArrayList, ByRef profiles As ArrayList)
         Dim triangle_list As ArrayList
         Dim found As Boolean
-        Dim pol2 As ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+        Dim pol2 As DelaunayHelper.Triangle
         Dim xy As erV7ets6y5wA8wFYhy
         Dim xz As erV7ets6y5wA8wFYhy
         Dim xx As erV7ets6y5wA8wFYhy
@@ -426,7 +426,7 @@ Module CrossSections
         Dim exists As Boolean
         For metritis = 0 To pinakas_diatomon.Count - 1
             triangle_list = New ArrayList
-            pol2 = New ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+            pol2 = New DelaunayHelper.Triangle
 
             xy = New erV7ets6y5wA8wFYhy
             xz = New erV7ets6y5wA8wFYhy
@@ -440,7 +440,7 @@ Module CrossSections
             xx.eGoHZapVwe = -999.999
 
             For metritis_2 = 0 To triangles.Count - 1
-                pol2 = New ewg40t6gZUgWaaSDQs.eRiWGOYiepI8bAAPxv
+                pol2 = New DelaunayHelper.Triangle
                 pol2 = triangles.Item(metritis_2)
                 found = IsPointInTriangle(xy, pol2)
                 If found = True Then
@@ -458,7 +458,7 @@ Module CrossSections
                     triangle_list.Add(xx)
                 End If
                 p1 = New erV7ets6y5wA8wFYhy
-                found = GetSegmentIntersection(pol2.eeNHm24KSZ.eOqH9hyeLV, pol2.eeNHm24KSZ.eHiHOULSft, pol2.e6nHJwgfax.eOqH9hyeLV, pol2.e6nHJwgfax.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                found = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
@@ -466,7 +466,7 @@ Module CrossSections
                         triangle_list.Add(p1)
                     End If
                 End If
-                found = GetSegmentIntersection(pol2.e6nHJwgfax.eOqH9hyeLV, pol2.e6nHJwgfax.eHiHOULSft, pol2.ec7HbZ98qu.eOqH9hyeLV, pol2.ec7HbZ98qu.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                found = GetSegmentIntersection(pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
@@ -474,7 +474,7 @@ Module CrossSections
                         triangle_list.Add(p1)
                     End If
                 End If
-                found = GetSegmentIntersection(pol2.eeNHm24KSZ.eOqH9hyeLV, pol2.eeNHm24KSZ.eHiHOULSft, pol2.ec7HbZ98qu.eOqH9hyeLV, pol2.ec7HbZ98qu.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                found = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
@@ -891,12 +891,12 @@ Module CrossSections
         k = list_1.Count - 1
         farStart = list_1.Item(0)
         farEnd = list_1.Item(1)
-        a1 = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+        a1 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
         For i = 0 To list_1.Count - 1
             apostasi_1 = CType(list_1.Item(i), erV7ets6y5wA8wFYhy)
             For j = 0 To list_1.Count - 1
                 apostasi_2 = CType(list_1.Item(j), erV7ets6y5wA8wFYhy)
-                a2 = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(apostasi_1.eOqH9hyeLV, apostasi_1.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
+                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(apostasi_1.eOqH9hyeLV, apostasi_1.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
                 If a1 < a2 Then
                     a1 = a2
                     farStart = apostasi_1
@@ -907,13 +907,13 @@ Module CrossSections
         list_2.Add(farStart)
         list_1.Remove(farStart)
         points_1 = New erV7ets6y5wA8wFYhy
-        Dim apostasi As Double = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+        Dim apostasi As Double = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
         ' k is the original count minus one, so the loop stops once list_2 holds every point.
         While list_2.Count - 1 <> k
             lastPoint = CType(list_2.Item(list_2.Count - 1), erV7ets6y5wA8wFYhy)
             For i = 0 To list_1.Count - 1
                 apostasi_2 = CType(list_1.Item(i), erV7ets6y5wA8wFYhy)
-                a2 = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(lastPoint.eOqH9hyeLV, lastPoint.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
+                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(lastPoint.eOqH9hyeLV, lastPoint.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
                 If a2 < apostasi AndAlso a2 <> 0 Then
                     apostasi = a2
                     points_1 = apostasi_2
@@ -922,7 +922,7 @@ Module CrossSections
             list_2.Add(points_1)
             list_1.Remove(points_1)
             ' The search bound is reset to the largest pair value before each step.
-            apostasi = eMeGRTCKkN3xPCpUMM.ewg40t6gZUgWaaSDQs.euYvZwEmoN(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+            apostasi = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
         End While
 
         points.Clear()

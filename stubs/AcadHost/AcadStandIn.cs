@@ -1,5 +1,5 @@
 // Stand-in for the running CAD program (a host: D7), one class per ProgId, over CadCore's one drawing per process.
-// Built with the type library of each namespace (see AcadTypes.cs). Prompts take their answers from CadCore's
+// Built once per type library (AcadHost, AcadHost.Interop, BricscadHost; see stubs/AutoCAD/AcadTypes.cs). Prompts take their answers from CadCore's
 // InputQueue; an empty queue answers as Esc does: the prompt throws, as the CAD's prompts do.
 using System;
 using System.Collections;
@@ -218,7 +218,8 @@ namespace CadStandIn.Acad
         static double[] PointAnswer(object prompt)
         {
             U.Say(prompt);
-            var p = InputQueue.NextPoint();
+            double[] p;
+            try { p = InputQueue.NextPoint(); } catch (FormatException) { throw U.Fail("Invalid point"); }
             if (p == null) throw U.Fail("User input cancelled");
             return p;
         }

@@ -1,0 +1,13 @@
+' Members of the one global module that the earthworks and long-section files need (gaps/lorlefen.md 1.2).
+Namespace eUIVtVlgrPQRY70rTx
+
+    Partial Module edjyOpXl0bkauU3G8D
+
+        ''' <summary>A file name from the current time, without spaces (Form_mikotomi's temporary files).</summary>
+        Public Sub Current_time_Without_space_char(ByRef fileName As String)
+            fileName = DateTime.Now.ToString("yyyyMMddHHmmssfffffff")
+        End Sub
+
+    End Module
+
+End Namespace

@@ -1,0 +1,52 @@
+// BricsCAD connector 037 ("BricsCAD 2023", C# half completed per D6) against the BricsCAD stand-in.
+using System.Collections.Generic;
+using System.IO;
+using CadStandIn;
+using Xunit;
+using Brics = bricscad_2023.bricscad_2023.Class_CadCommands;
+using static CadRunH5;
+
+public class BricscadConnectorTests
+{
+    static Brics Connected()
+    {
+        var c = new Brics();
+        Assert.True(c.connect2Cad());
+        return c;
+    }
+
+    [Fact]
+    public void Connects_to_the_standin_and_not_without_it()
+    {
+        Fresh();
+        Connected();
+        Assert.False(ConnectsWithout("BricscadHost.dll", typeof(Brics)));
+    }
+
+    [Fact]
+    public void Writes_aligned_text_and_reads_a_picked_line_until_Esc()
+    {
+        Fresh("pick 1,1");
+        var c = Connected();
+        c.AddText2("T", new[] { 9.0, 9.0, 0.0 }, 1.0, "top_center");
+        Drawing.Add("LINE", 0, 0, 0, 3, 4, 0);
+        var coords = new List<double>();
+        Assert.Equal(1, c.GetLineCoordinates3(ref coords));
+        Assert.Equal(new double[] { 0, 0, 3, 4 }, coords);
+        Assert.Equal(3, c.GetLineCoordinates3(ref coords));
+        Assert.Equal(7, Only("TEXT").Alignment);
+    }
+
+    [Fact]
+    public void Exports_the_drawing_to_DXF_and_imports_it_again()
+    {
+        Fresh();
+        var c = Connected();
+        Drawing.Add("POINT", 7, 8, 9);
+        var dxf = TempFile(".dxf");
+        c.exportDwgToDxf(dxf);
+        Fresh();
+        c.LoadDxfTodWG_File(dxf);
+        Assert.Equal(new double[] { 7, 8, 9 }, Only("POINT").Coords);
+    }
+}
