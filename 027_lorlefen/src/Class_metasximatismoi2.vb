@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Collections.Generic
 Public Class Class_metasximatismoi2
     Public Sub New()
-        Startup.ModuleInit.Initialize()
+        Protector.Initialize()
     End Sub
 
     ''' <summary>
@@ -44,7 +44,7 @@ Public Class Class_metasximatismoi2
         ''' </summary>
         Private dxdyList As List(Of Double)
         Public Sub New()
-            Startup.ModuleInit.Initialize()
+            Protector.Initialize()
 
             startCoords = New List(Of Double)
             endCoords = New List(Of Double)
@@ -126,7 +126,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the means xs, ys of the start points
         Private Sub calcStartMeans()
-            If Protection.Runtime.Check(2276) Then
+            If Protector.eWVHxdvdya(2276) Then
                 Return
             End If
 
@@ -146,7 +146,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the parameter a
         Private Sub calcParamA()
-            If Not Protection.Runtime.Check(2280) Then
+            If Not Protector.eWVHxdvdya(2280) Then
                 Return
             End If
 
@@ -175,7 +175,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the parameter b
         Private Sub calcParamB()
-            If Not Protection.Runtime.Check(2284) Then
+            If Not Protector.eWVHxdvdya(2284) Then
                 Return
             End If
 
@@ -203,7 +203,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the means xr,yr of the end points
         Private Sub calcEndMeans()
-            If Protection.Runtime.Check(2288) Then
+            If Protector.eWVHxdvdya(2288) Then
                 Return
             End If
 
@@ -223,7 +223,7 @@ Public Class Class_metasximatismoi2
 
         ' returns the coords mean
         Private Function coordsMean(coords_pin As List(Of Double)) As Double()
-            If Protection.Runtime.Check(2292) Then
+            If Protector.eWVHxdvdya(2292) Then
                 Return Nothing
             End If
 
@@ -248,7 +248,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates Xrms_, Yrms_ residuals
         Private Sub calcResiduals()
-            If Not Protection.Runtime.Check(2296) Then
+            If Not Protector.eWVHxdvdya(2296) Then
                 Return
             End If
 
@@ -301,7 +301,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the parameters 
         Public Sub calculate_parameteres()
-            If Not Protection.Runtime.Check(2300) Then
+            If Not Protector.eWVHxdvdya(2300) Then
                 Return
             End If
 
@@ -334,7 +334,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the transformed coordinates
         Public Sub calculateTransformedCoords()
-            If Protection.Runtime.Check(2304) Then
+            If Protector.eWVHxdvdya(2304) Then
                 Return
             End If
 
@@ -355,7 +355,7 @@ Public Class Class_metasximatismoi2
                                           ByVal CoordsToTransform As List(Of Double), ByRef TransformedCoords As List(Of Double),
                                           ByRef params As List(Of String))
 
-            If Not Protection.Runtime.Check(2308) Then
+            If Not Protector.eWVHxdvdya(2308) Then
                 Return
             End If
 
@@ -386,12 +386,12 @@ Public Class Class_metasximatismoi2
 
             ' Lines are appended without clearing params, so params must not be Nothing. The order
             ' is rmsX, rmsY, a, b, Tx, Ty.
-            params.Add(Protection.Runtime.GetText(329078) & Me.rmsX)
-            params.Add(Protection.Runtime.GetText(329092) & Me.rmsY)
-            params.Add(Protection.Runtime.GetText(329106) & Me.a_param)
-            params.Add(Protection.Runtime.GetText(329114) & Me.b_param)
-            params.Add(Protection.Runtime.GetText(329122) & Me.tx_param)
-            params.Add(Protection.Runtime.GetText(329132) & Me.ty_param)
+            params.Add(Protector.ekyHrWWdEQ(329078) & Me.rmsX)
+            params.Add(Protector.ekyHrWWdEQ(329092) & Me.rmsY)
+            params.Add(Protector.ekyHrWWdEQ(329106) & Me.a_param)
+            params.Add(Protector.ekyHrWWdEQ(329114) & Me.b_param)
+            params.Add(Protector.ekyHrWWdEQ(329122) & Me.tx_param)
+            params.Add(Protector.ekyHrWWdEQ(329132) & Me.ty_param)
 
             ' Set after the fit, because calculate_parameteres clears coordsToTrans.
             Me.coordsToTrans = CoordsToTransform
@@ -438,7 +438,7 @@ Public Class Class_metasximatismoi2
         Private dxdyList As List(Of Double)
 
         Public Sub New()
-            Startup.ModuleInit.Initialize()
+            Protector.Initialize()
 
             Me.startCoords = New List(Of Double)
             Me.endCoords = New List(Of Double)
@@ -525,7 +525,7 @@ Public Class Class_metasximatismoi2
         ' calculate the means xs, ys
         Private Sub calcStartMeans()
 
-            If Protection.Runtime.Check(2312) Then
+            If Protector.eWVHxdvdya(2312) Then
                 Return
             End If
 
@@ -542,7 +542,7 @@ Public Class Class_metasximatismoi2
 
         ' returns the coords mean
         Private Function coordsMean(coords_pin As List(Of Double)) As Double()
-            If Protection.Runtime.Check(2316) Then
+            If Protector.eWVHxdvdya(2316) Then
                 Return Nothing
             End If
 
@@ -567,7 +567,7 @@ Public Class Class_metasximatismoi2
 
         ' calculates the parameteres
         Public Sub calculate_parameters()
-            If Protection.Runtime.Check(2320) Then
+            If Protector.eWVHxdvdya(2320) Then
                 Return
             End If
 
@@ -690,7 +690,7 @@ Public Class Class_metasximatismoi2
 
         ' calculate the new transformed coordinates from the transformation parameters
         Public Sub calculate_transformed_coords()
-            If Not Protection.Runtime.Check(2324) Then
+            If Not Protector.eWVHxdvdya(2324) Then
                 Return
             End If
 
@@ -710,7 +710,7 @@ Public Class Class_metasximatismoi2
                                          ByVal CoordsToTransform As List(Of Double), ByRef TransformedCoords As List(Of Double),
                                          ByRef params As List(Of String))
 
-            If Protection.Runtime.Check(2328) Then
+            If Protector.eWVHxdvdya(2328) Then
                 Return
             End If
 
@@ -729,14 +729,14 @@ Public Class Class_metasximatismoi2
 
             ' The order here is rmsX, rmsY, a1, a2, b1, b2, Tx, Ty, which differs from the
             ' property order. Lines are appended to params.
-            params.Add(Protection.Runtime.GetText(329142) & Me.rmsX)
-            params.Add(Protection.Runtime.GetText(329156) & Me.rmsY)
-            params.Add(Protection.Runtime.GetText(329170) & Me.a1_param)
-            params.Add(Protection.Runtime.GetText(329180) & Me.a2_param)
-            params.Add(Protection.Runtime.GetText(329190) & Me.b1_param)
-            params.Add(Protection.Runtime.GetText(329200) & Me.b2_param)
-            params.Add(Protection.Runtime.GetText(329210) & Me.tx_param)
-            params.Add(Protection.Runtime.GetText(329220) & Me.ty_param)
+            params.Add(Protector.ekyHrWWdEQ(329142) & Me.rmsX)
+            params.Add(Protector.ekyHrWWdEQ(329156) & Me.rmsY)
+            params.Add(Protector.ekyHrWWdEQ(329170) & Me.a1_param)
+            params.Add(Protector.ekyHrWWdEQ(329180) & Me.a2_param)
+            params.Add(Protector.ekyHrWWdEQ(329190) & Me.b1_param)
+            params.Add(Protector.ekyHrWWdEQ(329200) & Me.b2_param)
+            params.Add(Protector.ekyHrWWdEQ(329210) & Me.tx_param)
+            params.Add(Protector.ekyHrWWdEQ(329220) & Me.ty_param)
 
             ' Set after the fit, because calculate_parameters clears coordsToTrans.
             Me.coordsToTrans = CoordsToTransform

@@ -33,34 +33,36 @@ Partial Public Class Form1
         ' by product or sorted by release year, so code that reads cadVerNum should compare
         ' against single values rather than ranges. For example, AutoCAD 2010 to 2025 get 1 to 12,
         ' but AutoCAD 2026 gets 51.
+        ' A label whose own command set is in no project creates the fullest connector of the same CAD
+        ' (AutoCAD 2021, ZwCad 2025, gcad 2026, BricsCAD 2025, elmeTo 2026 Premium, PelvoDex 2020 build) and keeps its cadVerNum.
         If cadVer = "AutoCAD 2010 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2010_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             ' CADinstallPath holds the product label itself, not a folder path.
             CADinstallPath = cadVer
             cadVerNum = 1
         ElseIf cadVer = "AutoCAD 2013 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2013_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 2
         ElseIf cadVer = "AutoCAD 2015 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2015_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 3
         ElseIf cadVer = "AutoCAD 2017 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2017_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 4
         ElseIf cadVer = "AutoCAD 2018 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2018_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 5
         ElseIf cadVer = "AutoCAD 2019 64-bit" Then
-            cadCommands = New ClassLibrary1.acad2019_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 6
         ElseIf cadVer = "AutoCAD 2020 64-bit" Then
 
-            cadCommands = New ClassLibrary1.acad2020_x64_300.Class_CadCommands
+            cadCommands = New ClassLibrary1.acad2021_x64_300.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 7
         ElseIf cadVer = "AutoCAD 2021 64-bit" Then
@@ -101,7 +103,7 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 14
         ElseIf cadVer = "elmeTo 2022 64-bit" Then
-            cadCommands = New elmeTo2022.elmeTo2022x64.Class_CadCommands_elmeTo
+            cadCommands = New norreNor.norreNor.Class_CadCommands_elmeTo
             CADinstallPath = cadVer
             cadVerNum = 15
         ElseIf cadVer = "elmeTo 2022 prime 64-bit" Then
@@ -111,11 +113,11 @@ Partial Public Class Form1
             ' products.
             cadVerNum = 47
         ElseIf cadVer = "elmeTo 2023 64-bit" Then
-            cadCommands = New elmeTo2023.elmeTo2023x64.Class_CadCommands_elmeTo
+            cadCommands = New norreNor.norreNor.Class_CadCommands_elmeTo
             CADinstallPath = cadVer
             cadVerNum = 16
         ElseIf cadVer = "elmeTo 2023 64-bit" Then
-            cadCommands = New elmeTo2023.elmeTo2023x64.Class_CadCommands_elmeTo
+            cadCommands = New norreNor.norreNor.Class_CadCommands_elmeTo
             CADinstallPath = cadVer
             cadVerNum = 17
         ElseIf cadVer = "elmeTo 2025 64-bit" Then
@@ -133,11 +135,11 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 18
         ElseIf cadVer = "BricsCAD 2021 64-bit" Then
-            cadCommands = New bricscad_2021.bricscad_2021.Class_CadCommands
+            cadCommands = New bricscad_2025.bricscad_2025.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 19
         ElseIf cadVer = "BricsCAD 2022 64-bit" Then
-            cadCommands = New bricscad_2022.bricscad_2022.Class_CadCommands
+            cadCommands = New bricscad_2025.bricscad_2025.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 20
         ElseIf cadVer = "BricsCAD 2023 64-bit" Then
@@ -145,7 +147,7 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 21
         ElseIf cadVer = "BricsCAD 2024 64-bit" Then
-            cadCommands = New bricscad_2024.bricscad_2024.Class_CadCommands
+            cadCommands = New bricscad_2025.bricscad_2025.Class_CadCommands
             CADinstallPath = cadVer
             cadVerNum = 22
         ElseIf cadVer = "BricsCAD 2025 64-bit" Then
@@ -165,12 +167,11 @@ Partial Public Class Form1
             cadVerNum = 47
 
         ElseIf cadVer = "CMS 12.1 64-bit" Then
-            cadCommands = New cms_121_intellicad.cms_121_intellicad.Class_CadCommands_cms_121_intellicad
+            cadCommands = New norreNor.norreNor.Class_CadCommands_elmeTo
             CADinstallPath = cadVer
             cadVerNum = 48
         ElseIf cadVer = "CMS 13.0 64-bit" Then
-            ' The class name carries the 12.1 suffix, but it comes from the 13.0 namespace.
-            cadCommands = New cms_130_intellicad.cms_130_intellicad.Class_CadCommands_cms_121_intellicad
+            cadCommands = New norreNor.norreNor.Class_CadCommands_elmeTo
             CADinstallPath = cadVer
             cadVerNum = 49
         ElseIf cadVer = "gcad 2018 64-bit" Then
@@ -178,32 +179,32 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 31
         ElseIf cadVer = "gcad 2019 64-bit" Then
-            cadCommands = New GstarCAD_2019.GstarCAD_2019x64_190714.Class_CadCommands_GstarCAD_2019x64_190714
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 32
         ElseIf cadVer = "gcad 2020 64-bit" Then
-            cadCommands = New GstarCAD_2020.GstarCAD_2020x64_200113.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 33
         ElseIf cadVer = "gcad 2021 64-bit" Then
-            cadCommands = New GstarCAD2021_x64.GstarCAD2021_x64_300_201015.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 34
         ElseIf cadVer = "gcad 2022 64-bit" Then
-            cadCommands = New GstarCAD2022_x64_220715.GstarCAD2022_x64_220715.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 35
         ElseIf cadVer = "gcad 2023 64-bit" Then
-            cadCommands = New GstarCAD2023_x64_220928.GstarCAD2023_x64_220928.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 36
         ElseIf cadVer = "gcad 2024 64-bit" Then
             ' gcad 2024 reuses the 2023 command set under its own cadVerNum.
-            cadCommands = New GstarCAD2023_x64_220928.GstarCAD2023_x64_220928.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 37
         ElseIf cadVer = "gcad 2025 64-bit" Then
-            cadCommands = New GstarCAD2025_x64_240628.GstarCAD2025_x64_240628.Class_CadCommands_GstarCAD
+            cadCommands = New GstarCAD2026_x64_250625.GstarCAD2026_x64_250625.Class_CadCommands_GstarCAD
             CADinstallPath = cadVer
             cadVerNum = 38
         ElseIf cadVer = "gcad 2026 64-bit" Then
@@ -237,7 +238,7 @@ Partial Public Class Form1
         ElseIf cadVer = "PelvoDex 2023/24 64-bit" Then
             ' The label contains a slash, so any code that builds it must reproduce "2023/24"
             ' exactly.
-            cadCommands = New pelvodex2024.pelvodex2024_x64.Class_CadCommands_Pelvodex
+            cadCommands = New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
             CADinstallPath = cadVer
             cadVerNum = 29
         ElseIf cadVer = "PelvoDex 2024/25 64-bit" Then
@@ -245,27 +246,27 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 30
         ElseIf cadVer = "PelvoDex 2026 64-bit" Then
-            cadCommands = New pelvodex2026.pelvodex2026.Class_CadCommands_Pelvodex
+            cadCommands = New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
             CADinstallPath = cadVer
             cadVerNum = 50
         ElseIf cadVer = "ZwCad 2018 64-bit" Then
-            cadCommands = New zwcad2018.zwcad2018x64_20180316.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             cadVerNum = 39
         ElseIf cadVer = "ZwCad 2019 64-bit" Then
-            cadCommands = New zwcad2019.zwcad2019x64_20190128.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             cadVerNum = 40
         ElseIf cadVer = "ZwCad 2020 64-bit" Then
-            cadCommands = New zwcad2020.zwcad2020x64_20200107.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             cadVerNum = 41
         ElseIf cadVer = "ZwCad 2021 64-bit" Then
-            cadCommands = New zwcad2021_x64_300.zwcad2021_x64_300.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             cadVerNum = 42
         ElseIf cadVer = "ZwCad 2022 64-bit" Then
-            cadCommands = New zwcad2022_x64_22_20_2021_12_16.zwcad2022_x64_22_20_2021_12_16.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             cadVerNum = 43
         ElseIf cadVer = "ZwCad 2023 64-bit" Then
@@ -282,7 +283,7 @@ Partial Public Class Form1
             CADinstallPath = cadVer
             cadVerNum = 46
         ElseIf cadVer = "ZwCad 2026 64-bit" Then
-            cadCommands = New zwcad2026.zwcad2026.Class_CadCommands_Zwcad
+            cadCommands = New zwcad2025_x64.zwcad2025_x64.Class_CadCommands_Zwcad
             CADinstallPath = cadVer
             ' 52 is the highest value assigned in this method, and it follows 51 for AutoCAD 2026.
             cadVerNum = 52

@@ -10,7 +10,6 @@ Partial Public Class Form1
 
     Private version As String
 
-    Private Const VK_ESCAPE As Integer = &H1B  ' Escape key
     Private Const VK_ENTER As Integer = &HD    ' Enter key
 
     '###############################################################################################################################################################################

@@ -42,7 +42,7 @@ Public Class Form_Diloseis
                 '----------------------------------------
             End If
         Catch ex As Exception
-            lorlefen.UIModule.MsgBoxTP("Το επεξεργαζόμενο αρχείο είναι σε λάθος μορφή", "")
+            ShowMessage("Το επεξεργαζόμενο αρχείο είναι σε λάθος μορφή", "")
         End Try
     End Sub
 
@@ -56,7 +56,7 @@ Public Class Form_Diloseis
             MsgBox("Έγιναν οι αλλαγές")
             '----------------------------------------
         Catch ex As Exception
-            lorlefen.UIModule.MsgBoxTP("Δεν επιλέξατε αγωγή", "")
+            ShowMessage("Δεν επιλέξατε αγωγή", "")
         End Try
     End Sub
 
@@ -98,7 +98,7 @@ Public Class Form_Diloseis
                     ListBox1.SelectedItem = (fil_nms + ".dat")
                 End If
             Catch ex As Exception
-                lorlefen.UIModule.MsgBoxTP("Κάτι πήγε στραβά τη δημιουργία ", "")
+                ShowMessage("Κάτι πήγε στραβά τη δημιουργία ", "")
             End Try
         End If
     End Sub
@@ -119,7 +119,7 @@ Public Class Form_Diloseis
                 My.Computer.FileSystem.DeleteFile(path_file)
                 '----------------------------------------
             Catch ex As Exception
-                lorlefen.UIModule.MsgBoxTP("Δεν επιλέξατε αρχείο ", "")
+                ShowMessage("Δεν επιλέξατε αρχείο ", "")
             End Try
         End If
     End Sub
@@ -128,31 +128,31 @@ Public Class Form_Diloseis
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         ' An empty editor blocks insertion before the licence check.
         If TextBox1.Text = "" Then
-            lorlefen.UIModule.MsgBoxTP("Δεν επιλέξατε αγωγή για προσθήκη", "")
+            ShowMessage("Δεν επιλέξατε αγωγή για προσθήκη", "")
         Else
             '----------------------------------------
-            Dim check_licence As Boolean = lorlefen.UIModule.DImox.check_key()
+            Dim check_licence As Boolean = LicenceState.IsActive()
             '----------------------------------------
             If check_licence = False Then
-                lorlefen.UIModule.MsgBoxTP(lorlefen.UIModule.username_unreg, "")
+                ShowMessage(MessageNotActivated, "")
             Else
                 Try
                     ' Hidden so the connection point can be picked in the drawing.
                     Me.Hide()
-                    Dim result() As Double = lorlefen.UIModule.DImox.get_points("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
+                    Dim result() As Double = cadCommands.GetPoint("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
                     '----------------------------------------
                     Dim txt_d0c As String = TextBox1.Text
-                    Dim d_app = lorlefen.UIModule.DImox
+                    Dim d_app = cadCommands
                     ' Argument order is point, NumericUpDown1, text, NumericUpDown2. In the
                     ' designer decimals, 65536 sets scale 1, so {6,0,0,65536} is 0.6 and
                     ' {50,0,0,0} is 50, capped at 1000.
-                    d_app.e90Dr16rmeWJNX5Sqp(result, NumericUpDown1.Value, txt_d0c, NumericUpDown2.Value)
+                    d_app.AddMtext(result, NumericUpDown1.Value, txt_d0c, NumericUpDown2.Value)
                     '----------------------------------------
-                    lorlefen.UIModule.MsgBoxTP("Έγινε αποθήκευση της αγωγής στο μοντέλο", "")
+                    ShowMessage("Έγινε αποθήκευση της αγωγής στο μοντέλο", "")
                     '----------------------------------------
                     Me.Show()
                 Catch ex As Exception
-                    lorlefen.UIModule.MsgBoxTP("Προέκυψε κάποιο πρόβλημα στο σσγκεκριμένο φρέαρ", "")
+                    ShowMessage("Προέκυψε κάποιο πρόβλημα στο σσγκεκριμένο φρέαρ", "")
                 End Try
             End If
         End If
@@ -182,33 +182,33 @@ Public Class Form_Diloseis
                 tbx13.AppendText(tbx12.Text & System.Environment.NewLine)
             End If
         Catch ex As Exception
-            lorlefen.UIModule.MsgBoxTP("Πρέπει να έχετε συμπλήρωσει τα στοιχεία της βάσης", "")
+            ShowMessage("Πρέπει να έχετε συμπλήρωσει τα στοιχεία της βάσης", "")
         End Try
     End Sub
 
     Private Sub Button5_Click(sender As System.Object, e As System.EventArgs) Handles Button5.Click
         '----------------------------------------
-        Dim check_licence As Boolean = lorlefen.UIModule.DImox.check_key()
+        Dim check_licence As Boolean = LicenceState.IsActive()
         '----------------------------------------
         If check_licence = False Then
-            lorlefen.UIModule.MsgBoxTP(lorlefen.UIModule.username_unreg, "")
+            ShowMessage(MessageNotActivated, "")
             Me.Show()
         Else
             Try
                 Me.Hide()
-                Dim result() As Double = lorlefen.UIModule.DImox.get_points("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
+                Dim result() As Double = cadCommands.GetPoint("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
                 '----------------------------------------
                 Dim txt_d0c As String = tbx13.Text
-                Dim d_app = lorlefen.UIModule.DImox
+                Dim d_app = cadCommands
                 ' Same call and order as the edit tab, here with NumericUpDown4 first (default 50)
                 ' and NumericUpDown3 third (default 0.6). tbx13 text goes in unsaved.
-                d_app.e90Dr16rmeWJNX5Sqp(result, NumericUpDown4.Value, txt_d0c, NumericUpDown3.Value)
+                d_app.AddMtext(result, NumericUpDown4.Value, txt_d0c, NumericUpDown3.Value)
                 '----------------------------------------
-                lorlefen.UIModule.MsgBoxTP("Έγινε αποθήκευση της αγωγής στο μοντέλο", "")
+                ShowMessage("Έγινε αποθήκευση της αγωγής στο μοντέλο", "")
                 '----------------------------------------
                 Me.Show()
             Catch ex As Exception
-                lorlefen.UIModule.MsgBoxTP("Προέκυψε κάποιο πρόβλημα στο σσγκεκριμένο φρέαρ", "")
+                ShowMessage("Προέκυψε κάποιο πρόβλημα στο σσγκεκριμένο φρέαρ", "")
             End Try
         End If
     End Sub

@@ -508,7 +508,7 @@ Public Class Form_GeoreferenceImage
         Dim length As Double = length_x
         ' The image is placed at the lower-left corner of the bounding box, with length_x giving
         ' its width in drawing units.
-        Call AcadApplication.call_GeoreferenceTifImage(name, CornersOfOriginalImage, length, 0)
+        Call cadCommands.AddRaster(name, CornersOfOriginalImage, length, 0)
         transformedImage.Dispose()
         imageToTransform.Dispose()
 #Enable Warning
@@ -564,8 +564,8 @@ Public Class Form_GeoreferenceImage
 
             Dim CornersOfOriginalImage(2) As Double
             Dim MiddleOfOriginal(2) As Double
-            CornersOfOriginalImage = AcadApplication.GetInterfaceObject("AutoCAD.Application.23")
-            MiddleOfOriginal = AcadApplication.ZoomWindow(CornersOfOriginalImage, "")
+            CornersOfOriginalImage = cadCommands.GetPoint("AutoCAD.Application.23")
+            MiddleOfOriginal = cadCommands.GetCorner(CornersOfOriginalImage, "")
             Me.Show()
 
             CoordsOfImageToGeoref.Clear()

@@ -10,22 +10,22 @@ Public Class Form_Layers
         If Not Form_main.isLorlefenOpen Then Return
         listOflayers.Clear()
 
-        Dim isOpen As Boolean = Form_main.CadApplication.isOpen
+        Dim isOpen As Boolean = Form_main.cadCommands.connect2Cad()
         If Not isOpen Then
-            Form_main.ShowMessage(Form_main.Msg06, "")
+            Form_main.ShowMessage(Form_main.NoCadConnectionMessage, "")
             Show()
             Return
         End If
 
         Dim folderPath As String = Application.UserAppDataPath
         Dim fileName As String
-        Form_main.GetTempFileName(fileName)
+        Form_main.Current_time_Without_space_char(fileName)
 
         Dim dxfPath As String = folderPath & "\" & "tempdrawing" & "\" & fileName & ".dxf"
 
 
         Try
-            Form_main.CadApplication.SaveToFixedFileNameTempDXF(dxfPath)
+            Form_main.cadCommands.exportDwgToDxf(dxfPath)
         Catch e As Exception
 
         End Try
@@ -48,17 +48,17 @@ Public Class Form_Layers
 
         Dim funk_drawing_name As String = ""
 
-        Dim isOpen As Boolean = Form_main.CadApplication.isOpen
+        Dim isOpen As Boolean = Form_main.cadCommands.connect2Cad()
         If Not isOpen Then
-            Form_main.ShowMessage(Form_main.Msg06, "")
+            Form_main.ShowMessage(Form_main.NoCadConnectionMessage, "")
             Show()
             Return ""
         End If
 
         Try
 
-            Threading.Thread.Sleep(Form_main.functionInterval)
-            Form_main.CadApplication.GetCurentDraingName(funk_drawing_name)
+            Threading.Thread.Sleep(Form_main.timeWaitOrderExecute)
+            Form_main.cadCommands.GetActiveDrawingName(funk_drawing_name)
         Catch e As Exception
             ' Any failure yields an empty name, which is shown as is.
             Return ""
@@ -72,19 +72,19 @@ Public Class Form_Layers
         If Not Form_main.isLorlefenOpen Then Return
         listOflayers.Clear()
 
-        Dim isOpen As Boolean = Form_main.CadApplication.isOpen
+        Dim isOpen As Boolean = Form_main.cadCommands.connect2Cad()
         If Not isOpen Then
-            Form_main.ShowMessage(Form_main.Msg06, "")
+            Form_main.ShowMessage(Form_main.NoCadConnectionMessage, "")
             Show()
             Return
         End If
 
-        Threading.Thread.Sleep(Form_main.functionInterval)
+        Threading.Thread.Sleep(Form_main.timeWaitOrderExecute)
         ' This replaces the caller's list instead of filling it. Called with the field, the field
         ' ends up holding the returned list.
-        listOflayers = Form_main.CadApplication.VariusListOfLayersOfDrawing()
-        Threading.Thread.Sleep(Form_main.functionInterval)
-        selectedLayer = Form_main.CadApplication.CurentLayerName()
+        listOflayers = Form_main.cadCommands.GetListOfAllLayersName()
+        Threading.Thread.Sleep(Form_main.timeWaitOrderExecute)
+        selectedLayer = Form_main.cadCommands.GetActiveLayerName()
 
     End Sub
 
@@ -162,16 +162,16 @@ Public Class Form_Layers
 
     Private Sub LB_layers_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles LB_layers.MouseDoubleClick
         If Not Form_main.isLorlefenOpen Then Return
-        Dim isOpen As Boolean = Form_main.CadApplication.isOpen
+        Dim isOpen As Boolean = Form_main.cadCommands.connect2Cad()
         If Not isOpen Then
-            Form_main.ShowMessage(Form_main.Msg06, "")
+            Form_main.ShowMessage(Form_main.NoCadConnectionMessage, "")
             Show()
         Else
             Try
                 ' With no selection, this throws and goes straight to the drawing-name check.
                 selectedLayer = LB_layers.SelectedItem.ToString
-                Threading.Thread.Sleep(Form_main.functionInterval)
-                Form_main.CadApplication.setCurentLayerName(selectedLayer)
+                Threading.Thread.Sleep(Form_main.timeWaitOrderExecute)
+                Form_main.cadCommands.LayerActive(selectedLayer)
             Catch ex As Exception
                 Try
                     Dim text As String = GetDrawingName()
@@ -212,10 +212,10 @@ Public Class Form_Layers
         Try
             Dim selectedItem As String = LB_layers.SelectedItem.ToString
             ' The on/off state is read from the CAD program each time, never cached.
-            If Form_main.CadApplication.IsLayerOn(selectedItem) = True Then
-                Form_main.CadApplication.setLayerOnOFF(selectedItem, False)
+            If Form_main.cadCommands.IsLayerOn(selectedItem) = True Then
+                Form_main.cadCommands.layerOnOff(selectedItem, False)
             Else
-                Form_main.CadApplication.setLayerOnOFF(selectedItem, True)
+                Form_main.cadCommands.layerOnOff(selectedItem, True)
             End If
         Catch ex As Exception
         End Try

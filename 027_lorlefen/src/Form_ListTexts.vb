@@ -19,9 +19,9 @@ Public Class Form_ListTexts
         If rowClicked < 0 Then Return
         ' Skips the trailing empty row, whose index equals the item count.
         If rowClicked = TetxsListFromDxf.Count / 5 Then Return
-        Dim test As Boolean = Module_Global.CadApp.NumberScale
+        Dim test As Boolean = Module_Global.cadCommands.connect2Cad()
 
-        If test = False Then Module_Global.ShowInStatusBar(Module_Global.MessageCadNotReady, "") : Return
+        If test = False Then Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "") : Return
 
         Dim p1(2) As Double
         Dim p2(2) As Double
@@ -33,9 +33,9 @@ Public Class Form_ListTexts
         p2(1) = Me.DTGVtetxs.Item(4, rowClicked).Value + 5
 
         Try
-            System.Threading.Thread.Sleep(Module_Global.DelayTime)
-            Module_Global.CadApp.ZoomToAreaScale(p1, p2)
-            System.Threading.Thread.Sleep(Module_Global.DelayTime * 4)
+            System.Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
+            Module_Global.cadCommands.zoomWindow(p1, p2)
+            System.Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute * 4)
         Catch ex As Exception
         End Try
 
@@ -43,28 +43,28 @@ Public Class Form_ListTexts
     End Sub
 
     Private Sub Form_ChangeProjection_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim test As Boolean = Module_Global.CadApp.NumberOpen
+        Dim test As Boolean = Module_Global.cadCommands.connect2Cad()
         If test = False Then
-            Module_Global.ShowInStatusBar(Module_Global.MessageCadNotReady, "")
+            Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "")
             Me.Close() : Return
         End If
         Dim dxfPath As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
         Try
-            Module_Global.CadApp.ExportDxf(dxfPath)
+            Module_Global.cadCommands.exportDwgToDxf(dxfPath)
         Catch ex As Exception
-            Module_Global.ShowInStatusBar("Lỗi xuất file .dxf", "")
+            Module_Global.ShowMessage("Lỗi xuất file .dxf", "")
             Me.Close() : Return
         End Try
 
         Dim getList As Boolean = Class_DxfToCad.GetTetxtsListFromDxf(dxfPath, TetxsListFromDxf)
         If getList = False Then
-            Module_Global.ShowInStatusBar("Lỗi đọc danh sách Text từ file .dxf", "")
+            Module_Global.ShowMessage("Lỗi đọc danh sách Text từ file .dxf", "")
             Me.Close()
         End If
 
 
         If TetxsListFromDxf.Count = 0 Then
-            Module_Global.ShowInStatusBar("Không có Text trong bản vẽ", "")
+            Module_Global.ShowMessage("Không có Text trong bản vẽ", "")
             Me.Close()
         End If
 
@@ -124,9 +124,9 @@ Public Class Form_ListTexts
             sWriter.Dispose()
 
 
-            Module_Global.ShowInStatusBar("Xuất danh sách Text ra file Text (.txt) thành công : đang mở...", "")
+            Module_Global.ShowMessage("Xuất danh sách Text ra file Text (.txt) thành công : đang mở...", "")
             Try
-                System.Threading.Thread.Sleep(Module_Global.DelayTime)
+                System.Threading.Thread.Sleep(Module_Global.timeWaitOrderExecute)
                 Process.Start(savePath)
 
             Catch ex As Exception
@@ -135,7 +135,7 @@ Public Class Form_ListTexts
         Catch ex As Exception
             sWriter.Close()
             sWriter.Dispose()
-            Module_Global.ShowInStatusBar("Lỗi xuất file .txt", "")
+            Module_Global.ShowMessage("Lỗi xuất file .txt", "")
             Exit Sub
         End Try
 

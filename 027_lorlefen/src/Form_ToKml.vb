@@ -112,7 +112,7 @@ Public Class Form_ToKml
 
         ' Without a KML file association the run is refused and the dialog is shown again
         ' unchanged.
-        Dim assocPresent As Boolean = CBool(GlobalVars.MainFormObject.IsAssociatedWithExtension)
+        Dim assocPresent As Boolean = CBool(GlobalVars.IsAssociatedWithExtension(".kml"))
         If assocPresent = False Then
             GlobalVars.ShowMessage(GlobalVars.NoKmlAssociationText, "")
             Me.Show()
@@ -121,7 +121,7 @@ Public Class Form_ToKml
             Try
                 ' The main form is activated before this TopMost dialog is shown again, so the
                 ' dialog stays in front.
-                GlobalVars.MainFormObject.Activate()
+                Form1.Activate()
                 Me.Show()
 
             Catch ex As Exception
@@ -305,7 +305,7 @@ Public Class Form_ToKml
 
     Private Function GetDwgColorForKml(num As String) As String
 
-        Dim result As String = GlobalVars.MainFormObject.GetAcadColor2(num)
+        Dim result As String = GlobalVars.GetAcadColor2(num)
         Return result
 
     End Function

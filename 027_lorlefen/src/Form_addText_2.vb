@@ -33,15 +33,15 @@ Public Class Form_addText_2
         ' variable is then replaced by a new list. When no layer exists, the list stays empty.
         listOflayers.Clear()
 
-        Dim res As Boolean = IC.CadInterface.LayerExists()
+        Dim res As Boolean = cadCommands.LayerExists("0")
 
         If res = False Then
-            IC.ExecScriptCommandRAW(IC.LayerCreate, "")
+            cadCommands.LayerAdd("0")
             Me.Show()
         Else
-            System.Threading.Thread.Sleep(IC.SleepTimeInsert)
-            listOflayers = IC.CadInterface.LayerList()
-            System.Threading.Thread.Sleep(IC.SleepTimeInsert)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
+            listOflayers = cadCommands.GetListOfAllLayersName()
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
         End If
 
     End Sub
@@ -52,7 +52,7 @@ Public Class Form_addText_2
     Public Sub InsertListOfLayersToComboBox()
 
         ' When this is False the combo box keeps its previous items.
-        If IC.AutocadIsWork Then
+        If cadCommands.connect2Cad() Then
 
             GetListOfLayers2(listOfLayers)
 
@@ -131,7 +131,7 @@ Public Class Form_addText_2
                 objWriter.Close()
                 objWriter.Dispose()
 
-                Threading.Thread.Sleep(IC.SleepTimeInsert)
+                Threading.Thread.Sleep(timeWaitOrderExecute)
             End If
 
             ' Every line, blank ones included, becomes a list entry.

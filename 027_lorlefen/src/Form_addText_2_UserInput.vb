@@ -38,7 +38,7 @@ Public Class Form_addText_2_UserInput
             ' A count of 1 means only the blank new-entry row is left, so saving would leave an
             ' empty file.
             If DGVText.Rows.Count = 1 Then
-                UT_2Text("已無法再刪除，因為必須保留一行未刪除。", "")
+                ShowMessage("已無法再刪除，因為必須保留一行未刪除。", "")
                 Exit Sub
             End If
             listContent.Clear()

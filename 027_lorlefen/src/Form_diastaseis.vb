@@ -61,15 +61,15 @@ Public Class Form_diastaseis
 
         Dim lista As New List(Of Class_DxfToCad.dxfLorlefenPoint)
 
-        Dim bRet As Boolean = lorlefenLib.LtLorlefenHasActiveDoc
+        Dim bRet As Boolean = cadCommands.connect2Cad()
         If bRet = False Then
-            addRecentLine(mem_no_active_doc_message, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
 
         Try
-            Dim apokomeni_sid_afti As List(Of String) = lorlefenLib.GetSidSelection  ' aposperasma sid antikimenon entolh Sid
+            Dim apokomeni_sid_afti As List(Of String) = cadCommands.GetLineCoordinates2()  ' aposperasma sid antikimenon entolh Sid
             Dim p As Int32 = 0
             ' Each selected entry is split on commas, and its first two fields become x and y. An
             ' entry with fewer than two fields throws and ends in the Catch below.
@@ -84,13 +84,13 @@ Public Class Form_diastaseis
 
             ' With nothing selected there is nothing to annotate, so the form comes back.
             If lista.Count = 0 Then
-                addRecentLine("", "")
+                ShowMessage("", "")
                 Me.Show()
                 Exit Sub
             End If
 
         Catch ex As Exception
-            addRecentLine("", "")
+            ShowMessage("", "")
             Me.Show()
             Exit Sub
         End Try
@@ -102,18 +102,18 @@ Public Class Form_diastaseis
             ' chainage interval runs 1 to 1000.
             Dim responsse As Boolean = Class_DxfToCad.diastasiologisiGrammis(patrun_file, lista, CB_anagrfi_diastaseon.Checked, CB_anagrafi_mikous_stous_kombous.Checked, CB_xiliometrisi_grammis.Checked, CDbl(NUD_ipsos_text.Value), CInt(NUD_dekadikaPsifia.Value), CDbl(NUD_xiliometrisi.Value))
             If Not responsse Then
-                addRecentLine("", "")
+                ShowMessage("", "")
                 Me.Show()
                 Exit Sub
             End If
             ' The pause falls between writing the file and inserting it. Its length comes from the
             ' settings.
             Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
-            lorlefenLib.InsertPolyline(patrun_file) ' eisagei grafiki kampylh
-            addRecentLine("", "")
+            cadCommands.LoadDxfTodWG_File(patrun_file) ' eisagei grafiki kampylh
+            ShowMessage("", "")
             Me.Close()
         Catch ex As Exception
-            addRecentLine("", "")
+            ShowMessage("", "")
             Me.Show()
             Exit Sub
         End Try

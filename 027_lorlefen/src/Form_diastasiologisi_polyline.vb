@@ -4,9 +4,9 @@ Public Class Form_diastasiologisi_polyline
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Hide()
 
-        Dim acadOpen As Boolean = lorlefen.acadApp.ActiveDocument
+        Dim acadOpen As Boolean = cadCommands.connect2Cad()
         If Not acadOpen Then
-            Emfanisi_minimatos(minima_den_entopistike_cad, "")
+            ShowMessage(NoCadConnectionMessage, "")
             ' Shows the dialog again so the user can retry after the early exit.
             Me.Show()
             Exit Sub
@@ -20,21 +20,21 @@ Public Class Form_diastasiologisi_polyline
 
         Threading.Thread.Sleep(500)
 
-        acadApp.GetEntity(start_pline, kodikos, "Επίλεξε POLYLINE")
+        cadCommands.getCoordinatesFromLwPolyline(start_pline, kodikos, "Επίλεξε POLYLINE")
         If kodikos = "" Then
-            Emfanisi_minimatos("POLYLINE δεν επιλέχθηκε." & vbCrLf, "")
+            ShowMessage("POLYLINE δεν επιλέχθηκε." & vbCrLf, "")
             Me.Show()
             Exit Sub
         End If
 
         If kodikos = "Not 3DPolyline" Then
-            Emfanisi_minimatos("PLINE δεν είναι 3DPolyline." & vbCrLf, "")
+            ShowMessage("PLINE δεν είναι 3DPolyline." & vbCrLf, "")
             Me.Show()
             Exit Sub
         End If
 
         If kodikos = "Not Polyline" Then
-            Emfanisi_minimatos("PLINE δεν είναι Polyline." & vbCrLf, "")
+            ShowMessage("PLINE δεν είναι Polyline." & vbCrLf, "")
             Me.Show()
             Exit Sub
         End If
@@ -66,7 +66,7 @@ Public Class Form_diastasiologisi_polyline
         For a As Integer = 0 To koryfes_pline.Count - 2
 
             'Αποστάσεις κορυφών polyline
-            Dim apostasi As Double = distance_gc_point_point(koryfes_pline.Item(a).X, koryfes_pline.Item(a).Y, koryfes_pline.Item(a + 1).X, koryfes_pline.Item(a + 1).Y)
+            Dim apostasi As Double = GeometryMath.Distance(koryfes_pline.Item(a).X, koryfes_pline.Item(a).Y, koryfes_pline.Item(a + 1).X, koryfes_pline.Item(a + 1).Y)
             If apostasi = 0 Then Continue For
 
             'Εύρεση θέσης μέσης κορυφήε
@@ -75,7 +75,7 @@ Public Class Form_diastasiologisi_polyline
             xarakter(2) = 0
 
             'Εύρεση γωνίας της γεωμετρικής ευθείας
-            Dim gonia_apole As Double = Gonnia_agkistrou_point_to_point(koryfes_pline.Item(a), koryfes_pline.Item(a + 1))
+            Dim gonia_apole As Double = Class_Mikotomi.mathMikotomi.goniaDieuthinis(koryfes_pline.Item(a).X, koryfes_pline.Item(a).Y, koryfes_pline.Item(a + 1).X, koryfes_pline.Item(a + 1).Y)
 
             'Μορφοποίηση της απόστασης
             Dim tyxaia2 As String
@@ -107,13 +107,13 @@ Public Class Form_diastasiologisi_polyline
             ' text base lies on the segment.
             xarakter(1) = xarakter(1) + NUD_Htxt.Value / 2 * Math.Cos(gonia_xaraktira32 - PI / 2)
 
-            If sham_offset_ypiresia > 0 Then Threading.Thread.Sleep(sham_offset_ypiresia)
-            acadApp.AddText(tyxaia2, xarakter, NUD_Htxt.Value, "Diastaseis", gonia_xaraktira)
+            If timeWaitOrderExecute > 0 Then Threading.Thread.Sleep(timeWaitOrderExecute)
+            cadCommands.AddText(tyxaia2, xarakter, NUD_Htxt.Value, "Diastaseis", gonia_xaraktira)
 
         Next
 
-        acadApp.Prompt(vbCrLf & "Η διαστασιολόγηση της POLYLINE ολοκληρώθηκε." & vbCrLf)
-        acadApp.Prompt(vbCrLf)
+        cadCommands.Prompt(vbCrLf & "Η διαστασιολόγηση της POLYLINE ολοκληρώθηκε." & vbCrLf)
+        cadCommands.Prompt(vbCrLf)
         Me.Close()
 
     End Sub

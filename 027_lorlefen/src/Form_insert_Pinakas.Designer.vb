@@ -22,7 +22,7 @@ Partial Class Form_insert_Pinakas
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        If Temel.IsUnlocked(1416) = False Then Exit Sub
+        If LicenceState.IsActive() = False Then Exit Sub
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
@@ -43,11 +43,11 @@ Partial Class Form_insert_Pinakas
         '
         Me.GroupBox1.Controls.Add(Me.DataGridView1)
         Me.GroupBox1.Location = New System.Drawing.Point(10, 8)
-        Me.GroupBox1.Name = _prefix1 + "230156"
+        Me.GroupBox1.Name = StringTable.ekyHrWWdEQ(230156)
         Me.GroupBox1.Size = New System.Drawing.Size(611, 461)
         Me.GroupBox1.TabIndex = 0
         Me.GroupBox1.TabStop = False
-        Me.GroupBox1.Text = _prefix1 + "230178"
+        Me.GroupBox1.Text = StringTable.ekyHrWWdEQ(230178)
         '
         'DataGridView1
         '
@@ -57,7 +57,7 @@ Partial Class Form_insert_Pinakas
         Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGridView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DataGridView1.Location = New System.Drawing.Point(3, 16)
-        Me.DataGridView1.Name = _prefix1 + "230196"
+        Me.DataGridView1.Name = StringTable.ekyHrWWdEQ(230196)
         Me.DataGridView1.Size = New System.Drawing.Size(605, 442)
         Me.DataGridView1.TabIndex = 0
         '
@@ -65,7 +65,7 @@ Partial Class Form_insert_Pinakas
         '
         Me.NumericUpDown1.DecimalPlaces = 2
         Me.NumericUpDown1.Location = New System.Drawing.Point(243, 17)
-        Me.NumericUpDown1.Name = _prefix1 + "230226"
+        Me.NumericUpDown1.Name = StringTable.ekyHrWWdEQ(230226)
         Me.NumericUpDown1.Size = New System.Drawing.Size(52, 20)
         Me.NumericUpDown1.TabIndex = 1
         Me.NumericUpDown1.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -75,46 +75,46 @@ Partial Class Form_insert_Pinakas
         '
         Me.Label1.AutoSize = True
         Me.Label1.Location = New System.Drawing.Point(151, 21)
-        Me.Label1.Name = _prefix1 + "230258"
+        Me.Label1.Name = StringTable.ekyHrWWdEQ(230258)
         Me.Label1.Size = New System.Drawing.Size(86, 13)
         Me.Label1.TabIndex = 2
-        Me.Label1.Text = _prefix1 + "230274"
+        Me.Label1.Text = StringTable.ekyHrWWdEQ(230274)
         '
         'Button3
         '
         Me.Button3.Enabled = False
         Me.Button3.Location = New System.Drawing.Point(489, 493)
-        Me.Button3.Name = _prefix1 + "230306"
+        Me.Button3.Name = StringTable.ekyHrWWdEQ(230306)
         Me.Button3.Size = New System.Drawing.Size(132, 23)
         Me.Button3.TabIndex = 4
-        Me.Button3.Text = _prefix1 + "230324"
+        Me.Button3.Text = StringTable.ekyHrWWdEQ(230324)
         Me.Button3.UseVisualStyleBackColor = True
         '
         'Label2
         '
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(13, 21)
-        Me.Label2.Name = _prefix1 + "230358"
+        Me.Label2.Name = StringTable.ekyHrWWdEQ(230358)
         Me.Label2.Size = New System.Drawing.Size(77, 13)
         Me.Label2.TabIndex = 5
-        Me.Label2.Text = _prefix1 + "230374"
+        Me.Label2.Text = StringTable.ekyHrWWdEQ(230374)
         '
         'TextBox1
         '
         Me.TextBox1.Location = New System.Drawing.Point(96, 18)
-        Me.TextBox1.Name = _prefix1 + "230404"
+        Me.TextBox1.Name = StringTable.ekyHrWWdEQ(230404)
         Me.TextBox1.Size = New System.Drawing.Size(33, 20)
         Me.TextBox1.TabIndex = 6
-        Me.TextBox1.Text = _prefix1 + "230424"
+        Me.TextBox1.Text = StringTable.ekyHrWWdEQ(230424)
         Me.TextBox1.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'Button1
         '
         Me.Button1.Location = New System.Drawing.Point(342, 493)
-        Me.Button1.Name = _prefix1 + "230430"
+        Me.Button1.Name = StringTable.ekyHrWWdEQ(230430)
         Me.Button1.Size = New System.Drawing.Size(132, 23)
         Me.Button1.TabIndex = 7
-        Me.Button1.Text = _prefix1 + "230448"
+        Me.Button1.Text = StringTable.ekyHrWWdEQ(230448)
         Me.Button1.UseVisualStyleBackColor = True
         '
         'GroupBox2
@@ -124,15 +124,15 @@ Partial Class Form_insert_Pinakas
         Me.GroupBox2.Controls.Add(Me.Label1)
         Me.GroupBox2.Controls.Add(Me.NumericUpDown1)
         Me.GroupBox2.Location = New System.Drawing.Point(13, 479)
-        Me.GroupBox2.Name = _prefix1 + "230482"
+        Me.GroupBox2.Name = StringTable.ekyHrWWdEQ(230482)
         Me.GroupBox2.Size = New System.Drawing.Size(313, 48)
         Me.GroupBox2.TabIndex = 1
         Me.GroupBox2.TabStop = False
-        Me.GroupBox2.Text = _prefix1 + "230504"
+        Me.GroupBox2.Text = StringTable.ekyHrWWdEQ(230504)
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.FileName = _prefix1 + "230526"
+        Me.OpenFileDialog1.FileName = StringTable.ekyHrWWdEQ(230526)
         '
         'Form_insert_Pinakas
         '
@@ -144,9 +144,9 @@ Partial Class Form_insert_Pinakas
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.GroupBox1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.Name = _prefix1 + "230560"
+        Me.Name = StringTable.ekyHrWWdEQ(230560)
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = _prefix1 + "230602"
+        Me.Text = StringTable.ekyHrWWdEQ(230602)
         Me.TopMost = True
         Me.GroupBox1.ResumeLayout(False)
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()

@@ -27,28 +27,28 @@ Public Class Form_insert_Pinakas
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If Temel.IsUnlocked(1420) = False Then Exit Sub
+        If LicenceState.IsActive() = False Then Exit Sub
         ' Reset both counts so a second file does not inherit the size of the previous one.
         maximumRows = 0
         maximumColoumns = 0
 
         Try
             'Try getting filename
-            OpenFileDialog1.Title = _prefix2 + "230636"
+            OpenFileDialog1.Title = StringTable.ekyHrWWdEQ(230636)
             ' Clearing the name first means a cancelled dialog leaves it empty, which is how
             ' cancel is detected below.
             OpenFileDialog1.FileName = ""
-            OpenFileDialog1.Filter = _prefix2 + "230670"
+            OpenFileDialog1.Filter = StringTable.ekyHrWWdEQ(230670)
             OpenFileDialog1.ShowDialog(Me)
             If OpenFileDialog1.FileName <> "" Then
                 filenameToOpen = OpenFileDialog1.FileName
             Else
-                GlobalVariables.show(_prefix2 + "230762", "")
+                GlobalVariables.ShowMessage(StringTable.ekyHrWWdEQ(230762), "")
                 Exit Sub
             End If
 
         Catch ex As Exception
-            GlobalVariables.show(_prefix2 + "230806", "")
+            GlobalVariables.ShowMessage(StringTable.ekyHrWWdEQ(230806), "")
             Exit Sub
         End Try
 
@@ -96,17 +96,17 @@ Public Class Form_insert_Pinakas
             ' Drawing is only offered once a file has loaded without error.
             Button3.Enabled = True
         Catch ex As Exception
-            GlobalVariables.show(_prefix2 + "230880", "")
+            GlobalVariables.ShowMessage(StringTable.ekyHrWWdEQ(230880), "")
         End Try
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        If Temel.IsUnlocked(1424) = False Then Exit Sub
+        If LicenceState.IsActive() = False Then Exit Sub
 
         '#########################################
-        Dim isOk As Boolean = GlobalVariables.cadObject.FileIsClosed
+        Dim isOk As Boolean = GlobalVariables.cadCommands.connect2Cad()
         If isOk = False Then
-            GlobalVariables.show(GlobalVariables.fileOpenMessage, "")
+            GlobalVariables.ShowMessage(GlobalVariables.NoCadConnectionMessage, "")
             MyBase.Show()
             Exit Sub
         End If
@@ -125,10 +125,10 @@ Public Class Form_insert_Pinakas
 
         Dim returnPt1() As Double
         Try
-            returnPt1 = GlobalVariables.cadObject.GetPoint(_prefix2 + "230982")
+            returnPt1 = GlobalVariables.cadCommands.GetPoint(StringTable.ekyHrWWdEQ(230982))
         Catch ex As Exception
-            GlobalVariables.cadObject.SendKey(_prefix2 + "231086")
-            GlobalVariables.cadObject.Show()
+            GlobalVariables.cadCommands.Prompt(StringTable.ekyHrWWdEQ(231086))
+            GlobalVariables.cadCommands.myAppActivate()
             Exit Sub
         End Try
 
@@ -143,10 +143,10 @@ Public Class Form_insert_Pinakas
             pt1(1) = returnPt1(1) - (numberOfRows * 2) * cellWidth
             pt1(2) = 0
 
-            Thread.Sleep(GlobalVariables.stpTime)
+            Thread.Sleep(GlobalVariables.timeWaitOrderExecute)
             ' This draws the left border from the picked point down to the table bottom.
-            GlobalVariables.cadObject.InsertEntityReturnFirstTwoPoints(returnPt1, pt1)
-            Thread.Sleep(GlobalVariables.stpTime)
+            GlobalVariables.cadCommands.AddLine(returnPt1, pt1)
+            Thread.Sleep(GlobalVariables.timeWaitOrderExecute)
 
             For i As Integer = 0 To numberOfColoumns - 1
                 Dim maximumLengthText As Integer = 0
@@ -173,8 +173,8 @@ Public Class Form_insert_Pinakas
                     pt2(2) = 0
                     Dim textstring As String = DataGridView1.Item(i, r).Value
 
-                    Thread.Sleep(GlobalVariables.stpTime)
-                    GlobalVariables.cadObject.InsertText(textstring, pt2, cellWidth, _prefix2 + "231192")
+                    Thread.Sleep(GlobalVariables.timeWaitOrderExecute)
+                    GlobalVariables.cadCommands.AddText(textstring, pt2, cellWidth, StringTable.ekyHrWWdEQ(231192))
                     pt2(1) = pt2(1) - cellWidth
                     pt2(2) = 0
                 Next
@@ -185,9 +185,9 @@ Public Class Form_insert_Pinakas
                 pt1(0) = pt2(0)
                 pt1(1) = returnPt1(1) - (numberOfRows * 2) * cellWidth
 
-                Thread.Sleep(GlobalVariables.stpTime)
+                Thread.Sleep(GlobalVariables.timeWaitOrderExecute)
                 ' Right divider of this column.
-                GlobalVariables.cadObject.InsertEntitySameStartPoints(pt2, pt1)
+                GlobalVariables.cadCommands.AddLine(pt2, pt1)
 
             Next
 
@@ -205,12 +205,12 @@ Public Class Form_insert_Pinakas
             ' The loop draws rows plus one lines, giving the top and bottom edges as well, each
             ' reaching the last column's right edge.
             For i As Integer = 0 To numberOfRows
-                GlobalVariables.cadObject.InsertEntityByCoords(line1, line2)
+                GlobalVariables.cadCommands.AddLine(line1, line2)
                 line1(1) = line1(1) - (cellWidth * 2)
                 line2(1) = line1(1)
             Next
         Catch ex As Exception
-            GlobalVariables.show(_prefix2 + "231292", "")
+            GlobalVariables.ShowMessage(StringTable.ekyHrWWdEQ(231292), "")
         End Try
     End Sub
 

@@ -11,14 +11,14 @@ Public Class Form_registration_2
 
     Private Sub Form_registration_2_Load(sender As Object,
                                          e As EventArgs) Handles MyBase.Load
-        checkregister.getHardware_id()
-        TB_pccode.Text = checkregister.my_hardware_id
+        checkregister.computePcCode()
+        TB_pccode.Text = checkregister.pcCode
 
-        If Not (checkregister.checkValidCode(My.Settings.Scode)) Then
+        If Not (checkregister.isValidSerial(My.Settings.Scode)) Then
             BT_UNREGISTER.Hide()
             TB_REGISTRATION_CODE.Text = ""
-            Dim myTrialDaysLeft As Integer = checkregister.Trial_days -
-                                              checkregister.MyNumberOfDays
+            Dim myTrialDaysLeft As Integer = checkregister.trialDays -
+                                              checkregister.usedDays
             If (myTrialDaysLeft < 0) Then myTrialDaysLeft = 0
             LB_trialDaysLeft.Text = "DAYS LEFT IN TRIAL VERSION: " &
                                      CStr(myTrialDaysLeft)
@@ -146,19 +146,19 @@ Public Class Form_registration_2
                 Exit Sub
             End If
             If Not (checkregister.Hardware_Permission()) Then
-                checkregister.ThongbaoLoi("This computer can not be activated.", "")
+                checkregister.ShowMessage("This computer can not be activated.", "")
                 Exit Sub
             End If
             Dim myavlue As String = ""
             Dim myCode As String = TB_REGISTRATION_CODE.Text
             LB_registerStatus.Text = "contacting activate server to check code..."
-            checkregister.getHardware_id()
+            checkregister.computePcCode()
             Await Task.Run(Sub()
-                               myavlue = registerProgram(myCode, checkregister.my_hardware_id)
+                               myavlue = registerProgram(myCode, checkregister.pcCode)
                            End Sub)
 
-            If (checkregister.checkValidCode(myavlue)) Then
-                My.Settings.pccode1 = checkregister.my_hardware_id
+            If (checkregister.isValidSerial(myavlue)) Then
+                My.Settings.pccode1 = checkregister.pcCode
                 My.Settings.regCode = myCode
                 My.Settings.Scode = myavlue
                 My.Settings.Save()
@@ -226,13 +226,13 @@ Public Class Form_registration_2
             End If
 
             If Not (checkregister.Hardware_Permission()) Then
-                checkregister.ThongbaoLoi("This computer can not be un-activated.", "")
+                checkregister.ShowMessage("This computer can not be un-activated.", "")
                 Exit Sub
             End If
 
             Dim myvalue As String = ""
             LB_registerStatus.Text = "contacting activate server..."
-            checkregister.getHardware_id()
+            checkregister.computePcCode()
             Await Task.Run(Sub()
                                myvalue = unRegisterProgram(My.Settings.regCode, My.Settings.Scode)
                            End Sub)

@@ -31,9 +31,9 @@ Public Class Form_sxediasiGrammisApoSimia
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If Globals_.ENABLE_EVENT_HANDLERS = False Then Exit Sub
         Try
-            Dim res As Boolean = Globals_.Cad.GetCadApp
+            Dim res As Boolean = Globals_.cadCommands.connect2Cad()
             If (res = False) Then
-                SetGlobals(Globals_.msg10, "")
+                ShowMessage(Globals_.NoCadConnectionMessage, "")
                 ' The form stays open with the pasted text so the user can retry once the CAD
                 ' program is running.
                 Me.Show()
@@ -47,10 +47,10 @@ Public Class Form_sxediasiGrammisApoSimia
             ' cannot be read.
             If RB_trexonlayer.Checked = True Then
                 Try
-                    System.Threading.Thread.Sleep(Globals_.sleepTimeDefault)
-                    tmp_layerName = Globals_.Cad.GetCurrentLayer
+                    System.Threading.Thread.Sleep(Globals_.timeWaitOrderExecute)
+                    tmp_layerName = Globals_.cadCommands.GetActiveLayerName()
 
-                    System.Threading.Thread.Sleep(Globals_.sleepTimeDefault)
+                    System.Threading.Thread.Sleep(Globals_.timeWaitOrderExecute)
                 Catch ex As Exception
                     tmp_layerName = ""
                 End Try
@@ -64,7 +64,7 @@ Public Class Form_sxediasiGrammisApoSimia
             ' Only an entirely empty box is rejected. A blank line reaches the parser, fails on
             ' words(1) and ends in the outer handler.
             If TextBox1.Text = "" Then
-                SetGlobals("Δεν εχετε καταχωρησει συντεταγμενες!", "")
+                ShowMessage("Δεν εχετε καταχωρησει συντεταγμενες!", "")
                 Return
             End If
             ' The "other" separator is read again here because its handler copies the text box
@@ -158,40 +158,40 @@ Public Class Form_sxediasiGrammisApoSimia
             Dim syntet_temp1 As String = System.Windows.Forms.Application.UserAppDataPath
 
             Dim asas As String
-            Globals_.GetNextAA(asas)
+            Globals_.Current_time_Without_space_char(asas)
             ' Example: if GetNextAA yields "7", the file is UserAppDataPath\7.gscad.
             Dim syntet_ex1 As String = syntet_temp1 & "\" & asas & ".gscad"
             Dim res2 = Class_DxfToCad.DrawPolygonofromSyntetagmenes(syntet_ex1, egsaPoints1, tmp_layerName)
             If res2 = False Then
-                SetGlobals(Globals_.msg133, "")
+                ShowMessage(Globals_.CommandFailedText, "")
                 Return
             End If
 
 
             Try
-                Globals_.Cad.WriteCadPoints(syntet_ex1)
+                Globals_.cadCommands.LoadDxfTodWG_File(syntet_ex1)
 
                 System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
                 ' A zoom failure is ignored, so the success message still shows once the points
                 ' are written.
                 Try
-                    Globals_.Cad.ZoomExtends()
+                    Globals_.cadCommands.ZoomExtends()
                 Catch ex As Exception
 
                 End Try
-                SetGlobals(Globals_.msg26, "")
+                ShowMessage(Globals_.CommandCompletedText, "")
                 Me.Close()
                 Exit Sub
             Catch ex As Exception
-                SetGlobals(Globals_.msg24, "")
+                ShowMessage(Globals_.CommandFailedText, "")
                 Me.Close()
                 Exit Sub
             End Try
 
 
         Catch ex As Exception
-            SetGlobals(Globals_.msg131, "")
+            ShowMessage(Globals_.CommandFailedText, "")
             Me.Close()
             Exit Sub
         End Try

@@ -24,7 +24,7 @@ Partial Class NoticeForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        If Not Global.Protection.StringDecoder.CheckGuard(1728) Then
+        If Not Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(1728) Then
             Me.TextBox1 = New System.Windows.Forms.TextBox()
             Me.CB_dontShowAgain = New System.Windows.Forms.CheckBox()
             Me.Button1 = New System.Windows.Forms.Button()
@@ -35,29 +35,29 @@ Partial Class NoticeForm
             Me.TextBox1.BorderStyle = System.Windows.Forms.BorderStyle.None
             Me.TextBox1.Location = New System.Drawing.Point(2, 0)
             Me.TextBox1.Multiline = True
-            Me.TextBox1.Name = Global.Protection.StringDecoder.GetString(268702)
+            Me.TextBox1.Name = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(268702)
             Me.TextBox1.ReadOnly = True
             Me.TextBox1.Size = New System.Drawing.Size(365, 67)
             Me.TextBox1.TabIndex = 0
-            Me.TextBox1.Text = Global.Protection.StringDecoder.GetString(268722)
+            Me.TextBox1.Text = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(268722)
             '
             'CB_dontShowAgain
             '
             Me.CB_dontShowAgain.AutoSize = True
             Me.CB_dontShowAgain.Location = New System.Drawing.Point(2, 55)
-            Me.CB_dontShowAgain.Name = Global.Protection.StringDecoder.GetString(269112)
+            Me.CB_dontShowAgain.Name = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269112)
             Me.CB_dontShowAgain.Size = New System.Drawing.Size(205, 17)
             Me.CB_dontShowAgain.TabIndex = 3
-            Me.CB_dontShowAgain.Text = Global.Protection.StringDecoder.GetString(269148)
+            Me.CB_dontShowAgain.Text = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269148)
             Me.CB_dontShowAgain.UseVisualStyleBackColor = True
             '
             'Button1
             '
             Me.Button1.Location = New System.Drawing.Point(271, 52)
-            Me.Button1.Name = Global.Protection.StringDecoder.GetString(269216)
+            Me.Button1.Name = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269216)
             Me.Button1.Size = New System.Drawing.Size(75, 23)
             Me.Button1.TabIndex = 4
-            Me.Button1.Text = Global.Protection.StringDecoder.GetString(269234)
+            Me.Button1.Text = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269234)
             Me.Button1.UseVisualStyleBackColor = True
             '
             'NoticeForm
@@ -69,8 +69,8 @@ Partial Class NoticeForm
             Me.Controls.Add(Me.CB_dontShowAgain)
             Me.Controls.Add(Me.TextBox1)
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
-            Me.Name = Global.Protection.StringDecoder.GetString(269242)
-            Me.Text = Global.Protection.StringDecoder.GetString(269270)
+            Me.Name = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269242)
+            Me.Text = Global.e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(269270)
             Me.ResumeLayout(False)
             Me.PerformLayout()
 

@@ -6,7 +6,7 @@ Namespace Global.Dialogs
 Friend Class NoticeForm
 
     ''' <summary>
-    ''' Control fields stay Nothing if CheckGuard(1728) returns True.
+    ''' Control fields stay Nothing if the guard eWVHxdvdya(1728) returns True.
     ''' </summary>
     Public Sub New()
 

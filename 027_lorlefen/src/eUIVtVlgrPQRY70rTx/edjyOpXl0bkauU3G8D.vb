@@ -46,6 +46,15 @@ Namespace eUIVtVlgrPQRY70rTx
             pcCode = String.Join("-", parts.Select(Function(p) p.Replace("-", "")))
         End Sub
 
+        ''' <summary>The value the registration request sends as "secure".</summary>
+        Public myiss As Integer
+
+        ''' <summary>This computer can be activated when its id has the six parts the machine check compares.</summary>
+        Public Function Hardware_Permission() As Boolean
+            computePcCode()
+            Return pcCode.Split("-"c).Length >= 6
+        End Function
+
         ''' <summary>Starts the trial on the first run and counts the days used of it.</summary>
         Public Sub loadRegistration()
             LicenceState.StartTrial()

@@ -1,0 +1,246 @@
+Imports System.IO
+Imports System.Reflection
+Imports lorlefen
+Imports netDxf
+Imports netDxf.Entities
+Imports netDxf.Blocks
+
+''' <summary>The points, property-details and grid jobs, run through their forms' handlers with a recording CAD.</summary>
+Public Class PointsTests
+
+    ''' <summary>The CAD as the forms call it (late bound): picks come from queues, inserted DXFs are recorded.</summary>
+    Public Class RecordingCad
+        Public Picks As New Queue(Of Double())
+        Public Polyline As Double()
+        Public Inserted As New List(Of String)
+        Public Drawing As String
+        Public Sub exportDwgToDxf(path As String)
+            IO.File.Copy(Drawing, path, True)
+        End Sub
+        Public Function connect2Cad() As Boolean
+            Return True
+        End Function
+        Public Function GetPoint(prompt As String) As Double()
+            Return Picks.Dequeue()
+        End Function
+        Public Function GetCorner(first As Double(), prompt As String) As Double()
+            Return Picks.Dequeue()
+        End Function
+        Public Sub getCoordinatesFromLwPolyline(ByRef coords As Double(), ByRef message As String, prompt As String)
+            coords = Polyline
+            message = "Successful"
+        End Sub
+        Public Function GetLineCoordinates3(ByRef coords As List(Of Double)) As Integer
+            coords.AddRange(Polyline)
+            Return 1
+        End Function
+        Public Sub LoadDxfTodWG_File(path As String)
+            Inserted.Add(path)
+        End Sub
+        Public Sub myCadUpdate()
+        End Sub
+    End Class
+
+    Private Shared Function Ctl(Of T)(form As Form, name As String) As T
+        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form), T)
+    End Function
+
+    Private Shared Sub Click(form As Form, handler As String)
+        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Runs the action, closing every dialog it opens and returning the texts the dialogs held.</summary>
+    Private Shared Function ClosingDialogs(action As Action, ParamArray owners As Form()) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim closer As EventHandler = Sub(s, e)
+                                         For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal AndAlso Not owners.Contains(o)).ToList()
+                                             seen.Add(String.Join("|", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                             f.Close()
+                                         Next
+                                     End Sub
+        AddHandler Application.Idle, closer
+        Try
+            action()
+        Finally
+            RemoveHandler Application.Idle, closer
+        End Try
+        Return seen
+    End Function
+
+    Private Shared Function Temp(ext As String) As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
+    End Function
+
+    Private Const X0 As Double = 476000, Y0 As Double = 4206000
+
+    ''' <summary>Ten numbered EGSA87 points, AA,X,Y,Z,code.</summary>
+    Private Shared Function PointLines() As List(Of String)
+        Return Enumerable.Range(1, 10).Select(Function(i) i & "," & (X0 + i * 12.5) & "," & (Y0 + i * 7.25) & "," & (100 + i) & ",K" & i).ToList()
+    End Function
+
+    Private Shared Function ImportForm(file As String) As Form_import_points
+        Dim form As New Form_import_points()
+        form.Show()
+        ' Load installs a culture whose separators are hidden strings (DECISIONS.md D1); the file uses ".".
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Ctl(Of RadioButton)(form, "RB_other").Checked = True
+        Ctl(Of TextBox)(form, "TextBoxCoordsSpliter").Text = ","
+        Ctl(Of CheckBox)(form, "CB_ignoreErros").Checked = True
+        Ctl(Of OpenFileDialog)(form, "OpenFileDialog1").FileName = file
+        Return form
+    End Function
+
+    Private Shared Function GridPoints(form As Form) As List(Of String)
+        Dim grid = Ctl(Of DataGridView)(form, "DataGridView1")
+        Return grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Join(",", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value, Globalization.CultureInfo.InvariantCulture)))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub PointsFileIsImportedWithItsBadLineReportedAndWrittenAsPointBlocks()
+        Dim file = Temp(".txt")
+        Dim lines = PointLines()
+        lines.Insert(5, "99,476100.x,4206050,101,K")
+        IO.File.WriteAllLines(file, lines)
+        Dim form = ImportForm(file)
+
+        Dim dialogs = ClosingDialogs(Sub() form.importPointsToDataGridView(), form)
+
+        Assert.Equal(PointLines(), GridPoints(form))
+        Assert.Single(dialogs)
+        Assert.Contains("99,476100.x,4206050,101,K", dialogs(0))
+        ' The points go to a DXF as one block insert each, number / elevation / code in its attributes.
+        Dim rows = GridPoints(form).Select(Function(l) l.Split(","c)).Select(Function(c) New Class_DxfToCad.dxfLorlefenPoint With {.aa = c(0), .x = CDbl(c(1)), .y = CDbl(c(2)), .z = CDbl(c(3)), .code = c(4)}).ToList()
+        Dim dxf = Temp(".dxf")
+        Assert.True(Class_DxfToCad.ImportLorlefenPointsBlockToCad(rows, 0.5, False, False, dxf))
+        Dim inserts = DxfDocument.Load(dxf).Inserts.ToList()
+        Assert.Equal(10, inserts.Count)
+        Assert.Equal(rows.Select(Function(p) p.aa & " " & p.x & " " & p.y & " " & p.z & " " & p.code),
+                     inserts.Select(Function(i) CStr(i.Attributes(0).Value) & " " & i.Position.X & " " & i.Position.Y & " " & CStr(i.Attributes(1).Value) & " " & CStr(i.Attributes(2).Value)))
+    End Sub
+
+    <Fact>
+    Public Sub BadLineStopsTheImportWhenErrorsAreNotIgnored()
+        Dim file = Temp(".txt")
+        Dim lines = PointLines()
+        lines.Insert(3, "4;476050;4206029")
+        IO.File.WriteAllLines(file, lines)
+        Dim form = ImportForm(file)
+        Ctl(Of CheckBox)(form, "CB_ignoreErros").Checked = False
+
+        Dim dialogs = ClosingDialogs(Sub() form.importPointsToDataGridView(), form)
+
+        Assert.Single(dialogs)
+        Assert.Contains("4;476050;4206029", dialogs(0))
+        Assert.Empty(GridPoints(form))
+    End Sub
+
+    <Fact>
+    Public Sub DrawingPointsAreListedExportedAndReadBackByTheImport()
+        ' A drawing as the CAD saves it: numbered survey points (Α/Α, ΥΨΟΣ, ΚΩΔ), one station, one plain point.
+        Dim doc As New DxfDocument()
+        Dim block As New Block("lorlefenPoint")
+        For Each tag In {"Α/Α", "ΥΨΟΣ", "ΚΩΔ"}
+            block.AttributeDefinitions.Add(New AttributeDefinition(tag))
+        Next
+        Dim lines = PointLines()
+        lines.Reverse()
+        lines.Add("S1," & X0 & "," & Y0 & ",99.5,ST")
+        For Each l In lines
+            Dim c = l.Split(","c)
+            Dim ins As New Insert(block) With {.Position = New Vector3(CDbl(c(1)), CDbl(c(2)), 0)}
+            ins.Attributes(0).Value = c(0) : ins.Attributes(1).Value = c(3) : ins.Attributes(2).Value = c(4)
+            doc.AddEntity(ins)
+        Next
+        doc.AddEntity(New netDxf.Entities.Point With {.Position = New Vector3(X0 + 1, Y0 + 1, 5)})
+        Dim dxf = Temp(".dxf")
+        doc.Save(dxf)
+
+        ' Listed: numbered points sorted, the plain point as a surplus row; the station in the second grid.
+        Module_global.cadCommands = New RecordingCad With {.Drawing = dxf}
+        Dim list As New Form_ListPoints()
+        Assert.Empty(ClosingDialogs(Sub() list.Show(), list))
+        Dim listed = Ctl(Of DataGridView)(list, "DataGridView1").Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Cells(0).Value IsNot Nothing).ToList()
+        Assert.Equal(PointLines().Select(Function(l) l.Split(","c)(0)).Concat({"Controll_1"}), listed.Select(Function(r) CStr(r.Cells(0).Value)))
+        Assert.Equal(X0 + 12.5, CDbl(listed(0).Cells(1).Value))
+        Assert.Equal("S1", Ctl(Of DataGridView)(list, "DataGridView2").Rows(0).Cells(0).Value)
+        list.Close()
+
+        Dim file = Temp(".lorlefen")
+        Assert.Equal(11, Form_export_points.WritePointsFile(dxf, file))
+        Dim expected = PointLines()
+        expected.Add("S1," & X0 & "," & Y0 & ",99.5,ST")
+        Assert.Equal(expected, IO.File.ReadAllLines(file))
+
+        Dim form = ImportForm(file)
+        Dim dialogs = ClosingDialogs(Sub() form.importPointsToDataGridView(), form)
+        Assert.Empty(dialogs)
+        Assert.Equal(expected, GridPoints(form))
+    End Sub
+
+    ''' <summary>A closed boundary of six vertices, counter-clockwise, closing vertex repeated.</summary>
+    Private Shared ReadOnly Boundary As Double() = {X0, Y0, X0 + 40, Y0, X0 + 60, Y0 + 20, X0 + 50, Y0 + 45, X0 + 20, Y0 + 50, X0 - 5, Y0 + 25, X0, Y0}
+
+    <Fact>
+    Public Sub PropertyBoundaryGetsVertexLabelsSideLengthsAndCoordinateTable()
+        Dim cad As New RecordingCad With {.Polyline = Boundary}
+        cad.Picks.Enqueue({X0 + 70, Y0 + 60, 0})
+        Module_global.cadCommands = cad
+        Dim form As New Form_stixia_idioktisias()
+        form.Show()
+        ClosingDialogs(Sub()
+                           For Each cb In {"CheckBox1", "CheckBox2", "CheckBox3", "CheckBox4"}
+                               Ctl(Of CheckBox)(form, cb).Checked = True
+                           Next
+                       End Sub, form)
+        Ctl(Of RadioButton)(form, "RadioButton1").Checked = True
+        Ctl(Of CheckBox)(form, "CheckBox5").Checked = False
+        Ctl(Of CheckBox)(form, "CheckBox6").Checked = False
+        Ctl(Of CheckBox)(form, "CB_export_pinaka_synt_to_txt").Checked = False
+
+        Dim dialogs = ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
+
+        Assert.Empty(dialogs)
+        Assert.Single(cad.Inserted)
+        Dim doc = DxfDocument.Load(cad.Inserted(0))
+        Dim onLayer = Function(layer As String) doc.Texts.Where(Function(t) t.Layer.Name = layer).Select(Function(t) t.Value).ToList()
+        Assert.Equal(6, doc.Circles.Where(Function(c) c.Layer.Name = "KYKLOI").Count())
+        Assert.Equal({"Α", "Β", "Γ", "Δ", "Ε", "Ζ"}, onLayer("ONOMA-SHMEIOU").OrderBy(Function(s) s))
+        Assert.Equal({"25.5", "26.9", "28.3", "30.4", "35.4", "40.0"}, onLayer("DIEYTHYNSEIS").Select(Function(s) s.Replace(",", ".")).OrderBy(Function(s) s))
+        Assert.NotEmpty(doc.Texts.Cast(Of EntityObject)().Concat(doc.Lines).Concat(doc.LwPolylines).Where(Function(e) e.Layer.Name = "SXEDIASH_PINAKA"))
+    End Sub
+
+    <Fact>
+    Public Sub GridIsDrawnForTwoPickedCorners()
+        Dim cad As New RecordingCad()
+        cad.Picks.Enqueue({X0 + 3, Y0 + 7, 0})
+        cad.Picks.Enqueue({X0 + 233, Y0 + 188, 0})
+        Module_global.cadCommands = cad
+        Dim form As New Form_kannabos2()
+        Ctl(Of ComboBox)(form, "ComboBox1").Text = "1/50"
+
+        ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
+
+        Assert.Single(cad.Inserted)
+        Dim doc = DxfDocument.Load(cad.Inserted(0))
+        Dim labels = doc.Texts.Select(Function(t) t.Value).Concat(doc.Inserts.SelectMany(Function(i) i.Attributes.Select(Function(a) CStr(a.Value)))).ToList()
+        Assert.Contains(CStr(X0 + 50), labels)
+        Assert.Contains(CStr(Y0 + 150), labels)
+        Assert.DoesNotContain(CStr(X0), labels)
+    End Sub
+
+    <Fact>
+    Public Sub PolylineVerticesBecomeNumberedPointBlocks()
+        Dim cad As New RecordingCad With {.Polyline = {X0, Y0, X0 + 10, Y0 + 5, X0 + 20, Y0}}
+        Module_global.cadCommands = cad
+        Dim form As New Form_CreatePointsFromPolyline()
+        Ctl(Of NumericUpDown)(form, "NUDStartNumber").Value = 7
+
+        ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
+
+        Assert.Single(cad.Inserted)
+        Dim inserts = DxfDocument.Load(cad.Inserted(0)).Inserts.ToList()
+        Assert.Equal({"7", "8", "9"}, inserts.Select(Function(i) CStr(i.Attributes(0).Value)))
+        Assert.Equal(X0 + 10, inserts(1).Position.X)
+    End Sub
+
+End Class
