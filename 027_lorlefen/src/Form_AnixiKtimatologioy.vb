@@ -33,11 +33,11 @@ Public Class Form_AnixiKtimatologioy
         Dim diplP As Double = 4.0 * Math.Sqrt(embadon)
         ' Area 0 makes diplP 0; returning here avoids dividing by it below.
         If embadon = 0 Then
-            Class_MessageBox.showWarningMessage("Εισάγετε την τιμή του Εμβαδού που βρίσκεται μέσα στο τετράγωνο.", "")
+            ShowMessage("Εισάγετε την τιμή του Εμβαδού που βρίσκεται μέσα στο τετράγωνο.", "")
             Return
         End If
         If perimetros = 0 Then
-            Class_MessageBox.showWarningMessage("Εισάγετε την τιμή της Περιμέτρου που βρίσκεται μέσα στο τετράγωνο.", "")
+            ShowMessage("Εισάγετε την τιμή της Περιμέτρου που βρίσκεται μέσα στο τετράγωνο.", "")
             Return
         End If
 

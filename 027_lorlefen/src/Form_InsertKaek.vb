@@ -403,9 +403,9 @@ Public Class Form_InsertKaek
 
     Private Sub BtnImportToCad_Click(sender As Object, e As EventArgs) Handles BtnImportToCad.Click
         'Ελέγχει αν είναι διαθέσιμο το CAD
-        Dim cadIsReady As Boolean = App_Cad_To.Visible
+        Dim cadIsReady As Boolean = cadCommands.connect2Cad()
         If Not cadIsReady Then
-            Show_Cad_Message(cad_not_active_message, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
@@ -426,17 +426,17 @@ Public Class Form_InsertKaek
 
             'Εισάγει το αρχείο DXF στο CAD
             Try
-                App_Cad_To.ImportDxf(a1_dxf_file_path)
+                cadCommands.LoadDxfTodWG_File(a1_dxf_file_path)
             Catch ex As Exception
                 Class_Varius.lorlefen_message5("Αποτυχία εισαγώγης Κτήματος με ΚΑΕΚ στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ", "")
                 Exit Sub
             End Try
 
             'Session Sleep
-            Thread.Sleep(Class_Code_Number.time_wait_order_execute_value)
+            Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
             Try
-                App_Cad_To.Update()
+                cadCommands.myCadUpdate()
             Catch ex As Exception
 
             End Try
@@ -466,11 +466,11 @@ Public Class Form_InsertKaek
 
                 ' These sleeps run on the UI thread, so the dialog stops responding while they
                 ' last.
-                Thread.Sleep(Class_Code_Number.time_wait_order_execute_value)
+                Thread.Sleep(My.Settings.time_wait_order_execute_value)
 
-                App_Cad_To.ZoomWindow(pointMin, pointMax)
+                cadCommands.zoomWindow(pointMin, pointMax)
 
-                Thread.Sleep(Class_Code_Number.time_wait_order_execute_value * 5)
+                Thread.Sleep(My.Settings.time_wait_order_execute_value * 5)
             Catch ex As Exception
 
             End Try

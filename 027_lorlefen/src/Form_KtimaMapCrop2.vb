@@ -696,13 +696,13 @@ Public Class form_KtimaMapCrop2
         Dim bottomRightPoint(2) As Double
         Dim pixel As Double
 
-        If Not CBool(lorlefen_param.LoadedDrawing) Then
-            ShowFormWithMessage(StartupForm, "")
+        If Not CBool(cadCommands.connect2Cad()) Then
+            ShowMessage(FormsEx.FormsEx.LicenseFormClosedMessage, "")
             MyBase.Show()
             Return
         End If
 
-        Dim newImage As String = CStr(lorlefen_param.newImage)
+        Dim newImage As String = CStr(newImage)
         If String.IsNullOrWhiteSpace(newImage) Then
             MessageBox.Show("Δεν ορίστηκε φάκελος εικόνας διορθωμένων (πεδίο «Διαδρομή αποθήκευσης» της φόρμας). Ανοίξτε ξανά την ενέργεια με επιλεγμένο φάκελο εξόδου.", "Αποθήκευση", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
@@ -897,7 +897,7 @@ Public Class form_KtimaMapCrop2
                 End If
 
                 ' Passes the bottom-left corner and the world width of the crop.
-                Call lorlefen_param.ReferencePoint2(newFileName, bottomLeftPoint, pixel, 0)
+                Call cadCommands.AddRaster(newFileName, bottomLeftPoint, pixel, 0)
                 Class_Varius.lorlefen_message5("Το αποκαλυφθέν Δίκτυο", "Το μέσα στα όρια της ενημέρωσης ορισθέν δίκτυο το αντιγράψατε.", "")
 
                 ' Close raises FormClosing, which already calls SaveCropSettings. Execution

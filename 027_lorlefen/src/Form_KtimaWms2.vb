@@ -50,10 +50,9 @@ Public Class Form_KtimaWms2
             width = DeltaXmap / DeltaYmap * height
         End If
 
-        ' The bbox lists element 1 of each transformed pair before element 0. The numbers enter
-        ' the URL through CStr, so their text follows the thread culture that the Load handler
-        ' sets.
-        KtimaUrl = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + CStr(LowerY_WGS84) + "," + CStr(LowerX_WGS84) + "," + CStr(HigherY_WGS84) + "," + CStr(HigherX_WGS84) + "&width=" + CStr(width) + "&height=" + CStr(height)
+        ' The bbox lists element 1 of each transformed pair before element 0, written with a
+        ' decimal point whatever the thread culture that the Load handler sets.
+        KtimaUrl = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + LowerY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + LowerX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "&width=" + CStr(width) + "&height=" + CStr(height)
 
         Return KtimaUrl
     End Function
@@ -65,9 +64,9 @@ Public Class Form_KtimaWms2
     ''' </summary>
     Public Function insertImageToCad(imgSavePath As String, Xmin As Double, Ymin As Double, Xmax As Double, Ymax As Double) As Boolean
         Try
-            Dim AcadDocOpen As Boolean = ThisDrawing.Active()
+            Dim AcadDocOpen As Boolean = cadCommands.connect2Cad()
             If AcadDocOpen = False Then
-                showMsgBox(Msg_CreateNewDocument, "")
+                ShowMessage(FormsEx.FormsEx.LicenseFormClosedMessage, "")
                 Return False
             End If
             Dim DeltaXmap As Double = Xmax - Xmin ' Διαφορά Xmax- Xmin
@@ -84,7 +83,7 @@ Public Class Form_KtimaWms2
             Dim sizeImage As System.Drawing.Size
             sizeImage.Height = newHeight
             sizeImage.Width = Width
-            Dim test = ResizeImage(bmp_An, sizeImage)
+            Dim test = CadastralTools.CadastralHelpers.ResizeImage(bmp_An, sizeImage)
             ' Image.FromFile keeps the file open until the image is disposed, so it must be
             ' released before the resized copy is saved under the same path.
             bmp_An.Dispose()
@@ -93,9 +92,9 @@ Public Class Form_KtimaWms2
             Dim scalePNG As Double
             ' The scale passed to InsertImage is the area's width along the lower edge in drawing
             ' units. The insertion point is the lower-left corner.
-            scalePNG = CalculatedistanceTwoPoints(Xmin, Ymin, Xmax, Ymin)
+            scalePNG = Distance(Xmin, Ymin, Xmax, Ymin)
             Dim insertionPoint As Double() = {Xmin, Ymin, 0.0}
-            ThisDrawing.InsertImage(imgSavePath, insertionPoint, scalePNG, 0)
+            cadCommands.AddRaster(imgSavePath, insertionPoint, scalePNG, 0)
             Return True
         Catch ex As Exception
             Return False
@@ -110,10 +109,10 @@ Public Class Form_KtimaWms2
 
         If ApplicationDevelopment Then
             Try
-                TB_Xmin.Text = Xmin_KTIMA
-                TB_Xmax.Text = Xmax_KTIMA
-                TB_Ymin.Text = Ymin_KTIMA
-                TB_Ymax.Text = Ymax_KTIMA
+                TB_Xmin.Text = wmsMinX
+                TB_Xmax.Text = wmsMaxX
+                TB_Ymin.Text = wmsMinY
+                TB_Ymax.Text = wmsMaxY
 
                 Dim LowerX_WGS84, LowerY_WGS84, HigherX_WGS84, HigherY_WGS84 As Double
 
@@ -122,16 +121,16 @@ Public Class Form_KtimaWms2
                 Dim temp_koord1() As Double = {0.0, 0.0}
                 Dim temp_koord2() As Double = {0.0, 0.0}
 
-                temp_koord1 = loCOordinates.transform_EGSA87_to_WGS84(Xmin_KTIMA, Ymin_KTIMA)
+                temp_koord1 = loCOordinates.transform_EGSA87_to_WGS84(wmsMinX, wmsMinY)
                 LowerX_WGS84 = temp_koord1(0)
                 LowerY_WGS84 = temp_koord1(1)
 
-                temp_koord2 = loCOordinates.transform_EGSA87_to_WGS84(Xmax_KTIMA, Ymax_KTIMA)
+                temp_koord2 = loCOordinates.transform_EGSA87_to_WGS84(wmsMaxX, wmsMaxY)
                 HigherX_WGS84 = temp_koord2(0)
                 HigherY_WGS84 = temp_koord2(1)
 
-                Dim DeltaXmap As Double = Xmax_KTIMA - Xmin_KTIMA ' Διαφορά Xmax- Xmin
-                Dim DeltaYmap As Double = Ymax_KTIMA - Ymin_KTIMA ' Διαφορά Ymax- Ymin
+                Dim DeltaXmap As Double = wmsMaxX - wmsMinX ' Διαφορά Xmax- Xmin
+                Dim DeltaYmap As Double = wmsMaxY - wmsMinY ' Διαφορά Ymax- Ymin
 
                 Dim width, height As Integer
                 If DeltaXmap > DeltaYmap Then
@@ -142,7 +141,7 @@ Public Class Form_KtimaWms2
                     width = DeltaXmap / DeltaYmap * height
                 End If
 
-                Dim KtimaUrl As String = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + CStr(LowerY_WGS84) + "," + CStr(LowerX_WGS84) + "," + CStr(HigherY_WGS84) + "," + CStr(HigherX_WGS84) + "&width=" + CStr(width) + "&height=" + CStr(height)
+                Dim KtimaUrl As String = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + LowerY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + LowerX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "&width=" + CStr(width) + "&height=" + CStr(height)
 
                 Dim userDocPath1 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                 userDocPath1 = Path.Combine(userDocPath1, "Ktimatologio_Map_Image")
@@ -163,15 +162,15 @@ Public Class Form_KtimaWms2
                 Me.Focus()
 
             Catch ex As Exception
-                Xmin_KTIMA = 0.0
-                Xmax_KTIMA = 0.0
-                Ymin_KTIMA = 0.0
-                Ymax_KTIMA = 0.0
+                wmsMinX = 0.0
+                wmsMaxX = 0.0
+                wmsMinY = 0.0
+                wmsMaxY = 0.0
 
-                TB_Xmin.Text = Xmin_KTIMA
-                TB_Xmax.Text = Xmax_KTIMA
-                TB_Ymin.Text = Ymin_KTIMA
-                TB_Ymax.Text = Ymax_KTIMA
+                TB_Xmin.Text = wmsMinX
+                TB_Xmax.Text = wmsMaxX
+                TB_Ymin.Text = wmsMinY
+                TB_Ymax.Text = wmsMaxY
 
                 PbKtimaImage.Image = Nothing
             End Try
@@ -184,14 +183,14 @@ Public Class Form_KtimaWms2
         If ApplicationDevelopment Then
         Else
             Try
-                Dim AcadDocOpen As Boolean = ThisDrawing.Active()
+                Dim AcadDocOpen As Boolean = cadCommands.connect2Cad()
                 If AcadDocOpen = False Then
-                    showMsgBox(Msg_CreateNewDocument, "")
+                    ShowMessage(FormsEx.FormsEx.LicenseFormClosedMessage, "")
                     Me.Show()
                     Exit Sub
                 End If
 
-                Dim drawingPath As String = ThisDrawing.Path
+                Dim drawingPath As String = cadCommands.myCadPath()
                 Dim overwriteImage As Boolean = True
                 Dim imgSavePath As String = Nothing
                 Dim fileName As String
@@ -205,8 +204,8 @@ Public Class Form_KtimaWms2
                 oBmp.Save(imgSavePath, Imaging.ImageFormat.Jpeg)
                 oBmp.Dispose()
 
-                Dim DeltaXmap As Double = Xmax_KTIMA - Xmin_KTIMA ' Διαφορά Xmax- Xmin
-                Dim DeltaYmap As Double = Ymax_KTIMA - Ymin_KTIMA ' Διαφορά Ymax- Ymin
+                Dim DeltaXmap As Double = wmsMaxX - wmsMinX ' Διαφορά Xmax- Xmin
+                Dim DeltaYmap As Double = wmsMaxY - wmsMinY ' Διαφορά Ymax- Ymin
                 Dim AXDivBY As Double = DeltaXmap / DeltaYmap
                 Dim bmp_An = System.Drawing.Image.FromFile(imgSavePath)
                 Dim Width As Integer = bmp_An.Width
@@ -216,21 +215,21 @@ Public Class Form_KtimaWms2
                 Dim sizeImage As System.Drawing.Size
                 sizeImage.Height = newHeight
                 sizeImage.Width = Width
-                Dim resized = ResizeImage(bmp_An, sizeImage)
+                Dim resized = CadastralTools.CadastralHelpers.ResizeImage(bmp_An, sizeImage)
                 bmp_An.Dispose()
                 resized.Save(imgSavePath, Imaging.ImageFormat.Jpeg)
                 resized.Dispose()
                 ' This uses the same placement rule as insertImageToCad: the lower-left corner and
                 ' the area's width as the scale.
-                Dim scalePNG As Double = CalculatedistanceTwoPoints(Xmin_KTIMA, Ymin_KTIMA, Xmax_KTIMA, Ymin_KTIMA)
-                Dim insertionPoint As Double() = {Xmin_KTIMA, Ymin_KTIMA, 0.0}
-                ThisDrawing.InsertImage(imgSavePath, insertionPoint, scalePNG, 0)
+                Dim scalePNG As Double = Distance(wmsMinX, wmsMinY, wmsMaxX, wmsMinY)
+                Dim insertionPoint As Double() = {wmsMinX, wmsMinY, 0.0}
+                cadCommands.AddRaster(imgSavePath, insertionPoint, scalePNG, 0)
 
-                showMsgBox("Image inserted into the drawing!", "")
+                ShowMessage("Image inserted into the drawing!", "")
                 Me.Close()
 
             Catch ex As Exception
-                showMsgBox("Please Select Current View in Autocad!", "")
+                ShowMessage("Please Select Current View in Autocad!", "")
             End Try
 
         End If
@@ -245,17 +244,17 @@ Public Class Form_KtimaWms2
                 ' again after the area has been checked.
                 Me.Hide()
 
-                Dim AcadDocOpen As Boolean = ThisDrawing.Active()
+                Dim AcadDocOpen As Boolean = cadCommands.connect2Cad()
                 If AcadDocOpen = False Then
-                    showMsgBox(Msg_CreateNewDocument, "")
+                    ShowMessage(FormsEx.FormsEx.LicenseFormClosedMessage, "")
                     Me.Show()
                     Exit Sub
                 End If
 
                 Try
                     ' The picked points are read by index 0 and 1 below as X and Y.
-                    List_coordinates_EGSA87 = ThisDrawing.GetPoint("Select first corner of area:")
-                    List_coordinates2_EGSA87 = ThisDrawing.GetCorner(List_coordinates_EGSA87, "Select opposite corner:")
+                    List_coordinates_EGSA87 = cadCommands.GetPoint("Select first corner of area:")
+                    List_coordinates2_EGSA87 = cadCommands.GetCorner(List_coordinates_EGSA87, "Select opposite corner:")
                 Catch ex As Exception
                     Exit Sub
                 End Try
@@ -274,17 +273,17 @@ Public Class Form_KtimaWms2
                 ' A corner outside X 80000–1050000 or Y 3760000–4660000 is rejected, as the
                 ' message says. The stored area is reset to zeros and the image is cleared.
                 If X1 < 80000.0 Or X1 > 1050000.0 Then
-                    showMsgBox("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
+                    ShowMessage("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
 
-                    Xmin_KTIMA = 0.0
-                    Xmax_KTIMA = 0.0
-                    Ymin_KTIMA = 0.0
-                    Ymax_KTIMA = 0.0
+                    wmsMinX = 0.0
+                    wmsMaxX = 0.0
+                    wmsMinY = 0.0
+                    wmsMaxY = 0.0
 
-                    TB_Xmin.Text = Xmin_KTIMA
-                    TB_Xmax.Text = Xmax_KTIMA
-                    TB_Ymin.Text = Ymin_KTIMA
-                    TB_Ymax.Text = Ymax_KTIMA
+                    TB_Xmin.Text = wmsMinX
+                    TB_Xmax.Text = wmsMaxX
+                    TB_Ymin.Text = wmsMinY
+                    TB_Ymax.Text = wmsMaxY
 
                     PbKtimaImage.Image = Nothing
                     Me.Show()
@@ -292,17 +291,17 @@ Public Class Form_KtimaWms2
                     Exit Sub
 
                 ElseIf X2 < 80000.0 Or X2 > 1050000.0 Then
-                    showMsgBox("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
+                    ShowMessage("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
 
-                    Xmin_KTIMA = 0.0
-                    Xmax_KTIMA = 0.0
-                    Ymin_KTIMA = 0.0
-                    Ymax_KTIMA = 0.0
+                    wmsMinX = 0.0
+                    wmsMaxX = 0.0
+                    wmsMinY = 0.0
+                    wmsMaxY = 0.0
 
-                    TB_Xmin.Text = Xmin_KTIMA
-                    TB_Xmax.Text = Xmax_KTIMA
-                    TB_Ymin.Text = Ymin_KTIMA
-                    TB_Ymax.Text = Ymax_KTIMA
+                    TB_Xmin.Text = wmsMinX
+                    TB_Xmax.Text = wmsMaxX
+                    TB_Ymin.Text = wmsMinY
+                    TB_Ymax.Text = wmsMaxY
 
                     PbKtimaImage.Image = Nothing
                     Me.Show()
@@ -311,33 +310,33 @@ Public Class Form_KtimaWms2
                 End If
 
                 If Y1 < 3760000.0 Or Y1 > 4660000.0 Then
-                    showMsgBox("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
+                    ShowMessage("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
 
-                    Xmin_KTIMA = 0.0
-                    Xmax_KTIMA = 0.0
-                    Ymin_KTIMA = 0.0
-                    Ymax_KTIMA = 0.0
+                    wmsMinX = 0.0
+                    wmsMaxX = 0.0
+                    wmsMinY = 0.0
+                    wmsMaxY = 0.0
 
-                    TB_Xmin.Text = Xmin_KTIMA
-                    TB_Xmax.Text = Xmax_KTIMA
-                    TB_Ymin.Text = Ymin_KTIMA
-                    TB_Ymax.Text = Ymax_KTIMA
+                    TB_Xmin.Text = wmsMinX
+                    TB_Xmax.Text = wmsMaxX
+                    TB_Ymin.Text = wmsMinY
+                    TB_Ymax.Text = wmsMaxY
 
                     PbKtimaImage.Image = Nothing
                     Me.Show()
 
                     Exit Sub
                 ElseIf Y2 < 3760000.0 Or Y2 > 4660000.0 Then
-                    showMsgBox("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
-                    Xmin_KTIMA = 0.0
-                    Xmax_KTIMA = 0.0
-                    Ymin_KTIMA = 0.0
-                    Ymax_KTIMA = 0.0
+                    ShowMessage("Μακριά Από Την Περιοχή Της Ελλάδος!!!", "Περιοχή Εντελώς Εκτός Ελλάδος")
+                    wmsMinX = 0.0
+                    wmsMaxX = 0.0
+                    wmsMinY = 0.0
+                    wmsMaxY = 0.0
 
-                    TB_Xmin.Text = Xmin_KTIMA
-                    TB_Xmax.Text = Xmax_KTIMA
-                    TB_Ymin.Text = Ymin_KTIMA
-                    TB_Ymax.Text = Ymax_KTIMA
+                    TB_Xmin.Text = wmsMinX
+                    TB_Xmax.Text = wmsMaxX
+                    TB_Ymin.Text = wmsMinY
+                    TB_Ymax.Text = wmsMaxY
 
                     PbKtimaImage.Image = Nothing
                     Me.Show()
@@ -356,15 +355,15 @@ Public Class Form_KtimaWms2
                 SortedXS.Sort()
                 SortedYS.Sort()
 
-                Xmin_KTIMA = SortedXS(0)
-                Ymin_KTIMA = SortedYS(0)
-                Xmax_KTIMA = SortedXS(1)
-                Ymax_KTIMA = SortedYS(1)
+                wmsMinX = SortedXS(0)
+                wmsMinY = SortedYS(0)
+                wmsMaxX = SortedXS(1)
+                wmsMaxY = SortedYS(1)
 
-                TB_Xmin.Text = Xmin_KTIMA
-                TB_Xmax.Text = Xmax_KTIMA
-                TB_Ymin.Text = Ymin_KTIMA
-                TB_Ymax.Text = Ymax_KTIMA
+                TB_Xmin.Text = wmsMinX
+                TB_Xmax.Text = wmsMaxX
+                TB_Ymin.Text = wmsMinY
+                TB_Ymax.Text = wmsMaxY
 
                 '' Calculating and Downloading Ktimatologio Image
 
@@ -376,16 +375,16 @@ Public Class Form_KtimaWms2
                     Dim temp_koord1() As Double = {0.0, 0.0}
                     Dim temp_koord2() As Double = {0.0, 0.0}
 
-                    temp_koord1 = loCOordinates.transform_EGSA87_to_WGS84(Xmin_KTIMA, Ymin_KTIMA)
+                    temp_koord1 = loCOordinates.transform_EGSA87_to_WGS84(wmsMinX, wmsMinY)
                     LowerX_WGS84 = temp_koord1(0)
                     LowerY_WGS84 = temp_koord1(1)
 
-                    temp_koord2 = loCOordinates.transform_EGSA87_to_WGS84(Xmax_KTIMA, Ymax_KTIMA)
+                    temp_koord2 = loCOordinates.transform_EGSA87_to_WGS84(wmsMaxX, wmsMaxY)
                     HigherX_WGS84 = temp_koord2(0)
                     HigherY_WGS84 = temp_koord2(1)
 
-                    Dim DeltaXmap As Double = Xmax_KTIMA - Xmin_KTIMA ' Διαφορά Xmax- Xmin
-                    Dim DeltaYmap As Double = Ymax_KTIMA - Ymin_KTIMA ' Διαφορά Ymax- Ymin
+                    Dim DeltaXmap As Double = wmsMaxX - wmsMinX ' Διαφορά Xmax- Xmin
+                    Dim DeltaYmap As Double = wmsMaxY - wmsMinY ' Διαφορά Ymax- Ymin
 
                     Dim width, height As Integer
                     If DeltaXmap > DeltaYmap Then
@@ -396,7 +395,7 @@ Public Class Form_KtimaWms2
                         width = DeltaXmap / DeltaYmap * height
                     End If
 
-                    Dim KtimaUrl As String = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + CStr(LowerY_WGS84) + "," + CStr(LowerX_WGS84) + "," + CStr(HigherY_WGS84) + "," + CStr(HigherX_WGS84) + "&width=" + CStr(width) + "&height=" + CStr(height)
+                    Dim KtimaUrl As String = "https://gis.ktimanet.gr/wms/ktbasemap/default.aspx?language=ell&bbox=" + LowerY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + LowerX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherY_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "," + HigherX_WGS84.ToString(Globalization.CultureInfo.InvariantCulture) + "&width=" + CStr(width) + "&height=" + CStr(height)
 
                     Dim userDocPath1 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                     userDocPath1 = Path.Combine(userDocPath1, "Ktimatologio_Map_Image")
@@ -413,15 +412,15 @@ Public Class Form_KtimaWms2
                     Me.Show()
                 End If
             Catch ex As Exception
-                Xmin_KTIMA = 0.0
-                Xmax_KTIMA = 0.0
-                Ymin_KTIMA = 0.0
-                Ymax_KTIMA = 0.0
+                wmsMinX = 0.0
+                wmsMaxX = 0.0
+                wmsMinY = 0.0
+                wmsMaxY = 0.0
 
-                TB_Xmin.Text = Xmin_KTIMA
-                TB_Xmax.Text = Xmax_KTIMA
-                TB_Ymin.Text = Ymin_KTIMA
-                TB_Ymax.Text = Ymax_KTIMA
+                TB_Xmin.Text = wmsMinX
+                TB_Xmax.Text = wmsMaxX
+                TB_Ymin.Text = wmsMinY
+                TB_Ymax.Text = wmsMaxY
 
                 PbKtimaImage.Image = Nothing
             End Try
@@ -467,13 +466,13 @@ Public Class Form_KtimaWms2
             PBImportFotoMosaic.Show()
 
             Dim aotomoz As Integer = CB_Fotomosaic.Text
-            Dim PlatosKtima As Double = Xmax_KTIMA - Xmin_KTIMA
-            Dim YpsosKtima As Double = Ymax_KTIMA - Ymin_KTIMA
+            Dim PlatosKtima As Double = wmsMaxX - wmsMinX
+            Dim YpsosKtima As Double = wmsMaxY - wmsMinY
             Dim minPlatosXYpsosKtima As Double = Math.Min(PlatosKtima, YpsosKtima)
             ' The smaller side must be at least sqrt(count)*10. For 4 tiles that is 20, so a
             ' 15-unit-high area is rejected before any download.
             If minPlatosXYpsosKtima < (Math.Sqrt(aotomoz) * 10) Then
-                showMsgBox("Δεν Βρέθηκαν Αεροφωτογραφίες!!", "Δεν Βρέθηκαν Αεροφωτογραφίες")
+                ShowMessage("Δεν Βρέθηκαν Αεροφωτογραφίες!!", "Δεν Βρέθηκαν Αεροφωτογραφίες")
                 LabelImportFotoMosaic.Hide()
                 Btn_StopFotomosaic.Hide()
                 PBImportFotoMosaic.Hide()
@@ -493,22 +492,22 @@ Public Class Form_KtimaWms2
                     ' Cancel is checked only between tiles, so a download already running still
                     ' finishes and its tile is inserted first.
                     If Cancel_process_fotomosaic Then
-                        showMsgBox("Ο Χρήστης Ακύρωσε!!", "")
+                        ShowMessage("Ο Χρήστης Ακύρωσε!!", "")
                         LabelImportFotoMosaic.Hide()
                         Btn_StopFotomosaic.Hide()
                         PBImportFotoMosaic.Hide()
                         Exit Sub
                     End If
 
-                    Dim newXmin As Double = Xmin_KTIMA + i * PlatosimeroOryf
-                    Dim newYmin As Double = Ymin_KTIMA + j * YpsosimeroOryf
+                    Dim newXmin As Double = wmsMinX + i * PlatosimeroOryf
+                    Dim newYmin As Double = wmsMinY + j * YpsosimeroOryf
                     Dim newXmax As Double = newXmin + PlatosimeroOryf
                     Dim newYmax As Double = newYmin + YpsosimeroOryf
 
                     Dim newKtimaUrl As String = urlForKtimaImage(newXmin, newYmin, newXmax, newYmax)
                     Dim savePathImage As String = Nothing
 
-                    Dim temp_folder_path As String = CStr(ThisDrawing.Path)
+                    Dim temp_folder_path As String = CStr(cadCommands.myCadPath())
                     Dim fileName As String
                     getDateTimeString(fileName)
                     ' Each tile file goes into the drawing's folder under a name built from the
@@ -543,10 +542,10 @@ Public Class Form_KtimaWms2
             LabelImportFotoMosaic.Hide()
             Btn_StopFotomosaic.Hide()
             PBImportFotoMosaic.Hide()
-            showMsgBox("PROCESS COMPELTED!!!", "")
+            ShowMessage("PROCESS COMPELTED!!!", "")
 
         Catch ex As Exception
-            showMsgBox("Database Error!", "")
+            ShowMessage("Database Error!", "")
             LabelImportFotoMosaic.Hide()
             Btn_StopFotomosaic.Hide()
             PBImportFotoMosaic.Hide()

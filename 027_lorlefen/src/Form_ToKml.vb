@@ -143,6 +143,18 @@ Public Class Form_ToKml
 
     End Sub
 
+    ''' <summary>
+    ''' The export: the CAD collects the drawing's entities by layer and writes them to newFileName as
+    ''' KML, with the form's choices (tessellation, line width, altitude mode, icon and its size, the
+    ''' entity types, drawing or user heights).
+    ''' </summary>
+    Private Sub bw_DoWork(sender As Object, e As DoWorkEventArgs)
+        bw.ReportProgress(0, newFileName)
+        cadCommands.selectEntitiesToExportToKml()
+        cadCommands.IndexAllEntities()
+        cadCommands.FromAutocadEntitiesToKmlEntities(AltMode, TheFactor, SrvTransType, FileType, AbsExg, CheckBoxExpPoints.Checked, CheckBoxExpLines.Checked, CheckBoxExpText.Checked, CheckBoxExpMText.Checked, CheckBoxExpPolylines.Checked, CheckBoxExp3dFaces.Checked, CheckBoxExpCircles.Checked, RadioButtonKeepDwgHeight.Checked, newFileName, RealExg)
+    End Sub
+
 
     ''' <summary>
     ''' Reads the string written by SaveMyKmlFormSettings. Six "@" sections are expected, for

@@ -195,6 +195,31 @@ Public Class Form_addText_2
 
     End Sub
 
+    ''' <summary>
+    ''' Inserts the text at each point picked in the drawing, on the chosen layer, until the pick is
+    ''' cancelled.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs)
+
+        If TBinsert.Text = "" Then Exit Sub
+        If Not cadCommands.connect2Cad() Then ShowMessage(NoCadConnectionMessage, "") : Exit Sub
+
+        If CBLayers.SelectedIndex > 0 Then cadCommands.LayerActive(CStr(CBLayers.SelectedItem))
+        Me.Hide()
+        Do
+            Dim p As Double()
+            Try
+                p = cadCommands.GetPoint(TBinsert.Text)
+            Catch ex As Exception
+                Exit Do
+            End Try
+            If p Is Nothing Then Exit Do
+            cadCommands.AddText(TBinsert.Text, p, CDbl(NUDTextHeight.Value), "bottom" & textAlign.ToLower())
+        Loop
+        Me.Show()
+
+    End Sub
+
     Private Sub RBAlignLeft_CheckedChanged(sender As Object, e As EventArgs) Handles RBAlignLeft.CheckedChanged
 
         If RBAlignLeft.Checked Then

@@ -1,6 +1,14 @@
 Imports System.Math
 
 Public Class Form_diastasiologisi_polyline
+
+    ''' <summary>A polyline vertex with the handle and note of its entity.</summary>
+    Private Structure PointF_29
+        Dim X As Double
+        Dim Y As Double
+        Dim handleEntity As String
+        Dim sxolioEntity1 As String
+    End Structure
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Hide()
 

@@ -74,18 +74,18 @@ Public Class Form_dimiourgia_Dxf_Gia_Ktimatologio
 
     Public Function selectktimaline(ByRef CoordsList As List(Of Double), TB As TextBox) As Integer
 
-        Dim check As Boolean = gsBasicDwg.CheckIfCadApplicationExist()
+        Dim check As Boolean = cadCommands.connect2Cad()
         If Not check Then
-            ShowMessage(selectdrivers, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Return 0
         End If
 
 
         TB.Text = "ΕΠΙΛΕΞΕ ΓΡΑΜΜΗ"
         TB.BackColor = Color.White
-        Thread.Sleep(SleepTime)
-        Dim res As Integer = gsBasicDwg.Select2DKtimatologioLine(CoordsList)
-        Thread.Sleep(SleepTime)
+        Thread.Sleep(timeWaitOrderExecute)
+        Dim res As Integer = cadCommands.GetLineCoordinates3(CoordsList)
+        Thread.Sleep(timeWaitOrderExecute)
         ' Only result 1 marks the box as selected. Callers reset it themselves if the points later
         ' fail the grid check.
         If res = 1 Then
@@ -98,13 +98,13 @@ Public Class Form_dimiourgia_Dxf_Gia_Ktimatologio
         pointsK.Clear()
         Me.Hide()
 
-        Dim check As Boolean = gsBasicDwg.CheckIfCadApplicationExist()
+        Dim check As Boolean = cadCommands.connect2Cad()
         If Not check Then
-            ShowMessage(selectdrivers, "")
+            ShowMessage(NoCadConnectionMessage, "")
         Else
-            Thread.Sleep(SleepTime)
-            Dim res As Integer = gsBasicDwg.Select2DKtimatologioLine(pointsK)
-            Thread.Sleep(SleepTime)
+            Thread.Sleep(timeWaitOrderExecute)
+            Dim res As Integer = cadCommands.GetLineCoordinates3(pointsK)
+            Thread.Sleep(timeWaitOrderExecute)
             If res = 2 Then
                 ShowMessage("ΗΡΘΕ ΣΕ ΔΙΕΓΧΩΝΙΣΜΟ Η ΓΡΑΜΜΗ", "")
                 Me.Show()
@@ -222,9 +222,9 @@ Public Class Form_dimiourgia_Dxf_Gia_Ktimatologio
                 If SaveFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 ' Stop on an empty name even after OK.
                 If Me.SaveFileDialog1.FileName = "" Then Exit Sub
-                Dim check As Boolean = gsBasicDwg.CheckIfCadApplicationExist()
+                Dim check As Boolean = cadCommands.connect2Cad()
                 If Not check Then
-                    ShowMessage(selectdrivers, "")
+                    ShowMessage(NoCadConnectionMessage, "")
                     Me.Show()
                     Exit Sub
                 End If

@@ -1,6 +1,6 @@
 Public Class Form_ktimaLayers
     Public Sub New()
-        RuntimeLoader.Startup.Initialize()
+        Protector.Initialize()
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -10,15 +10,15 @@ Public Class Form_ktimaLayers
     End Sub
     Private Sub Form_ktimaLayers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        If (ProtectedStrings.Store.Check(1072)) Then
+        If (Protector.eWVHxdvdya(1072)) Then
             Return
         End If
         ' The current culture can be read-only, so a clone is edited instead. The new separators
         ' stay on this UI thread after the form closes and affect all later number formatting and
         ' parsing there.
         Dim culture As System.Globalization.CultureInfo = DirectCast(System.Globalization.CultureInfo.CurrentCulture.Clone(), System.Globalization.CultureInfo)
-        culture.NumberFormat.NumberGroupSeparator = ProtectedStrings.Store.GetString(191972)
-        culture.NumberFormat.NumberDecimalSeparator = ProtectedStrings.Store.GetString(191978)
+        culture.NumberFormat.NumberGroupSeparator = Protector.ekyHrWWdEQ(191972)
+        culture.NumberFormat.NumberDecimalSeparator = Protector.ekyHrWWdEQ(191978)
         System.Threading.Thread.CurrentThread.CurrentCulture = culture
         System.Threading.Thread.CurrentThread.CurrentUICulture = culture
 
@@ -37,7 +37,7 @@ Public Class Form_ktimaLayers
 
 
         Dim theLayers As String
-        theLayers = ProtectedStrings.Store.GetString(191984)
+        theLayers = Protector.ekyHrWWdEQ(191984)
         Dim lArr_Layers() As String
         ' Each "@"-separated piece becomes one list entry, so an empty piece adds a blank item.
         lArr_Layers = theLayers.Split({"@"c})
@@ -110,7 +110,7 @@ Public Class Form_ktimaLayers
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        If ProtectedStrings.Store.Check(1076) Then
+        If Protector.eWVHxdvdya(1076) Then
             Return
         Else
 
@@ -120,33 +120,30 @@ Public Class Form_ktimaLayers
 
             End If
 
-            Dim x1 As Boolean = EGNUU_HOST.hostObject.editorHasActiveDocument
+            Dim x1 As Boolean = cadCommands.connect2Cad()
 
 
             ' Re-showing the form keeps the user's choices while they open a drawing.
             If x1 = False Then
-                EGNUU_HOST.postMessage(EGNUU_HOST.hostMessage, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
 
             Try
-                ' Each layer blocks the UI thread for twice speedLispCommand. For example, at 200
+                ' Each layer blocks the UI thread for twice timeWaitOrderExecute. For example, at 200
                 ' ms, three layers take 1.2 s.
                 For Each itm In Me.ListBox_Telika.Items
-                    System.Threading.Thread.Sleep(EGNUU_HOST.speedLispCommand)
-                    Dim theCommand As String
-                    theCommand = "_vlaythaw" & vbCrLf & itm.ToString
-                    EGNUU_HOST.hostObject.executeLispCommand(theCommand)
-                    System.Threading.Thread.Sleep(EGNUU_HOST.speedLispCommand)
-                    EGNUU_HOST.hostObject.executeLispCommand(itm.ToString)
+                    System.Threading.Thread.Sleep(timeWaitOrderExecute)
+                    cadCommands.LayerAdd(itm.ToString)
+                    System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
                 Next
 
-                EGNUU_HOST.postMessage(ProtectedStrings.Store.GetString(192730), "")
+                ShowMessage(Protector.ekyHrWWdEQ(192730), "")
 
             Catch ex As Exception
-                EGNUU_HOST.postMessage(ProtectedStrings.Store.GetString(192830), "")
+                ShowMessage(Protector.ekyHrWWdEQ(192830), "")
             End Try
 
             Me.Close()

@@ -9,9 +9,9 @@ Imports System
 ''' </summary>
 Public Class Form_polygonaKtimatologioy
 
-    Private whouseCad As String = Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 117610}})
-    Private str_TextEditbox003_WebBrowser_MapPageUrlBase01 As String = Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 117666}})
-    Private str_TextEditbox002_WebBrowser_MapPageUrlBase02 As String = Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 118106}})
+    Private whouseCad As String = Protector.ekyHrWWdEQ(117610)
+    Private str_TextEditbox003_WebBrowser_MapPageUrlBase01 As String = Protector.ekyHrWWdEQ(117666)
+    Private str_TextEditbox002_WebBrowser_MapPageUrlBase02 As String = Protector.ekyHrWWdEQ(118106)
     Private MapPageText As String
     Private ExtendGeoPoint01 As New Class_DxfToCad.EgsaPoint
     Private ExtendGeoPoint02 As New Class_DxfToCad.EgsaPoint
@@ -65,12 +65,12 @@ Public Class Form_polygonaKtimatologioy
         ' Sorting each axis separately makes point 01 the lower-left and point 02 the upper-right
         ' corner, whatever the pick order: picks (500,300) and (400,350) give 01 = (400,300), 02 =
         ' (500,350).
-        sort_points_E.Add(Picked_EgsaPoint01(0))
-        sort_points_E.Add(Picked_EgsaPoint02(0))
+        sort_points_E.Add(FirstPoint(0))
+        sort_points_E.Add(SecondPoint(0))
         sort_points_E.Sort()
 
-        sort_points_N.Add(Picked_EgsaPoint01(1))
-        sort_points_N.Add(Picked_EgsaPoint02(1))
+        sort_points_N.Add(FirstPoint(1))
+        sort_points_N.Add(SecondPoint(1))
         sort_points_N.Sort()
 
         ExtendGeoPoint01.x = sort_points_E(0)
@@ -114,22 +114,22 @@ Public Class Form_polygonaKtimatologioy
                                                           Me.NUD_KaekHight.Value)
             ' When drawing fails nothing is sent to CAD and the form stays open.
             If Not status_draw Then
-                Class_Varius.lorlefen_message5(whouseCad, Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 118908}}), "")
+                Class_Varius.lorlefen_message5(whouseCad, Protector.ekyHrWWdEQ(118908), "")
                 Exit Sub
             End If
 
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
             '----------send to CAD--------------------------------------
             Try
-                My_CADobject.InsertDxfFile(fi_scpath)
+                cadCommands.LoadDxfTodWG_File(fi_scpath)
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(whouseCad, Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119054}}), "")
+                Class_Varius.lorlefen_message5(whouseCad, Protector.ekyHrWWdEQ(119054), "")
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(time_wait_cad_command)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
             Try
-                My_CADobject.ZoomExtents()
+                cadCommands.ZoomExtents()
             Catch ex As Exception
                 ' The DXF is already inserted here, so a failed zoom only closes the form.
                 Me.Close()
@@ -138,7 +138,7 @@ Public Class Form_polygonaKtimatologioy
             Me.Close()
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(whouseCad, Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119188}}), "")
+            Class_Varius.lorlefen_message5(whouseCad, Protector.ekyHrWWdEQ(119188), "")
         End Try
 
     End Sub
@@ -155,22 +155,22 @@ Public Class Form_polygonaKtimatologioy
         While reader.EndOfStream = False
             line = reader.ReadLine()
 
-            If line.Contains(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119246}})) And line.Contains(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119270}})) Then
+            If line.Contains(Protector.ekyHrWWdEQ(119246)) And line.Contains(Protector.ekyHrWWdEQ(119270)) Then
 
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119296}}), "")
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119320}}), "")
+                line = line.Replace(Protector.ekyHrWWdEQ(119296), "")
+                line = line.Replace(Protector.ekyHrWWdEQ(119320), "")
                 ' Each kept line is stored after a marker, so liness always holds marker/value
                 ' pairs and its count stays even.
-                liness.Add(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119346}}))
+                liness.Add(Protector.ekyHrWWdEQ(119346))
                 liness.Add(line)
 
-            ElseIf line.Contains(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119358}})) And line.Contains(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119388}})) Then
+            ElseIf line.Contains(Protector.ekyHrWWdEQ(119358)) And line.Contains(Protector.ekyHrWWdEQ(119388)) Then
 
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119420}}), "")
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119450}}), "")
-                liness.Add(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119482}}))
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119514}}), Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119520}}))
-                line = line.Replace(Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119526}}), Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119532}}))
+                line = line.Replace(Protector.ekyHrWWdEQ(119420), "")
+                line = line.Replace(Protector.ekyHrWWdEQ(119450), "")
+                liness.Add(Protector.ekyHrWWdEQ(119482))
+                line = line.Replace(Protector.ekyHrWWdEQ(119514), Protector.ekyHrWWdEQ(119520))
+                line = line.Replace(Protector.ekyHrWWdEQ(119526), Protector.ekyHrWWdEQ(119532))
                 liness.Add(line)
 
 
@@ -188,7 +188,7 @@ Public Class Form_polygonaKtimatologioy
             If d = liness.Count - 2 Then Exit For
             ' A parcel counts only when an outline pair is directly followed by a code pair;
             ' anything else is skipped.
-            If liness(d) = Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119538}}) And liness(d + 2) = Class_Linq5.Element_Attribute_With_Value(New SortedList() From {{"val", 119570}}) Then
+            If liness(d) = Protector.ekyHrWWdEQ(119538) And liness(d + 2) = Protector.ekyHrWWdEQ(119570) Then
                 ' Outlines whose code is not numeric are dropped.
                 If Not IsNumeric(liness(d + 3)) Then Continue For
                 Dim DThe_ktima_polygon As New Class_DxfToCad.ktima_polygon
@@ -232,7 +232,7 @@ Public Class Form_polygonaKtimatologioy
 
         ' With no parcels the form closes; the loop below then has nothing to show.
         If Array_GeT_BordersCoordinates.Count = 0 Then
-            lorlefen_message("error 2657", "")
+            ShowMessage("error 2657", "")
             Me.Close()
         End If
 

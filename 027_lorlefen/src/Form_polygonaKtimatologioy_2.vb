@@ -29,10 +29,10 @@ Public Class Form_polygonaKtimatologioy_2
             _transFactory = New ProjNet.CoordinateSystems.Transformations.CoordinateTransformationFactory()
 
             ' Ορισμός πρώτου συστήματος (WKT)
-            Dim egsaWkt As String = EncodedStrings.GetString(333856)
+            Dim egsaWkt As String = Protector.ekyHrWWdEQ(333856)
 
             ' Ορισμός δεύτερου συστήματος (WKT)
-            Dim etrsWkt As String = EncodedStrings.GetString(334240)
+            Dim etrsWkt As String = Protector.ekyHrWWdEQ(334240)
 
             ' Δημιουργία CoordinateSystem αντικειμένων από WKT
             _egsa87 = DirectCast(_ctFactory.CreateFromWkt(egsaWkt), ProjNet.CoordinateSystems.GeographicCoordinateSystem)
@@ -97,10 +97,10 @@ Public Class Form_polygonaKtimatologioy_2
         Dim tempItem As Double
         Dim mod_sPoints As String
 
-        mod_sPoints = sPoints.Replace(EncodedStrings.GetString(204838), EncodedStrings.GetString(204844))
-        mod_sPoints = mod_sPoints.Replace(EncodedStrings.GetString(204850), EncodedStrings.GetString(204856))
+        mod_sPoints = sPoints.Replace(Protector.ekyHrWWdEQ(204838), Protector.ekyHrWWdEQ(204844))
+        mod_sPoints = mod_sPoints.Replace(Protector.ekyHrWWdEQ(204850), Protector.ekyHrWWdEQ(204856))
 
-        Dim split = mod_sPoints.Trim().Split(New String() {EncodedStrings.GetString(204862), EncodedStrings.GetString(204868)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim split = mod_sPoints.Trim().Split(New String() {Protector.ekyHrWWdEQ(204862), Protector.ekyHrWWdEQ(204868)}, StringSplitOptions.RemoveEmptyEntries)
 
         _listOfXpoints_B = New List(Of Double)()
 
@@ -121,9 +121,9 @@ Public Class Form_polygonaKtimatologioy_2
 
 
     Private Function ParseXYListFromConsoleEK(sPoints As String) As List(Of Double)
-        Dim text As String = sPoints.Replace(EncodedStrings.GetString(204874), EncodedStrings.GetString(204880)).Replace(EncodedStrings.GetString(204886), EncodedStrings.GetString(204892))
+        Dim text As String = sPoints.Replace(Protector.ekyHrWWdEQ(204874), Protector.ekyHrWWdEQ(204880)).Replace(Protector.ekyHrWWdEQ(204886), Protector.ekyHrWWdEQ(204892))
 
-        text = text.Replace(EncodedStrings.GetString(204898), EncodedStrings.GetString(204904))
+        text = text.Replace(Protector.ekyHrWWdEQ(204898), Protector.ekyHrWWdEQ(204904))
 
         ' Only space and tab separate tokens here. Any other separator has to be turned into one
         ' of these by the replacements above.
@@ -134,7 +134,7 @@ Public Class Form_polygonaKtimatologioy_2
         Dim invariantCulture = CultureInfo.InvariantCulture
         ' The culture is built on every call. An unknown culture name throws
         ' CultureNotFoundException.
-        Dim greekCulture = New CultureInfo(EncodedStrings.GetString(204910))
+        Dim greekCulture = New CultureInfo(Protector.ekyHrWWdEQ(204910))
 
         For Each token As String In tokens
             Dim s As String = token.Trim()
@@ -154,7 +154,7 @@ Public Class Form_polygonaKtimatologioy_2
             End If
 
             ' 3ο. Αν ακόμα αποτύχει, δοκιμάζουμε μετά από αντικατάσταση
-            Dim replaced = s.Replace(EncodedStrings.GetString(204924), EncodedStrings.GetString(204930))
+            Dim replaced = s.Replace(Protector.ekyHrWWdEQ(204924), Protector.ekyHrWWdEQ(204930))
             ' Tokens that fail all three attempts are dropped without notice, so the result can
             ' have an odd count.
             If Double.TryParse(replaced, NumberStyles.Float, invariantCulture, val) Then
@@ -284,8 +284,8 @@ Public Class Form_polygonaKtimatologioy_2
         ' apply to all culture-sensitive formatting and parsing on this thread from here on,
         ' including other forms.
         Dim culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        culture.NumberFormat.NumberGroupSeparator = EncodedStrings.GetString(204936)
-        culture.NumberFormat.NumberDecimalSeparator = EncodedStrings.GetString(204942)
+        culture.NumberFormat.NumberGroupSeparator = Protector.ekyHrWWdEQ(204936)
+        culture.NumberFormat.NumberDecimalSeparator = Protector.ekyHrWWdEQ(204942)
 
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
@@ -367,7 +367,7 @@ Public Class Form_polygonaKtimatologioy_2
         End If
     End Sub
 
-    Private messageTitle As String = EncodedStrings.GetString(204054)
+    Private messageTitle As String = Protector.ekyHrWWdEQ(204054)
 
     ' ============================================================
     '                     INSERT BUTTON
@@ -376,9 +376,9 @@ Public Class Form_polygonaKtimatologioy_2
     Private Sub BtnInsertPolygons_Click(sender As Object, e As EventArgs) Handles BtnInsertPolygons.Click
         ' This is a late-bound property read on mCad. If it is false, the form is shown again and
         ' nothing is written.
-        Dim is_Autocad_Run As Boolean = CBool(CallByName(mCad, EncodedStrings.GetString(204948), CallType.Get))
+        Dim is_Autocad_Run As Boolean = CBool(CallByName(cadCommands, Protector.ekyHrWWdEQ(204948), CallType.Get))
         If is_Autocad_Run = False Then
-            lorlefen_message(message_01, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
             Return
         End If
@@ -390,7 +390,7 @@ Public Class Form_polygonaKtimatologioy_2
             Dim isDxfCreated1 As Boolean = Class_DxfToCad.DrawPolygonaKtimatologioy2(PinakasKtimaPolygons, DxfDocumentSavePathName4, cbPolygon.Checked, cbPolygonEK.Checked, cbKaek.Checked, cbBlock.Checked, NUD_KaekHight.Value)
 
             If isDxfCreated1 = False Then
-                Class_Varius.lorlefen_message5(messageTitle, EncodedStrings.GetString(204974), "")
+                Class_Varius.lorlefen_message5(messageTitle, Protector.ekyHrWWdEQ(204974), "")
                 Exit Sub
             End If
 
@@ -402,29 +402,29 @@ Public Class Form_polygonaKtimatologioy_2
             'Open dxf file into a new cad drawing
             '_________________________________________________________________
             Try
-                CallByName(mCad, EncodedStrings.GetString(205082), CallType.Method, DxfDocumentSavePathName4)
+                CallByName(cadCommands, Protector.ekyHrWWdEQ(205082), CallType.Method, DxfDocumentSavePathName4)
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(messageTitle, EncodedStrings.GetString(205120), "")
+                Class_Varius.lorlefen_message5(messageTitle, Protector.ekyHrWWdEQ(205120), "")
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(time_paush_value)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             'Close opened cad drawing
             '____________________________________________________________________
             Try
                 ' If this call throws, the form is closed without the completion message.
-                CallByName(mCad, EncodedStrings.GetString(205228), CallType.Method)
+                CallByName(cadCommands, Protector.ekyHrWWdEQ(205228), CallType.Method)
             Catch ex As Exception
                 Me.Close()
             End Try
 
-            Class_Varius.lorlefen_message5(messageTitle, EncodedStrings.GetString(205254), "")
+            Class_Varius.lorlefen_message5(messageTitle, Protector.ekyHrWWdEQ(205254), "")
 
             Me.Close()
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(messageTitle, EncodedStrings.GetString(205368), "")
+            Class_Varius.lorlefen_message5(messageTitle, Protector.ekyHrWWdEQ(205368), "")
 
         End Try
     End Sub
@@ -451,11 +451,11 @@ Public Class Form_polygonaKtimatologioy_2
             boxBLngMax As Double
 
         ' Element 0 is passed to Egsa87_To_Etrs89 as the easting and element 1 as the northing.
-        lat188 = p1MarkedPolygonEastingNorthing(0)
-        lng188 = p1MarkedPolygonEastingNorthing(1)
+        lat188 = NW(0)
+        lng188 = NW(1)
 
-        lat187 = p2MarkedPolygonEastingNorthing(0)
-        lng187 = p2MarkedPolygonEastingNorthing(1)
+        lat187 = SE(0)
+        lng187 = SE(1)
 
         Try
             TB_polygon.Clear()
@@ -474,8 +474,8 @@ Public Class Form_polygonaKtimatologioy_2
             boxBLngMin = Math.Min(p3BLng, p4BLng)
             boxBLngMax = Math.Max(p3BLng, p4BLng)
 
-            Dim paramsP As String = String.Format(CultureInfo.InvariantCulture, EncodedStrings.GetString(335130), boxBLatMin, boxBLngMin, boxBLatMax, boxBLngMax)
-            Dim infoszlayer As String = EncodedStrings.GetString(335164) & paramsP & EncodedStrings.GetString(335604)
+            Dim paramsP As String = String.Format(CultureInfo.InvariantCulture, Protector.ekyHrWWdEQ(335130), boxBLatMin, boxBLngMin, boxBLatMax, boxBLngMax)
+            Dim infoszlayer As String = Protector.ekyHrWWdEQ(335164) & paramsP & Protector.ekyHrWWdEQ(335604)
 
             Dim json_Text3 As String
 
@@ -487,26 +487,26 @@ Public Class Form_polygonaKtimatologioy_2
             ' The response is parsed as XML. A body that is not XML, or a 25 s timeout above,
             ' throws, and the outer Catch closes the form.
             Dim xdoc_SearchMethod As XDocument = XDocument.Parse(json_Text3)
-            Dim ns_OGC As XNamespace = EncodedStrings.GetString(335736)
-            Dim ns_GML As XNamespace = EncodedStrings.GetString(335824)
+            Dim ns_OGC As XNamespace = Protector.ekyHrWWdEQ(335736)
+            Dim ns_GML As XNamespace = Protector.ekyHrWWdEQ(335824)
 
             Dim polygonCount8 As Integer = 0
             Dim polygonCountEK As Integer = 0
 
-            For Each f In xdoc_SearchMethod.Descendants(ns_OGC + EncodedStrings.GetString(335888))
+            For Each f In xdoc_SearchMethod.Descendants(ns_OGC + Protector.ekyHrWWdEQ(335888))
                 Dim poly As New Class_DxfToCad.ktima_polygon
                 poly.points_wgs84 = New List(Of Class_DxfToCad.WGS84Point)()
                 poly.points_egsa = New List(Of Class_DxfToCad.EgsaPoint)()
 
                 Dim kaekValue As String = ""
-                Dim eEKNode = f.Descendants(ns_OGC + EncodedStrings.GetString(335922)).FirstOrDefault()
+                Dim eEKNode = f.Descendants(ns_OGC + Protector.ekyHrWWdEQ(335922)).FirstOrDefault()
 
                 If eEKNode IsNot Nothing Then
                     kaekValue = eEKNode.Value.Trim()
                 Else
                     ' The second node is used only when the first is absent. A feature with
                     ' neither keeps an empty kaek.
-                    Dim ApoplrostikesNode = f.Descendants(ns_OGC + EncodedStrings.GetString(335978)).FirstOrDefault()
+                    Dim ApoplrostikesNode = f.Descendants(ns_OGC + Protector.ekyHrWWdEQ(335978)).FirstOrDefault()
                     If ApoplrostikesNode IsNot Nothing Then
                         kaekValue = ApoplrostikesNode.Value.Trim()
                     End If
@@ -516,7 +516,7 @@ Public Class Form_polygonaKtimatologioy_2
 
                 Dim wgs84_list As New List(Of Class_DxfToCad.WGS84Point)()
 
-                Dim coordsNodes = f.Descendants(ns_GML + EncodedStrings.GetString(335996)).Descendants(ns_GML + EncodedStrings.GetString(336016)).Descendants(ns_GML + EncodedStrings.GetString(336040)).ToList()
+                Dim coordsNodes = f.Descendants(ns_GML + Protector.ekyHrWWdEQ(335996)).Descendants(ns_GML + Protector.ekyHrWWdEQ(336016)).Descendants(ns_GML + Protector.ekyHrWWdEQ(336040)).ToList()
 
                 If coordsNodes.Count > 0 Then
                     For Each coordsNode In coordsNodes
@@ -532,7 +532,7 @@ Public Class Form_polygonaKtimatologioy_2
                         Next
                     Next
                 Else
-                    Dim posList = f.Descendants(ns_GML + EncodedStrings.GetString(336058)).Descendants(ns_GML + EncodedStrings.GetString(336078)).Descendants(ns_GML + EncodedStrings.GetString(336102)).ToList()
+                    Dim posList = f.Descendants(ns_GML + Protector.ekyHrWWdEQ(336058)).Descendants(ns_GML + Protector.ekyHrWWdEQ(336078)).Descendants(ns_GML + Protector.ekyHrWWdEQ(336102)).ToList()
 
                     For Each pl In posList
                         Dim rawNums As String = pl.Value
@@ -569,15 +569,15 @@ Public Class Form_polygonaKtimatologioy_2
                 ' The second test, Not ... < 0, is the same as >= 0, so a kaek matching either
                 ' text, ignoring case, counts as EK. EK polygons are counted but not written to
                 ' TB_polygon, and they are still added to PinakasKtimaPolygons.
-                Dim isEkPolygon = Not String.IsNullOrEmpty(poly.kaek) AndAlso (poly.kaek.IndexOf(EncodedStrings.GetString(336112), StringComparison.OrdinalIgnoreCase) >= 0 OrElse Not poly.kaek.IndexOf(EncodedStrings.GetString(336120), StringComparison.OrdinalIgnoreCase) < 0)
+                Dim isEkPolygon = Not String.IsNullOrEmpty(poly.kaek) AndAlso (poly.kaek.IndexOf(Protector.ekyHrWWdEQ(336112), StringComparison.OrdinalIgnoreCase) >= 0 OrElse Not poly.kaek.IndexOf(Protector.ekyHrWWdEQ(336120), StringComparison.OrdinalIgnoreCase) < 0)
 
                 If isEkPolygon Then
                     polygonCountEK += 1
                 Else
-                    TB_polygon.AppendText(EncodedStrings.GetString(336128) & poly.kaek & Environment.NewLine)
+                    TB_polygon.AppendText(Protector.ekyHrWWdEQ(336128) & poly.kaek & Environment.NewLine)
 
                     For Each egsaPoint In poly.points_egsa
-                        Dim coordsLine As String = String.Format(CultureInfo.InvariantCulture, EncodedStrings.GetString(336142), egsaPoint.x, egsaPoint.y)
+                        Dim coordsLine As String = String.Format(CultureInfo.InvariantCulture, Protector.ekyHrWWdEQ(336142), egsaPoint.x, egsaPoint.y)
                         TB_polygon.AppendText(coordsLine & Environment.NewLine)
                     Next
 
@@ -589,11 +589,11 @@ Public Class Form_polygonaKtimatologioy_2
 
             ' Empty text is shown only when no feature of either kind was found.
             If polygonCount8 = 0 AndAlso polygonCountEK = 0 Then
-                TB_polygon.Text = EncodedStrings.GetString(336172)
+                TB_polygon.Text = Protector.ekyHrWWdEQ(336172)
             Else
-                TB_polygon.AppendText(EncodedStrings.GetString(336246) & Environment.NewLine)
-                TB_polygon.AppendText(EncodedStrings.GetString(336338) & polygonCount8.ToString() & Environment.NewLine)
-                TB_polygon.AppendText(EncodedStrings.GetString(336384) & polygonCountEK.ToString() & Environment.NewLine)
+                TB_polygon.AppendText(Protector.ekyHrWWdEQ(336246) & Environment.NewLine)
+                TB_polygon.AppendText(Protector.ekyHrWWdEQ(336338) & polygonCount8.ToString() & Environment.NewLine)
+                TB_polygon.AppendText(Protector.ekyHrWWdEQ(336384) & polygonCountEK.ToString() & Environment.NewLine)
             End If
 
             ' ---------- JSON Preparation ----------
@@ -618,30 +618,30 @@ Public Class Form_polygonaKtimatologioy_2
                 Dim kaekStr As String = If(poly2.kaek, String.Empty)
                 ' kaek is written between literal JSON fragments, so these replacements run before
                 ' it is appended.
-                kaekStr = kaekStr.Replace(EncodedStrings.GetString(336464), EncodedStrings.GetString(336470)).Replace(EncodedStrings.GetString(336478), EncodedStrings.GetString(336484))
+                kaekStr = kaekStr.Replace(Protector.ekyHrWWdEQ(336464), Protector.ekyHrWWdEQ(336470)).Replace(Protector.ekyHrWWdEQ(336478), Protector.ekyHrWWdEQ(336484))
 
-                jsonSb.Append(EncodedStrings.GetString(336492))
+                jsonSb.Append(Protector.ekyHrWWdEQ(336492))
                 jsonSb.Append(kaekStr)
-                jsonSb.Append(EncodedStrings.GetString(336514))
+                jsonSb.Append(Protector.ekyHrWWdEQ(336514))
 
                 Dim i As Integer
                 For i = 0 To poly2.points_wgs84.Count - 1
                     Dim pt = poly2.points_wgs84(i)
 
-                    jsonSb.Append(EncodedStrings.GetString(336538))
+                    jsonSb.Append(Protector.ekyHrWWdEQ(336538))
                     ' The invariant culture is needed here because Load changed the thread's
                     ' separators, and JSON needs '.' as the decimal point.
                     jsonSb.Append(pt.lat.ToString(CultureInfo.InvariantCulture))
-                    jsonSb.Append(EncodedStrings.GetString(336556))
+                    jsonSb.Append(Protector.ekyHrWWdEQ(336556))
                     jsonSb.Append(pt.lng.ToString(CultureInfo.InvariantCulture))
-                    jsonSb.Append(EncodedStrings.GetString(336574))
+                    jsonSb.Append(Protector.ekyHrWWdEQ(336574))
 
                     If i < poly2.points_wgs84.Count - 1 Then
                         jsonSb.Append(","c)
                     End If
                 Next
 
-                jsonSb.Append(EncodedStrings.GetString(336580))
+                jsonSb.Append(Protector.ekyHrWWdEQ(336580))
             Next
 
             jsonSb.Append("]"c)
@@ -650,7 +650,7 @@ Public Class Form_polygonaKtimatologioy_2
 
             ' ---------- WebView2 Initialization ----------
             If WebView21 Is Nothing Then
-                MessageBox.Show(EncodedStrings.GetString(336588))
+                MessageBox.Show(Protector.ekyHrWWdEQ(336588))
                 Exit Sub
             End If
 
@@ -670,26 +670,26 @@ Public Class Form_polygonaKtimatologioy_2
                                                                        End If
 
                                                                        If Not args2.IsSuccess Then
-                                                                           MessageBox.Show(EncodedStrings.GetString(375846) & args2.HttpStatusCode.ToString())
+                                                                           MessageBox.Show(Protector.ekyHrWWdEQ(375846) & args2.HttpStatusCode.ToString())
                                                                            Return
                                                                        End If
                                                                        Try
-                                                                           Dim script As String = EncodedStrings.GetString(375898) & polygonsJson & EncodedStrings.GetString(375936)
+                                                                           Dim script As String = Protector.ekyHrWWdEQ(375898) & polygonsJson & Protector.ekyHrWWdEQ(375936)
                                                                            Await WebView21.CoreWebView2.ExecuteScriptAsync(script)
                                                                            ThisisBreak = True
                                                                        Catch ex As Exception
-                                                                           MessageBox.Show(EncodedStrings.GetString(376166) & ex.Message)
+                                                                           MessageBox.Show(Protector.ekyHrWWdEQ(376166) & ex.Message)
                                                                        End Try
                                                                    End Sub
 
             ' This is a local file next to the executable, so the Uri is a file URI.
-            Dim mapUrl As String = System.IO.Path.Combine(Application.StartupPath, EncodedStrings.GetString(336676))
+            Dim mapUrl As String = System.IO.Path.Combine(Application.StartupPath, Protector.ekyHrWWdEQ(336676))
             WebView21.Source = New Uri(mapUrl)
 
         Catch ex As Exception
             ' Any failure while loading closes the form, so PinakasKtimaPolygons is never used
             ' half-filled.
-            MessageBox.Show(EncodedStrings.GetString(336706) & ex.Message)
+            MessageBox.Show(Protector.ekyHrWWdEQ(336706) & ex.Message)
             Me.Close()
             Exit Sub
         End Try

@@ -83,7 +83,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("True$True$True$True$True$True$True@1@True$3@Marker1$2@KeepDwgHeight$5@7")>
         Public Property KmlFormSettings() As String
             Get
                 Return CType(Me("KmlFormSettings"), String)

@@ -12,5 +12,23 @@ Namespace eUIVtVlgrPQRY70rTx
         Public eJ81Y4jJ29 As Double
         Public eu31UJEAHv As String = ""
         Public erh1ngBHNZ As Double
+
+        ''' <summary>The cadastre WMS area (Form1 "Κτηματολόγιο wms", Form_KtimaWms2): the two picks and the EGSA87 box.</summary>
+        Public wmsFirstPoint As Double()
+        Public wmsSecondPoint As Double()
+        Public wmsMinX As Double
+        Public wmsMinY As Double
+        Public wmsMaxX As Double
+        Public wmsMaxY As Double
+        ''' <summary>The development switch the WMS form reads; off in the program.</summary>
+        Public ApplicationDevelopment As Boolean
+
+        ''' <summary>The folder where form_KtimaMapCrop2 saves the cropped map images (beside the WMS downloads).</summary>
+        Public newImage As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Ktimatologio_Map_Image")
+
+        ''' <summary>Date and time as file-name text, e.g. 20261214_153012.</summary>
+        Public Sub getDateTimeString(ByRef text As String)
+            text = DateTime.Now.ToString("yyyyMMdd_HHmmss")
+        End Sub
     End Module
 End Namespace

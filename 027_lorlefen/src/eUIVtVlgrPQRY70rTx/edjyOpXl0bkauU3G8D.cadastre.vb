@@ -1,0 +1,16 @@
+' The global module's members for the cadastre jobs (gaps/lorlefen.md 1.2, DECISIONS.md D4).
+Namespace eUIVtVlgrPQRY70rTx
+
+    Partial Module edjyOpXl0bkauU3G8D
+
+        ''' <summary>The two corners picked in the CAD for the parcel import (Form1.13 as lorlefen_auto.NW/SE).</summary>
+        Public NW() As Double
+        Public SE() As Double
+
+        ''' <summary>The two corners picked for the older parcel import (Form1.8).</summary>
+        Public FirstPoint() As Double
+        Public SecondPoint() As Double
+
+    End Module
+
+End Namespace

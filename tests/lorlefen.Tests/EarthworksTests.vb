@@ -1,0 +1,210 @@
+Imports System.IO
+Imports System.Reflection
+Imports lorlefen
+Imports lorlefen.Class_XomatismoiLorlefen
+Imports netDxf
+Imports netDxf.Entities
+
+''' <summary>Earthworks by cross-sections, TIN volumes with log and heat map, and the long section.</summary>
+Public Class EarthworksTests
+
+    Private Const X0 As Double = 475000, Y0 As Double = 4203000
+
+    ''' <summary>The CAD as the jobs call it (cadCommands): the axis it hands out, the point picked, the DXFs inserted.</summary>
+    Public Class CadDouble
+        Public Axis As Double(), Inserted As New List(Of String)
+        Public Function connect2Cad() As Boolean
+            Return True
+        End Function
+        Public Sub myAppActivate()
+        End Sub
+        Public Sub myCadUpdate()
+        End Sub
+        Public Sub getCoordinatesFromLwPolyline(ByRef coords As Double(), ByRef message As String, prompt As String)
+            coords = Axis
+            message = "Successful"
+        End Sub
+        Public Function GetLineCoordinates3(ByRef coords As List(Of Double)) As Integer
+            coords.AddRange(Axis)
+            Return 1
+        End Function
+        Public Function GetPoint(prompt As String) As Double()
+            Return {X0, Y0 - 200, 0}
+        End Function
+        Public Sub LoadDxfTodWG_File(path As String)
+            Inserted.Add(path)
+        End Sub
+    End Class
+
+    ''' <summary>A TIN of 3DFACEs on a 10 m grid over the rectangle, z from the local x and y.</summary>
+    Private Shared Function TinDxf(xa As Double, xb As Double, ya As Double, yb As Double, z As Func(Of Double, Double, Double)) As String
+        Dim doc As New DxfDocument
+        Dim v = Function(x As Double, y As Double) New Vector3(X0 + x, Y0 + y, z(x, y))
+        For x = xa To xb - 10 Step 10
+            For y = ya To yb - 10 Step 10
+                doc.AddEntity(New Face3d With {.FirstVertex = v(x, y), .SecondVertex = v(x + 10, y), .ThirdVertex = v(x + 10, y + 10), .FourthVertex = v(x + 10, y + 10)})
+                doc.AddEntity(New Face3d With {.FirstVertex = v(x, y), .SecondVertex = v(x + 10, y + 10), .ThirdVertex = v(x, y + 10), .FourthVertex = v(x, y + 10)})
+            Next
+        Next
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        doc.Save(file)
+        Return file
+    End Function
+
+    Private Shared Function Field(target As Object, name As String) As FieldInfo
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    ''' <summary>Runs a form's click handler as the button does, closing the modal messages it shows.</summary>
+    Private Shared Sub Click(form As Form, handler As String)
+        Using closer As New Timer With {.Interval = 300}
+            AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form AndAlso f.Modal).ToList().ForEach(Sub(f) f.Close())
+            closer.Start()
+            form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
+        End Using
+    End Sub
+
+    ''' <summary>The axis along the middle of the 40 m wide strip, 100 m long.</summary>
+    Private Shared ReadOnly Axis As Double() = {X0, Y0 + 20, X0 + 100, Y0 + 20}
+
+    <Fact>
+    Public Sub CrossSectionsOfAPlaneOneMetreAboveFlatGroundGiveItsVolume()
+        Dim ground = TinDxf(-10, 110, 0, 40, Function(x, y) 100)
+        Dim cad As New CadDouble With {.Axis = Axis}
+        Module_global.cadCommands = cad
+        Using form As New Form_xomatismoiNEW()
+            form.Show()
+            Click(form, "Btn_SelectAkosna_Click")
+            Field(form, "arxikiEpifaneiaFilePath").SetValue(form, ground)
+            Field(form, "arxikiEpifaneiaTriangles").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfXomatismoiTriangle(ground))
+            form.RB_SelectArxikiEpifaneia.Checked = True
+            form.RB_TelikiEpifaneiaEpipedo.Checked = True
+            form.Tb_IpsometroTelikisEpipedisEpifaneias.Text = "101"
+            form.TB_ApostasiDiatomon.Text = "20"
+            form.Tb_platosAristera.Text = "30"
+            form.Tb_platosDeksia.Text = "30"
+            Click(form, "Btn_OK_Click")
+
+            ' Six sections 20 m apart, each 40 m wide (clipped to the surfaces) and 1 m of fill.
+            Dim table = CType(Field(form, "pinakasDiatomon").GetValue(form), List(Of pinakasdiatomis))
+            Assert.Equal(6, table.Count)
+            Assert.All(table, Sub(r) Assert.Equal(40, r.epixomaepifaneia, 2))
+            Assert.All(table, Sub(r) Assert.Equal(0, r.orygmaEpifaneia, 2))
+            ' By hand: 1 m x 100 m x 40 m.
+            Assert.Equal(4000, table.Sum(Function(r) r.epixomaOgos), 1)
+            Assert.Equal(0, table.Sum(Function(r) r.orygmaOgos), 1)
+        End Using
+        Assert.Single(cad.Inserted)
+        Assert.True(DxfDocument.Load(cad.Inserted(0)).LwPolylines.Count >= 6)
+    End Sub
+
+    <Fact>
+    Public Sub SectionAreasAreSplitWhereTheSurfacesCross()
+        ' Ground falls 2 m across the 40 m strip through the design level: 20 m2 of cut and 20 m2 of fill a section.
+        Dim ground = DxfToTriangles(TinDxf(-10, 110, 0, 40, Function(x, y) 100 + 0.1 * (y - 20)))
+        Dim design = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 100)
+        Dim orio = calculateKoinoOrio2Epifaneion(ground, design)
+        Dim lines = calculateGrammesDiatomonEosToKoinoOrio(Axis, 25, orio, False)
+
+        Dim sections = calculateDiatomes(ground, design, orio, lines)
+
+        Assert.Equal({"0+000", "0+025", "0+050", "0+075", "0+100"}, sections.Select(Function(d) d.xiliometrikiThesi))
+        Assert.All(sections, Sub(d) Assert.Equal(20, d.embadonOrygmatos, 3))
+        Assert.All(sections, Sub(d) Assert.Equal(20, d.embadonEpixosis, 3))
+    End Sub
+
+    <Fact>
+    Public Sub SectionsAlsoStandAtAxisVerticesNotTooCloseToAStation()
+        ' An L-shaped axis 47 + 30 m long, sections every 20 m: the corner at 47 is 7 m from a station, so it gets one.
+        Dim lines = calculateGrammesDiatomon({0, 0, 47, 0, 47, 30}, 20, 5, 5, True)
+
+        Dim along = lines.Select(Function(l) If(l.centerPoint.Y = 0, l.centerPoint.X, 47 + l.centerPoint.Y))
+        Assert.Equal({0.0, 20, 40, 47, 60, 77}, along.Select(Function(d) Math.Round(d, 6)))
+        ' The corner's section halves the corner's angle.
+        Dim corner = lines(3)
+        Assert.Equal(47 - 5 / Math.Sqrt(2), corner.leftPoint.X, 6)
+        Assert.Equal(5 / Math.Sqrt(2), corner.leftPoint.Y, 6)
+    End Sub
+
+    <Fact>
+    Public Sub FewerThanThreeOrTwoPointsAreRefused()
+        Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
+        Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
+
+        Assert.Empty(calculateGrammesDiatomon({X0, Y0}, 20, 5, 5, False))
+        Assert.Empty(calculateKoinoOrio2Epifaneion(ground, New List(Of xTriangle)))
+        Dim twoPoints = New List(Of xPoint) From {New xPoint With {.X = X0, .Y = Y0}, New xPoint With {.X = X0 + 20, .Y = Y0}}
+        Dim sections = calculateDiatomes(ground, ground, twoPoints, lines)
+        Assert.Equal(lines.Count, sections.Count)
+        Assert.All(sections, Sub(d) Assert.Empty(d.PerigrammaDiatomis))
+    End Sub
+
+    Private Shared Function DxfToTriangles(file As String) As List(Of xTriangle)
+        Return Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfXomatismoiTriangle(file)
+    End Function
+
+    ''' <summary>Runs the TIN volumes screen on the two surfaces (a DXF path, or a plane height) and returns the log and the run folder.</summary>
+    Private Shared Function RunTin(initial As Object, final As Object, ByRef run As String) As String()
+        Dim results = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "LORLEFEN", "ResultsVTR")
+        Dim before = If(Directory.Exists(results), Directory.GetDirectories(results), {})
+        Using form As New Form_xomatismoiTIN()
+            form.Show()
+            If TypeOf initial Is String Then form.RB_SelectArxikiEpifaneia.Checked = True : form.Tb_NameArxikiEpifaneia.Text = CStr(initial) Else form.RB_ArxikiEpifaneiaEpipedo.Checked = True : form.NUD__IpsometroArxikisEpipedisEpifaneias.Value = CDec(initial)
+            If TypeOf final Is String Then form.RB_SelectTelikiEpifaneia.Checked = True : form.Tb_NameTelikiEpifaneia.Text = CStr(final) Else form.RB_TelikiEpifaneiaEpipedo.Checked = True : form.NUD_IpsometroTelikisEpipedisEpifaneias.Value = CDec(final)
+            Click(form, "Btn_OK_Click")
+        End Using
+        run = Directory.GetDirectories(results).Except(before).Single()
+        Assert.Single(Directory.GetFiles(run, "DebugHeatmap_*.png"))
+        Return File.ReadAllLines(Directory.GetFiles(run, "DebugLog_*.txt").Single())
+    End Function
+
+    Private Shared Function LogValue(log As String(), label As String) As Double
+        Return Double.Parse(log.Single(Function(l) l.Contains(label)).Split(":"c)(1).Trim().Split(" "c)(0), Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    <Fact>
+    Public Sub TinAgainstAPlaneWritesTheVolumeLogAndTheHeatMap()
+        Dim run As String = Nothing
+        Dim log = RunTin(TinDxf(0, 100, 0, 40, Function(x, y) 100), 101D, run)
+
+        ' By hand: 1 m of fill over 100 m x 40 m.
+        Assert.Equal(4000, LogValue(log, "Ogos  (m3)"))
+        Assert.Equal(0, LogValue(log, "Kivos (m3)"))
+        Assert.Equal(4000, LogValue(log, "Emvadon Koinou Oriou"))
+    End Sub
+
+    <Fact>
+    Public Sub TinAgainstTinGivesCutFillAndTheCommonArea()
+        ' The design TIN covers only x 0..50 of the ground, which falls 2 m across the strip through its level.
+        Dim run As String = Nothing
+        Dim log = RunTin(TinDxf(0, 100, 0, 40, Function(x, y) 100 + 0.1 * (y - 20)), TinDxf(0, 50, 0, 40, Function(x, y) 100), run)
+
+        Assert.Equal(1000, LogValue(log, "Kivos (m3)"))
+        Assert.Equal(1000, LogValue(log, "Ogos  (m3)"))
+        Assert.Equal(2000, LogValue(log, "Emvadon Koinou Oriou"))
+    End Sub
+
+    <Fact>
+    Public Sub LongSectionTakesTheStationsFromTheSurfaceAndDrawsTheTable()
+        ' Ground rises 5 m over the 100 m axis.
+        Dim ground = TinDxf(-10, 110, 0, 40, Function(x, y) 100 + 0.05 * x)
+        Dim cad As New CadDouble With {.Axis = Axis}
+        Module_global.cadCommands = cad
+        Using form As New Form_mikotomi()
+            form.Show()
+            Click(form, "Btn_selectMikotomiLine_Click")
+            Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfMikTriangle(CType(Field(form, "listOfMikrotriangleForMikotomi").GetValue(form), List(Of Class_Mikotomi.mikTriangle)), ground)
+            form.NudApostasiDiatomon.Value = 20
+            Click(form, "BtnSxediasiMikotomis_Click")
+
+            Dim stations = CType(Field(form, "listOfMikotomiDistwAkron").GetValue(form), List(Of Class_Mikotomi.mikPoint))
+            Assert.Equal({0.0, 20, 40, 60, 80, 100}, stations.Select(Function(s) Math.Round(s.apostasiApoArxiAksona, 6)))
+            Assert.Equal({100.0, 101, 102, 103, 104, 105}, stations.Select(Function(s) Math.Round(s.z, 6)))
+        End Using
+        ' The stations on the plan as survey point blocks, then the profile drawing and its table.
+        Assert.Equal(2, cad.Inserted.Count)
+        Assert.Equal(6, DxfDocument.Load(cad.Inserted(0)).Inserts.Count)
+        Assert.NotEmpty(DxfDocument.Load(cad.Inserted(1)).Texts)
+    End Sub
+
+End Class
