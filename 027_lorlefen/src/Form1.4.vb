@@ -18,7 +18,7 @@ Partial Public Class Form1
     Private Sub ΕπιλογήΣημείωνToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΣημείωνToolStripMenuItem.Click
 
         ' A failed check returns before anything is cleared, so earlier selections stay untouched.
-        If Class_telikos_elegxos_leptwn.check_license_final_return_True_or_False(82) = False Then Exit Sub
+        If Class_telikos_elegxos_leptwn.licenseSelect(82) = False Then Exit Sub
 
         ' A cloned culture with "." as decimal and "," as group separator is set on the thread.
         ' Numbers then format the same under any Windows locale, and this stays in force on the UI
@@ -43,11 +43,11 @@ Partial Public Class Form1
 
         Try
 
-            Dim result As Boolean = AcadApp.visible
+            Dim result As Boolean = cadCommands.visible
 
             ' av to ergaleio den einai anikto
             If result = False Then
-                lorlefen_message5(cad_not_open_message, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -56,12 +56,12 @@ Partial Public Class Form1
 
             Try
                 ' The pauses space out the COM calls so CAD can answer between requests.
-                System.Threading.Thread.Sleep(cad_wait_time)
-                Extents = AcadApp.GetVariable("EXTMAX") ' (double) Area extents (read-only)
-                System.Threading.Thread.Sleep(cad_wait_time)
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
+                Extents = cadCommands.GetVariable("EXTMAX") ' (double) Area extents (read-only)
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
-                ExtentsMin = AcadApp.GetVariable(Extents, "EXTMIN")
-                System.Threading.Thread.Sleep(cad_wait_time)
+                ExtentsMin = cadCommands.GetVariable(Extents, "EXTMIN")
+                System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(version, "Ετοιμαστείτε ο autocad δεν απαντά.", "")
@@ -84,7 +84,7 @@ Partial Public Class Form1
 
             Try
 
-                AcadApp.SaveAs(DxfFile_Path)
+                cadCommands.SaveAs(DxfFile_Path)
 
             Catch ex As System.Exception
                 Class_Varius.lorlefen_message5(version, "Ετοιμαστείτε ο autocad δεν απαντά.", "")
@@ -230,7 +230,7 @@ Partial Public Class Form1
     '################################################################################################################################################################################
     Private Sub ΕπιλογήBreaklineToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήBreaklineToolStripMenuItem.Click
 
-        If Class_telikos_elegxos_leptwn.check_license_final_return_True_or_False(86) = False Then Exit Sub
+        If Class_telikos_elegxos_leptwn.licenseSelect(86) = False Then Exit Sub
 
         Dim customCulture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
         customCulture.NumberFormat.NumberGroupSeparator = ","
@@ -238,11 +238,11 @@ Partial Public Class Form1
         Thread.CurrentThread.CurrentCulture = customCulture
         Thread.CurrentThread.CurrentUICulture = customCulture
 
-        Dim result As Boolean = AcadApp.visible
+        Dim result As Boolean = cadCommands.visible
 
         ' av to ergaleio den einai anikto
         If result = False Then
-            lorlefen_message5(cad_not_open_message, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Exit Sub
         End If
 
@@ -273,7 +273,7 @@ Partial Public Class Form1
                 Dim Kovw() As Double = Nothing
                 Dim kwd_BreakLine As String = ""
 
-                AcadApp.GetInteger(Kovw, kwd_BreakLine,
+                cadCommands.GetInteger(Kovw, kwd_BreakLine,
                 "Επιλέξτε το αναγνωριστικό κόμψο BreakLine ή [] για έξοδο.")
 
                 ' An empty keyword restarts the prompt without reading Kovw.
@@ -346,7 +346,7 @@ Partial Public Class Form1
 
     Private Sub ΕπιλογήΟριογραμμήςToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΟριογραμμήςToolStripMenuItem.Click
 
-        If Class_telikos_elegxos_leptwn.check_license_final_return_True_or_False(87) = False Then Exit Sub
+        If Class_telikos_elegxos_leptwn.licenseSelect(87) = False Then Exit Sub
 
         Dim customCulture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
         customCulture.NumberFormat.NumberGroupSeparator = ","
@@ -360,11 +360,11 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        Dim result As Boolean = AcadApp.visible
+        Dim result As Boolean = cadCommands.visible
 
         ' αν το ergaleio den einai anikto
         If result = False Then
-            lorlefen_message5(cad_not_open_message, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Exit Sub
         End If
 
@@ -378,7 +378,7 @@ Partial Public Class Form1
         ' Kovw : Θα περιέχει τη λίστα των συντεταγμένων
         'kwd_Boundline  : Θα περιέχει το keyword που επέλεξες
         Try
-            AcadApp.GetInteger(Kovw, kwd_Boundline,
+            cadCommands.GetInteger(Kovw, kwd_Boundline,
             "Επιλέξτε κόμψο αναγνωριστικό στο περίγραμμα ή [Πολύγωνο]")
 
         Catch ex As System.Exception
@@ -424,9 +424,9 @@ Partial Public Class Form1
         ' The selected points are rebuilt from TempPointsForDtm, the unmerged set from the point
         ' pick. The 0.05 merge from that step is not carried over here.
         Class_DtmLorlefen.RemovePointsLogoYpsometrouKaiLogoApostasis(Class_DtmLorlefen.TempPointsForDtm,
-                                                                 foo_ypsometrou,
-                                                                 apostasi_value,
-                                                                 ADIASTATO_buffer,
+                                                                 UserPromptBox.Zmin_selectionRedactor,
+                                                                 UserPromptBox.Zmax_selectionRedactor,
+                                                                 UserPromptBox.Radious_selectionRedactor,
                                                                  Class_DtmLorlefen.selectedPointsForDtm)
 
         ' Both counts are filled by the call below, which uses a 0.001 tolerance.
@@ -504,7 +504,7 @@ Partial Public Class Form1
 
             End If
         Catch ex As Exception
-            lorlefen_message5(ex.ToString, "")
+            ShowMessage(ex.ToString, "")
         End Try
     End Sub
 

@@ -61,10 +61,10 @@ Partial Public Class Form1
             Else
                 ' Only one line window is allowed. A second click while it is open does nothing,
                 ' and any exception here is swallowed.
-                Dim isOpen = Application.OpenForms().OfType(Of Form_add_line).Any
+                Dim isOpen = Application.OpenForms().OfType(Of Form_sxediasiGrammisApoSimia).Any
                 If Not isOpen Then
 
-                    Dim l As New Form_add_line
+                    Dim l As New Form_sxediasiGrammisApoSimia
                     l.Show()
 
                 End If

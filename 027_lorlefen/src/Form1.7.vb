@@ -29,7 +29,7 @@ Partial Public Class Form1
     Private messageCaption As String
 
     Private Sub ΣημείωνToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣημείωνToolStripMenuItem.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         ' The current culture is cloned because it can be read-only. The clone uses "," for
         ' decimals and "." for grouping, and is set on the UI thread, so it stays in force after
         ' this handler returns and affects all later number formatting and parsing on that thread.
@@ -82,7 +82,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕπιφάνειαςToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιφάνειαςToolStripMenuItem.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         OpenFileDialog1.Title = "Άνοιγμα Ψηφιακούμοντέλου Εδάφους (DXF format)"
         ' FileName is cleared first because the dialog's result is not checked. A cancelled dialog
         ' leaves it empty, and that is how cancel is detected below instead of reusing the
@@ -93,8 +93,7 @@ Partial Public Class Form1
         If OpenFileDialog1.FileName = "" Then
             Exit Sub
         End If
-        ' path is a form-level field, so it keeps this file name after the handler ends.
-        path = OpenFileDialog1.FileName
+        Dim path As String = OpenFileDialog1.FileName
         Dim surface3d As New List(Of Class_DtmLorlefen.DtmTriangle)
         Dim result As Boolean = Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfDtmTriangle(surface3d, path)
         If result = False Then
@@ -117,11 +116,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = CadApplication.Valid()
+            Dim is_valid_version As Boolean = cadCommands.Valid()
             If is_valid_version = False Then
-                ShowCadMessage(unsupportedVersionMessage, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
             Dim isOpen As Boolean = False
@@ -148,19 +147,19 @@ Partial Public Class Form1
     End Sub
 
     Private Sub TestPointInTriangleToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        If CadApplication Is Nothing Then Exit Sub
-        Dim is_valid_version As Boolean = CadApplication.Valid()
+        If cadCommands Is Nothing Then Exit Sub
+        Dim is_valid_version As Boolean = cadCommands.Valid()
         Dim trianglePoints As Double()
         Dim message As String
         If is_valid_version = False Then
-            ShowCadMessage(unsupportedVersionMessage, "")
+            ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
         Else
             trianglePoints = Nothing
             message = ""
             System.Threading.Thread.Sleep(500)
-            CadApplication.SelectTrianglePoints(trianglePoints, message, "")
-            Dim pointCoordinates As Double() = CadApplication.GetPointCoordinates("")
+            cadCommands.SelectTrianglePoints(trianglePoints, message, "")
+            Dim pointCoordinates As Double() = cadCommands.GetPointCoordinates("")
             Dim testPoint As New Class_Mikotomi.mikPoint
             Dim triangle As New Class_Mikotomi.mikTriangle
             Dim vertex1 As New Class_Mikotomi.mikPoint
@@ -184,7 +183,7 @@ Partial Public Class Form1
             testPoint.x = pointCoordinates(0)
             testPoint.y = pointCoordinates(1)
             testPoint.z = 0
-            ShowCadMessage(CStr(Class_Mikotomi.mathMikotomi.isPointInsideTriangle(testPoint, triangle)), CStr(Class_Mikotomi.mathMikotomi.getElevationOfPointInsideTriangle(testPoint, triangle)))
+            ShowMessage(CStr(Class_Mikotomi.mathMikotomi.isPointInsideTriangle(testPoint, triangle)), CStr(Class_Mikotomi.mathMikotomi.getElevationOfPointInsideTriangle(testPoint, triangle)))
         End If
     End Sub
 
@@ -213,11 +212,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub LayerManagerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LayerManagerToolStripMenuItem.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = CadApplication.Valid()
+            Dim is_valid_version As Boolean = cadCommands.Valid()
             If is_valid_version = False Then
-                ShowCadMessage(unsupportedVersionMessage, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
             Dim isOpen As Boolean = False
@@ -238,9 +237,9 @@ Partial Public Class Form1
 
     Private Sub ΕισαγωγήTextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕισαγωγήTextToolStripMenuItem.Click
         Try
-            Dim is_valid_version As Boolean = CadApplication.Valid()
+            Dim is_valid_version As Boolean = cadCommands.Valid()
             If is_valid_version = False Then
-                ShowCadMessage(unsupportedVersionMessage, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
             ' This is the same single-instance rule, checked by type through LINQ.
@@ -255,11 +254,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΛίσταTextΣχεδίουToolStripMenuItem1.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = CadApplication.Valid()
+            Dim is_valid_version As Boolean = cadCommands.Valid()
             If is_valid_version = False Then
-                ShowCadMessage(unsupportedVersionMessage, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
             Dim isOpen As Boolean = False
@@ -279,23 +278,23 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = CadApplication.Valid()
+            Dim is_valid_version As Boolean = cadCommands.Valid()
             If is_valid_version = False Then
-                ShowCadMessage(unsupportedVersionMessage, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
             ' Here an open instance is found by its Name string rather than its type. It is
             ' brought to front and activated instead of a second one being created.
             For Each currentForm As Form In Application.OpenForms
-                If currentForm.Name = "Form_add_line" Then
+                If currentForm.Name = "Form_sxediasiGrammisApoSimia" Then
                     currentForm.BringToFront()
                     currentForm.Activate()
                     Exit Sub
                 End If
             Next
-            Dim form As New Form_add_line
+            Dim form As New Form_sxediasiGrammisApoSimia
             form.Show()
         Catch ex As Exception
 
@@ -303,7 +302,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕξαγωγήΣυντεταγμένωνΚορυφώνΓραμμήςToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕξαγωγήΣυντεταγμένωνΚορυφώνΓραμμήςToolStripMenuItem.Click
-        If CadApplication Is Nothing Then Exit Sub
+        If cadCommands Is Nothing Then Exit Sub
         ' The same thread-wide culture change as in the point-based DTM handler applies here. It
         ' takes effect before the coordinate strings are built, so decimals in the file use ",".
         Dim Culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
@@ -312,15 +311,15 @@ Partial Public Class Form1
         Threading.Thread.CurrentThread.CurrentCulture = Culture
         Threading.Thread.CurrentThread.CurrentUICulture = Culture
 
-        Dim is_valid_version As Boolean = CadApplication.Valid()
+        Dim is_valid_version As Boolean = cadCommands.Valid()
         If is_valid_version = False Then
-            ShowCadMessage(unsupportedVersionMessage, "")
+            ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
             Exit Sub
         End If
         Try
             Dim s7 As New List(Of String)
-            s7 = CadApplication.Select_Polylines_Returning_Coordinates_2()
+            s7 = cadCommands.Select_Polylines_Returning_Coordinates_2()
 
             If s7.Count > 0 Then
                 SaveFileDialog1.Title = "Αποθήκευση Αρχείου Συντεταγμένων(.txt format)"
@@ -358,7 +357,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ' Any failure from polyline selection onward ends with a full regeneration command
             ' sent to the CAD application.
-            CadApplication.RunInterCommand("'_.REGENALL ")
+            cadCommands.RunInterCommand("'_.REGENALL ")
         End Try
     End Sub
 

@@ -48,6 +48,9 @@ Partial Public Class Form1
     Private serverAddress As String
     Private sWait, sGoogleMapForm, sExportDxfCadastreCommand, sConnectionLangDialog As String
     Private sCadComboboxDefaultText, sCadComboboxDefaultText2, sCadComboboxDefaultText3, sCadComboboxDefaultText4 As String
+    Private unsupportedVersionMessage As String
+    ' The pause (ms) before a saved file is opened.
+    Private time_message As Integer
     ' The CAD numbers selectCadVersion gives the elmeTo 2020 and the 27th label (the sequence of cadVerNum).
     Private Const elmeto2020ver As Integer = 13
     Private Const offset27 As Integer = 27

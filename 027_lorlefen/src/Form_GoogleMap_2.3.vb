@@ -230,6 +230,9 @@ Partial Public Class Form_GoogleMap_2
                 ' This is set only after all four corners are converted.
                 ' gotoLocationWhenMapBrowserStarts reads it to redraw the area after a page load.
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = True
+                ' Starts the periodic tile count and enables map type switching from here on.
+                TimerCalcMapTiles.Start()
+                eLoZov9TBd = True
                 ' The checkbox only decides whether the outline is drawn; the zoom happens either
                 ' way.
                 If CheckBox_Hide_Rectangle.Checked Then

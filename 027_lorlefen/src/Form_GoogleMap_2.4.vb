@@ -31,11 +31,6 @@ Partial Public Class Form_GoogleMap_2
 
     End Sub
 
-    Private Sub TSBtn_SelectArea_Click(sender As Object, e As EventArgs)
-        ' Starts the periodic tile count and enables map type switching from here on.
-        TimerCalcMapTiles.Start()
-        eLoZov9TBd = True
-    End Sub
     Private Sub Button_Cartesians_Coords_Go_Click(sender As Object, e As EventArgs) Handles Button_Cartesians_Coords_Go.Click
         Try
 

@@ -702,7 +702,7 @@ Public Class form_KtimaMapCrop2
             Return
         End If
 
-        Dim newImage As String = CStr(newImage)
+        Dim newImage As String = CStr(Module_global.newImage)
         If String.IsNullOrWhiteSpace(newImage) Then
             MessageBox.Show("Δεν ορίστηκε φάκελος εικόνας διορθωμένων (πεδίο «Διαδρομή αποθήκευσης» της φόρμας). Ανοίξτε ξανά την ενέργεια με επιλεγμένο φάκελο εξόδου.", "Αποθήκευση", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return

@@ -214,7 +214,7 @@ Public Class Form_addText_2
                 Exit Do
             End Try
             If p Is Nothing Then Exit Do
-            cadCommands.AddText(TBinsert.Text, p, CDbl(NUDTextHeight.Value), "bottom" & textAlign.ToLower())
+            cadCommands.AddText(TBinsert.Text, p, CDbl(NUDTextHeight.Value), "middle" & textAlign.ToLower())
         Loop
         Me.Show()
 

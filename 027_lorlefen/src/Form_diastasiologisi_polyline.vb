@@ -29,7 +29,7 @@ Public Class Form_diastasiologisi_polyline
         Threading.Thread.Sleep(500)
 
         cadCommands.getCoordinatesFromLwPolyline(start_pline, kodikos, "Επίλεξε POLYLINE")
-        If kodikos = "" Then
+        If kodikos = "" Or kodikos = "Failed" Then
             ShowMessage("POLYLINE δεν επιλέχθηκε." & vbCrLf, "")
             Me.Show()
             Exit Sub

@@ -14,7 +14,7 @@ Public Class Form_registration_2
         checkregister.computePcCode()
         TB_pccode.Text = checkregister.pcCode
 
-        If Not (checkregister.isValidSerial(My.Settings.Scode)) Then
+        If Not (CadastralTools.CadastralHelpers.IsValidChecksumCode(My.Settings.Scode)) Then
             BT_UNREGISTER.Hide()
             TB_REGISTRATION_CODE.Text = ""
             Dim myTrialDaysLeft As Integer = checkregister.trialDays -
@@ -157,7 +157,7 @@ Public Class Form_registration_2
                                myavlue = registerProgram(myCode, checkregister.pcCode)
                            End Sub)
 
-            If (checkregister.isValidSerial(myavlue)) Then
+            If (CadastralTools.CadastralHelpers.IsValidChecksumCode(myavlue)) Then
                 My.Settings.pccode1 = checkregister.pcCode
                 My.Settings.regCode = myCode
                 My.Settings.Scode = myavlue

@@ -187,16 +187,16 @@ Public Class Form_xartisKtimatologiou_Theasi2
     Dim result_lisp As Boolean
     ' The LISP draw check runs before the form is minimized, so a failure leaves the form in
     ' place.
-    result_lisp = CBool(Module_Globals.CadConnector.UseLispDraw)
+    result_lisp = CBool(cadCommands.connect2Cad())
 
     If result_lisp = False Then
-      Class_Varius.lorlefen_message3(Module_Globals.ErrMessageLispDraw, "")
+      Class_Varius.lorlefen_message3(Module_Globals.NoCadConnectionMessage, "")
       Me.Show()
       Exit Sub
     End If
 
     If My.Settings.DontShowGoToCad = False Then
-      Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Χ,Υ (Σημείου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.CadAppName, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στο σημείο/αρχή που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
+      Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Χ,Υ (Σημείου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στο σημείο/αρχή που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
     End If
 
     Try
@@ -204,11 +204,11 @@ Public Class Form_xartisKtimatologiou_Theasi2
       ' the UI thread for SmallDelay.
       Me.WindowState = FormWindowState.Minimized  ' Ελαχιστοποιώ την παρούσα Φόρμα. 
       Dim point_coords(2) As Double
-      Threading.Thread.Sleep(Module_Globals.SmallDelay) ' Add a small delay to ensure stability
+      Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute) ' Add a small delay to ensure stability
       Try
         ' Any exception from GetPoint is reported as a cancel and ends the handler with the form
         ' restored.
-        point_coords = Module_Globals.CadConnector.GetPoint("Επιλέξτε σημείο: ")  ' <---- Επιλογή ενός σημείου από το τρέχον αρχείο του CAD
+        point_coords = cadCommands.GetPoint("Επιλέξτε σημείο: ")  ' <---- Επιλογή ενός σημείου από το τρέχον αρχείο του CAD
       Catch ex As Exception
         Class_Varius.lorlefen_message5("CAD -> Επιστροφή στο Lorlefen", "Ακύρωση", "")
 
@@ -227,7 +227,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
       End Try
 
-      Threading.Thread.Sleep(Module_Globals.SmallDelay) ' Add a small delay to ensure stability
+      Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute) ' Add a small delay to ensure stability
       ' Only X and Y are read, and index 2 is ignored. These limits match those in
       ' Btn_goToPoint_Click and Btn_SelectArea_Click and must change together.
       Dim x As Double = point_coords(0)
@@ -320,15 +320,15 @@ Public Class Form_xartisKtimatologiou_Theasi2
     Threading.Thread.CurrentThread.CurrentUICulture = ci
 
     Dim result_lisp As Boolean
-    result_lisp = CBool(Module_Globals.CadConnector.UseLispDraw)
+    result_lisp = CBool(cadCommands.connect2Cad())
 
     If result_lisp = False Then
-      Module_Globals.lorlefen_message4(Module_Globals.ErrMessageLispDraw, "")
+      Module_Globals.ShowMessage(Module_Globals.NoCadConnectionMessage, "")
       Me.Show()
     Else
       Try
         If My.Settings.DontShowGoToCad = False Then
-          Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Πολυγώνου (Μια ενεργή γραμμή Πολυγωνου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.CadAppName, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στα όρια πολυγώνου που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
+          Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Πολυγώνου (Μια ενεργή γραμμή Πολυγωνου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στα όρια πολυγώνου που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
         End If
 
         Me.WindowState = FormWindowState.Minimized  ' Ελαχιστοποιώ την παρούσα Φόρμα. 
@@ -337,7 +337,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         ' Blocks the UI thread for a fixed 500 ms, not the SmallDelay used by the other handlers.
         Threading.Thread.Sleep(500)
         Try
-          Module_Globals.CadConnector.GetPolylineVerticesWithType(polygon_coords, polyline_type, "Επιλέξτε πολύγραμμη: ")
+          cadCommands.getCoordinatesFromLwPolyline(polygon_coords, polyline_type, "Επιλέξτε πολύγραμμη: ")
         Catch ex As Exception
           Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή πολυγώνου στο CAD", "Δοκιμάστε ξανά αργότερα!", "")
 
@@ -352,7 +352,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Exit Sub
         End Try
 
-        Threading.Thread.Sleep(Module_Globals.SmallDelay) ' Add a small delay to ensure stability
+        Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute) ' Add a small delay to ensure stability
 
         ' The type string is the only result check. "", "Cancel" and "NotAPolyline" stop here, and
         ' any other value is drawn on the map as it is.
@@ -445,30 +445,30 @@ Public Class Form_xartisKtimatologiou_Theasi2
     Threading.Thread.CurrentThread.CurrentUICulture = ci
 
     Dim result_lisp As Boolean
-    result_lisp = CBool(Module_Globals.CadConnector.UseLispDraw)
+    result_lisp = CBool(cadCommands.connect2Cad())
 
     If result_lisp = False Then
-      Module_Globals.lorlefen_message4(Module_Globals.ErrMessageLispDraw, "")
+      Module_Globals.ShowMessage(Module_Globals.NoCadConnectionMessage, "")
       Me.Show()
       Exit Sub
     End If
 
     Try
       If My.Settings.DontShowGoToCad = False Then
-        Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Περιοχής", "Επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο. " & Module_Globals.CadAppName, "Ορίστε με το ποντίκι δύο απέναντι γωνίες της περιοχής.")
+        Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Περιοχής", "Επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο. " & Module_Globals.cadVer, "Ορίστε με το ποντίκι δύο απέναντι γωνίες της περιοχής.")
       End If
 
       Me.WindowState = FormWindowState.Minimized  ' Ελαχιστοποιώ την παρούσα Φόρμα. 
       Dim gs2wg_converter As New gs2wg.Class1()
 
       Try
-        Threading.Thread.Sleep(Module_Globals.SmallDelay) ' Add a small delay to ensure stability
+        Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute) ' Add a small delay to ensure stability
         ' GetCorner receives the first corner as its base point. Both picks are stored in
         ' Module_Globals, so they remain there after this handler ends.
-        Module_Globals.AreaPoint1 = Module_Globals.CadConnector.GetPolygonCoords("Επιλέξτε την πρώτη γωνία: ")
-        Threading.Thread.Sleep(Module_Globals.SmallDelay)
-        Module_Globals.AreaPoint2 = Module_Globals.CadConnector.GetCorner(Module_Globals.AreaPoint1, "Επιλέξτε την απέναντι γωνία: ")
-        Threading.Thread.Sleep(Module_Globals.SmallDelay)
+        Module_Globals.AreaPoint1 = cadCommands.GetPoint("Επιλέξτε την πρώτη γωνία: ")
+        Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
+        Module_Globals.AreaPoint2 = cadCommands.GetCorner(Module_Globals.AreaPoint1, "Επιλέξτε την απέναντι γωνία: ")
+        Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
       Catch ex As Exception
         Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή περιοχής στο CAD: ", "Δοκιμάστε ξανά αργότερα!", "")
 
@@ -644,7 +644,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       Dim targetForm As Form = System.Windows.Forms.Application.OpenForms().OfType(Of Form).FirstOrDefault(Function(f) String.Equals(f.Name, myChildFormName, StringComparison.OrdinalIgnoreCase))
       If targetForm Is Nothing Then
 
-        Dim form_KtimaMapCrop As New form_KtimaMapCrop2()
+        Dim form_KtimaMapCrop As New form_KtimaMapCrop2(imageFile)
         form_KtimaMapCrop.ImagePath = imageFile
         form_KtimaMapCrop.Show()
 
@@ -733,10 +733,10 @@ Public Class Form_xartisKtimatologiou_Theasi2
       TimerCheckKtimaMapSelectedPoly2.Start()
     Else
       If result.Item1 = True Then
-        Dim UseLispDraw2 As Boolean = CBool(Module_Globals.CadConnector.UseLispDraw)
+        Dim UseLispDraw2 As Boolean = CBool(cadCommands.connect2Cad())
 
         If UseLispDraw2 = False Then
-          Module_Globals.lorlefen_message4(Module_Globals.ErrMessageLispDraw, "")
+          Module_Globals.ShowMessage(Module_Globals.NoCadConnectionMessage, "")
           Me.Show()
           Exit Sub
         End If
@@ -758,7 +758,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
           Try
-            Module_Globals.CadConnector.insert_dxf_to_drawing(legacyFilePath)
+            cadCommands.LoadDxfTodWG_File(legacyFilePath)
 
           Catch ex As Exception
 
@@ -768,11 +768,11 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
           End Try
 
-          Threading.Thread.Sleep(Module_Globals.SmallDelay)
+          Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
 
           ' Zoom failures are ignored because the insert has already succeeded by this point.
           Try
-            Module_Globals.CadConnector.Zoom_Extents()
+            cadCommands.Zoom_Extents()
           Catch ex As Exception
             ' do nothing
           End Try
@@ -801,9 +801,9 @@ Public Class Form_xartisKtimatologiou_Theasi2
             doubleArray2(1) = ktima_egsa_list_of_y(ktima_egsa_list_of_y.Count - 1) + 10
             doubleArray2(2) = 0
 
-            Threading.Thread.Sleep(Module_Globals.SmallDelay)
-            Module_Globals.CadConnector.zoom_window(doubleArray1, doubleArray2)
-            Threading.Thread.Sleep(Module_Globals.SmallDelay * 5)
+            Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
+            cadCommands.zoomWindow(doubleArray1, doubleArray2)
+            Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute * 5)
 
           Catch ex As Exception
             ' do nothing 

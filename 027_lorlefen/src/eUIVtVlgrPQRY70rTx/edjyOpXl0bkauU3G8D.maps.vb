@@ -26,6 +26,24 @@ Namespace eUIVtVlgrPQRY70rTx
         ''' <summary>The folder where form_KtimaMapCrop2 saves the cropped map images (beside the WMS downloads).</summary>
         Public newImage As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Ktimatologio_Map_Image")
 
+        ''' <summary>The web map that Form_xartisKtimatologiou_Theasi2 opens (its three pages) and the CAD pick it starts with.</summary>
+        Public Enum MapKind
+            Theasi1
+            Theasi2
+            Theasi3
+        End Enum
+        Public Enum ToolKind
+            None
+            Point
+            Polygon
+            Area
+        End Enum
+        Public MapSource As MapKind
+        Public SelectedTool As ToolKind
+        ''' <summary>The two corners of the area picked in the CAD for the web map.</summary>
+        Public AreaPoint1 As Double()
+        Public AreaPoint2 As Double()
+
         ''' <summary>Date and time as file-name text, e.g. 20261214_153012.</summary>
         Public Sub getDateTimeString(ByRef text As String)
             text = DateTime.Now.ToString("yyyyMMdd_HHmmss")

@@ -20,14 +20,17 @@ Namespace eUIVtVlgrPQRY70rTx
         Public trialDays As Integer
         Public msg_from_server As String = ""
 
-        ''' <summary>The parts of the program behind the licence: each is open while the product is registered or in trial.</summary>
+        ''' <summary>
+        ''' The licence gate of a part of the program (a licensePart, or the id of the menu command that asks):
+        ''' each is open while the product is registered or in trial.
+        ''' </summary>
         Public Enum licensePart
             lights
             settings
             lightsEro
         End Enum
 
-        Public Function licenseSelect(part As licensePart) As Boolean
+        Public Function licenseSelect(part As Integer) As Boolean
             Return LicenceState.IsActive()
         End Function
 
