@@ -17,7 +17,7 @@ Partial Public Class Form1
         Thread.CurrentThread.CurrentUICulture = culture
         Dim cadReady As Boolean
         Try
-            If Not CadGlobals.CheckCad() Then
+            If Not CadGlobals.is_cad_selected() Then
                 CadGlobals.ShowMessage("", "")
                 Return
             End If
@@ -26,11 +26,11 @@ Partial Public Class Form1
         End Try
         ' The old polygon and flag are cleared first, so a cancelled or failed pick leaves no
         ' earlier selection behind.
-        CadGlobals.PolygonLatLon.Clear()
-        CadGlobals.PolygonSelected = False
-        cadReady = CBool(CadGlobals.CadApp.IsReady)
+        CadGlobals.SelectedPolylineVertices.Clear()
+        CadGlobals.GoToPolylineClick = False
+        cadReady = CBool(CadGlobals.cadCommands.connect2Cad())
         If Not cadReady Then
-            CadGlobals.ShowMessage(CadGlobals.CadNotReadyMessage, "")
+            CadGlobals.ShowMessage(CadGlobals.NoCadConnectionMessage, "")
             Me.Show()
         Else
             Try
@@ -43,7 +43,7 @@ Partial Public Class Form1
                 End If
             Catch ex As Exception
             End Try
-            If Not My.Settings.DontShowGoToCad Then Class_Varius.lorlefen_message5(messageTitle, "" & CadGlobals.CadName, "")
+            If Not My.Settings.DontShowGoToCad Then Class_Varius.lorlefen_message5(messageTitle, "" & CadGlobals.cadVer, "")
             Try
                 Dim coords() As Double = Nothing
                 Dim xList As New List(Of Double)
@@ -54,12 +54,12 @@ Partial Public Class Form1
                 Dim converter As gs2wg.Class1
                 Dim mapForm As Form_GoogleMap_2
                 Try
-                    CadGlobals.CadApp.SelectPolygon(coords, result, "")
+                    CadGlobals.cadCommands.getCoordinatesFromLwPolyline(coords, result, "")
                 Catch ex As Exception
                     Class_Varius.lorlefen_message3("", "")
                     Return
                 End Try
-                Thread.Sleep(CadGlobals.CadDelay)
+                Thread.Sleep(CadGlobals.timeWaitOrderExecute)
                 If result = "" Then
                     Class_Varius.lorlefen_message3("", "")
                     Me.Show()
@@ -80,17 +80,17 @@ Partial Public Class Form1
                 ' three vertices UBound is 5 and i takes 0, 2 and 4. An odd length makes coords(i
                 ' + 1) throw, and the outer Catch handles it.
                 For i = 0 To UBound(coords, 1) Step 2
-                    Dim pt As New CadGlobals.CadPoint
+                    Dim pt As New Class_DxfToCad.EgsaPoint
                     pt.X = coords(i)
                     pt.Y = coords(i + 1)
-                    pt.Name = ""
+                    pt.aa = ""
                     pt.Description = ""
                     xList.Add(pt.X)
                     yList.Add(pt.Y)
                     Dim lat As Double = CDbl(converter.latwgs(pt.X, pt.Y))
                     Dim lon As Double = CDbl(converter.lonwgs(pt.X, pt.Y))
-                    CadGlobals.PolygonLatLon.Add(lat)
-                    CadGlobals.PolygonLatLon.Add(lon)
+                    CadGlobals.SelectedPolylineVertices.Add(lat)
+                    CadGlobals.SelectedPolylineVertices.Add(lon)
                 Next
                 ' X and Y are sorted separately, so the min and max corners are bounding-box
                 ' corners rather than picked vertices. Vertices (100000, 4000000) and (200000,
@@ -99,10 +99,10 @@ Partial Public Class Form1
                 yList.Sort()
                 ' These bounds are written before the range checks below, so they hold new values
                 ' even when the pick is rejected.
-                CadGlobals.MinLat = CDbl(converter.latwgs(xList(0), yList(0)))
-                CadGlobals.MinLon = CDbl(converter.lonwgs(xList(0), yList(0)))
-                CadGlobals.MaxLat = CDbl(converter.latwgs(xList(xList.Count - 1), yList(yList.Count - 1)))
-                CadGlobals.MaxLon = CDbl(converter.lonwgs(xList(xList.Count - 1), yList(yList.Count - 1)))
+                CadGlobals.PolylineMinX = CDbl(converter.latwgs(xList(0), yList(0)))
+                CadGlobals.PolylineMinY = CDbl(converter.lonwgs(xList(0), yList(0)))
+                CadGlobals.PolylineMaxX = CDbl(converter.latwgs(xList(xList.Count - 1), yList(yList.Count - 1)))
+                CadGlobals.PolylineMaxY = CDbl(converter.lonwgs(xList(xList.Count - 1), yList(yList.Count - 1)))
                 ' Only the sorted extremes are tested, which is enough to put every vertex inside
                 ' X 80000–1050000 and Y 3760000–4660000.
                 If xList(0) < 80000.0 Or xList(xList.Count - 1) > 1050000.0 Then
@@ -115,7 +115,7 @@ Partial Public Class Form1
                 End If
                 ' This is the only place the flag becomes True, after both range checks have
                 ' passed.
-                CadGlobals.PolygonSelected = True
+                CadGlobals.GoToPolylineClick = True
                 mapForm = New Form_GoogleMap_2()
                 mapForm.Show()
                 mapForm.Activate()
@@ -137,7 +137,7 @@ Partial Public Class Form1
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
         Try
-            If Not CadGlobals.CheckCad() Then
+            If Not CadGlobals.is_cad_selected() Then
                 Class_Varius.lorlefen_message3("", "")
                 Return
             End If
@@ -146,7 +146,7 @@ Partial Public Class Form1
         End Try
         ' The map type is set before the reuse check, so an existing window is reactivated with
         ' this setting too.
-        CadGlobals.MapScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
+        CadastralTools.CadastralHelpers.ScriptSettings.mapType = Class_XartesKtimatologiouScriptSettings_.maptype_.theasiXarton
         Try
             ' An existing cadastre window is restored and brought forward instead of opening a
             ' second one.
@@ -170,8 +170,8 @@ Partial Public Class Form1
     Private Sub ΕπιλογήΣημείουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΣημείουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem.Click
         ' These handlers differ only in the map kind and pick mode they set before opening the
         ' viewer.
-        CadGlobals.SelectedMapKind = CadGlobals.MapKind.Ktimatologio
-        CadGlobals.SelectedPickMode = CadGlobals.PickMode.Point
+        CadGlobals.MapSource = CadGlobals.MapKind.Theasi1
+        CadGlobals.SelectedTool = CadGlobals.ToolKind.Point
         Dim viewForm As New Form_xartisKtimatologiou_Theasi2()
         viewForm.Show()
         viewForm.BringToFront()
@@ -186,8 +186,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΘέασηΧάρτηToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΘέασηΧάρτηToolStripMenuItem.Click
-        CadGlobals.SelectedMapKind = CadGlobals.MapKind.DasikosXartis
-        CadGlobals.SelectedPickMode = CadGlobals.PickMode.None
+        CadGlobals.MapSource = CadGlobals.MapKind.Theasi3
+        CadGlobals.SelectedTool = CadGlobals.ToolKind.None
         Dim viewForm As New Form_xartisKtimatologiou_Theasi2()
         viewForm.Show()
         viewForm.BringToFront()
@@ -197,8 +197,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕπιλογήΣημείουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΣημείουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem1.Click
-        CadGlobals.SelectedMapKind = CadGlobals.MapKind.DasikosXartis
-        CadGlobals.SelectedPickMode = CadGlobals.PickMode.Point
+        CadGlobals.MapSource = CadGlobals.MapKind.Theasi3
+        CadGlobals.SelectedTool = CadGlobals.ToolKind.Point
         Dim viewForm As New Form_xartisKtimatologiou_Theasi2()
         viewForm.Show()
         viewForm.BringToFront()
@@ -208,8 +208,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕπιλογήΠολυγώνουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠολυγώνουΣτοCADΚαιΘέασηΣτοΧάρτηToolStripMenuItem1.Click
-        CadGlobals.SelectedMapKind = CadGlobals.MapKind.DasikosXartis
-        CadGlobals.SelectedPickMode = CadGlobals.PickMode.Polygon
+        CadGlobals.MapSource = CadGlobals.MapKind.Theasi3
+        CadGlobals.SelectedTool = CadGlobals.ToolKind.Polygon
         Dim viewForm As New Form_xartisKtimatologiou_Theasi2()
         viewForm.Show()
         viewForm.BringToFront()
@@ -224,9 +224,9 @@ Partial Public Class Form1
         Dim xs, ys As List(Of Double)
         Dim wmsForm As Form_KtimaWms2
         Try
-            cadReady = CBool(CadGlobals.CadApp.IsReady)
+            cadReady = CBool(CadGlobals.cadCommands.connect2Cad())
             If Not cadReady Then
-                CadGlobals.ShowMessage(CadGlobals.CadNotReadyMessage, "")
+                CadGlobals.ShowMessage(CadGlobals.NoCadConnectionMessage, "")
                 Me.Show()
                 Return
             End If
@@ -243,8 +243,8 @@ Partial Public Class Form1
             Try
                 ' GetCorner uses the first point as its base. A cancelled pick throws, and the
                 ' method then returns without a message.
-                CadGlobals.FirstCorner = CType(CadGlobals.CadApp.GetPoint(""), Double())
-                CadGlobals.SecondCorner = CType(CadGlobals.CadApp.GetCorner(CadGlobals.FirstCorner, ""), Double())
+                CadGlobals.wmsFirstPoint = CType(CadGlobals.cadCommands.GetPoint(""), Double())
+                CadGlobals.wmsSecondPoint = CType(CadGlobals.cadCommands.GetCorner(CadGlobals.wmsFirstPoint, ""), Double())
             Catch ex As Exception
                 Return
             End Try
@@ -252,10 +252,10 @@ Partial Public Class Form1
             ys = New List(Of Double)
             ' Each corner is rounded to three decimals before the range test, so the test and the
             ' stored bounds use the same values.
-            x1 = Math.Round(CadGlobals.FirstCorner(0), 3)
-            y1 = Math.Round(CadGlobals.FirstCorner(1), 3)
-            x2 = Math.Round(CadGlobals.SecondCorner(0), 3)
-            y2 = Math.Round(CadGlobals.SecondCorner(1), 3)
+            x1 = Math.Round(CadGlobals.wmsFirstPoint(0), 3)
+            y1 = Math.Round(CadGlobals.wmsFirstPoint(1), 3)
+            x2 = Math.Round(CadGlobals.wmsSecondPoint(0), 3)
+            y2 = Math.Round(CadGlobals.wmsSecondPoint(1), 3)
             If x1 < 80000.0 Or x1 > 1050000.0 Then
                 CadGlobals.ShowMessage("", "")
                 Return

@@ -7,7 +7,7 @@ Partial Public Class Form1
     Private Sub ΚτηματολόγιοwebToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΚτηματολόγιοwebToolStripMenuItem.Click
 
         ' The license check runs first, so a refused license leaves the thread culture unchanged.
-        If security_service.tryOff_no_license_message(security_service.tryOff_no_license_message_srv_X) Then Exit Sub
+        If Not security_service.licenseSelect(security_service.tryOff_no_license_message_srv_X) Then Exit Sub
         Dim culture As CultureInfo = CultureInfo.CurrentCulture.Clone()
         culture.NumberFormat.NumberGroupSeparator = "," ' Change the thousands separator
         culture.NumberFormat.NumberDecimalSeparator = "." ' Change the decimal separator
@@ -18,7 +18,7 @@ Partial Public Class Form1
 
         Try
             ' An exception from this check ends the command silently.
-            If Not Module_Globals.IsDrawingOpen() Then
+            If Not Module_Globals.is_cad_selected() Then
                 Class_Varius.lorlefen_message3("Δεν ορίστηκε ανοιχτό σχέδιο", "")
                 Exit Sub
             End If
@@ -26,9 +26,9 @@ Partial Public Class Form1
             Exit Sub
         End Try
         ' check if a drawing file is open
-        Dim isLegendOpen As Boolean = Module_Globals.utils.isFileOpen
+        Dim isLegendOpen As Boolean = Module_Globals.cadCommands.connect2Cad()
         If isLegendOpen = False Then
-            Module_Globals.ShowMessage(Module_Globals.MsgNoOpenFile, "")
+            Module_Globals.ShowMessage(Module_Globals.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
@@ -37,8 +37,8 @@ Partial Public Class Form1
 
         Try
             ' Any failure while picking a point ends the command without a message.
-            Module_Globals.firstPoint = Module_Globals.utils.getPoint("Πρώτο άκρο")
-            Module_Globals.secondPoint = Module_Globals.utils.getPoint(Module_Globals.firstPoint, "Δεύτερο άκρο")
+            Module_Globals.firstPoint = Module_Globals.cadCommands.GetPoint("Πρώτο άκρο")
+            Module_Globals.secondPoint = Module_Globals.cadCommands.GetCorner(Module_Globals.firstPoint, "Δεύτερο άκρο")
         Catch ex As Exception
             Exit Sub
         End Try
@@ -62,7 +62,7 @@ Partial Public Class Form1
         ' The drawing is checked again after picking. A failed check or an exception ends the
         ' command before the bounds file is written.
         Try
-            If Not Module_Globals.IsDrawingOpen() Then
+            If Not Module_Globals.is_cad_selected() Then
                 Module_Globals.ShowMessage("Δεν ορίστηκε ανοιχτό σχέδιο", "Θα πρέπει να τονιστεί η σελίδα που γνωρίζετε τις συντεταγμένες του πρώτου και του δεύτερου άκρου")
 
                 Exit Sub
@@ -181,7 +181,7 @@ Partial Public Class Form1
 
     Private Sub ΚτηματολόγιοwmsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΚτηματολόγιοwmsToolStripMenuItem.Click
 
-        If security_service.tryOff_no_license_message(security_service.tryOff_no_license_message_srv_X) Then Exit Sub
+        If Not security_service.licenseSelect(security_service.tryOff_no_license_message_srv_X) Then Exit Sub
         Dim culture As CultureInfo = CultureInfo.CurrentCulture.Clone()
         culture.NumberFormat.NumberGroupSeparator = "," ' Change the thousands separator
         culture.NumberFormat.NumberDecimalSeparator = "." ' Change the decimal separator
@@ -189,7 +189,7 @@ Partial Public Class Form1
         System.Threading.Thread.CurrentThread.CurrentUICulture = culture
 
         Try
-            If Not Module_Globals.IsDrawingOpen() Then
+            If Not Module_Globals.is_cad_selected() Then
                 Class_Varius.lorlefen_message3("Δεν ορίστηκε ανοιχτό σχέδιο", "")
                 Exit Sub
             End If
@@ -201,9 +201,9 @@ Partial Public Class Form1
         ' with no message.
         Try
             ' check if a drawing file is open
-            Dim isFileOpen As Boolean = Module_Globals.utils.isFileOpen
+            Dim isFileOpen As Boolean = Module_Globals.cadCommands.connect2Cad()
             If Not isFileOpen Then
-                Module_Globals.ShowMessage(Module_Globals.MsgNoOpenFile, "")
+                Module_Globals.ShowMessage(Module_Globals.NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -221,8 +221,8 @@ Partial Public Class Form1
 
             ' Ask coords to be selected from drawing.
             Try
-                Module_Globals.wmsFirstPoint = Module_Globals.utils.getPoint("Πρώτο άκρο")
-                Module_Globals.wmsSecondPoint = Module_Globals.utils.getPoint(Module_Globals.wmsFirstPoint, "Δεύτερο άκρο")
+                Module_Globals.wmsFirstPoint = Module_Globals.cadCommands.GetPoint("Πρώτο άκρο")
+                Module_Globals.wmsSecondPoint = Module_Globals.cadCommands.GetCorner(Module_Globals.wmsFirstPoint, "Δεύτερο άκρο")
             Catch ex As Exception
                 Exit Sub
             End Try

@@ -7,28 +7,28 @@ Partial Public Class Form1
     Private msgErrorTitle As String
 
     Private Sub ShowKtimaWeb_Click(sender As Object, e As EventArgs)
-        Dim isCadReady As Boolean = CBool(CallByName(clsVar.CadObject, "", CallType.Get))
+        Dim isCadReady As Boolean = CBool(CallByName(clsVar.cadCommands, "", CallType.Get))
         Dim folderPath As String
         Dim writer As System.IO.StreamWriter
         Dim x As Double, y As Double
         Dim xText As String, yText As String, line As String
         Dim ktimaForm As Form_KtimaWeb3
         If Not isCadReady Then
-            clsVar.ShowMessage(clsVar.Msg_CadNotReady, "")
+            clsVar.ShowMessage(clsVar.NoCadConnectionMessage, "")
             MyBase.Show()
         Else
             Try
-                clsVar.My_coord_X_from_ECS = CType(CallByName(clsVar.CadObject, "", CallType.Get, ""), Double())
-                clsVar.My_coord_Y_from_ECS = CType(CallByName(clsVar.CadObject, "", CallType.Get, clsVar.My_coord_X_from_ECS, ""), Double())
+                clsVar.firstPoint = CType(CallByName(clsVar.cadCommands, "", CallType.Get, ""), Double())
+                clsVar.secondPoint = CType(CallByName(clsVar.cadCommands, "", CallType.Get, clsVar.firstPoint, ""), Double())
             Catch ex As Exception
                 ' A failed or cancelled pick leaves without any message.
                 Exit Sub
             End Try
             ' Each check gets the X and Y of one picked point, first the first point and then the
             ' second.
-            If Class_Varius.checkEgsa_Coord_X_and_Coord_Y(clsVar.My_coord_X_from_ECS(0), clsVar.My_coord_X_from_ECS(1)) = False Then
+            If Class_Varius.checkEgsa_Coord_X_and_Coord_Y(clsVar.firstPoint(0), clsVar.firstPoint(1)) = False Then
                 clsVar.ShowMessage("", "")
-            ElseIf Class_Varius.checkEgsa_Coord_X_and_Coord_Y(clsVar.My_coord_Y_from_ECS(0), clsVar.My_coord_Y_from_ECS(1)) = False Then
+            ElseIf Class_Varius.checkEgsa_Coord_X_and_Coord_Y(clsVar.secondPoint(0), clsVar.secondPoint(1)) = False Then
                 clsVar.ShowMessage("", "")
             Else
                 Try
@@ -44,16 +44,16 @@ Partial Public Class Form1
                 ' rounded to 3 decimals. For example, (500000.1234, 4200000) and (499000,
                 ' 4201000.5678) give MinX 499000, MaxX 500000.123, MinY 4200000 and MaxY
                 ' 4201000.568.
-                clsVar.MinX = Math.Round(Math.Min(clsVar.My_coord_X_from_ECS(0), clsVar.My_coord_Y_from_ECS(0)), 3)
-                clsVar.MaxX = Math.Round(Math.Max(clsVar.My_coord_X_from_ECS(0), clsVar.My_coord_Y_from_ECS(0)), 3)
-                clsVar.MinY = Math.Round(Math.Min(clsVar.My_coord_X_from_ECS(1), clsVar.My_coord_Y_from_ECS(1)), 3)
-                clsVar.MaxY = Math.Round(Math.Max(clsVar.My_coord_X_from_ECS(1), clsVar.My_coord_Y_from_ECS(1)), 3)
+                clsVar.MinX = Math.Round(Math.Min(clsVar.firstPoint(0), clsVar.secondPoint(0)), 3)
+                clsVar.MaxX = Math.Round(Math.Max(clsVar.firstPoint(0), clsVar.secondPoint(0)), 3)
+                clsVar.MinY = Math.Round(Math.Min(clsVar.firstPoint(1), clsVar.secondPoint(1)), 3)
+                clsVar.MaxY = Math.Round(Math.Max(clsVar.firstPoint(1), clsVar.secondPoint(1)), 3)
                 folderPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
                 folderPath = Path.Combine(folderPath, "")
                 If Not Directory.Exists(folderPath) Then Directory.CreateDirectory(folderPath)
-                clsVar.KtimaCoordsFile = folderPath & ""
+                clsVar.boundsFilePath = folderPath & ""
                 ' False overwrites the file, so each run keeps only the latest rectangle.
-                writer = New StreamWriter(clsVar.KtimaCoordsFile, False)
+                writer = New StreamWriter(clsVar.boundsFilePath, False)
                 ' Five lines form a closed ring: MinX,MinY then MinX,MaxY then MaxX,MaxY then
                 ' MaxX,MinY, and back to the first corner.
                 x = clsVar.MinX
@@ -176,13 +176,13 @@ Partial Public Class Form1
 
         ' The CAD state is read only after the old window is closed, so that window is gone even
         ' if the CAD is not ready.
-        isCadReady = CBool(CallByName(clsVar.CadObject, "", CallType.Get))
+        isCadReady = CBool(CallByName(clsVar.cadCommands, "", CallType.Get))
         If Not isCadReady Then
-            Class_Varius.lorlefen_message5(msgErrorTitle, clsVar.Msg_CadNotReady, "")
+            Class_Varius.lorlefen_message5(msgErrorTitle, clsVar.NoCadConnectionMessage, "")
             MyBase.Show()
         Else
             ' The DontShowGoToCad setting suppresses this reminder.
-            If Not My.Settings.DontShowGoToCad Then Class_Varius.lorlefen_message5(msgErrorTitle, "" & clsVar.CadProgramName, "")
+            If Not My.Settings.DontShowGoToCad Then Class_Varius.lorlefen_message5(msgErrorTitle, "" & clsVar.cadVer, "")
             Try
                 Dim x1 As Double, y1 As Double, x2 As Double, y2 As Double
                 Dim xList As System.Collections.ArrayList, yList As System.Collections.ArrayList
@@ -190,21 +190,21 @@ Partial Public Class Form1
                 Try
                     ' Each pause blocks the UI thread for SleepTime milliseconds, three times in
                     ' all.
-                    Thread.Sleep(clsVar.SleepTime)
-                    clsVar.KtimaPoint1 = CType(CallByName(clsVar.CadObject, "", CallType.Get, ""), Double())
-                    Thread.Sleep(clsVar.SleepTime)
-                    clsVar.KtimaPoint2 = CType(CallByName(clsVar.CadObject, "", CallType.Get, clsVar.KtimaPoint1, ""), Double())
-                    Thread.Sleep(clsVar.SleepTime)
+                    Thread.Sleep(clsVar.timeWaitOrderExecute)
+                    clsVar.NW = CType(CallByName(clsVar.cadCommands, "", CallType.Get, ""), Double())
+                    Thread.Sleep(clsVar.timeWaitOrderExecute)
+                    clsVar.SE = CType(CallByName(clsVar.cadCommands, "", CallType.Get, clsVar.NW, ""), Double())
+                    Thread.Sleep(clsVar.timeWaitOrderExecute)
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(msgErrorTitle, "", "")
                     Exit Sub
                 End Try
                 xList = New System.Collections.ArrayList()
                 yList = New System.Collections.ArrayList()
-                x1 = clsVar.KtimaPoint1(0)
-                y1 = clsVar.KtimaPoint1(1)
-                x2 = clsVar.KtimaPoint2(0)
-                y2 = clsVar.KtimaPoint2(1)
+                x1 = clsVar.NW(0)
+                y1 = clsVar.NW(1)
+                x2 = clsVar.SE(0)
+                y2 = clsVar.SE(1)
                 ' Values exactly on a bound are accepted, because only strictly smaller or larger
                 ' values are rejected.
                 If x1 < 80000 Or x1 > 1050000 Then

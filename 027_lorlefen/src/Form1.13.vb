@@ -39,24 +39,24 @@ Partial Public Class Form1
         Else
             openfinfo.Close()
         End If
-        g = lorlefen_auto.dcadacad.get_bounds_from_user()
+        g = lorlefen_auto.cadCommands.connect2Cad()
         If (g = False) Then
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.m1, "")
+            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         Else
             If My.Settings.DontShowGoToCad = False Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "You can go to acad cad in order to select objects..." & lorlefen_auto.m2, "")
+                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "You can go to acad cad in order to select objects..." & lorlefen_auto.cadVer, "")
             End If
             Try
             Try
-                Threading.Thread.Sleep(lorlefen_auto.wait)
-                lorlefen_auto.NW = lorlefen_auto.dcadacad.GetPoint("Select first point")
-                Threading.Thread.Sleep(lorlefen_auto.wait)
+                Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
+                lorlefen_auto.NW = lorlefen_auto.cadCommands.GetPoint("Select first point")
+                Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
                 ' The opposite corner is picked relative to NW, so this call must follow GetPoint.
                 ' The vbLf puts the prompt on a new line in the CAD command line.
-                lorlefen_auto.SE = lorlefen_auto.dcadacad.GetCorner(lorlefen_auto.NW, vbLf & "Select opposite corner: ")
-                Threading.Thread.Sleep(lorlefen_auto.wait)
+                lorlefen_auto.SE = lorlefen_auto.cadCommands.GetCorner(lorlefen_auto.NW, vbLf & "Select opposite corner: ")
+                Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Something was wrong...", "")
                 Exit Sub
@@ -136,9 +136,9 @@ Partial Public Class Form1
         System.Threading.Thread.CurrentThread.CurrentCulture = my1culture
         System.Threading.Thread.CurrentThread.CurrentUICulture = my1culture
 
-        Dim c As Boolean = lorlefen_auto.dcadacad.is_cad_selected()
+        Dim c As Boolean = lorlefen_auto.cadCommands.connect2Cad()
         If c = False Then
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.m1, "")
+            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
@@ -155,16 +155,16 @@ Partial Public Class Form1
             Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
             Try
-                lorlefen_auto.dcadacad.Open(dxfPath)
+                lorlefen_auto.cadCommands.LoadDxfTodWG_File(dxfPath)
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Δεν ήταν δυνατό να ανοίξει το DXF.", "")
                 Exit Sub
             End Try
 
 
-            System.Threading.Thread.Sleep(lorlefen_auto.wait)
+            System.Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
             Try
-                lorlefen_auto.dcadacad.ZoomExtents()
+                lorlefen_auto.cadCommands.ZoomExtents()
             Catch ex As Exception
                 Me.Close()
             End Try
@@ -192,9 +192,9 @@ Partial Public Class Form1
                 right_point_X(0) = pointsX(pointsX.Count - 1) + 10
                 right_point_X(1) = pointsY(pointsY.Count - 1) + 10
                 right_point_X(2) = 0
-                Threading.Thread.Sleep(lorlefen_auto.wait)
-                lorlefen_auto.dcadacad.ZoomWindow(left_point_X, right_point_X)
-                Threading.Thread.Sleep(lorlefen_auto.wait * 5)
+                Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
+                lorlefen_auto.cadCommands.ZoomWindow(left_point_X, right_point_X)
+                Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute * 5)
             Catch ex As Exception
 
             End Try
@@ -269,10 +269,10 @@ Partial Public Class Form1
     End Function
 
     Private Sub HelpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HelpToolStripMenuItem.Click
-        ' The map menu entries differ only in the MapView and CadPick pair they leave in lorlefen_auto
+        ' The map menu entries differ only in the MapSource and SelectedTool pair they leave in lorlefen_auto
         ' before the map form is created.
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View1
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.None
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi1
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.None
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
         cadas.BringToFront()
@@ -299,20 +299,20 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕπιλογήΣημείουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs)
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View3
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi3
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
     End Sub
 
     Private Sub ΕπιλογήΠολυγώνουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem5_Click(sender As Object, e As EventArgs)
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View2
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi2
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
     End Sub
 
     Private Sub ΕπιλογήΠεριοχήςΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠολυγώνουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View1
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.Area
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi1
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.Area
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
         cadas.BringToFront()
@@ -330,8 +330,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΕπιλογήΠεριοχήςΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem8_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠεριοχήςΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View3
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.Area
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi3
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.Area
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
         cadas.BringToFront()
@@ -341,30 +341,30 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΠροβολήΧάρτηToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ΠροβολήΧάρτηToolStripMenuItem2.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View2
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.None
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi2
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.None
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
 
     End Sub
 
     Private Sub ΕπιλογήΣημείουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΣημείουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View2
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.Point
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi2
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.Point
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
     End Sub
 
     Private Sub ΕπιλογήΠολυγώνουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠολυγώνουΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem1.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View2
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.Polygon
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi2
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.Polygon
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
     End Sub
 
     Private Sub ΕπιλογήΠεριοχήςΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΕπιλογήΠεριοχήςΣτοCadΚαιΠροβολήΣτοΧάρτηToolStripMenuItem1.Click
-        lorlefen_auto.map_view = lorlefen_auto.MapView.View2
-        lorlefen_auto.cad_pick = lorlefen_auto.CadPick.Area
+        lorlefen_auto.MapSource = lorlefen_auto.MapKind.Theasi2
+        lorlefen_auto.SelectedTool = lorlefen_auto.ToolKind.Area
         Dim cadas As New Form_xartisKtimatologiou_Theasi2
         cadas.Show()
         cadas.BringToFront()

@@ -12,13 +12,13 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ΣχεδίασηΚάθετηςΓραμμήςToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣχεδίασηΚάθετηςΓραμμήςToolStripMenuItem.Click
         ' When this flag is set, the command does nothing.
-        If StringTable.Flag(708) Then Exit Sub
+        If StringTable.eWVHxdvdya(708) Then Exit Sub
         Try
             ' The property name comes from the string table. If CAD is not ready, a message is
             ' shown and this form is shown again.
-            Dim cadReady As Boolean = CBool(CallByName(CadApp, StringTable.Text(148310), CallType.Get))
+            Dim cadReady As Boolean = CBool(CallByName(cadCommands, StringTable.ekyHrWWdEQ(148310), CallType.Get))
             If Not cadReady Then
-                ShowMessage(CadNotRunningMessage, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -43,11 +43,11 @@ Partial Public Class Form1
             Dim pointYkaybis() As Double
 
 
-            pointKethetouprosKamph = CadApp.GetPoint("Υποδείξτε κάθετο σημείο προς έλεγχο")
-            Thread.Sleep(CadDelay)
-            pointYkaybis = CadApp.GetPoint("Υποδείξτε κορυφή καμπής-Ύ", pointKethetouprosKamph)
-            Thread.Sleep(CadDelay)
-            pointKayseos = CadApp.GetPoint("Υποδείξτε κατεύθυνση καμπής", pointYkaybis)
+            pointKethetouprosKamph = cadCommands.GetPoint("Υποδείξτε κάθετο σημείο προς έλεγχο")
+            Thread.Sleep(timeWaitOrderExecute)
+            pointYkaybis = cadCommands.GetPoint2("Υποδείξτε κορυφή καμπής-Ύ", pointKethetouprosKamph)
+            Thread.Sleep(timeWaitOrderExecute)
+            pointKayseos = cadCommands.GetPoint2("Υποδείξτε κατεύθυνση καμπής", pointYkaybis)
 
 
             ' These are offsets from the vertex B. The first pair (to A) is used only for polar1;
@@ -108,7 +108,7 @@ Partial Public Class Form1
             If angleKaybis2 > (2.0 * Math.PI) Then
                 angleKaybis2 = angleKaybis2 - (2.0 * Math.PI)
             End If
-            tolmi = GeometryUtils.Distance(pA.X, pA.Y, pB.X, pB.Y)
+            tolmi = GeometryMath.Distance(pA.X, pA.Y, pB.X, pB.Y)
             tolmiX = pB.X + tolmi * Math.Sin(angleKaybis2)
 
             tolmiY = pB.Y + tolmi * Math.Cos(angleKaybis2)
@@ -119,18 +119,18 @@ Partial Public Class Form1
             pcadThethe(1) = tolmiY
 
 
-            Thread.Sleep(CadDelay)
+            Thread.Sleep(timeWaitOrderExecute)
             Try
                 ' The end point and the vertex are passed as the two points of the call. A failure
                 ' here is swallowed, so nothing is drawn and no message is shown.
-                CallByName(CadApp, StringTable.Text(148566), CallType.Method, pcadThethe, pointYkaybis)
+                CallByName(cadCommands, StringTable.ekyHrWWdEQ(148566), CallType.Method, pcadThethe, pointYkaybis)
             Catch d4 As System.Exception
             End Try
 
 
             Try
             Catch ex As Exception
-                CallByName(CadApp, StringTable.Text(148584), CallType.Method)
+                CallByName(cadCommands, StringTable.ekyHrWWdEQ(148584), CallType.Method)
             End Try
         Catch exOuter As Exception
         End Try
@@ -151,14 +151,14 @@ Partial Public Class Form1
 
 
     Private Sub ΘέασηΟρθοφωτογραφίαςToolStripMenuItem1_Click(sender As Object, e As EventArgs)
-        If StringTable.Flag(712) Then Exit Sub
+        If StringTable.eWVHxdvdya(712) Then Exit Sub
         Try
             ' If an orthophoto form is already open, it is reused and maximized instead of opening
             ' a second one. The match is by form Name. An exception falls through to opening a new
             ' form.
             If Application.OpenForms.OfType(Of Form_TheasiOrtofotoxarton)().Any() Then
                 For Each chForm As Form In My.Application.OpenForms
-                    If (chForm.Name = StringTable.Text(148598)) Then
+                    If (chForm.Name = StringTable.ekyHrWWdEQ(148598)) Then
                         chForm.WindowState = FormWindowState.Maximized
                         chForm.BringToFront()
                         Exit Sub
@@ -203,12 +203,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΠληροφορίεςΣημείουPointIDToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΠληροφορίεςΣημείουPointIDToolStripMenuItem1.Click
-        If StringTable.Flag(716) Then Exit Sub
+        If StringTable.eWVHxdvdya(716) Then Exit Sub
         ' The changed separators apply to this thread's culture and stay after the handler
         ' returns. They affect all later number formatting and parsing on the UI thread.
         Dim culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        culture.NumberFormat.NumberGroupSeparator = StringTable.Text(148652)
-        culture.NumberFormat.NumberDecimalSeparator = StringTable.Text(148658)
+        culture.NumberFormat.NumberGroupSeparator = StringTable.ekyHrWWdEQ(148652)
+        culture.NumberFormat.NumberDecimalSeparator = StringTable.ekyHrWWdEQ(148658)
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
 
@@ -217,9 +217,10 @@ Partial Public Class Form1
             ' the shared field.
             SelectedPoint.X = 0.0
             SelectedPoint.Y = 0.0
-            Dim cadReady As Boolean = CBool(CallByName(CadApp, StringTable.Text(148664), CallType.Get))
+            coordinatesValidationNumber = 0
+            Dim cadReady As Boolean = CBool(CallByName(cadCommands, StringTable.ekyHrWWdEQ(148664), CallType.Get))
             If Not cadReady Then
-                Class_Varius.lorlefen_message5(appTitle, CadNotRunningMessage, "")
+                Class_Varius.lorlefen_message5(appTitle, NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -229,7 +230,7 @@ Partial Public Class Form1
                 ' enumerating a collection that has just changed, which would throw.
                 If (Application.OpenForms.OfType(Of Form_pointID)().Any()) Then
                     For Each chForm As Form In My.Application.OpenForms
-                        If (chForm.Name = StringTable.Text(148690)) Then
+                        If (chForm.Name = StringTable.ekyHrWWdEQ(148690)) Then
                             chForm.Close()
                             Exit For
                         End If
@@ -238,36 +239,37 @@ Partial Public Class Form1
             Catch ex As Exception
             End Try
             If Not (My.Settings.DontShowGoToCad) Then
-                Class_Varius.lorlefen_message5(appTitle, StringTable.Text(148718) + CadName, StringTable.Text(148762))
+                Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(148718) + cadVer, StringTable.ekyHrWWdEQ(148762))
             End If
             Dim pointXY(2) As Double
-            Thread.Sleep(CadDelay)
+            Thread.Sleep(timeWaitOrderExecute)
             Try
-                pointXY = CadApp.GetPoint(StringTable.Text(148880))
+                pointXY = cadCommands.GetPoint(StringTable.ekyHrWWdEQ(148880))
 
             Catch
-                Class_Varius.lorlefen_message5(appTitle, StringTable.Text(148918), "")
+                Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(148918), "")
                 Exit Sub
             End Try
 
 
-            Thread.Sleep(CadDelay)
+            Thread.Sleep(timeWaitOrderExecute)
             SelectedPoint.X = pointXY(0)
             SelectedPoint.Y = pointXY(1)
+            coordinatesValidationNumber = 1
             Dim F_pointID_Load As New Form_pointID()
             F_pointID_Load.Show()
         Catch exOuter As Exception
-            Class_Varius.lorlefen_message5(appTitle, StringTable.Text(148964), "")
+            Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(148964), "")
         End Try
     End Sub
 
     Private Sub ΔημιουργίαDxfToolStripMenuItem2_Click(sender As Object, e As EventArgs)
         ' Unlike the orthophoto handler above, this one runs only when its flag is set.
-        If StringTable.Flag(720) Then
+        If StringTable.eWVHxdvdya(720) Then
             Try
                 If Application.OpenForms.OfType(Of Form_TheasiOrtofotoxarton)().Any() Then
                     For Each chForm As Form In My.Application.OpenForms
-                        If (chForm.Name = StringTable.Text(149020)) Then
+                        If (chForm.Name = StringTable.ekyHrWWdEQ(149020)) Then
                             chForm.WindowState = FormWindowState.Maximized
                             chForm.BringToFront()
                             Exit Sub
@@ -291,43 +293,43 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ΠληροφορίεςΚατάτμησηςMenuItemClick(sender As Object, e As EventArgs)
-        If StringTable.Flag(724) Then
+        If StringTable.eWVHxdvdya(724) Then
             Dim culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-            culture.NumberFormat.NumberGroupSeparator = StringTable.Text(149074)
-            culture.NumberFormat.NumberDecimalSeparator = StringTable.Text(149080)
+            culture.NumberFormat.NumberGroupSeparator = StringTable.ekyHrWWdEQ(149074)
+            culture.NumberFormat.NumberDecimalSeparator = StringTable.ekyHrWWdEQ(149080)
             Thread.CurrentThread.CurrentCulture = culture
             Thread.CurrentThread.CurrentUICulture = culture
             Try
                 ' A false result shows a message. An exception exits without any message.
-                If Not (CheckCadSettings()) Then
-                    Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149086), "")
+                If Not (is_cad_selected()) Then
+                    Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149086), "")
                     Exit Sub
                 End If
             Catch ex As Exception
                 Exit Sub
             End Try
 
-            Dim cadReady As Boolean = CBool(CallByName(CadApp, StringTable.Text(149166), CallType.Get))
+            Dim cadReady As Boolean = CBool(CallByName(cadCommands, StringTable.ekyHrWWdEQ(149166), CallType.Get))
             If Not cadReady Then
-                Class_Varius.lorlefen_message5(appTitle, CadNotRunningMessage, "")
+                Class_Varius.lorlefen_message5(appTitle, NoCadConnectionMessage, "")
                 Me.Show()
             Else
                 If Not (My.Settings.DontShowGoToCad) Then
-                    Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149192) + CadName, StringTable.Text(149238))
+                    Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149192) + cadVer, StringTable.ekyHrWWdEQ(149238))
                 End If
                 Try
                     Try
 
-                        Thread.Sleep(CadDelay)
+                        Thread.Sleep(timeWaitOrderExecute)
                         ' FirstPoint and SecondPoint are shared fields. They keep the picked
                         ' values even when a range check below rejects them.
-                        FirstPoint = CadApp.GetPoint(StringTable.Text(149366))
-                        Thread.Sleep(CadDelay)
-                        SecondPoint = CadApp.GetPoint(FirstPoint, StringTable.Text(149470))
-                        Thread.Sleep(CadDelay)
+                        FirstPoint = cadCommands.GetPoint(StringTable.ekyHrWWdEQ(149366))
+                        Thread.Sleep(timeWaitOrderExecute)
+                        SecondPoint = cadCommands.GetCorner(FirstPoint, StringTable.ekyHrWWdEQ(149470))
+                        Thread.Sleep(timeWaitOrderExecute)
 
                     Catch
-                        Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149556), "")
+                        Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149556), "")
                         Exit Sub
 
                     End Try
@@ -344,25 +346,25 @@ Partial Public Class Form1
                     ' bounds included. Each of the four checks has its own message and stops
                     ' before the polygon dialog opens.
                     If (polar1 < 80000.0 Or polar1 > 1050000.0) Then
-                        Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149604), StringTable.Text(149694))
+                        Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149604), StringTable.ekyHrWWdEQ(149694))
                         Exit Sub
                     End If
                     If (polar3 < 80000.0 Or polar3 > 1050000.0) Then
-                        Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149768), StringTable.Text(149858))
+                        Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149768), StringTable.ekyHrWWdEQ(149858))
                         Exit Sub
                     End If
                     If (polar2 < 3760000.0 Or polar2 > 4660000.0) Then
-                        Class_Varius.lorlefen_message5(appTitle, StringTable.Text(149932), StringTable.Text(150022))
+                        Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(149932), StringTable.ekyHrWWdEQ(150022))
                         Exit Sub
                     End If
                     If (polar4 < 3760000.0 Or polar4 > 4660000.0) Then
-                        Class_Varius.lorlefen_message5(appTitle, StringTable.Text(150096), StringTable.Text(150186))
+                        Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(150096), StringTable.ekyHrWWdEQ(150186))
                         Exit Sub
                     End If
                     Dim F_polygonaKtimatologioy As New Form_polygonaKtimatologioy()
                     F_polygonaKtimatologioy.ShowDialog()
                 Catch exOuter As Exception
-                    Class_Varius.lorlefen_message5(appTitle, StringTable.Text(150260), "")
+                    Class_Varius.lorlefen_message5(appTitle, StringTable.ekyHrWWdEQ(150260), "")
                 End Try
             End If
         End If

@@ -13,14 +13,14 @@ Partial Public Class Form1
         ' True.
         If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(728) Then Return
 
-        Dim isReady As Boolean = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150316), CallType.Get))
+        Dim isReady As Boolean = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150316), CallType.Get))
 
         Dim resultText As String
 
         ' When not ready, a message is shown and this form is shown again; the point lists and
         ' fields keep their earlier values.
         If isReady = False Then
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eLv13RdIqa, "")
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
@@ -39,16 +39,16 @@ Partial Public Class Form1
 
 
         Try
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
+            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
 
-            success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
+            success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
 
             ' The loop only ends once the value reaches 2 or a call throws, so at least two point
             ' pairs are always read below.
             If success < 2 Then
                 Do While success <= 1
-                    Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
-                    success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
+                    Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+                    success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
                 Loop
             End If
         Catch ex As Exception
@@ -59,7 +59,7 @@ Partial Public Class Form1
         ' The element order must match the indices read back below, because the called member
         ' returns its outputs through this array.
         Dim selectArgs As Object() = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehs1W3UFNX, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eE81pRh7dy, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e0i183tBU6, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eEk1c6TGLa, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJ81Y4jJ29, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eu31UJEAHv, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1ngBHNZ, resultText, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150776)}
-        CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150736), CallType.Method, selectArgs)
+        CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150736), CallType.Method, selectArgs)
 
         eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehs1W3UFNX = CType(selectArgs(0), Double())
         eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eE81pRh7dy = CType(selectArgs(1), Double())
@@ -78,15 +78,15 @@ Partial Public Class Form1
             For i = 0 To success - 1
                 Dim point1(2) As Double
                 Dim point2(2) As Double
-                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
-                point1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150844), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150864) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150892)), Double())
+                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+                point1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150844), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150864) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150892)), Double())
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD.Add(point1(0))
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD.Add(point1(1))
-                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
+                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
                 ' point1 goes in through the array and is read back after the call, because the
                 ' member may write to it.
                 Dim pointArgs As Object() = {e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150982) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151010), point1}
-                point2 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150960), CallType.Get, pointArgs), Double())
+                point2 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150960), CallType.Get, pointArgs), Double())
                 point1 = CType(pointArgs(1), Double())
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI.Add(point2(0))
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI.Add(point2(1))
@@ -94,7 +94,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ' Reached mid-loop, the lists may hold only some of the points; the georeference form
             ' is not opened.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151080), "")
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151080), "")
             Exit Sub
         End Try
         ' ShowDialog blocks, so Focus and BringToFront run only after the dialog closes.
@@ -125,8 +125,8 @@ Partial Public Class Form1
 
 
         ' Both values are set before the map form is created and shown.
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eWvvVggAby = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eql5CBqNjiGmoDxTJX.SelectPolygon
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ecnvKbeMXm = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehyH8PWngEyyd8msVG.FromCadPolygon
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedTool = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ToolKind.Polygon
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapSource = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapKind.Theasi1
         Dim kie As Form = New Form_xartisKtimatologiou_Theasi2
         kie.Show()
         kie.BringToFront()
@@ -164,7 +164,7 @@ Partial Public Class Form1
         Threading.Thread.CurrentThread.CurrentUICulture = chgCI
 
         Try
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehYRlu3Ygv() = False Then
+            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.is_cad_selected() = False Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151148), "")
                 Exit Sub
             End If
@@ -183,11 +183,11 @@ Partial Public Class Form1
 
             Dim success As Boolean
 
-            success = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151228), CallType.Get))
+            success = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151228), CallType.Get))
 
 
             If success = False Then
-                Class_Varius.lorlefen_message3(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eLv13RdIqa, "")
+                Class_Varius.lorlefen_message3(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.NoCadConnectionMessage, "")
                 Me.Show()
                 Return
             End If
@@ -197,7 +197,7 @@ Partial Public Class Form1
                 ' Any open map form is closed before a new one opens; errors while closing are
                 ' ignored.
                 If Application.OpenForms().OfType(Of Form_GoogleMap_2).Any Then
-                    For Each frm As Form In e70MHsIyN8IfCAa1hy.eIMBC6OQqff6aSoee1.etmB12dvB.OpenForms
+                    For Each frm As Form In My.Application.OpenForms
                         If frm.Name = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151254) Then
                             frm.Close()
 
@@ -211,20 +211,20 @@ Partial Public Class Form1
 
             ' The prompt is skipped when the user has turned it off in the settings.
             If My.Settings.DontShowGoToCad = False Then
-                Class_Varius.lorlefen_message5(DOSIMA, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151290) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQg10K07v7, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151334))
+                Class_Varius.lorlefen_message5(DOSIMA, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151290) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadVer, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151334))
             End If
 
 
             Dim X1(2) As Double
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
+            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
             Try
-                X1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151380), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151400)), Double())
+                X1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151380), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151400)), Double())
             Catch ex As Exception
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151438), "")
                 Exit Sub
             End Try
 
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eG81hUmO8T)
+            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
 
             eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV = X1(0)
             eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft = X1(1)
@@ -248,9 +248,9 @@ Partial Public Class Form1
 
             ' Slot 0 is set to 1; slots 1 and 2 hold the converted values as text, rounded to 9
             ' decimal places (about 0.1 mm for degrees).
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eucF1BNPmw(0) = 1
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eucF1BNPmw(1) = Math.Round(cord(0), 9).ToString()
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eucF1BNPmw(2) = Math.Round(cord(1), 9).ToString()
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(0) = 1
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(1) = Math.Round(cord(0), 9).ToString()
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(2) = Math.Round(cord(1), 9).ToString()
 
             Dim kie As New Form_GoogleMap_2
             ' Show is non-modal, so this handler returns while the map stays open.

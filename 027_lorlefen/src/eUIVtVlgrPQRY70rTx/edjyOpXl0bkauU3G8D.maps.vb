@@ -44,6 +44,10 @@ Namespace eUIVtVlgrPQRY70rTx
         Public AreaPoint1 As Double()
         Public AreaPoint2 As Double()
 
+        ''' <summary>The georeferenced image to insert (Form1 "Γεωαναφορά Εικόνας") and its world file.</summary>
+        Public m_ImagePath As String = ""
+        Public my_Global_Path As String = ""
+
         ''' <summary>Date and time as file-name text, e.g. 20261214_153012.</summary>
         Public Sub getDateTimeString(ByRef text As String)
             text = DateTime.Now.ToString("yyyyMMdd_HHmmss")
