@@ -164,7 +164,7 @@ Partial Public Class Form1
 
             System.Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
             Try
-                lorlefen_auto.cadCommands.ZoomExtents()
+                lorlefen_auto.cadCommands.myCadUpdate()
             Catch ex As Exception
                 Me.Close()
             End Try

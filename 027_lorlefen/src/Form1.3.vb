@@ -6,14 +6,14 @@ Partial Public Class Form1
 Inherits Form
 
     Private Sub PositionOpenForm_Click(sender As Object, e As EventArgs)
-        If Not SecureStrings.Store.IsSet(620) Then Return
+        If Not Protector.eWVHxdvdya(620) Then Return
 
         For Each ff As Form In Application.OpenForms
 
             ' Only the first open form with this Name is handled, and it is moved only when
             ' calculateStartPosisionOfTheFormGlueToForm1 returns True; errors leave it where it
             ' is.
-            If ff.Name = SecureStrings.Store.GetText(140034) Then
+            If ff.Name = Protector.ekyHrWWdEQ(140034) Then
                 Try
 
 
@@ -120,8 +120,8 @@ Inherits Form
     End Sub
 
     Private Sub OpenAnagrafiIspometron_Click(sender As Object, e As EventArgs)
-        Dim f As Form_anagrafi_ispometron
-        f = New Form_anagrafi_ispometron
+        Dim f As Form_anagrafi_ispometron_NEW
+        f = New Form_anagrafi_ispometron_NEW
         ' Show is modeless, so the handler returns at once and each click opens another instance.
         f.Show()
     End Sub
@@ -134,8 +134,8 @@ Inherits Form
         Try
             ' CurrentFile is set by LoadTriangles_Click; while it is empty the isoipsis form is
             ' not opened.
-            If CadLink.Session.CurrentFile = "" Then
-                CadLink.Session.ShowMessage(SecureStrings.Store.GetText(140058), "")
+            If CurrentFile = "" Then
+                ShowMessage(Protector.ekyHrWWdEQ(140058), "")
                 Return
             End If
 
@@ -169,8 +169,8 @@ Inherits Form
     End Sub
 
     Private Sub ShowImportText_Click(sender As Object, e As EventArgs)
-        Dim f As Form_tools_import_text
-        f = New Form_tools_import_text
+        Dim f As Form_addText_2
+        f = New Form_addText_2
         ' Modeless, like OpenAnagrafiIspometron_Click; ShowImportTextDialog_Click opens the same
         ' form modally.
         f.Show()
@@ -178,8 +178,8 @@ Inherits Form
 
     Private Sub ShowImportTextDialog_Click(sender As Object, e As EventArgs)
         Try
-            Dim f As Form_tools_import_text
-            f = New Form_tools_import_text
+            Dim f As Form_addText_2
+            f = New Form_addText_2
             f.ShowDialog()
         Catch ex As Exception
         End Try
@@ -207,7 +207,7 @@ Inherits Form
     ''' </summary>
     Private Sub LoadTriangles_Click(sender As Object, e As EventArgs)
 
-        If SecureStrings.Store.IsSet(624) Then Return
+        If Protector.eWVHxdvdya(624) Then Return
 
         Try
 
@@ -215,8 +215,8 @@ Inherits Form
             ' returns, instead of reusing the last file.
             OpenFileDialog1.FileName = ""
 
-            OpenFileDialog1.Title = SecureStrings.Store.GetText(140118)
-            OpenFileDialog1.Filter = SecureStrings.Store.GetText(140168)
+            OpenFileDialog1.Title = Protector.ekyHrWWdEQ(140118)
+            OpenFileDialog1.Filter = Protector.ekyHrWWdEQ(140168)
             OpenFileDialog1.ShowDialog(Me)
             Try
 
@@ -224,13 +224,13 @@ Inherits Form
 
                 ' Set before parsing, so it stays set even when the load fails; OpenIsoipsis_Click
                 ' only requires it to be non-empty.
-                CadLink.Session.CurrentFile = OpenFileDialog1.FileName
+                CurrentFile = OpenFileDialog1.FileName
 
                 ' Emptied first; if a line fails, the list keeps only the triangles read before
                 ' that line.
                 Topography.Calc.Triangles.Clear()
                 Dim f As StreamReader
-                f = New StreamReader(CadLink.Session.CurrentFile)
+                f = New StreamReader(CurrentFile)
 
                 Dim c As Topography.Calc.Triangle
 
@@ -262,7 +262,7 @@ Inherits Form
                 f.Dispose()
 
             Catch ex As Exception
-                MsgBox(SecureStrings.Store.GetText(140260))
+                MsgBox(Protector.ekyHrWWdEQ(140260))
             End Try
 
         Catch ex As Exception
@@ -284,7 +284,7 @@ Inherits Form
 
     Private Sub CheckConnection_Click(sender As Object, e As EventArgs)
         Dim ps As Boolean
-        ps = CadLink.Session.TestConnection()
+        ps = cadCommands.connect2Cad()
         ' MsgBox shows the Boolean as True or False.
         MsgBox(ps)
     End Sub
@@ -304,8 +304,8 @@ Inherits Form
 
     Private Sub Registration_Click(sender As Object, e As EventArgs)
         Try
-            Dim f As Form_registration
-            f = New Form_registration
+            Dim f As Form_registration_2
+            f = New Form_registration_2
             f.ShowDialog()
 
         Catch ex As Exception
@@ -350,24 +350,24 @@ Inherits Form
     Private Sub RunCadCommand_Click(sender As Object, e As EventArgs)
 
 
-        If Not SecureStrings.Store.IsSet(628) Then Return
+        If Not Protector.eWVHxdvdya(628) Then Return
 
         Dim ce As Boolean
         ' Member names are resolved at run time through CallByName; the returned Object is
         ' converted to Boolean, and False stops the action with the not-connected message.
-        ce = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140336), CallType.Get)
+        ce = CallByName(cadCommands, Protector.ekyHrWWdEQ(140336), CallType.Get)
         If Not ce Then
 
-            CadLink.Session.ShowMessage(CadLink.Session.NotConnectedText, "")
+            ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
             Return
         End If
 
         Try
-            CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140362), CallType.Method)
+            CallByName(cadCommands, Protector.ekyHrWWdEQ(140362), CallType.Method)
         Catch ex As Exception
 
-            CadLink.Session.ShowMessage(SecureStrings.Store.GetText(140390), "")
+            ShowMessage(Protector.ekyHrWWdEQ(140390), "")
 
         End Try
     End Sub
@@ -377,10 +377,10 @@ Inherits Form
         Try
 
             Dim ce As Boolean
-            ce = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140446), CallType.Get)
+            ce = CallByName(cadCommands, Protector.ekyHrWWdEQ(140446), CallType.Get)
             If Not ce Then
 
-                CadLink.Session.ShowMessage(CadLink.Session.NotConnectedText, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Return
             End If
             ' Only one Form_addText_2 at a time: when one is open nothing happens, and the open
@@ -407,14 +407,14 @@ Inherits Form
     ''' </summary>
     Private Sub ExportCadList_Click(sender As Object, e As EventArgs)
 
-        If Not SecureStrings.Store.IsSet(632) Then Return
+        If Not Protector.eWVHxdvdya(632) Then Return
 
 
         Dim ce As Boolean
-        ce = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140472), CallType.Get)
+        ce = CallByName(cadCommands, Protector.ekyHrWWdEQ(140472), CallType.Get)
         If Not ce Then
 
-            CadLink.Session.ShowMessage(CadLink.Session.NotConnectedText, "")
+            ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
             Return
         End If
@@ -425,14 +425,14 @@ Inherits Form
 
             ' The result must convert to List(Of String); another type throws, and Nothing throws
             ' at Count. Both reach the outer Catch, which calls back into the CAD.
-            f = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140498), CallType.Get)
+            f = CallByName(cadCommands, Protector.ekyHrWWdEQ(140498), CallType.Get)
 
             If f.Count > 0 Then
                 Dim line As String
                 line = ""
 
-                SaveFileDialog1.Title = SecureStrings.Store.GetText(140538)
-                SaveFileDialog1.Filter = SecureStrings.Store.GetText(140586)
+                SaveFileDialog1.Title = Protector.ekyHrWWdEQ(140538)
+                SaveFileDialog1.Filter = Protector.ekyHrWWdEQ(140586)
                 ' Cancel returns before any file is created.
                 If SaveFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Return
                 Dim p As StreamWriter
@@ -454,7 +454,7 @@ Inherits Form
 
                     p.Close()
                 Catch ex As Exception
-                    MsgBox(SecureStrings.Store.GetText(140678))
+                    MsgBox(Protector.ekyHrWWdEQ(140678))
                     p.Close()
                 End Try
 
@@ -462,7 +462,7 @@ Inherits Form
             End If
             Try
 
-                Thread.Sleep(CadLink.Session.StepDelay)
+                Thread.Sleep(timeWaitOrderExecute)
 
 
                 ' Process.Start on a file path opens it with the program associated with its
@@ -472,7 +472,7 @@ Inherits Form
             End Try
 
         Catch ex As Exception
-            CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140752), CallType.Method, SecureStrings.Store.GetText(140768))
+            CallByName(cadCommands, Protector.ekyHrWWdEQ(140752), CallType.Method, Protector.ekyHrWWdEQ(140768))
         End Try
     End Sub
 
@@ -483,14 +483,14 @@ Inherits Form
     ''' </summary>
     Private Sub RotatedPoint_Click(sender As Object, e As EventArgs)
 
-        If SecureStrings.Store.IsSet(636) Then Return
+        If Protector.eWVHxdvdya(636) Then Return
 
         Try
             Dim ce As Boolean
-            ce = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140816), CallType.Get)
+            ce = CallByName(cadCommands, Protector.ekyHrWWdEQ(140816), CallType.Get)
             If Not ce Then
 
-                CadLink.Session.ShowMessage(CadLink.Session.NotConnectedText, "")
+                ShowMessage(unsupportedVersionMessage, "")
                 Me.Show()
                 Return
             End If
@@ -505,17 +505,17 @@ Inherits Form
             ' Each pick is passed the previous point: c5 needs c4 and c6 needs c5, so these calls
             ' must stay in this order. Each returned array must hold X and Y at indexes 0 and 1,
             ' or the outer Catch ends the action.
-            c4 = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140842), CallType.Get, SecureStrings.Store.GetText(140862))
+            c4 = CallByName(cadCommands, Protector.ekyHrWWdEQ(140842), CallType.Get, Protector.ekyHrWWdEQ(140862))
 
-            Thread.Sleep(CadLink.Session.StepDelay)
+            Thread.Sleep(timeWaitOrderExecute)
 
             Dim c5() As Double
-            c5 = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140916), CallType.Get, SecureStrings.Store.GetText(140938), c4)
+            c5 = CallByName(cadCommands, Protector.ekyHrWWdEQ(140916), CallType.Get, Protector.ekyHrWWdEQ(140938), c4)
 
-            Thread.Sleep(CadLink.Session.StepDelay)
+            Thread.Sleep(timeWaitOrderExecute)
 
             Dim c6() As Double
-            c6 = CallByName(CadLink.Session.App, SecureStrings.Store.GetText(140996), CallType.Get, SecureStrings.Store.GetText(141018), c5)
+            c6 = CallByName(cadCommands, Protector.ekyHrWWdEQ(140996), CallType.Get, Protector.ekyHrWWdEQ(141018), c5)
 
 
             Dim dhmiourgia_metavlitis_xa As Double
@@ -535,9 +535,9 @@ Inherits Form
             dhmiourgia_metavlitis_hmitonou_A_c4 = c6(0) - c5(0)
             dimiourgia_metv_hmitonou_c4_A = c6(1) - c5(1)
 
-            Dim dhmios_c4 As CadLink.Session.Point2D
-            Dim dhmios_c5 As CadLink.Session.Point2D
-            Dim dhmios_c6 As CadLink.Session.Point2D
+            Dim dhmios_c4 As PointPtr
+            Dim dhmios_c5 As PointPtr
+            Dim dhmios_c6 As PointPtr
             dhmios_c4.X = c4(0)
             dhmios_c4.Y = c4(1)
 
@@ -564,7 +564,7 @@ Inherits Form
 
             Dim dhmiourgiaTheseon As Boolean
 
-            dhmiourgiaTheseon = Topography.Calc.IsLeftTurn(dhmios_c5, dhmios_c6, dhmios_c4)
+            dhmiourgiaTheseon = Not GeometryUtils.IsClockwise(dhmios_c5, dhmios_c6, dhmios_c4)
 
             Dim kino_xeri_deksi As Double
             Dim kino_xeri_aristero As Double
@@ -599,7 +599,7 @@ Inherits Form
             If kino_xeri_aristero > (2 * PI) Then kino_xeri_aristero = kino_xeri_aristero - (2 * PI)
 
 
-            Dim aisthitirio_metakinicotita As Double = Topography.Calc.Distance(dhmios_c4.X, dhmios_c4.Y, dhmios_c5.X, dhmios_c5.Y)
+            Dim aisthitirio_metakinicotita As Double = GeometryMath.Distance(dhmios_c4.X, dhmios_c4.Y, dhmios_c5.X, dhmios_c5.Y)
 
             Dim c7(2) As Double
 
@@ -610,9 +610,9 @@ Inherits Form
             c7(1) = dhmios_c5.Y + aisthitirio_metakinicotita * Cos(kino_xeri_aristero)
 
 
-            Thread.Sleep(CadLink.Session.StepDelay)
+            Thread.Sleep(timeWaitOrderExecute)
 
-            CallByName(CadLink.Session.App, SecureStrings.Store.GetText(141072), CallType.Method, c7, c5)
+            CallByName(cadCommands, Protector.ekyHrWWdEQ(141072), CallType.Method, c7, c5)
 
 
         Catch ex As Exception

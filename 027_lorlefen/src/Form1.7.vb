@@ -118,7 +118,7 @@ Partial Public Class Form1
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem_Click(sender As Object, e As EventArgs)
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.Valid()
+            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
             If is_valid_version = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
@@ -148,7 +148,7 @@ Partial Public Class Form1
 
     Private Sub TestPointInTriangleToolStripMenuItem_Click(sender As Object, e As EventArgs)
         If cadCommands Is Nothing Then Exit Sub
-        Dim is_valid_version As Boolean = cadCommands.Valid()
+        Dim is_valid_version As Boolean = cadCommands.connect2Cad()
         Dim trianglePoints As Double()
         Dim message As String
         If is_valid_version = False Then
@@ -214,7 +214,7 @@ Partial Public Class Form1
     Private Sub LayerManagerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LayerManagerToolStripMenuItem.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.Valid()
+            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
             If is_valid_version = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
@@ -237,7 +237,7 @@ Partial Public Class Form1
 
     Private Sub ΕισαγωγήTextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕισαγωγήTextToolStripMenuItem.Click
         Try
-            Dim is_valid_version As Boolean = cadCommands.Valid()
+            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
             If is_valid_version = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
@@ -256,7 +256,7 @@ Partial Public Class Form1
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΛίσταTextΣχεδίουToolStripMenuItem1.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.Valid()
+            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
             If is_valid_version = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
@@ -280,7 +280,7 @@ Partial Public Class Form1
     Private Sub ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.Valid()
+            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
             If is_valid_version = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
@@ -311,7 +311,7 @@ Partial Public Class Form1
         Threading.Thread.CurrentThread.CurrentCulture = Culture
         Threading.Thread.CurrentThread.CurrentUICulture = Culture
 
-        Dim is_valid_version As Boolean = cadCommands.Valid()
+        Dim is_valid_version As Boolean = cadCommands.connect2Cad()
         If is_valid_version = False Then
             ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
@@ -319,7 +319,7 @@ Partial Public Class Form1
         End If
         Try
             Dim s7 As New List(Of String)
-            s7 = cadCommands.Select_Polylines_Returning_Coordinates_2()
+            s7 = cadCommands.GetLineCoordinates2()
 
             If s7.Count > 0 Then
                 SaveFileDialog1.Title = "Αποθήκευση Αρχείου Συντεταγμένων(.txt format)"
@@ -357,7 +357,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ' Any failure from polyline selection onward ends with a full regeneration command
             ' sent to the CAD application.
-            cadCommands.RunInterCommand("'_.REGENALL ")
+            cadCommands.myCadUpdate()
         End Try
     End Sub
 

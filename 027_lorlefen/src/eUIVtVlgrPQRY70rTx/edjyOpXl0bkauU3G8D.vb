@@ -65,19 +65,9 @@ Namespace eUIVtVlgrPQRY70rTx
             trialDays = LicenceState.TrialDays
         End Sub
 
-        ''' <summary>
-        ''' The registration rule (as Form_registration_2.checkResponseFromServer2): the number / 4, rounded,
-        ''' has 8 digits, and the digit pairs (0,7), (5,1), (3,2) and (6,4) each sum to 9.
-        ''' </summary>
+        ''' <summary>The registration rule, which CadastralHelpers holds (as Form_registration_2.checkResponseFromServer2).</summary>
         Public Function isValidSerial(code As String) As Boolean
-            Try
-                Dim d = CStr(CInt(CInt(code) / 4))
-                If d.Length <> 8 Then Return False
-                Dim digit = Function(i As Integer) CInt(d.Substring(i, 1))
-                Return digit(0) + digit(7) = 9 AndAlso digit(5) + digit(1) = 9 AndAlso digit(3) + digit(2) = 9 AndAlso digit(6) + digit(4) = 9
-            Catch ex As Exception
-                Return False
-            End Try
+            Return CadastralTools.CadastralHelpers.IsValidChecksumCode(code)
         End Function
 
         ''' <summary>Asks the program's server for the latest version; a newer one is announced, no reply is no news.</summary>
