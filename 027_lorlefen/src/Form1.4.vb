@@ -43,7 +43,7 @@ Partial Public Class Form1
 
         Try
 
-            Dim result As Boolean = cadCommands.visible
+            Dim result As Boolean = cadCommands.connect2Cad()
 
             ' av to ergaleio den einai anikto
             If result = False Then
@@ -84,14 +84,14 @@ Partial Public Class Form1
 
             Try
 
-                cadCommands.SaveAs(DxfFile_Path)
+                cadCommands.exportDwgToDxf(DxfFile_Path)
 
             Catch ex As System.Exception
                 Class_Varius.lorlefen_message5(version, "Ετοιμαστείτε ο autocad δεν απαντά.", "")
                 Exit Sub
             End Try
 
-            ' The DXF written by SaveAs is read back next, so this wait comes before parsing it.
+            ' The DXF written by exportDwgToDxf is read back next, so this wait comes before parsing it.
             System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
 
             Try
@@ -238,7 +238,7 @@ Partial Public Class Form1
         Thread.CurrentThread.CurrentCulture = customCulture
         Thread.CurrentThread.CurrentUICulture = customCulture
 
-        Dim result As Boolean = cadCommands.visible
+        Dim result As Boolean = cadCommands.connect2Cad()
 
         ' av to ergaleio den einai anikto
         If result = False Then
@@ -273,7 +273,7 @@ Partial Public Class Form1
                 Dim Kovw() As Double = Nothing
                 Dim kwd_BreakLine As String = ""
 
-                cadCommands.GetInteger(Kovw, kwd_BreakLine,
+                cadCommands.getCoordinatesFromLwPolyline(Kovw, kwd_BreakLine,
                 "Επιλέξτε το αναγνωριστικό κόμψο BreakLine ή [] για έξοδο.")
 
                 ' An empty keyword restarts the prompt without reading Kovw.
@@ -360,7 +360,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        Dim result As Boolean = cadCommands.visible
+        Dim result As Boolean = cadCommands.connect2Cad()
 
         ' αν το ergaleio den einai anikto
         If result = False Then
@@ -378,7 +378,7 @@ Partial Public Class Form1
         ' Kovw : Θα περιέχει τη λίστα των συντεταγμένων
         'kwd_Boundline  : Θα περιέχει το keyword που επέλεξες
         Try
-            cadCommands.GetInteger(Kovw, kwd_Boundline,
+            cadCommands.getCoordinatesFromLwPolyline(Kovw, kwd_Boundline,
             "Επιλέξτε κόμψο αναγνωριστικό στο περίγραμμα ή [Πολύγωνο]")
 
         Catch ex As System.Exception

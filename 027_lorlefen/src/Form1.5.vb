@@ -18,7 +18,7 @@ Partial Public Class Form1
             System.Threading.Thread.CurrentThread.CurrentUICulture = customCulture
             ' When the CAD program is busy or cannot be reached, the macro is not sent. The user
             ' gets the connection message instead.
-            Dim acadext1 As Boolean = cadCommands.IsQuiescent
+            Dim acadext1 As Boolean = cadCommands.connect2Cad()
             If acadext1 = False Then
                 ShowMessage(sConnectionLangDialog, "")
                 MyBase.Show()
@@ -28,12 +28,12 @@ Partial Public Class Form1
 
                     ' The macro text and the wait value both come from the settings. Whatever text
                     ' the call returns is shown to the user as it is.
-                    Dim resultText As String = cadCommands.RunMacro(My.Settings.changePointsTextHeightWait, My.Settings.time_wait_order_execute_value)
+                    Dim resultText As String = cadCommands.changeLorlefenPointsTextHeight2(My.Settings.changePointsTextHeightWait, My.Settings.time_wait_order_execute_value)
                     ShowMessage(resultText, "")
                     ' A failed Regen is ignored, so a change that has already been reported is not
                     ' turned into an error.
                     Try
-                        cadCommands.Regen()
+                        cadCommands.myCadUpdate()
                     Catch ex As Exception
                     End Try
 
@@ -55,7 +55,7 @@ Partial Public Class Form1
     Private Sub ΓραμμήνToolStripMenuItem_Click(sender As Object, e As EventArgs)
 
         Try
-            Dim acadext1 As Boolean = cadCommands.IsQuiescent
+            Dim acadext1 As Boolean = cadCommands.connect2Cad()
             If acadext1 = False Then
                 ShowMessage(sConnectionLangDialog, "")
             Else

@@ -28,7 +28,7 @@ Partial Public Class Form1
             System.Threading.Thread.CurrentThread.CurrentUICulture = aCI
 
             Try
-                Dim cs_exist_model As Boolean = GlobalData.exist_any_model_in_form()
+                Dim cs_exist_model As Boolean = GlobalData.is_cad_selected()
                 If Not cs_exist_model Then
                     Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(144558), "")
                     Exit Sub
@@ -38,9 +38,9 @@ Partial Public Class Form1
                 Exit Sub
             End Try
 
-            Dim ex_model As Boolean = GlobalData.ModelInCad.export_model()
+            Dim ex_model As Boolean = GlobalData.cadCommands.connect2Cad()
             If Not ex_model Then
-                GlobalData.show_LORLEFEN(GlobalData.CadApplicationName, "")
+                GlobalData.ShowMessage(GlobalData.cadVer, "")
                 Me.Show()
                 Exit Sub
             End If
@@ -63,7 +63,7 @@ Partial Public Class Form1
 
             Try
                 If Not My.Settings.DontShowGoToCad Then
-                    Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(144700) & GlobalData.titlename, Protector.ekyHrWWdEQ(144746))
+                    Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(144700) & GlobalData.cadVer, Protector.ekyHrWWdEQ(144746))
 
                 End If
 
@@ -74,15 +74,15 @@ Partial Public Class Form1
                     ' Every call to the CAD model is separated by a pause of
                     ' GlobalData.waiting_time milliseconds on the UI thread. Any failure in this
                     ' block ends the command with a message.
-                    Thread.Sleep(GlobalData.waiting_time)
+                    Thread.Sleep(GlobalData.timeWaitOrderExecute)
                     ' Index 0 is x and index 1 is y. The second point is derived from the first by
                     ' the CAD model.
-                    GlobalData.Form_xy = CType(GlobalData.ModelInCad.GetXY(Protector.ekyHrWWdEQ(144812)), Double())
+                    GlobalData.e1VRk8nPPP = CType(GlobalData.cadCommands.GetPoint(Protector.ekyHrWWdEQ(144812)), Double())
 
-                    Thread.Sleep(GlobalData.waiting_time)
-                    GlobalData.CorrespondenceXY = CType(GlobalData.ModelInCad.getCorrespondenceCoords(GlobalData.Form_xy, Protector.ekyHrWWdEQ(144916)), Double())
+                    Thread.Sleep(GlobalData.timeWaitOrderExecute)
+                    GlobalData.eOMRh0F6xP = CType(GlobalData.cadCommands.GetCorner(GlobalData.e1VRk8nPPP, Protector.ekyHrWWdEQ(144916)), Double())
 
-                    Thread.Sleep(GlobalData.waiting_time)
+                    Thread.Sleep(GlobalData.timeWaitOrderExecute)
 
                 Catch ex As Exception
                     Class_Varius.lorlefen_message3(Protector.ekyHrWWdEQ(145002), "")
@@ -95,11 +95,11 @@ Partial Public Class Form1
 
                 ' Despite the min/max names, these are just the first picked point and the point
                 ' returned for it. Their order is only settled by the sort below.
-                Dim x_min_grgs87 As Double = GlobalData.Form_xy(0)
-                Dim y_min_grgs87 As Double = GlobalData.Form_xy(1)
+                Dim x_min_grgs87 As Double = GlobalData.e1VRk8nPPP(0)
+                Dim y_min_grgs87 As Double = GlobalData.e1VRk8nPPP(1)
 
-                Dim x_max_grgs87 As Double = GlobalData.CorrespondenceXY(0)
-                Dim y_max_grgs87 As Double = GlobalData.CorrespondenceXY(1)
+                Dim x_max_grgs87 As Double = GlobalData.eOMRh0F6xP(0)
+                Dim y_max_grgs87 As Double = GlobalData.eOMRh0F6xP(1)
 
                 ' Each bound is inclusive, so 80000 and 1050000 pass. The first failing check
                 ' shows its own message and stops before any conversion or map work.
@@ -139,41 +139,41 @@ Partial Public Class Form1
 
                 ' Each corner pairs one sorted x with one sorted y. Northwest takes both smaller
                 ' values, southeast both larger, and the other two mix them.
-                Dim northWestCoord As New GlobalData._2dDoublePointCoord
-                Dim northEastCoord As New GlobalData._2dDoublePointCoord
-                Dim southEastCoord As New GlobalData._2dDoublePointCoord
-                Dim southWestCoord As New GlobalData._2dDoublePointCoord
+                Dim northWestCoord As New PointPtr
+                Dim northEastCoord As New PointPtr
+                Dim southEastCoord As New PointPtr
+                Dim southWestCoord As New PointPtr
 
                 northWestCoord.x = CType(arr1(0), Double)
                 northWestCoord.y = CType(arr2(0), Double)
-                GlobalData.Northwest = northWestCoord
+                GlobalData.eQxRRPBoWm = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = northWestCoord.x, .eHiHOULSft = northWestCoord.y}
                 northEastCoord.x = CType(arr1(0), Double)
                 northEastCoord.y = CType(arr2(1), Double)
-                GlobalData.Northeast = northEastCoord
+                GlobalData.eK9R1N0JVh = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = northEastCoord.x, .eHiHOULSft = northEastCoord.y}
                 southEastCoord.x = CType(arr1(1), Double)
                 southEastCoord.y = CType(arr2(1), Double)
                 southWestCoord.x = CType(arr1(1), Double)
                 southWestCoord.y = CType(arr2(0), Double)
-                GlobalData.Southwest = southWestCoord
+                GlobalData.e9QRFiuHMK = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = southWestCoord.x, .eHiHOULSft = southWestCoord.y}
 
 
                 ' Width is the larger x minus the smaller, and height the larger y minus the
                 ' smaller, so neither can be negative. For example, x 420000/450000 and y
                 ' 4200000/4210000 give 30000 by 10000.
-                GlobalData.FormWidth_grgs87 = southWestCoord.x - northWestCoord.x
-                GlobalData.FormHeight_grgs87 = northEastCoord.y - northWestCoord.y
+                GlobalData.eRe1oXUV5D = southWestCoord.x - northWestCoord.x
+                GlobalData.elL1sWt4LR = northEastCoord.y - northWestCoord.y
 
-                GlobalData.NorthwestWGS.latitudeWGS84 = CType(GE.latwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.NorthwestWGS.longitudeWGS84 = CType(GE.lonwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.NortheastWGS.latitudeWGS84 = CType(GE.latwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.NortheastWGS.longitudeWGS84 = CType(GE.lonwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.SoutheastWGS.latitudeWGS84 = CType(GE.latwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.SoutheastWGS.longitudeWGS84 = CType(GE.lonwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.SouthwestWGS.latitudeWGS84 = CType(GE.latwgs(southWestCoord.x, southWestCoord.y), Double)
-                GlobalData.SouthwestWGS.longitudeWGS84 = CType(GE.lonwgs(southWestCoord.x, southWestCoord.y), Double)
+                GlobalData.eDy1lTmrik.e11HVGXOA3 = CType(GE.latwgs(northWestCoord.x, northWestCoord.y), Double)
+                GlobalData.eDy1lTmrik.efqHa0KMqN = CType(GE.lonwgs(northWestCoord.x, northWestCoord.y), Double)
+                GlobalData.eHf12OWtBh.e11HVGXOA3 = CType(GE.latwgs(northEastCoord.x, northEastCoord.y), Double)
+                GlobalData.eHf12OWtBh.efqHa0KMqN = CType(GE.lonwgs(northEastCoord.x, northEastCoord.y), Double)
+                GlobalData.eZP1mpOXRG.e11HVGXOA3 = CType(GE.latwgs(southEastCoord.x, southEastCoord.y), Double)
+                GlobalData.eZP1mpOXRG.efqHa0KMqN = CType(GE.lonwgs(southEastCoord.x, southEastCoord.y), Double)
+                GlobalData.eQc1JWfL6R.e11HVGXOA3 = CType(GE.latwgs(southWestCoord.x, southWestCoord.y), Double)
+                GlobalData.eQc1JWfL6R.efqHa0KMqN = CType(GE.lonwgs(southWestCoord.x, southWestCoord.y), Double)
 
                 ' Both flags are set only after all eight conversions have succeeded.
-                GlobalData.MapCoordsCalculated = True
+                GlobalData.eW71R5RJqL = True
                 GlobalData.FormLoadedSuccessfully = True
 
                 Dim GoogleMap As New Form_GoogleMap_2
@@ -205,7 +205,7 @@ Partial Public Class Form1
         OpenFileDialog1.ShowDialog(Me)
         ' FileName was cleared above, so an empty value here means the dialog was cancelled.
         If OpenFileDialog1.FileName = "" Then Exit Sub
-        GlobalData.Map_Image_Path = OpenFileDialog1.FileName
+        Module_Globals.m_ImagePath = OpenFileDialog1.FileName
         Dim Form_Insert_geo_image_2 As New Form_import_georef_image
         Form_Insert_geo_image_2.ShowDialog()
 
@@ -308,8 +308,8 @@ Partial Public Class Form1
 
                     ' The property is read by name at run time and converted with CBool. The purge
                     ' runs only when that value is True.
-                    If CBool(CallByName(GlobalData.ModelInCad, Protector.ekyHrWWdEQ(146248), CallType.Get)) Then
-                        GlobalData.ModelInCad.purgeDrawing()
+                    If CBool(CallByName(GlobalData.cadCommands, Protector.ekyHrWWdEQ(146248), CallType.Get)) Then
+                        GlobalData.cadCommands.PurgeDrawing()
                     End If
 
                 End If
@@ -390,9 +390,9 @@ Partial Public Class Form1
                 If (answer3 = DialogResult.Yes) Then
                     ' The model must export successfully before inserting. On failure, the CAD
                     ' application and this form are shown again and nothing is inserted.
-                    Dim export_points_model As Boolean = GlobalData.ModelInCad.export_model_static()
+                    Dim export_points_model As Boolean = GlobalData.cadCommands.connect2Cad()
                     If Not export_points_model Then
-                        GlobalData.show_LORLEFEN(GlobalData.CadApplicationName, "")
+                        GlobalData.ShowMessage(GlobalData.cadVer, "")
                         Me.Show()
                         Exit Sub
                     End If
@@ -407,7 +407,7 @@ Partial Public Class Form1
                     ' around the insert.
                     System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
                     Try
-                        GlobalData.ModelInCad.insertDxf(exPointsPath)
+                        GlobalData.cadCommands.LoadDxfTodWG_File(exPointsPath)
                     Catch ex As Exception
                         Class_Varius.lorlefen_message5(FilenameCadAlone, Protector.ekyHrWWdEQ(146984), "")
                         Exit Sub
@@ -416,7 +416,7 @@ Partial Public Class Form1
 
                     Try
                         ' A zoom failure is ignored because the DXF has already been inserted.
-                        GlobalData.ModelInCad.Zoom_Extents()
+                        GlobalData.cadCommands.Zoom_Extents()
                     Catch
 
                     End Try

@@ -355,8 +355,8 @@ Partial Public Class Form1
 
             End Try
         Catch ex As Exception
-            ' Any failure from polyline selection onward ends with a full regeneration command
-            ' sent to the CAD application.
+            ' Any failure from polyline selection onward ends with a refresh of the drawing
+            ' in the CAD application.
             cadCommands.myCadUpdate()
         End Try
     End Sub

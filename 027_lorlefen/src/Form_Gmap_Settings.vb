@@ -7,9 +7,9 @@ Public Class Form_Gmap_Settings
     Private Sub Form_Gmap_Settings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Setting Value outside the designer limits (wait 1 to 500, overlap 0 to 80) throws, so
         ' the stored values must already be in range.
-        NumericUpDown_Map_Tiles_transaction_time_wait.Value = transaction_time_wait
-        NumericUpDown_overlapX.Value = overlapX
-        NumericUpDown_overlapY.Value = overlapY
+        NumericUpDown_Map_Tiles_transaction_time_wait.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq
+        NumericUpDown_overlapX.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ
+        NumericUpDown_overlapY.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio
         If My.Settings.GoogleMapShowIcons = True Then
             RB_mapWithIcons.Checked = True
         Else
@@ -18,12 +18,12 @@ Public Class Form_Gmap_Settings
     End Sub
 
     Private Sub Button_OK_Click(sender As Object, e As EventArgs) Handles Button_OK.Click
-        transaction_time_wait = Convert.ToInt32(NumericUpDown_Map_Tiles_transaction_time_wait.Value)
-        My.Settings.gmap_TransWait = transaction_time_wait
-        overlapX = Convert.ToInt32(NumericUpDown_overlapX.Value)
-        My.Settings.gmap_OverlapX = overlapX
-        overlapY = Convert.ToInt32(NumericUpDown_overlapY.Value)
-        My.Settings.gmap_OverlapY = overlapY
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq = Convert.ToInt32(NumericUpDown_Map_Tiles_transaction_time_wait.Value)
+        My.Settings.gmap_TransWait = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ = Convert.ToInt32(NumericUpDown_overlapX.Value)
+        My.Settings.gmap_OverlapX = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio = Convert.ToInt32(NumericUpDown_overlapY.Value)
+        My.Settings.gmap_OverlapY = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio
 
 
         If RB_mapWithIcons.Checked = True Then
@@ -56,10 +56,10 @@ Public Class Form_Gmap_Settings
         ' srid is compared as text; any value but "4326" gives a warning worded by the icon
         ' choice.
         If My.Settings.GoogleMapShowIcons = True And srid <> "4326" Then
-            setActiveLabelColor("google Map", "Google Map has geodetecic data")
+            ShowMessage("google Map", "Google Map has geodetecic data")
         End If
         If My.Settings.GoogleMapShowIcons = False And srid <> "4326" Then
-            setActiveLabelColor("google Map", "Google Map is WGS84 geodetecic only")
+            ShowMessage("google Map", "Google Map is WGS84 geodetecic only")
         End If
 
 

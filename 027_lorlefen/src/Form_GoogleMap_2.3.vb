@@ -12,7 +12,7 @@ Partial Public Class Form_GoogleMap_2
 
     Private eMUZFQZGgY As String
 
-    Dim esMZvhUf3p As Class_WebControlCommands_
+    Dim esMZvhUf3p As New Class_WebControlCommands_
 
 #Region "EventsCode"
     ''' <summary>
@@ -46,7 +46,7 @@ Partial Public Class Form_GoogleMap_2
         End Try
     End Sub
 
-    Private Sub Form_GoogleMap_2_Load(sender As Object, e As EventArgs)
+    Private Sub Form_GoogleMap_2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(976) = True Then
             Dim culture As System.Globalization.CultureInfo
             ' The current culture can be read-only, so a clone is changed and then installed. Only
@@ -95,7 +95,7 @@ Partial Public Class Form_GoogleMap_2
             Try
                 ' When this flag is False the user gets a message and no picking starts. If
                 ' reading it throws, the form comes back without a message.
-                If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehYRlu3Ygv = False Then
+                If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.is_cad_selected() = False Then
                     Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180880), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180934))
                     Show()
                     WindowState = FormWindowState.Maximized
@@ -110,7 +110,7 @@ Partial Public Class Form_GoogleMap_2
             End Try
             Dim cadReady As Boolean
             Try
-                cadReady = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180962), CallType.Get))
+                cadReady = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180962), CallType.Get))
                 If cadReady = False Then
                     Class_Varius.lorlefen_message5(eMUZFQZGgY, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eLv13RdIqa, "")
                     Show()
@@ -127,9 +127,9 @@ Partial Public Class Form_GoogleMap_2
                 Try
                     ' The first point is read back from secondPointArgs(0) after the second call,
                     ' so whatever that call leaves in the array element is what gets stored.
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181080), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181100)), Double())
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181080), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181100)), Double())
                     Dim secondPointArgs() As Object = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181204)}
-                    Dim secondPointResult As Object = CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZn1ixj0nm, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181182), CallType.Get, secondPointArgs)
+                    Dim secondPointResult As Object = CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181182), CallType.Get, secondPointArgs)
                     eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP = CType(secondPointArgs(0), Double())
                     eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eOMRh0F6xP = CType(secondPointResult, Double())
                 Catch ex As Exception
@@ -150,28 +150,28 @@ Partial Public Class Form_GoogleMap_2
                 ' anything shared is written, so a rejected pick leaves the previous selection and
                 ' its outline untouched.
                 If a1 < 80000 Or a1 > 1050000 Then
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181338), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181428))
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181338), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181428))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
                 If c1 < 80000 Or c1 > 1050000 Then
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181502), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181592))
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181502), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181592))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
                 If b1 < 3760000 Or b1 > 4660000 Then
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181666), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181756))
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181666), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181756))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
                 If d1 < 3760000 Or d1 > 4660000 Then
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181830), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181920))
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181830), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181920))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
@@ -247,7 +247,7 @@ Partial Public Class Form_GoogleMap_2
                 ' It is cleared on failure so that a later page load does not redraw corners that
                 ' may be only partly converted.
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = False
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eAdQp31m9d(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181994), "")
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181994), "")
                 Show()
                 WindowState = FormWindowState.Maximized
                 Activate()
@@ -291,7 +291,7 @@ Partial Public Class Form_GoogleMap_2
         End Try
     End Sub
 
-    Private Sub Form_GoogleMap_2_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub Form_GoogleMap_2_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         ' The browser is disposed along with the form, and the next Load creates a new one.
         MapBrowser.Dispose()
         eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.efE1bBGVwW = 0

@@ -37,24 +37,24 @@ Partial Public Class Form_GoogleMap_2
             ' IsNumeric runs before any CDbl so that the range checks below cannot throw on bad
             ' text.
             If Not IsNumeric(TextBox_X_Coord.Text) Then
-                lorlefen_message5(My.Resources.G_message4, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message4, "")
                 Exit Sub
             End If
 
             If Not IsNumeric(TextBox_Y_Coord.Text) Then
-                lorlefen_message5(My.Resources.G_message5, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message5, "")
                 Exit Sub
             End If
 
             ' Accepted grid window is X 80000–1050000 and Y 3760000–4660000. The polyline bounds
             ' in TSBtn_SelectOrio_Click use the same limits.
             If CDbl(TextBox_X_Coord.Text) < 80000 Or CDbl(TextBox_X_Coord.Text) > 1050000 Then
-                lorlefen_message5(My.Resources.G_message2a, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message2a, "")
                 Exit Sub
             End If
 
             If CDbl(TextBox_Y_Coord.Text) < 3760000 Or CDbl(TextBox_Y_Coord.Text) > 4660000 Then
-                lorlefen_message5(My.Resources.G_message3a, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message3a, "")
                 Exit Sub
             End If
 
@@ -74,7 +74,7 @@ Partial Public Class Form_GoogleMap_2
             End If
 
         Catch ex As Exception
-            lorlefen_message5(My.Resources.General_Error11, "")
+            Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.General_Error11, "")
         End Try
 
     End Sub
@@ -106,23 +106,23 @@ Partial Public Class Form_GoogleMap_2
     Private Sub Button_Geodetic_Coords_Go_Click(sender As Object, e As EventArgs) Handles Button_Geodetic_Coords_Go.Click
         Try
             If Not IsNumeric(TextBox_Lng.Text) Then
-                lorlefen_message5(My.Resources.G_message4, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message4, "")
                 Exit Sub
             End If
 
             If Not IsNumeric(TextBox_Lat.Text) Then
-                lorlefen_message5(My.Resources.G_message5, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message5, "")
                 Exit Sub
             End If
 
             ' Accepted geodetic window is longitude 19.15–29.3 and latitude 34.3–42.
             If CDbl(TextBox_Lng.Text) < 19.15 Or CDbl(TextBox_Lng.Text) > 29.3 Then
-                lorlefen_message5(My.Resources.G_message2, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message2, "")
                 Exit Sub
             End If
 
             If CDbl(TextBox_Lat.Text) < 34.3 Or CDbl(TextBox_Lat.Text) > 42 Then
-                lorlefen_message5(My.Resources.G_message3, "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message3, "")
                 Exit Sub
             End If
 
@@ -136,7 +136,7 @@ Partial Public Class Form_GoogleMap_2
             End If
 
         Catch ex As Exception
-            lorlefen_message5(My.Resources.General_Error11, "")
+            Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.General_Error11, "")
         End Try
 
     End Sub
@@ -216,7 +216,7 @@ Partial Public Class Form_GoogleMap_2
 
     Private Sub TSBtn_SelectOrio_Click(sender As Object, e As EventArgs) Handles TSBtn_SelectOrio.Click
         Try
-            Dim exist As Boolean = cad_test_connection()
+            Dim exist As Boolean = cadCommands.connect2Cad()
             If exist = False Then
                 Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message78, My.Resources.G_message79)
                 Me.Show()
@@ -233,7 +233,7 @@ Partial Public Class Form_GoogleMap_2
         End Try
 
         Try
-            Dim Exist3 As Boolean = runMacro2.hasActiveDocument
+            Dim Exist3 As Boolean = cadCommands.connect2Cad()
 
             If Exist3 = False Then
                 Class_Varius.lorlefen_message5(eMUZFQZGgY, msg_no_active_document, "")
@@ -245,7 +245,7 @@ Partial Public Class Form_GoogleMap_2
                 ' The form is hidden so the user can pick in the CAD window. Every exit path below
                 ' must show and maximize it again.
                 Me.Hide()
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message_360 & cad_software_global, My.Resources.G_message_361)
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message_360 & cadVer, My.Resources.G_message_361)
             End If
 
 
@@ -267,7 +267,8 @@ Partial Public Class Form_GoogleMap_2
 
 
             Try
-                runMacro2.coda5_get_polyline_points(points, pointsErr, "")
+                Dim lineCoords As New List(Of Double)
+                pointsErr = cadCommands.GetLineCoordinates3(lineCoords) : points = lineCoords.ToArray()
 
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message22, "")
@@ -277,7 +278,7 @@ Partial Public Class Form_GoogleMap_2
                 Exit Sub
             End Try
 
-            System.Threading.Thread.Sleep(waitVariusVersions)
+            System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             ' An empty pointsErr is treated as failure. Only a non-empty value other than
             ' G_message23 or G_message25 goes on to the vertex loop.
@@ -344,7 +345,7 @@ Partial Public Class Form_GoogleMap_2
             ' Only the minimum and maximum of each axis are checked, so checking them covers every
             ' vertex.
             If CDbl(TestNorth.Item(0)) < 80000 Or CDbl(TestNorth.Item(TestNorth.Count - 1)) > 1050000 Then
-                lorlefen_message5("", "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -352,7 +353,7 @@ Partial Public Class Form_GoogleMap_2
             End If
 
             If CDbl(TestEast.Item(0)) < 3760000 Or CDbl(TestEast.Item(TestEast.Count - 1)) > 4660000 Then
-                lorlefen_message5("", "")
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()

@@ -10,10 +10,10 @@ Partial Public Class Form_GoogleMap_2
     Private Sub TSBtn_SelectPoint_Click(a As Object, b As EventArgs) Handles TSBtn_SelectPoint.Click
         Try
             'αν δεν υπάρχει ανοικτό AutoCAD
-            If Not check_acad_if_document_is_open() Then
+            If Not cadCommands.connect2Cad() Then
                 ' Every exit path brings the window back maximised, because it is hidden while the
                 ' point is picked in the drawing.
-                Call Class_Varius.lorlefen_message5(cad_version, lorlefenLangs(186083), lorlefenLangs(186137))
+                Call Class_Varius.lorlefen_message5(cad_version, StringTable.ekyHrWWdEQ(186083), StringTable.ekyHrWWdEQ(186137))
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -27,7 +27,7 @@ Partial Public Class Form_GoogleMap_2
         End Try
         Try
             'διαβάζω απο τον AutoCAD την γραμμή εντολών το πρώτο σημείο που επιλέχθηκε
-            Dim acDocument_Locked As Boolean = p_activeobj.GetLockedDocumentStatus
+            Dim acDocument_Locked As Boolean = cadCommands.connect2Cad()
             If acDocument_Locked = False Then
                 Class_Varius.lorlefen_message5(cad_version, string_errorReadingOfAcadCommandLinePoint, "")
                 Me.Show()
@@ -37,17 +37,17 @@ Partial Public Class Form_GoogleMap_2
             End If
             ' Hidden so the drawing is reachable for picking the point.
             Me.Hide()
-            Class_Varius.lorlefen_message5(cad_version, "Please wait seconds until new window is loaded." & acad_applicationName, "")
+            Class_Varius.lorlefen_message5(cad_version, "Please wait seconds until new window is loaded." & cadVer, "")
 
             Dim currPoint_egsa87X_Y As New Class_acadApplication_er_cogo
             Dim currPoint_eastNorth() As Double = New Double(2) {}
 
-            Call System.Threading.Thread.Sleep(e_delay_time_for_sleep)
+            Call System.Threading.Thread.Sleep(timeWaitOrderExecute)
             'ανανέωση συντεταγμένων
 
             Try
                 'διάβασε τις συντεταγμένες px απο το Autocad Command Line
-                currPoint_eastNorth = p_activeobj.get_acad_point_coords("")
+                currPoint_eastNorth = cadCommands.GetPoint("")
             Catch ex As Exception
                 Call Class_Varius.lorlefen_message5(cad_version, string_errorReadingOfAcadCommandLinePoint, "")
                 Me.Show()
@@ -55,7 +55,7 @@ Partial Public Class Form_GoogleMap_2
                 Me.Activate()
                 Exit Sub
             End Try
-            Call System.Threading.Thread.Sleep(e_delay_time_for_sleep)
+            Call System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             ' Only East 80000 to 1050000 and North 3760000 to 4660000 are accepted; anything else
             ' is reported and the conversion is skipped.
@@ -91,7 +91,7 @@ Partial Public Class Form_GoogleMap_2
             'mylat
             e_form_googleMap_gotoPoint_ID_LAT = Math.Round(WGS84Point_xy(1), 9)
             'εμφανίζεται το σημείο στο window googlemaps στην θέση που όρισε ο χρήστης με τον cad
-            WebControlCommands.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
+            esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
             Me.Show()
             Me.WindowState = FormWindowState.Maximized
             Me.Activate()
@@ -120,7 +120,7 @@ Partial Public Class Form_GoogleMap_2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        WebControlCommands.deleteSelectedPolylines(MapBrowser)
+        esMZvhUf3p.deleteSelectedPolylines(MapBrowser)
     End Sub
 
 
@@ -149,7 +149,7 @@ Partial Public Class Form_GoogleMap_2
             cnt_EastNorth.North_Y = e_Form_topOrio_X_Y.North_Y + (e_form_lefttopOrio_X_Y.North_Y - e_Form_topOrio_X_Y.North_Y) / 2
             e_form_location_EastNorth.Add(cnt_EastNorth)
         Else
-            Dim s_bounds As String = Await WebControlCommands.getMapBounds(MapBrowser)
+            Dim s_bounds As String = Await esMZvhUf3p.getMapBounds(MapBrowser)
             ' getMapBounds is expected to return four numbers joined by "@", as lat and lng of one
             ' corner followed by lat and lng of the opposite corner.
             Dim results_bounds As String() = s_bounds.Split(New Char() {"@"c})
@@ -171,13 +171,13 @@ Partial Public Class Form_GoogleMap_2
 
             ' Total span of the tile row, with each extra tile overlapping the previous one.
             ' Example: tile width 500, three tiles, 20% overlap gives 500*2*0.8+500 = 1300.
-            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - e_x_overlap_segments_in_percentage / 100) + map_width
+            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ / 100) + map_width
             ' Half of the gap between the tile span and the selection width goes on each side, so
             ' the grid sits centred over the selection.
             Dim Range_X As Double = Math.Abs(tiles_Width - sel_Width)
             Dim halfRange_X As Double = Range_X / 2
 
-            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - e_y_overlap_segments_in_percentage / 100) + map_height
+            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio / 100) + map_height
             Dim Range_Y As Double = Math.Abs(tiles_Height - sel_Height)
             Dim halfRange_Y As Double = Range_Y / 2
 
@@ -195,8 +195,8 @@ Partial Public Class Form_GoogleMap_2
                     Dim tileCntr_EastNorth As New Class_acadApplication_er_cogo
                     ' Neighbouring centres are one tile minus the overlap apart. Example: width
                     ' 500 at 20% overlap puts them 400 apart.
-                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - e_x_overlap_segments_in_percentage / 100)
-                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - e_y_overlap_segments_in_percentage / 100)
+                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ / 100)
+                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio / 100)
                     e_form_location_EastNorth.Add(tileCntr_EastNorth)
                 Next
             Next

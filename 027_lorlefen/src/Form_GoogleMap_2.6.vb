@@ -1,5 +1,7 @@
 Imports System.Drawing.Imaging
 Imports System.Globalization
+Imports GeoPoint = lorlefen.FormsEx.FormsEx.GeoPoint
+Imports XYZ = lorlefen.FormsEx.FormsEx.PlanePoint
 
 Partial Public Class Form_GoogleMap_2
     Inherits System.Windows.Forms.Form
@@ -15,7 +17,7 @@ Partial Public Class Form_GoogleMap_2
         System.Threading.Thread.CurrentThread.CurrentUICulture = enUS
         Try
             Dim coordinate As String
-            coordinate = Await GoogleMapProDistance.getMapBounds(Me.MapBrowser)
+            coordinate = Await esMZvhUf3p.getMapBounds(Me.MapBrowser)
             ' Four "@"-separated fields are expected: bottom-left, then top-right, each with Y
             ' first. Fewer fields throw, and the error is swallowed below.
             Dim listStr As String() = coordinate.Split("@")
@@ -44,22 +46,22 @@ Partial Public Class Form_GoogleMap_2
             dx2.Y = _wg2gs.yegsa(topLeft.X, topLeft.Y)
 
             Dim btn As Boolean
-            btn = doCad.isSave
+            btn = cadCommands.connect2Cad()
 
             If btn = False Then
-                statusMessageWithTimeout(saveOffMessage, "")
+                ShowMessage(saveOffMessage, "")
                 Me.Show()
                 Return
             End If
 
             Dim imgPath As String
-            imgPath = doCad.googleMapProSavePath
+            imgPath = newImage
             Dim isKeepTile As Boolean
             isKeepTile = True
 
             Dim dest_path As String = Nothing         '保存截图
             Dim MapBrowser_Image As String
-            makeSnapName(MapBrowser_Image)
+            getDateTimeString(MapBrowser_Image)
             MapBrowser_Image += ".jpg"
             dest_path = imgPath + "\" + MapBrowser_Image
 
@@ -130,7 +132,7 @@ Partial Public Class Form_GoogleMap_2
             End If
 
             Dim execText As Object
-            execText = doCad.Eval(dest_path, newDxy, curCenter_mid_dist, curAngle)
+            execText = cadCommands.AddRaster(dest_path, newDxy, curCenter_mid_dist, curAngle)
         Catch ex As Exception
         End Try
     End Function
@@ -138,7 +140,7 @@ Partial Public Class Form_GoogleMap_2
     Public Async Sub calculate_gmap_Dx_Dy_MapViewArea(webControl1 As CefSharp.WinForms.ChromiumWebBrowser)
         Try
             Dim coordinate As String
-            coordinate = Await GoogleMapProDistance.getMapBounds(Me.MapBrowser)
+            coordinate = Await esMZvhUf3p.getMapBounds(Me.MapBrowser)
             Dim listStr As String() = coordinate.Split("@")
 
             Dim bottomLeft As GeoPoint
@@ -165,8 +167,8 @@ Partial Public Class Form_GoogleMap_2
 
             ' These use the same spans as the import: horizontal along the top edge, vertical
             ' along the left edge.
-            gmap_Dx = dx2.X - dy1.X
-            gmap_Dy = dx1.Y - dx2.Y
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehn1guJ4sX = dx2.X - dy1.X
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1E4DVe8 = dx1.Y - dx2.Y
         Catch ex As Exception
         End Try
     End Sub
@@ -184,9 +186,9 @@ Partial Public Class Form_GoogleMap_2
             Me.BringToFront()
             Await ImportCurrentViewToCad()
             Me.TopMost = False
-            statusMessageWithTimeout("图片导入完成", "")
+            ShowMessage("图片导入完成", "")
         Catch ex As Exception
-            statusMessageWithTimeout("图片导入出现异常", "")
+            ShowMessage("图片导入出现异常", "")
             Me.TopMost = False
         End Try
 

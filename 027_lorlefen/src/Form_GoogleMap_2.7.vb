@@ -9,28 +9,28 @@ Partial Public Class Form_GoogleMap_2
     Private Async Sub ImportMapTilesToCADToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TSBtn_ImportMapTiles.Click
 
         ' Import runs only with a CAD connection and when TotalImageCount is not 1.
-        If cad_is_connected = True AndAlso Me.TotalImageCount <> 1 Then
+        If is_cad_selected() AndAlso Me.TotalImageCount <> 1 Then
             count_tile_to_draw = 0
-            cancel_import_tiles = False
+            eiTZHPvoUe = False
 
             Try
                 Await calculate_Centers_of_Map_Tiles()
 
                 ' With no tiles, nothing is shown or started and the toolbar stays enabled.
-                If mapTilesAddress.Count = 0 Then Return
+                If e_form_location_EastNorth.Count = 0 Then Return
 
-                Dim topleft_1_lat As Double = _gs2wg.latwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
-                Dim topleft_1_lon As Double = _gs2wg.lonwgs(mapTilesAddress(0).x, mapTilesAddress(0).y)
+                Dim topleft_1_lat As Double = _gs2wg.latwgs(e_form_location_EastNorth(0).East_X, e_form_location_EastNorth(0).North_Y)
+                Dim topleft_1_lon As Double = _gs2wg.lonwgs(e_form_location_EastNorth(0).East_X, e_form_location_EastNorth(0).North_Y)
                 ' The browser moves to the first tile now; each tick imports the view shown, then
                 ' moves on to the next tile.
-                mapFunctions.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
+                esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
 
                 ' Tile calculation pauses during import, and every exit path restarts it.
                 TimerCalcMapTiles.Stop()
 
 
-                ' show_timeout is in seconds, so 3 gives a 3000 ms gap between tiles.
-                TimerImportMapTiles.Interval = show_timeout * 1000
+                ' eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq is in seconds, so 3 gives a 3000 ms gap between tiles.
+                TimerImportMapTiles.Interval = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq * 1000
 
                 ToolStrip1.Enabled = False
                 GroupBox_mapTiles.Show()
@@ -51,7 +51,7 @@ Partial Public Class Form_GoogleMap_2
     Private Async Sub TimerImportMapTiles_Tick(sender As Object, e As EventArgs) Handles TimerImportMapTiles.Tick
 
         ' Cancel takes effect only at the start of a tick.
-        If cancel_import_tiles = True Then
+        If eiTZHPvoUe = True Then
             TimerImportMapTiles.Stop()
             TimerCalcMapTiles.Start()
             count_tile_to_draw = 0
@@ -73,7 +73,7 @@ Partial Public Class Form_GoogleMap_2
             ' tile is done.
             count_tile_to_draw = count_tile_to_draw + 1
 
-            If count_tile_to_draw = mapTilesAddress.Count Then
+            If count_tile_to_draw = e_form_location_EastNorth.Count Then
                 TimerImportMapTiles.Stop()
                 TimerCalcMapTiles.Start()
                 count_tile_to_draw = 0
@@ -83,15 +83,15 @@ Partial Public Class Form_GoogleMap_2
 
                 GroupBox_mapTiles.Hide()
 
-                editAttForm("Import map tiles completed...!", "")
+                ShowMessage("Import map tiles completed...!", "")
                 Return
 
             End If
 
-            Dim topleft_1_lat As Double = _gs2wg.latwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
-            Dim topleft_1_lon As Double = _gs2wg.lonwgs(mapTilesAddress(count_tile_to_draw).x, mapTilesAddress(count_tile_to_draw).y)
+            Dim topleft_1_lat As Double = _gs2wg.latwgs(e_form_location_EastNorth(count_tile_to_draw).East_X, e_form_location_EastNorth(count_tile_to_draw).North_Y)
+            Dim topleft_1_lon As Double = _gs2wg.lonwgs(e_form_location_EastNorth(count_tile_to_draw).East_X, e_form_location_EastNorth(count_tile_to_draw).North_Y)
             Label_countMapTiles.Text = "Import map tiles ..." & " Tile " & count_tile_to_draw + 1 & " of Total " & Me.TotalImageCount
-            mapFunctions.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
+            esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
         Catch ex As Exception
 
             ' Any failure ends the whole import with the same cleanup as completion.
@@ -103,7 +103,7 @@ Partial Public Class Form_GoogleMap_2
             GroupBox_mapTiles.Hide()
 
 
-            editAttForm("Import map tiles done..!", "")
+            ShowMessage("Import map tiles done..!", "")
         End Try
     End Sub
 End Class

@@ -234,7 +234,7 @@ Public Class Form_ImportShpFileDasikouxarti
 
 
             '-----Import Dxf arxeiou --------
-            Dim import_result As Boolean = cadCommands.Import_DXF_File()
+            Dim import_result As Boolean = cadCommands.connect2Cad()
 
             ' A False result is reported as CAD not being found, and the form is shown again so
             ' the user can retry.
@@ -264,7 +264,7 @@ Public Class Form_ImportShpFileDasikouxarti
                     ' Pauses give the CAD program time to process commands; a failed zoom is
                     ' ignored and the import continues.
                     Threading.Thread.Sleep(timeWaitOrderExecute)
-                    cadCommands.command_zoom_window(point1, point2)
+                    cadCommands.zoomWindow(point1, point2)
                     Threading.Thread.Sleep(timeWaitOrderExecute * 5)
                 Catch ex As Exception
 
@@ -276,7 +276,7 @@ Public Class Form_ImportShpFileDasikouxarti
 
             Try
                 ' If this call fails, a message is shown and the form stays open.
-                cadCommands.Cad_string_systemvariable_echo(filePath_gia_save)
+                cadCommands.LoadDxfTodWG_File(filePath_gia_save)
             Catch ex As Exception
                 lorlefen.Class_Varius.lorlefen_message5(comand, "Πρόβλημα στην εισαγωγή του .dxf αρχείου στο Cad.", "")
                 Exit Sub

@@ -705,5 +705,158 @@ Namespace My.Resources
                 Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message2() As String
+            Get
+                Return ResourceManager.GetString("G_message2", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message2a() As String
+            Get
+                Return ResourceManager.GetString("G_message2a", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message3() As String
+            Get
+                Return ResourceManager.GetString("G_message3", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message3a() As String
+            Get
+                Return ResourceManager.GetString("G_message3a", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message4() As String
+            Get
+                Return ResourceManager.GetString("G_message4", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message5() As String
+            Get
+                Return ResourceManager.GetString("G_message5", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message22() As String
+            Get
+                Return ResourceManager.GetString("G_message22", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message23() As String
+            Get
+                Return ResourceManager.GetString("G_message23", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message24() As String
+            Get
+                Return ResourceManager.GetString("G_message24", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message25() As String
+            Get
+                Return ResourceManager.GetString("G_message25", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message26() As String
+            Get
+                Return ResourceManager.GetString("G_message26", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message78() As String
+            Get
+                Return ResourceManager.GetString("G_message78", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message79() As String
+            Get
+                Return ResourceManager.GetString("G_message79", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message_360() As String
+            Get
+                Return ResourceManager.GetString("G_message_360", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message_361() As String
+            Get
+                Return ResourceManager.GetString("G_message_361", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property G_message_367() As String
+            Get
+                Return ResourceManager.GetString("G_message_367", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property General_Error11() As String
+            Get
+                Return ResourceManager.GetString("General_Error11", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace

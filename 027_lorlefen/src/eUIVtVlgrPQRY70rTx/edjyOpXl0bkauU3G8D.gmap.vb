@@ -1,0 +1,78 @@
+' Members of the global module that Form_GoogleMap_2 and Form_Gmap_Settings use (gaps/lorlefen.md 1.2, DECISIONS.md D4).
+Namespace eUIVtVlgrPQRY70rTx
+    Partial Module edjyOpXl0bkauU3G8D
+
+        ''' <summary>A point in geographic degrees: e11HVGXOA3 the latitude, efqHa0KMqN the longitude.</summary>
+        Public Structure eLatLon
+            Public e11HVGXOA3 As Double
+            Public efqHa0KMqN As Double
+        End Structure
+
+        ''' <summary>The area picked in the CAD for the Google map: its four corners in WGS84 (bottom left, top left, top right, bottom right).</summary>
+        Public eDy1lTmrik, eHf12OWtBh, eZP1mpOXRG, eQc1JWfL6R As eLatLon
+        ''' <summary>The same area in EGSA87: bottom left, top left and bottom right corner, its width and height, and whether it is set.</summary>
+        Public eQxRRPBoWm, eK9R1N0JVh, e9QRFiuHMK As erV7ets6y5wA8wFYhy
+        Public eRe1oXUV5D, elL1sWt4LR As Double
+        Public eW71R5RJqL As Boolean
+        ''' <summary>Set when Form1's area pick has opened the map with the area.</summary>
+        Public FormLoadedSuccessfully As Boolean
+        ''' <summary>The two points picked for the area.</summary>
+        Public e1VRk8nPPP, eOMRh0F6xP As Double()
+        ''' <summary>The ground size of one map view (the tile), in metres along X and Y.</summary>
+        Public ehn1guJ4sX, erh1E4DVe8 As Double
+        ''' <summary>The tile settings (Form_Gmap_Settings): wait between tiles in seconds, overlap X and Y in percent.</summary>
+        Public eM511WDVIq, eMi1FAAZXQ, eti1v7Bmio As Integer
+        ''' <summary>The page the map browser opens.</summary>
+        Public eQFFcHWpcK As String = ""
+        ''' <summary>Texts of the area pick: the CAD is not ready, and the end of the pick prompt.</summary>
+        Public eLv13RdIqa As String = ""
+        Public eQg10K07v7 As String = ""
+        Public efE1bBGVwW, epJ1CbXKyY As Double
+
+        ''' <summary>Requests that Form1's map commands leave for an open Form_GoogleMap_2: pick an area, go to the polyline, go to the point (element 0 = 1).</summary>
+        Public SelectAreaButtonClick As Boolean
+        Public GoToPolylineClick As Boolean
+        Public eb_disable_backgound_progress_timer(0) As Integer
+        ''' <summary>The point and the polyline (lat, lng, lat, lng...) to show, with the polyline's bounds.</summary>
+        Public SelectedPointLat, SelectedPointLng As Double
+        Public SelectedPolylineVertices As New List(Of Double)
+        Public PolylineMinX, PolylineMinY, PolylineMaxX, PolylineMaxY As Double
+
+        ''' <summary>The reference system of the Google map (WGS84).</summary>
+        Public srid As String = "4326"
+        ''' <summary>Messages of the map form whose text the files do not hold.</summary>
+        Public msg_no_active_document As String = ""
+        Public saveOffMessage As String = ""
+        Public string_errorConversionSystemReferencing As String = ""
+        Public string_errorReadingOfAcadCommandLinePoint As String = ""
+        Public string_messageOutOfEGSA87RangeValues As String = ""
+        Public string_messageOutOfEGSA87RangeValues_messageBoxDescription As String = ""
+
+        ''' <summary>A corner of the picked area as Form_Gmap_Settings reads it.</summary>
+        Public Structure GridCorner
+            Public North As Double
+            Public East As Double
+        End Structure
+        Public ReadOnly Property bottomLeftPoint As GridCorner
+            Get
+                Return New GridCorner With {.East = eQxRRPBoWm.eOqH9hyeLV, .North = eQxRRPBoWm.eHiHOULSft}
+            End Get
+        End Property
+        Public ReadOnly Property TopLeftPoint As GridCorner
+            Get
+                Return New GridCorner With {.East = eK9R1N0JVh.eOqH9hyeLV, .North = eK9R1N0JVh.eHiHOULSft}
+            End Get
+        End Property
+        Public ReadOnly Property BottomRightPoint As GridCorner
+            Get
+                Return New GridCorner With {.East = e9QRFiuHMK.eOqH9hyeLV, .North = e9QRFiuHMK.eHiHOULSft}
+            End Get
+        End Property
+        Public ReadOnly Property TopRightPoint As GridCorner
+            Get
+                Return New GridCorner With {.East = e9QRFiuHMK.eOqH9hyeLV, .North = eK9R1N0JVh.eHiHOULSft}
+            End Get
+        End Property
+
+    End Module
+End Namespace

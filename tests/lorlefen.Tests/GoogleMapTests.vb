@@ -1,0 +1,93 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports lorlefen
+
+''' <summary>The Google web map (J-L17) and its tile import (J-L18), run from Form1's area pick; Form1's exit clean-up.</summary>
+Public Class GoogleMapTests
+
+    ''' <summary>A CAD that answers the point pick and the opposite corner with the given points.</summary>
+    Public Class CornerCad
+        Public First, Second As Double()
+        Public Function connect2Cad() As Boolean
+            Return True
+        End Function
+        Public Function GetPoint(prompt As String) As Double()
+            Return First
+        End Function
+        Public Function GetCorner(firstPoint As Double(), prompt As String) As Double()
+            Return Second
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub AreaPickOpensTheMapAndGivesTheTileGrid()
+        Dim culture = CultureInfo.CurrentCulture
+        Module_global.cadCommands = New CornerCad With {.First = {476600, 4206000, 0}, .Second = {476000, 4206300, 0}}
+        Try
+            Using main As New Form1(), closer As New Timer With {.Interval = 50}
+                AddHandler closer.Tick, Sub()
+                                            For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).ToList()
+                                                f.Close()
+                                            Next
+                                        End Sub
+                closer.Start()
+                main.GetType().GetMethod("ΕπιλογήΠεριοχήςΚαιΠροβολήΣτοΧάρτηToolStripMenuItem_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
+                Dim map = Application.OpenForms.OfType(Of Form_GoogleMap_2)().Single()
+                Assert.NotNull(map.MapBrowser)
+
+                ' The picked corners in any order: the area is 600 x 300 m, its corners in WGS84 around the pick.
+                Assert.True(Module_global.eW71R5RJqL)
+                Assert.Equal(600, Module_global.eRe1oXUV5D, 6)
+                Assert.Equal(300, Module_global.elL1sWt4LR, 6)
+                Assert.Equal(476000, Module_global.eQxRRPBoWm.eOqH9hyeLV)
+                Assert.InRange(Module_global.eDy1lTmrik.e11HVGXOA3, 37.9, 38.1)
+                Assert.InRange(Module_global.eDy1lTmrik.efqHa0KMqN, 23.6, 23.8)
+                Assert.True(Module_global.eHf12OWtBh.e11HVGXOA3 > Module_global.eDy1lTmrik.e11HVGXOA3)
+                Assert.True(Module_global.eQc1JWfL6R.efqHa0KMqN > Module_global.eDy1lTmrik.efqHa0KMqN)
+
+                ' A 250 x 300 m view with 20 % overlap along X: steps of 200 m give 3 x 1 tiles.
+                Module_global.ehn1guJ4sX = 250 : Module_global.erh1E4DVe8 = 300
+                Module_global.eMi1FAAZXQ = 20 : Module_global.eti1v7Bmio = 0
+                map.calculate_TotalImageCount()
+                Assert.Equal(3, map.XimageCount)
+                Assert.Equal(3, map.TotalImageCount)
+
+                ' One view covers the area: one tile, centred on it.
+                Module_global.ehn1guJ4sX = 1000 : Module_global.erh1E4DVe8 = 1000
+                map.calculate_TotalImageCount()
+                Assert.Equal(1, map.TotalImageCount)
+                map.calculate_Centers_of_Map_Tiles().Wait()
+                Dim centre = map.e_form_location_EastNorth.Single()
+                Assert.Equal(476300, centre.East_X, 6)
+                Assert.Equal(4206150, centre.North_Y, 6)
+
+                ' Closing the map forgets the area.
+                map.Close()
+                Assert.False(Module_global.eW71R5RJqL)
+                Assert.Equal(0, Module_global.eDy1lTmrik.e11HVGXOA3)
+            End Using
+        Finally
+            Module_global.cadCommands = Nothing
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentUICulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheProgramDeletesItsTemporaryFiles()
+        ' The folder and file names are hidden strings (D1); with the stand-in they are the ids' digits.
+        Dim root = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146204))
+        Dim subDir = Path.Combine(root, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146242))
+        Directory.CreateDirectory(subDir)
+        Dim temp = Path.Combine(subDir, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146232))
+        File.WriteAllText(temp, "x")
+        Using main As New Form1()
+            main.GetType().GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, New FormClosingEventArgs(CloseReason.UserClosing, False)})
+        End Using
+        Assert.False(File.Exists(temp))
+        Assert.False(Directory.Exists(subDir))
+        Assert.True(Directory.Exists(root))
+    End Sub
+
+End Class
