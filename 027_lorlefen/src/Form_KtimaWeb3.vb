@@ -89,15 +89,15 @@ Public Class Form_KtimaWeb3
             ' The form is hidden so the user can pick points in the CAD window. The error paths
             ' show it again.
             Me.Hide()
-            Dim IsCadStartimated As Boolean = CBool(AutoCadApp.acad.IsCADStartedAsync())
+            Dim IsCadStartimated As Boolean = CBool(cadCommands.connect2Cad())
             If Not IsCadStartimated Then
-                AutoCadApp.ErrorForm(OutDoc_Str, "")
+                ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub
             Else
                 Try
-                    WCS_DoublePoint1 = CType(AutoCadApp.acad.GetCoordinatesAsync("GetFirstCorner"), Double())
-                    WCS_DoublePoint2 = CType(AutoCadApp.acad.GetCoordinatesAsync(WCS_DoublePoint1, "GetSecondCorner"), Double())
+                    WCS_DoublePoint1 = CType(cadCommands.GetPoint("GetFirstCorner"), Double())
+                    WCS_DoublePoint2 = CType(cadCommands.GetCorner(WCS_DoublePoint1, "GetSecondCorner"), Double())
                 Catch ex As Exception
                     Me.Show()
                     Exit Sub
@@ -105,7 +105,7 @@ Public Class Form_KtimaWeb3
 
                 ' Both corners are checked before the area is built from them.
                 If Not Class_Varius.checkEgsa_Coord_X_and_Coord_Y(WCS_DoublePoint1(0), WCS_DoublePoint1(1)) Then
-                    AutoCadApp.ErrorForm("The coordinate is not in the Coordinate System 
+                    ShowMessage("The coordinate is not in the Coordinate System 
 {0}
 Check Information from Help Button", "Coordinate Error")
                     Me.Show()
@@ -113,7 +113,7 @@ Check Information from Help Button", "Coordinate Error")
                 End If
 
                 If Not Class_Varius.checkEgsa_Coord_X_and_Coord_Y(WCS_DoublePoint2(0), WCS_DoublePoint2(1)) Then
-                    AutoCadApp.ErrorForm("The coordinate is not in the Coordinate System 
+                    ShowMessage("The coordinate is not in the Coordinate System 
 {2}
 Check Information from Help Button", "Coordinate Error")
                     Me.Show()
@@ -121,8 +121,8 @@ Check Information from Help Button", "Coordinate Error")
                 End If
 
                 Try
-                    If Not AutoCadApp.checkdblCicleForBorders() Then
-                        AutoCadApp.ErrorForm("Your selection does not correspond proportionally or there is an Error in Coordinate Transformation Library or in Values input in text boxes
+                    If Not checkdblCicleForBorders() Then
+                        ShowMessage("Your selection does not correspond proportionally or there is an Error in Coordinate Transformation Library or in Values input in text boxes
 Επιλέξατε περιοχή αποκοπής {0:f} Χ {1:f}
 Συμβουλή: Μετακινήστε το ορθογώνιο αποκοπής ώστε να είναι σε περιοχή που φαίνεται οτι προορίζεται να εξαχθεί", "Error in Script Language Support")
                         Exit Sub
@@ -304,11 +304,11 @@ Check Information from Help Button", "Coordinate Error")
 #Region "ImportMapToCad click"
     Private Sub ImportMapToCad_Click(sender As Object, e As EventArgs) Handles TSB_ImportMapToCad.Click
         If isSelectable = False Then
-            AutoCadApp.ErrorForm("Πρέπει να επιλέξετε μία περιοχή πρώτα", "")
+            ShowMessage("Πρέπει να επιλέξετε μία περιοχή πρώτα", "")
             Exit Sub
         End If
         If DWidth < 1 OrElse DHeight < 1 Then
-            AutoCadApp.ErrorForm("", "")
+            ShowMessage("", "")
             Exit Sub
         End If
 
@@ -325,9 +325,9 @@ Check Information from Help Button", "Coordinate Error")
         Dim SaveImage As String = Nothing
         ' The JPEG is saved beside the current drawing as Map_<name>.jpg, and a later import
         ' overwrites it.
-        ImageToLoad = CStr(AutoCadApp.acad.GetCurrentPath())
+        ImageToLoad = CStr(cadCommands.myCadPath())
         Dim DwgName As String = Nothing
-        AutoCadApp.GetCurrentAcadDimgName(DwgName)
+        cadCommands.GetActiveDrawingName(DwgName)
         DwgName = "Map_" & DwgName & ".jpg"
         SaveImage = ImageToLoad & "\" & DwgName
 
@@ -341,7 +341,7 @@ Check Information from Help Button", "Coordinate Error")
         Dim YDista As Double = WCSMaxY - WCSMinY
         Dim IScale As Double
         ' This is the width-to-height ratio of the picked area in drawing units. For example, 200
-        ' by 100 gives 2. It divides by zero if both corners share the same Y.
+        ' by 100 gives 2.
         IScale = XDista / YDista
         '============ Κλίμακα ==============
         Dim oImage As System.Drawing.Image
@@ -364,27 +364,27 @@ Check Information from Help Button", "Coordinate Error")
         ResizeSize.Height = ImageNewW
         ResizeSize.Width = ImageOw
 
-        Dim ResizeImage As Image = ScaleImage(oImage, ResizeSize)
+        Dim ResizeImage As Image = CadastralTools.CadastralHelpers.ResizeImage(oImage, ResizeSize)
         oImage.Dispose()
         ResizeImage.Save(SaveImage, System.Drawing.Imaging.ImageFormat.Jpeg)
         ResizeImage.Dispose()
 
-        Dim ScalseX As Double = acaqmgr.ImageObject.CalculateScalesXfromWCS(WCSMinX, WCSMinY, WCSMaxX, WCSMinY)
+        Dim ScalseX As Double = GeometryMath.Distance(WCSMinX, WCSMinY, WCSMaxX, WCSMinY)
         Dim InsertPoint(2) As Double
         ' The image is inserted at the lower-left corner of the picked area, at Z 0.
         InsertPoint(0) = WCSMinX
         InsertPoint(1) = WCSMinY
         InsertPoint(2) = 0
         ' The image application must be loaded before the insert.
-        Dim sl As Boolean = CBool(AutoCadApp.acad.isImageAppLoaded())
+        Dim sl As Boolean = CBool(cadCommands.connect2Cad())
         If sl = False Then
-            AutoCadApp.ErrorForm(OutDoc_Str, "")
+            ShowMessage(NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
 
-        AutoCadApp.acad.InsertImageToAcad(SaveImage, InsertPoint, ScalseX, 0)
-        AutoCadApp.ErrorForm("Image has been Imported", "")
+        cadCommands.AddRaster(SaveImage, InsertPoint, ScalseX, 0)
+        ShowMessage("Image has been Imported", "")
         Me.Close()
     End Sub
 #End Region

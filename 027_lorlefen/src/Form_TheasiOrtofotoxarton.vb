@@ -53,9 +53,9 @@ Public Class Form_TheasiOrtofotoxarton
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
         Dim Ap_has_lics As Boolean
-        Ap_has_lics = lorlefen.CadApp.LicenceNeed
+        Ap_has_lics = LicenceState.IsActive()
         If Ap_has_lics = False Then
-            lorlefen.ShowExceptionMessage(lorlefen.LicenceMessage, "")
+            ShowMessage(MessageNotActivated, "")
             Me.Show()
             Exit Sub
         End If
@@ -67,7 +67,7 @@ Public Class Form_TheasiOrtofotoxarton
 
             ' Έλεγχος αν το TextBox1 είναι κενό
             If TextBox1.Text = "" Then
-                lorlefen.ShowExceptionMessage("Παρακαλώ εισάγετε συντεταγμένες πριν συνεχίσετε.", "")
+                ShowMessage("Παρακαλώ εισάγετε συντεταγμένες πριν συνεχίσετε.", "")
                 Exit Sub
             End If
             ' Διαχωρισμός του κειμένου του TextBox σε γραμμές
@@ -113,7 +113,7 @@ Public Class Form_TheasiOrtofotoxarton
             ' Three vertices are the minimum for a polygon. The form closes here and the pasted
             ' coordinates are lost.
             If pointsList.Count < 3 Then
-                lorlefen.ShowExceptionMessage("Βεβαιωθείτε οτι εισάγατε τουλάχιστον 3 συντεταγμένες ", "")
+                ShowMessage("Βεβαιωθείτε οτι εισάγατε τουλάχιστον 3 συντεταγμένες ", "")
                 Me.Close()
                 Exit Sub
             End If
@@ -125,29 +125,29 @@ Public Class Form_TheasiOrtofotoxarton
             Dim finalDXFPath As String
 
             Dim tax_num As String
-            lorlefen.GetTaxNum(tax_num)
+            GetTaxNum(tax_num)
             finalDXFPath = UserAppDataPath + "\ΚΤΗΜΑΤΟΓΥΑΦΙΚΟ\" + tax_num + "\"
 
             Dim return_status As Boolean = Class_DxfToCad.DrawPolygonoKtimatologioyFromTheasi(finalDXFPath, pointsList, kataxwrisi_KAEK_gia_orfanous)
             If return_status = False Then
-                lorlefen.ShowExceptionMessage("Δεν ήταν δυνατή η αποτύπωση του σχήματος ", "")
+                ShowMessage("Δεν ήταν δυνατή η αποτύπωση του σχήματος ", "")
                 Exit Sub
             End If
 
             ' Εισαγωγή του σχεδίου στο CAD
             Try
-                lorlefen.CadApp.InsertDrawingFile(finalDXFPath)
+                cadCommands.LoadDxfTodWG_File(finalDXFPath)
                 ' The pause length comes from settings. Errors from ZoomExtents are ignored, so a
                 ' successful insert still reports completion.
                 System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value)
                 Try
-                    lorlefen.CadApp.ZoomExtents()
+                    cadCommands.ZoomExtents()
                 Catch ex As Exception
                 End Try
-                lorlefen.ShowExceptionMessage("Η εισαγωγή του σκαριφήματος ολοκληρώθηκε.", "")
+                ShowMessage("Η εισαγωγή του σκαριφήματος ολοκληρώθηκε.", "")
             Catch ex As Exception
                 ' Κλείσιμο της φόρμας αμέσως
-                lorlefen.ShowExceptionMessage("Δεν ήταν δυνατή η εισαγωγή αποτυπωμένης μορφής", "")
+                ShowMessage("Δεν ήταν δυνατή η εισαγωγή αποτυπωμένης μορφής", "")
                 Me.Close()
                 Exit Sub
 
@@ -176,13 +176,13 @@ Public Class Form_TheasiOrtofotoxarton
         ' arrayOfOptions(0) works as a request flag. A value of 1 asks to move the map to X
         ' arrayOfOptions(1) and Y arrayOfOptions(2). It is reset to 0 first, so each request is
         ' handled on only one tick.
-        If lorlefen.arrayOfOptions(0) = 0 Then
+        If arrayOfOptions(0) = 0 Then
             Exit Sub
         End If
-        If lorlefen.arrayOfOptions(0) = 1 Then
-            lorlefen.arrayOfOptions(0) = 0
-            Dim CoordX = lorlefen.arrayOfOptions(1)
-            Dim CoordY = lorlefen.arrayOfOptions(2)
+        If arrayOfOptions(0) = 1 Then
+            arrayOfOptions(0) = 0
+            Dim CoordX = arrayOfOptions(1)
+            Dim CoordY = arrayOfOptions(2)
             scriptMapBrowserGoToLocation(MapBrowser, CoordX, CoordY)
         End If
 

@@ -23,10 +23,10 @@ Public Class Class_XartesKtimatologiouScripts
             ' as an object on the next line.
             Dim coordsString As String = JsonConvert.DeserializeObject(Of String)(coordinatesScriptResult)
             Dim coordsStringFixed As JObject = JObject.Parse(coordsString)
-            lorlefen.ModuleCadToMap.eastingCAD = coordsStringFixed.Item("viewEasting").Value(Of Double)()
-            lorlefen.ModuleCadToMap.northingCAD = coordsStringFixed.Item("viewNorthing").Value(Of Double)()
-            lorlefen.ModuleCadToMap.userViewXDiff = coordsStringFixed.Item("viewWidthDiff").Value(Of Double)()
-            lorlefen.ModuleCadToMap.userViewYDiff = coordsStringFixed.Item("viewHeightDiff").Value(Of Double)()
+            ModuleCadToMap.eastingCAD = coordsStringFixed.Item("viewEasting").Value(Of Double)()
+            ModuleCadToMap.northingCAD = coordsStringFixed.Item("viewNorthing").Value(Of Double)()
+            ModuleCadToMap.userViewXDiff = coordsStringFixed.Item("viewWidthDiff").Value(Of Double)()
+            ModuleCadToMap.userViewYDiff = coordsStringFixed.Item("viewHeightDiff").Value(Of Double)()
 
         End Sub
 

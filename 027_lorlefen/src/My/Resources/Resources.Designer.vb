@@ -858,5 +858,32 @@ Namespace My.Resources
                 Return ResourceManager.GetString("General_Error11", resourceCulture)
             End Get
         End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property get_Current_Values_Of_Map_In_Web_View() As String
+            Get
+                Return ResourceManager.GetString("get_Current_Values_Of_Map_In_Web_View", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property Show_All_Markers_At_Map() As String
+            Get
+                Return ResourceManager.GetString("Show_All_Markers_At_Map", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property Hide_Map_All_Markers() As String
+            Get
+                Return ResourceManager.GetString("Hide_Map_All_Markers", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
