@@ -503,7 +503,7 @@ Public Class Form_stixia_idioktisias
                 ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 MyBase.Show()
                 Exit Sub
-            ElseIf errMsg = "operation_cancelled" Then
+            ElseIf errMsg = "operation_cancelled" OrElse errMsg = "Failed" Then
                 ShowMessageDialog("Η εντολή ακυρώθηκε", "")
                 MyBase.Show()
                 Exit Sub

@@ -72,7 +72,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("True@True@True@True@True@True@True@True@True@True@True@True@True@True@True@True@True@True@1/50")>
         Public Property KannabosFormSettings2() As String
             Get
                 Return CType(Me("KannabosFormSettings2"), String)
