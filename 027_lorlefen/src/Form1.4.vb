@@ -57,10 +57,10 @@ Partial Public Class Form1
             Try
                 ' The pauses space out the COM calls so CAD can answer between requests.
                 System.Threading.Thread.Sleep(timeWaitOrderExecute)
-                Extents = cadCommands.GetVariable("EXTMAX") ' (double) Area extents (read-only)
+                Extents = cadCommands.GetPoint("EXTMAX")
                 System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
-                ExtentsMin = cadCommands.GetVariable(Extents, "EXTMIN")
+                ExtentsMin = cadCommands.GetCorner(Extents, "EXTMIN")
                 System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             Catch ex As Exception
