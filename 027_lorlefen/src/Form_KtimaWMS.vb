@@ -233,7 +233,7 @@ Public Class Form_KtimaWMS
 
         Dim fileNameJPG As String = Nothing
         Dim filename As String = Nothing
-        FormsEx.FormsEx.GetNewFileName(filename)
+        getDateTimeString(filename)
         filename += ".jpg"
         fileNameJPG = driver + "\" + filename
         ' Throws if PictureBox1.Image is Nothing, as it is right after ToolStripButton5 clears it.

@@ -46,11 +46,6 @@ Namespace FormsEx
                 ThirdCorner_To_Read.Y = FirstCorner_To_Read.Y AndAlso ThirdCorner_To_Read.X > FirstCorner_To_Read.X
         End Function
 
-        ''' <summary>A file name made of the current date and time, to the second.</summary>
-        Public Shared Sub GetNewFileName(ByRef name As String)
-            name = DateTime.Now.ToString("yyyyMMdd_HHmmss")
-        End Sub
-
     End Class
 
 End Namespace
