@@ -182,6 +182,7 @@ Public Class ScreensTests
         Dim settings = lorlefen.My.MySettings.Default
         Dim before = {settings.time_wait_order_execute_value, settings.KtimatologioMapsScriptDelay}
         Dim purge = settings.purgeDrawing, wait = Module_global.timeWaitOrderExecute
+        Dim kml = settings.KmlFormSettings
         Try
             Using form As New Form_Settings()
                 form.Show()
@@ -194,6 +195,7 @@ Public Class ScreensTests
             settings.Reload()
             Assert.Equal({700, 1200}, {settings.time_wait_order_execute_value, settings.KtimatologioMapsScriptDelay})
             Assert.Equal(Not purge, settings.purgeDrawing)
+            Assert.Equal(kml, settings.KmlFormSettings)
             Using form As New Form_Settings()
                 form.Show()
                 Assert.Equal(1200D, form.NumericUpDown_Script.Value)
