@@ -34,6 +34,10 @@ Public Class EarthworksTests
         Public Sub LoadDxfTodWG_File(path As String)
             Inserted.Add(path)
         End Sub
+        Public Function GetLineCoordinates(ByRef length As Double) As List(Of String)
+            length = Math.Sqrt((Axis(2) - Axis(0)) ^ 2 + (Axis(3) - Axis(1)) ^ 2)
+            Return {Axis(0) & "," & Axis(1), Axis(2) & "," & Axis(3)}.ToList()
+        End Function
     End Class
 
     ''' <summary>A TIN of 3DFACEs on a 10 m grid over the rectangle, z from the local x and y.</summary>
@@ -96,6 +100,29 @@ Public Class EarthworksTests
         End Using
         Assert.Single(cad.Inserted)
         Assert.True(DxfDocument.Load(cad.Inserted(0)).LwPolylines.Count >= 6)
+    End Sub
+
+    <Fact>
+    Public Sub OldEarthworksScreenDrawsTheSectionsOfTwoFaceSurfaces()
+        Dim cad As New CadDouble With {.Axis = Axis}
+        Module_global.cadCommands = cad
+        Using form As New Form_xomatismoi()
+            form.Show()
+            Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+            Click(form, "Button4_Click")
+            Field(form, "Epifaneia_Yo").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfTrigono(TinDxf(-10, 110, 0, 40, Function(x, y) 100)))
+            Field(form, "Epifaneia_Ypo").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfTrigono(TinDxf(-10, 110, 0, 40, Function(x, y) 101)))
+            edvsIxE9aMNBoSaqOW.CrossSections.Flag2 = True : edvsIxE9aMNBoSaqOW.CrossSections.Flag3 = True
+            form.TextBox5.Text = "20"
+            form.TextBox3.Text = "10"
+            form.TextBox4.Text = "10"
+            Click(form, "Button5_Click")
+        End Using
+        Assert.Single(cad.Inserted)
+        Dim texts = DxfDocument.Load(cad.Inserted(0)).Texts.Select(Function(t) t.Value).ToList()
+        ' Six sections 20 m apart, 1 m x 20 m each; by hand 1 m x 100 m x 20 m = 2000 m3.
+        Assert.Equal({"0+000", "0+020", "0+040", "0+060", "0+080", "0+100"}, texts.Where(Function(t) t.StartsWith("0+")).Distinct())
+        Assert.Equal({"Σύνολα:", "0", "2000"}, texts.Skip(texts.Count - 3))
     End Sub
 
     <Fact>
