@@ -58,7 +58,7 @@ Partial Public Class acad2025_x64
                 ' Objects of any other type are skipped without notice.
                 Select Case Selection.Item(i).ObjectName
 
-                    Case "LWPolyline"
+                    Case "AcDbPolyline"
 
                         Dim tmppolyline As New mylwPoliline
                         Dim templine As AutoCAD.AcadLWPolyline = CType(Selection.Item(i), AutoCAD.AcadLWPolyline)
@@ -76,7 +76,7 @@ Partial Public Class acad2025_x64
 
                         m_list_lw_polyline.Add(tmppolyline)
 
-                    Case "Point"
+                    Case "AcDbPoint"
 
                         Dim temppoint As New myPoint
                         Dim tmplwpoint As AutoCAD.AcadPoint = CType(Selection.Item(i), AutoCAD.AcadPoint)
@@ -90,7 +90,7 @@ Partial Public Class acad2025_x64
 
                         m_list_points.Add(temppoint)
 
-                    Case "3DPolyline"
+                    Case "AcDb3dPolyline"
 
                         Dim temppline As New my3dPolyline
                         Dim tmppolyline As AutoCAD.Acad3DPolyline = CType(Selection.Item(i), AutoCAD.Acad3DPolyline)
@@ -104,7 +104,7 @@ Partial Public Class acad2025_x64
 
                         m_list_3dpolyline.Add(temppline)
 
-                    Case "Line"
+                    Case "AcDbLine"
 
                         Dim templine As New myLine
                         Dim line As AutoCAD.AcadLine = CType(Selection.Item(i), AutoCAD.AcadLine)
@@ -122,7 +122,7 @@ Partial Public Class acad2025_x64
 
                         m_list_lines.Add(templine)
 
-                    Case "Text"
+                    Case "AcDbText"
 
                         Dim temptext As New myText
                         Dim text As AutoCAD.AcadText = CType(Selection.Item(i), AutoCAD.AcadText)
@@ -140,7 +140,7 @@ Partial Public Class acad2025_x64
                         temptext.TextString = CleanTextString(text.TextString)
                         m_list_text.Add(temptext)
 
-                    Case "MText"
+                    Case "AcDbMText"
 
                         Dim tempmText As New myMText
                         Dim mtext As AutoCAD.AcadMText = CType(Selection.Item(i), AutoCAD.AcadMText)
@@ -156,7 +156,7 @@ Partial Public Class acad2025_x64
 
                         m_list_mtext.Add(tempmText)
 
-                    Case "Circle"
+                    Case "AcDbCircle"
 
                         Dim tempcircle As New myCircle
                         Dim circle As AutoCAD.AcadCircle = CType(Selection.Item(i), AutoCAD.AcadCircle)
@@ -172,7 +172,7 @@ Partial Public Class acad2025_x64
 
                         m_list_circles.Add(tempcircle)
 
-                    Case "3DFace"
+                    Case "AcDbFace"
 
                         Dim temp3dface As New my3dFace
                         Dim _3dFace As AutoCAD.Acad3DFace = CType(Selection.Item(i), AutoCAD.Acad3DFace)
@@ -203,7 +203,7 @@ Partial Public Class acad2025_x64
 
                         m_list_3dfaces.Add(temp3dface)
 
-                    Case "Blockreference"
+                    Case "AcDbBlockReference"
 
                         Dim insertionPt(2) As Double
                         Dim point As myPoint

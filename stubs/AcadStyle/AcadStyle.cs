@@ -368,12 +368,13 @@ namespace CadStandIn.AcadStyle
             }
         }
 
-        /// <summary>The user's picks, one a line from the input queue (a handle or "pick x,y"), ended by an empty line.</summary>
+        /// <summary>The user's picks, one a line from the input queue (a handle, "pick x,y" or "all"), ended by an empty line.</summary>
         public void SelectOnScreen(object FilterType = null, object FilterData = null)
         {
             string h;
             while (!string.IsNullOrEmpty(h = InputQueue.NextEntityHandle()))
             {
+                if (h.Equals("all", StringComparison.OrdinalIgnoreCase)) { Select(5, null, null, FilterType, FilterData); continue; }
                 var e = Drawing.Find(h);
                 if (e != null && Fits(e, FilterType, FilterData) && !Items.Contains(e)) Items.Add(e);
             }

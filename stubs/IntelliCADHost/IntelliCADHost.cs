@@ -371,6 +371,7 @@ namespace IntelliCADStandIn
             string h;
             while (!string.IsNullOrEmpty(h = InputQueue.NextEntityHandle()))
             {
+                if (h.Equals("all", StringComparison.OrdinalIgnoreCase)) picked.AddRange(Drawing.Entities.Where(x => Selectable(x) && Passes(x, filterType, filterData)));
                 var e = Drawing.Find(h);
                 if (e != null && Passes(e, filterType, filterData)) picked.Add(e);
             }

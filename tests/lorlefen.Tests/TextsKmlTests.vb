@@ -162,9 +162,6 @@ Public Class TextsKmlTests
     Public Sub KmlHoldsEveryExportedEntityInWgs84()
         Cad("all")
         SampleDrawing()
-        ' The AutoCAD 2009 connector: the 2025 one indexes no entity of the stand-in's drawing (report).
-        Module_global.cadCommands = New ClassLibrary1.acad2009_x32_300.Class_CadCommands()
-        Module_global.cadCommands.connect2Cad()
         Dim kml = Temp(".kml")
         Dim shown As List(Of String) = Nothing
         Using key = Registry.ClassesRoot.CreateSubKey(".kml")
