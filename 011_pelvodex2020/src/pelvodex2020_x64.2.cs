@@ -1,115 +1,12 @@
-// The connector's missing half (gaps/connectors-cs.md 2.1-2.2): the members this part's own methods
-// call, written as the IntelliCAD VB connectors (028_norreNor) write them, and the my* entity types
-// as the VB connectors declare them.
-using System;
-using System.Collections.Generic;
-
+// This connector's own part of its completed class. The shared part (Prompt, Update, GetPoint, GetCorner,
+// GetReal, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
 namespace pelvodex2020
 {
     public partial class pelvodex2020_x64
     {
-        public partial class Class_CadCommands_Pelvodex
+        public partial class Class_CadCommands_Pelvodex : IntelliCadShared.ConnectorBase
         {
-            public void Prompt(string myPrompt)
-            {
-                _cadApp_pelvodex.ActiveDocument.Utility.Prompt(myPrompt);
-                Update();
-            }
-
-            public void Update()
-            {
-                _cadApp_pelvodex.ActiveDocument.Regen(IntelliCAD.WhichViewport.vicActiveViewport);
-            }
-
-            public double[] GetPoint(string myPromt)
-            {
-                IntelliCAD.Point point = _cadApp_pelvodex.ActiveDocument.Utility.GetPoint(null, myPromt);
-                Prompt("\r\n");
-                return new double[] { point.x, point.y, point.z };
-            }
-
-            public double[] GetCorner(double[] FirstPoint, string myPromt)
-            {
-                IntelliCAD.Point basePoint = new IntelliCAD.Point { x = FirstPoint[0], y = FirstPoint[1], z = FirstPoint[2] };
-                IntelliCAD.Point point = _cadApp_pelvodex.ActiveDocument.Utility.GetCorner(basePoint, myPromt);
-                Prompt("\r\n");
-                return new double[] { point.x, point.y, point.z };
-            }
-
-            public double GetReal(string myPromt)
-            {
-                return _cadApp_pelvodex.ActiveDocument.Utility.GetReal(myPromt);
-            }
-
-            public class mylayer
-            {
-                public string LayerColor;
-                public string LayerName;
-                public bool LayerOn;
-                public bool layerFreeze;
-                public bool LayerLock;
-                public string Layerlineweight;
-            }
-            public class mylwPoliline
-            {
-                public string LayerName;
-                public string Color;
-                public string lineweight;
-                public double Elevation;
-                public bool Closed;
-                public double[] Coordinates;
-            }
-            public class myPoint
-            {
-                public double x, y, z;
-                public string LayerName;
-                public string Color;
-            }
-            public class myLine
-            {
-                public double x1, y1, z1, x2, y2, z2;
-                public string LayerName;
-                public string Color;
-            }
-            public class my3dPolyline
-            {
-                public string LayerName;
-                public string Color;
-                public string lineweight;
-                public bool Closed;
-                public double[] Coordinates;
-            }
-            public struct myText
-            {
-                public double x, y, z;
-                public string LayerName;
-                public string Color;
-                public string TextString;
-                public double Height;
-            }
-            public struct myMText
-            {
-                public double x, y, z;
-                public string LayerName;
-                public string Color;
-                public string TextString;
-                public double Height;
-            }
-            public class myCircle
-            {
-                public double x, y, z;
-                public string LayerName;
-                public string Color;
-                public double Radius;
-                public string lineweight;
-            }
-            public class my3dFace
-            {
-                public double x1, y1, z1, x2, y2, z2, x3, y3, z3, x4, y4, z4;
-                public string LayerName;
-                public string Color;
-                public string lineweight;
-            }
+            protected override IntelliCAD.Application App => _cadApp_pelvodex;
         }
     }
 }
