@@ -380,7 +380,7 @@ nextAlignment:
 
             Dim FilterType(0 To 0) As Short
             Dim FilterData(0 To 0) As Object
-            FilterType(0) = 2 : FilterData(0) = "INSERT"
+            FilterType(0) = 0 : FilterData(0) = "INSERT"
             mySelection.Select(AcSelect.acSelectionSetAll, , , FilterType, FilterData)
 
             Threading.Thread.Sleep(timeWaitOrderExecute)

@@ -243,9 +243,11 @@ Public Class PointsTests
         Assert.Equal(X0 + 10, inserts(1).Position.X)
     End Sub
 
-    <Fact>
-    Public Sub PointLabelsTakeTheHeightGivenInTheCad()
-        ' The label-height menu item on the GstarCAD connector, which has the job; the CAD is asked for the new height.
+    <Theory>
+    <InlineData("gcad 2022 64-bit", "ολοκληρώθηκε")>
+    <InlineData("AutoCAD 2025 64-bit", "sucessflly resized")>
+    Public Sub PointLabelsTakeTheHeightGivenInTheCad(label As String, done As String)
+        ' The label-height menu item on a connector that has the job; the CAD is asked for the new height.
         Dim queue = Temp(".txt")
         File.WriteAllLines(queue, {"0.5"})
         Environment.SetEnvironmentVariable("CADSTANDIN_INPUT", queue)
@@ -253,15 +255,15 @@ Public Class PointsTests
         CadStandIn.Drawing.Reset()
         For i = 1 To 3
             Dim p = CadStandIn.Drawing.Add("INSERT", X0 + i, Y0, 0)
-            p.BlockName = "LorlefenPoint" : p.Scale = 0.25 : p.Attributes("N") = CStr(i)
+            p.BlockName = "LorlefenPoint" : p.Scale = 0.25 : p.Height = 0.25 : p.Attributes("N") = CStr(i)
         Next
-        Module_global.cadVer = "gcad 2022 64-bit"
+        Module_global.cadVer = label
         Dim shown As List(Of String)
         Using main As New Form1()
             main.selectCadVersion()
             shown = ClosingDialogs(Sub() Click(main, "ΑλλαγήΎψουςTextΣημείωνToolStripMenuItem_Click"), main)
         End Using
-        Assert.Contains(shown, Function(t) t.Contains("ολοκληρώθηκε"))
+        Assert.Contains(shown, Function(t) t.Contains(done))
         Assert.All(CadStandIn.Drawing.Entities, Sub(e) Assert.Equal(0.5, e.Scale, 9))
     End Sub
 
