@@ -288,13 +288,13 @@ Partial Public Class Form1
             ' Here an open instance is found by its Name string rather than its type. It is
             ' brought to front and activated instead of a second one being created.
             For Each currentForm As Form In Application.OpenForms
-                If currentForm.Name = "Form_sxediasiGrammisApoSimia" Then
+                If currentForm.Name = "Form_Tools" Then
                     currentForm.BringToFront()
                     currentForm.Activate()
                     Exit Sub
                 End If
             Next
-            Dim form As New Form_sxediasiGrammisApoSimia
+            Dim form As New Form_Tools
             form.Show()
         Catch ex As Exception
 

@@ -159,6 +159,28 @@ Public Class TextsKmlTests
     End Sub
 
     <Fact>
+    Public Sub LineThroughNumberedPointsIsDrawnFromTheLinesMenu()
+        Cad()
+        SampleDrawing()
+        Using main As New Form1()
+            Dialogs(Sub()
+                        Click(main, "ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem_Click")
+                        Using tools = Application.OpenForms.OfType(Of Form_Tools)().Single()
+                            Ctl(Of TabControl)(tools, "TabControl1").SelectedIndex = 1
+                            Ctl(Of ComboBox)(tools, "CB_daxoristiko").SelectedItem = ","
+                            Ctl(Of TextBox)(tools, "TextBoxPoints").Text = "1,4,7"
+                            Click(tools, "BtnDrawLine_Click")
+                        End Using
+                    End Sub)
+        End Using
+        ' The drawing's three polylines, then the line through points 1, 4 and 7.
+        Dim line = Entities("LWPOLYLINE")
+        Assert.Equal(4, line.Count)
+        Dim xy = line(3).Coords.Where(Function(v, i) i Mod 3 < 2).Select(Function(v) Math.Round(v, 3))
+        Assert.Equal({X0 + 12.5, Y0 + 7.25, X0 + 50, Y0 + 29, X0 + 87.5, Y0 + 50.75}, xy)
+    End Sub
+
+    <Fact>
     Public Sub KmlHoldsEveryExportedEntityInWgs84()
         Cad("all")
         SampleDrawing()
