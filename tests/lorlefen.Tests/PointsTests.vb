@@ -243,16 +243,52 @@ Public Class PointsTests
         Assert.Equal(X0 + 10, inserts(1).Position.X)
     End Sub
 
+    <Fact>
+    Public Sub PointInformationShowsThePickedPointInEgsa87AndWgs84()
+        Form1.SelectedPoint.X = X0 : Form1.SelectedPoint.Y = Y0
+        Module_global.coordinatesValidationNumber = 1
+        Using form As New Form_pointID()
+            form.Show()
+            Application.DoEvents()
+            Dim text = Ctl(Of RichTextBox)(form, "rtb_1").Text
+            Assert.Contains("X,Y = " & X0 & "," & Y0, text)
+            Assert.Matches("Φ,Λ = 38\.00394\d*, 23\.72832\d*", text)
+        End Using
+    End Sub
+
+    ''' <summary>A fresh CAD stand-in drawing whose prompts take these answers.</summary>
+    Private Shared Sub StandIn(ParamArray answers As String())
+        Dim queue = Temp(".txt")
+        File.WriteAllLines(queue, answers)
+        Environment.SetEnvironmentVariable("CADSTANDIN_INPUT", queue)
+        CadStandIn.InputQueue.Reset()
+        CadStandIn.Drawing.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub OldGridScreenDrawsNodeCrossesAndTheFrame()
+        StandIn(X0 & "," & Y0, (X0 + 25) & "," & (Y0 + 25))
+        Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands()
+        Using form As New Form_kannabos()
+            form.Show()
+            form.ComboBox1.Text = "10m"
+            form.CheckBox1.Checked = True
+            form.CheckBox2.Checked = True
+            ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
+        End Using
+        ' Nodes at 10 m steps at least 10/3 m inside the corners: x and y 10, 20 → 4 crosses of 2 ticks, and the frame.
+        Dim lines = CadStandIn.Drawing.Entities.Where(Function(e) e.Type = "LINE").ToList()
+        Assert.Equal(8, lines.Count)
+        Assert.Contains(lines, Function(l) l.Coords(0) = X0 + 9.5 AndAlso l.Coords(1) = Y0 + 20 AndAlso l.Coords(3) = X0 + 10.5)
+        Assert.Equal({X0, Y0, X0 + 25, Y0}, CadStandIn.Drawing.Entities.Single(Function(e) e.Type = "LWPOLYLINE").Coords.Take(5).Where(Function(v, i) i <> 2))
+    End Sub
+
     <Theory>
     <InlineData("gcad 2022 64-bit", "ολοκληρώθηκε")>
     <InlineData("AutoCAD 2025 64-bit", "sucessflly resized")>
     Public Sub PointLabelsTakeTheHeightGivenInTheCad(label As String, done As String)
         ' The label-height menu item on a connector that has the job; the CAD is asked for the new height.
-        Dim queue = Temp(".txt")
-        File.WriteAllLines(queue, {"0.5"})
-        Environment.SetEnvironmentVariable("CADSTANDIN_INPUT", queue)
-        CadStandIn.InputQueue.Reset()
-        CadStandIn.Drawing.Reset()
+        StandIn("0.5")
         For i = 1 To 3
             Dim p = CadStandIn.Drawing.Add("INSERT", X0 + i, Y0, 0)
             p.BlockName = "LorlefenPoint" : p.Scale = 0.25 : p.Height = 0.25 : p.Attributes("N") = CStr(i)
