@@ -181,6 +181,17 @@ Public Class TextsKmlTests
     End Sub
 
     <Fact>
+    Public Sub PickedPolylineVerticesAreSavedToATextFile()
+        Cad("pick " & (X0 + 100) & "," & Y0)
+        SampleDrawing()
+        Dim file = Temp(".txt")
+        Using main As New Form1()
+            Dialogs(Sub() Click(main, "ΕξαγωγήΣυντεταγμένωνΚορυφώνΓραμμήςToolStripMenuItem_Click"), main.SaveFileDialog1, file)
+        End Using
+        Assert.Equal({"476100, 4206000", "476130, 4206000", "476130, 4206040"}, IO.File.ReadAllLines(file))
+    End Sub
+
+    <Fact>
     Public Sub KmlHoldsEveryExportedEntityInWgs84()
         Cad("all")
         SampleDrawing()
