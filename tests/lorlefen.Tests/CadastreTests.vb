@@ -42,10 +42,6 @@ Public Class CadastreTests
         End Sub
     End Class
 
-    Private Shared Function Ctl(Of T)(form As Form, name As String) As T
-        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form), T)
-    End Function
-
     ''' <summary>Runs a form's handler, closing every dialog it opens; returns the texts of their controls.</summary>
     Private Shared Function Click(form As Form, handler As String) As List(Of String)
         Return Run(form, Sub() form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty}))
@@ -66,10 +62,6 @@ Public Class CadastreTests
             RemoveHandler Application.Idle, closer
         End Try
         Return seen
-    End Function
-
-    Private Shared Function Temp(ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
     End Function
 
     ' ---------- J-L15: allowed area deviation ----------

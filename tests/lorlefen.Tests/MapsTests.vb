@@ -6,20 +6,6 @@ Imports System.Drawing
 ''' <summary>The web-map and map-image jobs (issue 12), run through their forms and workers without a browser.</summary>
 Public Class MapsTests
 
-    Private Shared Function Ctl(Of T)(owner As Object, name As String) As T
-        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-        Dim p = owner.GetType().GetProperty(name, flags)
-        Return CType(If(p IsNot Nothing, p.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner)), T)
-    End Function
-
-    Private Shared Sub Click(form As Object, handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Temp(ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
-    End Function
-
     ''' <summary>The CAD as the map forms call it (late bound): picks from a queue, DXFs and rasters recorded.</summary>
     Public Class RecordingCad
         Public Picks As New Queue(Of Double())
@@ -142,7 +128,6 @@ Public Class MapsTests
         End Using
     End Sub
 
-
     ''' <summary>Runs body on a shown form and puts back the thread culture that the form's Load changes.</summary>
     Private Shared Sub KeepingCulture(body As Action)
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture, uiCulture = Threading.Thread.CurrentThread.CurrentUICulture
@@ -193,7 +178,6 @@ Public Class MapsTests
             Assert.Equal(New Size(600, 400), stretched.Size)
         End Using
     End Sub
-
 
     ''' <summary>Runs body, then lets the form's awaits finish, while a timer closes every modal window that opens as a user's OK does; returns their texts.</summary>
     Private Shared Function ClosingDialogs(body As Action, Optional settle As Integer = 0) As List(Of String)
@@ -266,7 +250,6 @@ Public Class MapsTests
         Assert.Empty(closed.Rasters)
     End Sub
 
-
     ''' <summary>Opens the cadastre map viewer and clicks its "pick a point in the CAD" button; returns the messages shown.</summary>
     Private Shared Function PickPointForMap(pick As Double()) As List(Of String)
         Dim cad As New RecordingCad
@@ -293,7 +276,6 @@ Public Class MapsTests
         Dim outside = PickPointForMap({50000, 4206000, 0})
         Assert.Contains(outside, Function(m) m.Contains("μεταξύ 80000 και 1050000"))
     End Sub
-
 
     ''' <summary>A 200 x 100 image with a world file of 0.5 units a pixel, upper-left pixel centre at (476000.25, 4206049.75).</summary>
     Private Shared Function GeoreferencedImage(worldFile As String) As String

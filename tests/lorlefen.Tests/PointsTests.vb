@@ -41,14 +41,6 @@ Public Class PointsTests
         End Sub
     End Class
 
-    Private Shared Function Ctl(Of T)(form As Form, name As String) As T
-        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form), T)
-    End Function
-
-    Private Shared Sub Click(form As Form, handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
-    End Sub
-
     ''' <summary>Runs the action, closing every dialog it opens and returning the texts the dialogs held.</summary>
     Private Shared Function ClosingDialogs(action As Action, ParamArray owners As Form()) As List(Of String)
         Dim seen As New List(Of String)
@@ -65,10 +57,6 @@ Public Class PointsTests
             RemoveHandler Application.Idle, closer
         End Try
         Return seen
-    End Function
-
-    Private Shared Function Temp(ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
     End Function
 
     Private Const X0 As Double = 476000, Y0 As Double = 4206000
@@ -254,15 +242,6 @@ Public Class PointsTests
             Assert.Contains("X,Y = " & X0 & "," & Y0, text)
             Assert.Matches("Φ,Λ = 38\.00394\d*, 23\.72832\d*", text)
         End Using
-    End Sub
-
-    ''' <summary>A fresh CAD stand-in drawing whose prompts take these answers.</summary>
-    Private Shared Sub StandIn(ParamArray answers As String())
-        Dim queue = Temp(".txt")
-        File.WriteAllLines(queue, answers)
-        Environment.SetEnvironmentVariable("CADSTANDIN_INPUT", queue)
-        CadStandIn.InputQueue.Reset()
-        CadStandIn.Drawing.Reset()
     End Sub
 
     <Fact>

@@ -6,10 +6,6 @@ Imports lorlefen
 ''' <summary>Drone MRK export, About, licence activation and the program settings.</summary>
 Public Class ScreensTests
 
-    Private Shared Sub Click(form As Form, handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
-    End Sub
-
     ''' <summary>Runs the action, answering each dialog it opens: a folder dialog gets folder, every other one is closed. Returns the texts shown.</summary>
     Private Shared Function Answering(action As Action, owner As Form, Optional folder As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)

@@ -15,11 +15,7 @@ Public Class TextsKmlTests
 
     ''' <summary>A fresh drawing and connector; the answers are the user's picks, one a line.</summary>
     Private Shared Function Cad(ParamArray answers As String()) As Object
-        Drawing.Reset()
-        Dim queue = Temp(".txt")
-        File.WriteAllLines(queue, answers)
-        Environment.SetEnvironmentVariable("CADSTANDIN_INPUT", queue)
-        InputQueue.Reset()
+        StandIn(answers)
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands()
         Assert.True(CBool(Module_global.cadCommands.connect2Cad()))
@@ -49,18 +45,6 @@ Public Class TextsKmlTests
             p.Attributes("Α/Α") = CStr(i) : p.Attributes("ΥΨΟΣ") = CStr(100 + i) : p.Attributes("ΚΩΔ") = "K" & i
         Next
         Drawing.ActiveLayer = "0"
-    End Sub
-
-    Private Shared Function Temp(ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
-    End Function
-
-    Private Shared Function Ctl(Of T)(form As Form, name As String) As T
-        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form), T)
-    End Function
-
-    Private Shared Sub Click(form As Form, handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
     End Sub
 
     Private Shared Function Entities(type As String) As List(Of CadEntity)
