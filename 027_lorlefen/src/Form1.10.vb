@@ -12,7 +12,7 @@ Partial Public Class Form1
         ' use the changed separators.
         Dim culture As CultureInfo = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
         culture.NumberFormat.NumberGroupSeparator = ""
-        culture.NumberFormat.NumberDecimalSeparator = ""
+        culture.NumberFormat.NumberDecimalSeparator = "."
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
         Dim cadReady As Boolean
@@ -65,12 +65,12 @@ Partial Public Class Form1
                     Me.Show()
                     Return
                 End If
-                If result = "" Then
+                If result = "Failed" Then
                     Class_Varius.lorlefen_message3("", "")
                     Me.Show()
                     Return
                 End If
-                If result = "" Then
+                If result = "Command was cancelled" Then
                     Class_Varius.lorlefen_message3("", "")
                     Me.Show()
                     Return
@@ -133,7 +133,7 @@ Partial Public Class Form1
         Dim mapsForm As Form_Xartes_Ktimatologiou
         culture = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
         culture.NumberFormat.NumberGroupSeparator = ""
-        culture.NumberFormat.NumberDecimalSeparator = ""
+        culture.NumberFormat.NumberDecimalSeparator = "."
         Thread.CurrentThread.CurrentCulture = culture
         Thread.CurrentThread.CurrentUICulture = culture
         Try
