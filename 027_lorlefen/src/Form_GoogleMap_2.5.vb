@@ -128,8 +128,8 @@ Partial Public Class Form_GoogleMap_2
     ''' The flag is cleared before the jump, so each request raised elsewhere is handled once.
     ''' </summary>
     Private Sub Timer_GoToPoint_ID_Tick(sender As Object, e As EventArgs) Handles Timer_GoToPoint_ID.Tick
-        If eb_disable_backgound_progress_timer(0) = 1 Then
-            eb_disable_backgound_progress_timer(0) = 0
+        If SelectedPointData(0) = 1 Then
+            SelectedPointData(0) = 0
             Me.gotoPoint_ID_location()
         End If
     End Sub

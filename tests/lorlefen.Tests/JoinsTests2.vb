@@ -49,4 +49,25 @@ Public Class JoinsTests2
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PointFromTheQuickToolsReachesTheOpenMap()
+        Dim culture = CultureInfo.CurrentCulture
+        AutoCad()
+        Module_global.SelectedPointLat = 0
+        Try
+            Using map As New Form_GoogleMap_2(), tools As New Form_Tools()
+                map.Show()
+                Form_Tools.coords.X = X0 : Form_Tools.coords.Y = Y0
+                Click(tools, "BtnGmap_Click")
+                Click(map, "Timer_GoToPoint_ID_Tick")
+            End Using
+            Assert.Equal(New gs2wg.Class1().latwgs(X0, Y0), Module_global.SelectedPointLat, 7)
+            Assert.Equal(0, CInt(Module_global.SelectedPointData(0)))
+        Finally
+            Module_global.cadCommands = Nothing
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentUICulture = culture
+        End Try
+    End Sub
+
 End Class

@@ -29,10 +29,9 @@ Namespace eUIVtVlgrPQRY70rTx
         Public eQg10K07v7 As String = ""
         Public efE1bBGVwW, epJ1CbXKyY As Double
 
-        ''' <summary>Requests that Form1's map commands leave for an open Form_GoogleMap_2: pick an area, go to the polyline, go to the point (element 0 = 1).</summary>
+        ''' <summary>Requests that Form1's map commands leave for an open Form_GoogleMap_2: pick an area, go to the polyline (go to the point: SelectedPointData(0) = 1).</summary>
         Public SelectAreaButtonClick As Boolean
         Public GoToPolylineClick As Boolean
-        Public eb_disable_backgound_progress_timer(0) As Integer
         ''' <summary>The point and the polyline (lat, lng, lat, lng...) to show, with the polyline's bounds.</summary>
         Public SelectedPointLat, SelectedPointLng As Double
         Public SelectedPolylineVertices As New List(Of Double)
