@@ -371,7 +371,7 @@ Public Class Form_InsertKaek
         ' Only an exactly empty box is caught here. Whitespace is trimmed and then fails inside
         ' GetKaekPolygon.
         If TbKAEK.Text = "" Then
-            Class_Varius.lorlefen_message5("Γίνεται εισαγωγή ΚΑΕΚ σε σημειολογία : 1112345678", "Εισαγωγή ΚΑΕΚ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Γίνεται εισαγωγή ΚΑΕΚ σε σημειολογία : 1112345678", "Εισαγωγή ΚΑΕΚ")
             Exit Sub
         End If
 
@@ -389,7 +389,7 @@ Public Class Form_InsertKaek
         BtnImportToCad.Enabled = False
         BtnSaveDxf.Enabled = False
 
-        Class_Varius.lorlefen_message5("Ο ΚΑΕΚ δεν υποστηρίζεται από την εφαρμογή η λάθος σημειολογία και πληκτρολόγηση", "Εισαγωγή ΚΑΕΚ", Me.TbKAEK.Text)
+        Class_Varius.lorlefen_message5(Me.Name, "Ο ΚΑΕΚ δεν υποστηρίζεται από την εφαρμογή η λάθος σημειολογία και πληκτρολόγηση", "Εισαγωγή ΚΑΕΚ" & vbCrLf & Me.TbKAEK.Text)
 
     End Sub
 
@@ -417,7 +417,7 @@ Public Class Form_InsertKaek
             ' The DXF is written to a file under My Documents first, and the CAD program then
             ' imports that file.
             If Class_DxfToCad.DrawPolygonoKtimatologioyWithKAEK(m_kaekPolygon, a1_dxf_file_path) = False Then
-                Class_Varius.lorlefen_message5("Αποτυχία εισαγώγης Κτήματος στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ", "")
+                Class_Varius.lorlefen_message5(Me.Name, "Αποτυχία εισαγώγης Κτήματος στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ")
                 Exit Sub
             End If
 
@@ -428,7 +428,7 @@ Public Class Form_InsertKaek
             Try
                 cadCommands.LoadDxfTodWG_File(a1_dxf_file_path)
             Catch ex As Exception
-                Class_Varius.lorlefen_message5("Αποτυχία εισαγώγης Κτήματος με ΚΑΕΚ στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ", "")
+                Class_Varius.lorlefen_message5(Me.Name, "Αποτυχία εισαγώγης Κτήματος με ΚΑΕΚ στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ")
                 Exit Sub
             End Try
 
@@ -441,7 +441,7 @@ Public Class Form_InsertKaek
 
             End Try
 
-            Class_Varius.lorlefen_message5("Επιτυχημένη εισαγώγη Κτήματος με ΚΑΕΚ ", "Εισήχθη Κτήμα με ΚΑΕΚ ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Επιτυχημένη εισαγώγη Κτήματος με ΚΑΕΚ ", "Εισήχθη Κτήμα με ΚΑΕΚ ")
 
             ' Zoom errors are ignored, because success has already been reported to the user.
             Try
@@ -481,7 +481,7 @@ Public Class Form_InsertKaek
             BtnSaveDxf.Enabled = False
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5("Αποτυχία εισαγώγης Κτήματος με ΚΑΕΚ στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Αποτυχία εισαγώγης Κτήματος με ΚΑΕΚ στον Cad", "Εισήχθη Κτήμα με ΚΑΕΚ ")
             Exit Sub
         End Try
     End Sub
@@ -508,7 +508,7 @@ Public Class Form_InsertKaek
             Dim result As Boolean = Class_DxfToCad.DrawPolygonoKtimatologioyWithKAEK(m_kaekPolygon, dxfFile)
 
             If result = False Then
-                Class_Varius.lorlefen_message5("Αποτυχία αποθήκευσης Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ", "")
+                Class_Varius.lorlefen_message5(Me.Name, "Αποτυχία αποθήκευσης Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ")
 
                 TbKAEK.Text = ""
                 ' Only the failure path clears the map. After a successful save the drawn parcel
@@ -519,13 +519,13 @@ Public Class Form_InsertKaek
                 Return
             End If
 
-            Class_Varius.lorlefen_message5("Επιτυχημένη αποθήκευση Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Επιτυχημένη αποθήκευση Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ")
             TbKAEK.Text = ""
             BtnImportToCad.Enabled = False
             BtnSaveDxf.Enabled = False
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5("Αποτυχία αποθήκευσης Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Αποτυχία αποθήκευσης Κτήματος με ΚΑΕΚ", "Αποθηκεύτηκε Κτήμα με ΚΑΕΚ ")
 
             TbKAEK.Text = ""
             BtnImportToCad.Enabled = False

@@ -116,11 +116,11 @@ Public Class Form_xartisKtimatologiou_Theasi2
     Dim x As Double
     Dim y As Double
     If Not IsNumeric(TB_egsa_X.Text) Then
-      Class_Varius.lorlefen_message5("Διόρθωσε τη συντεταγμένη Χ (δεν πρέπει να περιλαμβάνει σύμβολα κλπ. Επίσης, για ψηφία χιλιάδων επιτρέπεται μόνο η τελεία (.) και όχι το κόμμα (,)", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη συντεταγμένη Χ (δεν πρέπει να περιλαμβάνει σύμβολα κλπ. Επίσης, για ψηφία χιλιάδων επιτρέπεται μόνο η τελεία (.) και όχι το κόμμα (,)", "")
       Exit Sub
     End If
     If Not IsNumeric(TB_egsa_Y.Text) Then
-      Class_Varius.lorlefen_message5("Διόρθωσε τη συντεταγμένη Χ (δεν πρέπει να περιλαμβάνει σύμβολα κλπ. Επίσης, για ψηφία χιλιάδων επιτρέπεται μόνο η τελεία (.) και όχι το κόμμα (,)", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη συντεταγμένη Χ (δεν πρέπει να περιλαμβάνει σύμβολα κλπ. Επίσης, για ψηφία χιλιάδων επιτρέπεται μόνο η τελεία (.) και όχι το κόμμα (,)", "")
       Exit Sub
     End If
 
@@ -128,21 +128,21 @@ Public Class Form_xartisKtimatologiou_Theasi2
     y = CDbl(TB_egsa_Y.Text)
     ' Example: X 475000 with Y 4200000 passes, while X 50000 is rejected by this check.
     If x < 80000 Or x > 1050000 Then
-      Class_Varius.lorlefen_message5("Διόρθωσε τη Χ συντεταγμένη (οι αποδεκτές τιμές βρίσκονται μεταξύ 80.000 και 1.050.000 με εξαίρεση τους ΒΡΑΧΩΔΕΙΣ ΧΑΡΤΕΣ (Θ.Β.) για αυτούς τα όρια είναι 30.000 με 400.000", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη Χ συντεταγμένη (οι αποδεκτές τιμές βρίσκονται μεταξύ 80.000 και 1.050.000 με εξαίρεση τους ΒΡΑΧΩΔΕΙΣ ΧΑΡΤΕΣ (Θ.Β.) για αυτούς τα όρια είναι 30.000 με 400.000", "")
       Exit Sub
     End If
     If y < 3760000 Or y > 4660000 Then
-      Class_Varius.lorlefen_message5("Διόρθωσε τη Υ συντεταγμένη (οι αποδεκτές τιμές βρίσκονται μεταξύ 3.760.000 και 4.660.000", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη Υ συντεταγμένη (οι αποδεκτές τιμές βρίσκονται μεταξύ 3.760.000 και 4.660.000", "")
       Exit Sub
     End If
     Try
       Dim success As Boolean = Await Class_XartesKtimatologiou_NEW.GoToPointAsync(Me.WebView21, x, y, 5000)
       If Not success Then
-        Class_Varius.lorlefen_message5("Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου. Παρακαλώ δοκιμάστε ξανά", "", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου. Παρακαλώ δοκιμάστε ξανά", "")
         Exit Sub
       End If
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου. Παρακαλώ δοκιμάστε ξανά", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου. Παρακαλώ δοκιμάστε ξανά", "")
       Exit Sub
     End Try
   End Sub
@@ -152,17 +152,17 @@ Public Class Form_xartisKtimatologiou_Theasi2
     kaek = TB_KAEK.Text
     ' Only the length is checked. Any 12 characters pass, and an empty box fails with length 0.
     If kaek.Length <> 12 Then
-      Class_Varius.lorlefen_message5("Διόρθωσε τον ΚΑΕΚ (οι αποδεκτές τιμές πρέπει να περιλαμβάνουν 12 χαρακτήρες (να περιλαμβάνουν και τα δύο σύμβολα παύλας με το .Net Rectangle Selection Library (github.com)", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τον ΚΑΕΚ (οι αποδεκτές τιμές πρέπει να περιλαμβάνουν 12 χαρακτήρες (να περιλαμβάνουν και τα δύο σύμβολα παύλας με το .Net Rectangle Selection Library (github.com)", "")
       Exit Sub
     End If
     Try
       Dim success As Boolean = Await Class_XartesKtimatologiou_NEW.GoToKaekAsync(Me.WebView21, kaek)
       If Not success Then
-        Class_Varius.lorlefen_message5("Ο εντοπισμός του ΚΑΕΚ απέτυχε ή δεν εντοπίστηκε καθόλου. Δοκιμάστε ξανά αφού επαληθεύσετε τα στοιχεία σας πάνω στο χάρτη ΤοπογραφικωνΔιαγραμμάτων", "", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Ο εντοπισμός του ΚΑΕΚ απέτυχε ή δεν εντοπίστηκε καθόλου. Δοκιμάστε ξανά αφού επαληθεύσετε τα στοιχεία σας πάνω στο χάρτη ΤοπογραφικωνΔιαγραμμάτων", "")
         Exit Sub
       End If
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Ο εντοπισμός του ΚΑΕΚ απέτυχε ή δεν εντοπίστηκε καθόλου. Δοκιμάστε ξανά αφού επαληθεύσετε τα στοιχεία σας πάνω στο χάρτη ΤοπογραφικωνΔιαγραμμάτων", "", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Ο εντοπισμός του ΚΑΕΚ απέτυχε ή δεν εντοπίστηκε καθόλου. Δοκιμάστε ξανά αφού επαληθεύσετε τα στοιχεία σας πάνω στο χάρτη ΤοπογραφικωνΔιαγραμμάτων", "")
       Exit Sub
     End Try
 
@@ -196,7 +196,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
     End If
 
     If My.Settings.DontShowGoToCad = False Then
-      Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Χ,Υ (Σημείου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στο σημείο/αρχή που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
+      Class_Varius.lorlefen_message5(Me.Name, "Μετάβαση στο CAD για Επιλογή Χ,Υ (Σημείου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer & vbCrLf & "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στο σημείο/αρχή που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
     End If
 
     Try
@@ -210,7 +210,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         ' restored.
         point_coords = cadCommands.GetPoint("Επιλέξτε σημείο: ")  ' <---- Επιλογή ενός σημείου από το τρέχον αρχείο του CAD
       Catch ex As Exception
-        Class_Varius.lorlefen_message5("CAD -> Επιστροφή στο Lorlefen", "Ακύρωση", "")
+        Class_Varius.lorlefen_message5(Me.Name, "CAD -> Επιστροφή στο Lorlefen", "Ακύρωση")
 
         ' Restores and raises the form after the CAD pick. Setting TopMost to True and then False
         ' puts the window above the CAD window without leaving it pinned on top. The same sequence
@@ -234,7 +234,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       Dim y As Double = point_coords(1)
       ' εγσα: 80000 < χ < 1050000
       If x < 80000 Or x > 1050000 Then
-        Class_Varius.lorlefen_message5("Διόρθωσε τη Χ συντεταγμένη", "Οι αποδεκτές τιμές βρίσκονται μεταξύ 80000 και 1050000 με εξαίρεση τους ΒΡΑΧΩΔΕΙΣ ΧΑΡΤΕΣ (Θ.Β.) για αυτούς τα όρια είναι 30.000 με 400.000", "Δοκιμάστε ξανά αργότερα!")
+        Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη Χ συντεταγμένη", "Οι αποδεκτές τιμές βρίσκονται μεταξύ 80000 και 1050000 με εξαίρεση τους ΒΡΑΧΩΔΕΙΣ ΧΑΡΤΕΣ (Θ.Β.) για αυτούς τα όρια είναι 30.000 με 400.000" & vbCrLf & "Δοκιμάστε ξανά αργότερα!")
 
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
@@ -247,7 +247,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
       Else
         If y < 3760000 Or y > 4660000 Then
-          Class_Varius.lorlefen_message5("Διόρθωσε τη Υ συντεταγμένη", "Οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)", "Δοκιμάστε ξανά αργότερα!")
+          Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τη Υ συντεταγμένη", "Οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)" & vbCrLf & "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -264,7 +264,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
         Dim success As Boolean = Await Class_XartesKtimatologiou_NEW.GoToPointAsync(Me.WebView21, x, y, 5000)
         If Not success Then
-          Class_Varius.lorlefen_message5("Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -277,7 +277,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Exit Sub
         End If
       Catch ex As Exception
-        Class_Varius.lorlefen_message5("Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τον εντοπισμό του σημείου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!")
 
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
@@ -297,7 +297,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       Me.TopMost = False
 
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή σημείου στο CAD", "Δοκιμάστε ξανά αργότερα!", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την επιλογή σημείου στο CAD", "Δοκιμάστε ξανά αργότερα!")
 
       Me.Show()
       Me.WindowState = FormWindowState.Maximized
@@ -328,7 +328,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
     Else
       Try
         If My.Settings.DontShowGoToCad = False Then
-          Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Πολυγώνου (Μια ενεργή γραμμή Πολυγωνου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer, "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στα όρια πολυγώνου που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
+          Class_Varius.lorlefen_message5(Me.Name, "Μετάβαση στο CAD για Επιλογή Πολυγώνου (Μια ενεργή γραμμή Πολυγωνου)", "Σε περίπτωση που το CAD έχει ανοίξει περισσότερα από ένα αρχεία, επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο που θέλετε να επεξεργαστείτε, και περιμένετε 5 δευτερόλεπτα ώστε να γίνει πλήρης ανάγνωση του σχεδίου." & Module_Globals.cadVer & vbCrLf & "Επόμενα, κάντε κλικ στην περιοχή χαρτογράφησης και τοποθετήστε τον κέρσορα στα όρια πολυγώνου που θέλετε να αντιγράψετε. Πιέστε το Αριστερό Πλήκτρο του Ποντικιού!")
         End If
 
         Me.WindowState = FormWindowState.Minimized  ' Ελαχιστοποιώ την παρούσα Φόρμα. 
@@ -339,7 +339,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         Try
           cadCommands.getCoordinatesFromLwPolyline(polygon_coords, polyline_type, "Επιλέξτε πολύγραμμη: ")
         Catch ex As Exception
-          Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή πολυγώνου στο CAD", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την επιλογή πολυγώνου στο CAD", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -357,7 +357,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         ' The type string is the only result check. "", "Cancel" and "NotAPolyline" stop here, and
         ' any other value is drawn on the map as it is.
         If polyline_type = "" Then
-          Class_Varius.lorlefen_message5("Δεν επιλέχθηκε πολύγωνο στο CAD", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Δεν επιλέχθηκε πολύγωνο στο CAD", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -370,7 +370,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Exit Sub
         End If
         If polyline_type = "Cancel" Then
-          Class_Varius.lorlefen_message5("Η επιλογή πολυγώνου ακυρώθηκε", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Η επιλογή πολυγώνου ακυρώθηκε", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -383,7 +383,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Exit Sub
         End If
         If polyline_type = "NotAPolyline" Then
-          Class_Varius.lorlefen_message5("Το στοιχείο που επιλέξατε δεν είναι πολύγραμμη", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Το στοιχείο που επιλέξατε δεν είναι πολύγραμμη", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -399,7 +399,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         Try
           Class_XartesKtimatologiou_NEW.DrawPolylineToKtimaMap(Me.WebView21, polygon_coords, 0.2)
         Catch ex As Exception
-          Class_Varius.lorlefen_message5("Σφάλμα κατά την εμφάνιση του πολυγώνου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την εμφάνιση του πολυγώνου στο Χάρτη Κτηματολογίου", "Δοκιμάστε ξανά αργότερα!")
 
           Me.Show()
           Me.WindowState = FormWindowState.Maximized
@@ -421,7 +421,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         Me.TopMost = False
 
       Catch ex As Exception
-        Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή πολυγώνου", "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την επιλογή πολυγώνου", "Δοκιμάστε ξανά αργότερα!")
 
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
@@ -455,7 +455,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
     Try
       If My.Settings.DontShowGoToCad = False Then
-        Class_Varius.lorlefen_message5("Μετάβαση στο CAD για Επιλογή Περιοχής", "Επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο. " & Module_Globals.cadVer, "Ορίστε με το ποντίκι δύο απέναντι γωνίες της περιοχής.")
+        Class_Varius.lorlefen_message5(Me.Name, "Μετάβαση στο CAD για Επιλογή Περιοχής", "Επιλέξτε στο παράθυρο του CAD το ενεργό αρχείο. " & Module_Globals.cadVer & vbCrLf & "Ορίστε με το ποντίκι δύο απέναντι γωνίες της περιοχής.")
       End If
 
       Me.WindowState = FormWindowState.Minimized  ' Ελαχιστοποιώ την παρούσα Φόρμα. 
@@ -470,7 +470,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         Module_Globals.AreaPoint2 = cadCommands.GetCorner(Module_Globals.AreaPoint1, "Επιλέξτε την απέναντι γωνία: ")
         Threading.Thread.Sleep(Module_Globals.timeWaitOrderExecute)
       Catch ex As Exception
-        Class_Varius.lorlefen_message5("Σφάλμα κατά την επιλογή περιοχής στο CAD: ", "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την επιλογή περιοχής στο CAD: ", "Δοκιμάστε ξανά αργότερα!")
 
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
@@ -497,7 +497,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       ' Each of the four values is checked on its own, so both corners must fall in range. The
       ' corners go to GoToAreaAsync in pick order, not sorted into minimum and maximum.
       If x1 < 80000 Or x1 > 1050000 Then
-        Class_Varius.lorlefen_message5("Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής:" & vbNewLine & "οι αποδεκτές τιμές συντεταγμένων χ βρίσκονται μεταξύ 80000 και 1050000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής:" & vbNewLine & "οι αποδεκτές τιμές συντεταγμένων χ βρίσκονται μεταξύ 80000 και 1050000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!")
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
         Me.BringToFront()
@@ -509,7 +509,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
         Exit Sub
       End If
       If x2 < 80000 Or x2 > 1050000 Then
-        Class_Varius.lorlefen_message5("Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής:" & vbNewLine & "οι αποδεκτές τιμές συντεταγμένων χ βρίσκονται μεταξύ 80000 και 1050000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής:" & vbNewLine & "οι αποδεκτές τιμές συντεταγμένων χ βρίσκονται μεταξύ 80000 και 1050000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!")
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
         Me.BringToFront()
@@ -522,7 +522,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       End If
 
       If y1 < 3760000 Or y1 > 4660000 Then
-        Class_Varius.lorlefen_message5("Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής: " & vbNewLine & "οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής: " & vbNewLine & "οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!")
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
         Me.BringToFront()
@@ -535,7 +535,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
       End If
       If y2 < 3760000 Or y2 > 4660000 Then
-        Class_Varius.lorlefen_message5("Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής: " & vbNewLine & "οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Διόρθωσε τα δεδομένα λήψης της Μεικτής Περιοχής: " & vbNewLine & "οι αποδεκτές τιμές βρίσκονται μεταξύ 3760000 και 4660000 με το .Net Rectangle Selection Library (github.com)" & vbNewLine, "Δοκιμάστε ξανά αργότερα!")
         Me.Show()
         Me.WindowState = FormWindowState.Maximized
         Me.BringToFront()
@@ -558,7 +558,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       Me.TopMost = False
 
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Σφάλμα: Δεν είναι δυνατή η εμφάνιση της περιοχής στο χάρτη ΤΕ (έλεγξε το σχέδιο ως προς τα πολύ μεγάλα ή πολύ μικρά μεγέθη) " & vbNewLine, "Δοκιμάστε ξανά αργότερα!", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα: Δεν είναι δυνατή η εμφάνιση της περιοχής στο χάρτη ΤΕ (έλεγξε το σχέδιο ως προς τα πολύ μεγάλα ή πολύ μικρά μεγέθη) " & vbNewLine, "Δοκιμάστε ξανά αργότερα!")
 
       Me.Show()
       Me.WindowState = FormWindowState.Maximized
@@ -627,13 +627,13 @@ Public Class Form_xartisKtimatologiou_Theasi2
       ' Capture KtimaMap image and bounds
       Dim success As Boolean = Await Class_XartesKtimatologiou_NEW.CaptureKtimaMapBoundsImageAsync(Me.WebView21, imageFile)
       If success = False Then
-        Class_Varius.lorlefen_message5("Σφάλμα κατά τη λήψη της εικόνας του Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τη λήψη της εικόνας του Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!")
         Exit Sub
       End If
 
       Dim success2 As Boolean = Await Class_XartesKtimatologiou_NEW.CaptureKtimaMapBoundsCoordsAsync(Me.WebView21, imageFile2)
       If success2 = False Then
-        Class_Varius.lorlefen_message5("Σφάλμα κατά τη λήψη του txt αρχείου του Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!", "")
+        Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τη λήψη του txt αρχείου του Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!")
         Exit Sub
       End If
 
@@ -659,7 +659,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
       End If
 
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Σφάλμα κατά τη λήψη δεδομένων από το Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά τη λήψη δεδομένων από το Χάρτη Κτηματολογίου.", "Δοκιμάστε ξανά αργότερα!")
     End Try
 
   End Sub
@@ -699,21 +699,21 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
             Dim success As Boolean = Class_DxfToCad.DrawPolygonoKtimatologioyWithKAEK(result.Item2, filePath)
             If success = False Then
-              Class_Varius.lorlefen_message5("Σφάλμα κατά την αποθήκευση του DXF.", "Δοκιμάστε ξανά αργότερα!", "")
+              Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την αποθήκευση του DXF.", "Δοκιμάστε ξανά αργότερα!")
               Exit Sub
             End If
 
-            Class_Varius.lorlefen_message5("Δημιουργήθηκε DXF.", "Το αρχείο αποθηκεύτηκε επιτυχώς.", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Δημιουργήθηκε DXF.", "Το αρχείο αποθηκεύτηκε επιτυχώς.")
 
           Else
             ' Nothing selected or not enough points
-            Class_Varius.lorlefen_message5("Δεν έχετε επιλέξει πολύγωνο από το Χάρτη Κτηματολογίου.", "Επιλέξτε πολύγωνο και δοκιμάστε ξανά.", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Δεν έχετε επιλέξει πολύγωνο από το Χάρτη Κτηματολογίου.", "Επιλέξτε πολύγωνο και δοκιμάστε ξανά.")
           End If
         End If
       End Using
 
     Catch ex As Exception
-      Class_Varius.lorlefen_message5("Σφάλμα κατά την αποθήκευση του DXF.", "Δοκιμάστε ξανά αργότερα!", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά την αποθήκευση του DXF.", "Δοκιμάστε ξανά αργότερα!")
     Finally
       TimerCheckKtimaMapSelectedPoly2.Start()
     End Try
@@ -729,7 +729,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
     Dim result = Await Class_XartesKtimatologiou_NEW.getSelectedPolyKtimaCoordinates(Me.WebView21)
     If result.Item1 = False Then
-      Class_Varius.lorlefen_message5("Δεν έχετε επιλέξει πολύγωνο από το Χάρτη Κτηματολογίου.", "Επιλέξτε πολύγωνο και δοκιμάστε ξανά.", "")
+      Class_Varius.lorlefen_message5(Me.Name, "Δεν έχετε επιλέξει πολύγωνο από το Χάρτη Κτηματολογίου.", "Επιλέξτε πολύγωνο και δοκιμάστε ξανά.")
       TimerCheckKtimaMapSelectedPoly2.Start()
     Else
       If result.Item1 = True Then
@@ -748,7 +748,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
           Dim success As Boolean = Class_DxfToCad.DrawPolygonoKtimatologioyWithKAEK(result.Item2, legacyFilePath)
           If success = False Then
-            Class_Varius.lorlefen_message5("Σφάλμα κατά το σχεδιασμό του αντιγράφου.", "Δοκιμάστε ξανά αργότερα!", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά το σχεδιασμό του αντιγράφου.", "Δοκιμάστε ξανά αργότερα!")
             TimerCheckKtimaMapSelectedPoly2.Start()
             Exit Sub
           End If
@@ -762,7 +762,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
           Catch ex As Exception
 
-            Class_Varius.lorlefen_message5("Σφάλμα κατά το σχεδιασμό του αντιγράφου/ων", "Δοκιμάστε ξανά αργότερα!", "")
+            Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά το σχεδιασμό του αντιγράφου/ων", "Δοκιμάστε ξανά αργότερα!")
             TimerCheckKtimaMapSelectedPoly2.Start()
             Exit Sub
 
@@ -776,7 +776,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           Catch ex As Exception
             ' do nothing
           End Try
-          Class_Varius.lorlefen_message5("Επυτυχής Σχεδιασμός αντιγράφου.", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Επυτυχής Σχεδιασμός αντιγράφου.", "Δοκιμάστε ξανά αργότερα!")
 
           Try
             Dim ktima_egsa_list_of_x As New List(Of Double)
@@ -810,7 +810,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
           End Try
 
         Catch ex As Exception
-          Class_Varius.lorlefen_message5("Σφάλμα κατά το σχεδιασμό του αντιγράφου/ων", "Δοκιμάστε ξανά αργότερα!", "")
+          Class_Varius.lorlefen_message5(Me.Name, "Σφάλμα κατά το σχεδιασμό του αντιγράφου/ων", "Δοκιμάστε ξανά αργότερα!")
           TimerCheckKtimaMapSelectedPoly2.Start()
         End Try
 

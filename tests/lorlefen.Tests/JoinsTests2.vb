@@ -70,4 +70,17 @@ Public Class JoinsTests2
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FailedKaekImportSaysSo()
+        AutoCad()
+        Try
+            Using form As New Form_InsertKaek()
+                Dim shown = Answering(Sub() Click(form, "BtnImportToCad_Click"))
+                Assert.Contains("Αποτυχία εισαγώγης Κτήματος", shown.Single())
+            End Using
+        Finally
+            Module_global.cadCommands = Nothing
+        End Try
+    End Sub
+
 End Class

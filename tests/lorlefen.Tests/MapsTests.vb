@@ -274,7 +274,7 @@ Public Class MapsTests
         Dim reached = PickPointForMap({476000, 4206000, 0})
         Assert.DoesNotContain(reached, Function(m) m.Contains("αποδεκτές τιμές") OrElse m.Contains("Δοκιμάστε ξανά"))
         Dim outside = PickPointForMap({50000, 4206000, 0})
-        Assert.Contains(outside, Function(m) m.Contains("μεταξύ 80000 και 1050000"))
+        Assert.Contains(outside, Function(m) m.Contains("Διόρθωσε τη Χ συντεταγμένη") AndAlso m.Contains("μεταξύ 80000 και 1050000"))
     End Sub
 
     ''' <summary>A 200 x 100 image with a world file of 0.5 units a pixel, upper-left pixel centre at (476000.25, 4206049.75).</summary>
