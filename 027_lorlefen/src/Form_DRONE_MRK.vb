@@ -90,8 +90,8 @@ Public Class Form_DRONE_MRK
             If m.Success Then
                 ' mapping: group 1..3 = X, Y, H; group 4..6 = ATTITUDE
                 ' group 7 = prva vrednost GIMBAL
-                Dim X = Double.Parse(m.Groups(1).Value).ToString("F3")
-                Dim Y = Double.Parse(m.Groups(2).Value).ToString("F3")
+                Dim X = Double.Parse(m.Groups(1).Value)
+                Dim Y = Double.Parse(m.Groups(2).Value)
                 Dim H = Double.Parse(m.Groups(3).Value).ToString("F3")
                 Dim Roll = Double.Parse(m.Groups(5).Value).ToString("F3")
                 Dim Pitch = Double.Parse(m.Groups(4).Value).ToString("F3")
@@ -249,7 +249,7 @@ Public Class Form_DRONE_MRK
 
             ' Pripravi vrstice za izvoz
             Dim exportLines As New List(Of String)
-            exportLines.Add("EPSG:6667")
+            exportLines.Add("EPSG:2100")
             Dim exportedCount As Integer = 0
 
             For Each row As DataGridViewRow In DataGridView1.Rows
@@ -415,7 +415,7 @@ Public Class Form_DRONE_MRK
             End If
 
             'trenutna datoteka
-            Dim outputKmlPath As String = Path.Combine(outputFolder, fileName & ".kml")
+            Dim outputKmlPath As String = Path.Combine(outputFolder, fileName)
 
             'Številke v invariantni kulturi
             Dim kmlCulture As CultureInfo = CultureInfo.InvariantCulture

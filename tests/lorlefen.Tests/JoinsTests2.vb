@@ -83,4 +83,33 @@ Public Class JoinsTests2
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DronePositionsKeepTheirDecimals()
+        Dim dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "flight.MRK"), {"DJI_20240601120001_0001_POINT1_ GPS(38.00012345,23.72954321,0) BAROMETER:150.000 ATTITUDE(1.5,-1.5,90.0) GIMBAL(-90,0,0)"})
+        File.WriteAllBytes(Path.Combine(dir, "DJI_0001_V.JPG"), {})
+        ' The photo's own position through the program's transform (rounded to 3 decimals first, it was 40 m off in E).
+        Dim exact As Double() = Nothing
+        ScreensTests.WithGrids(Sub()
+                                   exact = Class_CoordsTransformHepos2Egsa.From_Lat_Lon_Z_Hepos_2_E_N_H_egsa_with_correctionGrid_And_OrtometricHeight(38.00012345, 23.72954321, 150)
+                                   Using form As New Form_DRONE_MRK()
+                                       form.Show()
+                                       ScreensTests.Answering(Sub() Click(form, "Button1_Click"), form, dir)
+                                       form.RBwebodm.Checked = True
+                                       form.CboxKml.Checked = True
+                                       ScreensTests.Answering(Sub() Click(form, "BtnExport_Click"), form)
+                                   End Using
+                               End Sub)
+        Dim gcp = File.ReadAllLines(Path.Combine(dir, "exportWebOdmGcpFromRel.txt"))(1).Split(ControlChars.Tab)
+        Dim e = Double.Parse(gcp(1), CultureInfo.InvariantCulture), n = Double.Parse(gcp(2), CultureInfo.InvariantCulture)
+        Assert.InRange(e - exact(0), -0.001, 0.001)
+        Assert.InRange(n - exact(1), -0.001, 0.001)
+        ' The project's converter (a 3-parameter datum shift, not HEPOS) agrees within its metre.
+        Dim converter As New wg2gs.Classwg2gs()
+        Assert.InRange(e - converter.xegsa(23.72954321, 38.00012345), -1, 1)
+        Assert.InRange(n - converter.yegsa(23.72954321, 38.00012345), -1, 1)
+        Assert.True(File.Exists(Path.Combine(dir, "flight.kml")))
+    End Sub
+
 End Class

@@ -7,7 +7,7 @@ Imports lorlefen
 Public Class ScreensTests
 
     ''' <summary>Runs the action, answering each dialog it opens: a folder dialog gets folder, every other one is closed. Returns the texts shown.</summary>
-    Private Shared Function Answering(action As Action, owner As Form, Optional folder As String = Nothing) As List(Of String)
+    Friend Shared Function Answering(action As Action, owner As Form, Optional folder As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim answer As EventHandler =
             Sub(s, e)
@@ -47,7 +47,7 @@ Public Class ScreensTests
 
     ''' <summary>Runs body with the grid files beside the running program, where the transform reads them (the test runner's folder;
     ''' left there, as other runs may be reading them).</summary>
-    Private Shared Sub WithGrids(body As Action)
+    Friend Shared Sub WithGrids(body As Action)
         Dim grids = Path.Combine(Application.StartupPath, "Hepos_To_Egsa")
         Directory.CreateDirectory(grids)
         For Each f In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(Form_DRONE_MRK).Assembly.Location), "Hepos_To_Egsa"))
@@ -75,7 +75,7 @@ Public Class ScreensTests
         End Using
         Dim gcp = File.ReadAllLines(Path.Combine(dir, "exportWebOdmGcpFromRel.txt"))
         Assert.Equal(6, gcp.Length)
-        Assert.Equal("EPSG:6667", gcp(0))
+        Assert.Equal("EPSG:2100", gcp(0))
         For i = 1 To 5
             Dim f = gcp(i).Split(ControlChars.Tab)
             Assert.Equal(String.Format("DJI_{0:0000}_V.JPG", i), f(0))
