@@ -58,8 +58,8 @@ Public Class Form_stixia_idioktisias
             System.Threading.Thread.Sleep(timeWaitOrderExecute)
 
             ' Processing goes on only when errMsg holds some value other than "",
-            ' "operation_cancelled" or "no_polygons_selected". An empty message ends the pass the
-            ' same way a cancel does.
+            ' "operation_cancelled", "Failed" or "no_polygons_selected". An empty message ends the
+            ' pass the same way a cancel does.
             If errMsg = "" Then
                 ' brokewhile = False ends the caller's While loop. BrakeTheProgram = True keeps
                 ' Form_SelectAnotherOrio from opening, so cancelling stops the whole multi-parcel
@@ -68,7 +68,7 @@ Public Class Form_stixia_idioktisias
                 BrakeTheProgram = True
                 MyBase.Show()
                 Exit Sub
-            ElseIf errMsg = "operation_cancelled" Then
+            ElseIf errMsg = "operation_cancelled" OrElse errMsg = "Failed" Then
                 brokewhile = False
                 BrakeTheProgram = True
                 MyBase.Show()

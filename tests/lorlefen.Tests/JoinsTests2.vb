@@ -112,4 +112,17 @@ Public Class JoinsTests2
         Assert.True(File.Exists(Path.Combine(dir, "flight.kml")))
     End Sub
 
+    <Fact>
+    Public Sub CancelledPickOfSeveralParcelsEndsQuietly()
+        AutoCad()
+        Try
+            Using form As New Form_stixia_idioktisias()
+                form.CbEpilogiPolaplonIdioktision.Checked = True
+                Assert.Empty(Answering(Sub() Click(form, "Button1_Click")))
+            End Using
+        Finally
+            Module_global.cadCommands = Nothing
+        End Try
+    End Sub
+
 End Class
