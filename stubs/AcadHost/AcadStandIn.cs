@@ -151,7 +151,7 @@ namespace CadStandIn.Acad
             foreach (var e in Drawing.Entities.Skip(n))
             {
                 e.Coords = e.Coords.Select((v, i) => p[i % 3] + v * ScaleFactor).ToArray();
-                e.Height *= ScaleFactor; e.Radius *= ScaleFactor;
+                e.ScaleHeights(ScaleFactor); e.Radius *= ScaleFactor;
             }
             Drawing.Record();
             return null;
@@ -458,7 +458,7 @@ namespace CadStandIn.Acad
             e.BlockName = Name; e.Scale = Xscale; e.Rotation = Rotation;
             var att = def.FirstOrDefault(d => d.Type == "ATTDEF");
             if (att != null) e.Height = att.Height * Xscale;
-            foreach (var d in def.Where(d => d.Type == "ATTDEF")) foreach (var a in d.Attributes) e.Attributes[a.Key] = a.Value;
+            foreach (var d in def.Where(d => d.Type == "ATTDEF")) foreach (var a in d.Attributes) { e.Attributes[a.Key] = a.Value; e.AttributeHeights[a.Key] = d.Height * Xscale; }
             Drawing.Record();
             return new AcadBlockReferenceClass(e);
         }
@@ -549,7 +549,7 @@ namespace CadStandIn.Acad
         {
             var b = U.Pt(BasePoint);
             E.Coords = E.Coords.Select((v, i) => b[i % 3] + (v - b[i % 3]) * ScaleFactor).ToArray();
-            E.Height *= ScaleFactor; E.Radius *= ScaleFactor; E.Scale *= ScaleFactor; E.Width *= ScaleFactor;
+            E.ScaleHeights(ScaleFactor); E.Radius *= ScaleFactor; E.Scale *= ScaleFactor; E.Width *= ScaleFactor;
         }
         public void Move(object FromPoint, object ToPoint)
         {
@@ -664,7 +664,7 @@ namespace CadStandIn.Acad
         public double Height { get { return E.Height; } set { E.Height = value; } }
     }
 
-    /// <summary>One attribute of an INSERT: its value lives in the insert's Attributes; height and rotation are the insert's.</summary>
+    /// <summary>One attribute of an INSERT: its value and height live in the insert (Attributes, AttributeHeights); rotation is the insert's.</summary>
     public class AcadAttributeReferenceClass : AcadEntityClass, AcadAttributeReference
     {
         readonly string tag;
@@ -683,7 +683,7 @@ namespace CadStandIn.Acad
             }
             set { }
         }
-        public double Height { get { return E.Height; } set { E.Height = value; } }
+        public double Height { get { return E.AttributeHeight(tag); } set { E.AttributeHeights[tag] = value; } }
         public double Rotation { get { return E.Rotation; } set { E.Rotation = value; } }
     }
 

@@ -182,7 +182,7 @@ namespace CadStandIn.AcadStyle
             App.BlockDefs.TryGetValue(Name, out var def);
             var e = Drawing.Add("INSERT", P(InsertionPoint));
             e.BlockName = Name; e.Scale = Xscale; e.Rotation = Rotation;
-            if (def != null) foreach (var ad in def.AttDefs) e.Attributes[ad.Tag] = ad.Value;
+            if (def != null) foreach (var ad in def.AttDefs) { e.Attributes[ad.Tag] = ad.Value; e.AttributeHeights[ad.Tag] = ad.Height * Xscale; }
             Drawing.Record();
             return Wrap(e);
         }
@@ -619,7 +619,7 @@ namespace CadStandIn.AcadStyle
             var b = P(BasePoint);
             for (int i = 0; i < E.Coords.Length; i++) E.Coords[i] = b[i % 3] + (E.Coords[i] - b[i % 3]) * ScaleFactor;
             if (E.Type == "INSERT" || E.Type == "IMAGE") E.Scale *= ScaleFactor;
-            E.Height *= ScaleFactor; E.Radius *= ScaleFactor; E.Width *= ScaleFactor;
+            E.ScaleHeights(ScaleFactor); E.Radius *= ScaleFactor; E.Width *= ScaleFactor;
             Changed();
         }
 
@@ -672,12 +672,10 @@ namespace CadStandIn.AcadStyle
         double[] Base => Owner.Coords.Take(3).ToArray();
         public string TagString => Tag;
         public string TextString { get => Owner.Attributes[Tag]; set { Owner.Attributes[Tag] = value; Drawing.Record(); } }
-        static readonly System.Runtime.CompilerServices.ConditionalWeakTable<CadEntity, Dictionary<string, double>> heights =
-            new System.Runtime.CompilerServices.ConditionalWeakTable<CadEntity, Dictionary<string, double>>();
         public double Height
         {
-            get => heights.GetOrCreateValue(Owner).TryGetValue(Tag, out var h) ? h : (Def?.Height ?? 1) * Owner.Scale;
-            set { heights.GetOrCreateValue(Owner)[Tag] = value; Drawing.Record(); }
+            get => Owner.AttributeHeights.TryGetValue(Tag, out var h) ? h : (Def?.Height ?? 1) * Owner.Scale;
+            set { Owner.AttributeHeights[Tag] = value; Drawing.Record(); }
         }
         public double Rotation { get; set; }
         public string Layer { get => Owner.Layer; set { } }

@@ -26,6 +26,17 @@ namespace CadStandIn
         public bool Closed, Visible = true;
         public double Elevation, Height, Rotation, Radius, Scale = 1, Width;
         public Dictionary<string, string> Attributes = new Dictionary<string, string>();
+        /// <summary>An INSERT's attributes' text heights, by tag; a tag not held here has the insert's Height.</summary>
+        public Dictionary<string, double> AttributeHeights = new Dictionary<string, double>();
+
+        public double AttributeHeight(string tag) { double h; return AttributeHeights.TryGetValue(tag, out h) ? h : Height; }
+
+        /// <summary>Scales the text height, and each attribute's, as scaling the entity does.</summary>
+        public void ScaleHeights(double f)
+        {
+            Height *= f;
+            foreach (var k in AttributeHeights.Keys.ToList()) AttributeHeights[k] *= f;
+        }
     }
 
     public static class Drawing
@@ -155,7 +166,7 @@ namespace CadStandIn
                         head("INSERT"); if (e.Attributes.Count > 0) g(66, 1); g(2, e.BlockName); pt(10, 0); g(41, e.Scale); g(42, e.Scale); g(43, e.Scale); g(50, e.Rotation * 180 / Math.PI);
                         if (e.Attributes.Count > 0)
                         {
-                            foreach (var a in e.Attributes) { g(0, "ATTRIB"); g(8, e.Layer); pt(10, 0); g(40, e.Height > 0 ? e.Height : 1.0); g(1, a.Value); g(2, a.Key); g(70, 0); }
+                            foreach (var a in e.Attributes) { double ah = e.AttributeHeight(a.Key); g(0, "ATTRIB"); g(8, e.Layer); pt(10, 0); g(40, ah > 0 ? ah : 1.0); g(1, a.Value); g(2, a.Key); g(70, 0); }
                             g(0, "SEQEND"); g(8, e.Layer);
                         }
                         break;
@@ -238,7 +249,7 @@ namespace CadStandIn
                 poly.Coords = poly.Coords.Concat(q).ToArray();
                 return;
             }
-            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); return; }
+            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); insert.AttributeHeights[S(v, 2, "")] = D(v, 40); return; }
             if (type == "SEQEND") { poly = null; insert = null; return; }
             var e = new CadEntity { Handle = (nextHandle++).ToString("X"), Type = type, Layer = S(v, 8, "0") };
             AddLayer(e.Layer);

@@ -127,7 +127,7 @@ namespace IntelliCADStandIn
             foreach (var e in added)
             {
                 for (int i = 0; i < e.Coords.Length; i++) e.Coords[i] = e.Coords[i] * scale + at[i % 3];
-                e.Radius *= scale; e.Height *= scale;
+                e.Radius *= scale; e.ScaleHeights(scale);
             }
             Cad.Changed();
             return added;
@@ -215,7 +215,7 @@ namespace IntelliCADStandIn
             return Add<BlockInsert>("INSERT", Cad.Xyz(insertionPoint), e =>
             {
                 e.BlockName = block.Name; e.Scale = xScale; e.Rotation = rotation;
-                foreach (var a in block.AttributeDefs) e.Attributes[a.Tag] = a.Value;
+                foreach (var a in block.AttributeDefs) { e.Attributes[a.Tag] = a.Value; e.AttributeHeights[a.Tag] = a.Height * xScale; }
                 e.Height = block.AttributeDefs.Count > 0 ? block.AttributeDefs[0].Height * xScale : 0;
             });
         }
@@ -593,7 +593,7 @@ namespace IntelliCADStandIn
         public void ScaleEntity(Point basePoint, double scaleFactor)
         {
             Transform((x, y) => new[] { basePoint.x + (x - basePoint.x) * scaleFactor, basePoint.y + (y - basePoint.y) * scaleFactor });
-            E.Scale *= scaleFactor; E.Height *= scaleFactor;
+            E.Scale *= scaleFactor; E.ScaleHeights(scaleFactor);
             Cad.Changed();
         }
 
@@ -622,7 +622,7 @@ namespace IntelliCADStandIn
         public IEnumerator GetEnumerator() => insert.Attributes.Keys.Select(k => new IcadAttribute(insert, k)).ToList().GetEnumerator();
     }
 
-    /// <summary>An attribute of an insert: its tag and value live in the insert; height and place are the insert's.</summary>
+    /// <summary>An attribute of an insert: its tag, value and height live in the insert; place and rotation are the insert's.</summary>
     public class IcadAttribute : IcadEntity, IntelliCAD.Attribute
     {
         private string tag;
@@ -634,7 +634,7 @@ namespace IntelliCADStandIn
         }
         public string TextString { get => E.Attributes[tag]; set { E.Attributes[tag] = value; Cad.Changed(); } }
         public Point InsertionPoint { get => GetAt(0); set => SetAt(0, value); }
-        public double Height { get => E.Height; set { E.Height = value; Cad.Changed(); } }
+        public double Height { get => E.AttributeHeight(tag); set { E.AttributeHeights[tag] = value; Cad.Changed(); } }
         public double Rotation { get => E.Rotation; set { E.Rotation = value; Cad.Changed(); } }
     }
 
