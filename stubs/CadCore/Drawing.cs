@@ -91,7 +91,7 @@ namespace CadStandIn
             if (!string.IsNullOrEmpty(p)) SaveDxf(p);
         }
 
-        // ---- DXF writing (R12 layout; MTEXT and IMAGE as their own entities) ----
+        // ---- DXF writing (R12 layout; LWPOLYLINE, MTEXT and IMAGE as their own entities) ----
         static string N(double v) { return v.ToString("R", CultureInfo.InvariantCulture); }
 
         public static void SaveDxf(string path) { SaveDxf(path, Entities); }
@@ -135,12 +135,14 @@ namespace CadStandIn
                 switch (e.Type)
                 {
                     case "LWPOLYLINE":
+                        head("LWPOLYLINE"); g(90, c.Length / 3); g(70, e.Closed ? 1 : 0); g(38, e.Elevation);
+                        for (int i = 0; i + 1 < c.Length; i += 3) { g(10, c[i]); g(20, c[i + 1]); }
+                        break;
                     case "POLYLINE3D":
-                        bool is3d = e.Type == "POLYLINE3D";
-                        head("POLYLINE"); g(66, 1); g(10, 0.0); g(20, 0.0); g(30, is3d ? 0.0 : e.Elevation); g(70, (e.Closed ? 1 : 0) | (is3d ? 8 : 0));
-                        for (int i = 0; i + 2 < c.Length || i + 1 < c.Length && !is3d; i += 3)
+                        head("POLYLINE"); g(66, 1); g(10, 0.0); g(20, 0.0); g(30, 0.0); g(70, (e.Closed ? 1 : 0) | 8);
+                        for (int i = 0; i + 2 < c.Length; i += 3)
                         {
-                            g(0, "VERTEX"); g(8, e.Layer); pt(10, i); g(70, is3d ? 32 : 0);
+                            g(0, "VERTEX"); g(8, e.Layer); pt(10, i); g(70, 32);
                         }
                         g(0, "SEQEND"); g(8, e.Layer);
                         break;
@@ -148,7 +150,7 @@ namespace CadStandIn
                     case "MTEXT":
                         head(e.Type); pt(10, 0); g(40, e.Height); g(50, e.Rotation * 180 / Math.PI);
                         if (e.Type == "MTEXT") { g(41, e.Width); if (e.Alignment != 0) g(71, e.Alignment); }
-                        g(1, e.Text);
+                        g(1, e.Type == "MTEXT" ? e.Text.Replace("\r\n", "\\P").Replace("\n", "\\P") : e.Text);
                         if (e.Type == "TEXT" && e.Alignment != 0)
                         {
                             int h = e.Alignment < 6 ? e.Alignment : (e.Alignment - 6) % 3, v = e.Alignment < 6 ? 0 : 3 - (e.Alignment - 6) / 3;
