@@ -53,6 +53,13 @@ namespace CadStandIn
         public static string FullName = "";
         static int nextHandle = 0x100;
 
+        /// <summary>The drawing a run opens: the DXF file named by CADSTANDIN_OPEN, read when the drawing is first used.</summary>
+        static Drawing()
+        {
+            var p = Environment.GetEnvironmentVariable("CADSTANDIN_OPEN");
+            if (!string.IsNullOrEmpty(p)) { ImportDxf(p); FullName = Path.GetFullPath(p); }
+        }
+
         static Dictionary<string, CadLayer> NewLayers()
         {
             var d = new Dictionary<string, CadLayer>(StringComparer.OrdinalIgnoreCase);
