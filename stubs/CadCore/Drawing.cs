@@ -26,6 +26,17 @@ namespace CadStandIn
         public bool Closed, Visible = true;
         public double Elevation, Height, Rotation, Radius, Scale = 1, Width;
         public Dictionary<string, string> Attributes = new Dictionary<string, string>();
+        /// <summary>An INSERT's attributes' text heights, by tag; a tag not held here has the insert's Height.</summary>
+        public Dictionary<string, double> AttributeHeights = new Dictionary<string, double>();
+
+        public double AttributeHeight(string tag) { double h; return AttributeHeights.TryGetValue(tag, out h) ? h : Height; }
+
+        /// <summary>Scales the text height, and each attribute's, as scaling the entity does.</summary>
+        public void ScaleHeights(double f)
+        {
+            Height *= f;
+            foreach (var k in AttributeHeights.Keys.ToList()) AttributeHeights[k] *= f;
+        }
     }
 
     public static class Drawing
@@ -41,6 +52,13 @@ namespace CadStandIn
         public static Dictionary<string, List<CadEntity>> SelectionSets = new Dictionary<string, List<CadEntity>>(StringComparer.OrdinalIgnoreCase);
         public static string FullName = "";
         static int nextHandle = 0x100;
+
+        /// <summary>The drawing a run opens: the DXF file named by CADSTANDIN_OPEN, read when the drawing is first used.</summary>
+        static Drawing()
+        {
+            var p = Environment.GetEnvironmentVariable("CADSTANDIN_OPEN");
+            if (!string.IsNullOrEmpty(p)) { ImportDxf(p); FullName = Path.GetFullPath(p); }
+        }
 
         static Dictionary<string, CadLayer> NewLayers()
         {
@@ -80,7 +98,7 @@ namespace CadStandIn
             if (!string.IsNullOrEmpty(p)) SaveDxf(p);
         }
 
-        // ---- DXF writing (R12 layout; MTEXT and IMAGE as their own entities) ----
+        // ---- DXF writing (R12 layout; LWPOLYLINE, MTEXT and IMAGE as their own entities) ----
         static string N(double v) { return v.ToString("R", CultureInfo.InvariantCulture); }
 
         public static void SaveDxf(string path) { SaveDxf(path, Entities); }
@@ -124,12 +142,14 @@ namespace CadStandIn
                 switch (e.Type)
                 {
                     case "LWPOLYLINE":
+                        head("LWPOLYLINE"); g(90, c.Length / 3); g(70, e.Closed ? 1 : 0); g(38, e.Elevation);
+                        for (int i = 0; i + 1 < c.Length; i += 3) { g(10, c[i]); g(20, c[i + 1]); }
+                        break;
                     case "POLYLINE3D":
-                        bool is3d = e.Type == "POLYLINE3D";
-                        head("POLYLINE"); g(66, 1); g(10, 0.0); g(20, 0.0); g(30, is3d ? 0.0 : e.Elevation); g(70, (e.Closed ? 1 : 0) | (is3d ? 8 : 0));
-                        for (int i = 0; i + 2 < c.Length || i + 1 < c.Length && !is3d; i += 3)
+                        head("POLYLINE"); g(66, 1); g(10, 0.0); g(20, 0.0); g(30, 0.0); g(70, (e.Closed ? 1 : 0) | 8);
+                        for (int i = 0; i + 2 < c.Length; i += 3)
                         {
-                            g(0, "VERTEX"); g(8, e.Layer); pt(10, i); g(70, is3d ? 32 : 0);
+                            g(0, "VERTEX"); g(8, e.Layer); pt(10, i); g(70, 32);
                         }
                         g(0, "SEQEND"); g(8, e.Layer);
                         break;
@@ -137,7 +157,7 @@ namespace CadStandIn
                     case "MTEXT":
                         head(e.Type); pt(10, 0); g(40, e.Height); g(50, e.Rotation * 180 / Math.PI);
                         if (e.Type == "MTEXT") { g(41, e.Width); if (e.Alignment != 0) g(71, e.Alignment); }
-                        g(1, e.Text);
+                        g(1, e.Type == "MTEXT" ? e.Text.Replace("\r\n", "\\P").Replace("\n", "\\P") : e.Text);
                         if (e.Type == "TEXT" && e.Alignment != 0)
                         {
                             int h = e.Alignment < 6 ? e.Alignment : (e.Alignment - 6) % 3, v = e.Alignment < 6 ? 0 : 3 - (e.Alignment - 6) / 3;
@@ -155,7 +175,7 @@ namespace CadStandIn
                         head("INSERT"); if (e.Attributes.Count > 0) g(66, 1); g(2, e.BlockName); pt(10, 0); g(41, e.Scale); g(42, e.Scale); g(43, e.Scale); g(50, e.Rotation * 180 / Math.PI);
                         if (e.Attributes.Count > 0)
                         {
-                            foreach (var a in e.Attributes) { g(0, "ATTRIB"); g(8, e.Layer); pt(10, 0); g(40, e.Height > 0 ? e.Height : 1.0); g(1, a.Value); g(2, a.Key); g(70, 0); }
+                            foreach (var a in e.Attributes) { double ah = e.AttributeHeight(a.Key); g(0, "ATTRIB"); g(8, e.Layer); pt(10, 0); g(40, ah > 0 ? ah : 1.0); g(1, a.Value); g(2, a.Key); g(70, 0); }
                             g(0, "SEQEND"); g(8, e.Layer);
                         }
                         break;
@@ -238,7 +258,7 @@ namespace CadStandIn
                 poly.Coords = poly.Coords.Concat(q).ToArray();
                 return;
             }
-            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); return; }
+            if (type == "ATTRIB" && insert != null) { insert.Attributes[S(v, 2, "")] = S(v, 1, ""); insert.AttributeHeights[S(v, 2, "")] = D(v, 40); return; }
             if (type == "SEQEND") { poly = null; insert = null; return; }
             var e = new CadEntity { Handle = (nextHandle++).ToString("X"), Type = type, Layer = S(v, 8, "0") };
             AddLayer(e.Layer);
