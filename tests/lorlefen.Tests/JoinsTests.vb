@@ -1,0 +1,37 @@
+Imports System.Globalization
+Imports System.IO
+Imports lorlefen
+
+''' <summary>
+''' Jobs that stopped on a join or a slip (issue 19): the settings kept over a close, the drawing's point
+''' list as the first job, the long section from typed point numbers, the declaration templates.
+''' </summary>
+Public Class JoinsTests
+
+    <Fact>
+    Public Sub FirstStartMessageIsNotShownAgainAfterACloseThroughTheWindow()
+        Dim settings = lorlefen.My.MySettings.Default
+        Dim culture = CultureInfo.DefaultThreadCurrentCulture, uiCulture = CultureInfo.DefaultThreadCurrentUICulture
+        Dim threadCulture = CultureInfo.CurrentCulture, threadUiCulture = CultureInfo.CurrentUICulture
+        settings.RunFirstTime = True
+        settings.Save()
+        Try
+            ' The start as the program's entry runs it; once the first-run message is answered, the main window is closed.
+            Using closer As New Timer With {.Interval = 100}
+                AddHandler closer.Tick, Sub()
+                                            Dim open = Application.OpenForms.Cast(Of Form)().ToList()
+                                            open.Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+                                            If Not settings.RunFirstTime AndAlso Not open.Any(Function(f) f.Modal) Then open.OfType(Of Form1)().ToList().ForEach(Sub(f) f.Close())
+                                        End Sub
+                closer.Start()
+                lorlefen.My.Application.Run({})
+            End Using
+            settings.Reload()
+            Assert.False(settings.RunFirstTime)
+        Finally
+            CultureInfo.DefaultThreadCurrentCulture = culture : CultureInfo.DefaultThreadCurrentUICulture = uiCulture
+            CultureInfo.CurrentCulture = threadCulture : CultureInfo.CurrentUICulture = threadUiCulture
+        End Try
+    End Sub
+
+End Class
