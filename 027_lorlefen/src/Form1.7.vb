@@ -294,6 +294,7 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             Next
+            Form_Tools.fastToolsAction = Form_Tools.FastToolsActionType.DrawLine
             Dim form As New Form_Tools
             form.Show()
         Catch ex As Exception

@@ -146,11 +146,11 @@ Public Class TextsKmlTests
     Public Sub LineThroughNumberedPointsIsDrawnFromTheLinesMenu()
         Cad()
         SampleDrawing()
+        Form_Tools.fastToolsAction = Form_Tools.FastToolsActionType.MapInfo ' the tab a fresh start holds
         Using main As New Form1()
             Dialogs(Sub()
                         Click(main, "ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem_Click")
                         Using tools = Application.OpenForms.OfType(Of Form_Tools)().Single()
-                            Ctl(Of TabControl)(tools, "TabControl1").SelectedIndex = 1
                             Ctl(Of ComboBox)(tools, "CB_daxoristiko").SelectedItem = ","
                             Ctl(Of TextBox)(tools, "TextBoxPoints").Text = "1,4,7"
                             Click(tools, "BtnDrawLine_Click")
