@@ -34,4 +34,17 @@ Public Class JoinsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PointListIsFilledAsTheFirstJobAfterTheStart()
+        StandIn()
+        TextsKmlTests.SampleDrawing()
+        ' The connector as selectCadVersion makes it, before any job has connected it.
+        Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands()
+        Using form As New Form_ListPoints()
+            Dim shown = TextsKmlTests.Dialogs(Sub() form.Show())
+            Assert.Empty(shown)
+            Assert.Equal(Enumerable.Range(1, 10).Select(Function(i) CStr(i)), Enumerable.Range(0, 10).Select(Function(r) CStr(form.DataGridView1(0, r).Value)))
+        End Using
+    End Sub
+
 End Class

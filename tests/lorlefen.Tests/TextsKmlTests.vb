@@ -14,7 +14,7 @@ Public Class TextsKmlTests
     Private Const X0 As Double = 476000, Y0 As Double = 4206000
 
     ''' <summary>A fresh drawing and connector; the answers are the user's picks, one a line.</summary>
-    Private Shared Function Cad(ParamArray answers As String()) As Object
+    Friend Shared Function Cad(ParamArray answers As String()) As Object
         StandIn(answers)
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands()
@@ -23,7 +23,7 @@ Public Class TextsKmlTests
     End Function
 
     ''' <summary>Three polylines, five texts and ten survey point blocks on three layers.</summary>
-    Private Shared Sub SampleDrawing()
+    Friend Shared Sub SampleDrawing()
         For Each l In {"PLOT", "TEXTS", "POINTS"}
             Drawing.AddLayer(l)
         Next
@@ -55,7 +55,7 @@ Public Class TextsKmlTests
     ''' Runs the action; a file dialog that opens is answered with the file given, every other dialog is
     ''' closed. Returns the texts the closed dialogs held.
     ''' </summary>
-    Private Shared Function Dialogs(action As Action, Optional fileDialog As FileDialog = Nothing, Optional file As String = Nothing) As List(Of String)
+    Friend Shared Function Dialogs(action As Action, Optional fileDialog As FileDialog = Nothing, Optional file As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim closer As EventHandler =
             Sub(s, e)
