@@ -308,10 +308,10 @@ Public Class Form_mikotomi
             ModuleGuiForms.Current_time_Without_space_char(filename)
 
             Dim txtFilepath As String
-            txtFilepath = folder + "\TempOBJECTs\" + filename + ".txt"
+            txtFilepath = folder + "\TempOBJECTs\" + filename + ".dxf"
             '----- This is important
             Try
-                ' The CAD run must produce this txt file before GetPointsFromDxf reads it. The
+                ' The CAD run must produce this dxf file before GetPointsFromDxf reads it. The
                 ' configured pause separates the two steps.
                 ModuleGuiForms.cadCommands.exportDwgToDxf(txtFilepath)
             Catch ex As Exception

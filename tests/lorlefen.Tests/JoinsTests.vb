@@ -47,4 +47,19 @@ Public Class JoinsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LongSectionFromTypedPointNumbersFindsThemInTheDrawing()
+        TextsKmlTests.Cad("476000,4205900")
+        TextsKmlTests.SampleDrawing()
+        Using form As New Form_mikotomi()
+            form.Show()
+            form.CbMikotomiFromPoints.Checked = True
+            form.TbPointsForMikotomi.Text = "1,4-5"
+            Dim shown = TextsKmlTests.Dialogs(Sub() Click(form, "BtnSxediasiMikotomis_Click"))
+            Assert.Contains("Επιτυχής Διενέργεια Μικοτομής !!!", String.Join("|", shown))
+            Dim stations = Ctl(Of List(Of Class_Mikotomi.mikPoint))(form, "listOfMikotomiDistwAkron")
+            Assert.Equal({101.0, 104, 105}, stations.Select(Function(s) s.z))
+        End Using
+    End Sub
+
 End Class
