@@ -62,4 +62,29 @@ Public Class JoinsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub NewDeclarationTemplateIsMadeInTheShippedFolder()
+        Dim name = Guid.NewGuid().ToString("N")
+        Dim folder = Path.Combine(Path.GetDirectoryName(GetType(Form_Diloseis).Assembly.Location), "sillektiries")
+        Using form As New Form_Diloseis(), answer As New Timer With {.Interval = 50}
+            ' The name is typed into the input box and confirmed; any other message is closed.
+            AddHandler answer.Tick, Sub()
+                                        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).ToList()
+                                            Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+                                            If box Is Nothing Then f.Close() : Continue For
+                                            box.Text = name
+                                            CType(f.AcceptButton, Button).PerformClick()
+                                        Next
+                                    End Sub
+            answer.Start()
+            form.Show()
+            ' Load takes the folder beside the program that was started; under the test runner that is the runner's.
+            form.GetType().GetField("path", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, folder)
+            Click(form, "Button3_Click")
+            Assert.Equal(name & ".dat", form.ListBox1.SelectedItem)
+        End Using
+        Assert.True(File.Exists(Path.Combine(folder, name & ".dat")))
+        File.Delete(Path.Combine(folder, name & ".dat"))
+    End Sub
+
 End Class
