@@ -19,9 +19,9 @@ Public Class Form_Diloseis
             Dim tf As IO.FileInfo
             fi = drctInf.GetFiles()
             For Each tf In fi
-                ' Handlers rebuild each path as path & "\" & item.ToString, so every item must
-                ' render as the bare file name.
-                ListBox1.Items.Add(tf)
+                ' Handlers rebuild each path as path & "\" & item.ToString, so every item is the
+                ' bare file name (Mono's FileInfo renders as the full path).
+                ListBox1.Items.Add(tf.Name)
             Next
         Catch ex As Exception
 
@@ -92,8 +92,8 @@ Public Class Form_Diloseis
                     MsgBox("Υπάρχει ήδη αρχείο αγωγής με αυτό το όνομα")
                 Else
                     My.Computer.FileSystem.WriteAllText(path_file, TextBox1.Text, False)
-                    ' The item is a String while Load adds FileInfo objects. Setting SelectedItem
-                    ' raises SelectedIndexChanged, which reloads the new empty file into TextBox1.
+                    ' Setting SelectedItem raises SelectedIndexChanged, which reloads the new empty
+                    ' file into TextBox1.
                     ListBox1.Items.Add(fil_nms + ".dat")
                     ListBox1.SelectedItem = (fil_nms + ".dat")
                 End If
