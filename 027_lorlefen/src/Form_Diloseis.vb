@@ -137,6 +137,7 @@ Public Class Form_Diloseis
                 ShowMessage(MessageNotActivated, "")
             Else
                 Try
+                    If cadCommands.connect2Cad() = False Then ShowMessage(NoCadConnectionMessage, "") : Exit Sub
                     ' Hidden so the connection point can be picked in the drawing.
                     Me.Hide()
                     Dim result() As Double = cadCommands.GetPoint("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
@@ -195,6 +196,7 @@ Public Class Form_Diloseis
             Me.Show()
         Else
             Try
+                If cadCommands.connect2Cad() = False Then ShowMessage(NoCadConnectionMessage, "") : Exit Sub
                 Me.Hide()
                 Dim result() As Double = cadCommands.GetPoint("Επιλέξτε σημείο σύνδεσης της νέας αγωγής με υφιστάμενο δίκτυο")
                 '----------------------------------------

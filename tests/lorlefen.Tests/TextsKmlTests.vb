@@ -130,6 +130,7 @@ Public Class TextsKmlTests
     <Fact>
     Public Sub DeclarationTextIsInsertedAsMTextAtThePickedPoint()
         Cad(X0 & "," & Y0)
+        Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands() ' as the start makes it: not yet connected
         Using form As New Form_Diloseis()
             form.Show()
             Ctl(Of TextBox)(form, "TextBox1").Text = "ΟΛ/Α1" & vbCrLf & "ΑΓ/2,3"
