@@ -79,6 +79,7 @@ namespace CadStandIn.AcadStyle
 
         public void Update() { }
         public void ZoomWindow(object LowerLeft, object UpperRight) { }
+        public void ZoomExtents() { }
 
         public dynamic GetInterfaceObject(string ProgID) => Make<CmColor>("AcCmColor");
     }
@@ -103,6 +104,16 @@ namespace CadStandIn.AcadStyle
 
         public void Regen(object WhichViewports) { }
         public void PurgeAll() { }
+
+        /// <summary>The drawing's system variables (CadCore keeps them per drawing); an unknown name throws, as the CAD does.</summary>
+        public object GetVariable(string Name)
+        {
+            object v;
+            if (!Drawing.Variables.TryGetValue(Name, out v)) throw new COMException("Error getting system variable " + Name);
+            return v;
+        }
+
+        public void SetVariable(string Name, object Value) { Drawing.Variables[Name] = Value; }
 
         /// <summary>Import of a DXF file into the drawing.</summary>
         public dynamic Import(string FileName, object InsertionPoint, double ScaleFactor)

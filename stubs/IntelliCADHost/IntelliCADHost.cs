@@ -30,6 +30,8 @@ namespace IntelliCADStandIn
         {
             Drawing.Variables["VIEWWINDOW"] = new[] { lowerLeft.x, lowerLeft.y, upperRight.x, upperRight.y };
         }
+
+        public void ZoomExtents() { }
     }
 
     internal static class Cad
@@ -103,6 +105,15 @@ namespace IntelliCADStandIn
         }
 
         public void Regen(WhichViewport which) => Cad.Changed();
+
+        /// <summary>The drawing's system variables (kept per drawing by CadCore); an unknown name throws, as the CAD does.</summary>
+        public object GetVariable(string name)
+        {
+            if (!Drawing.Variables.TryGetValue(name, out var value)) throw new COMException("Error getting system variable " + name);
+            return value;
+        }
+
+        public void SetVariable(string name, object value) => Drawing.Variables[name] = value;
 
         /// <summary>Writes the selection set (or, with none, the whole drawing) as DXF; the extension is added when the name lacks it.</summary>
         public void Export(string fileName, string extension, object selectionSet = null)
