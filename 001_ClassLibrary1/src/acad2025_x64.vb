@@ -364,6 +364,28 @@ nextAlignment:
 
         End Sub
 
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return myAcadApp.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            myAcadApp.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            myAcadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            myAcadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
+        End Sub
+
 
         Public Function changeLorlefenPointsTextHeight2(ByVal changePointsTextHeightWait As Boolean, ByVal timeWaitOrderExecute As Integer) As String
 

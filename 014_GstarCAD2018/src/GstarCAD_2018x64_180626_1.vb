@@ -106,6 +106,21 @@ Partial Public Class GstarCAD_2018x64_180626
 
         End Sub
 
+        ''' <summary>Exports to DXF only what the user picks on screen (the path's four-character extension cut, as in exportDwgToDxf).</summary>
+        Public Sub exportSelectionDwgToDxf(ByVal filePath As String, ByVal timeToWaitCad As Integer)
+            Dim selection As GcadVbaLib.GcadSelectionSet
+            Try
+                selection = thisDrawing.ActiveDocument.SelectionSets.Add("expSelection")
+            Catch ex As Exception
+                thisDrawing.ActiveDocument.SelectionSets.Item("expSelection").Delete()
+                selection = thisDrawing.ActiveDocument.SelectionSets.Add("expSelection")
+            End Try
+            ' The wait lets the CAD window come forward before the user picks.
+            System.Threading.Thread.Sleep(timeToWaitCad)
+            selection.SelectOnScreen()
+            thisDrawing.ActiveDocument.Export(filePath.Substring(0, filePath.Length - 4), "DXF", selection)
+        End Sub
+
         Public Sub GetActiveDrawingName(ByRef ActiveDrawingName As String)
             Try
                 ' If the call fails, the caller's variable keeps whatever value it had before.
@@ -255,6 +270,28 @@ Partial Public Class GstarCAD_2018x64_180626
         End Function
         Public Sub PurgeDrawing()
             thisDrawing.ActiveDocument.PurgeAll()
+        End Sub
+
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return thisDrawing.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            thisDrawing.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            thisDrawing.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            thisDrawing.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
         End Sub
         Public Function changeLorlefenPointsTextHeight2(ByVal changePointsTextHeightWait As Boolean, ByVal timeWaitOrderExecute As Integer) As String
             Dim myPoint As GcadVbaLib.GcadBlockReference

@@ -311,6 +311,28 @@ Partial Public Class acad2021_x64_300
             acadApp.ActiveDocument.PurgeAll()
         End Sub
 
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return acadApp.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            acadApp.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            acadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            acadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
+        End Sub
+
         Public Function changeLorlefenPointsTextHeight2(ByVal changePointsTextHeightWait As Boolean, ByVal timeWaitOrderExecute As Integer) As String
             Const SsetName As String = "setChangeLorlefenPoints"
             Dim pointsSset As AcadSelectionSet

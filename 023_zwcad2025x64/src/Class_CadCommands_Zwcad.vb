@@ -89,6 +89,21 @@ Partial Public Class zwcad2025_x64
             End If
 
         End Sub
+
+        ''' <summary>Exports to DXF only what the user picks on screen (the path's four-character extension cut, as in exportDwgToDxf).</summary>
+        Public Sub exportSelectionDwgToDxf(ByVal filePath As String, ByVal timeToWaitCad As Integer)
+            Dim selection As ZALDELIX.ZcadSelectionSet
+            Try
+                selection = mycad.ActiveDocument.SelectionSets.Add("myselection")
+            Catch ex As Exception
+                mycad.ActiveDocument.SelectionSets.Item("myselection").Delete()
+                selection = mycad.ActiveDocument.SelectionSets.Add("myselection")
+            End Try
+            ' The wait lets the CAD window come forward before the user picks.
+            System.Threading.Thread.Sleep(timeToWaitCad)
+            selection.SelectOnScreen()
+            mycad.ActiveDocument.Export(filePath.Substring(0, filePath.Length - 4), "DXF", selection)
+        End Sub
         Public Sub GetActiveDrawingName(ByRef ActiveDrawingName As String)
             Try
                 ActiveDrawingName = mycad.ActiveDocument.Name
@@ -226,6 +241,28 @@ Partial Public Class zwcad2025_x64
 
         Public Sub PurgeDrawing()
             mycad.ActiveDocument.PurgeAll()
+        End Sub
+
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return mycad.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            mycad.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            mycad.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            mycad.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
         End Sub
 
 

@@ -83,6 +83,21 @@ Partial Public Class GstarCAD2026_x64_250625
             my_autocad.ActiveDocument.Export(onlyFileName, "dxf", myselection)
         End Sub
 
+        ''' <summary>Exports to DXF only what the user picks on screen (the path's four-character extension cut, as in exportDwgToDxf).</summary>
+        Public Sub exportSelectionDwgToDxf(ByVal filePath As String, ByVal timeToWaitCad As Integer)
+            Dim selection As GcadInternalLib.GcadSelectionSet
+            Try
+                selection = my_autocad.ActiveDocument.SelectionSets.Add("SelectedCadObjects")
+            Catch ex As Exception
+                my_autocad.ActiveDocument.SelectionSets.Item("SelectedCadObjects").Delete()
+                selection = my_autocad.ActiveDocument.SelectionSets.Add("SelectedCadObjects")
+            End Try
+            ' The wait lets the CAD window come forward before the user picks.
+            System.Threading.Thread.Sleep(timeToWaitCad)
+            selection.SelectOnScreen()
+            my_autocad.ActiveDocument.Export(filePath.Substring(0, filePath.Length - 4), "DXF", selection)
+        End Sub
+
         Sub GetActiveDrawingName(ByRef ActiveDrawingName As String)
             Try
                 ActiveDrawingName = my_autocad.ActiveDocument.Name
@@ -222,6 +237,28 @@ Partial Public Class GstarCAD2026_x64_250625
 
         Sub PurgeDrawing()
             my_autocad.ActiveDocument.PurgeAll()
+        End Sub
+
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return my_autocad.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            my_autocad.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            my_autocad.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            my_autocad.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
         End Sub
         Function changeLorlefenPointsTextHeight2(ByVal changePointsTextHeightWait As Boolean, ByVal timeWaitOrderExecute As Integer) As String
             Dim mySelectionSet As GcadInternalLib.GcadSelectionSet

@@ -402,6 +402,28 @@ Imports System.ComponentModel
             _cadApplication.ActiveDocument.PurgeAll()
 
         End Sub
+
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return _cadApplication.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            _cadApplication.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            _cadApplication.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            _cadApplication.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
+        End Sub
         ''' <summary>
         ''' Deletes any earlier "AlocalSel" set first, since adding a set under an existing name
         ''' fails.
