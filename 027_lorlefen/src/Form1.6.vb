@@ -416,7 +416,7 @@ Partial Public Class Form1
 
                     Try
                         ' A zoom failure is ignored because the DXF has already been inserted.
-                        GlobalData.cadCommands.Zoom_Extents()
+                        GlobalData.cadCommands.ZoomExtents()
                     Catch
 
                     End Try

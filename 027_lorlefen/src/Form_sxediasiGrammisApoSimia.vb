@@ -176,7 +176,7 @@ Public Class Form_sxediasiGrammisApoSimia
                 ' A zoom failure is ignored, so the success message still shows once the points
                 ' are written.
                 Try
-                    Globals_.cadCommands.ZoomExtends()
+                    Globals_.cadCommands.ZoomExtents()
                 Catch ex As Exception
 
                 End Try

@@ -772,7 +772,7 @@ Public Class Form_xartisKtimatologiou_Theasi2
 
           ' Zoom failures are ignored because the insert has already succeeded by this point.
           Try
-            cadCommands.Zoom_Extents()
+            cadCommands.ZoomExtents()
           Catch ex As Exception
             ' do nothing
           End Try
