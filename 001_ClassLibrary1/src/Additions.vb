@@ -9,7 +9,7 @@ Partial Public Class acad2025_x64
         ' Segments of the ring that stands for a circle in the KML export (36: 10 degree steps).
         Friend Const circleSegments As Integer = 36
 
-        ' Runs exportSelectionDwgToDxf when True and exportDwgToDxf, AddText2 and selectEntitiesToExportToKml when False.
+        ' exportDwgToDxf, exportSelectionDwgToDxf, AddText2 and selectEntitiesToExportToKml run while it is False.
         Private isp As Boolean
 
         ' A vertex of a reversed polyline (ReverseLines): a value, so each one added to a list keeps its own x, y.

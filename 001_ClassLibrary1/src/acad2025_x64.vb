@@ -130,8 +130,7 @@ Partial Public Class acad2025_x64
         Public Sub exportSelectionDwgToDxf(filePath As String, timeToWaitCad As Integer)
 
 
-            ' Unlike the other exports, this one runs only when isp is True.
-            If isp = False Then
+            If isp = True Then
                 Exit Sub
             End If
 

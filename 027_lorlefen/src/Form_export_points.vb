@@ -19,6 +19,10 @@ Public Class Form_export_points
     End Sub
 
     Private Sub Btn_select_Click(sender As Object, e As EventArgs) Handles Btn_select.Click
+        If Not cadCommands.connect2Cad() Then
+            ShowMessage(NoCadConnectionMessage)
+            Exit Sub
+        End If
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog(Me) <> DialogResult.OK OrElse SaveFileDialog1.FileName = "" Then Exit Sub
         Dim exportFile As String = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
