@@ -150,7 +150,7 @@ Partial Public Class acad2025_x64
 
         ''' <summary>
         ''' On success the array holds the picked polyline's flat x,y list and the message is
-        ''' "Successful". A cancelled pick or a non-lightweight polyline gives "Failed" and leaves
+        ''' "Successful", or "[Πολύγωνο]" for a closed one. A cancelled pick or a non-lightweight polyline gives "Failed" and leaves
         ''' the array untouched.
         ''' </summary>
         Public Sub getCoordinatesFromLwPolyline(ByRef pinakasSyntetagmenon() As Double, ByRef returnedMessage As String, ByVal myPrompt As String)
@@ -171,7 +171,8 @@ Partial Public Class acad2025_x64
             Thread.Sleep(200)
             pLine = entIdd
             pinakasSyntetagmenon = CType(pLine.Coordinates, Double())
-            returnedMessage = "Successful"
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            returnedMessage = If(pLine.Closed, "[Πολύγωνο]", "Successful")
         End Sub
 
         ''' <summary>

@@ -44,6 +44,8 @@ Partial Public Class GstarCAD_2018x64_180626
 
 
             returnedMessage = PA.ekyHrWWdEQ(3024)
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            If eGcadLWPolyline.Closed Then returnedMessage = "[Πολύγωνο]"
 
         End Sub
 

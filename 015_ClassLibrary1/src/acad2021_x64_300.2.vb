@@ -104,7 +104,8 @@ Partial Public Class acad2021_x64_300
 				' Coordinates holds x,y pairs only, and the polyline's elevation is not part of
 				' it.
 				pinakasSyntetagmenon = myLwPolyline.Coordinates
-				returnedMessage = "Success in selection of lwPolyline"
+				' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+				returnedMessage = If(myLwPolyline.Closed, "[Πολύγωνο]", "Success in selection of lwPolyline")
 				Exit Sub
 			Else
 				Exit Sub

@@ -316,7 +316,8 @@ Partial Public Class pelvodex2020_build_200617
             points = _cadApplication.Library.ConvertPointsToArray(myPolyline.Coordinates)
 
             pinakasSyntetagmenon = points
-            returnedMessage = "ok"
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            returnedMessage = If(myPolyline.Closed, "[Πολύγωνο]", "ok")
 
         End Sub
 

@@ -165,7 +165,8 @@ Partial Public Class zwcad2025_x64
             Dim palio_polygwni As ZALDELIX.ZcadLWPolyline
             palio_polygwni = ent
             pinakasSyntetagmenon = palio_polygwni.Coordinates
-            returnedMessage = "Done!"
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            returnedMessage = If(palio_polygwni.Closed, "[Πολύγωνο]", "Done!")
         End Sub
 
         ''' <summary>

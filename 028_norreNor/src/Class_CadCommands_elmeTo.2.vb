@@ -235,7 +235,8 @@ Partial Public Class norreNor
             lwpolyline = CType(myEntity, IntelliCAD.LWPolyline)
 
             pinakasSyntetagmenon = CType(my_autocad.Library.ConvertPointsToArray(lwpolyline.Coordinates, False), Double())
-            returnedMessage = "ok"
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            returnedMessage = If(lwpolyline.Closed, "[Πολύγωνο]", "ok")
 
         End Sub
 

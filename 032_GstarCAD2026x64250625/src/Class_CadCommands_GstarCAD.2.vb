@@ -446,7 +446,8 @@ Partial Public Class GstarCAD2026_x64_250625
             Else
                 myLwPolyline = entity
                 pinakasSyntetagmenon = myLwPolyline.Coordinates
-                returnedMessage = "ok"
+                ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+                returnedMessage = If(myLwPolyline.Closed, "[Πολύγωνο]", "ok")
                 Exit Sub
             End If
 

@@ -169,7 +169,8 @@ Partial Public Class bricscad_2025
             System.Threading.Thread.Sleep(200)
             Dim pl As BricscadDb.AcadLWPolyline = entLwPoly
             pinakasSyntetagmenon = pl.Coordinates
-            returnedMessage = "OK"
+            ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+            returnedMessage = If(pl.Closed, "[Πολύγωνο]", "OK")
 
 
         End Sub

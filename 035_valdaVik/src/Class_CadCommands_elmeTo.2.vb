@@ -336,7 +336,7 @@ Partial Public Class ixneNex
                 _cadApplication.ActiveDocument.Utility.GetEntity(anentity, apoint1, myPrompt)
             Catch ex As Exception
                 ' Any exception from GetEntity is reported as "Cancel"; pinakasSyntetagmenon is
-                ' assigned only when the message is "OK", so callers must check the message first.
+                ' assigned only when the message is "OK" or "[Πολύγωνο]", so callers must check the message first.
                 returnedMessage = "Cancel"
                 Exit Sub
             End Try
@@ -348,7 +348,8 @@ Partial Public Class ixneNex
             Else
                 apolyline = anentity
                 pinakasSyntetagmenon = _cadApplication.Library.ConvertPointsToArray(apolyline.Coordinates, False)
-                returnedMessage = "OK"
+                ' A closed polyline answers with the keyword of the DTM boundary prompt (Form1's Επιλογή Οριογραμμής).
+                returnedMessage = If(apolyline.Closed, "[Πολύγωνο]", "OK")
             End If
 
         End Sub
