@@ -48,7 +48,8 @@ Partial Public Class Form1
     Private serverAddress As String
     Private sWait, sGoogleMapForm, sExportDxfCadastreCommand, sConnectionLangDialog As String
     Private sCadComboboxDefaultText, sCadComboboxDefaultText2, sCadComboboxDefaultText3, sCadComboboxDefaultText4 As String
-    Private unsupportedVersionMessage As String
+    ' Shown when connect2Cad answers False: no CAD of the chosen version could be reached.
+    Private unsupportedVersionMessage As String = "Η έκδοση του CAD δεν υποστηρίζεται ή το CAD δεν απαντά."
     ' The pause (ms) before a saved file is opened.
     Private time_message As Integer
     ' The CAD numbers selectCadVersion gives the elmeTo 2020 and the 27th label (the sequence of cadVerNum).
