@@ -42,7 +42,7 @@ Public Class PointsTests
     End Class
 
     ''' <summary>Runs the action, closing every dialog it opens and returning the texts the dialogs held.</summary>
-    Private Shared Function ClosingDialogs(action As Action, ParamArray owners As Form()) As List(Of String)
+    Friend Shared Function ClosingDialogs(action As Action, ParamArray owners As Form()) As List(Of String)
         Dim seen As New List(Of String)
         Dim closer As EventHandler = Sub(s, e)
                                          For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal AndAlso Not owners.Contains(o)).ToList()
