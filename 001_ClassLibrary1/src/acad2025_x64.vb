@@ -130,8 +130,7 @@ Partial Public Class acad2025_x64
         Public Sub exportSelectionDwgToDxf(filePath As String, timeToWaitCad As Integer)
 
 
-            ' Unlike the other exports, this one runs only when isp is True.
-            If isp = False Then
+            If isp = True Then
                 Exit Sub
             End If
 
@@ -362,6 +361,28 @@ nextAlignment:
         Public Sub PurgeDrawing()
             myAcadApp.ActiveDocument.PurgeAll()
 
+        End Sub
+
+        ''' <summary>A system variable of the drawing, as the CAD holds it.</summary>
+        Public Function _GetSystemVariable(name As String) As Object
+            Return myAcadApp.ActiveDocument.GetVariable(name)
+        End Function
+
+        Public Sub _SetSystemVariable(name As String, value As Object)
+            myAcadApp.ActiveDocument.SetVariable(name, value)
+        End Sub
+
+        Public Sub ZoomExtents()
+            myAcadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>Centres the view on what the drawing holds (the CAD's zoom to the drawing's extents).</summary>
+        Public Sub command_zoom_center()
+            myAcadApp.ZoomExtents()
+        End Sub
+
+        ''' <summary>LoadDxfTodWG_File imports through the CAD and writes no LISP file, so there is none to delete.</summary>
+        Public Sub DeleteLorlefenLispFile5()
         End Sub
 
 
