@@ -79,6 +79,7 @@ namespace CadStandIn.AcadStyle
 
         public void Update() { }
         public void ZoomWindow(object LowerLeft, object UpperRight) { }
+        public void ZoomExtents() { }
 
         public dynamic GetInterfaceObject(string ProgID) => Make<CmColor>("AcCmColor");
     }
@@ -103,6 +104,11 @@ namespace CadStandIn.AcadStyle
 
         public void Regen(object WhichViewports) { }
         public void PurgeAll() { }
+
+        /// <summary>A system variable of the drawing (CadCore keeps them per drawing); a name it does not hold throws, as the CAD does.</summary>
+        public dynamic GetVariable(string Name) =>
+            Drawing.Variables.TryGetValue(Name, out var v) ? v : throw new COMException("Error getting system variable", unchecked((int)0x80020009));
+        public void SetVariable(string Name, object Value) => Drawing.Variables[Name] = Value;
 
         /// <summary>Import of a DXF file into the drawing.</summary>
         public dynamic Import(string FileName, object InsertionPoint, double ScaleFactor)
