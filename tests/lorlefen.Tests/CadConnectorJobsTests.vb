@@ -72,6 +72,8 @@ Public Class CadConnectorJobsTests
     <InlineData("ZwCad 2025 64-bit")>
     <InlineData("BricsCAD 2025 64-bit")>
     <InlineData("elmeTo 2025 64-bit")>
+    <InlineData("ZwCad 2023 64-bit")>
+    <InlineData("BricsCAD 2023 64-bit")>
     Public Sub DtmBoundaryTakesAClosedPolylineAndRefusesAnOpenOne(label As String)
         For Each closed In {False, True}
             StandIn("pick 10,0")
