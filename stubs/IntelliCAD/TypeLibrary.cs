@@ -34,6 +34,7 @@ namespace IntelliCAD
         Document ActiveDocument { get; }
         Library Library { get; }
         void ZoomWindow(Point lowerLeft, Point upperRight);
+        void ZoomExtents();
     }
 
     public interface Library
@@ -58,6 +59,8 @@ namespace IntelliCAD
         void Regen(WhichViewport which);
         void Export(string fileName, string extension, object selectionSet = null);
         object Import(string fileName, Point insertionPoint, double scale);
+        object GetVariable(string name);
+        void SetVariable(string name, object value);
     }
     public interface Document : IIcadDocument { }
 

@@ -30,6 +30,13 @@ namespace IntelliCADStandIn
         {
             Drawing.Variables["VIEWWINDOW"] = new[] { lowerLeft.x, lowerLeft.y, upperRight.x, upperRight.y };
         }
+
+        /// <summary>Fits the view to the extents of the drawing's entities; an empty drawing keeps its view.</summary>
+        public void ZoomExtents()
+        {
+            var boxes = Drawing.Entities.Where(e => e.Coords.Length >= 3).Select(IcadEntity.Box).ToList();
+            if (boxes.Count > 0) Drawing.Variables["VIEWWINDOW"] = new[] { boxes.Min(b => b[0]), boxes.Min(b => b[1]), boxes.Max(b => b[3]), boxes.Max(b => b[4]) };
+        }
     }
 
     internal static class Cad
@@ -118,6 +125,12 @@ namespace IntelliCADStandIn
         {
             return IcadEntity.Wrap(Placed(() => Drawing.ImportDxf(fileName), Cad.Xyz(insertionPoint), scale));
         }
+
+        /// <summary>A system variable of the drawing; one that the drawing does not hold fails, as in the CAD.</summary>
+        public object GetVariable(string name) =>
+            Drawing.Variables.TryGetValue(name, out var v) ? v : throw new COMException("Error getting system variable: " + name);
+
+        public void SetVariable(string name, object value) => Drawing.Variables[name] = value;
 
         internal static List<CadEntity> Placed(Action add, double[] at, double scale)
         {
