@@ -118,7 +118,7 @@ namespace elmeTo2022_prime
                 // names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg" gives
                 // "site", so a name containing a dot may fail to match the block.
                 string text4 = array2[0];
-                global::System.Guid clsid = new global::System.Guid("IcadPoint");
+                global::System.Guid clsid = new global::System.Guid("708C22AB-2ADD-11D3-95E9-006097466B5E");
                 global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = 0.0;
                 point.y = 0.0;
@@ -261,7 +261,7 @@ namespace elmeTo2022_prime
             /// </summary>
             public void AddText2(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0)
             {
-                global::System.Guid clsid = new global::System.Guid("IcadText");
+                global::System.Guid clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
                 global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = inpoint[0];
                 point.y = inpoint[1];
@@ -338,7 +338,7 @@ namespace elmeTo2022_prime
                 // null in that case; a non-zero angle with a null base point throws.
                 if (!(RotateAngle == 0.0))
                 {
-                    clsid = new global::System.Guid("IcadPoint");
+                    clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
                     global::IntelliCAD.Point point2 = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                     point2.x = RotateBasePoint[0];
                     point2.y = RotateBasePoint[1];
@@ -524,7 +524,7 @@ namespace elmeTo2022_prime
                 int result;
                 try
                 {
-                    global::System.Guid clsid = new global::System.Guid("IcadPoint");
+                    global::System.Guid clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
                     global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                     global::IntelliCAD.Entity entity = null;
                     object obj = entity;
