@@ -1,5 +1,5 @@
-// This connector's own part of its completed class. The shared part (Prompt, Update, GetPoint, GetCorner,
-// GetReal, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
+// This connector's own part of its completed class. The shared part (the members lorlefen calls that the
+// connector's own files lack, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
 using System;
 
 namespace pelvodex2025

@@ -364,7 +364,7 @@ namespace pelvodex2025
                         else
                         {
                             Prompt("Y");
-                            Update();
+                            myCadUpdate();
                             s1 = "Erro: Ha selecoes de outros elementos";
                             returnList.Add(s1);
                             returnList.Add(linePointsList);

@@ -1,5 +1,5 @@
-// This connector's own part of its completed class. The shared part (Prompt, Update, GetPoint, GetCorner,
-// GetReal, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
+// This connector's own part of its completed class. The shared part (the members lorlefen calls that the
+// connector's own files lack, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
 namespace pelvodex2020
 {
     public partial class pelvodex2020_x64
@@ -7,6 +7,9 @@ namespace pelvodex2020
         public partial class Class_CadCommands_Pelvodex : IntelliCadShared.ConnectorBase
         {
             protected override IntelliCAD.Application App => _cadApp_pelvodex;
+            // Its own selectEntitiesToExportToKml fills these: the shared KML export reads them.
+            protected override IntelliCAD.SelectionSet KmlSelection => _selSetEntities;
+            protected override System.Collections.Generic.List<mylayer> KmlLayers => layers2Dxf;
         }
     }
 }

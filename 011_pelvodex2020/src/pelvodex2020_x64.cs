@@ -335,7 +335,7 @@ namespace pelvodex2020
                         else
                         {
                             Prompt("Wrong item in your selection. Select lines againg");
-                            Update();
+                            myCadUpdate();
                             messageText = "Wrong item in your selection. Select lines again";
 
                             returnArray.Add(messageText);
@@ -527,7 +527,7 @@ namespace pelvodex2020
 
 
 
-            public void selectEntitiesToExportToKml()
+            public override void selectEntitiesToExportToKml()
             {
 
                 Prompt("Select objects to use for KMZ");

@@ -419,7 +419,7 @@ namespace wellaNix
                         else
                         {
                             this.Prompt(RuntimeHelper.ekyHrWWdEQ(1536));
-                            this.Update();
+                            this.myCadUpdate();
                             item = RuntimeHelper.ekyHrWWdEQ(1544);
                             result.Add(item);
                             result.Add(list);

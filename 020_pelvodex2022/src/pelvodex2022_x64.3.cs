@@ -1,5 +1,5 @@
-// This connector's own part of its completed class. The shared part (Prompt, Update, GetPoint, GetCorner,
-// GetReal, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
+// This connector's own part of its completed class. The shared part (the members lorlefen calls that the
+// connector's own files lack, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
 using System;
 
 namespace pelvodex2022
@@ -9,6 +9,9 @@ namespace pelvodex2022
         public partial class Class_CadCommands_Pelvodex : IntelliCadShared.ConnectorBase
         {
             protected override IntelliCAD.Application App => cad0;
+            // Its own selectEntitiesToExportToKml fills these: the shared KML export reads them.
+            protected override IntelliCAD.SelectionSet KmlSelection => ss;
+            protected override System.Collections.Generic.List<mylayer> KmlLayers => all_layers;
 
             private static string eXjgPlmat(double myNumber)
             {

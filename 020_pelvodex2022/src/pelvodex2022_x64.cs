@@ -424,7 +424,7 @@ namespace pelvodex2022
 							else
 							{
 								this.Prompt("Only Lines should be selected. Selection Cancelled ");
-								this.Update();
+								this.myCadUpdate();
 								string retrieval2 = "0";
 								outlist.Add(retrieval2);
 								outlist.Add(breaklines);
@@ -602,7 +602,7 @@ namespace pelvodex2022
 			/// layer, then lets the user pick entities into ss. The gathered selection is only kept
 			/// in ss for later use.
 			/// </summary>
-			public void selectEntitiesToExportToKml()
+			public override void selectEntitiesToExportToKml()
 			{
 				mylayer New_layer;
 				this.Prompt("Please Wait..Getting Layer information (Color,Lineweight,visibility)");

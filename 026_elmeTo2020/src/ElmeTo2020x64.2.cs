@@ -1,5 +1,5 @@
-// This connector's own part of its completed class. The shared part (Prompt, Update, GetPoint, GetCorner,
-// GetReal, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
+// This connector's own part of its completed class. The shared part (the members lorlefen calls that the
+// connector's own files lack, the my* entity types) is IntelliCadShared/ConnectorBase.cs, linked into the project.
 using System;
 
 namespace elmeTo2020
@@ -9,6 +9,9 @@ namespace elmeTo2020
         public partial class Class_CadCommands_elmeTo : IntelliCadShared.ConnectorBase
         {
             protected override IntelliCAD.Application App => cadApp;
+            // Its own selectEntitiesToExportToKml fills these: the shared KML export reads them.
+            protected override IntelliCAD.SelectionSet KmlSelection => tempSelectionSet;
+            protected override System.Collections.Generic.List<mylayer> KmlLayers => layers;
         }
     }
 

@@ -351,7 +351,7 @@ namespace elmeTo2020
                             // then "Nothing selected", but the list still holds the lines read
                             // before it.
                             this.Prompt("Only Lines are supported!");
-                            this.Update();
+                            this.myCadUpdate();
                             obj2 = "Nothing selected";
                             arrayList.Add(obj2);
                             arrayList.Add(list);
@@ -533,7 +533,7 @@ namespace elmeTo2020
             /// Rebuilds the layer list from scratch on every call and then leaves the picked
             /// entities in tempSelectionSet.
             /// </summary>
-            public void selectEntitiesToExportToKml()
+            public override void selectEntitiesToExportToKml()
             {
                 this.Prompt("\nSelect entities to export to kml: \n");
                 this.Prompt("\n--------------------------------- \n");

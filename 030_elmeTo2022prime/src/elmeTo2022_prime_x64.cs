@@ -411,7 +411,7 @@ namespace elmeTo2022_prime
                     // returned together with the error status, and the rest of the selection is
                     // ignored.
                     Prompt("Please Select only Lines...use except key to deselect lines...");
-                    Update();
+                    myCadUpdate();
                     return new global::System.Collections.ArrayList
                     {
                         "selection error", list
