@@ -55,7 +55,7 @@ Public Class TextsKmlTests
     ''' Runs the action; a file dialog that opens is answered with the file given, every other dialog is
     ''' closed. Returns the texts the closed dialogs held.
     ''' </summary>
-    Private Shared Function Dialogs(action As Action, Optional fileDialog As FileDialog = Nothing, Optional file As String = Nothing) As List(Of String)
+    Friend Shared Function Dialogs(action As Action, Optional fileDialog As FileDialog = Nothing, Optional file As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim closer As EventHandler =
             Sub(s, e)

@@ -1,0 +1,70 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports CadStandIn
+Imports lorlefen
+Imports Microsoft.Win32
+
+''' <summary>
+''' A job through an IntelliCAD-family C# connector (IntelliCadShared/ConnectorBase.cs), made by selectCadVersion from
+''' its label, on the CAD stand-in's drawing and input queue.
+''' </summary>
+Public Class IntelliCadJobsTests
+
+    <Fact>
+    Public Sub KmlOfAnIcadDrawingHoldsItsPolylineAndTextsInWgs84()
+        StandIn("all", "")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Module_global.cadVer = "ICAD 2023 64-bit"
+        Using main As New Form1()
+            main.selectCadVersion()
+        End Using
+        Assert.True(CBool(Module_global.cadCommands.connect2Cad()))
+        Drawing.AddLayer("PLOT")
+        Drawing.ActiveLayer = "PLOT"
+        Drawing.Add("LWPOLYLINE", 476000, 4206000, 0, 476030, 4206000, 0, 476030, 4206040, 0).Closed = True
+        Drawing.AddLayer("TEXTS")
+        Drawing.ActiveLayer = "TEXTS"
+        For Each t In {"T1", "T2"}
+            Dim e = Drawing.Add("TEXT", 476010, 4206010, 0)
+            e.Text = t
+            e.Height = 1.5
+        Next
+        Dim kml = Temp(".kml")
+        Dim shown As List(Of String)
+        Using key = Registry.ClassesRoot.CreateSubKey(".kml")
+            key.SetValue("", "kmlfile")
+        End Using
+        Try
+            Dim form As New Form_ToKml()
+            form.Show()
+            form.GetType().GetField("newFileName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, kml)
+            Ctl(Of CheckBox)(form, "CbOpenKmlFile").Checked = False
+            shown = TextsKmlTests.Dialogs(Sub()
+                                              Click(form, "ButtonOk_Click")
+                                              Dim until = Date.Now.AddSeconds(20)
+                                              Do While Not form.IsDisposed AndAlso Date.Now < until
+                                                  Application.DoEvents()
+                                                  Threading.Thread.Sleep(20)
+                                              Loop
+                                          End Sub)
+        Finally
+            Registry.ClassesRoot.DeleteSubKeyTree(".kml")
+        End Try
+
+        Assert.Equal({"Operation completed!"}, shown.Select(Function(s) s.Split("|"c)(2)))
+        Dim text = File.ReadAllText(kml)
+        ' The closed polyline returns to its first vertex; each text is a placemark named after it.
+        Dim path = Regex.Match(text, "<LineString>.*?<coordinates>([^<]*)</coordinates>").Groups(1).Value.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(4, path.Length)
+        Assert.Equal(path(0), path(3))
+        For Each c In path
+            Dim v = c.Split(","c).Select(Function(n) Double.Parse(n, Globalization.CultureInfo.InvariantCulture)).ToArray()
+            Assert.InRange(v(0), 23.6, 23.9)
+            Assert.InRange(v(1), 37.9, 38.1)
+        Next
+        Assert.Equal({"PLOT", "TEXTS"}, Regex.Matches(text, "<Folder><name>([^<]*)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal({"T1", "T2"}, Regex.Matches(text, "<Placemark><name>(T\d)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Sub
+
+End Class
