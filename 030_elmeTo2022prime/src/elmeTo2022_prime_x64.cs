@@ -119,7 +119,7 @@ namespace elmeTo2022_prime
                 // "site", so a name containing a dot may fail to match the block.
                 string text4 = array2[0];
                 global::System.Guid clsid = new global::System.Guid("708C22AB-2ADD-11D3-95E9-006097466B5E");
-                global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
+                global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = 0.0;
                 point.y = 0.0;
                 point.z = 0.0;
@@ -262,7 +262,7 @@ namespace elmeTo2022_prime
             public void AddText2(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0)
             {
                 global::System.Guid clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
-                global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
+                global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = inpoint[0];
                 point.y = inpoint[1];
                 point.z = inpoint[2];
@@ -339,7 +339,7 @@ namespace elmeTo2022_prime
                 if (!(RotateAngle == 0.0))
                 {
                     clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
-                    global::IntelliCAD.Point point2 = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
+                    global::IntelliCAD.Point point2 = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                     point2.x = RotateBasePoint[0];
                     point2.y = RotateBasePoint[1];
                     point2.z = RotateBasePoint[2];
@@ -525,7 +525,7 @@ namespace elmeTo2022_prime
                 try
                 {
                     global::System.Guid clsid = new global::System.Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
-                    global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::System.Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
+                    global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                     global::IntelliCAD.Entity entity = null;
                     object obj = entity;
                     ((global::IntelliCAD.IIcadUtility)cadApp.ActiveDocument.Utility).GetEntity(ref obj, ref point, "Select a line:");
