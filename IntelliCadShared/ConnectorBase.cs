@@ -51,7 +51,7 @@ namespace IntelliCadShared
             return App.ActiveDocument.Utility.GetString(false, myPromt);
         }
 
-        /// <summary>returnedMessage: "Cancel" (the pick failed), "Not Polyline Object Selected", or "OK" with the x,y pairs.</summary>
+        /// <summary>returnedMessage: "Cancel" (the pick failed), "Not Polyline Object Selected", or "OK" ("[Πολύγωνο]" when closed) with the x,y pairs.</summary>
         public void getCoordinatesFromLwPolyline(ref double[] pinakasSyntetagmenon, ref string returnedMessage, string myPrompt)
         {
             object entity = null;
@@ -71,7 +71,8 @@ namespace IntelliCadShared
                 return;
             }
             pinakasSyntetagmenon = (double[])App.Library.ConvertPointsToArray(((IntelliCAD.LWPolyline)entity).Coordinates, false);
-            returnedMessage = "OK";
+            // A closed polyline answers with the keyword of the DTM boundary prompt, as 035 does.
+            returnedMessage = ((IntelliCAD.LWPolyline)entity).Closed ? "[Πολύγωνο]" : "OK";
         }
 
         /// <summary>The vertices of a picked polyline or line as "x , y" (3 decimals); LineLength gets its length.</summary>

@@ -74,6 +74,7 @@ Public Class CadConnectorJobsTests
     <InlineData("elmeTo 2025 64-bit")>
     <InlineData("ZwCad 2023 64-bit")>
     <InlineData("BricsCAD 2023 64-bit")>
+    <InlineData("ICAD 2023 64-bit")>
     Public Sub DtmBoundaryTakesAClosedPolylineAndRefusesAnOpenOne(label As String)
         For Each closed In {False, True}
             StandIn("pick 10,0")
