@@ -1,9 +1,7 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports CadStandIn
 Imports lorlefen
-Imports Microsoft.Win32
 
 ''' <summary>
 ''' A job through an IntelliCAD-family C# connector (IntelliCadShared/ConnectorBase.cs), made by selectCadVersion from
@@ -31,28 +29,7 @@ Public Class IntelliCadJobsTests
             e.Height = 1.5
         Next
         Dim kml = Temp(".kml")
-        Dim shown As List(Of String)
-        Using key = Registry.ClassesRoot.CreateSubKey(".kml")
-            key.SetValue("", "kmlfile")
-        End Using
-        Try
-            Dim form As New Form_ToKml()
-            form.Show()
-            form.GetType().GetField("newFileName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, kml)
-            Ctl(Of CheckBox)(form, "CbOpenKmlFile").Checked = False
-            shown = TextsKmlTests.Dialogs(Sub()
-                                              Click(form, "ButtonOk_Click")
-                                              Dim until = Date.Now.AddSeconds(20)
-                                              Do While Not form.IsDisposed AndAlso Date.Now < until
-                                                  Application.DoEvents()
-                                                  Threading.Thread.Sleep(20)
-                                              Loop
-                                          End Sub)
-        Finally
-            Registry.ClassesRoot.DeleteSubKeyTree(".kml")
-        End Try
-
-        Assert.Equal({"Operation completed!"}, shown.Select(Function(s) s.Split("|"c)(2)))
+        Assert.Equal({"Operation completed!"}, TextsKmlTests.ExportKml(kml).Select(Function(s) s.Split("|"c)(2)))
         Dim text = File.ReadAllText(kml)
         ' The closed polyline returns to its first vertex; each text is a placemark named after it.
         Dim path = Regex.Match(text, "<LineString>.*?<coordinates>([^<]*)</coordinates>").Groups(1).Value.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)

@@ -176,12 +176,8 @@ Public Class TextsKmlTests
         Assert.Equal({"476100, 4206000", "476130, 4206000", "476130, 4206040"}, IO.File.ReadAllLines(file))
     End Sub
 
-    <Fact>
-    Public Sub KmlHoldsEveryExportedEntityInWgs84()
-        Cad("all")
-        SampleDrawing()
-        Dim kml = Temp(".kml")
-        Dim shown As List(Of String) = Nothing
+    ''' <summary>Form_ToKml's OK with a program registered for .kml, into the given file; the messages it showed.</summary>
+    Friend Shared Function ExportKml(kml As String) As List(Of String)
         Using key = Registry.ClassesRoot.CreateSubKey(".kml")
             key.SetValue("", "kmlfile")
         End Using
@@ -190,19 +186,25 @@ Public Class TextsKmlTests
             form.Show()
             form.GetType().GetField("newFileName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, kml)
             Ctl(Of CheckBox)(form, "CbOpenKmlFile").Checked = False
-            shown = Dialogs(Sub()
-                        Click(form, "ButtonOk_Click")
-                        Dim until = Date.Now.AddSeconds(20)
-                        Do While Not form.IsDisposed AndAlso Date.Now < until
-                            Application.DoEvents()
-                            Threading.Thread.Sleep(20)
-                        Loop
-                    End Sub)
+            Return Dialogs(Sub()
+                               Click(form, "ButtonOk_Click")
+                               Dim until = Date.Now.AddSeconds(20)
+                               Do While Not form.IsDisposed AndAlso Date.Now < until
+                                   Application.DoEvents()
+                                   Threading.Thread.Sleep(20)
+                               Loop
+                           End Sub)
         Finally
             Registry.ClassesRoot.DeleteSubKeyTree(".kml")
         End Try
+    End Function
 
-        Assert.Equal({"Operation completed!"}, shown.Select(Function(s) s.Split("|"c)(2)))
+    <Fact>
+    Public Sub KmlHoldsEveryExportedEntityInWgs84()
+        Cad("all")
+        SampleDrawing()
+        Dim kml = Temp(".kml")
+        Assert.Equal({"Operation completed!"}, ExportKml(kml).Select(Function(s) s.Split("|"c)(2)))
         Dim text = File.ReadAllText(kml)
         Dim coords = Regex.Matches(text, "<coordinates>\s*([^<]*)</coordinates>").Cast(Of Match)().Select(Function(m) m.Groups(1).Value.Trim()).ToList()
         Assert.Equal(3 + 5, coords.Count)
