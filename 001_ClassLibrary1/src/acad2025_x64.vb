@@ -397,7 +397,7 @@ nextAlignment:
                 End If
             Next
 
-            mySelection = myAcadApp.ActiveDocument.SelectionSets.Add("Selection")
+            mySelection = myAcadApp.ActiveDocument.SelectionSets.Add("selection")
 
             Dim FilterType(0 To 0) As Short
             Dim FilterData(0 To 0) As Object

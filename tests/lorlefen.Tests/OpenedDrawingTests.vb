@@ -25,9 +25,11 @@ Partial Public Class TextsKmlTests
 
     <Fact>
     Public Sub PointLabelsOfAnOpenedDrawingTakeTheGivenHeightInPlace()
-        Cad("2.5")
+        Cad("2.5", "1.0")
         OpenSurveyDxf()
         Using main As New Form1()
+            Assert.Contains("resized", Dialogs(Sub() Click(main, "ΑλλαγήΎψουςTextΣημείωνToolStripMenuItem_Click")).Single())
+            ' Again in the same session, over the selection set the first run made.
             Assert.Contains("resized", Dialogs(Sub() Click(main, "ΑλλαγήΎψουςTextΣημείωνToolStripMenuItem_Click")).Single())
         End Using
         Dim points = Entities("INSERT")
@@ -35,7 +37,7 @@ Partial Public Class TextsKmlTests
         For i = 1 To 5
             Dim p = points(i - 1)
             Assert.Equal({X0 + i * 10, Y0 + i * 5, 100.0 + i}, p.Coords)
-            Assert.All(p.Attributes.Keys, Sub(tag) Assert.Equal(2.5, p.AttributeHeight(tag), 9))
+            Assert.All(p.Attributes.Keys, Sub(tag) Assert.Equal(1.0, p.AttributeHeight(tag), 9))
         Next
     End Sub
 
