@@ -41,6 +41,7 @@ Public Class Form_IsoipsisNew
         ' Blocks the UI thread for the configured wait before the import command is sent.
         System.Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
         Try
+            If cadCommands.connect2Cad() = False Then Class_Varius.lorlefen_message5(Me.Name, NoCadConnectionMessage, "ΠΡΟΣΟΧΗ") : Exit Sub
             cadCommands.LoadDxfTodWG_File(path_dxf_triangles)
         Catch ex As Exception
             Class_Varius.lorlefen_message5(Me.Name, "ΔΕΝ ΠΡΑΓΜΑΤΟΠΟΙΗΘΗΚΕ Η ΕΙΣΑΓΩΓΗ ΤΩΝ 3D ΙΣΟΫΨΩΝ. ΔΟΚΙΜΑΣΤΕ ΠΑΛΙ.",

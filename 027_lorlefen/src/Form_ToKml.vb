@@ -129,6 +129,7 @@ Public Class Form_ToKml
                 Exit Sub
             End Try
         End If
+        If cadCommands.connect2Cad() = False Then GlobalVars.ShowMessage(GlobalVars.NoCadConnectionMessage, "") : Exit Sub
 
         Me.Panel1.Enabled = True
         Me.Panel1.Show()

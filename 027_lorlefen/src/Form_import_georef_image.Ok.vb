@@ -14,6 +14,7 @@ Partial Public Class Form_import_georef_image
         import_world_coordinates_X_left = jpw_E - jpw_A / 2
         import_world_coordinates_Y_bottom = jpw_F - jpw_D / 2 + jpw_D * Import_image_height
         Try
+            If Not cadCommands.connect2Cad() Then import_georef_image.showMessage(NoCadConnectionMessage, "") : Me.Close() : Exit Sub
             cadCommands.AddRaster(import_georef_image.m_ImagePath, {import_world_coordinates_X_left, import_world_coordinates_Y_bottom, 0.0}, Import_image_width * Math.Abs(jpw_A), 0)
         Catch ex As Exception
             import_georef_image.showMessage(NoCadConnectionMessage, "")

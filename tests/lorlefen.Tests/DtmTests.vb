@@ -113,10 +113,14 @@ Public Class DtmTests
     ''' <summary>The CAD as the contour form sees it: it takes the DXF to insert.</summary>
     Public Class InsertingCad
         Public Inserted As New List(Of String)
+        Private connected As Boolean
         Public Sub LoadDxfTodWG_File(path As String)
+            ' As a connector, it reaches the CAD only after connect2Cad.
+            If Not connected Then Throw New NullReferenceException()
             Inserted.Add(path)
         End Sub
         Public Function connect2Cad() As Boolean
+            connected = True
             Return True
         End Function
     End Class

@@ -315,6 +315,9 @@ Public Class MapsTests
         Assert.Equal(jpeg, raster(0))
         Assert.Equal({476000.0, 4206000.0, 0.0}, CType(raster(1), Double()))
         Assert.Equal(100.0, CDbl(raster(2)), 6)
+        Dim closed As New RecordingCad With {.DrawingOpen = False}
+        ImportGeoreferenced(jpeg, closed)
+        Assert.Empty(closed.Rasters)
     End Sub
 
     <Fact>

@@ -203,6 +203,8 @@ Public Class TextsKmlTests
     Public Sub KmlHoldsEveryExportedEntityInWgs84()
         Cad("all")
         SampleDrawing()
+        ' The first job after the start: the connector as selectCadVersion makes it, not yet connected.
+        Module_global.cadCommands = New ClassLibrary1.acad2025_x64.Class_CadCommands()
         Dim kml = Temp(".kml")
         Assert.Equal({"Operation completed!"}, ExportKml(kml).Select(Function(s) s.Split("|"c)(2)))
         Dim text = File.ReadAllText(kml)
