@@ -303,25 +303,17 @@ namespace IntelliCadShared
                 .AppendLine("<LineStyle>").AppendLine("<color>ff00aa00</color>").AppendLine("</LineStyle>").AppendLine("<ListStyle>").AppendLine("</ListStyle>").AppendLine("</Style>");
             foreach (var layer in selectedLayers.Where(l => l.LayerOn && !l.layerFreeze))
             {
-                var styles = new StringBuilder();
-                var marks = new StringBuilder();
-                var paths = new StringBuilder();
+                var marks = new List<KmlMark>();
+                var paths = new List<KmlPath>();
                 Action<string, double, double, double, string, double, string, double> placemark = (name, x, y, z, color, iconScale, iconPath, labelScale) =>
-                {
-                    string style = "placemarkstyle" + (name == null ? pointStyles++ : textStyles++);
-                    styles.Append("<Style id=\"" + style + "\"><IconStyle><scale>" + Kml(iconScale) + "</scale><Icon><href>" + iconPath + "</href></Icon></IconStyle>"
-                        + "<LabelStyle><color>" + ColorHex(layer.LayerName, color) + "</color><scale>" + Kml(labelScale) + "</scale></LabelStyle></Style>");
-                    marks.Append("<Placemark><name>" + name + "</name><styleUrl>#" + style + "</styleUrl><Point><altitudeMode>" + AltitudeMode + "</altitudeMode><coordinates>"
-                        + Kml(gr.lonwgs(x, y)) + "," + Kml(gr.latwgs(x, y)) + "," + Kml(z) + "</coordinates></Point></Placemark>");
-                };
-                // xyz holds x, y, z triples of the drawing; the path is written as lon, lat, z.
+                    marks.Add(new KmlMark { Style = "placemarkstyle" + (name == null ? pointStyles++ : textStyles++), Name = name, Lon = gr.lonwgs(x, y), Lat = gr.latwgs(x, y), Z = z,
+                        Color = ColorHex(layer.LayerName, color), IconScale = iconScale, IconPath = iconPath, LabelScale = labelScale });
+                // xyz holds x, y, z triples of the drawing; the path holds lon, lat, z.
                 Action<IList<double>, string> path = (xyz, color) =>
                 {
-                    string style = "linestyle" + lineStyles++;
-                    styles.Append("<Style id=\"" + style + "\"><LineStyle><color>" + ColorHex(layer.LayerName, color) + "</color><width>" + Kml(LineWidth) + "</width></LineStyle></Style>");
-                    paths.Append("<Placemark><name></name><styleUrl>#" + style + "</styleUrl><LineString><tessellate>" + TessellateLine + "</tessellate><altitudeMode>" + AltitudeMode + "</altitudeMode><coordinates>");
-                    for (int i = 0; i + 2 < xyz.Count; i += 3) paths.Append(Kml(gr.lonwgs(xyz[i], xyz[i + 1])) + "," + Kml(gr.latwgs(xyz[i], xyz[i + 1])) + "," + Kml(xyz[i + 2]) + " ");
-                    paths.Append("</coordinates></LineString></Placemark>");
+                    var lonLatZ = new List<double>();
+                    for (int i = 0; i + 2 < xyz.Count; i += 3) lonLatZ.AddRange(new[] { gr.lonwgs(xyz[i], xyz[i + 1]), gr.latwgs(xyz[i], xyz[i + 1]), xyz[i + 2] });
+                    paths.Add(new KmlPath { Style = "linestyle" + lineStyles++, Color = ColorHex(layer.LayerName, color), Coordinates = lonLatZ });
                 };
                 Func<string, bool> on = name => name == layer.LayerName;
                 if (CheckBoxExpPoints)
@@ -349,10 +341,39 @@ namespace IntelliCadShared
                 if (CheckBoxExpCircles)
                     foreach (var c in circles.Where(c => on(c.LayerName)))
                         path(Enumerable.Range(0, 9).SelectMany(k => new[] { c.x + c.Radius * Math.Sin(2 * Math.PI * (k % 8) / 8), c.y + c.Radius * Math.Cos(2 * Math.PI * (k % 8) / 8), c.z }).ToList(), c.Color);
-                kml.Append("<Folder><name>" + layer.LayerName + "</name>").Append(styles).Append(marks).Append(paths).Append("</Folder>");
+                kml.Append(KmlFolder(layer.LayerName, marks, paths, AltitudeMode, TessellateLine, LineWidth));
             }
             kml.AppendLine("</Document>").AppendLine("</kml>");
             File.WriteAllText(KmlFileSavePath, kml.ToString());
+        }
+
+        /// <summary>A placemark of the KML export in WGS84, with the name of its own style, its colour (aabbggrr), icon and label scale.</summary>
+        protected class KmlMark { public string Style, Name, Color, IconPath; public double Lon, Lat, Z, IconScale, LabelScale; }
+        /// <summary>A path of the KML export as lon, lat, z triples, with the name of its own style and its colour.</summary>
+        protected class KmlPath { public string Style, Color; public List<double> Coordinates; }
+
+        /// <summary>
+        /// One layer's folder of the KML export: the styles, then the placemarks, then the paths. A connector with KML
+        /// classes of its own (010, 020, 024) writes it through them.
+        /// </summary>
+        protected virtual string KmlFolder(string layerName, List<KmlMark> marks, List<KmlPath> paths, string altitudeMode, int tessellate, double lineWidth)
+        {
+            var kml = new StringBuilder("<Folder><name>" + layerName + "</name>");
+            foreach (var m in marks)
+                kml.Append("<Style id=\"" + m.Style + "\"><IconStyle><scale>" + Kml(m.IconScale) + "</scale><Icon><href>" + m.IconPath + "</href></Icon></IconStyle>"
+                    + "<LabelStyle><color>" + m.Color + "</color><scale>" + Kml(m.LabelScale) + "</scale></LabelStyle></Style>");
+            foreach (var p in paths)
+                kml.Append("<Style id=\"" + p.Style + "\"><LineStyle><color>" + p.Color + "</color><width>" + Kml(lineWidth) + "</width></LineStyle></Style>");
+            foreach (var m in marks)
+                kml.Append("<Placemark><name>" + m.Name + "</name><styleUrl>#" + m.Style + "</styleUrl><Point><altitudeMode>" + altitudeMode + "</altitudeMode><coordinates>"
+                    + Kml(m.Lon) + "," + Kml(m.Lat) + "," + Kml(m.Z) + "</coordinates></Point></Placemark>");
+            foreach (var p in paths)
+            {
+                kml.Append("<Placemark><name></name><styleUrl>#" + p.Style + "</styleUrl><LineString><tessellate>" + tessellate + "</tessellate><altitudeMode>" + altitudeMode + "</altitudeMode><coordinates>");
+                for (int i = 0; i + 2 < p.Coordinates.Count; i += 3) kml.Append(Kml(p.Coordinates[i]) + "," + Kml(p.Coordinates[i + 1]) + "," + Kml(p.Coordinates[i + 2]) + " ");
+                kml.Append("</coordinates></LineString></Placemark>");
+            }
+            return kml.Append("</Folder>").ToString();
         }
 
         private static string Kml(double n) => n.ToString(System.Globalization.CultureInfo.InvariantCulture);

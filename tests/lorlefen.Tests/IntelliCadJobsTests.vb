@@ -10,10 +10,10 @@ Imports lorlefen
 Public Class IntelliCadJobsTests
 
     <Fact>
-    Public Sub KmlOfAnIcadDrawingHoldsItsPolylineAndTextsInWgs84()
+    Public Sub KmlOfAPelvoDex2025DrawingIsWrittenThroughItsOwnKmlWriter()
         StandIn("all", "")
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
-        Module_global.cadVer = "ICAD 2023 64-bit"
+        Module_global.cadVer = "PelvoDex 2024/25 64-bit"
         Using main As New Form1()
             main.selectCadVersion()
         End Using
@@ -31,8 +31,10 @@ Public Class IntelliCadJobsTests
         Dim kml = Temp(".kml")
         Assert.Equal({"Operation completed!"}, TextsKmlTests.ExportKml(kml).Select(Function(s) s.Split("|"c)(2)))
         Dim text = File.ReadAllText(kml)
-        ' The closed polyline returns to its first vertex; each text is a placemark named after it.
-        Dim path = Regex.Match(text, "<LineString>.*?<coordinates>([^<]*)</coordinates>").Groups(1).Value.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        System.Xml.Linq.XDocument.Parse(text)
+        ' The closed polyline returns to its first vertex; each text is a placemark named after it, its style given
+        ' by reference inside an inline Style, as the connector's own writer writes it.
+        Dim path = Regex.Match(text, "<LineString>.*?<coordinates>([^<]*)</coordinates>", RegexOptions.Singleline).Groups(1).Value.Split({" "c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(4, path.Length)
         Assert.Equal(path(0), path(3))
         For Each c In path
@@ -40,8 +42,8 @@ Public Class IntelliCadJobsTests
             Assert.InRange(v(0), 23.6, 23.9)
             Assert.InRange(v(1), 37.9, 38.1)
         Next
-        Assert.Equal({"PLOT", "TEXTS"}, Regex.Matches(text, "<Folder><name>([^<]*)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
-        Assert.Equal({"T1", "T2"}, Regex.Matches(text, "<Placemark><name>(T\d)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal({"PLOT", "TEXTS"}, Regex.Matches(text, "<Folder>\s*<name>([^<]*)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal({"T1", "T2"}, Regex.Matches(text, "<Placemark>\s*<name>(T\d)</name>\s*<Style>\s*<styleUrl>#").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Sub
 
 End Class
