@@ -248,7 +248,7 @@ namespace IntelliCadShared
 
         /// <summary>
         /// A block carrying one of the point block's three attribute tags gives a point and the three texts, on the
-        /// product's own layers and in their layers' colours (tags and layer names are hidden strings, DECISIONS.md D1).
+        /// product's own layers and in their layers' colours (tags and layer names are hidden strings).
         /// </summary>
         private void IndexPointBlock(IntelliCAD.BlockInsert block)
         {

@@ -1,4 +1,4 @@
-' Members that the first commit's pieces of this connector call but that no piece holds (gaps/connectors-vb.md 2.3).
+' Members that the pieces of this connector call and that no other piece declares.
 Partial Public Class acad2025_x64
 
     Partial Public Class Class_CadCommands

@@ -142,6 +142,6 @@ namespace pelvodex2019
 
 namespace ClassLibrary1.Licensing
 {
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class CadLicenseProvider : ProductLicenseProvider { }
 }

@@ -22,6 +22,6 @@ namespace pelvodex2025
 
 namespace Dorteren2000_2025
 {
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class DorterenLicenseProvider : ProductLicenseProvider { }
 }

@@ -12,6 +12,6 @@ namespace wellaNix
         }
     }
 
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class RuntimeLicenseProvider : ProductLicenseProvider { }
 }

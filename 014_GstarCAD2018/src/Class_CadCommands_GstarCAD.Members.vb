@@ -1,4 +1,4 @@
-' Names the connector's pieces use and the first commit does not declare: IndexAllEntities' names for the
+' Names the connector's pieces use and no other piece declares: IndexAllEntities' names for the
 ' selection and entity lists (the same lists the other pieces fill, see Sub New), the circle division of the
 ' KML export, and the 2D vertex ReverseLines keeps.
 Partial Public Class GstarCAD_2018x64_180626

@@ -1,4 +1,4 @@
-' The product's licence check (DECISIONS.md D3) that mylayer names and the first commit does not hold.
+' The product's licence check that mylayer names: a licence only while lorlefen is registered or in trial.
 Namespace eCfH05NpnAb8xd6cN7
 
     Public Class eJHYSerAR5NdplpJp0

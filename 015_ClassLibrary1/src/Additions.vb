@@ -1,4 +1,4 @@
-' Members that the first commit's pieces of this connector call but that no piece holds (gaps/connectors-vb.md 2.3).
+' Members that the pieces of this connector call and that no other piece declares.
 Partial Public Class acad2021_x64_300
 
     Partial Public Class Class_CadCommands
@@ -14,7 +14,7 @@ Partial Public Class acad2021_x64_300
             Public apokislo As Double
         End Structure
 
-        ' The licence gate of selectAllEntitiesWindow: the product's licence state (D3).
+        ' The licence gate of selectAllEntitiesWindow: the product's licence state (registered or in trial).
         Private ReadOnly Property getpwd As Boolean
             Get
                 Return LicenceState.IsActive()

@@ -1,4 +1,4 @@
-// The members that lorlefen calls on this connector (cadCommands) and that no half of it held (issue 22), written as
+// The members that lorlefen calls on this connector (cadCommands) and that neither half of it declares, written as
 // the family's VB connector (023, ZwCad 2025) writes them, against the ZWCAD type library (stubs/ZALDELIX). The
 // system variables, the zoom members and DeleteLorlefenLispFile5 are called by lorlefen on every connector.
 using System;

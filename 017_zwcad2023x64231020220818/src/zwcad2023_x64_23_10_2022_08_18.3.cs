@@ -1,4 +1,4 @@
-// The KML export that lorlefen runs after selectEntitiesToExportToKml (issue 22), as the family's VB connector (023)
+// The KML export that lorlefen runs after selectEntitiesToExportToKml, as the family's VB connector (023)
 // does it: IndexAllEntities sorts the picked entities into the lists by kind and keeps the layers they use,
 // FromAutocadEntitiesToKmlEntities writes a KML folder per used layer that is on, with the Greek grid (EGSA87)
 // coordinates in WGS84 (gs2wg) and each entity's colour from the KML colour table (023's hexcolors resource).

@@ -22,12 +22,12 @@ namespace pelvodex2022
         }
     }
 
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class EmbeddedLicenseProvider : ProductLicenseProvider { }
 }
 
 namespace eGQAAbNWP96EImt1BU
 {
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class ewbrZRpJKsnU5ce8dc : ProductLicenseProvider { }
 }

@@ -1,4 +1,4 @@
-' The licence gates this connector's methods ask and its files lack (DECISIONS.md D3): each call site needs
+' The licence gates this connector's methods ask and its files lack: each call site needs
 ' them True, so they answer from the product's licence state, True only while lorlefen is registered or in trial.
 Partial Public Class pelvodex2020_build_200617
     Partial Public Class Class_CadCommands_Pelvodex

@@ -1,4 +1,4 @@
-' Members the connector's pieces use and the first commit does not hold: the prompt texts of the point-block
+' Members the connector's pieces use and no other piece declares: the prompt texts of the point-block
 ' jobs (the family's own wording), the prefix of the KML style ids, and the circle division of the KML export.
 Partial Public Class zwcad2025_x64
     Partial Public Class Class_CadCommands_Zwcad

@@ -22,6 +22,6 @@ namespace icad_renrefen_2023
 
 namespace eHlo7tPSxnT0STqo5V
 {
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class ePD5qYvgRqdqhTNPDc : ProductLicenseProvider { }
 }

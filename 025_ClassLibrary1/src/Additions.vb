@@ -1,4 +1,4 @@
-' Members that the first commit's pieces of this connector call but that no piece holds (gaps/connectors-vb.md 2.3).
+' Members that the pieces of this connector call and that no other piece declares.
 Partial Public Class acad2009_x32_300
 
     Partial Public Class Class_CadCommands
@@ -14,7 +14,7 @@ Partial Public Class acad2009_x32_300
         ' Segments of the ring that stands for a circle in the KML export (36: 10 degree steps).
         Friend Const circleSegments As Integer = 36
 
-        ' The gate of ReverseLines, getCoordinatesFromLwPolyline and AddElevationStringToContourLine: the product's licence state (D3).
+        ' The gate of ReverseLines, getCoordinatesFromLwPolyline and AddElevationStringToContourLine: the product's licence state (registered or in trial).
         Private Function checkIoValidity() As Boolean
             Return LicenceState.IsActive()
         End Function

@@ -15,6 +15,6 @@ namespace elmeTo2020
         }
     }
 
-    // The product's licence check (DECISIONS.md D3): a licence only while lorlefen is registered or in trial.
+    // The product's licence check: a licence only while lorlefen is registered or in trial.
     public class AppLicenseProvider : ProductLicenseProvider { }
 }

@@ -1,4 +1,4 @@
-' The product's one licence state (DECISIONS.md D3): the trial counts the days since the first run,
+' The product's one licence state: the trial counts the days since the first run,
 ' kept in the per-user registry; lorlefen's Form1_Load records whether the serial is valid. The
 ' connectors' licence providers run in lorlefen's process and answer from here.
 Imports System.Globalization

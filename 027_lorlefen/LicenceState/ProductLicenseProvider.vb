@@ -1,4 +1,4 @@
-' The licence provider the connectors' classes name (DECISIONS.md D3), under each connector's own name: it grants a
+' The licence provider the connectors' classes name, under each connector's own name: it grants a
 ' licence only while lorlefen is registered or in its trial (LicenceState).
 Imports System.ComponentModel
 

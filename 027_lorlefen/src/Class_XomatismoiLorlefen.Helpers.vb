@@ -1,5 +1,5 @@
-' Helpers of Class_XomatismoiLorlefen that its pieces call and that the first commit lacks
-' (gaps/lorlefen.md 1.5), written from their callers.
+' Helpers of Class_XomatismoiLorlefen that its pieces call and no other piece declares,
+' written from their callers.
 Partial Public Class Class_XomatismoiLorlefen
 
     ''' <summary>Each triangle of the surface as its own closed ring (first vertex repeated at the end).</summary>

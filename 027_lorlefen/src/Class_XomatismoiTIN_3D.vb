@@ -1,4 +1,4 @@
-' Plain stand-in for the 3-D viewer of Form_xomatismoiTIN (missing from the first commit). The viewer is a
+' Plain stand-in for the 3-D viewer of Form_xomatismoiTIN. The viewer is a
 ' browser page over WebView2, a renderer that is not rebuilt here: this starts the form's browser control
 ' and shows nothing.
 Imports Microsoft.Web.WebView2.WinForms

@@ -1,4 +1,4 @@
-' Fields of Form_CreatePointsFromPolyline that its code uses (gaps/lorlefen.md 1.5).
+' Fields of Form_CreatePointsFromPolyline that its code uses.
 Partial Public Class Form_CreatePointsFromPolyline
 
     ''' <summary>Pause (ms) around the polyline pick.</summary>

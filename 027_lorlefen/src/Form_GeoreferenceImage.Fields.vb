@@ -1,5 +1,5 @@
-' Fields and helper of Form_GeoreferenceImage that the first commit uses and does not hold
-' (gaps/lorlefen.md 1.5), written from their uses. The picked pairs and the image's properties
+' Fields and helper of Form_GeoreferenceImage that its code uses and no other file declares,
+' written from their uses. The picked pairs and the image's properties
 ' come from the global module, where Form1.GeoreferenceImage stores them before opening the form.
 Imports System.Globalization
 

@@ -1,4 +1,4 @@
-' Form_KtimaWeb3's fields and helper that the first commit's file uses and does not hold (gaps/lorlefen.md 1.5).
+' Form_KtimaWeb3's fields and helper that its code uses and no other file declares.
 Partial Public Class Form_KtimaWeb3
 
     ' The menu handler (Form1.11) leaves the picked rectangle and its ring file in the global module;

@@ -1,4 +1,4 @@
-' The field separator of the .lorlefen point list (gaps/lorlefen.md 1.5): the comma, so that the
+' The field separator of the .lorlefen point list: the comma, so that the
 ' file reads back through the point import's AA,X,Y,Z,code layout.
 Friend Module CommandeFromOpenE5
 

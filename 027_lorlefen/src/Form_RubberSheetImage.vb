@@ -1,5 +1,5 @@
-' The first commit opens this form from Form1.9's RubberSheetImage handler (which no menu item reaches) and holds
-' none of its code: this is the plainest form that caller needs.
+' The form that Form1.9's RubberSheetImage handler (which no menu item reaches) opens. It has no code of
+' its own: this is the plainest form that caller needs.
 Public Class Form_RubberSheetImage
     Inherits System.Windows.Forms.Form
 End Class

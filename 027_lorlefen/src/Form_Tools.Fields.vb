@@ -1,4 +1,4 @@
-' Fields of Form_Tools that its code uses (gaps/lorlefen.md 1.5): the tab it opens on, the point
+' Fields of Form_Tools that its code uses: the tab it opens on, the point
 ' it acts on, and how the line reaches the CAD.
 Partial Public Class Form_Tools
 

@@ -1,5 +1,5 @@
-' The cadastre / forest map window that Form1, Form_Tools and Form_pointID open (missing from the first commit,
-' gaps/lorlefen.md 1.7), in its plainest form: a web view on the map that the shared script settings
+' The cadastre / forest map window that Form1, Form_Tools and Form_pointID open,
+' in its plainest form: a web view on the map that the shared script settings
 ' (CadastralHelpers.ScriptSettings) name, which goes to their point or KAEK once the page has loaded.
 Imports Microsoft.Web.WebView2.WinForms
 

@@ -1,5 +1,5 @@
-' The OK handler of Form_import_georef_image, which its constructor wires and the first commit does not hold
-' (gaps/lorlefen-jobs.md 4), written from the fields it fills: the image goes into the drawing where its
+' The OK handler of Form_import_georef_image, which its constructor wires,
+' written from the fields it fills: the image goes into the drawing where its
 ' world file puts it.
 Partial Public Class Form_import_georef_image
     ''' <summary>

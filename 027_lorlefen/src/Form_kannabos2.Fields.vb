@@ -1,4 +1,4 @@
-' Fields of Form_kannabos2 that its code uses (gaps/lorlefen.md 1.5), and the custom-scale dialog it opens.
+' Fields of Form_kannabos2 that its code uses, and the custom-scale dialog it opens.
 Partial Public Class Form_kannabos2
 
     ''' <summary>The custom scale ("Άλλο..."): the grid spacing is maxLength / 10, the label gap decimalDivision.</summary>

@@ -1,4 +1,4 @@
-' The small "map loading" window Form_KtimaWeb3 shows while its page script runs (gaps/lorlefen.md 1.7):
+' The small "map loading" window Form_KtimaWeb3 shows while its page script runs:
 ' its caller places it (StartPosition, Location) and closes it by its name.
 Public Class Form_loadingMap
     Inherits Form

@@ -1,6 +1,6 @@
 Imports lorlefen.CadastralTools.CadastralHelpers
 
-' Fields of Form_stixia_idioktisias that its code uses (gaps/lorlefen.md 1.5): the boundary and
+' Fields of Form_stixia_idioktisias that its code uses: the boundary and
 ' label lists kept across the parcels of one run, and the run's counters and settings.
 Partial Public Class Form_stixia_idioktisias
 

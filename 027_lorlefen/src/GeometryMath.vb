@@ -1,5 +1,5 @@
 ''' <summary>
-''' Plane geometry the drawing code names under several names (gaps/lorlefen.md 1.5); the callers
+''' Plane geometry the drawing code names under several names; the callers
 ''' of the other names point here.
 ''' </summary>
 Public Module GeometryMath

@@ -1,6 +1,6 @@
 Imports dt_dl4.scEntities
 
-' Fields of the isoipsis form that its code uses (gaps/lorlefen.md 1.5); the caller fills the points.
+' Fields of the isoipsis form that its code uses; the caller fills the points.
 Partial Public Class isoipsis
 
     ''' <summary>True: the contours come from a TIN surface (ptsTin, ptsTinForContours, DHigFilePath2017).</summary>

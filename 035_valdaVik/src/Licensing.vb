@@ -1,4 +1,4 @@
-' The product's licence check (DECISIONS.md D3), missing from the first commit: a licence, and the licence
+' The product's licence check: a licence, and the licence
 ' gate that the connector's methods ask, only while lorlefen is registered or in its trial.
 Namespace Licensing
 

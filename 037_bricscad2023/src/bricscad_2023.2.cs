@@ -1,4 +1,4 @@
-// The members that bricscad_2023.cs calls and that its missing half held (DECISIONS.md D6), written as the
+// The members that bricscad_2023.cs calls and that no other half declares, written as the
 // family's VB connector (034_bricscad2025) writes them: the my* data types, Prompt, GetReal, myCadUpdate, myAppActivate.
 using System.Diagnostics;
 using Microsoft.VisualBasic;

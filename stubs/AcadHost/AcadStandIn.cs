@@ -1,4 +1,4 @@
-// Stand-in for the running CAD program (a host: D7), one class per ProgId, over CadCore's one drawing per process.
+// Stand-in for the running CAD program (a host), one class per ProgId, over CadCore's one drawing per process.
 // Built once per type library (AcadHost, AcadHost.Interop, BricscadHost; see stubs/AutoCAD/AcadTypes.cs). Prompts take their answers from CadCore's
 // InputQueue; an empty queue answers as Esc does: the prompt throws, as the CAD's prompts do.
 using System;

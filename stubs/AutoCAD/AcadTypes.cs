@@ -1,7 +1,7 @@
-// Stand-in for the CAD's COM type library (outside code: D7): the interfaces, enums and members that the
+// Stand-in for the CAD's COM type library (outside code): the interfaces, enums and members that the
 // connectors call, nothing more. One source, built three times (one library per namespace):
 // AutoCAD (AutoCAD.csproj), Autodesk.AutoCAD.Interop(.Common) (AutoCAD.Interop.csproj), BricscadApp/BricscadDb
-// (Bricscad.csproj). The utility interface is the first commit's fragment 008_AutoCAD/src/IAcadUtility.cs.
+// (Bricscad.csproj). The utility interface is the fragment 008_AutoCAD/src/IAcadUtility.cs.
 using System.Collections;
 #if BRICS
 namespace BricscadDb

@@ -1,4 +1,4 @@
-// Stand-in for the COM class registry (D7): GetObject/CreateObject by ProgId, and creation by CLSID, find the
+// Stand-in for the COM class registry: GetObject/CreateObject by ProgId, and creation by CLSID, find the
 // stand-in class carrying that [ProgId]/[Guid] in the loaded assemblies or the program's folder (*.dll).
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// Stand-in for a running CAD program (a host, not in the repository): DECISIONS.md D7.
+// Stand-in for a running CAD program (a host, not in the repository).
 // One plain in-memory drawing per process, shared by every stand-in application object,
 // with a real ASCII DXF record (SaveDxf) and DXF import (ImportDxf).
 using System;

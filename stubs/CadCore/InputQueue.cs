@@ -1,4 +1,4 @@
-// Stand-in for the user at a CAD prompt (D7): the answers come, one a line and in order, from the plain
+// Stand-in for the user at a CAD prompt: the answers come, one a line and in order, from the plain
 // text file named by the environment variable CADSTANDIN_INPUT. An empty queue answers as Esc does (null).
 using System;
 using System.Globalization;

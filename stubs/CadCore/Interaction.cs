@@ -1,4 +1,4 @@
-// Stand-in for Microsoft.VisualBasic.Interaction for C# callers (D7): GetObject(, "X") can't attach to a running
+// Stand-in for Microsoft.VisualBasic.Interaction for C# callers: GetObject(, "X") can't attach to a running
 // program under Mono, so it hands back the stand-in CAD for that ProgId; the other members forward to the runtime.
 using CadStandIn;
 using Microsoft.VisualBasic;

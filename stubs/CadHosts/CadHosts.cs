@@ -1,4 +1,4 @@
-// Stand-in for the running CAD programs (hosts, not in the repository; DECISIONS.md D7): one class per ProgId that
+// Stand-in for the running CAD programs (hosts, not in the repository): one class per ProgId that
 // the ZWCAD, GstarCAD and nanoCAD connectors attach to. Each is its family's application object over CadCore's one
 // drawing per process (stubs/AcadStyle); the connectors find it by ProgId (CadCore's ComRegistry), never by name.
 using System.Runtime.InteropServices;

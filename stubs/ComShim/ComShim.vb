@@ -1,4 +1,4 @@
-' Stand-in for the VB runtime's GetObject (D7): under Mono GetObject(, "X") can't attach to a running program,
+' Stand-in for the VB runtime's GetObject: under Mono GetObject(, "X") can't attach to a running program,
 ' so this global module (it shadows Microsoft.VisualBasic.Interaction.GetObject for VB callers) hands back the
 ' stand-in CAD for that ProgId from CadCore's ComRegistry.
 Public Module ComShim

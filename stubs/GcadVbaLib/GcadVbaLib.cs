@@ -1,5 +1,5 @@
 // Type library stand-in for the GstarCAD automation interfaces of namespace GcadVbaLib (014, 019). Only the names
-// the connectors use; the interfaces IGcadUtility and IGcadSelectionSet are the first commit's (031_GcadVbaLib/src).
+// the connectors use; the interfaces IGcadUtility and IGcadSelectionSet are those of 031_GcadVbaLib/src.
 // The work is done in stubs/AcadStyle over CadCore's one drawing; the running CAD behind the ProgId
 // "GstarCAD.Application" is stubs/CadHosts.
 using System;

@@ -1,4 +1,4 @@
-// Stand-in for two COM members that fail under Mono (DECISIONS.md D7): Activator.CreateInstance on a
+// Stand-in for two COM members that fail under Mono: Activator.CreateInstance on a
 // type from Type.GetTypeFromCLSID aborts the process, and Marshal.GetTypeFromCLSID throws. These
 // global-namespace classes shadow System.Activator and System.Runtime.InteropServices.Marshal for the
 // connectors without changing their calls, and hand back this library's object for the class ids that

@@ -1,6 +1,6 @@
-// Stand-in for the IntelliCAD COM type library (outside code, DECISIONS.md D7): only the interfaces,
+// Stand-in for the IntelliCAD COM type library (outside code): only the interfaces,
 // enums and members that the IntelliCAD-family connectors call. WhichViewport, VerticalAlignment and
-// UserInputType come from the first commit's fragments (002, 003). Point and Points are classes because
+// UserInputType come from the fragments in 002 and 003. Point and Points are classes because
 // the connectors create them with new. The stand-in CAD behind these interfaces is stubs/IntelliCADHost.
 using System.Collections;
 

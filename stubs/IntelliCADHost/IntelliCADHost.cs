@@ -1,4 +1,4 @@
-// Stand-in for a running IntelliCAD-based CAD program (a host, not in the repository): DECISIONS.md D7.
+// Stand-in for a running IntelliCAD-based CAD program (a host, not in the repository).
 // One class per ProgId that the connectors ask for, all over CadCore's one drawing per process. Prompts take
 // their answers from CadCore's InputQueue; an empty queue is the user's Esc, which throws as the CAD does.
 // Blocks (definitions) and selection sets are kept here, in memory, for the process.

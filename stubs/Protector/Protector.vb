@@ -1,7 +1,7 @@
-' Stand-in for the obfuscator's runtime (outside code, not in the repository): DECISIONS.md D1-D2.
+' Stand-in for the obfuscator's runtime (outside code, not in the repository).
 ' It knows no text: every string id comes back as its own decimal digits. The guard answers
 ' each call site so that the code takes the path its own structure shows as the normal one; it
-' never stands for the licence or trial check (D3).
+' never stands for the licence or trial check.
 Imports System.Globalization
 Imports System.Reflection
 Imports System.Runtime.CompilerServices
@@ -25,7 +25,7 @@ Namespace e2vtg3P6cIKKZX1wD5
         Public Shared Sub Initialize()
         End Sub
 
-        ' gaps/lorlefen.md 1.1, gaps/connectors-*.md 2.2-2.3
+        ' The call sites whose guard answers True, "assembly:id": the path each site's own code shows as the normal one.
         Private Shared ReadOnly TrueSites As New HashSet(Of String) From {
             "lorlefen:82", "lorlefen:86", "lorlefen:87", "lorlefen:156", "lorlefen:164", "lorlefen:620", "lorlefen:628",
             "lorlefen:632", "lorlefen:664", "lorlefen:668", "lorlefen:672", "lorlefen:720", "lorlefen:724", "lorlefen:732",

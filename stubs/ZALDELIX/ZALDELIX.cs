@@ -1,5 +1,5 @@
 // Type library stand-in for the ZWCAD automation interfaces (namespace ZALDELIX, plus the two ZwCad names that
-// 023 spells). Only the names the connectors use; the enums the first commit holds come from
+// 023 spells). Only the names the connectors use; the enums come from
 // 029_ZALDELIX/src/ZcEnums.cs. The work is done in stubs/AcadStyle over CadCore's one drawing; the running
 // CAD behind the ProgId "ZWCAD.Application" is stubs/CadHosts.
 using System;

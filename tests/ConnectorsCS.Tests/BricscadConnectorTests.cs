@@ -1,4 +1,4 @@
-// BricsCAD connector 037 ("BricsCAD 2023", C# half completed per D6) against the BricsCAD stand-in.
+// BricsCAD connector 037 ("BricsCAD 2023", its C# half completed) against the BricsCAD stand-in.
 using System.Collections.Generic;
 using System.IO;
 using CadStandIn;

@@ -49,7 +49,7 @@ Public Class CadConnectorJobsTests
     <InlineData("gcad 2026 64-bit")>
     <InlineData("ZwCad 2025 64-bit")>
     Public Sub PointsPickedOnScreenAreExported(label As String)
-        ' J-L02 (Εξαγωγή Σημείων → Με Επιλογή Σημείων): the connector exports what the user picks, the program writes
+        ' D2 → Σημεία → Εξαγωγή Σημείων → Με Επιλογή Σημείων: the connector exports what the user picks, the program writes
         ' the numbered points of that export.
         StandIn("pick 476010,4206010", "pick 476020,4206020", "")
         For i = 1 To 3

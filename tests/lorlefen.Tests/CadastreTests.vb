@@ -64,7 +64,7 @@ Public Class CadastreTests
         Return seen
     End Function
 
-    ' ---------- J-L15: allowed area deviation ----------
+    ' ---------- Αποδεκτή Απόκλιση Εμβαδούς: allowed area deviation ----------
 
     Private Shared Function Tolerance(area As Decimal, perimeter As Decimal, region As String) As String()
         Dim form As New Form_AnixiKtimatologioy()
@@ -112,7 +112,7 @@ Public Class CadastreTests
         form.Close()
     End Sub
 
-    ' ---------- J-L12: a parcel by KAEK ----------
+    ' ---------- Από ΚΑΕΚ: a parcel by KAEK ----------
 
     ''' <summary>Sends the cadastre site's requests to a local listener that answers with the saved page.</summary>
     Private Class SavedSite
@@ -188,7 +188,7 @@ Public Class CadastreTests
         form.Close()
     End Sub
 
-    ' ---------- J-L10: parcels of a CAD rectangle, the DXF the insert writes ----------
+    ' ---------- Επιλογή Περιοχής στο Cad: parcels of a CAD rectangle, the DXF the insert writes ----------
 
     Private Shared Function Parcel(kaek As String, ParamArray xy As Double()) As Class_DxfToCad.ktima_polygon
         Dim p As New Class_DxfToCad.ktima_polygon With {.kaek = kaek, .points_egsa = New List(Of Class_DxfToCad.EgsaPoint)}
@@ -219,7 +219,7 @@ Public Class CadastreTests
         Assert.InRange(texts(1).Position.X - 476000, 20.0, 45.0)
     End Sub
 
-    ' ---------- J-L11: parcels from an open-data JSON file ----------
+    ' ---------- Από ΚΗΔΟΔΕΔΟΜΕΝΑ: parcels from an open-data JSON file ----------
 
     Private Const KtimaJson As String = "{""type"":""FeatureCollection"",""features"":[" &
         "{""properties"":{""kaek"":""050681503001""},""geometry"":{""type"":""Polygon"",""coordinates"":[" &
@@ -258,7 +258,7 @@ Public Class CadastreTests
         Assert.ThrowsAny(Of Exception)(Function() ParseKtima("{""features"":[{""properties"":{""kaek"":""1""},""geometry"":{""coordinates"":[[[[476000,4206000],[476020,4206000],[476020,4206015]]]]}}]}"))
     End Sub
 
-    ' ---------- J-L13: cadastre layers ----------
+    ' ---------- Δημιουργία Layers Κτηματολογίου: cadastre layers ----------
 
     <Fact>
     Public Sub ChosenCadastreLayersAreCreatedInTheCad()
@@ -295,7 +295,7 @@ Public Class CadastreTests
         form.Close()
     End Sub
 
-    ' ---------- J-L37: the submission DXF ----------
+    ' ---------- Add On → Δημιουργία Dxf Για Το Κτηματολόγιο: the submission DXF ----------
 
     Private Shared Function SubmissionForm(cad As CadastreCad) As Form_dimiourgia_Dxf_Gia_Ktimatologio
         Module_global.cadCommands = cad

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Reflection
 Imports lorlefen
 
-''' <summary>The Google web map (J-L17) and its tile import (J-L18), run from Form1's area pick; Form1's exit clean-up.</summary>
+''' <summary>The Google web map (Χάρτης Ιστού → Κτηματολόγιο Ιστού) and its tile import, run from Form1's area pick; Form1's exit clean-up.</summary>
 Public Class GoogleMapTests
 
     ''' <summary>A CAD that answers the point pick and the opposite corner with the given points.</summary>
@@ -76,7 +76,7 @@ Public Class GoogleMapTests
 
     <Fact>
     Public Sub ClosingTheProgramDeletesItsTemporaryFiles()
-        ' The folder and file names are hidden strings (D1); with the stand-in they are the ids' digits.
+        ' The folder and file names are hidden strings; with the stand-in they are the ids' digits.
         Dim root = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146204))
         Dim subDir = Path.Combine(root, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146242))
         Directory.CreateDirectory(subDir)

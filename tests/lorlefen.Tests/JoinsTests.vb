@@ -3,7 +3,7 @@ Imports System.IO
 Imports lorlefen
 
 ''' <summary>
-''' Jobs that stopped on a join or a slip (issue 19): the settings kept over a close, the drawing's point
+''' Jobs that stopped on a join or a slip: the settings kept over a close, the drawing's point
 ''' list as the first job, the long section from typed point numbers, the declaration templates.
 ''' </summary>
 Public Class JoinsTests

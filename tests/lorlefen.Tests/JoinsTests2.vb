@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.IO
 Imports lorlefen
 
-''' <summary>Issue 19, items 6-10: the map area pick, the point sent to the web map, the KAEK messages, the drone MRK export, the multi-parcel cancel.</summary>
+''' <summary>More jobs that stopped on a join: the map area pick, the point sent to the web map, the KAEK messages, the drone MRK export, the multi-parcel cancel.</summary>
 Public Class JoinsTests2
 
     Private Const X0 As Double = 476000, Y0 As Double = 4206000

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports lorlefen
 Imports System.Drawing
 
-''' <summary>The web-map and map-image jobs (issue 12), run through their forms and workers without a browser.</summary>
+''' <summary>The web-map and map-image jobs, run through their forms and workers without a browser.</summary>
 Public Class MapsTests
 
     ''' <summary>The CAD as the map forms call it (late bound): picks from a queue, DXFs and rasters recorded.</summary>

@@ -3,7 +3,8 @@ Imports lorlefen
 
 ''' <summary>
 ''' Jobs on a surveyor's own drawing (a DXF read in as the CAD opens it) and on the DXF the drawing exports: the
-''' point label height (J-L05), the text list beside a multi-line declaration (J-L28, J-L27), contours read back (J-L44).
+''' point label height (Αλλαγή Ύψους Text Σημείων), the text list (Λίστα Text Σχεδίου) beside a multi-line declaration
+''' (Δηλώσεις-Όροι Δόμησης), contours read back as Αναγραφή Υψομέτρου Ισοϋψών reads them.
 ''' </summary>
 Partial Public Class TextsKmlTests
 

@@ -69,7 +69,7 @@ Public Class PointsTests
     Private Shared Function ImportForm(file As String) As Form_import_points
         Dim form As New Form_import_points()
         form.Show()
-        ' Load installs a culture whose separators are hidden strings (DECISIONS.md D1); the file uses ".".
+        ' Load installs a culture whose separators are hidden strings; the file uses ".".
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Ctl(Of RadioButton)(form, "RB_other").Checked = True
         Ctl(Of TextBox)(form, "TextBoxCoordsSpliter").Text = ","

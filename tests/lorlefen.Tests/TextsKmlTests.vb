@@ -223,7 +223,7 @@ Public Class TextsKmlTests
         Cad()
         Using form As New Form_insert_Pinakas()
             form.Show()
-            ' The dialog's filter is a hidden string (DECISIONS.md D1): the pick ends in the job's own message.
+            ' The dialog's filter is a hidden string: the pick ends in the job's own message.
             Assert.Single(Dialogs(Sub() Click(form, "Button1_Click")))
             Assert.Equal(0, Ctl(Of DataGridView)(form, "DataGridView1").RowCount)
         End Using

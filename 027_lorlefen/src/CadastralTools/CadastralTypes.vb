@@ -1,5 +1,5 @@
-' Types of CadastralHelpers' settings fields that the first commit names and does not hold
-' (gaps/lorlefen.md 1.6); nothing reads a member of them.
+' Types of CadastralHelpers' settings fields that no other file declares;
+' nothing reads a member of them.
 Namespace CadastralTools
 
     Public Class DrawingSettings

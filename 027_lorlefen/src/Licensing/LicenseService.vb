@@ -1,5 +1,5 @@
-' The licensing service that CadastralHelpers reads (gaps/lorlefen.md 3), not in the repository.
-' It answers from the product's one licence state (LicenceState, DECISIONS.md D3): licensed only
+' The licensing service that CadastralHelpers reads, in its plainest form.
+' It answers from the product's one licence state (LicenceState): licensed only
 ' when registered, else the trial's days; it accepts no key and makes none.
 Namespace CadastralTools
 

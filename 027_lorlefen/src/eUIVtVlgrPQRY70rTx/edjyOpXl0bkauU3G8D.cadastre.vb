@@ -1,4 +1,4 @@
-' The global module's members for the cadastre jobs (gaps/lorlefen.md 1.2, DECISIONS.md D4).
+' The global module's members for the cadastre jobs.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D

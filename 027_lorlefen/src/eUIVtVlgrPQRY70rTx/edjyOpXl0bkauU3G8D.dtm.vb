@@ -1,4 +1,4 @@
-' Members of the one global module that the DTM and contour files need (gaps/lorlefen.md 1.2, 1.6).
+' Members of the one global module that the DTM and contour files need.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D

@@ -1,4 +1,4 @@
-' The global module's members that the Form1 menu pieces 1.8-1.13 use (gaps/lorlefen.md 1.2, DECISIONS.md D4).
+' The global module's members that the Form1 menu pieces 1.8-1.13 use.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D

@@ -1,4 +1,4 @@
-' Members of the global module that Form_GoogleMap_2 and Form_Gmap_Settings use (gaps/lorlefen.md 1.2, DECISIONS.md D4).
+' Members of the global module that Form_GoogleMap_2 and Form_Gmap_Settings use.
 Namespace eUIVtVlgrPQRY70rTx
     Partial Module edjyOpXl0bkauU3G8D
 

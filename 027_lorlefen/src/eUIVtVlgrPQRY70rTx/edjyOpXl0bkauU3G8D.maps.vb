@@ -1,4 +1,4 @@
-' Members of the global module that the map and image jobs use (gaps/lorlefen.md 1.2).
+' Members of the global module that the map and image jobs use.
 Namespace eUIVtVlgrPQRY70rTx
     Partial Module edjyOpXl0bkauU3G8D
         ''' <summary>Georeferencing (Form1.GeoreferenceImage): image points and true points, x,y per pair.</summary>

@@ -1,4 +1,4 @@
-' Members of the one global module that the points, property and grid files need (gaps/lorlefen.md 1.2).
+' Members of the one global module that the points, property and grid files need.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D
@@ -36,7 +36,7 @@ Namespace eUIVtVlgrPQRY70rTx
         ''' <summary>Shown where a job needs the licence (registered or in trial) and it is not there.</summary>
         Public MessageNotActivated As String = "Το πρόγραμμα δεν είναι ενεργοποιημένο."
 
-        ''' <summary>True when every point lies in the EGSA87 window (gaps/lorlefen-jobs.md 0.5).</summary>
+        ''' <summary>True when every point lies in the EGSA87 window (X 80 000-1 050 000, Y 3 760 000-4 660 000).</summary>
         Friend Function PointsAreGeoReferenced(points As List(Of classDataGridViewimport)) As Boolean
             Return CadastralTools.CadastralHelpers.ArePointsInGridRange(points.Select(Function(p) New CadastralTools.CadastralHelpers.SurveyPoint With {.X = p.x, .Y = p.y}).ToList())
         End Function

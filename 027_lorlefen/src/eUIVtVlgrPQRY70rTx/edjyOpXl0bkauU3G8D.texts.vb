@@ -1,4 +1,4 @@
-' Members of the global module that the text, layer, table and KML forms read (gaps/lorlefen.md 1.2):
+' Members of the global module that the text, layer, table and KML forms read:
 ' Form_addText_2_UserInput, Form_sxediasiGrammisApoSimia, Form_Layers, Form_ToKml.
 Imports Microsoft.Win32
 

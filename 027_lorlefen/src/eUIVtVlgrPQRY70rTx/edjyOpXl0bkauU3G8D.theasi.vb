@@ -1,4 +1,4 @@
-' Members of the one global module that the orthophoto view form (Form_TheasiOrtofotoxarton) needs (gaps/lorlefen.md 1.2).
+' Members of the one global module that the orthophoto view form (Form_TheasiOrtofotoxarton) needs.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D

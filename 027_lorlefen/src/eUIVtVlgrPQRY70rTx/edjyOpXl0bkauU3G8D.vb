@@ -1,4 +1,4 @@
-' The program's one global module (gaps/lorlefen.md 1.2, DECISIONS.md D4): the files reach it
+' The program's one global module: the files reach it
 ' under many names (Module_global, Module_Globals, Varia, ...), pointed here by Import aliases.
 Imports System.Net
 Imports System.Net.NetworkInformation

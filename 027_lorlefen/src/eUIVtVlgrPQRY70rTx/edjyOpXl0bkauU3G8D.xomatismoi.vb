@@ -1,4 +1,4 @@
-' Members of the one global module that the earthworks and long-section files need (gaps/lorlefen.md 1.2).
+' Members of the one global module that the earthworks and long-section files need.
 Namespace eUIVtVlgrPQRY70rTx
 
     Partial Module edjyOpXl0bkauU3G8D
