@@ -9,8 +9,13 @@ Partial Public Class acad2025_x64
         ' Segments of the ring that stands for a circle in the KML export (36: 10 degree steps).
         Friend Const circleSegments As Integer = 36
 
-        ' exportDwgToDxf, exportSelectionDwgToDxf, AddText2 and selectEntitiesToExportToKml run while it is False.
-        Private isp As Boolean
+        ' The lite version, as 035's IsActLiteVersion: True once the product's licence is no longer active (LicenceState).
+        ' exportDwgToDxf, exportSelectionDwgToDxf, AddText2 and selectEntitiesToExportToKml run only while it is False.
+        Private ReadOnly Property isp As Boolean
+            Get
+                Return Not LicenceState.IsActive()
+            End Get
+        End Property
 
         ' A vertex of a reversed polyline (ReverseLines): a value, so each one added to a list keeps its own x, y.
         Private Structure Syntetagmeni

@@ -89,7 +89,7 @@ Partial Public Class acad2025_x64
         'exporting dxf file to files
         Public Sub exportDwgToDxf(ByVal filepath As String)
 
-            ' This export runs only when isp is False.
+            ' This export runs only when isp is False: the product licensed or inside its trial.
             If isp = True Then
                 Exit Sub
             End If

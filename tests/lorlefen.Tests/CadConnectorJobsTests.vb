@@ -65,6 +65,18 @@ Public Class CadConnectorJobsTests
         Assert.Equal({"1", "2"}, IO.File.ReadAllLines(file).Select(Function(l) l.Split(","c)(0)))
     End Sub
 
+    <Fact>
+    Public Sub PointExportDoesNothingOnceTheTrialIsOver()
+        ' With the trial over (first run 31 days back), AutoCAD 2025's selection export asks for no pick and writes no DXF.
+        StandIn("pick 476010,4206010", "pick 476020,4206020", "")
+        Dim dxf = Temp(".dxf")
+        WithCad("AutoCAD 2025 64-bit", Sub(main)
+                                           Assert.True(CBool(Module_global.cadCommands.connect2Cad()))
+                                           StartTests.WithFirstRun(31, Sub() Module_global.cadCommands.exportSelectionDwgToDxf(dxf, 0))
+                                       End Sub)
+        Assert.False(IO.File.Exists(dxf))
+    End Sub
+
     <Theory>
     <InlineData("AutoCAD 2025 64-bit")>
     <InlineData("AutoCAD 2021 64-bit")>
