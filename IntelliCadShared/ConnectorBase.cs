@@ -21,6 +21,9 @@ namespace IntelliCadShared
 
         protected static IntelliCAD.Point Pt(double[] c) => new IntelliCAD.Point { x = c[0], y = c[1], z = c[2] };
 
+        /// <summary>The lite version, as 035's IsActLiteVersion: the product's licence is no longer active (LicenceState).</summary>
+        protected static bool IsActLiteVersion => !LicenceState.IsActive();
+
         public void Prompt(string myPrompt)
         {
             App.ActiveDocument.Utility.Prompt(myPrompt);
@@ -175,6 +178,7 @@ namespace IntelliCadShared
         /// <summary>Keeps every layer's colour index, state and lineweight, then lets the user pick the entities.</summary>
         public virtual void selectEntitiesToExportToKml()
         {
+            if (IsActLiteVersion) return;
             Prompt("Select the entities to export to kml");
             kmlLayers.Clear();
             foreach (IntelliCAD.Layer layer in App.ActiveDocument.Layers)
@@ -530,6 +534,7 @@ namespace IntelliCadShared
         /// </summary>
         public void AddText(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0, double[] RotateBasePoint = null, double RotateAngle = 0)
         {
+            if (IsActLiteVersion) return;
             IntelliCAD.Point point = Pt(inpoint);
             IntelliCAD.Text text = App.ActiveDocument.ModelSpace.AddText(TextString, point, textHeight);
             IntelliCAD.HorizontalAlignment? h = null;
@@ -558,6 +563,7 @@ namespace IntelliCadShared
 
         public void AddLine(double[] StartPoint, double[] EndPoint)
         {
+            if (IsActLiteVersion) return;
             App.ActiveDocument.ModelSpace.AddLine(Pt(StartPoint), Pt(EndPoint)).Update();
         }
 

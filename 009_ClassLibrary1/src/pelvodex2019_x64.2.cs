@@ -22,6 +22,7 @@ namespace pelvodex2019
             /// <summary>Inserts the DXF file at the origin as a block named after the file (up to its first dot) and explodes it.</summary>
             public void LoadDxfTodWG_File(string Docfilepath)
             {
+                if (IsActLiteVersion) return;
                 string[] parts = Docfilepath.Split('\\', '/');
                 string blockName = parts[parts.Length - 1].Split('.')[0];
                 myCad.ActiveDocument.ModelSpace.InsertBlock(new IntelliCAD.Point(), Docfilepath, 1, 1, 1, 0);
@@ -33,6 +34,7 @@ namespace pelvodex2019
             /// <summary>Writes the whole drawing to filepath, which ends in ".dxf".</summary>
             public void exportDwgToDxf(string filepath)
             {
+                if (IsActLiteVersion) return;
                 IntelliCAD.SelectionSet all = NewSelectionSet("Selection1");
                 all.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null);
                 myCad.ActiveDocument.Export(filepath.Substring(0, filepath.Length - 4), "DXF", all);
@@ -41,6 +43,7 @@ namespace pelvodex2019
             /// <summary>Writes the entities in or crossing a window of two picked corners to filePath.</summary>
             public void exportSelectionDwgToDxf(string filePath, int timeToWaitCad)
             {
+                if (IsActLiteVersion) return;
                 double[] first = GetPoint("Select Window corner point");
                 Thread.Sleep(timeToWaitCad);
                 double[] second = GetCorner(first, "Select other corner");
