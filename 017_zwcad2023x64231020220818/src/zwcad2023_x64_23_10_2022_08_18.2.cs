@@ -260,6 +260,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			/// </summary>
 			public void getCoordinatesFromLwPolyline(ref double[] pinakasSyntetagmenon, ref string returnedMessage, string myPrompt)
 			{
+				if (!LicenceState.IsActive()) return;
 				object ent, pnt;
 				try
 				{

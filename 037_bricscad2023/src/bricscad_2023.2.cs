@@ -1,5 +1,7 @@
 // The members that bricscad_2023.cs calls and that its missing half held (DECISIONS.md D6), written as the
 // family's VB connector (034_bricscad2025) writes them: the my* data types, Prompt, GetReal, myCadUpdate, myAppActivate.
+// As 034's, each data class validates the product's licence (LicenceState) once, before its first use.
+using System.ComponentModel;
 using System.Diagnostics;
 using Microsoft.VisualBasic;
 
@@ -24,29 +26,39 @@ namespace bricscad_2023 {
                 Interaction.AppActivate(Process.GetProcessesByName("bricscad")[0].MainWindowTitle);
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class mylayer {
+                static mylayer() => LicenseManager.Validate(typeof(mylayer));
                 public string LayerColor, LayerName, Layerlineweight;
                 public bool LayerOn, layerFreeze, LayerLock;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class mylwPoliline {
+                static mylwPoliline() => LicenseManager.Validate(typeof(mylwPoliline));
                 public string LayerName, Color, lineweight;
                 public double Elevation;
                 public bool Closed;
                 public double[] Coordinates;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class myPoint {
+                static myPoint() => LicenseManager.Validate(typeof(myPoint));
                 public double x, y, z;
                 public string LayerName, Color;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class myLine {
+                static myLine() => LicenseManager.Validate(typeof(myLine));
                 public double x1, y1, z1, x2, y2, z2;
                 public string LayerName, Color;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class my3dPolyline {
+                static my3dPolyline() => LicenseManager.Validate(typeof(my3dPolyline));
                 public string LayerName, Color, lineweight;
                 public bool Closed;
                 public double[] Coordinates;
@@ -62,12 +74,16 @@ namespace bricscad_2023 {
                 public string LayerName, Color, TextString;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class myCircle {
+                static myCircle() => LicenseManager.Validate(typeof(myCircle));
                 public double x, y, z, Radius;
                 public string LayerName, Color, lineweight;
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class my3dFace {
+                static my3dFace() => LicenseManager.Validate(typeof(my3dFace));
                 public double x1, y1, z1, x2, y2, z2, x3, y3, z3, x4, y4, z4;
                 public string LayerName, Color, lineweight;
             }

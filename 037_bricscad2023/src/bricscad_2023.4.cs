@@ -4,9 +4,10 @@
 // coordinates in WGS84 (gs2wg) and each entity's colour from the KML colour table (034's hexcolors resource).
 // 034's pieces compare the entity kinds with blank names; the kinds here are the type library's, as this connector's
 // own GetLineCoordinates3 compares them. 034's block branch wants blank attribute tags, which no block carries, so it
-// adds nothing and is left out.
+// adds nothing and is left out. As 034's, each KML class validates the product's licence (LicenceState) before its first use.
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Globalization;
 using System.Resources;
 using System.Text;
@@ -256,7 +257,9 @@ namespace bricscad_2023 {
             }
 
             /// <summary>The KML file: its name is the save path; two fixed styles, then the folders in the order they were added.</summary>
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class Document {
+                static Document() => LicenseManager.Validate(typeof(Document));
                 private string m_name;
                 private List<folder> myFolders = new List<folder>();
 
@@ -305,7 +308,9 @@ namespace bricscad_2023 {
                 }
             }
 
+            [LicenseProvider(typeof(ProductLicenseProvider))]
             public class folder {
+                static folder() => LicenseManager.Validate(typeof(folder));
                 public string name = "";
                 public readonly List<Placemark> placemarks = new List<Placemark>();
                 public readonly List<Path> paths = new List<Path>();
@@ -319,10 +324,14 @@ namespace bricscad_2023 {
                 public void addPathStyle(pathStyle myPathStyle) { pathStyles.Add(myPathStyle); }
             }
 
-            public class Placemark { public double lat, lng, z; public string styleName, name, altitudeMode; }
-            public class Path { public string name, tessellate, styleName, altitudeMode; public List<double> coordinates; }
-            public class placemarkStyle { public string styleName, color, iconPath; public double iconScale, textHeight; }
-            public class pathStyle { public string styleName, color; public double lineWidth; }
+            [LicenseProvider(typeof(ProductLicenseProvider))]
+            public class Placemark { public double lat, lng, z; public string styleName, name, altitudeMode; static Placemark() => LicenseManager.Validate(typeof(Placemark)); }
+            [LicenseProvider(typeof(ProductLicenseProvider))]
+            public class Path { public string name, tessellate, styleName, altitudeMode; public List<double> coordinates; static Path() => LicenseManager.Validate(typeof(Path)); }
+            [LicenseProvider(typeof(ProductLicenseProvider))]
+            public class placemarkStyle { public string styleName, color, iconPath; public double iconScale, textHeight; static placemarkStyle() => LicenseManager.Validate(typeof(placemarkStyle)); }
+            [LicenseProvider(typeof(ProductLicenseProvider))]
+            public class pathStyle { public string styleName, color; public double lineWidth; static pathStyle() => LicenseManager.Validate(typeof(pathStyle)); }
         }
     }
 }
