@@ -330,7 +330,7 @@ namespace ClassLibrary1
 				}
 				else if (Operators.CompareString(text, "m-left", false) == 0)
 				{
-					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
+					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentLeft;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					val.TextAlignmentPoint = inpoint;
 				}
