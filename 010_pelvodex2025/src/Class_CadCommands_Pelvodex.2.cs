@@ -43,18 +43,16 @@ namespace pelvodex2025
                 {
                     string kml = "";
                     kml = kml + "   <Placemark> "+"\r\n";
-                    kml = kml + "      <name>"+e.name+"</name>"+"\r\n";
+                    kml = kml + "      <name>"+System.Security.SecurityElement.Escape(e.name)+"</name>"+"\r\n";
                     // The description element is left out when the description is null or empty,
                     // so the element never appears with no content.
                     if (!string.IsNullOrEmpty(e.description))
                     {
-                        kml = kml + "      <description>"+e.description+"</description>"+"\r\n";
+                        kml = kml + "      <description>"+System.Security.SecurityElement.Escape(e.description)+"</description>"+"\r\n";
                     }
-                    // The style reference sits inside an inline Style element. Placemark and path
+                    // The style reference is a direct child of the Placemark. Placemark and path
                     // output share this layout.
-                    kml = kml + "      <Style>"+"\r\n";
-                    kml = kml + "         <styleUrl>"+e.styleName+"</styleUrl>"+"\r\n";
-                    kml += "      </Style>"+"\r\n";
+                    kml = kml + "      <styleUrl>"+e.styleName+"</styleUrl>"+"\r\n";
                     kml = kml + "      <Point>"+"\r\n";
                     kml = kml + "         <altitudeMode>"+e.altitudeMode+"</altitudeMode>"+"\r\n";
                     kml = kml + "         <coordinates>"+doubleToString(e.lng)+","+doubleToString(e.lat)+","+doubleToString(e.z)+"</coordinates>"+"\r\n";
@@ -71,9 +69,7 @@ namespace pelvodex2025
                     string kml = "";
                     kml = kml + "   <Placemark> "+"\r\n";
                     kml = kml + "      <name>"+e.name+"</name>"+"\r\n";
-                    kml = kml + "      <Style>"+"\r\n";
-                    kml = kml + "         <styleUrl>"+e.styleName+"</styleUrl>"+"\r\n";
-                    kml += "      </Style>"+"\r\n";
+                    kml = kml + "      <styleUrl>"+e.styleName+"</styleUrl>"+"\r\n";
                     kml = kml + "      <LineString>"+"\r\n";
                     kml = kml + "         <tessellate>"+e.tessellate+"</tessellate>"+"\r\n";
                     kml = kml + "         <altitudeMode>"+e.altitudeMode+"</altitudeMode>"+"\r\n";

@@ -33,7 +33,7 @@ Public Class IntelliCadJobsTests
         Dim text = File.ReadAllText(kml)
         System.Xml.Linq.XDocument.Parse(text)
         ' The closed polyline returns to its first vertex; each text is a placemark named after it, its style given
-        ' by reference inside an inline Style, as the connector's own writer writes it.
+        ' by reference, as the connector's own writer writes it.
         Dim path = Regex.Match(text, "<LineString>.*?<coordinates>([^<]*)</coordinates>", RegexOptions.Singleline).Groups(1).Value.Split({" "c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(4, path.Length)
         Assert.Equal(path(0), path(3))
@@ -43,7 +43,7 @@ Public Class IntelliCadJobsTests
             Assert.InRange(v(1), 37.9, 38.1)
         Next
         Assert.Equal({"PLOT", "TEXTS"}, Regex.Matches(text, "<Folder>\s*<name>([^<]*)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
-        Assert.Equal({"T1", "T2"}, Regex.Matches(text, "<Placemark>\s*<name>(T\d)</name>\s*<Style>\s*<styleUrl>#").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal({"T1", "T2"}, Regex.Matches(text, "<Placemark>\s*<name>(T\d)</name>\s*<styleUrl>#").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Sub
 
 End Class
