@@ -94,7 +94,7 @@ namespace pelvodex2025
                 // The path is split on backslashes only. The last segment is taken as the file
                 // name.
                 string[] parts = Docfilepath.Split('\\');
-                string FileName = parts[parts.Length - 1].Split('.')[0];
+                string FileName = System.IO.Path.GetFileNameWithoutExtension(parts[parts.Length - 1]);
 
                 IntelliCAD.Point oPoint = (IntelliCAD.Point)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("{2F35DFE0-BA54-11CF-9DA5-00AA0062F248}")));
                 {
@@ -122,8 +122,8 @@ namespace pelvodex2025
                 IntelliCAD.SelectionSet oSS = intelli.ActiveDocument.SelectionSets.Add(selectionSetName);
 
                 // Group code 2 filters on block name. The insert is matched by the file name with
-                // no folder and no extension. For example, "C:\x\site.v2.dwg" gives "site",
-                // because the name is cut at its first dot.
+                // no folder and no extension. For example, "C:\x\site.v2.dwg" gives "site.v2",
+                // because the name is cut at its last dot.
                 short[] DXFCode1 = new short[] { 2 };
                 
                 object[] selValue = new object[] { FileName };

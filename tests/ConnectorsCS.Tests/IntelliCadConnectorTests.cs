@@ -105,6 +105,19 @@ public class IntelliCadConnectorTests
     }
 
     [Fact]
+    public void PelvoDex_2025_explodes_a_dxf_whose_name_holds_a_dot()
+    {
+        Fresh();
+        Drawing.Add("CIRCLE", 1, 2, 0).Radius = 3;
+        Drawing.SaveDxf("site.v2.dxf");
+        Drawing.Reset();
+        var c = new pelvodex2025.pelvodex2025_x64.Class_CadCommands_Pelvodex();
+        Assert.True(c.connect2Cad());
+        c.LoadDxfTodWG_File("site.v2.dxf");
+        Assert.Equal(new double[] { 1, 2, 0 }, Only("CIRCLE").Coords);
+    }
+
+    [Fact]
     public void Prompts_take_the_queued_answers_and_Esc_takes_the_cancel_path()
     {
         Fresh("3,4", "7,8,1", "2.5");
