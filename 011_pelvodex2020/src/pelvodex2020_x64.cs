@@ -318,10 +318,10 @@ namespace pelvodex2020
                     for (int i = 0; i <= _selSetEntities.Count - 1; i++)
                     {
 
-                        // Only entities named "LINE" are accepted. The first entity of any other
+                        // Only entities named "AcDbLine" are accepted. The first entity of any other
                         // kind ends the whole call, and the list then holds only the lines read
                         // before it.
-                        if (((IntelliCAD.Entity)_selSetEntities.Cast<object>().ElementAtOrDefault(i)).EntityName == "LINE")
+                        if (((IntelliCAD.Entity)_selSetEntities.Cast<object>().ElementAtOrDefault(i)).EntityName == "AcDbLine")
                         {
                             IntelliCAD.Line selectedLine = (IntelliCAD.Line)_selSetEntities.Cast<object>().ElementAtOrDefault(i);
                             IntelliCAD.Point _StartPoint = selectedLine.StartPoint;

@@ -105,6 +105,18 @@ public class IntelliCadConnectorTests
     }
 
     [Fact]
+    public void PelvoDex_2020_takes_picked_lines_as_break_lines()
+    {
+        Fresh("pick 0,0", "");
+        var c = new pelvodex2020.pelvodex2020_x64.Class_CadCommands_Pelvodex();
+        Assert.True(c.connect2Cad());
+        Drawing.Add("LINE", 0, 0, 1, 4, 3, 2);
+        ArrayList breaklines = c.SelectBreakLinesForDtm2();
+        Assert.Equal("ok", breaklines[0]);
+        Assert.Equal(new[] { "0;0;1;4;3;2" }, (List<string>)breaklines[1]);
+    }
+
+    [Fact]
     public void PelvoDex_2025_explodes_a_dxf_whose_name_holds_a_dot()
     {
         Fresh();
