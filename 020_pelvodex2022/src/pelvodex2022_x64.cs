@@ -305,7 +305,7 @@ namespace pelvodex2022
 					}
 					else if ((Operators.CompareString(text, "BottomCenter", TextCompare: false) == 0))
 					{
-						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
+						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
 					else if ((Operators.CompareString(text, "MiddleCenter", TextCompare: false) == 0))
