@@ -145,7 +145,7 @@ namespace bricscad_2023 {
                 // "default", leaves the text at the alignment AddText created it with.
                 if (Operators.CompareString(key, "default", false) != 0) {
                     if (Operators.CompareString(key, "baseline_left", false) == 0) {
-                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentCenter;
+                        acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleLeft;
                         // TextAlignmentPoint is set after Alignment on purpose. Once the text is
                         // no longer left-aligned, it is placed by this point rather than by the
                         // insertion point.
@@ -203,13 +203,12 @@ namespace bricscad_2023 {
                 IEnumerator enumerator = null;
                 try {
                     // Clears a leftover set with that name before adding a new one. The set
-                    // cleared here is "SelectPointsToChangeTextHeight", not "SelectBreakLines", so
-                    // a leftover "SelectBreakLines" set makes the Add below throw.
+                    // cleared here is "SelectBreakLines", so the Add below does not collide.
                     enumerator = this.CadApplication.ActiveDocument.SelectionSets.GetEnumerator();
                     while (enumerator.MoveNext()) {
                         BricscadApp.AcadSelectionSet acadSelectionSet = (BricscadApp.AcadSelectionSet)enumerator.Current;
-                        if (Operators.CompareString(acadSelectionSet.Name, "SelectPointsToChangeTextHeight", false) == 0) {
-                            this.CadApplication.ActiveDocument.SelectionSets.Item("SelectPointsToChangeTextHeight").Delete();
+                        if (Operators.CompareString(acadSelectionSet.Name, "SelectBreakLines", false) == 0) {
+                            this.CadApplication.ActiveDocument.SelectionSets.Item("SelectBreakLines").Delete();
                             break;
                         }
                     }
@@ -241,10 +240,11 @@ namespace bricscad_2023 {
                     // loop grows quadratically with the selection size.
                     BricscadDb.AcadEntity acadEntity = (BricscadDb.AcadEntity)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
                     if (Operators.CompareString(acadEntity.EntityName, "AcDb3dPolyline", false) == 0) {
-                        // A 3D polyline is cast to AcadLine to read StartPoint and EndPoint.
-                        BricscadDb.AcadLine acadLine = (BricscadDb.AcadLine)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
-                        double[] array = (double[])acadLine.StartPoint;
-                        double[] array2 = (double[])acadLine.EndPoint;
+                        // The first and last vertices of the 3D polyline's coordinates give the
+                        // start and end points.
+                        double[] coords = (double[])((BricscadDb.Acad3DPolyline)acadEntity).Coordinates;
+                        double[] array = new double[]{ coords[0], coords[1], coords[2] };
+                        double[] array2 = new double[]{ coords[coords.Length - 3], coords[coords.Length - 2], coords[coords.Length - 1] };
                         string item = string.Concat(new string[]{
                             Conversions.ToString(array[0]),
                             ",",

@@ -38,6 +38,18 @@ public class BricscadConnectorTests
     }
 
     [Fact]
+    public void Takes_the_ends_of_a_picked_3d_polyline_as_a_break_line_each_time()
+    {
+        Fresh("pick 0,0", "", "pick 0,0", "");
+        var c = Connected();
+        Drawing.Add("POLYLINE3D", 0, 0, 10, 5, 5, 11, 9, 0, 12);
+        c.SelectBreakLinesForDtm2();
+        var breaklines = c.SelectBreakLinesForDtm2();
+        Assert.Equal("selecionou", breaklines[0]);
+        Assert.Equal(new[] { "0,0,10,9,0,12" }, (List<string>)breaklines[1]);
+    }
+
+    [Fact]
     public void Exports_the_drawing_to_DXF_and_imports_it_again()
     {
         Fresh();
