@@ -19,12 +19,12 @@ namespace pelvodex2019
 
             // The file half that the family's other connectors hold in their own files, as 035_valdaVik writes it.
 
-            /// <summary>Inserts the DXF file at the origin as a block named after the file (up to its first dot) and explodes it.</summary>
+            /// <summary>Inserts the DXF file at the origin as a block named after the file (without its extension) and explodes it.</summary>
             public void LoadDxfTodWG_File(string Docfilepath)
             {
                 if (IsActLiteVersion) return;
                 string[] parts = Docfilepath.Split('\\', '/');
-                string blockName = parts[parts.Length - 1].Split('.')[0];
+                string blockName = System.IO.Path.GetFileNameWithoutExtension(parts[parts.Length - 1]);
                 myCad.ActiveDocument.ModelSpace.InsertBlock(new IntelliCAD.Point(), Docfilepath, 1, 1, 1, 0);
                 IntelliCAD.SelectionSet inserted = NewSelectionSet("temSelect");
                 inserted.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, new short[] { 2 }, new object[] { blockName });

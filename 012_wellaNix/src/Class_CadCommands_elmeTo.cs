@@ -112,12 +112,9 @@ namespace wellaNix
                 {
                     '\\'
                 });
-                // The block name is the file name up to its first dot. For example,
-                // "C:\work\site.v2.dxf" gives "site", not "site.v2".
-                string text = array[checked(array.Length - 1)].Split(new char[]
-                {
-                    '.'
-                })[0];
+                // The block name is the file name without its extension. For example,
+                // "C:\work\site.v2.dxf" gives "site.v2".
+                string text = System.IO.Path.GetFileNameWithoutExtension(array[checked(array.Length - 1)]);
                 IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(318))));
                 point.x = 0.0;
                 point.y = 0.0;

@@ -129,7 +129,7 @@ namespace pelvodex2022
 					string[] array = styleName.Split('\\');
 					string Docfilepath2 = array[array.Length - 1];
 					string[] array2 = Docfilepath2.Split('.');
-					strNewName = array2[0];
+					strNewName = System.IO.Path.GetFileNameWithoutExtension(Docfilepath2);
 					// Point objects are created directly from this COM class id; the same id is
 					// used wherever a point is built in this class.
 					Guid clsid = new Guid("F263B0C4-AFCA-11d2-B1FE-0000F8751734");

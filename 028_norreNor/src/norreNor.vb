@@ -52,12 +52,12 @@ Partial Public Class norreNor
 
         Public Sub LoadDxfTodWG_File(ByVal Docfilepath As String)
 
-            ' The name is the text after the last backslash and before the first dot, so
-            ' "C:\maps\plan.v2.dxf" gives "plan"; the block filter below relies on this name.
+            ' The name is the text after the last backslash without its extension, so
+            ' "C:\maps\plan.v2.dxf" gives "plan.v2"; the block filter below relies on this name.
             Dim tokens As String() = Docfilepath.Split(New Char() {CChar("\")})
             Dim FileName As String = tokens(tokens.Length - 1)
             Dim tokenstoDelete As String() = FileName.Split(New Char() {CChar(".")})
-            Dim FileNameWhithOutTimeStampAndDot As String = tokenstoDelete(0)
+            Dim FileNameWhithOutTimeStampAndDot As String = IO.Path.GetFileNameWithoutExtension(FileName)
 
 
 

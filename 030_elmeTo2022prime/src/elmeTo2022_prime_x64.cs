@@ -114,10 +114,10 @@ namespace elmeTo2022_prime
                 string text3 = array[array.Length - 1];
                 char[] separators = new char[] { '.' };
                 string[] array2 = text3.Split(separators);
-                // The block name is the file name up to its first dot, because the CAD application
-                // names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg" gives
-                // "site", so a name containing a dot may fail to match the block.
-                string text4 = array2[0];
+                // The block name is the file name without its extension, because the CAD
+                // application names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg"
+                // gives "site.v2".
+                string text4 = System.IO.Path.GetFileNameWithoutExtension(text3);
                 global::System.Guid clsid = new global::System.Guid("708C22AB-2ADD-11D3-95E9-006097466B5E");
                 global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = 0.0;

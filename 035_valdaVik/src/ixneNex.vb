@@ -112,9 +112,9 @@ Imports System.ComponentModel
             Else
 
                 Dim geoCadDocArray As String() = Docfilepath.Split("\"c)
-                ' The block name is the file name up to its first dot; "C:\maps\site.v2.dxf" gives
-                ' "site".
-                Dim geoCadDocName As String = geoCadDocArray(geoCadDocArray.Length - 1).Split("."c)(0)
+                ' The block name is the file name without its extension; "C:\maps\site.v2.dxf"
+                ' gives "site.v2".
+                Dim geoCadDocName As String = IO.Path.GetFileNameWithoutExtension(geoCadDocArray(geoCadDocArray.Length - 1))
                 Dim insertionPoint As IntelliCAD.Point = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("a69fbcb4-84a9-11d1-8697-080009bec73b")))
                 insertionPoint.x = 0
                 insertionPoint.y = 0
