@@ -468,12 +468,11 @@ namespace pelvodex2022 {
 			// folder path. For "C:\a\b.dxf" the parts are "C:", "a" and "b.dxf", so i runs 0 to 1.
 			// With no backslash the bound is -1, the loop does nothing, and the script lands in
 			// the current directory.
+			lispFolderPath = "";
 			int num = 0;
 			int num2 = checked(array.Length - 2);
 			for (int i = num; i <= num2; i = checked(i + 1))
 			{
-				// lispFolderPath starts as null, and string concatenation treats null as empty, so
-				// the first segment is not prefixed.
 				lispFolderPath = lispFolderPath + array[i] + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15072);
 			}
 			// Must run before the two names below are built, since they read lispNameWithoutLSP.
