@@ -211,9 +211,10 @@ Partial Public Class zwcad2025_x64
 
                 For i = 0 To (sset2.Count - 1)
                     If sset2(i).EntityName = "AcDb3dPolyline" Then
-                        Dim PL As ZALDELIX.ZcadLine = sset2(i)
-                        Dim StartP As Double() = CType(PL.StartPoint, Double())
-                        Dim EndP As Double() = CType(PL.EndPoint, Double())
+                        ' The first and last vertices of the 3D polyline give the start and end points.
+                        Dim PL As Double() = CType(sset2(i).Coordinates, Double())
+                        Dim StartP As Double() = {PL(0), PL(1), PL(2)}
+                        Dim EndP As Double() = {PL(PL.Length - 3), PL(PL.Length - 2), PL(PL.Length - 1)}
                         ' Each line is stored as "x1,y1,z1,x2,y2,z2", for example "0,0,10,5,5,12".
                         Dim lineCoordString As String = StartP(0) & "," & StartP(1) & "," & StartP(2) & "," & EndP(0) & "," & EndP(1) & "," & EndP(2)
                         myLinesList.Add(lineCoordString)

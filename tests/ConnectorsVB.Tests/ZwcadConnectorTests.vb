@@ -62,6 +62,15 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Takes_the_ends_of_a_picked_3d_polyline_as_a_break_line()
+        Fresh("pick 0,0", "")
+        Dim c = Connected()
+        Drawing.Add("POLYLINE3D", 0, 0, 10, 5, 5, 11, 9, 0, 12)
+        Dim breaklines = c.SelectBreakLinesForDtm2()
+        Assert.Equal({"0,0,10,9,0,12"}, DirectCast(breaklines(1), List(Of String)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Prompts_take_the_queued_answers_and_Esc_takes_the_cancel_path()
         Fresh("3,4", "2.5", "Yes")
         Dim c = Connected()
