@@ -108,7 +108,7 @@ gtSetP1:
             Next
 
 gtSetP1:
-            Dim SSet1 As ZALDELIX.ZcadSelectionSet = mConnect.ActiveDocument.SelectionSets.Add("SetP23")
+            Dim SSet1 As ZALDELIX.ZcadSelectionSet = mConnect.ActiveDocument.SelectionSets.Add("SetP12")
             Dim FTyp(0) As Short
             Dim fdata(0) As Object
             FTyp(0) = 0

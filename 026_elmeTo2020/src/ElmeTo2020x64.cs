@@ -164,7 +164,7 @@ namespace elmeTo2020
                     Thread.Sleep(timeToWaitCad);
                     this.cadApp.ActiveDocument.SelectionSets.Item("tempSSet992").Delete();
                     Thread.Sleep(timeToWaitCad);
-                    this.tempSelectionSet = this.cadApp.ActiveDocument.SelectionSets.Add("tempSSet994");
+                    this.tempSelectionSet = this.cadApp.ActiveDocument.SelectionSets.Add("tempSSet992");
                     ProjectData.ClearProjectError();
                 }
 
@@ -552,8 +552,8 @@ namespace elmeTo2020
                     this.layers.Add(mylayer);
                 }
 
-                // If Add fails because the name is already taken, the old set is deleted and a set
-                // is created under the second name.
+                // If Add fails because the name is already taken, the old set is deleted and the set
+                // is created again under the same name.
                 try
                 {
                     this.tempSelectionSet = this.cadApp.ActiveDocument.SelectionSets.Add("tempSSet1798");
@@ -562,7 +562,7 @@ namespace elmeTo2020
                 {
                     ProjectData.SetProjectError(projectError);
                     this.cadApp.ActiveDocument.SelectionSets.Item("tempSSet1798").Delete();
-                    this.tempSelectionSet = this.cadApp.ActiveDocument.SelectionSets.Add("tempSSet1807");
+                    this.tempSelectionSet = this.cadApp.ActiveDocument.SelectionSets.Add("tempSSet1798");
                     ProjectData.ClearProjectError();
                 }
 
