@@ -1,4 +1,4 @@
-' Form1 members that the menu pieces Form1.8-Form1.13 use and no other piece of Form1 declares.
+' Form1 members that the menu pieces Form1.PointsMenu.vb and Form1.PerpendicularLineAndCadastre.vb use and no other piece of Form1 declares.
 Partial Public Class Form1
 
     ''' <summary>The point picked for "Πληροφορίες Σημείου (PointID)"; Form_pointID reads it.</summary>

@@ -1,4 +1,4 @@
-' Form1 members that the menu piece Form1.3 uses and no other piece of Form1 declares.
+' Form1 members that the menu piece Form1.PointsMenu.vb uses and no other piece of Form1 declares.
 Partial Public Class Form1
 
     ''' <summary>The triangle file LoadTriangles_Click read last; OpenIsoipsis_Click needs one.</summary>

@@ -1,7 +1,7 @@
 ' Form_KtimaWeb3's fields and helper that its code uses and no other file declares.
 Partial Public Class Form_KtimaWeb3
 
-    ' The menu handler (Form1.11) leaves the picked rectangle and its ring file in the global module;
+    ' The menu handler (Form1.KtimaWebWms.vb) leaves the picked rectangle and its ring file in the global module;
     ' the form starts from them and overwrites them with its own picks.
     Private WCSMinX As Double = Module_Globals.minX
     Private WCSMinY As Double = Module_Globals.minY

@@ -22,7 +22,7 @@ Public Class CadCommandsNamesTests
     End Function
 
     Public Shared Function Connectors() As IEnumerable(Of Object())
-        Return Found(File.ReadAllText(Lorlefen("Form1.2.vb")), "cadCommands = New ([\w.]+)").Distinct().Select(Function(c) New Object() {c})
+        Return Found(File.ReadAllText(Lorlefen("Form1.SelectCadVersion.vb")), "cadCommands = New ([\w.]+)").Distinct().Select(Function(c) New Object() {c})
     End Function
 
     Private Shared Function TypesIn(dll As String) As IEnumerable(Of Type)

@@ -1,6 +1,6 @@
 Imports lorlefen
 
-''' <summary>Menu items joined by Form1.3 and Form1.7 open their screens through Form1's own handlers.</summary>
+''' <summary>Menu items joined by Form1.PointsMenu.vb and Form1.ContoursTextsLines.vb open their screens through Form1's own handlers.</summary>
 Public Class MenuTests3
 
     ''' <summary>A CAD that is open and has no drawing to read.</summary>
