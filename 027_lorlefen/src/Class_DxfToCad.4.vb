@@ -236,17 +236,17 @@ Partial Public Class Class_DxfToCad
     ' face is handled as a triangle.
     For Each f3d As Face3d In DxfGeometry.Faces3d
       Dim Trigono As New eMeGRTCKkN3xPCpUMM.DelaunayHelper.Triangle
-      Trigono.P1.eOqH9hyeLV = f3d.FirstVertex.X
-      Trigono.P1.eHiHOULSft = f3d.FirstVertex.Y
-      Trigono.P1.eGoHZapVwe = f3d.FirstVertex.Z
+      Trigono.P1.X = f3d.FirstVertex.X
+      Trigono.P1.Y = f3d.FirstVertex.Y
+      Trigono.P1.Z = f3d.FirstVertex.Z
 
-      Trigono.P2.eOqH9hyeLV = f3d.SecondVertex.X
-      Trigono.P2.eHiHOULSft = f3d.SecondVertex.Y
-      Trigono.P2.eGoHZapVwe = f3d.SecondVertex.Z
+      Trigono.P2.X = f3d.SecondVertex.X
+      Trigono.P2.Y = f3d.SecondVertex.Y
+      Trigono.P2.Z = f3d.SecondVertex.Z
 
-      Trigono.P3.eOqH9hyeLV = f3d.ThirdVertex.X
-      Trigono.P3.eHiHOULSft = f3d.ThirdVertex.Y
-      Trigono.P3.eGoHZapVwe = f3d.ThirdVertex.Z
+      Trigono.P3.X = f3d.ThirdVertex.X
+      Trigono.P3.Y = f3d.ThirdVertex.Y
+      Trigono.P3.Z = f3d.ThirdVertex.Z
 
       ListOfTriangles.Add(Trigono)
 

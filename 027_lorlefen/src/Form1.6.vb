@@ -146,15 +146,15 @@ Partial Public Class Form1
 
                 northWestCoord.x = CType(arr1(0), Double)
                 northWestCoord.y = CType(arr2(0), Double)
-                GlobalData.eQxRRPBoWm = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = northWestCoord.x, .eHiHOULSft = northWestCoord.y}
+                GlobalData.eQxRRPBoWm = New GlobalData.Point3D With {.X = northWestCoord.x, .Y = northWestCoord.y}
                 northEastCoord.x = CType(arr1(0), Double)
                 northEastCoord.y = CType(arr2(1), Double)
-                GlobalData.eK9R1N0JVh = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = northEastCoord.x, .eHiHOULSft = northEastCoord.y}
+                GlobalData.eK9R1N0JVh = New GlobalData.Point3D With {.X = northEastCoord.x, .Y = northEastCoord.y}
                 southEastCoord.x = CType(arr1(1), Double)
                 southEastCoord.y = CType(arr2(1), Double)
                 southWestCoord.x = CType(arr1(1), Double)
                 southWestCoord.y = CType(arr2(0), Double)
-                GlobalData.e9QRFiuHMK = New GlobalData.erV7ets6y5wA8wFYhy With {.eOqH9hyeLV = southWestCoord.x, .eHiHOULSft = southWestCoord.y}
+                GlobalData.e9QRFiuHMK = New GlobalData.Point3D With {.X = southWestCoord.x, .Y = southWestCoord.y}
 
 
                 ' Width is the larger x minus the smaller, and height the larger y minus the

@@ -177,8 +177,8 @@ Partial Public Class Form1
 
             ' Reset first, so a failed pick cannot leave the previous point's coordinates in
             ' place.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y = 0
 
 
             Dim success As Boolean
@@ -226,25 +226,25 @@ Partial Public Class Form1
 
             Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV = X1(0)
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft = X1(1)
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X = X1(0)
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y = X1(1)
 
 
             ' The point must lie within these Greek grid bounds before conversion. For example,
             ' (480000, 4200000) passes, while an easting of 50000 is rejected here.
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV < 80000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV > 1050000 Then
+            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X < 80000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X > 1050000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151486), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151574))
                 Exit Sub
             End If
 
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft < 3760000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft > 4660000 Then
+            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y < 3760000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y > 4660000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151648), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151736))
                 Exit Sub
             End If
 
             Dim transformer As New Class_coordinatesTransformation_GpsToolkit
             Dim cord(1) As Double
-            cord = transformer.transform_EGSA87_to_WGS84(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eOqH9hyeLV, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.eHiHOULSft)
+            cord = transformer.transform_EGSA87_to_WGS84(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y)
 
             ' Slot 0 is set to 1; slots 1 and 2 hold the converted values as text, rounded to 9
             ' decimal places (about 0.1 mm for degrees).

@@ -190,43 +190,43 @@ Partial Public Class Form_GoogleMap_2
                 ' east and max north, mpoint3 is max east and max north, and mpoint4 is max east
                 ' and min north. Only mpoint1, mpoint2 and mpoint4 are kept in shared fields;
                 ' mpoint3 survives only as its converted latitude and longitude.
-                Dim mpoint1, mpoint2, mpoint3, mpoint4 As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-                mpoint1 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-                mpoint2 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-                mpoint3 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-                mpoint4 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+                Dim mpoint1, mpoint2, mpoint3, mpoint4 As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+                mpoint1 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+                mpoint2 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+                mpoint3 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+                mpoint4 = New eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
 
-                mpoint1.eOqH9hyeLV = CDbl(alist(0))
-                mpoint1.eHiHOULSft = CDbl(blist(0))
+                mpoint1.X = CDbl(alist(0))
+                mpoint1.Y = CDbl(blist(0))
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm = mpoint1
 
-                mpoint2.eOqH9hyeLV = CDbl(alist(0))
-                mpoint2.eHiHOULSft = CDbl(blist(1))
+                mpoint2.X = CDbl(alist(0))
+                mpoint2.Y = CDbl(blist(1))
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh = mpoint2
 
-                mpoint3.eOqH9hyeLV = CDbl(alist(1))
-                mpoint3.eHiHOULSft = CDbl(blist(1))
+                mpoint3.X = CDbl(alist(1))
+                mpoint3.Y = CDbl(blist(1))
 
-                mpoint4.eOqH9hyeLV = CDbl(alist(1))
-                mpoint4.eHiHOULSft = CDbl(blist(0))
+                mpoint4.X = CDbl(alist(1))
+                mpoint4.Y = CDbl(blist(0))
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK = mpoint4
 
                 ' Because of the sort, both extents are zero or positive. With the example above,
                 ' the width is 50000 and the height 100000 grid units, and these feed the tile
                 ' counts in calculate_TotalImageCount.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eRe1oXUV5D = mpoint4.eOqH9hyeLV - mpoint1.eOqH9hyeLV
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.elL1sWt4LR = mpoint2.eHiHOULSft - mpoint1.eHiHOULSft
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eRe1oXUV5D = mpoint4.X - mpoint1.X
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.elL1sWt4LR = mpoint2.Y - mpoint1.Y
 
                 ' Each corner is converted on its own and all four are passed on, so the outline
                 ' follows the four grid corners rather than a box built from two converted points.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint1.eOqH9hyeLV, mpoint1.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint1.eOqH9hyeLV, mpoint1.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint2.eOqH9hyeLV, mpoint2.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint2.eOqH9hyeLV, mpoint2.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint3.eOqH9hyeLV, mpoint3.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint3.eOqH9hyeLV, mpoint3.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint4.eOqH9hyeLV, mpoint4.eHiHOULSft))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint4.eOqH9hyeLV, mpoint4.eHiHOULSft))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y))
                 ' This is set only after all four corners are converted.
                 ' gotoLocationWhenMapBrowserStarts reads it to redraw the area after a page load.
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = True
@@ -269,12 +269,12 @@ Partial Public Class Form_GoogleMap_2
             eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = 0
             eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = 0
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.eOqH9hyeLV = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.eHiHOULSft = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.eOqH9hyeLV = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.eHiHOULSft = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.eOqH9hyeLV = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.eHiHOULSft = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.Y = 0
 
             LabelMapTilesCount.Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182050)
             ' With the flag cleared, the FrameLoadEnd handler does not zoom when the reloaded page

@@ -33,28 +33,28 @@ Partial Public Class Form_GoogleMap_2
     ''' <summary>The corners of the picked area (Area.eQxRRPBoWm bottom left, eK9R1N0JVh top left, e9QRFiuHMK bottom right).</summary>
     Private ReadOnly Property e_Form_topOrio_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.eQxRRPBoWm.eOqH9hyeLV, .North_Y = Area.eQxRRPBoWm.eHiHOULSft}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.eQxRRPBoWm.X, .North_Y = Area.eQxRRPBoWm.Y}
         End Get
     End Property
     Private ReadOnly Property e_form_lefttopOrio_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.eK9R1N0JVh.eOqH9hyeLV, .North_Y = Area.eK9R1N0JVh.eHiHOULSft}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.eK9R1N0JVh.X, .North_Y = Area.eK9R1N0JVh.Y}
         End Get
     End Property
     Private ReadOnly Property e_bRight_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.e9QRFiuHMK.eOqH9hyeLV, .North_Y = Area.e9QRFiuHMK.eHiHOULSft}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.e9QRFiuHMK.X, .North_Y = Area.e9QRFiuHMK.Y}
         End Get
     End Property
     ''' <summary>The area's bottom-left and top-right corners, in EGSA87 and in WGS84 (X longitude, Y latitude).</summary>
     Private ReadOnly Property CadSW As PointPtr
         Get
-            Return New PointPtr With {.X = Area.eQxRRPBoWm.eOqH9hyeLV, .Y = Area.eQxRRPBoWm.eHiHOULSft}
+            Return New PointPtr With {.X = Area.eQxRRPBoWm.X, .Y = Area.eQxRRPBoWm.Y}
         End Get
     End Property
     Private ReadOnly Property CadNE As PointPtr
         Get
-            Return New PointPtr With {.X = Area.e9QRFiuHMK.eOqH9hyeLV, .Y = Area.eK9R1N0JVh.eHiHOULSft}
+            Return New PointPtr With {.X = Area.e9QRFiuHMK.X, .Y = Area.eK9R1N0JVh.Y}
         End Get
     End Property
     Private ReadOnly Property GoogleSW As PointPtr

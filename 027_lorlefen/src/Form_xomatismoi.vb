@@ -3,7 +3,7 @@ Imports netDxf.Entities
 Imports netDxf.Tables
 Imports System.Threading
 Imports edvsIxE9aMNBoSaqOW
-Imports Shmeio = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+Imports Shmeio = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
 Imports SectionLine = edvsIxE9aMNBoSaqOW.CrossSections.CrossSectionLine
 
 Public Class Form_xomatismoi
@@ -219,8 +219,8 @@ Public Class Form_xomatismoi
             Dim gwniaAksona As Double = Azimuth(polo1, polo2)
 
             ' πρώτη τομή στην αρχή του άξονα
-            segment(0) = polo1.eOqH9hyeLV
-            segment(1) = polo1.eHiHOULSft
+            segment(0) = polo1.X
+            segment(1) = polo1.Y
 
             ' Offsets use Sin for X and Cos for Y, so the angle is treated as measured from
             ' the +Y axis. Turning it by -π/2 gives the left side and by +π/2 the right side,
@@ -244,12 +244,12 @@ Public Class Form_xomatismoi
             h = h + 1
 
             Dim protiTomi As New SectionLine
-            protiTomi.LeftPoint.eOqH9hyeLV = polyline1(0)
-            protiTomi.LeftPoint.eHiHOULSft = polyline1(1)
-            protiTomi.AxisPoint.eOqH9hyeLV = segment(0)
-            protiTomi.AxisPoint.eHiHOULSft = segment(1)
-            protiTomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
-            protiTomi.RightPoint.eHiHOULSft = polo2edafi(1)
+            protiTomi.LeftPoint.X = polyline1(0)
+            protiTomi.LeftPoint.Y = polyline1(1)
+            protiTomi.AxisPoint.X = segment(0)
+            protiTomi.AxisPoint.Y = segment(1)
+            protiTomi.RightPoint.X = polo2edafi(0)
+            protiTomi.RightPoint.Y = polo2edafi(1)
             SectionLines.Add(protiTomi)
 
             ' posotita holds the length walked along the axis since the last section.
@@ -262,7 +262,7 @@ Public Class Form_xomatismoi
                 polo1 = CType(Axonas_shmeia.Item(i), Shmeio)
                 polo2 = CType(Axonas_shmeia.Item(i + 1), Shmeio)
 
-                Dim distance As Double = Math.Sqrt((polo1.eOqH9hyeLV - polo2.eOqH9hyeLV) ^ 2 + (polo1.eHiHOULSft - polo2.eHiHOULSft) ^ 2)
+                Dim distance As Double = Math.Sqrt((polo1.X - polo2.X) ^ 2 + (polo1.Y - polo2.Y) ^ 2)
 
                 posotita = posotita + distance
 
@@ -276,8 +276,8 @@ Public Class Form_xomatismoi
                     gwniaAksona = Azimuth(polo1, polo2)
                     posotita = posotita - distance
 
-                    segment(0) = polo1.eOqH9hyeLV + (ApostasiTomis1 - posotita) * Math.Sin(gwniaAksona)
-                    segment(1) = polo1.eHiHOULSft + (ApostasiTomis1 - posotita) * Math.Cos(gwniaAksona)
+                    segment(0) = polo1.X + (ApostasiTomis1 - posotita) * Math.Sin(gwniaAksona)
+                    segment(1) = polo1.Y + (ApostasiTomis1 - posotita) * Math.Cos(gwniaAksona)
 
                     polyline1(0) = segment(0) + pl * Math.Sin(gwniaAksona - Math.PI / 2)
                     polyline1(1) = segment(1) + pl * Math.Cos(gwniaAksona - Math.PI / 2)
@@ -301,20 +301,20 @@ Public Class Form_xomatismoi
                     ' include the cut points, not only the polyline read in Button4.
                     posotita = 0
                     distance = 0
-                    polo1.eOqH9hyeLV = segment(0)
-                    polo1.eHiHOULSft = segment(1)
+                    polo1.X = segment(0)
+                    polo1.Y = segment(1)
                     Axonas_shmeia.Item(i) = polo1
                     ' Stepping back makes Next revisit index i, which now starts at the cut
                     ' point. Without it, the remaining part of the segment would be skipped.
                     i = i - 1
 
                     Dim tomi As New SectionLine
-                    tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
-                    tomi.LeftPoint.eHiHOULSft = polyline1(1)
-                    tomi.AxisPoint.eOqH9hyeLV = segment(0)
-                    tomi.AxisPoint.eHiHOULSft = segment(1)
-                    tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
-                    tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                    tomi.LeftPoint.X = polyline1(0)
+                    tomi.LeftPoint.Y = polyline1(1)
+                    tomi.AxisPoint.X = segment(0)
+                    tomi.AxisPoint.Y = segment(1)
+                    tomi.RightPoint.X = polo2edafi(0)
+                    tomi.RightPoint.Y = polo2edafi(1)
                     SectionLines.Add(tomi)
 
                 ElseIf posotita = ApostasiTomis1 Then
@@ -322,8 +322,8 @@ Public Class Form_xomatismoi
                     ' spacing. It is an exact Double comparison, so it is reached only when
                     ' the sums match to the last bit.
                     gwniaAksona = Azimuth(polo1, polo2)
-                    segment(0) = polo1.eOqH9hyeLV + ApostasiTomis1 * Math.Sin(gwniaAksona)
-                    segment(1) = polo1.eHiHOULSft + ApostasiTomis1 * Math.Cos(gwniaAksona)
+                    segment(0) = polo1.X + ApostasiTomis1 * Math.Sin(gwniaAksona)
+                    segment(1) = polo1.Y + ApostasiTomis1 * Math.Cos(gwniaAksona)
 
                     polyline1(0) = segment(0) + pl * Math.Sin(gwniaAksona - Math.PI / 2)
                     polyline1(1) = segment(1) + pl * Math.Cos(gwniaAksona - Math.PI / 2)
@@ -345,18 +345,18 @@ Public Class Form_xomatismoi
 
                     posotita = 0
                     distance = 0
-                    polo1.eOqH9hyeLV = segment(0)
-                    polo1.eHiHOULSft = segment(1)
+                    polo1.X = segment(0)
+                    polo1.Y = segment(1)
                     Axonas_shmeia.Item(i) = polo1
                     i = i - 1
 
                     Dim tomi As New SectionLine
-                    tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
-                    tomi.LeftPoint.eHiHOULSft = polyline1(1)
-                    tomi.AxisPoint.eOqH9hyeLV = segment(0)
-                    tomi.AxisPoint.eHiHOULSft = segment(1)
-                    tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
-                    tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                    tomi.LeftPoint.X = polyline1(0)
+                    tomi.LeftPoint.Y = polyline1(1)
+                    tomi.AxisPoint.X = segment(0)
+                    tomi.AxisPoint.Y = segment(1)
+                    tomi.RightPoint.X = polo2edafi(0)
+                    tomi.RightPoint.Y = polo2edafi(1)
                     SectionLines.Add(tomi)
                 End If
 
@@ -372,8 +372,8 @@ Public Class Form_xomatismoi
             ' A closing section at the axis end is added only if the last cut point differs
             ' from the end vertex when both are rounded to 3 decimals. This avoids two
             ' sections on the same spot when the spacing divides the axis length.
-            segmentAxonas(0) = poloB.eOqH9hyeLV
-            segmentAxonas(1) = poloB.eHiHOULSft
+            segmentAxonas(0) = poloB.X
+            segmentAxonas(1) = poloB.Y
 
             ' τελευταία τομή στο τέλος του άξονα
             If Math.Round(segment(0), 3) <> Math.Round(segmentAxonas(0), 3) Or Math.Round(segment(1), 3) <> Math.Round(segmentAxonas(1), 3) Then
@@ -399,12 +399,12 @@ Public Class Form_xomatismoi
                 h = h + 1
 
                 Dim tomi As New SectionLine
-                tomi.LeftPoint.eOqH9hyeLV = polyline1(0)
-                tomi.LeftPoint.eHiHOULSft = polyline1(1)
-                tomi.AxisPoint.eOqH9hyeLV = segmentAxonas(0)
-                tomi.AxisPoint.eHiHOULSft = segmentAxonas(1)
-                tomi.RightPoint.eOqH9hyeLV = polo2edafi(0)
-                tomi.RightPoint.eHiHOULSft = polo2edafi(1)
+                tomi.LeftPoint.X = polyline1(0)
+                tomi.LeftPoint.Y = polyline1(1)
+                tomi.AxisPoint.X = segmentAxonas(0)
+                tomi.AxisPoint.Y = segmentAxonas(1)
+                tomi.RightPoint.X = polo2edafi(0)
+                tomi.RightPoint.Y = polo2edafi(1)
                 SectionLines.Add(tomi)
             End If
 
@@ -438,8 +438,8 @@ Public Class Form_xomatismoi
                 End If
 
                 Dim Surface_points(2) As Double
-                Surface_points(0) = obj.RightPoint.eOqH9hyeLV
-                Surface_points(1) = obj.RightPoint.eHiHOULSft
+                Surface_points(0) = obj.RightPoint.X
+                Surface_points(1) = obj.RightPoint.Y
                 Surface_points(2) = 0
 
                 ' The chainage text is stored on the section. It is shown in the quantities
@@ -579,8 +579,8 @@ Public Class Form_xomatismoi
             ' Only its X and Y are used.
             Dim simeioEisagogis() As Double = CType(cadCommands.GetPoint("Επιλέξτε σημείο τοποθέτησης των τομών"), Double())
             Dim thesiTomis As New Shmeio
-            thesiTomis.eOqH9hyeLV = simeioEisagogis(0)
-            thesiTomis.eHiHOULSft = simeioEisagogis(1)
+            thesiTomis.X = simeioEisagogis(0)
+            thesiTomis.Y = simeioEisagogis(1)
             ' The frame width is each side width rounded up to a multiple of 5, plus 10. For
             ' example, pl = 2 and plat = 2 give 5 + 5 + 10 = 20.
             Dim platosPlaisiou As Double = Math.Ceiling(pl / 5) * 5 + Math.Ceiling(plat / 5) * 5 + 10
@@ -719,12 +719,12 @@ Public Class Form_xomatismoi
                     Dim thesiAxonaStinTomi As Double = GetRotatedAxisX(SectionLines(arTomis))
                     ' The horizontal shift puts the axis at ceil(pl/5)*5 + 5 from the frame
                     ' anchor, the same place the offset labels mark as 0.
-                    Dim metatopisiX As Double = thesiTomis.eOqH9hyeLV + Math.Ceiling(pl / 5) * 5 + 5 - thesiAxonaStinTomi
+                    Dim metatopisiX As Double = thesiTomis.X + Math.Ceiling(pl / 5) * 5 + 5 - thesiAxonaStinTomi
                     Dim elaxistoYpsometro As Double = GetMinimumElevation(listaYo, listaYpo)
                     ' The vertical shift maps the lowest elevation of both profiles to 5 units
                     ' above the anchor. Subtracting metatopisiY later gives back the real
                     ' elevation.
-                    Dim metatopisiY As Double = thesiTomis.eHiHOULSft + 5 - elaxistoYpsometro
+                    Dim metatopisiY As Double = thesiTomis.Y + 5 - elaxistoYpsometro
                     ' The coordinates are stored flat: X at even indexes and Y at odd ones, so
                     ' each array holds twice as many values as its list has points.
                     Dim syntYo(listaYo.Count * 2 - 1) As Double
@@ -734,15 +734,15 @@ Public Class Form_xomatismoi
                     For j As Double = 0 To listaYo.Count - 1
                         Dim shmeio As Shmeio = CType(listaYo(CInt(j)), Shmeio)
                         thesiPinaka = j * 2
-                        syntYo(CInt(thesiPinaka)) = shmeio.eOqH9hyeLV + metatopisiX
-                        syntYo(CInt(thesiPinaka + 1)) = shmeio.eHiHOULSft + metatopisiY
+                        syntYo(CInt(thesiPinaka)) = shmeio.X + metatopisiX
+                        syntYo(CInt(thesiPinaka + 1)) = shmeio.Y + metatopisiY
                     Next
 
                     For j As Double = 0 To listaYpo.Count - 1
                         Dim shmeio As Shmeio = CType(listaYpo(CInt(j)), Shmeio)
                         thesiPinaka = j * 2
-                        syntYpo(CInt(thesiPinaka)) = shmeio.eOqH9hyeLV + metatopisiX
-                        syntYpo(CInt(thesiPinaka + 1)) = shmeio.eHiHOULSft + metatopisiY
+                        syntYpo(CInt(thesiPinaka)) = shmeio.X + metatopisiX
+                        syntYpo(CInt(thesiPinaka + 1)) = shmeio.Y + metatopisiY
                     Next
 
                     Class_DxfToCad.addLwPolineToDxfDoc(myDocument, syntYo, LayerGkriza, False)
@@ -906,12 +906,12 @@ Public Class Form_xomatismoi
                 ' one, raised by the tallest frame in that row plus 40.
                 If arTomis = epomeniAllagiSeiras - 1 Then
                     epomeniAllagiSeiras = epomeniAllagiSeiras + tomesAnaSeira
-                    thesiTomis.eHiHOULSft = thesiTomis.eHiHOULSft + megistoYpsos + 40
+                    thesiTomis.Y = thesiTomis.Y + megistoYpsos + 40
                     megistoYpsos = 0
-                    thesiTomis.eOqH9hyeLV = simeioEisagogis(0)
+                    thesiTomis.X = simeioEisagogis(0)
                 Else
                     ' Within a row, each frame is followed by a gap as wide as itself.
-                    thesiTomis.eOqH9hyeLV = thesiTomis.eOqH9hyeLV + platosPlaisiou + platosPlaisiou
+                    thesiTomis.X = thesiTomis.X + platosPlaisiou + platosPlaisiou
                 End If
             Next
 
@@ -1235,8 +1235,8 @@ Public Class Form_xomatismoi
                 ' Each vertex comes as text with ',' between the coordinates. CDbl therefore
                 ' needs '.' as the decimal mark, which Load puts on the thread culture.
                 Dim syntetagmenes As String() = korifes(t).Split(","c)
-                shmeio.eOqH9hyeLV = CDbl(syntetagmenes(0))
-                shmeio.eHiHOULSft = CDbl(syntetagmenes(1))
+                shmeio.X = CDbl(syntetagmenes(0))
+                shmeio.Y = CDbl(syntetagmenes(1))
                 Axonas_shmeia.Add(shmeio)
             Next
 

@@ -34,9 +34,9 @@ Public Class ConverterTests
 
     <Fact>
     Public Sub BoxQueryHoldsTheWgsCornersOfTheView()
-        Dim center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        center.eOqH9hyeLV = East
-        center.eHiHOULSft = North
+        Dim center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        center.X = East
+        center.Y = North
         Dim query = Common.Globals.GetBoxQuery(New System.Drawing.Size(800, 600), center, 2)
         Dim converter As New gs2wg.Class1()
         Dim expected = "&BOX=" & converter.lonwgs(East - 800, North - 600) & "," & converter.latwgs(East - 800, North - 600) & "," &

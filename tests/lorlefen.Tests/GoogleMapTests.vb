@@ -40,7 +40,7 @@ Public Class GoogleMapTests
                 Assert.True(Module_global.eW71R5RJqL)
                 Assert.Equal(600, Module_global.eRe1oXUV5D, 6)
                 Assert.Equal(300, Module_global.elL1sWt4LR, 6)
-                Assert.Equal(476000, Module_global.eQxRRPBoWm.eOqH9hyeLV)
+                Assert.Equal(476000, Module_global.eQxRRPBoWm.X)
                 Assert.InRange(Module_global.eDy1lTmrik.e11HVGXOA3, 37.9, 38.1)
                 Assert.InRange(Module_global.eDy1lTmrik.efqHa0KMqN, 23.6, 23.8)
                 Assert.True(Module_global.eHf12OWtBh.e11HVGXOA3 > Module_global.eDy1lTmrik.e11HVGXOA3)

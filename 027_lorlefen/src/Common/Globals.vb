@@ -1,10 +1,10 @@
 Imports lorlefen
 Namespace Global.Common
 Module Globals
-    Public PointA As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-    Public PointB As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Public PointA As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+    Public PointB As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
     Public ScaleValue As Double
-    Public PointC As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Public PointC As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
     Public StartScreenPoint As Point
     Public EndScreenPoint As Point
     Public MaxImageSize As Integer = 800
@@ -19,21 +19,21 @@ Module Globals
     ''' The box spans viewSize pixels, each counted as scale units, around center; a 800x600 view at
     ''' scale 0.5 covers 400x300. Both corners are converted to WGS84 before being written.
     ''' </summary>
-    Public Function GetBoxQuery(ByVal viewSize As System.Drawing.Size, ByVal center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal scale As System.Double) As String
+    Public Function GetBoxQuery(ByVal viewSize As System.Drawing.Size, ByVal center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D, ByVal scale As System.Double) As String
         Dim converter As gs2wg.Class1 = New gs2wg.Class1()
 
-        Dim minCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        Dim maxCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim minCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Dim maxCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
         Dim minCornerWgs As GMap.NET.PointLatLng
-        minCorner.eOqH9hyeLV = center.eOqH9hyeLV - (viewSize.Width / 2) * scale
-        minCorner.eHiHOULSft = center.eHiHOULSft - (viewSize.Height / 2) * scale
-        maxCorner.eOqH9hyeLV = center.eOqH9hyeLV + (viewSize.Width / 2) * scale
-        maxCorner.eHiHOULSft = center.eHiHOULSft + (viewSize.Height / 2) * scale
-        minCornerWgs.Lat = converter.latwgs(minCorner.eOqH9hyeLV, minCorner.eHiHOULSft)
-        minCornerWgs.Lng = converter.lonwgs(minCorner.eOqH9hyeLV, minCorner.eHiHOULSft)
+        minCorner.X = center.X - (viewSize.Width / 2) * scale
+        minCorner.Y = center.Y - (viewSize.Height / 2) * scale
+        maxCorner.X = center.X + (viewSize.Width / 2) * scale
+        maxCorner.Y = center.Y + (viewSize.Height / 2) * scale
+        minCornerWgs.Lat = converter.latwgs(minCorner.X, minCorner.Y)
+        minCornerWgs.Lng = converter.lonwgs(minCorner.X, minCorner.Y)
         Dim maxCornerWgs As GMap.NET.PointLatLng
-        maxCornerWgs.Lat = converter.latwgs(maxCorner.eOqH9hyeLV, maxCorner.eHiHOULSft)
-        maxCornerWgs.Lng = converter.lonwgs(maxCorner.eOqH9hyeLV, maxCorner.eHiHOULSft)
+        maxCornerWgs.Lat = converter.latwgs(maxCorner.X, maxCorner.Y)
+        maxCornerWgs.Lng = converter.lonwgs(maxCorner.X, maxCorner.Y)
         Dim imageSize As System.Drawing.Size = GetImageSize(viewSize)
 
         ' BOX lists longitude before latitude for each corner, min corner first. W and H come from

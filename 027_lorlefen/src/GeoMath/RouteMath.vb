@@ -1,5 +1,5 @@
 Imports lorlefen
-Imports Point3D = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+Imports Point3D = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
 Namespace Global.GeoMath
     Module RouteMath
         Public Structure Bounds
@@ -24,34 +24,34 @@ Namespace Global.GeoMath
             Dim deltaZ As Double
             Dim distance As Double
             Dim offset As Double
-            distance = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(line.Start.eOqH9hyeLV, line.Start.eHiHOULSft, line.[End].eOqH9hyeLV, line.[End].eHiHOULSft)
-            startZ = line.Start.eGoHZapVwe
-            endZ = line.[End].eGoHZapVwe
+            distance = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(line.Start.X, line.Start.Y, line.[End].X, line.[End].Y)
+            startZ = line.Start.Z
+            endZ = line.[End].Z
             If elevation = startZ Then
-                result.eOqH9hyeLV = line.Start.eOqH9hyeLV
-                result.eHiHOULSft = line.Start.eHiHOULSft
-                result.eGoHZapVwe = elevation
+                result.X = line.Start.X
+                result.Y = line.Start.Y
+                result.Z = elevation
             ElseIf endZ > startZ Then
                 deltaZ = endZ - startZ
                 targetZ = elevation
                 offset = (targetZ - startZ) * distance / deltaZ
                 ' Sin gives X and Cos gives Y because the bearing is measured clockwise from +Y.
-                result.eOqH9hyeLV = line.Start.eOqH9hyeLV + offset * System.Math.Sin(CalculateBearing(line.Start, line.[End]))
-                result.eHiHOULSft = line.Start.eHiHOULSft + offset * System.Math.Cos(CalculateBearing(line.Start, line.[End]))
-                result.eGoHZapVwe = elevation
+                result.X = line.Start.X + offset * System.Math.Sin(CalculateBearing(line.Start, line.[End]))
+                result.Y = line.Start.Y + offset * System.Math.Cos(CalculateBearing(line.Start, line.[End]))
+                result.Z = elevation
             ElseIf startZ > endZ Then
                 deltaZ = startZ - endZ
                 targetZ = elevation
                 ' On a falling segment the offset is still measured from Start, so the Z
                 ' difference is taken as startZ minus the target.
                 offset = (startZ - targetZ) * distance / deltaZ
-                result.eOqH9hyeLV = line.Start.eOqH9hyeLV + offset * System.Math.Sin(CalculateBearing(line.Start, line.[End]))
-                result.eHiHOULSft = line.Start.eHiHOULSft + offset * System.Math.Cos(CalculateBearing(line.Start, line.[End]))
-                result.eGoHZapVwe = elevation
+                result.X = line.Start.X + offset * System.Math.Sin(CalculateBearing(line.Start, line.[End]))
+                result.Y = line.Start.Y + offset * System.Math.Cos(CalculateBearing(line.Start, line.[End]))
+                result.Z = elevation
             ElseIf startZ = endZ Then
-                result.eOqH9hyeLV = line.Start.eOqH9hyeLV
-                result.eHiHOULSft = line.Start.eHiHOULSft
-                result.eGoHZapVwe = elevation
+                result.X = line.Start.X
+                result.Y = line.Start.Y
+                result.Z = elevation
             End If
             Return result
         End Function
@@ -62,8 +62,8 @@ Namespace Global.GeoMath
         Function CalculateBearing(ByVal fromPoint As Point3D, ByVal toPoint As Point3D) As Double
             Dim dx As Double
             Dim angle As Double
-            dx = toPoint.eOqH9hyeLV - fromPoint.eOqH9hyeLV
-            angle = System.Math.Atan2(toPoint.eHiHOULSft - fromPoint.eHiHOULSft, dx)
+            dx = toPoint.X - fromPoint.X
+            angle = System.Math.Atan2(toPoint.Y - fromPoint.Y, dx)
             If angle < 0 Then angle += 2 * System.Math.PI
             angle = System.Math.PI / 2 * 5 - angle
             If angle > 2 * System.Math.PI Then angle -= 2 * System.Math.PI

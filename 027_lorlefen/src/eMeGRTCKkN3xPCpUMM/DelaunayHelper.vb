@@ -33,7 +33,7 @@ Module DelaunayHelper
     ''' <param name="p1">first point</param>
     ''' <param name="p2">second point</param>
     ''' <param name="p3">third point</param>
-    Function CircumCircle(ByVal p1 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal p2 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal p3 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy) As Triangle
+    Function CircumCircle(ByVal p1 As edjyOpXl0bkauU3G8D.Point3D, ByVal p2 As edjyOpXl0bkauU3G8D.Point3D, ByVal p3 As edjyOpXl0bkauU3G8D.Point3D) As Triangle
         Dim squareDiff1 As Double
         Dim squareDiff2 As Double
         Dim det As Double
@@ -42,37 +42,37 @@ Module DelaunayHelper
 
         aResult = Nothing
 
-        squareDiff1 = p1.eOqH9hyeLV ^ 2 + p1.eHiHOULSft ^ 2 - p2.eOqH9hyeLV ^ 2 - p2.eHiHOULSft ^ 2
-        squareDiff2 = p2.eOqH9hyeLV ^ 2 + p2.eHiHOULSft ^ 2 - p3.eOqH9hyeLV ^ 2 - p3.eHiHOULSft ^ 2
+        squareDiff1 = p1.X ^ 2 + p1.Y ^ 2 - p2.X ^ 2 - p2.Y ^ 2
+        squareDiff2 = p2.X ^ 2 + p2.Y ^ 2 - p3.X ^ 2 - p3.Y ^ 2
         ' det is twice the signed area of the triangle. Collinear or repeated points make it zero,
         ' and the Double divisions below then give infinity or NaN instead of raising an error.
         ' Example: (0,0), (2,0), (0,2) give det 4, center (1,1) and radius 1.41421.
-        det = (p2.eOqH9hyeLV - p1.eOqH9hyeLV) * (p3.eHiHOULSft - p2.eHiHOULSft) - (p3.eOqH9hyeLV - p2.eOqH9hyeLV) * (p2.eHiHOULSft - p1.eHiHOULSft)
+        det = (p2.X - p1.X) * (p3.Y - p2.Y) - (p3.X - p2.X) * (p2.Y - p1.Y)
         Dim numX As Double
         Dim denom As Double
 
-        numX = -1 * squareDiff1 * (p3.eHiHOULSft - p2.eHiHOULSft) + squareDiff2 * (p2.eHiHOULSft - p1.eHiHOULSft)
+        numX = -1 * squareDiff1 * (p3.Y - p2.Y) + squareDiff2 * (p2.Y - p1.Y)
         denom = 2 * det
         numX = numX / denom
         centerX = numX
 
         Dim numY As Double
 
-        numY = -1 * squareDiff2 * (p2.eOqH9hyeLV - p1.eOqH9hyeLV) + squareDiff1 * (p3.eOqH9hyeLV - p2.eOqH9hyeLV)
+        numY = -1 * squareDiff2 * (p2.X - p1.X) + squareDiff1 * (p3.X - p2.X)
         denom = 2 * det
         numY = numY / denom
         ' From here det holds the center Y, not the determinant, and is read that way below.
         det = numY
         Dim radius As Double
-        radius = Distance(centerX, det, p1.eOqH9hyeLV, p1.eHiHOULSft)
+        radius = Distance(centerX, det, p1.X, p1.Y)
 
         aResult.P1 = p1
 
         aResult.P2 = p2
         aResult.P3 = p3
-        aResult.Center.eOqH9hyeLV = centerX
-        aResult.Center.eHiHOULSft = det
-        aResult.Center.eGoHZapVwe = 0
+        aResult.Center.X = centerX
+        aResult.Center.Y = det
+        aResult.Center.Z = 0
         aResult.Radius = radius
 
 
@@ -84,14 +84,14 @@ Module DelaunayHelper
     ''' </summary>
     ''' <param name="point">point</param>
     ''' <param name="tri">triangle with its circle</param>
-    Function IsPointInCircle(ByVal point As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, ByVal tri As Triangle) _
+    Function IsPointInCircle(ByVal point As edjyOpXl0bkauU3G8D.Point3D, ByVal tri As Triangle) _
              As Boolean
 
         Dim dist As Double
 
         ' Both this distance and Radius are rounded to five decimals, so a point whose true
         ' distance exceeds the radius by less than that rounding can still count as inside.
-        dist = Distance(point.eOqH9hyeLV, point.eHiHOULSft, tri.Center.eOqH9hyeLV, tri.Center.eHiHOULSft)
+        dist = Distance(point.X, point.Y, tri.Center.X, tri.Center.Y)
         If dist > tri.Radius Then
             Return False
         Else
@@ -105,10 +105,10 @@ Module DelaunayHelper
     ''' </summary>
     ''' <param name="points">points to sort</param>
     ''' <param name="center">center point</param>
-    Function SortByAngle(ByVal points As ArrayList, ByVal center As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy) As ArrayList
+    Function SortByAngle(ByVal points As ArrayList, ByVal center As edjyOpXl0bkauU3G8D.Point3D) As ArrayList
 
         Dim result As ArrayList
-        Dim pts() As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim pts() As edjyOpXl0bkauU3G8D.Point3D
         Dim angles() As Double
         Dim i As Integer
 
@@ -119,7 +119,7 @@ Module DelaunayHelper
 
         For i = 0 To points.Count - 1
             pts(i) = points(i)
-            angles(i) = System.Math.Atan2(pts(i).eHiHOULSft - center.eHiHOULSft, pts(i).eOqH9hyeLV - center.eOqH9hyeLV)
+            angles(i) = System.Math.Atan2(pts(i).Y - center.Y, pts(i).X - center.X)
         Next
 
         ' Array.Sort reorders pts together with their angle keys. Atan2 returns -π to π, so the
@@ -141,8 +141,8 @@ Module DelaunayHelper
     ''' <param name="startPoint">start of the segment</param>
     ''' <param name="endPoint">end of the segment</param>
     ''' <param name="tri">triangle</param>
-    Function IsSegmentCrossingTriangle(ByVal startPoint As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, _
-             ByVal endPoint As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, _
+    Function IsSegmentCrossingTriangle(ByVal startPoint As edjyOpXl0bkauU3G8D.Point3D, _
+             ByVal endPoint As edjyOpXl0bkauU3G8D.Point3D, _
              ByVal tri As Triangle) As Boolean
 
         Dim vertices As ArrayList
@@ -159,22 +159,22 @@ Module DelaunayHelper
 
         ' Rounding here and at the intersection point lets the endpoint test below match points
         ' that differ only by floating-point noise.
-        x1 = Math.Round(startPoint.eOqH9hyeLV, 3)
-        y1 = Math.Round(startPoint.eHiHOULSft, 3)
-        x2 = Math.Round(endPoint.eOqH9hyeLV, 3)
-        y2 = Math.Round(endPoint.eHiHOULSft, 3)
+        x1 = Math.Round(startPoint.X, 3)
+        y1 = Math.Round(startPoint.Y, 3)
+        x2 = Math.Round(endPoint.X, 3)
+        y2 = Math.Round(endPoint.Y, 3)
 
         For i = 0 To 2
-            Dim aP1 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-            Dim aP2 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+            Dim aP1 As edjyOpXl0bkauU3G8D.Point3D
+            Dim aP2 As edjyOpXl0bkauU3G8D.Point3D
             aP2 = Nothing
             aP1 = Nothing
             aP1 = vertices(i)
             aP2 = vertices(i + 1)
-            Dim p1_x As Double = aP1.eOqH9hyeLV
-            Dim p1_y As Double = aP1.eHiHOULSft
-            Dim p2_x As Double = aP2.eOqH9hyeLV
-            Dim p2_y As Double = aP2.eHiHOULSft
+            Dim p1_x As Double = aP1.X
+            Dim p1_y As Double = aP1.Y
+            Dim p2_x As Double = aP2.X
+            Dim p2_y As Double = aP2.Y
 
             Dim denom As Double
             denom = (p2_y - p1_y) * (x2 - x1) - (p2_x - p1_x) * (y2 - y1)
@@ -217,14 +217,14 @@ Module DelaunayHelper
     ''' <param name="lineStart">start of the line</param>
     ''' <param name="lineEnd">end of the line</param>
     ''' <param name="point">point to test</param>
-    Function IsPointOnLeft(ByVal lineStart As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, _
-             ByVal lineEnd As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy, _
-             ByVal point As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy) As Boolean
+    Function IsPointOnLeft(ByVal lineStart As edjyOpXl0bkauU3G8D.Point3D, _
+             ByVal lineEnd As edjyOpXl0bkauU3G8D.Point3D, _
+             ByVal point As edjyOpXl0bkauU3G8D.Point3D) As Boolean
 
         ' A zero cross product means the point lies on the line, and that returns False. Example:
         ' for the line (0,0) to (1,0), the point (0,1) gives 1, so it is on the left.
-        If (lineEnd.eOqH9hyeLV - lineStart.eOqH9hyeLV) * (point.eHiHOULSft - lineStart.eHiHOULSft) - _
-           (lineEnd.eHiHOULSft - lineStart.eHiHOULSft) * (point.eOqH9hyeLV - lineStart.eOqH9hyeLV) > 0 Then
+        If (lineEnd.X - lineStart.X) * (point.Y - lineStart.Y) - _
+           (lineEnd.Y - lineStart.Y) * (point.X - lineStart.X) > 0 Then
             ' a positive cross product puts the point on the left side
             Return True
         Else
@@ -237,11 +237,11 @@ Module DelaunayHelper
     ''' Centroid of a triangle
     ''' </summary>
     ''' <param name="tri">triangle</param>
-    Function TriangleCentroid(ByVal tri As Triangle) As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        Dim aP1 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        Dim aP2 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        Dim aP3 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
-        Dim aResult As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+    Function TriangleCentroid(ByVal tri As Triangle) As edjyOpXl0bkauU3G8D.Point3D
+        Dim aP1 As edjyOpXl0bkauU3G8D.Point3D
+        Dim aP2 As edjyOpXl0bkauU3G8D.Point3D
+        Dim aP3 As edjyOpXl0bkauU3G8D.Point3D
+        Dim aResult As edjyOpXl0bkauU3G8D.Point3D
 
         aP1 = Nothing
         aP2 = Nothing
@@ -252,8 +252,8 @@ Module DelaunayHelper
         aP2 = tri.P2
         aP3 = tri.P3
         ' Example: vertices (0,0), (3,0) and (0,3) give (1,1).
-        aResult.eOqH9hyeLV = (aP1.eOqH9hyeLV + aP2.eOqH9hyeLV + aP3.eOqH9hyeLV) / 3
-        aResult.eHiHOULSft = (aP1.eHiHOULSft + aP2.eHiHOULSft + aP3.eHiHOULSft) / 3
+        aResult.X = (aP1.X + aP2.X + aP3.X) / 3
+        aResult.Y = (aP1.Y + aP2.Y + aP3.Y) / 3
 
         Return aResult
     End Function
@@ -265,41 +265,41 @@ Module DelaunayHelper
     Sub AddEnclosingPoints(ByVal points As ArrayList)
         Dim maxX As Double
         Dim maxY As Double
-        Dim aP As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Dim aP As edjyOpXl0bkauU3G8D.Point3D
         Dim i As Integer
 
         aP = Nothing
 
         ' An empty list fails here, so at least one point is required.
         aP = points(0)
-        maxX = Math.Abs(aP.eOqH9hyeLV)
-        maxY = Math.Abs(aP.eHiHOULSft)
+        maxX = Math.Abs(aP.X)
+        maxY = Math.Abs(aP.Y)
 
         For i = 1 To points.Count - 1
             aP = points(i)
             ' maxX and maxY end as the largest absolute X and Y over all points, and the helpers
             ' sit at three times these. Example: points within |x| ≤ 10 and |y| ≤ 5 give (30, 0),
             ' (0, 15) and (-30, -15).
-            If Math.Abs(aP.eOqH9hyeLV) > Math.Abs(maxX) Then maxX = Math.Abs(aP.eOqH9hyeLV)
-            If Math.Abs(aP.eHiHOULSft) > Math.Abs(maxY) Then maxY = Math.Abs(aP.eHiHOULSft)
+            If Math.Abs(aP.X) > Math.Abs(maxX) Then maxX = Math.Abs(aP.X)
+            If Math.Abs(aP.Y) > Math.Abs(maxY) Then maxY = Math.Abs(aP.Y)
         Next
 
-        aP.eUkHwLDNn6 = "right"
-        aP.eOqH9hyeLV = 3 * maxX
-        aP.eHiHOULSft = 0
-        aP.eGoHZapVwe = 0
+        aP.Name = "right"
+        aP.X = 3 * maxX
+        aP.Y = 0
+        aP.Z = 0
         points.Add(aP)
 
-        aP.eUkHwLDNn6 = "up"
-        aP.eOqH9hyeLV = 0
-        aP.eHiHOULSft = 3 * maxY
-        aP.eGoHZapVwe = 0
+        aP.Name = "up"
+        aP.X = 0
+        aP.Y = 3 * maxY
+        aP.Z = 0
         points.Add(aP)
 
-        aP.eUkHwLDNn6 = "left"
-        aP.eOqH9hyeLV = -3 * maxX
-        aP.eHiHOULSft = -3 * maxY
-        aP.eGoHZapVwe = 0
+        aP.Name = "left"
+        aP.X = -3 * maxX
+        aP.Y = -3 * maxY
+        aP.Z = 0
         points.Add(aP)
 
     End Sub
@@ -307,13 +307,13 @@ Module DelaunayHelper
     '''<summary>Triangle with its circumscribed circle</summary>
     Public Structure Triangle
         '''<summary>First vertex</summary>
-        Public P1 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Public P1 As edjyOpXl0bkauU3G8D.Point3D
         '''<summary>Second vertex</summary>
-        Public P2 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Public P2 As edjyOpXl0bkauU3G8D.Point3D
         '''<summary>Third vertex</summary>
-        Public P3 As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Public P3 As edjyOpXl0bkauU3G8D.Point3D
         '''<summary>Center of the circumscribed circle</summary>
-        Public Center As edjyOpXl0bkauU3G8D.erV7ets6y5wA8wFYhy
+        Public Center As edjyOpXl0bkauU3G8D.Point3D
         '''<summary>Radius</summary>
         Public Radius As Double
     End Structure

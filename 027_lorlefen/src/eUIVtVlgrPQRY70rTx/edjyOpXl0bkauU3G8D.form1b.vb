@@ -18,8 +18,8 @@ Namespace eUIVtVlgrPQRY70rTx
         ''' <summary>Set while a map command that picks in the CAD runs; cleared when it fails part-way.</summary>
         Public CommandRunning As Boolean
 
-        ''' <summary>The point picked in the CAD for the Google map (EGSA87 X in eOqH9hyeLV, Y in eHiHOULSft).</summary>
-        Public eh9FhkIS45 As erV7ets6y5wA8wFYhy
+        ''' <summary>The point picked in the CAD for the Google map (EGSA87 X and Y).</summary>
+        Public eh9FhkIS45 As Point3D
 
         ''' <summary>The WebView2 runtime is installed when its updater has recorded a version (pv) for it.</summary>
         Public Function IsWebView2Installed() As Boolean

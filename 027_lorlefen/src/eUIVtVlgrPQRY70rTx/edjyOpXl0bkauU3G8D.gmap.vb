@@ -11,7 +11,7 @@ Namespace eUIVtVlgrPQRY70rTx
         ''' <summary>The area picked in the CAD for the Google map: its four corners in WGS84 (bottom left, top left, top right, bottom right).</summary>
         Public eDy1lTmrik, eHf12OWtBh, eZP1mpOXRG, eQc1JWfL6R As eLatLon
         ''' <summary>The same area in EGSA87: bottom left, top left and bottom right corner, its width and height, and whether it is set.</summary>
-        Public eQxRRPBoWm, eK9R1N0JVh, e9QRFiuHMK As erV7ets6y5wA8wFYhy
+        Public eQxRRPBoWm, eK9R1N0JVh, e9QRFiuHMK As Point3D
         Public eRe1oXUV5D, elL1sWt4LR As Double
         Public eW71R5RJqL As Boolean
         ''' <summary>Set when Form1's area pick has opened the map with the area.</summary>
@@ -54,22 +54,22 @@ Namespace eUIVtVlgrPQRY70rTx
         End Structure
         Public ReadOnly Property bottomLeftPoint As GridCorner
             Get
-                Return New GridCorner With {.East = eQxRRPBoWm.eOqH9hyeLV, .North = eQxRRPBoWm.eHiHOULSft}
+                Return New GridCorner With {.East = eQxRRPBoWm.X, .North = eQxRRPBoWm.Y}
             End Get
         End Property
         Public ReadOnly Property TopLeftPoint As GridCorner
             Get
-                Return New GridCorner With {.East = eK9R1N0JVh.eOqH9hyeLV, .North = eK9R1N0JVh.eHiHOULSft}
+                Return New GridCorner With {.East = eK9R1N0JVh.X, .North = eK9R1N0JVh.Y}
             End Get
         End Property
         Public ReadOnly Property BottomRightPoint As GridCorner
             Get
-                Return New GridCorner With {.East = e9QRFiuHMK.eOqH9hyeLV, .North = e9QRFiuHMK.eHiHOULSft}
+                Return New GridCorner With {.East = e9QRFiuHMK.X, .North = e9QRFiuHMK.Y}
             End Get
         End Property
         Public ReadOnly Property TopRightPoint As GridCorner
             Get
-                Return New GridCorner With {.East = e9QRFiuHMK.eOqH9hyeLV, .North = eK9R1N0JVh.eHiHOULSft}
+                Return New GridCorner With {.East = e9QRFiuHMK.X, .North = eK9R1N0JVh.Y}
             End Get
         End Property
 

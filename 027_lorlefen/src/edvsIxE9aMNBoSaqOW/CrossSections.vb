@@ -12,9 +12,9 @@ Module CrossSections
     ''' form "a+b".
     ''' </summary>
     Public Structure CrossSectionLine
-        Dim LeftPoint As erV7ets6y5wA8wFYhy
-        Dim AxisPoint As erV7ets6y5wA8wFYhy
-        Dim RightPoint As erV7ets6y5wA8wFYhy
+        Dim LeftPoint As Point3D
+        Dim AxisPoint As Point3D
+        Dim RightPoint As Point3D
         Dim Station As String
     End Structure
 
@@ -34,25 +34,25 @@ Module CrossSections
     Public DataList9 As ArrayList = New ArrayList
 
     ''' <summary>
-    ''' Height on the plane through the triangle's three vertices, with eOqH9hyeLV and eHiHOULSft as
-    ''' x and y and eGoHZapVwe as z. The point need not lie inside the triangle. Example: vertices
+    ''' Height (Z) on the plane through the triangle's three vertices at the point's X and Y.
+    ''' The point need not lie inside the triangle. Example: vertices
     ''' (0,0,0), (1,0,0), (0,1,1) give the plane z = y, so (0.25, 0.5) returns 0.5.
     ''' </summary>
-    Function InterpolateZ(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As DelaunayHelper.Triangle) As Double
-        Dim x1 As Double = triangle.P1.eOqH9hyeLV
-        Dim y1 As Double = triangle.P1.eHiHOULSft
-        Dim z1 As Double = triangle.P1.eGoHZapVwe
+    Function InterpolateZ(ByVal point As Point3D, ByVal triangle As DelaunayHelper.Triangle) As Double
+        Dim x1 As Double = triangle.P1.X
+        Dim y1 As Double = triangle.P1.Y
+        Dim z1 As Double = triangle.P1.Z
 
-        Dim x2 As Double = triangle.P2.eOqH9hyeLV
-        Dim y2 As Double = triangle.P2.eHiHOULSft
-        Dim z2 As Double = triangle.P2.eGoHZapVwe
+        Dim x2 As Double = triangle.P2.X
+        Dim y2 As Double = triangle.P2.Y
+        Dim z2 As Double = triangle.P2.Z
 
-        Dim x3 As Double = triangle.P3.eOqH9hyeLV
-        Dim y3 As Double = triangle.P3.eHiHOULSft
-        Dim z3 As Double = triangle.P3.eGoHZapVwe
+        Dim x3 As Double = triangle.P3.X
+        Dim y3 As Double = triangle.P3.Y
+        Dim z3 As Double = triangle.P3.Z
 
-        Dim x As Double = point.eOqH9hyeLV
-        Dim y As Double = point.eHiHOULSft
+        Dim x As Double = point.X
+        Dim y As Double = point.Y
         Dim aa As Double = y1 * (z3 - z2) + y2 * (z1 - z3) + y3 * (z2 - z1)
         Dim bb As Double = x1 * (z3 - z2) + x2 * (z1 - z3) + x3 * (z2 - z1)
         ' cc is twice the signed plan area of the triangle. It is zero when the vertices are
@@ -69,7 +69,7 @@ Module CrossSections
     ''' accepted if the rightward ray, the leftward ray or an exact plan-coordinate vertex match
     ''' accepts it.
     ''' </summary>
-    Function IsPointInTriangle(ByVal point As erV7ets6y5wA8wFYhy, ByVal triangle As DelaunayHelper.Triangle) As Boolean
+    Function IsPointInTriangle(ByVal point As Point3D, ByVal triangle As DelaunayHelper.Triangle) As Boolean
         Dim triangle_list As New ArrayList()
         triangle_list.Add(triangle.P1)
         triangle_list.Add(triangle.P2)
@@ -83,12 +83,12 @@ Module CrossSections
         Return False
     End Function
 
-    Function IsTriangleVertex(ByVal triangle As DelaunayHelper.Triangle, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
-        If point.eOqH9hyeLV = triangle.P1.eOqH9hyeLV And point.eHiHOULSft = triangle.P1.eHiHOULSft Then
+    Function IsTriangleVertex(ByVal triangle As DelaunayHelper.Triangle, ByVal point As Point3D) As Boolean
+        If point.X = triangle.P1.X And point.Y = triangle.P1.Y Then
             Return True
-        ElseIf point.eOqH9hyeLV = triangle.P2.eOqH9hyeLV And point.eHiHOULSft = triangle.P2.eHiHOULSft Then
+        ElseIf point.X = triangle.P2.X And point.Y = triangle.P2.Y Then
             Return True
-        ElseIf point.eOqH9hyeLV = triangle.P3.eOqH9hyeLV And point.eHiHOULSft = triangle.P3.eHiHOULSft Then
+        ElseIf point.X = triangle.P3.X And point.Y = triangle.P3.Y Then
             Return True
         Else
             Return False
@@ -101,9 +101,9 @@ Module CrossSections
     ''' (min_gwn_x, min_gwn_y) to (min_meikt_x, max_gwn_x). Each edge runs from (max_meikt_x,
     ''' min_meikt_y) to (max_meikt_y, max_gwn_y).
     ''' </summary>
-    Function IsInsideByRightRay(ByVal polygon As ArrayList, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
-        Dim pol1 As erV7ets6y5wA8wFYhy
-        Dim pol2 As erV7ets6y5wA8wFYhy
+    Function IsInsideByRightRay(ByVal polygon As ArrayList, ByVal point As Point3D) As Boolean
+        Dim pol1 As Point3D
+        Dim pol2 As Point3D
         Dim min_gwn_x As Double
         Dim max_gwn_x As Double
         Dim min_gwn_y As Double
@@ -119,17 +119,17 @@ Module CrossSections
         Dim metritis As Integer
         Dim qs3 As Double
         Dim qs4 As Double
-        min_gwn_x = point.eOqH9hyeLV
-        min_gwn_y = point.eHiHOULSft
+        min_gwn_x = point.X
+        min_gwn_y = point.Y
         min_meikt_x = 1000000000000000000
-        max_gwn_x = point.eHiHOULSft
+        max_gwn_x = point.Y
         For metritis = 0 To polygon.Count - 2
             pol1 = polygon.Item(metritis)
             pol2 = polygon.Item(metritis + 1)
-            max_meikt_x = pol1.eOqH9hyeLV
-            min_meikt_y = pol1.eHiHOULSft
-            max_meikt_y = pol2.eOqH9hyeLV
-            max_gwn_y = pol2.eHiHOULSft
+            max_meikt_x = pol1.X
+            min_meikt_y = pol1.Y
+            max_meikt_y = pol2.X
+            max_gwn_y = pol2.Y
             paronomastis = ((max_gwn_y - min_meikt_y) * (min_meikt_x - min_gwn_x)) - ((max_meikt_y - max_meikt_x) * (max_gwn_x - min_gwn_y))
             ' Edges parallel to the ray are skipped, so a horizontal edge never counts.
             If paronomastis = 0 Then Continue For
@@ -152,9 +152,9 @@ Module CrossSections
     ''' <summary>
     ''' Same crossing count with the ray running left to x = −1e18.
     ''' </summary>
-    Function IsInsideByLeftRay(ByVal polygon As ArrayList, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
-        Dim pol1 As erV7ets6y5wA8wFYhy
-        Dim pol2 As erV7ets6y5wA8wFYhy
+    Function IsInsideByLeftRay(ByVal polygon As ArrayList, ByVal point As Point3D) As Boolean
+        Dim pol1 As Point3D
+        Dim pol2 As Point3D
         Dim min_gwn_x As Double
         Dim max_gwn_x As Double
         Dim min_gwn_y As Double
@@ -170,17 +170,17 @@ Module CrossSections
         Dim metritis As Integer
         Dim qs3 As Double
         Dim qs4 As Double
-        min_gwn_x = point.eOqH9hyeLV
-        min_gwn_y = point.eHiHOULSft
+        min_gwn_x = point.X
+        min_gwn_y = point.Y
         min_meikt_x = -1000000000000000000
-        max_gwn_x = point.eHiHOULSft
+        max_gwn_x = point.Y
         For metritis = 0 To polygon.Count - 2
             pol1 = polygon.Item(metritis)
             pol2 = polygon.Item(metritis + 1)
-            max_meikt_x = pol1.eOqH9hyeLV
-            min_meikt_y = pol1.eHiHOULSft
-            max_meikt_y = pol2.eOqH9hyeLV
-            max_gwn_y = pol2.eHiHOULSft
+            max_meikt_x = pol1.X
+            min_meikt_y = pol1.Y
+            max_meikt_y = pol2.X
+            max_gwn_y = pol2.Y
             paronomastis = ((max_gwn_y - min_meikt_y) * (min_meikt_x - min_gwn_x)) - ((max_meikt_y - max_meikt_x) * (max_gwn_x - min_gwn_y))
             If paronomastis = 0 Then Continue For
             qs3 = (max_meikt_y - max_meikt_x) * (min_gwn_y - min_meikt_y) - (max_gwn_y - min_meikt_y) * (min_gwn_x - max_meikt_x)
@@ -203,7 +203,7 @@ Module CrossSections
     ''' both accepted in [0, 1], so touching ends count. Only x and y of intersection are written.
     ''' Example: AB (0,0)–(2,0) and CD (1,−1)–(1,1) give t1 = t2 = 0.5 and the point (1, 0).
     ''' </summary>
-    Function GetSegmentIntersection(ByVal ax As Double, ByVal ay As Double, ByVal bx As Double, ByVal by As Double, ByVal cx As Double, ByVal cy As Double, ByVal dx As Double, ByVal dy As Double, ByRef intersection As erV7ets6y5wA8wFYhy) As Boolean
+    Function GetSegmentIntersection(ByVal ax As Double, ByVal ay As Double, ByVal bx As Double, ByVal by As Double, ByVal cx As Double, ByVal cy As Double, ByVal dx As Double, ByVal dy As Double, ByRef intersection As Point3D) As Boolean
         Dim x1 As Double = ax
         Dim y1 As Double = ay
         Dim x2 As Double = bx
@@ -225,8 +225,8 @@ Module CrossSections
         Dim t1 = eswteriko_x / paronomastis
         Dim t2 = eswteriko_y / paronomastis
         If t1 >= 0 AndAlso t1 <= 1 AndAlso t2 >= 0 AndAlso t2 <= 1 Then
-            intersection.eOqH9hyeLV = x1 + t1 * (x2 - x1)
-            intersection.eHiHOULSft = y1 + t1 * (y2 - y1)
+            intersection.X = x1 + t1 * (x2 - x1)
+            intersection.Y = y1 + t1 * (y2 - y1)
             Return True
         Else
             Return False
@@ -237,12 +237,12 @@ Module CrossSections
     ''' Matches on x and y rounded to 3 decimals, ignoring z. Math.Round rounds halves to even. Two
     ''' values closer than 0.001 can still round to different numbers and fail to match.
     ''' </summary>
-    Function ContainsPoint(ByVal points As ArrayList, ByVal point As erV7ets6y5wA8wFYhy) As Boolean
-        Dim h As erV7ets6y5wA8wFYhy
+    Function ContainsPoint(ByVal points As ArrayList, ByVal point As Point3D) As Boolean
+        Dim h As Point3D
         For metritis = 0 To points.Count - 1
             h = points.Item(metritis)
-            If Math.Round(h.eOqH9hyeLV, 3) = Math.Round(point.eOqH9hyeLV, 3) Then
-                If Math.Round(h.eHiHOULSft, 3) = Math.Round(point.eHiHOULSft, 3) Then Return True
+            If Math.Round(h.X, 3) = Math.Round(point.X, 3) Then
+                If Math.Round(h.Y, 3) = Math.Round(point.Y, 3) Then Return True
             End If
         Next
         Return False
@@ -252,12 +252,12 @@ Module CrossSections
     ''' Bearing measured clockwise from the +y axis, in [0, 2π). Example: toward (1, 1) gives π/4,
     ''' toward (1, −1) gives 3π/4. Coincident points fall through every branch and return 0.
     ''' </summary>
-    Function Azimuth(ByVal fromPoint As erV7ets6y5wA8wFYhy, ByVal toPoint As erV7ets6y5wA8wFYhy) As Double
+    Function Azimuth(ByVal fromPoint As Point3D, ByVal toPoint As Point3D) As Double
         Dim gonia As Double
         Dim xdiaf As Double
         Dim ydiaf As Double
-        xdiaf = toPoint.eOqH9hyeLV - fromPoint.eOqH9hyeLV
-        ydiaf = toPoint.eHiHOULSft - fromPoint.eHiHOULSft
+        xdiaf = toPoint.X - fromPoint.X
+        ydiaf = toPoint.Y - fromPoint.Y
         If xdiaf > 0 And ydiaf > 0 Then
             gonia = Math.Atan(Math.Abs(xdiaf / ydiaf))
             Return gonia
@@ -300,16 +300,16 @@ Module CrossSections
     End Function
 
     ''' <summary>
-    ''' Rotates clockwise by angle and appends to target, which is not cleared first. eGoHZapVwe is
+    ''' Rotates clockwise by angle and appends to target, which is not cleared first. Z is
     ''' not assigned here; RotatePointsInPlace carries it over.
     ''' </summary>
     Sub RotatePoints(ByVal angle As Double, ByVal source As ArrayList, ByRef target As ArrayList)
-        Dim h As erV7ets6y5wA8wFYhy
-        Dim vr As erV7ets6y5wA8wFYhy
+        Dim h As Point3D
+        Dim vr As Point3D
         For metritis = 0 To source.Count - 1
             h = source.Item(metritis)
-            vr.eOqH9hyeLV = h.eOqH9hyeLV * Math.Cos(angle) + h.eHiHOULSft * Math.Sin(angle)
-            vr.eHiHOULSft = -h.eOqH9hyeLV * Math.Sin(angle) + h.eHiHOULSft * Math.Cos(angle)
+            vr.X = h.X * Math.Cos(angle) + h.Y * Math.Sin(angle)
+            vr.Y = -h.X * Math.Sin(angle) + h.Y * Math.Cos(angle)
             target.Add(vr)
         Next
     End Sub
@@ -322,62 +322,62 @@ Module CrossSections
         Dim inside As Boolean
         Dim triangle_list As New ArrayList()
         Dim pol1 As New DelaunayHelper.Triangle
-        Dim tomi As erV7ets6y5wA8wFYhy
+        Dim tomi As Point3D
         Dim intersects As Boolean
         Dim exists As Boolean
         Dim pol2 As DelaunayHelper.Triangle
         ' −999.999 marks an end or axis point that no triangle contains, and the marker stays in
         ' the result. When several triangles contain a point, the last one in the list sets its
         ' height.
-        section.LeftPoint.eGoHZapVwe = -999.999
-        section.AxisPoint.eGoHZapVwe = -999.999
-        section.RightPoint.eGoHZapVwe = -999.999
+        section.LeftPoint.Z = -999.999
+        section.AxisPoint.Z = -999.999
+        section.RightPoint.Z = -999.999
         For metritis = 0 To triangles.Count - 1
             pol1 = triangles.Item(metritis)
             inside = IsPointInTriangle(section.LeftPoint, pol1)
             If inside Then
-                section.LeftPoint.eGoHZapVwe = InterpolateZ(section.LeftPoint, pol1)
+                section.LeftPoint.Z = InterpolateZ(section.LeftPoint, pol1)
             End If
             inside = IsPointInTriangle(section.AxisPoint, pol1)
             If inside Then
-                section.AxisPoint.eGoHZapVwe = InterpolateZ(section.AxisPoint, pol1)
+                section.AxisPoint.Z = InterpolateZ(section.AxisPoint, pol1)
             End If
             inside = IsPointInTriangle(section.RightPoint, pol1)
             If inside Then
-                section.RightPoint.eGoHZapVwe = InterpolateZ(section.RightPoint, pol1)
+                section.RightPoint.Z = InterpolateZ(section.RightPoint, pol1)
             End If
         Next
         triangle_list.Add(section.LeftPoint)
         triangle_list.Add(section.AxisPoint)
         triangle_list.Add(section.RightPoint)
-        tomi = New erV7ets6y5wA8wFYhy
+        tomi = New Point3D
         pol2 = New DelaunayHelper.Triangle
         ' An edge shared by two triangles yields the same crossing twice. ContainsPoint drops the
         ' repeat at 3-decimal precision, so the height comes from the triangle that produced the
         ' first copy.
         For metritis = 0 To triangles.Count - 1
             pol2 = triangles.Item(metritis)
-            intersects = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P1.X, pol2.P1.Y, pol2.P2.X, pol2.P2.Y, section.LeftPoint.X, section.LeftPoint.Y, section.RightPoint.X, section.RightPoint.Y, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
-                    tomi.eGoHZapVwe = InterpolateZ(tomi, pol2)
+                    tomi.Z = InterpolateZ(tomi, pol2)
                     triangle_list.Add(tomi)
                 End If
             End If
-            intersects = GetSegmentIntersection(pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P2.X, pol2.P2.Y, pol2.P3.X, pol2.P3.Y, section.LeftPoint.X, section.LeftPoint.Y, section.RightPoint.X, section.RightPoint.Y, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
-                    tomi.eGoHZapVwe = InterpolateZ(tomi, pol2)
+                    tomi.Z = InterpolateZ(tomi, pol2)
                     triangle_list.Add(tomi)
                 End If
             End If
-            intersects = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, section.LeftPoint.eOqH9hyeLV, section.LeftPoint.eHiHOULSft, section.RightPoint.eOqH9hyeLV, section.RightPoint.eHiHOULSft, tomi)
+            intersects = GetSegmentIntersection(pol2.P1.X, pol2.P1.Y, pol2.P3.X, pol2.P3.Y, section.LeftPoint.X, section.LeftPoint.Y, section.RightPoint.X, section.RightPoint.Y, tomi)
             If intersects = True Then
                 exists = ContainsPoint(triangle_list, tomi)
                 If exists = False Then
-                    tomi.eGoHZapVwe = InterpolateZ(tomi, pol2)
+                    tomi.Z = InterpolateZ(tomi, pol2)
                     triangle_list.Add(tomi)
                 End If
             End If
@@ -391,17 +391,17 @@ Module CrossSections
     ''' </summary>
     Sub SortByX(ByVal points As ArrayList)
         Dim no_move_occured As Boolean = True
-        Dim pol1 As erV7ets6y5wA8wFYhy
-        Dim pol2 As erV7ets6y5wA8wFYhy
+        Dim pol1 As Point3D
+        Dim pol2 As Point3D
         While no_move_occured
             no_move_occured = False
             For jw = 0 To points.Count - 2
-                pol1 = New erV7ets6y5wA8wFYhy
-                pol2 = New erV7ets6y5wA8wFYhy
+                pol1 = New Point3D
+                pol2 = New Point3D
 
                 pol1 = points.Item(jw)
                 pol2 = points.Item(jw + 1)
-                If pol2.eOqH9hyeLV < pol1.eOqH9hyeLV Then
+                If pol2.X < pol1.X Then
                     points.Item(jw) = (pol2)
                     points.Item(jw + 1) = (pol1)
                     no_move_occured = True
@@ -419,66 +419,66 @@ Module CrossSections
         Dim triangle_list As ArrayList
         Dim found As Boolean
         Dim pol2 As DelaunayHelper.Triangle
-        Dim xy As erV7ets6y5wA8wFYhy
-        Dim xz As erV7ets6y5wA8wFYhy
-        Dim xx As erV7ets6y5wA8wFYhy
-        Dim p1 As erV7ets6y5wA8wFYhy
+        Dim xy As Point3D
+        Dim xz As Point3D
+        Dim xx As Point3D
+        Dim p1 As Point3D
         Dim exists As Boolean
         For metritis = 0 To pinakas_diatomon.Count - 1
             triangle_list = New ArrayList
             pol2 = New DelaunayHelper.Triangle
 
-            xy = New erV7ets6y5wA8wFYhy
-            xz = New erV7ets6y5wA8wFYhy
-            xx = New erV7ets6y5wA8wFYhy
+            xy = New Point3D
+            xz = New Point3D
+            xx = New Point3D
 
             xy = pinakas_diatomon(metritis).LeftPoint
-            xy.eGoHZapVwe = -999.999
+            xy.Z = -999.999
             xz = pinakas_diatomon(metritis).AxisPoint
-            xz.eGoHZapVwe = -999.999
+            xz.Z = -999.999
             xx = pinakas_diatomon(metritis).RightPoint
-            xx.eGoHZapVwe = -999.999
+            xx.Z = -999.999
 
             For metritis_2 = 0 To triangles.Count - 1
                 pol2 = New DelaunayHelper.Triangle
                 pol2 = triangles.Item(metritis_2)
                 found = IsPointInTriangle(xy, pol2)
                 If found = True Then
-                    xy.eGoHZapVwe = InterpolateZ(xy, pol2)
+                    xy.Z = InterpolateZ(xy, pol2)
                     triangle_list.Add(xy)
                 End If
                 found = IsPointInTriangle(xz, pol2)
                 If found = True Then
-                    xz.eGoHZapVwe = InterpolateZ(xz, pol2)
+                    xz.Z = InterpolateZ(xz, pol2)
                     triangle_list.Add(xz)
                 End If
                 found = IsPointInTriangle(xx, pol2)
                 If found = True Then
-                    xx.eGoHZapVwe = InterpolateZ(xx, pol2)
+                    xx.Z = InterpolateZ(xx, pol2)
                     triangle_list.Add(xx)
                 End If
-                p1 = New erV7ets6y5wA8wFYhy
-                found = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                p1 = New Point3D
+                found = GetSegmentIntersection(pol2.P1.X, pol2.P1.Y, pol2.P2.X, pol2.P2.Y, pinakas_diatomon(metritis).LeftPoint.X, pinakas_diatomon(metritis).LeftPoint.Y, pinakas_diatomon(metritis).RightPoint.X, pinakas_diatomon(metritis).RightPoint.Y, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
-                        p1.eGoHZapVwe = InterpolateZ(p1, pol2)
+                        p1.Z = InterpolateZ(p1, pol2)
                         triangle_list.Add(p1)
                     End If
                 End If
-                found = GetSegmentIntersection(pol2.P2.eOqH9hyeLV, pol2.P2.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                found = GetSegmentIntersection(pol2.P2.X, pol2.P2.Y, pol2.P3.X, pol2.P3.Y, pinakas_diatomon(metritis).LeftPoint.X, pinakas_diatomon(metritis).LeftPoint.Y, pinakas_diatomon(metritis).RightPoint.X, pinakas_diatomon(metritis).RightPoint.Y, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
-                        p1.eGoHZapVwe = InterpolateZ(p1, pol2)
+                        p1.Z = InterpolateZ(p1, pol2)
                         triangle_list.Add(p1)
                     End If
                 End If
-                found = GetSegmentIntersection(pol2.P1.eOqH9hyeLV, pol2.P1.eHiHOULSft, pol2.P3.eOqH9hyeLV, pol2.P3.eHiHOULSft, pinakas_diatomon(metritis).LeftPoint.eOqH9hyeLV, pinakas_diatomon(metritis).LeftPoint.eHiHOULSft, pinakas_diatomon(metritis).RightPoint.eOqH9hyeLV, pinakas_diatomon(metritis).RightPoint.eHiHOULSft, p1)
+                found = GetSegmentIntersection(pol2.P1.X, pol2.P1.Y, pol2.P3.X, pol2.P3.Y, pinakas_diatomon(metritis).LeftPoint.X, pinakas_diatomon(metritis).LeftPoint.Y, pinakas_diatomon(metritis).RightPoint.X, pinakas_diatomon(metritis).RightPoint.Y, p1)
                 If found = True Then
                     exists = ContainsPoint(triangle_list, p1)
                     If exists = False Then
-                        p1.eGoHZapVwe = InterpolateZ(p1, pol2)
+                        p1.Z = InterpolateZ(p1, pol2)
                         triangle_list.Add(p1)
                     End If
                 End If
@@ -488,18 +488,18 @@ Module CrossSections
     End Sub
 
     ''' <summary>
-    ''' Rotates like RotatePoints but overwrites each item in place and keeps eGoHZapVwe.
+    ''' Rotates like RotatePoints but overwrites each item in place and keeps Z.
     ''' </summary>
     Sub RotatePointsInPlace(ByVal angle As Double, ByVal points As ArrayList)
-        Dim pol As erV7ets6y5wA8wFYhy
-        Dim pol_2 As erV7ets6y5wA8wFYhy
+        Dim pol As Point3D
+        Dim pol_2 As Point3D
         For metritis = 0 To points.Count - 1
-            pol = New erV7ets6y5wA8wFYhy
-            pol_2 = New erV7ets6y5wA8wFYhy
+            pol = New Point3D
+            pol_2 = New Point3D
             pol = points.Item(metritis)
-            pol_2.eOqH9hyeLV = pol.eOqH9hyeLV * Math.Cos(angle) + pol.eHiHOULSft * Math.Sin(angle)
-            pol_2.eHiHOULSft = -pol.eOqH9hyeLV * Math.Sin(angle) + pol.eHiHOULSft * Math.Cos(angle)
-            pol_2.eGoHZapVwe = pol.eGoHZapVwe
+            pol_2.X = pol.X * Math.Cos(angle) + pol.Y * Math.Sin(angle)
+            pol_2.Y = -pol.X * Math.Sin(angle) + pol.Y * Math.Cos(angle)
+            pol_2.Z = pol.Z
             points.Item(metritis) = (pol_2)
         Next
     End Sub
@@ -509,11 +509,11 @@ Module CrossSections
     ''' before this.
     ''' </summary>
     Sub UseZAsY(ByRef points As ArrayList)
-        Dim h As erV7ets6y5wA8wFYhy
+        Dim h As Point3D
         For metritis = 0 To points.Count - 1
-            h = New erV7ets6y5wA8wFYhy
+            h = New Point3D
             h = points.Item(metritis)
-            h.eHiHOULSft = h.eGoHZapVwe
+            h.Y = h.Z
             points.Item(metritis) = (h)
         Next
     End Sub
@@ -529,18 +529,18 @@ Module CrossSections
 
         Dim metritis As Integer
         Dim pinax_aktinon(1) As Double
-        Dim trent As erV7ets6y5wA8wFYhy
-        trent = New erV7ets6y5wA8wFYhy
-        Dim p5 As erV7ets6y5wA8wFYhy
-        p5 = New erV7ets6y5wA8wFYhy
+        Dim trent As Point3D
+        trent = New Point3D
+        Dim p5 As Point3D
+        p5 = New Point3D
         If profil_terrein.Count > 0 Then
-            p5 = CType(profil_terrein.Item(0), erV7ets6y5wA8wFYhy)
-            max_alti_y = p5.eGoHZapVwe
-            min_alti_y = p5.eGoHZapVwe
+            p5 = CType(profil_terrein.Item(0), Point3D)
+            max_alti_y = p5.Z
+            min_alti_y = p5.Z
         ElseIf profil_sxedio.Count > 0 Then
-            p5 = CType(profil_sxedio.Item(0), erV7ets6y5wA8wFYhy)
-            max_alti_y = p5.eGoHZapVwe
-            min_alti_y = p5.eGoHZapVwe
+            p5 = CType(profil_sxedio.Item(0), Point3D)
+            max_alti_y = p5.Z
+            min_alti_y = p5.Z
         Else
             pinax_aktinon(0) = 0
             pinax_aktinon(1) = 0
@@ -548,13 +548,13 @@ Module CrossSections
         End If
         For metritis = 0 To profil_terrein.Count - 1
             trent = profil_terrein(metritis)
-            If trent.eGoHZapVwe > max_alti_y Then max_alti_y = trent.eGoHZapVwe
-            If trent.eGoHZapVwe < min_alti_y Then min_alti_y = trent.eGoHZapVwe
+            If trent.Z > max_alti_y Then max_alti_y = trent.Z
+            If trent.Z < min_alti_y Then min_alti_y = trent.Z
         Next
         For metritis = 0 To profil_sxedio.Count - 1
-            trent = CType(profil_sxedio.Item(metritis), erV7ets6y5wA8wFYhy)
-            If trent.eGoHZapVwe > max_alti_y Then max_alti_y = trent.eGoHZapVwe
-            If trent.eGoHZapVwe < min_alti_y Then min_alti_y = trent.eGoHZapVwe
+            trent = CType(profil_sxedio.Item(metritis), Point3D)
+            If trent.Z > max_alti_y Then max_alti_y = trent.Z
+            If trent.Z < min_alti_y Then min_alti_y = trent.Z
         Next
         min_alti_y = (Math.Floor(min_alti_y / 5)) * 5
         max_alti_y = (Math.Ceiling(max_alti_y / 5)) * 5
@@ -567,11 +567,11 @@ Module CrossSections
     ''' x of the axis point after the same rotation RotatePoints applies with SectionRotationAngle.
     ''' </summary>
     Function GetRotatedAxisX(ByVal section As CrossSectionLine) As Double
-        Dim axisPoint As erV7ets6y5wA8wFYhy
-        axisPoint = New erV7ets6y5wA8wFYhy
+        Dim axisPoint As Point3D
+        axisPoint = New Point3D
         axisPoint = section.AxisPoint
         Dim gwn As Double = SectionRotationAngle(section)
-        Dim alti As Double = axisPoint.eOqH9hyeLV * Math.Cos(gwn) + axisPoint.eHiHOULSft * Math.Sin(gwn)
+        Dim alti As Double = axisPoint.X * Math.Cos(gwn) + axisPoint.Y * Math.Sin(gwn)
         Return alti
     End Function
 
@@ -579,15 +579,15 @@ Module CrossSections
     ''' corners needs at least 8 elements. It receives x,y pairs in this order: origin, origin plus
     ''' height, origin plus width and height, origin plus width.
     ''' </summary>
-    Sub GetRectangle(ByVal origin As erV7ets6y5wA8wFYhy, ByVal height As Double, ByVal width As Double, ByRef corners As Double())
-        corners(0) = origin.eOqH9hyeLV
-        corners(1) = origin.eHiHOULSft
-        corners(2) = origin.eOqH9hyeLV
-        corners(3) = origin.eHiHOULSft + height
-        corners(4) = origin.eOqH9hyeLV + width
-        corners(5) = origin.eHiHOULSft + height
-        corners(6) = origin.eOqH9hyeLV + width
-        corners(7) = origin.eHiHOULSft
+    Sub GetRectangle(ByVal origin As Point3D, ByVal height As Double, ByVal width As Double, ByRef corners As Double())
+        corners(0) = origin.X
+        corners(1) = origin.Y
+        corners(2) = origin.X
+        corners(3) = origin.Y + height
+        corners(4) = origin.X + width
+        corners(5) = origin.Y + height
+        corners(6) = origin.X + width
+        corners(7) = origin.Y
 
     End Sub
 
@@ -597,23 +597,23 @@ Module CrossSections
     ''' appended once per segment touching it. Nothing is de-duplicated.
     ''' </summary>
     Sub IntersectPolylines(ByVal firstLine As ArrayList, ByVal secondLine As ArrayList, ByRef crossings As ArrayList)
-        Dim startA As erV7ets6y5wA8wFYhy
-        Dim endA As erV7ets6y5wA8wFYhy
+        Dim startA As Point3D
+        Dim endA As Point3D
         For metritis = 0 To firstLine.Count - 2
-            startA = New erV7ets6y5wA8wFYhy
-            endA = New erV7ets6y5wA8wFYhy
+            startA = New Point3D
+            endA = New Point3D
 
-            startA = CType(firstLine.Item(metritis), erV7ets6y5wA8wFYhy)
-            endA = CType(firstLine.Item(metritis + 1), erV7ets6y5wA8wFYhy)
+            startA = CType(firstLine.Item(metritis), Point3D)
+            endA = CType(firstLine.Item(metritis + 1), Point3D)
             For iar = 0 To secondLine.Count - 2
-                Dim startB, endB, crossing As erV7ets6y5wA8wFYhy
+                Dim startB, endB, crossing As Point3D
                 Dim band As Boolean = False
-                startB = CType(secondLine.Item(iar), erV7ets6y5wA8wFYhy)
-                endB = CType(secondLine.Item(iar + 1), erV7ets6y5wA8wFYhy)
-                crossing = New erV7ets6y5wA8wFYhy
-                band = GetSegmentIntersection(startA.eOqH9hyeLV, startA.eHiHOULSft, endA.eOqH9hyeLV, endA.eHiHOULSft, startB.eOqH9hyeLV, startB.eHiHOULSft, endB.eOqH9hyeLV, endB.eHiHOULSft, crossing)
+                startB = CType(secondLine.Item(iar), Point3D)
+                endB = CType(secondLine.Item(iar + 1), Point3D)
+                crossing = New Point3D
+                band = GetSegmentIntersection(startA.X, startA.Y, endA.X, endA.Y, startB.X, startB.Y, endB.X, endB.Y, crossing)
                 If band = True Then
-                    crossing.eGoHZapVwe = crossing.eHiHOULSft
+                    crossing.Z = crossing.Y
                     crossings.Add(crossing)
                 End If
             Next
@@ -625,11 +625,11 @@ Module CrossSections
     ''' Example: baseLevel 0, height 12 and axis x 7 give 0 + 15 + 5 − 7 = 13.
     ''' </summary>
     Function GetVerticalShift(ByVal section As CrossSectionLine, ByVal baseLevel As Double, ByVal height As Double) As Double
-        Dim axisPoint As erV7ets6y5wA8wFYhy
-        axisPoint = New erV7ets6y5wA8wFYhy
+        Dim axisPoint As Point3D
+        axisPoint = New Point3D
         axisPoint = (section.AxisPoint)
         Dim gwn As Double = SectionRotationAngle(section)
-        Dim alti As Double = axisPoint.eOqH9hyeLV * Math.Cos(gwn) + axisPoint.eHiHOULSft * Math.Sin(gwn)
+        Dim alti As Double = axisPoint.X * Math.Cos(gwn) + axisPoint.Y * Math.Sin(gwn)
         Dim unit As Double = baseLevel + (Math.Ceiling(height / 5)) * 5 + 5
         Dim d As Double = unit - alti
         Return d
@@ -651,30 +651,30 @@ Module CrossSections
         If profil_sxedio.Count <= 1 Then
             Return 10
         End If
-        Dim trent As erV7ets6y5wA8wFYhy
-        trent = New erV7ets6y5wA8wFYhy
-        Dim p5 As erV7ets6y5wA8wFYhy
-        p5 = New erV7ets6y5wA8wFYhy
+        Dim trent As Point3D
+        trent = New Point3D
+        Dim p5 As Point3D
+        p5 = New Point3D
         If profil_terrein.Count > 1 Then
-            p5 = CType(profil_terrein.Item(0), erV7ets6y5wA8wFYhy)
-            max_alti = p5.eHiHOULSft
-            min_alti = p5.eHiHOULSft
+            p5 = CType(profil_terrein.Item(0), Point3D)
+            max_alti = p5.Y
+            min_alti = p5.Y
         ElseIf profil_sxedio.Count > 1 Then
-            p5 = CType(profil_sxedio.Item(0), erV7ets6y5wA8wFYhy)
-            max_alti = p5.eHiHOULSft
-            min_alti = p5.eHiHOULSft
+            p5 = CType(profil_sxedio.Item(0), Point3D)
+            max_alti = p5.Y
+            min_alti = p5.Y
         End If
         For metritis = 0 To profil_terrein.Count - 1
-            trent = New erV7ets6y5wA8wFYhy
-            trent = CType(profil_terrein.Item(metritis), erV7ets6y5wA8wFYhy)
-            If trent.eHiHOULSft > max_alti Then max_alti = trent.eHiHOULSft
-            If trent.eHiHOULSft < min_alti Then min_alti = trent.eHiHOULSft
+            trent = New Point3D
+            trent = CType(profil_terrein.Item(metritis), Point3D)
+            If trent.Y > max_alti Then max_alti = trent.Y
+            If trent.Y < min_alti Then min_alti = trent.Y
         Next
         For metritis = 0 To profil_sxedio.Count - 1
-            Dim trent2 As New erV7ets6y5wA8wFYhy
-            trent2 = CType(profil_sxedio.Item(metritis), erV7ets6y5wA8wFYhy)
-            If trent2.eHiHOULSft > max_alti Then max_alti = trent2.eHiHOULSft
-            If trent2.eHiHOULSft < min_alti Then min_alti = trent2.eHiHOULSft
+            Dim trent2 As New Point3D
+            trent2 = CType(profil_sxedio.Item(metritis), Point3D)
+            If trent2.Y > max_alti Then max_alti = trent2.Y
+            If trent2.Y < min_alti Then min_alti = trent2.Y
         Next
         Dim w As Double = ((Math.Ceiling(max_alti / 5)) * 5 - (Math.Floor(min_alti / 5)) * 5) + 10
         Return w
@@ -685,19 +685,19 @@ Module CrossSections
     ''' multiple of 5; below zero, −2.3 gives −5.
     ''' </summary>
     Function GetMinimumElevation(ByVal profil_terrein As ArrayList, ByVal profil_sxedio As ArrayList) As Double
-        Dim p1 As erV7ets6y5wA8wFYhy
-        p1 = New erV7ets6y5wA8wFYhy
-        p1 = CType(profil_terrein.Item(0), erV7ets6y5wA8wFYhy)
-        Dim min_altitude As Double = p1.eHiHOULSft
+        Dim p1 As Point3D
+        p1 = New Point3D
+        p1 = CType(profil_terrein.Item(0), Point3D)
+        Dim min_altitude As Double = p1.Y
         For metritis = 0 To profil_terrein.Count - 1
-            Dim point As New erV7ets6y5wA8wFYhy
-            point = CType(profil_terrein.Item(metritis), erV7ets6y5wA8wFYhy)
-            If point.eHiHOULSft < min_altitude Then min_altitude = point.eHiHOULSft
+            Dim point As New Point3D
+            point = CType(profil_terrein.Item(metritis), Point3D)
+            If point.Y < min_altitude Then min_altitude = point.Y
         Next
         For metritis = 0 To profil_sxedio.Count - 1
-            Dim point2 As New erV7ets6y5wA8wFYhy
-            point2 = CType(profil_sxedio.Item(metritis), erV7ets6y5wA8wFYhy)
-            If point2.eHiHOULSft < min_altitude Then min_altitude = point2.eHiHOULSft
+            Dim point2 As New Point3D
+            point2 = CType(profil_sxedio.Item(metritis), Point3D)
+            If point2.Y < min_altitude Then min_altitude = point2.Y
         Next
         Dim w As Double = Math.Floor(min_altitude / 5) * 5
         Return w
@@ -708,11 +708,11 @@ Module CrossSections
     ''' and an empty array adds nothing. Example: {1, 2, 3, 4} adds (1,2) and (3,4).
     ''' </summary>
     Sub ArrayToPoints(ByVal coordinates As Double(), ByRef points As ArrayList)
-        Dim h As erV7ets6y5wA8wFYhy
+        Dim h As Point3D
         For metritis = 0 To UBound(coordinates) - 1 Step 2
-            h = New erV7ets6y5wA8wFYhy
-            h.eOqH9hyeLV = coordinates(metritis)
-            h.eHiHOULSft = coordinates(metritis + 1)
+            h = New Point3D
+            h.X = coordinates(metritis)
+            h.Y = coordinates(metritis + 1)
             points.Add(h)
         Next
     End Sub
@@ -724,20 +724,20 @@ Module CrossSections
     ''' from it.
     ''' </summary>
     Function ComputeCutFillAreas(ByVal terrainProfile As ArrayList, ByVal designProfile As ArrayList) As Double()
-        Dim x1 As erV7ets6y5wA8wFYhy
-        Dim test As erV7ets6y5wA8wFYhy
-        x1 = New erV7ets6y5wA8wFYhy
-        test = CType(designProfile.Item(0), erV7ets6y5wA8wFYhy)
-        x1 = CType(designProfile.Item(1), erV7ets6y5wA8wFYhy)
-        If test.eOqH9hyeLV = x1.eOqH9hyeLV Then
-            If x1.eHiHOULSft = test.eHiHOULSft Then
+        Dim x1 As Point3D
+        Dim test As Point3D
+        x1 = New Point3D
+        test = CType(designProfile.Item(0), Point3D)
+        x1 = CType(designProfile.Item(1), Point3D)
+        If test.X = x1.X Then
+            If x1.Y = test.Y Then
                 designProfile.RemoveAt(0)
             End If
         End If
-        test = CType(designProfile.Item(designProfile.Count - 2), erV7ets6y5wA8wFYhy)
-        x1 = CType(designProfile.Item(designProfile.Count - 1), erV7ets6y5wA8wFYhy)
-        If test.eOqH9hyeLV = x1.eOqH9hyeLV Then
-            If x1.eHiHOULSft = test.eHiHOULSft Then
+        test = CType(designProfile.Item(designProfile.Count - 2), Point3D)
+        x1 = CType(designProfile.Item(designProfile.Count - 1), Point3D)
+        If test.X = x1.X Then
+            If x1.Y = test.Y Then
                 designProfile.RemoveAt(designProfile.Count - 1)
             End If
         End If
@@ -745,33 +745,33 @@ Module CrossSections
         ' coordinates in both lists. The matching below then compares those rounded values.
         Dim lista_2 As New ArrayList
         Dim lista_3 As New ArrayList
-        Dim traitement As erV7ets6y5wA8wFYhy
-        Dim vr As erV7ets6y5wA8wFYhy
+        Dim traitement As Point3D
+        Dim vr As Point3D
         For metritis = 0 To terrainProfile.Count - 1
-            traitement = New erV7ets6y5wA8wFYhy
-            vr = New erV7ets6y5wA8wFYhy
-            traitement = CType(terrainProfile.Item(metritis), erV7ets6y5wA8wFYhy)
-            vr.eOqH9hyeLV = Math.Round(traitement.eOqH9hyeLV, 3)
-            vr.eHiHOULSft = Math.Round(traitement.eHiHOULSft, 3)
-            vr.eGoHZapVwe = Math.Round(traitement.eGoHZapVwe, 3)
+            traitement = New Point3D
+            vr = New Point3D
+            traitement = CType(terrainProfile.Item(metritis), Point3D)
+            vr.X = Math.Round(traitement.X, 3)
+            vr.Y = Math.Round(traitement.Y, 3)
+            vr.Z = Math.Round(traitement.Z, 3)
             lista_2.Add(vr)
         Next
         For metritis = 0 To designProfile.Count - 1
-            traitement = New erV7ets6y5wA8wFYhy
-            vr = New erV7ets6y5wA8wFYhy
-            traitement = CType(designProfile.Item(metritis), erV7ets6y5wA8wFYhy)
-            vr.eOqH9hyeLV = Math.Round(traitement.eOqH9hyeLV, 3)
-            vr.eHiHOULSft = Math.Round(traitement.eHiHOULSft, 3)
-            vr.eGoHZapVwe = Math.Round(traitement.eGoHZapVwe, 3)
+            traitement = New Point3D
+            vr = New Point3D
+            traitement = CType(designProfile.Item(metritis), Point3D)
+            vr.X = Math.Round(traitement.X, 3)
+            vr.Y = Math.Round(traitement.Y, 3)
+            vr.Z = Math.Round(traitement.Z, 3)
             lista_3.Add(vr)
         Next
 
         Dim pinax_meikt(1) As Double
         Dim sum_x_synolo As Double = 0
         Dim sum_x As Double = 0
-        Dim pol As New erV7ets6y5wA8wFYhy
-        Dim prt1 As New erV7ets6y5wA8wFYhy
-        Dim prt2 As erV7ets6y5wA8wFYhy
+        Dim pol As New Point3D
+        Dim prt1 As New Point3D
+        Dim prt2 As Point3D
         Dim list_tomes As New ArrayList
         ' The first piece opens at the first design point. Terrain point 0 is never added, so the
         ' walk starts at terrain index 1.
@@ -779,8 +779,8 @@ Module CrossSections
         list_tomes.Add(pol)
 
         For metritis_2 = 1 To lista_2.Count - 1
-            prt2 = New erV7ets6y5wA8wFYhy
-            prt2 = CType(lista_2.Item(metritis_2), erV7ets6y5wA8wFYhy)
+            prt2 = New Point3D
+            prt2 = CType(lista_2.Item(metritis_2), Point3D)
             ' A terrain point that also lies on the design profile closes a piece. The polygon is
             ' the terrain points gathered since the previous shared point, followed by the design
             ' points between the two shared points in reverse order.
@@ -805,7 +805,7 @@ Module CrossSections
                 ' The list is emptied and the shared point is added right after, so each piece
                 ' starts at the point that closed the previous one.
                 list_tomes.Clear()
-                Dim pol4 As New erV7ets6y5wA8wFYhy
+                Dim pol4 As New Point3D
                 pol4 = prt1
                 pol = prt2
             End If
@@ -825,26 +825,26 @@ Module CrossSections
     ''' </summary>
     Function PolygonArea(ByVal polygon As ArrayList) As Double
         Dim sum_x As Double
-        Dim pol_1 As erV7ets6y5wA8wFYhy
-        Dim pol_2 As erV7ets6y5wA8wFYhy
-        Dim pol_3 As erV7ets6y5wA8wFYhy
+        Dim pol_1 As Point3D
+        Dim pol_2 As Point3D
+        Dim pol_3 As Point3D
         For metritis = 1 To polygon.Count - 2
-            pol_1 = New erV7ets6y5wA8wFYhy
-            pol_2 = New erV7ets6y5wA8wFYhy
-            pol_3 = New erV7ets6y5wA8wFYhy
-            pol_1 = CType(polygon.Item(metritis), erV7ets6y5wA8wFYhy)
-            pol_2 = CType(polygon.Item(metritis + 1), erV7ets6y5wA8wFYhy)
-            pol_3 = CType(polygon.Item(metritis - 1), erV7ets6y5wA8wFYhy)
-            sum_x = sum_x + pol_1.eHiHOULSft * (pol_2.eOqH9hyeLV - pol_3.eOqH9hyeLV)
+            pol_1 = New Point3D
+            pol_2 = New Point3D
+            pol_3 = New Point3D
+            pol_1 = CType(polygon.Item(metritis), Point3D)
+            pol_2 = CType(polygon.Item(metritis + 1), Point3D)
+            pol_3 = CType(polygon.Item(metritis - 1), Point3D)
+            sum_x = sum_x + pol_1.Y * (pol_2.X - pol_3.X)
         Next
-        pol_1 = CType(polygon.Item(0), erV7ets6y5wA8wFYhy)
-        pol_2 = CType(polygon.Item(1), erV7ets6y5wA8wFYhy)
-        pol_3 = CType(polygon.Item(polygon.Count - 1), erV7ets6y5wA8wFYhy)
-        sum_x = sum_x + pol_1.eHiHOULSft * (pol_2.eOqH9hyeLV - pol_3.eOqH9hyeLV)
-        pol_1 = CType(polygon.Item(polygon.Count - 1), erV7ets6y5wA8wFYhy)
-        pol_2 = CType(polygon.Item(0), erV7ets6y5wA8wFYhy)
-        pol_3 = CType(polygon.Item(polygon.Count - 2), erV7ets6y5wA8wFYhy)
-        sum_x = sum_x + pol_1.eHiHOULSft * (pol_2.eOqH9hyeLV - pol_3.eOqH9hyeLV)
+        pol_1 = CType(polygon.Item(0), Point3D)
+        pol_2 = CType(polygon.Item(1), Point3D)
+        pol_3 = CType(polygon.Item(polygon.Count - 1), Point3D)
+        sum_x = sum_x + pol_1.Y * (pol_2.X - pol_3.X)
+        pol_1 = CType(polygon.Item(polygon.Count - 1), Point3D)
+        pol_2 = CType(polygon.Item(0), Point3D)
+        pol_3 = CType(polygon.Item(polygon.Count - 2), Point3D)
+        sum_x = sum_x + pol_1.Y * (pol_2.X - pol_3.X)
         Return sum_x / 2
     End Function
 
@@ -870,33 +870,33 @@ Module CrossSections
     ''' greater than the last's.
     ''' </summary>
     Sub OrderPointsByNearest(ByRef points As ArrayList)
-        Dim farEnd As erV7ets6y5wA8wFYhy
-        Dim lastPoint As erV7ets6y5wA8wFYhy
-        Dim farStart As erV7ets6y5wA8wFYhy
-        farEnd = New erV7ets6y5wA8wFYhy
-        lastPoint = New erV7ets6y5wA8wFYhy
-        farStart = New erV7ets6y5wA8wFYhy
-        Dim list_1 As New List(Of erV7ets6y5wA8wFYhy)
+        Dim farEnd As Point3D
+        Dim lastPoint As Point3D
+        Dim farStart As Point3D
+        farEnd = New Point3D
+        lastPoint = New Point3D
+        farStart = New Point3D
+        Dim list_1 As New List(Of Point3D)
         Dim i, j, k As Integer
-        Dim list_2 As New List(Of erV7ets6y5wA8wFYhy)
+        Dim list_2 As New List(Of Point3D)
         Dim a1, a2 As Double
-        Dim apostasi_1, apostasi_2 As erV7ets6y5wA8wFYhy
-        Dim points_1 As erV7ets6y5wA8wFYhy
+        Dim apostasi_1, apostasi_2 As Point3D
+        Dim points_1 As Point3D
         For i = 0 To points.Count - 1
-            Dim item As erV7ets6y5wA8wFYhy
-            item = CType(points.Item(i), erV7ets6y5wA8wFYhy)
+            Dim item As Point3D
+            item = CType(points.Item(i), Point3D)
             list_1.Add(item)
         Next
-        points_1 = New erV7ets6y5wA8wFYhy
+        points_1 = New Point3D
         k = list_1.Count - 1
         farStart = list_1.Item(0)
         farEnd = list_1.Item(1)
-        a1 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+        a1 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         For i = 0 To list_1.Count - 1
-            apostasi_1 = CType(list_1.Item(i), erV7ets6y5wA8wFYhy)
+            apostasi_1 = CType(list_1.Item(i), Point3D)
             For j = 0 To list_1.Count - 1
-                apostasi_2 = CType(list_1.Item(j), erV7ets6y5wA8wFYhy)
-                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(apostasi_1.eOqH9hyeLV, apostasi_1.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
+                apostasi_2 = CType(list_1.Item(j), Point3D)
+                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(apostasi_1.X, apostasi_1.Y, apostasi_2.X, apostasi_2.Y)
                 If a1 < a2 Then
                     a1 = a2
                     farStart = apostasi_1
@@ -906,14 +906,14 @@ Module CrossSections
         Next
         list_2.Add(farStart)
         list_1.Remove(farStart)
-        points_1 = New erV7ets6y5wA8wFYhy
-        Dim apostasi As Double = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+        points_1 = New Point3D
+        Dim apostasi As Double = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         ' k is the original count minus one, so the loop stops once list_2 holds every point.
         While list_2.Count - 1 <> k
-            lastPoint = CType(list_2.Item(list_2.Count - 1), erV7ets6y5wA8wFYhy)
+            lastPoint = CType(list_2.Item(list_2.Count - 1), Point3D)
             For i = 0 To list_1.Count - 1
-                apostasi_2 = CType(list_1.Item(i), erV7ets6y5wA8wFYhy)
-                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(lastPoint.eOqH9hyeLV, lastPoint.eHiHOULSft, apostasi_2.eOqH9hyeLV, apostasi_2.eHiHOULSft)
+                apostasi_2 = CType(list_1.Item(i), Point3D)
+                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(lastPoint.X, lastPoint.Y, apostasi_2.X, apostasi_2.Y)
                 If a2 < apostasi AndAlso a2 <> 0 Then
                     apostasi = a2
                     points_1 = apostasi_2
@@ -922,19 +922,19 @@ Module CrossSections
             list_2.Add(points_1)
             list_1.Remove(points_1)
             ' The search bound is reset to the largest pair value before each step.
-            apostasi = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.eOqH9hyeLV, farStart.eHiHOULSft, farEnd.eOqH9hyeLV, farEnd.eHiHOULSft)
+            apostasi = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         End While
 
         points.Clear()
-        Dim apost As erV7ets6y5wA8wFYhy
+        Dim apost As Point3D
         For i = 0 To list_2.Count - 1
-            apost = CType(list_2.Item(i), erV7ets6y5wA8wFYhy)
+            apost = CType(list_2.Item(i), Point3D)
             points.Add(apost)
         Next
-        Dim pr1, pr2 As erV7ets6y5wA8wFYhy
-        pr1 = CType(points.Item(0), erV7ets6y5wA8wFYhy)
-        pr2 = CType(points.Item(points.Count - 1), erV7ets6y5wA8wFYhy)
-        If pr1.eOqH9hyeLV > pr2.eOqH9hyeLV Then
+        Dim pr1, pr2 As Point3D
+        pr1 = CType(points.Item(0), Point3D)
+        pr2 = CType(points.Item(points.Count - 1), Point3D)
+        If pr1.X > pr2.X Then
             points.Reverse()
         End If
     End Sub
