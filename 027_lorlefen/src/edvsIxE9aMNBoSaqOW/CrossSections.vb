@@ -864,7 +864,7 @@ Module CrossSections
     End Function
 
     ''' <summary>
-    ''' Needs at least two points. Starts at one end of the pair with the largest euYvZwEmoN value.
+    ''' Needs at least two points. Starts at one end of the pair with the largest Distance value.
     ''' It then keeps appending the remaining point with the smallest nonzero value from the last
     ''' appended point. At the end the list is reversed if needed so the first point's x is not
     ''' greater than the last's.
