@@ -77,10 +77,10 @@ Partial Public Class Form1
                     Thread.Sleep(GlobalData.timeWaitOrderExecute)
                     ' Index 0 is x and index 1 is y. The second point is derived from the first by
                     ' the CAD model.
-                    GlobalData.e1VRk8nPPP = CType(GlobalData.cadCommands.GetPoint(Protector.ekyHrWWdEQ(144812)), Double())
+                    GlobalData.gmapFirstPoint = CType(GlobalData.cadCommands.GetPoint(Protector.ekyHrWWdEQ(144812)), Double())
 
                     Thread.Sleep(GlobalData.timeWaitOrderExecute)
-                    GlobalData.eOMRh0F6xP = CType(GlobalData.cadCommands.GetCorner(GlobalData.e1VRk8nPPP, Protector.ekyHrWWdEQ(144916)), Double())
+                    GlobalData.gmapSecondPoint = CType(GlobalData.cadCommands.GetCorner(GlobalData.gmapFirstPoint, Protector.ekyHrWWdEQ(144916)), Double())
 
                     Thread.Sleep(GlobalData.timeWaitOrderExecute)
 
@@ -95,11 +95,11 @@ Partial Public Class Form1
 
                 ' Despite the min/max names, these are just the first picked point and the point
                 ' returned for it. Their order is only settled by the sort below.
-                Dim x_min_grgs87 As Double = GlobalData.e1VRk8nPPP(0)
-                Dim y_min_grgs87 As Double = GlobalData.e1VRk8nPPP(1)
+                Dim x_min_grgs87 As Double = GlobalData.gmapFirstPoint(0)
+                Dim y_min_grgs87 As Double = GlobalData.gmapFirstPoint(1)
 
-                Dim x_max_grgs87 As Double = GlobalData.eOMRh0F6xP(0)
-                Dim y_max_grgs87 As Double = GlobalData.eOMRh0F6xP(1)
+                Dim x_max_grgs87 As Double = GlobalData.gmapSecondPoint(0)
+                Dim y_max_grgs87 As Double = GlobalData.gmapSecondPoint(1)
 
                 ' Each bound is inclusive, so 80000 and 1050000 pass. The first failing check
                 ' shows its own message and stops before any conversion or map work.
@@ -146,34 +146,34 @@ Partial Public Class Form1
 
                 northWestCoord.x = CType(arr1(0), Double)
                 northWestCoord.y = CType(arr2(0), Double)
-                GlobalData.eQxRRPBoWm = New GlobalData.Point3D With {.X = northWestCoord.x, .Y = northWestCoord.y}
+                GlobalData.BottomLeftEgsa = New GlobalData.Point3D With {.X = northWestCoord.x, .Y = northWestCoord.y}
                 northEastCoord.x = CType(arr1(0), Double)
                 northEastCoord.y = CType(arr2(1), Double)
-                GlobalData.eK9R1N0JVh = New GlobalData.Point3D With {.X = northEastCoord.x, .Y = northEastCoord.y}
+                GlobalData.TopLeftEgsa = New GlobalData.Point3D With {.X = northEastCoord.x, .Y = northEastCoord.y}
                 southEastCoord.x = CType(arr1(1), Double)
                 southEastCoord.y = CType(arr2(1), Double)
                 southWestCoord.x = CType(arr1(1), Double)
                 southWestCoord.y = CType(arr2(0), Double)
-                GlobalData.e9QRFiuHMK = New GlobalData.Point3D With {.X = southWestCoord.x, .Y = southWestCoord.y}
+                GlobalData.BottomRightEgsa = New GlobalData.Point3D With {.X = southWestCoord.x, .Y = southWestCoord.y}
 
 
                 ' Width is the larger x minus the smaller, and height the larger y minus the
                 ' smaller, so neither can be negative. For example, x 420000/450000 and y
                 ' 4200000/4210000 give 30000 by 10000.
-                GlobalData.eRe1oXUV5D = southWestCoord.x - northWestCoord.x
-                GlobalData.elL1sWt4LR = northEastCoord.y - northWestCoord.y
+                GlobalData.AreaWidth = southWestCoord.x - northWestCoord.x
+                GlobalData.AreaHeight = northEastCoord.y - northWestCoord.y
 
-                GlobalData.eDy1lTmrik.e11HVGXOA3 = CType(GE.latwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.eDy1lTmrik.efqHa0KMqN = CType(GE.lonwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.eHf12OWtBh.e11HVGXOA3 = CType(GE.latwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.eHf12OWtBh.efqHa0KMqN = CType(GE.lonwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.eZP1mpOXRG.e11HVGXOA3 = CType(GE.latwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.eZP1mpOXRG.efqHa0KMqN = CType(GE.lonwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.eQc1JWfL6R.e11HVGXOA3 = CType(GE.latwgs(southWestCoord.x, southWestCoord.y), Double)
-                GlobalData.eQc1JWfL6R.efqHa0KMqN = CType(GE.lonwgs(southWestCoord.x, southWestCoord.y), Double)
+                GlobalData.BottomLeftLatLng.Lat = CType(GE.latwgs(northWestCoord.x, northWestCoord.y), Double)
+                GlobalData.BottomLeftLatLng.Lng = CType(GE.lonwgs(northWestCoord.x, northWestCoord.y), Double)
+                GlobalData.TopLeftLatLng.Lat = CType(GE.latwgs(northEastCoord.x, northEastCoord.y), Double)
+                GlobalData.TopLeftLatLng.Lng = CType(GE.lonwgs(northEastCoord.x, northEastCoord.y), Double)
+                GlobalData.TopRightLatLng.Lat = CType(GE.latwgs(southEastCoord.x, southEastCoord.y), Double)
+                GlobalData.TopRightLatLng.Lng = CType(GE.lonwgs(southEastCoord.x, southEastCoord.y), Double)
+                GlobalData.BottomRightLatLng.Lat = CType(GE.latwgs(southWestCoord.x, southWestCoord.y), Double)
+                GlobalData.BottomRightLatLng.Lng = CType(GE.lonwgs(southWestCoord.x, southWestCoord.y), Double)
 
                 ' Both flags are set only after all eight conversions have succeeded.
-                GlobalData.eW71R5RJqL = True
+                GlobalData.AreaIsSet = True
                 GlobalData.FormLoadedSuccessfully = True
 
                 Dim GoogleMap As New Form_GoogleMap_2

@@ -22,8 +22,8 @@ Partial Public Class Form_GoogleMap_2
     Public Sub gotoLocationWhenMapBrowserStarts()
         Timer_GoToPoint_ID.Start()
         Timer_GoToPolyline.Start()
-        If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = True Then
-            esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN)
+        If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = True Then
+            esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
         End If
     End Sub
     ''' <summary>
@@ -39,8 +39,8 @@ Partial Public Class Form_GoogleMap_2
             ' 200 and overlap 20 give a step of 160 and Ceiling(6.25) = 7 tiles. An overlap of 100
             ' or a zero tile size gives an infinite quotient, so CInt throws, the catch swallows
             ' it and the counts keep their last values.
-            Me.XimageCount = CInt(Math.Ceiling(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eRe1oXUV5D / (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehn1guJ4sX * (1 - (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ / 100)))))
-            Me.YimageCount = CInt(Math.Ceiling(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.elL1sWt4LR / (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1E4DVe8 * (1 - (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio / 100)))))
+            Me.XimageCount = CInt(Math.Ceiling(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaWidth / (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWidth * (1 - (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX / 100)))))
+            Me.YimageCount = CInt(Math.Ceiling(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaHeight / (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileHeight * (1 - (eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY / 100)))))
             Me.TotalImageCount = XimageCount * YimageCount
         Catch ex As Exception
         End Try
@@ -59,17 +59,17 @@ Partial Public Class Form_GoogleMap_2
             System.Threading.Thread.CurrentThread.CurrentUICulture = culture
 
             If My.Settings.GoogleMapShowIcons = True Then
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180736)
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180736)
             Else
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180808)
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180808)
             End If
 
             LabelFotomosaiko.Text = ""
             GroupBox_mapTiles.Hide()
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eM511WDVIq = My.Settings.gmap_TransWait
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ = My.Settings.gmap_OverlapX
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio = My.Settings.gmap_OverlapY
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds = My.Settings.gmap_TransWait
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX = My.Settings.gmap_OverlapX
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY = My.Settings.gmap_OverlapY
             ' CEF can be initialized only once per process, so reopening the form must skip this
             ' step.
             If Cef.IsInitialized = False Then
@@ -77,7 +77,7 @@ Partial Public Class Form_GoogleMap_2
                 Cef.Initialize(settings)
             End If
 
-            MapBrowser = New ChromiumWebBrowser(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK)
+            MapBrowser = New ChromiumWebBrowser(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl)
             SplitContainer_GoogleMapViewer.Panel2.Controls.Add(MapBrowser)
 
             ' FrameLoadEnd fires for every finished frame load, including reloads, and it runs on
@@ -112,7 +112,7 @@ Partial Public Class Form_GoogleMap_2
             Try
                 cadReady = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180962), CallType.Get))
                 If cadReady = False Then
-                    Class_Varius.lorlefen_message5(eMUZFQZGgY, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eLv13RdIqa, "")
+                    Class_Varius.lorlefen_message5(eMUZFQZGgY, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.CadNotReadyMessage, "")
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
@@ -122,16 +122,16 @@ Partial Public Class Form_GoogleMap_2
                 ' below shows, maximizes and activates it again, so any new return path needs the
                 ' same three calls.
                 Me.Hide()
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180988) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQg10K07v7, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181034))
+                Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180988) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaPickPromptSuffix, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181034))
                 Dim woWgsCalculator As New gs2wg.Class1
                 Try
                     ' The first point is read back from secondPointArgs(0) after the second call,
                     ' so whatever that call leaves in the array element is what gets stored.
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181080), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181100)), Double())
-                    Dim secondPointArgs() As Object = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181204)}
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181080), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181100)), Double())
+                    Dim secondPointArgs() As Object = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181204)}
                     Dim secondPointResult As Object = CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181182), CallType.Get, secondPointArgs)
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP = CType(secondPointArgs(0), Double())
-                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eOMRh0F6xP = CType(secondPointResult, Double())
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint = CType(secondPointArgs(0), Double())
+                    eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapSecondPoint = CType(secondPointResult, Double())
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181290), "")
                     Show()
@@ -142,10 +142,10 @@ Partial Public Class Form_GoogleMap_2
                 Dim alist As New ArrayList
                 Dim blist As New ArrayList
                 Dim a1, b1, c1, d1 As Double
-                a1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP(0)
-                b1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e1VRk8nPPP(1)
-                c1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eOMRh0F6xP(0)
-                d1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eOMRh0F6xP(1)
+                a1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint(0)
+                b1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint(1)
+                c1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapSecondPoint(0)
+                d1 = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapSecondPoint(1)
                 ' Each coordinate is checked on its own against the accepted grid range before
                 ' anything shared is written, so a rejected pick leaves the previous selection and
                 ' its outline untouched.
@@ -198,47 +198,47 @@ Partial Public Class Form_GoogleMap_2
 
                 mpoint1.X = CDbl(alist(0))
                 mpoint1.Y = CDbl(blist(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm = mpoint1
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftEgsa = mpoint1
 
                 mpoint2.X = CDbl(alist(0))
                 mpoint2.Y = CDbl(blist(1))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh = mpoint2
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftEgsa = mpoint2
 
                 mpoint3.X = CDbl(alist(1))
                 mpoint3.Y = CDbl(blist(1))
 
                 mpoint4.X = CDbl(alist(1))
                 mpoint4.Y = CDbl(blist(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK = mpoint4
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightEgsa = mpoint4
 
                 ' Because of the sort, both extents are zero or positive. With the example above,
                 ' the width is 50000 and the height 100000 grid units, and these feed the tile
                 ' counts in calculate_TotalImageCount.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eRe1oXUV5D = mpoint4.X - mpoint1.X
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.elL1sWt4LR = mpoint2.Y - mpoint1.Y
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaWidth = mpoint4.X - mpoint1.X
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaHeight = mpoint2.Y - mpoint1.Y
 
                 ' Each corner is converted on its own and all four are passed on, so the outline
                 ' follows the four grid corners rather than a box built from two converted points.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = CDbl(woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = CDbl(woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y))
                 ' This is set only after all four corners are converted.
                 ' gotoLocationWhenMapBrowserStarts reads it to redraw the area after a page load.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = True
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = True
                 ' Starts the periodic tile count and enables map type switching from here on.
                 TimerCalcMapTiles.Start()
                 eLoZov9TBd = True
                 ' The checkbox only decides whether the outline is drawn; the zoom happens either
                 ' way.
                 If CheckBox_Hide_Rectangle.Checked Then
-                    esMZvhUf3p.zoomToSelectedAreaWithoutRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN)
+                    esMZvhUf3p.zoomToSelectedAreaWithoutRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 Else
-                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN)
+                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 End If
                 Show()
                 WindowState = FormWindowState.Maximized
@@ -246,7 +246,7 @@ Partial Public Class Form_GoogleMap_2
             Catch ex As Exception
                 ' It is cleared on failure so that a later page load does not redraw corners that
                 ' may be only partly converted.
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = False
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = False
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181994), "")
                 Show()
                 WindowState = FormWindowState.Maximized
@@ -260,33 +260,33 @@ Partial Public Class Form_GoogleMap_2
         Try
             ' Zeroing every corner is what CheckBox_Hide_Rectangle_CheckedChanged treats as no
             ' selection.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng = 0
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.X = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQxRRPBoWm.Y = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.X = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e9QRFiuHMK.Y = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.X = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eK9R1N0JVh.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftEgsa.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftEgsa.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightEgsa.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightEgsa.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftEgsa.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftEgsa.Y = 0
 
             LabelMapTilesCount.Text = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182050)
             ' With the flag cleared, the FrameLoadEnd handler does not zoom when the reloaded page
             ' finishes.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = False
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = False
 
             If My.Settings.GoogleMapShowIcons = True Then
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182112)
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182112)
             Else
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182184)
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl = e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(182184)
             End If
-            MapBrowser.Load(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQFFcHWpcK)
+            MapBrowser.Load(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapPageUrl)
         Catch ex As Exception
         End Try
     End Sub
@@ -296,15 +296,15 @@ Partial Public Class Form_GoogleMap_2
         MapBrowser.Dispose()
         eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.efE1bBGVwW = 0
         eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.epJ1CbXKyY = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = 0
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eW71R5RJqL = False
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = False
     End Sub
 
     Private Sub CheckBox_Hide_Rectangle_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Hide_Rectangle.CheckedChanged
@@ -315,10 +315,10 @@ Partial Public Class Form_GoogleMap_2
                 Else
                     ' All eight values at zero is the state left by reload and close and means no
                     ' area is selected, so there is nothing to outline.
-                    If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3 = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3 = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3 = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3 = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN = 0 Then
+                    If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng = 0 Then
                         Exit Sub
                     End If
-                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eDy1lTmrik.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eHf12OWtBh.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eZP1mpOXRG.efqHa0KMqN, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.e11HVGXOA3, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eQc1JWfL6R.efqHa0KMqN)
+                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 End If
             Catch ex As Exception
             End Try

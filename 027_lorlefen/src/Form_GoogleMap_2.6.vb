@@ -167,8 +167,8 @@ Partial Public Class Form_GoogleMap_2
 
             ' These use the same spans as the import: horizontal along the top edge, vertical
             ' along the left edge.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehn1guJ4sX = dx2.X - dy1.X
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1E4DVe8 = dx1.Y - dx2.Y
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWidth = dx2.X - dy1.X
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileHeight = dx1.Y - dx2.Y
         Catch ex As Exception
         End Try
     End Sub

@@ -30,41 +30,41 @@ Partial Public Class Form_GoogleMap_2
     Private lat_pointmarker, lng_pointmarker As Double
     Private e_form_googleMap_gotoPoint_ID_LAT, e_form_googleMap_gotoPoint_ID_LON As Double
 
-    ''' <summary>The corners of the picked area (Area.eQxRRPBoWm bottom left, eK9R1N0JVh top left, e9QRFiuHMK bottom right).</summary>
+    ''' <summary>The corners of the picked area (Area.BottomLeftEgsa, TopLeftEgsa, BottomRightEgsa).</summary>
     Private ReadOnly Property e_Form_topOrio_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.eQxRRPBoWm.X, .North_Y = Area.eQxRRPBoWm.Y}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.BottomLeftEgsa.X, .North_Y = Area.BottomLeftEgsa.Y}
         End Get
     End Property
     Private ReadOnly Property e_form_lefttopOrio_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.eK9R1N0JVh.X, .North_Y = Area.eK9R1N0JVh.Y}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.TopLeftEgsa.X, .North_Y = Area.TopLeftEgsa.Y}
         End Get
     End Property
     Private ReadOnly Property e_bRight_X_Y As Class_acadApplication_er_cogo
         Get
-            Return New Class_acadApplication_er_cogo With {.East_X = Area.e9QRFiuHMK.X, .North_Y = Area.e9QRFiuHMK.Y}
+            Return New Class_acadApplication_er_cogo With {.East_X = Area.BottomRightEgsa.X, .North_Y = Area.BottomRightEgsa.Y}
         End Get
     End Property
     ''' <summary>The area's bottom-left and top-right corners, in EGSA87 and in WGS84 (X longitude, Y latitude).</summary>
     Private ReadOnly Property CadSW As PointPtr
         Get
-            Return New PointPtr With {.X = Area.eQxRRPBoWm.X, .Y = Area.eQxRRPBoWm.Y}
+            Return New PointPtr With {.X = Area.BottomLeftEgsa.X, .Y = Area.BottomLeftEgsa.Y}
         End Get
     End Property
     Private ReadOnly Property CadNE As PointPtr
         Get
-            Return New PointPtr With {.X = Area.e9QRFiuHMK.X, .Y = Area.eK9R1N0JVh.Y}
+            Return New PointPtr With {.X = Area.BottomRightEgsa.X, .Y = Area.TopLeftEgsa.Y}
         End Get
     End Property
     Private ReadOnly Property GoogleSW As PointPtr
         Get
-            Return New PointPtr With {.X = Area.eDy1lTmrik.efqHa0KMqN, .Y = Area.eDy1lTmrik.e11HVGXOA3}
+            Return New PointPtr With {.X = Area.BottomLeftLatLng.Lng, .Y = Area.BottomLeftLatLng.Lat}
         End Get
     End Property
     Private ReadOnly Property GoogleNE As PointPtr
         Get
-            Return New PointPtr With {.X = Area.eZP1mpOXRG.efqHa0KMqN, .Y = Area.eZP1mpOXRG.e11HVGXOA3}
+            Return New PointPtr With {.X = Area.TopRightLatLng.Lng, .Y = Area.TopRightLatLng.Lat}
         End Get
     End Property
 

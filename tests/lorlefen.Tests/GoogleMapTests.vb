@@ -37,24 +37,24 @@ Public Class GoogleMapTests
                 Assert.NotNull(map.MapBrowser)
 
                 ' The picked corners in any order: the area is 600 x 300 m, its corners in WGS84 around the pick.
-                Assert.True(Module_global.eW71R5RJqL)
-                Assert.Equal(600, Module_global.eRe1oXUV5D, 6)
-                Assert.Equal(300, Module_global.elL1sWt4LR, 6)
-                Assert.Equal(476000, Module_global.eQxRRPBoWm.X)
-                Assert.InRange(Module_global.eDy1lTmrik.e11HVGXOA3, 37.9, 38.1)
-                Assert.InRange(Module_global.eDy1lTmrik.efqHa0KMqN, 23.6, 23.8)
-                Assert.True(Module_global.eHf12OWtBh.e11HVGXOA3 > Module_global.eDy1lTmrik.e11HVGXOA3)
-                Assert.True(Module_global.eQc1JWfL6R.efqHa0KMqN > Module_global.eDy1lTmrik.efqHa0KMqN)
+                Assert.True(Module_global.AreaIsSet)
+                Assert.Equal(600, Module_global.AreaWidth, 6)
+                Assert.Equal(300, Module_global.AreaHeight, 6)
+                Assert.Equal(476000, Module_global.BottomLeftEgsa.X)
+                Assert.InRange(Module_global.BottomLeftLatLng.Lat, 37.9, 38.1)
+                Assert.InRange(Module_global.BottomLeftLatLng.Lng, 23.6, 23.8)
+                Assert.True(Module_global.TopLeftLatLng.Lat > Module_global.BottomLeftLatLng.Lat)
+                Assert.True(Module_global.BottomRightLatLng.Lng > Module_global.BottomLeftLatLng.Lng)
 
                 ' A 250 x 300 m view with 20 % overlap along X: steps of 200 m give 3 x 1 tiles.
-                Module_global.ehn1guJ4sX = 250 : Module_global.erh1E4DVe8 = 300
-                Module_global.eMi1FAAZXQ = 20 : Module_global.eti1v7Bmio = 0
+                Module_global.TileWidth = 250 : Module_global.TileHeight = 300
+                Module_global.TileOverlapX = 20 : Module_global.TileOverlapY = 0
                 map.calculate_TotalImageCount()
                 Assert.Equal(3, map.XimageCount)
                 Assert.Equal(3, map.TotalImageCount)
 
                 ' One view covers the area: one tile, centred on it.
-                Module_global.ehn1guJ4sX = 1000 : Module_global.erh1E4DVe8 = 1000
+                Module_global.TileWidth = 1000 : Module_global.TileHeight = 1000
                 map.calculate_TotalImageCount()
                 Assert.Equal(1, map.TotalImageCount)
                 map.calculate_Centers_of_Map_Tiles().Wait()
@@ -64,8 +64,8 @@ Public Class GoogleMapTests
 
                 ' Closing the map forgets the area.
                 map.Close()
-                Assert.False(Module_global.eW71R5RJqL)
-                Assert.Equal(0, Module_global.eDy1lTmrik.e11HVGXOA3)
+                Assert.False(Module_global.AreaIsSet)
+                Assert.Equal(0, Module_global.BottomLeftLatLng.Lat)
             End Using
         Finally
             Module_global.cadCommands = Nothing

@@ -2,31 +2,31 @@
 Namespace eUIVtVlgrPQRY70rTx
     Partial Module edjyOpXl0bkauU3G8D
 
-        ''' <summary>A point in geographic degrees: e11HVGXOA3 the latitude, efqHa0KMqN the longitude.</summary>
-        Public Structure eLatLon
-            Public e11HVGXOA3 As Double
-            Public efqHa0KMqN As Double
+        ''' <summary>A point in geographic degrees: latitude and longitude.</summary>
+        Public Structure LatLng
+            Public Lat As Double
+            Public Lng As Double
         End Structure
 
         ''' <summary>The area picked in the CAD for the Google map: its four corners in WGS84 (bottom left, top left, top right, bottom right).</summary>
-        Public eDy1lTmrik, eHf12OWtBh, eZP1mpOXRG, eQc1JWfL6R As eLatLon
+        Public BottomLeftLatLng, TopLeftLatLng, TopRightLatLng, BottomRightLatLng As LatLng
         ''' <summary>The same area in EGSA87: bottom left, top left and bottom right corner, its width and height, and whether it is set.</summary>
-        Public eQxRRPBoWm, eK9R1N0JVh, e9QRFiuHMK As Point3D
-        Public eRe1oXUV5D, elL1sWt4LR As Double
-        Public eW71R5RJqL As Boolean
+        Public BottomLeftEgsa, TopLeftEgsa, BottomRightEgsa As Point3D
+        Public AreaWidth, AreaHeight As Double
+        Public AreaIsSet As Boolean
         ''' <summary>Set when Form1's area pick has opened the map with the area.</summary>
         Public FormLoadedSuccessfully As Boolean
         ''' <summary>The two points picked for the area.</summary>
-        Public e1VRk8nPPP, eOMRh0F6xP As Double()
+        Public gmapFirstPoint, gmapSecondPoint As Double()
         ''' <summary>The ground size of one map view (the tile), in metres along X and Y.</summary>
-        Public ehn1guJ4sX, erh1E4DVe8 As Double
+        Public TileWidth, TileHeight As Double
         ''' <summary>The tile settings (Form_Gmap_Settings): wait between tiles in seconds, overlap X and Y in percent.</summary>
-        Public eM511WDVIq, eMi1FAAZXQ, eti1v7Bmio As Integer
+        Public TileWaitSeconds, TileOverlapX, TileOverlapY As Integer
         ''' <summary>The page the map browser opens.</summary>
-        Public eQFFcHWpcK As String = ""
+        Public MapPageUrl As String = ""
         ''' <summary>Texts of the area pick: the CAD is not ready, and the end of the pick prompt.</summary>
-        Public eLv13RdIqa As String = ""
-        Public eQg10K07v7 As String = ""
+        Public CadNotReadyMessage As String = ""
+        Public AreaPickPromptSuffix As String = ""
         Public efE1bBGVwW, epJ1CbXKyY As Double
 
         ''' <summary>Requests that Form1's map commands leave for an open Form_GoogleMap_2: pick an area, go to the polyline (go to the point: SelectedPointData(0) = 1).</summary>
@@ -54,22 +54,22 @@ Namespace eUIVtVlgrPQRY70rTx
         End Structure
         Public ReadOnly Property bottomLeftPoint As GridCorner
             Get
-                Return New GridCorner With {.East = eQxRRPBoWm.X, .North = eQxRRPBoWm.Y}
+                Return New GridCorner With {.East = BottomLeftEgsa.X, .North = BottomLeftEgsa.Y}
             End Get
         End Property
         Public ReadOnly Property TopLeftPoint As GridCorner
             Get
-                Return New GridCorner With {.East = eK9R1N0JVh.X, .North = eK9R1N0JVh.Y}
+                Return New GridCorner With {.East = TopLeftEgsa.X, .North = TopLeftEgsa.Y}
             End Get
         End Property
         Public ReadOnly Property BottomRightPoint As GridCorner
             Get
-                Return New GridCorner With {.East = e9QRFiuHMK.X, .North = e9QRFiuHMK.Y}
+                Return New GridCorner With {.East = BottomRightEgsa.X, .North = BottomRightEgsa.Y}
             End Get
         End Property
         Public ReadOnly Property TopRightPoint As GridCorner
             Get
-                Return New GridCorner With {.East = e9QRFiuHMK.X, .North = eK9R1N0JVh.Y}
+                Return New GridCorner With {.East = BottomRightEgsa.X, .North = TopLeftEgsa.Y}
             End Get
         End Property
 
