@@ -27,13 +27,13 @@ Partial Public Class Form1
 
         ' Cleared before the count is read, so the lists only ever hold this run's points, and an
         ' early exit below leaves them empty.
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD.Clear()
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI.Clear()
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJ81Y4jJ29 = Nothing
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eEk1c6TGLa = Nothing
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Clear()
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Clear()
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight = Nothing
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth = Nothing
 
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eu31UJEAHv = ""
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1ngBHNZ = 0
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath = ""
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale = 0
 
         Dim success As Integer
 
@@ -58,16 +58,16 @@ Partial Public Class Form1
 
         ' The element order must match the indices read back below, because the called member
         ' returns its outputs through this array.
-        Dim selectArgs As Object() = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehs1W3UFNX, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eE81pRh7dy, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e0i183tBU6, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eEk1c6TGLa, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJ81Y4jJ29, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eu31UJEAHv, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1ngBHNZ, resultText, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150776)}
+        Dim selectArgs As Object() = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterInsertionPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale, resultText, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150776)}
         CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150736), CallType.Method, selectArgs)
 
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehs1W3UFNX = CType(selectArgs(0), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eE81pRh7dy = CType(selectArgs(1), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.e0i183tBU6 = CType(selectArgs(2), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eEk1c6TGLa = CDbl(selectArgs(3))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJ81Y4jJ29 = CDbl(selectArgs(4))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eu31UJEAHv = CStr(selectArgs(5))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.erh1ngBHNZ = CDbl(selectArgs(6))
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint = CType(selectArgs(0), Double())
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint = CType(selectArgs(1), Double())
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterInsertionPoint = CType(selectArgs(2), Double())
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth = CDbl(selectArgs(3))
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight = CDbl(selectArgs(4))
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath = CStr(selectArgs(5))
+        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale = CDbl(selectArgs(6))
         resultText = CStr(selectArgs(7))
 
         Try
@@ -80,16 +80,16 @@ Partial Public Class Form1
                 Dim point2(2) As Double
                 Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
                 point1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150844), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150864) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150892)), Double())
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD.Add(point1(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD.Add(point1(1))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Add(point1(0))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Add(point1(1))
                 Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
                 ' point1 goes in through the array and is read back after the call, because the
                 ' member may write to it.
                 Dim pointArgs As Object() = {e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150982) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151010), point1}
                 point2 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150960), CallType.Get, pointArgs), Double())
                 point1 = CType(pointArgs(1), Double())
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI.Add(point2(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI.Add(point2(1))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Add(point2(0))
+                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Add(point2(1))
             Next
         Catch ex As Exception
             ' Reached mid-loop, the lists may hold only some of the points; the georeference form
@@ -177,8 +177,8 @@ Partial Public Class Form1
 
             ' Reset first, so a failed pick cannot leave the previous point's coordinates in
             ' place.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X = 0
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y = 0
 
 
             Dim success As Boolean
@@ -226,25 +226,25 @@ Partial Public Class Form1
 
             Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X = X1(0)
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y = X1(1)
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X = X1(0)
+            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y = X1(1)
 
 
             ' The point must lie within these Greek grid bounds before conversion. For example,
             ' (480000, 4200000) passes, while an easting of 50000 is rejected here.
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X < 80000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X > 1050000 Then
+            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X < 80000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X > 1050000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151486), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151574))
                 Exit Sub
             End If
 
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y < 3760000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y > 4660000 Then
+            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y < 3760000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y > 4660000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151648), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151736))
                 Exit Sub
             End If
 
             Dim transformer As New Class_coordinatesTransformation_GpsToolkit
             Dim cord(1) As Double
-            cord = transformer.transform_EGSA87_to_WGS84(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.X, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eh9FhkIS45.Y)
+            cord = transformer.transform_EGSA87_to_WGS84(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y)
 
             ' Slot 0 is set to 1; slots 1 and 2 hold the converted values as text, rounded to 9
             ' decimal places (about 0.1 mm for degrees).

@@ -5,14 +5,14 @@ Imports System.Globalization
 
 Partial Public Class Form_GeoreferenceImage
     ' Image points (start) and true points (end), x,y per pair, as the handler picked them.
-    Private ControlPoints_ImageToGcp As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.em81HRs5XD
-    Private DATUM_Image As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJp14YnFlI
+    Private ControlPoints_ImageToGcp As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints
+    Private DATUM_Image As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints
     ' The image's bounding box in the drawing (min and max corner), its size in pixels and its file.
-    Private RealCoords_gcp_cornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ehs1W3UFNX
-    Private CornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eE81pRh7dy
-    Private WIDTH_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eEk1c6TGLa
-    Private HEIGHT_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eJ81Y4jJ29
-    Private image_transformed_DEFAULTcrop As String = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eu31UJEAHv
+    Private RealCoords_gcp_cornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint
+    Private CornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint
+    Private WIDTH_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth
+    Private HEIGHT_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight
+    Private image_transformed_DEFAULTcrop As String = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath
 
     Private ControlPointsInNewImage As New List(Of Double)
     Private ControlPointsSeparatorsOfImageGeoref As New List(Of Double)

@@ -91,8 +91,8 @@ Public Class MapsTests
 
     ''' <summary>Opens the georeferencing form on the pairs as Form1.GeoreferenceImage leaves them, and fits.</summary>
     Private Shared Function Georeference(imagePoints As Double(), truePoints As Double(), similarity As Boolean) As Form_GeoreferenceImage
-        Module_global.em81HRs5XD.Clear() : Module_global.em81HRs5XD.AddRange(imagePoints)
-        Module_global.eJp14YnFlI.Clear() : Module_global.eJp14YnFlI.AddRange(truePoints)
+        Module_global.GeorefImagePoints.Clear() : Module_global.GeorefImagePoints.AddRange(imagePoints)
+        Module_global.GeorefTruePoints.Clear() : Module_global.GeorefTruePoints.AddRange(truePoints)
         Dim form As New Form_GeoreferenceImage()
         form.Show()
         Application.DoEvents()

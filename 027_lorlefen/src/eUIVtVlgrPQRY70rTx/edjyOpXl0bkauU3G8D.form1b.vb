@@ -19,7 +19,7 @@ Namespace eUIVtVlgrPQRY70rTx
         Public CommandRunning As Boolean
 
         ''' <summary>The point picked in the CAD for the Google map (EGSA87 X and Y).</summary>
-        Public eh9FhkIS45 As Point3D
+        Public GoogleMapPoint As Point3D
 
         ''' <summary>The WebView2 runtime is installed when its updater has recorded a version (pv) for it.</summary>
         Public Function IsWebView2Installed() As Boolean

@@ -2,16 +2,16 @@
 Namespace eUIVtVlgrPQRY70rTx
     Partial Module edjyOpXl0bkauU3G8D
         ''' <summary>Georeferencing (Form1.GeoreferenceImage): image points and true points, x,y per pair.</summary>
-        Public em81HRs5XD As New List(Of Double)
-        Public eJp14YnFlI As New List(Of Double)
+        Public GeorefImagePoints As New List(Of Double)
+        Public GeorefTruePoints As New List(Of Double)
         ''' <summary>The picked raster's bounding box (min, max), insertion point, size in pixels, file and scale.</summary>
-        Public ehs1W3UFNX As Double()
-        Public eE81pRh7dy As Double()
-        Public e0i183tBU6 As Double()
-        Public eEk1c6TGLa As Double
-        Public eJ81Y4jJ29 As Double
-        Public eu31UJEAHv As String = ""
-        Public erh1ngBHNZ As Double
+        Public RasterMinPoint As Double()
+        Public RasterMaxPoint As Double()
+        Public RasterInsertionPoint As Double()
+        Public RasterWidth As Double
+        Public RasterHeight As Double
+        Public RasterPath As String = ""
+        Public RasterScale As Double
 
         ''' <summary>The cadastre WMS area (Form1 "Κτηματολόγιο wms", Form_KtimaWms2): the two picks and the EGSA87 box.</summary>
         Public wmsFirstPoint As Double()
