@@ -5,7 +5,7 @@ Imports System.Text
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private eoHVTHhkhZ As String
+    Private messageFormName As String
 
     Private Sub ΕπιλογήΠεριοχήςΣτοCadToolStripMenuItem_Click(a As Object, b As EventArgs) Handles ΕπιλογήΠεριοχήςΣτοCadToolStripMenuItem.Click
         '-----------------------------------------------------------------------------
@@ -25,7 +25,7 @@ Partial Public Class Form1
         Try
             ' If the CAD check itself throws, the handler exits without a message.
             If (lorlefen_auto.is_cad_selected() = False) Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Cad was not selected .Please reselect Cad", "")
+                Class_Varius.lorlefen_message5(messageFormName, "Cad was not selected .Please reselect Cad", "")
                 Exit Sub
             End If
         Catch ex As Exception
@@ -41,12 +41,12 @@ Partial Public Class Form1
         End If
         g = lorlefen_auto.cadCommands.connect2Cad()
         If (g = False) Then
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.NoCadConnectionMessage, "")
+            Class_Varius.lorlefen_message5(messageFormName, lorlefen_auto.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         Else
             If My.Settings.DontShowGoToCad = False Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "You can go to acad cad in order to select objects..." & lorlefen_auto.cadVer, "")
+                Class_Varius.lorlefen_message5(messageFormName, "You can go to acad cad in order to select objects..." & lorlefen_auto.cadVer, "")
             End If
             Try
             Try
@@ -58,7 +58,7 @@ Partial Public Class Form1
                 lorlefen_auto.SE = lorlefen_auto.cadCommands.GetCorner(lorlefen_auto.NW, vbLf & "Select opposite corner: ")
                 Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Something was wrong...", "")
+                Class_Varius.lorlefen_message5(messageFormName, "Something was wrong...", "")
                 Exit Sub
             End Try
 
@@ -75,19 +75,19 @@ Partial Public Class Form1
             ' 80000 to 1050000 and y from 3760000 to 4660000, with the limits accepted. For
             ' example, (476000, 4200000) passes, but (476000, 420000) fails on y.
             If (x1 < 80000.0 Or x1 > 1050000.0) Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Your selected points are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
+                Class_Varius.lorlefen_message5(messageFormName, "Your selected points are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
                 Exit Sub
             End If
             If (x2 < 80000.0 Or x2 > 1050000.0) Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Your selected  point are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
+                Class_Varius.lorlefen_message5(messageFormName, "Your selected  point are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
                 Exit Sub
             End If
             If (y1 < 3760000.0 Or y1 > 4660000.0) Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Your selected point are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
+                Class_Varius.lorlefen_message5(messageFormName, "Your selected point are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
                 Exit Sub
             End If
             If (y2 < 3760000.0 Or y2 > 4660000.0) Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Your selected point  are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
+                Class_Varius.lorlefen_message5(messageFormName, "Your selected point  are not belongs to Egsa87 system." & vbCrLf & " Please draw polygon again", "Cad point not Valid")
                 Exit Sub
             End If
             Dim closed_form As New Form_polygonaKtimatologioy_2
@@ -100,7 +100,7 @@ Partial Public Class Form1
                 closed_form.Activate()
             closed_form.Focus()
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Something was wrong...", "")
+                Class_Varius.lorlefen_message5(messageFormName, "Something was wrong...", "")
             End Try
         End If
     End Sub
@@ -122,7 +122,7 @@ Partial Public Class Form1
             Dim jsonText As String = IO.File.ReadAllText(ofd.FileName, Encoding.UTF8)
             klista = ParseKtimaJson(jsonText)
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Σφάλμα ανάγνωσης JSON αρχείου.", "")
+            Class_Varius.lorlefen_message5(messageFormName, "Σφάλμα ανάγνωσης JSON αρχείου.", "")
             Exit Sub
         End Try
 
@@ -138,7 +138,7 @@ Partial Public Class Form1
 
         Dim c As Boolean = lorlefen_auto.cadCommands.connect2Cad()
         If c = False Then
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, lorlefen_auto.NoCadConnectionMessage, "")
+            Class_Varius.lorlefen_message5(messageFormName, lorlefen_auto.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
@@ -148,7 +148,7 @@ Partial Public Class Form1
             Dim ok As Boolean = Class_DxfToCad.DrawPolygonaKtimatologioyJson(klista, dxfPath)
 
             If ok = False Then
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Δεν ήταν δυνατή η δημιουργία σχεδίου.", "")
+                Class_Varius.lorlefen_message5(messageFormName, "Δεν ήταν δυνατή η δημιουργία σχεδίου.", "")
                 Exit Sub
             End If
 
@@ -157,7 +157,7 @@ Partial Public Class Form1
             Try
                 lorlefen_auto.cadCommands.LoadDxfTodWG_File(dxfPath)
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Δεν ήταν δυνατό να ανοίξει το DXF.", "")
+                Class_Varius.lorlefen_message5(messageFormName, "Δεν ήταν δυνατό να ανοίξει το DXF.", "")
                 Exit Sub
             End Try
 
@@ -198,10 +198,10 @@ Partial Public Class Form1
             Catch ex As Exception
 
             End Try
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Το Ktimatologio άνοιξε με επιτυχία!", "")
+            Class_Varius.lorlefen_message5(messageFormName, "Το Ktimatologio άνοιξε με επιτυχία!", "")
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(eoHVTHhkhZ, "Παρουσιάστηκε πρόβλημα στρατηγικής δημιουργίας.", "")
+            Class_Varius.lorlefen_message5(messageFormName, "Παρουσιάστηκε πρόβλημα στρατηγικής δημιουργίας.", "")
         End Try
 
     End Sub

@@ -7,7 +7,7 @@ Partial Public Class Form_GoogleMap_2
     ''' called.
     ''' </summary>
     Public Sub gotToPolyline_Location()
-        esMZvhUf3p.zoomToSelectedPolyline(MapBrowser, GlobalVariables.SelectedPolylineVertices, GlobalVariables.PolylineMinX, GlobalVariables.PolylineMinY, GlobalVariables.PolylineMaxX, GlobalVariables.PolylineMaxY)
+        webCommands.zoomToSelectedPolyline(MapBrowser, GlobalVariables.SelectedPolylineVertices, GlobalVariables.PolylineMinX, GlobalVariables.PolylineMinY, GlobalVariables.PolylineMaxX, GlobalVariables.PolylineMaxY)
     End Sub
     ''' <summary>
     ''' Centres the map on the selected point and places a marker there.
@@ -21,7 +21,7 @@ Partial Public Class Form_GoogleMap_2
 
         ' The globals set just above are passed on, so the marker always matches SelectedPointLat
         ' and SelectedPointLng after this call.
-        esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, GlobalVariables.SelectedPointLat, GlobalVariables.SelectedPointLng)
+        webCommands.gotoLaocationWithMarker(MapBrowser, GlobalVariables.SelectedPointLat, GlobalVariables.SelectedPointLng)
 
 
     End Sub

@@ -10,9 +10,9 @@ Imports gs2wg
 Partial Public Class Form_GoogleMap_2
     Inherits System.Windows.Forms.Form
 
-    Private eMUZFQZGgY As String
+    Private messageFormName As String
 
-    Dim esMZvhUf3p As New Class_WebControlCommands_
+    Dim webCommands As New Class_WebControlCommands_
 
 #Region "EventsCode"
     ''' <summary>
@@ -23,7 +23,7 @@ Partial Public Class Form_GoogleMap_2
         Timer_GoToPoint_ID.Start()
         Timer_GoToPolyline.Start()
         If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = True Then
-            esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
+            webCommands.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
         End If
     End Sub
     ''' <summary>
@@ -96,7 +96,7 @@ Partial Public Class Form_GoogleMap_2
                 ' When this flag is False the user gets a message and no picking starts. If
                 ' reading it throws, the form comes back without a message.
                 If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.is_cad_selected() = False Then
-                    Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180880), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180934))
+                    Class_Varius.lorlefen_message5(messageFormName, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180880), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180934))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
@@ -112,7 +112,7 @@ Partial Public Class Form_GoogleMap_2
             Try
                 cadReady = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180962), CallType.Get))
                 If cadReady = False Then
-                    Class_Varius.lorlefen_message5(eMUZFQZGgY, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.CadNotReadyMessage, "")
+                    Class_Varius.lorlefen_message5(messageFormName, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.CadNotReadyMessage, "")
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
@@ -122,7 +122,7 @@ Partial Public Class Form_GoogleMap_2
                 ' below shows, maximizes and activates it again, so any new return path needs the
                 ' same three calls.
                 Me.Hide()
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180988) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaPickPromptSuffix, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181034))
+                Class_Varius.lorlefen_message5(messageFormName, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(180988) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaPickPromptSuffix, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181034))
                 Dim woWgsCalculator As New gs2wg.Class1
                 Try
                     ' The first point is read back from secondPointArgs(0) after the second call,
@@ -133,7 +133,7 @@ Partial Public Class Form_GoogleMap_2
                     eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapFirstPoint = CType(secondPointArgs(0), Double())
                     eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.gmapSecondPoint = CType(secondPointResult, Double())
                 Catch ex As Exception
-                    Class_Varius.lorlefen_message5(eMUZFQZGgY, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181290), "")
+                    Class_Varius.lorlefen_message5(messageFormName, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181290), "")
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
@@ -232,13 +232,13 @@ Partial Public Class Form_GoogleMap_2
                 eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.AreaIsSet = True
                 ' Starts the periodic tile count and enables map type switching from here on.
                 TimerCalcMapTiles.Start()
-                eLoZov9TBd = True
+                mapTypeChangeEnabled = True
                 ' The checkbox only decides whether the outline is drawn; the zoom happens either
                 ' way.
                 If CheckBox_Hide_Rectangle.Checked Then
-                    esMZvhUf3p.zoomToSelectedAreaWithoutRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
+                    webCommands.zoomToSelectedAreaWithoutRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 Else
-                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
+                    webCommands.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 End If
                 Show()
                 WindowState = FormWindowState.Maximized
@@ -311,14 +311,14 @@ Partial Public Class Form_GoogleMap_2
         If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(988) = True Then
             Try
                 If CheckBox_Hide_Rectangle.Checked Then
-                    esMZvhUf3p.HideRectangleOfSelectedArea(MapBrowser)
+                    webCommands.HideRectangleOfSelectedArea(MapBrowser)
                 Else
                     ' All eight values at zero is the state left by reload and close and means no
                     ' area is selected, so there is nothing to outline.
                     If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat = 0 And eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng = 0 Then
                         Exit Sub
                     End If
-                    esMZvhUf3p.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
+                    webCommands.zoomToSelectedAreaWithRectangle(MapBrowser, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopLeftLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TopRightLatLng.Lng, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lat, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.BottomRightLatLng.Lng)
                 End If
             Catch ex As Exception
             End Try

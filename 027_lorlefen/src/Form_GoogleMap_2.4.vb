@@ -3,15 +3,15 @@ Imports CefSharp
 Partial Public Class Form_GoogleMap_2
     Inherits System.Windows.Forms.Form
 
-    Private eLoZov9TBd As Boolean
+    Private mapTypeChangeEnabled As Boolean
     Private eaYZs5ADt6 As gs2wg.Class1
-    Private eiTZHPvoUe As Boolean
+    Private stopImportRequested As Boolean
 
     Private Sub CBoxMapType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBoxMapType.SelectedIndexChanged
-        ' Map type changes are ignored until eLoZov9TBd is True, and in this file only
+        ' Map type changes are ignored until mapTypeChangeEnabled is True, and in this file only
         ' TSBtn_SelectArea_Click sets it. Until then, picking a type in the combo box has no
         ' effect.
-        If Not eLoZov9TBd = True Then
+        If Not mapTypeChangeEnabled = True Then
             Exit Sub
         End If
         ' Matches on the displayed Greek item text, so renaming a combo item changes which branch
@@ -37,24 +37,24 @@ Partial Public Class Form_GoogleMap_2
             ' IsNumeric runs before any CDbl so that the range checks below cannot throw on bad
             ' text.
             If Not IsNumeric(TextBox_X_Coord.Text) Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message4, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message4, "")
                 Exit Sub
             End If
 
             If Not IsNumeric(TextBox_Y_Coord.Text) Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message5, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message5, "")
                 Exit Sub
             End If
 
             ' Accepted grid window is X 80000–1050000 and Y 3760000–4660000. The polyline bounds
             ' in TSBtn_SelectOrio_Click use the same limits.
             If CDbl(TextBox_X_Coord.Text) < 80000 Or CDbl(TextBox_X_Coord.Text) > 1050000 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message2a, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message2a, "")
                 Exit Sub
             End If
 
             If CDbl(TextBox_Y_Coord.Text) < 3760000 Or CDbl(TextBox_Y_Coord.Text) > 4660000 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message3a, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message3a, "")
                 Exit Sub
             End If
 
@@ -68,27 +68,27 @@ Partial Public Class Form_GoogleMap_2
             lng_pointmarker = _gs2wg.lonwgs(x, y)
 
             If Not CheckBox_Hide_Point_Marker.Checked Then
-                esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
+                webCommands.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
             Else
-                esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
+                webCommands.gotoLaocationWithoutMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
             End If
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.General_Error11, "")
+            Class_Varius.lorlefen_message5(messageFormName, My.Resources.General_Error11, "")
         End Try
 
     End Sub
     Private Sub CheckBox_Hide_Point_Marker_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Hide_Point_Marker.CheckedChanged
         Try
             If CheckBox_Hide_Point_Marker.Checked Then
-                esMZvhUf3p.deleteMarker(MapBrowser)
+                webCommands.deleteMarker(MapBrowser)
             Else
                 ' 0,0 means no location has been entered yet, so there is nothing to redraw. Any
                 ' failure in this handler is swallowed without a message.
                 If lat_pointmarker = 0 And lng_pointmarker = 0 Then
                     Exit Sub
                 End If
-                esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
+                webCommands.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
             End If
         Catch ex As Exception
 
@@ -106,23 +106,23 @@ Partial Public Class Form_GoogleMap_2
     Private Sub Button_Geodetic_Coords_Go_Click(sender As Object, e As EventArgs) Handles Button_Geodetic_Coords_Go.Click
         Try
             If Not IsNumeric(TextBox_Lng.Text) Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message4, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message4, "")
                 Exit Sub
             End If
 
             If Not IsNumeric(TextBox_Lat.Text) Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message5, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message5, "")
                 Exit Sub
             End If
 
             ' Accepted geodetic window is longitude 19.15–29.3 and latitude 34.3–42.
             If CDbl(TextBox_Lng.Text) < 19.15 Or CDbl(TextBox_Lng.Text) > 29.3 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message2, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message2, "")
                 Exit Sub
             End If
 
             If CDbl(TextBox_Lat.Text) < 34.3 Or CDbl(TextBox_Lat.Text) > 42 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message3, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message3, "")
                 Exit Sub
             End If
 
@@ -130,13 +130,13 @@ Partial Public Class Form_GoogleMap_2
             lng_pointmarker = CDbl(TextBox_Lng.Text)
 
             If Not CheckBox_Hide_Point_Marker.Checked Then
-                esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
+                webCommands.gotoLaocationWithMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
             Else
-                esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
+                webCommands.gotoLaocationWithoutMarker(MapBrowser, lat_pointmarker, lng_pointmarker)
             End If
 
         Catch ex As Exception
-            Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.General_Error11, "")
+            Class_Varius.lorlefen_message5(messageFormName, My.Resources.General_Error11, "")
         End Try
 
     End Sub
@@ -182,7 +182,7 @@ Partial Public Class Form_GoogleMap_2
         End Try
     End Sub
     Private Sub Btn_stopImportingMapTiles_Click(sender As Object, e As EventArgs) Handles Btn_stopImportingMapTiles.Click
-        eiTZHPvoUe = True
+        stopImportRequested = True
     End Sub
     Private Sub ShowImportState_Click(sender As Object, e As EventArgs)
         MsgBox(StopImportingImages)
@@ -218,7 +218,7 @@ Partial Public Class Form_GoogleMap_2
         Try
             Dim exist As Boolean = cadCommands.connect2Cad()
             If exist = False Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message78, My.Resources.G_message79)
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message78, My.Resources.G_message79)
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -236,7 +236,7 @@ Partial Public Class Form_GoogleMap_2
             Dim Exist3 As Boolean = cadCommands.connect2Cad()
 
             If Exist3 = False Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, msg_no_active_document, "")
+                Class_Varius.lorlefen_message5(messageFormName, msg_no_active_document, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -245,7 +245,7 @@ Partial Public Class Form_GoogleMap_2
                 ' The form is hidden so the user can pick in the CAD window. Every exit path below
                 ' must show and maximize it again.
                 Me.Hide()
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message_360 & cadVer, My.Resources.G_message_361)
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message_360 & cadVer, My.Resources.G_message_361)
             End If
 
 
@@ -271,7 +271,7 @@ Partial Public Class Form_GoogleMap_2
                 pointsErr = cadCommands.GetLineCoordinates3(lineCoords) : points = lineCoords.ToArray()
 
             Catch ex As Exception
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message22, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message22, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -283,14 +283,14 @@ Partial Public Class Form_GoogleMap_2
             ' An empty pointsErr is treated as failure. Only a non-empty value other than
             ' G_message23 or G_message25 goes on to the vertex loop.
             If pointsErr = "" Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message22, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message22, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
                 Exit Sub
             ElseIf pointsErr = My.Resources.G_message23 Then
 
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message24, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message24, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -298,7 +298,7 @@ Partial Public Class Form_GoogleMap_2
 
             ElseIf pointsErr = My.Resources.G_message25 Then
 
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message26, "")
+                Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message26, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -345,7 +345,7 @@ Partial Public Class Form_GoogleMap_2
             ' Only the minimum and maximum of each axis are checked, so checking them covers every
             ' vertex.
             If CDbl(TestNorth.Item(0)) < 80000 Or CDbl(TestNorth.Item(TestNorth.Count - 1)) > 1050000 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, "", "")
+                Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
@@ -353,14 +353,14 @@ Partial Public Class Form_GoogleMap_2
             End If
 
             If CDbl(TestEast.Item(0)) < 3760000 Or CDbl(TestEast.Item(TestEast.Count - 1)) > 4660000 Then
-                Class_Varius.lorlefen_message5(eMUZFQZGgY, "", "")
+                Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
                 Me.Activate()
                 Exit Sub
             End If
 
-            esMZvhUf3p.zoomToSelectedPolyline(MapBrowser, PolylineCadPointsEWS, lat_sw, lng_sw, lat_ne, lng_ne)
+            webCommands.zoomToSelectedPolyline(MapBrowser, PolylineCadPointsEWS, lat_sw, lng_sw, lat_ne, lng_ne)
 
             Me.Show()
             Me.WindowState = FormWindowState.Maximized
@@ -369,7 +369,7 @@ Partial Public Class Form_GoogleMap_2
 
             ' Clears the shared StopImportingImages flag whenever picking the polyline fails.
             StopImportingImages = False
-            Class_Varius.lorlefen_message5(eMUZFQZGgY, My.Resources.G_message_367, "")
+            Class_Varius.lorlefen_message5(messageFormName, My.Resources.G_message_367, "")
             Me.Show()
             Me.WindowState = FormWindowState.Maximized
             Me.Activate()

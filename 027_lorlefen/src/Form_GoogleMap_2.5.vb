@@ -91,7 +91,7 @@ Partial Public Class Form_GoogleMap_2
             'mylat
             e_form_googleMap_gotoPoint_ID_LAT = Math.Round(WGS84Point_xy(1), 9)
             'εμφανίζεται το σημείο στο window googlemaps στην θέση που όρισε ο χρήστης με τον cad
-            esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
+            webCommands.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
             Me.Show()
             Me.WindowState = FormWindowState.Maximized
             Me.Activate()
@@ -120,7 +120,7 @@ Partial Public Class Form_GoogleMap_2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        esMZvhUf3p.deleteSelectedPolylines(MapBrowser)
+        webCommands.deleteSelectedPolylines(MapBrowser)
     End Sub
 
 
@@ -149,7 +149,7 @@ Partial Public Class Form_GoogleMap_2
             cnt_EastNorth.North_Y = e_Form_topOrio_X_Y.North_Y + (e_form_lefttopOrio_X_Y.North_Y - e_Form_topOrio_X_Y.North_Y) / 2
             e_form_location_EastNorth.Add(cnt_EastNorth)
         Else
-            Dim s_bounds As String = Await esMZvhUf3p.getMapBounds(MapBrowser)
+            Dim s_bounds As String = Await webCommands.getMapBounds(MapBrowser)
             ' getMapBounds is expected to return four numbers joined by "@", as lat and lng of one
             ' corner followed by lat and lng of the opposite corner.
             Dim results_bounds As String() = s_bounds.Split(New Char() {"@"c})

@@ -17,7 +17,7 @@ Partial Public Class Form_GoogleMap_2
         System.Threading.Thread.CurrentThread.CurrentUICulture = enUS
         Try
             Dim coordinate As String
-            coordinate = Await esMZvhUf3p.getMapBounds(Me.MapBrowser)
+            coordinate = Await webCommands.getMapBounds(Me.MapBrowser)
             ' Four "@"-separated fields are expected: bottom-left, then top-right, each with Y
             ' first. Fewer fields throw, and the error is swallowed below.
             Dim listStr As String() = coordinate.Split("@")
@@ -140,7 +140,7 @@ Partial Public Class Form_GoogleMap_2
     Public Async Sub calculate_gmap_Dx_Dy_MapViewArea(webControl1 As CefSharp.WinForms.ChromiumWebBrowser)
         Try
             Dim coordinate As String
-            coordinate = Await esMZvhUf3p.getMapBounds(Me.MapBrowser)
+            coordinate = Await webCommands.getMapBounds(Me.MapBrowser)
             Dim listStr As String() = coordinate.Split("@")
 
             Dim bottomLeft As GeoPoint

@@ -11,7 +11,7 @@ Partial Public Class Form_GoogleMap_2
         ' Import runs only with a CAD connection and when TotalImageCount is not 1.
         If is_cad_selected() AndAlso Me.TotalImageCount <> 1 Then
             count_tile_to_draw = 0
-            eiTZHPvoUe = False
+            stopImportRequested = False
 
             Try
                 Await calculate_Centers_of_Map_Tiles()
@@ -23,7 +23,7 @@ Partial Public Class Form_GoogleMap_2
                 Dim topleft_1_lon As Double = _gs2wg.lonwgs(e_form_location_EastNorth(0).East_X, e_form_location_EastNorth(0).North_Y)
                 ' The browser moves to the first tile now; each tick imports the view shown, then
                 ' moves on to the next tile.
-                esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
+                webCommands.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
 
                 ' Tile calculation pauses during import, and every exit path restarts it.
                 TimerCalcMapTiles.Stop()
@@ -51,7 +51,7 @@ Partial Public Class Form_GoogleMap_2
     Private Async Sub TimerImportMapTiles_Tick(sender As Object, e As EventArgs) Handles TimerImportMapTiles.Tick
 
         ' Cancel takes effect only at the start of a tick.
-        If eiTZHPvoUe = True Then
+        If stopImportRequested = True Then
             TimerImportMapTiles.Stop()
             TimerCalcMapTiles.Start()
             count_tile_to_draw = 0
@@ -91,7 +91,7 @@ Partial Public Class Form_GoogleMap_2
             Dim topleft_1_lat As Double = _gs2wg.latwgs(e_form_location_EastNorth(count_tile_to_draw).East_X, e_form_location_EastNorth(count_tile_to_draw).North_Y)
             Dim topleft_1_lon As Double = _gs2wg.lonwgs(e_form_location_EastNorth(count_tile_to_draw).East_X, e_form_location_EastNorth(count_tile_to_draw).North_Y)
             Label_countMapTiles.Text = "Import map tiles ..." & " Tile " & count_tile_to_draw + 1 & " of Total " & Me.TotalImageCount
-            esMZvhUf3p.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
+            webCommands.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
         Catch ex As Exception
 
             ' Any failure ends the whole import with the same cleanup as completion.
