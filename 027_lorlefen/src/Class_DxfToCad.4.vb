@@ -235,7 +235,7 @@ Partial Public Class Class_DxfToCad
     ' Only Face3d entities are read, and only the first three vertices of each face, so every
     ' face is handled as a triangle.
     For Each f3d As Face3d In DxfGeometry.Faces3d
-      Dim Trigono As New eMeGRTCKkN3xPCpUMM.DelaunayHelper.Triangle
+      Dim Trigono As New Delaunay.DelaunayHelper.Triangle
       Trigono.P1.X = f3d.FirstVertex.X
       Trigono.P1.Y = f3d.FirstVertex.Y
       Trigono.P1.Z = f3d.FirstVertex.Z

@@ -13,42 +13,42 @@ Partial Public Class Form1
         ' True.
         If e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(728) Then Return
 
-        Dim isReady As Boolean = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150316), CallType.Get))
+        Dim isReady As Boolean = CBool(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150316), CallType.Get))
 
         Dim resultText As String
 
         ' When not ready, a message is shown and this form is shown again; the point lists and
         ' fields keep their earlier values.
         If isReady = False Then
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.NoCadConnectionMessage, "")
+            GlobalState.GlobalModule.ShowMessage(GlobalState.GlobalModule.NoCadConnectionMessage, "")
             Me.Show()
             Exit Sub
         End If
 
         ' Cleared before the count is read, so the lists only ever hold this run's points, and an
         ' early exit below leaves them empty.
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Clear()
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Clear()
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight = Nothing
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth = Nothing
+        GlobalState.GlobalModule.GeorefImagePoints.Clear()
+        GlobalState.GlobalModule.GeorefTruePoints.Clear()
+        GlobalState.GlobalModule.RasterHeight = Nothing
+        GlobalState.GlobalModule.RasterWidth = Nothing
 
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath = ""
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale = 0
+        GlobalState.GlobalModule.RasterPath = ""
+        GlobalState.GlobalModule.RasterScale = 0
 
         Dim success As Integer
 
 
         Try
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+            Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
 
-            success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
+            success = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
 
             ' The loop only ends once the value reaches 2 or a call throws, so at least two point
             ' pairs are always read below.
             If success < 2 Then
                 Do While success <= 1
-                    Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
-                    success = CInt(CDbl(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
+                    Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
+                    success = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
                 Loop
             End If
         Catch ex As Exception
@@ -58,16 +58,16 @@ Partial Public Class Form1
 
         ' The element order must match the indices read back below, because the called member
         ' returns its outputs through this array.
-        Dim selectArgs As Object() = {eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterInsertionPoint, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale, resultText, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150776)}
-        CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150736), CallType.Method, selectArgs)
+        Dim selectArgs As Object() = {GlobalState.GlobalModule.RasterMinPoint, GlobalState.GlobalModule.RasterMaxPoint, GlobalState.GlobalModule.RasterInsertionPoint, GlobalState.GlobalModule.RasterWidth, GlobalState.GlobalModule.RasterHeight, GlobalState.GlobalModule.RasterPath, GlobalState.GlobalModule.RasterScale, resultText, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150776)}
+        CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150736), CallType.Method, selectArgs)
 
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint = CType(selectArgs(0), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint = CType(selectArgs(1), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterInsertionPoint = CType(selectArgs(2), Double())
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth = CDbl(selectArgs(3))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight = CDbl(selectArgs(4))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath = CStr(selectArgs(5))
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterScale = CDbl(selectArgs(6))
+        GlobalState.GlobalModule.RasterMinPoint = CType(selectArgs(0), Double())
+        GlobalState.GlobalModule.RasterMaxPoint = CType(selectArgs(1), Double())
+        GlobalState.GlobalModule.RasterInsertionPoint = CType(selectArgs(2), Double())
+        GlobalState.GlobalModule.RasterWidth = CDbl(selectArgs(3))
+        GlobalState.GlobalModule.RasterHeight = CDbl(selectArgs(4))
+        GlobalState.GlobalModule.RasterPath = CStr(selectArgs(5))
+        GlobalState.GlobalModule.RasterScale = CDbl(selectArgs(6))
         resultText = CStr(selectArgs(7))
 
         Try
@@ -78,23 +78,23 @@ Partial Public Class Form1
             For i = 0 To success - 1
                 Dim point1(2) As Double
                 Dim point2(2) As Double
-                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
-                point1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150844), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150864) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150892)), Double())
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Add(point1(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints.Add(point1(1))
-                Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+                Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
+                point1 = CType(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150844), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150864) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150892)), Double())
+                GlobalState.GlobalModule.GeorefImagePoints.Add(point1(0))
+                GlobalState.GlobalModule.GeorefImagePoints.Add(point1(1))
+                Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
                 ' point1 goes in through the array and is read back after the call, because the
                 ' member may write to it.
                 Dim pointArgs As Object() = {e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150982) & i + 1 & e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151010), point1}
-                point2 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150960), CallType.Get, pointArgs), Double())
+                point2 = CType(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150960), CallType.Get, pointArgs), Double())
                 point1 = CType(pointArgs(1), Double())
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Add(point2(0))
-                eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints.Add(point2(1))
+                GlobalState.GlobalModule.GeorefTruePoints.Add(point2(0))
+                GlobalState.GlobalModule.GeorefTruePoints.Add(point2(1))
             Next
         Catch ex As Exception
             ' Reached mid-loop, the lists may hold only some of the points; the georeference form
             ' is not opened.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151080), "")
+            GlobalState.GlobalModule.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151080), "")
             Exit Sub
         End Try
         ' ShowDialog blocks, so Focus and BringToFront run only after the dialog closes.
@@ -125,8 +125,8 @@ Partial Public Class Form1
 
 
         ' Both values are set before the map form is created and shown.
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedTool = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ToolKind.Polygon
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapSource = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.MapKind.Theasi1
+        GlobalState.GlobalModule.SelectedTool = GlobalState.GlobalModule.ToolKind.Polygon
+        GlobalState.GlobalModule.MapSource = GlobalState.GlobalModule.MapKind.Theasi1
         Dim kie As Form = New Form_xartisKtimatologiou_Theasi2
         kie.Show()
         kie.BringToFront()
@@ -164,7 +164,7 @@ Partial Public Class Form1
         Threading.Thread.CurrentThread.CurrentUICulture = chgCI
 
         Try
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.is_cad_selected() = False Then
+            If GlobalState.GlobalModule.is_cad_selected() = False Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151148), "")
                 Exit Sub
             End If
@@ -177,17 +177,17 @@ Partial Public Class Form1
 
             ' Reset first, so a failed pick cannot leave the previous point's coordinates in
             ' place.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X = 0
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y = 0
+            GlobalState.GlobalModule.GoogleMapPoint.X = 0
+            GlobalState.GlobalModule.GoogleMapPoint.Y = 0
 
 
             Dim success As Boolean
 
-            success = CBool(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151228), CallType.Get))
+            success = CBool(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151228), CallType.Get))
 
 
             If success = False Then
-                Class_Varius.lorlefen_message3(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.NoCadConnectionMessage, "")
+                Class_Varius.lorlefen_message3(GlobalState.GlobalModule.NoCadConnectionMessage, "")
                 Me.Show()
                 Return
             End If
@@ -211,46 +211,46 @@ Partial Public Class Form1
 
             ' The prompt is skipped when the user has turned it off in the settings.
             If My.Settings.DontShowGoToCad = False Then
-                Class_Varius.lorlefen_message5(DOSIMA, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151290) & eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadVer, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151334))
+                Class_Varius.lorlefen_message5(DOSIMA, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151290) & GlobalState.GlobalModule.cadVer, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151334))
             End If
 
 
             Dim X1(2) As Double
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+            Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
             Try
-                X1 = CType(CallByName(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151380), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151400)), Double())
+                X1 = CType(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151380), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151400)), Double())
             Catch ex As Exception
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151438), "")
                 Exit Sub
             End Try
 
-            Thread.Sleep(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.timeWaitOrderExecute)
+            Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
 
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X = X1(0)
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y = X1(1)
+            GlobalState.GlobalModule.GoogleMapPoint.X = X1(0)
+            GlobalState.GlobalModule.GoogleMapPoint.Y = X1(1)
 
 
             ' The point must lie within these Greek grid bounds before conversion. For example,
             ' (480000, 4200000) passes, while an easting of 50000 is rejected here.
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X < 80000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X > 1050000 Then
+            If GlobalState.GlobalModule.GoogleMapPoint.X < 80000 Or GlobalState.GlobalModule.GoogleMapPoint.X > 1050000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151486), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151574))
                 Exit Sub
             End If
 
-            If eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y < 3760000 Or eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y > 4660000 Then
+            If GlobalState.GlobalModule.GoogleMapPoint.Y < 3760000 Or GlobalState.GlobalModule.GoogleMapPoint.Y > 4660000 Then
                 Class_Varius.lorlefen_message3(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151648), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(151736))
                 Exit Sub
             End If
 
             Dim transformer As New Class_coordinatesTransformation_GpsToolkit
             Dim cord(1) As Double
-            cord = transformer.transform_EGSA87_to_WGS84(eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.X, eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GoogleMapPoint.Y)
+            cord = transformer.transform_EGSA87_to_WGS84(GlobalState.GlobalModule.GoogleMapPoint.X, GlobalState.GlobalModule.GoogleMapPoint.Y)
 
             ' Slot 0 is set to 1; slots 1 and 2 hold the converted values as text, rounded to 9
             ' decimal places (about 0.1 mm for degrees).
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(0) = 1
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(1) = Math.Round(cord(0), 9).ToString()
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.SelectedPointData(2) = Math.Round(cord(1), 9).ToString()
+            GlobalState.GlobalModule.SelectedPointData(0) = 1
+            GlobalState.GlobalModule.SelectedPointData(1) = Math.Round(cord(0), 9).ToString()
+            GlobalState.GlobalModule.SelectedPointData(2) = Math.Round(cord(1), 9).ToString()
 
             Dim kie As New Form_GoogleMap_2
             ' Show is non-modal, so this handler returns while the map stays open.

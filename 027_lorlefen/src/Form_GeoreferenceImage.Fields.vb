@@ -5,14 +5,14 @@ Imports System.Globalization
 
 Partial Public Class Form_GeoreferenceImage
     ' Image points (start) and true points (end), x,y per pair, as the handler picked them.
-    Private ControlPoints_ImageToGcp As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefImagePoints
-    Private DATUM_Image As List(Of Double) = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.GeorefTruePoints
+    Private ControlPoints_ImageToGcp As List(Of Double) = GlobalState.GlobalModule.GeorefImagePoints
+    Private DATUM_Image As List(Of Double) = GlobalState.GlobalModule.GeorefTruePoints
     ' The image's bounding box in the drawing (min and max corner), its size in pixels and its file.
-    Private RealCoords_gcp_cornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMinPoint
-    Private CornersOfImageToGeoref As Double() = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterMaxPoint
-    Private WIDTH_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterWidth
-    Private HEIGHT_Image As Double = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterHeight
-    Private image_transformed_DEFAULTcrop As String = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.RasterPath
+    Private RealCoords_gcp_cornersOfImageToGeoref As Double() = GlobalState.GlobalModule.RasterMinPoint
+    Private CornersOfImageToGeoref As Double() = GlobalState.GlobalModule.RasterMaxPoint
+    Private WIDTH_Image As Double = GlobalState.GlobalModule.RasterWidth
+    Private HEIGHT_Image As Double = GlobalState.GlobalModule.RasterHeight
+    Private image_transformed_DEFAULTcrop As String = GlobalState.GlobalModule.RasterPath
 
     Private ControlPointsInNewImage As New List(Of Double)
     Private ControlPointsSeparatorsOfImageGeoref As New List(Of Double)

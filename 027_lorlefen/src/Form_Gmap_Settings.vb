@@ -7,9 +7,9 @@ Public Class Form_Gmap_Settings
     Private Sub Form_Gmap_Settings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Setting Value outside the designer limits (wait 1 to 500, overlap 0 to 80) throws, so
         ' the stored values must already be in range.
-        NumericUpDown_Map_Tiles_transaction_time_wait.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds
-        NumericUpDown_overlapX.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX
-        NumericUpDown_overlapY.Value = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY
+        NumericUpDown_Map_Tiles_transaction_time_wait.Value = GlobalState.GlobalModule.TileWaitSeconds
+        NumericUpDown_overlapX.Value = GlobalState.GlobalModule.TileOverlapX
+        NumericUpDown_overlapY.Value = GlobalState.GlobalModule.TileOverlapY
         If My.Settings.GoogleMapShowIcons = True Then
             RB_mapWithIcons.Checked = True
         Else
@@ -18,12 +18,12 @@ Public Class Form_Gmap_Settings
     End Sub
 
     Private Sub Button_OK_Click(sender As Object, e As EventArgs) Handles Button_OK.Click
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds = Convert.ToInt32(NumericUpDown_Map_Tiles_transaction_time_wait.Value)
-        My.Settings.gmap_TransWait = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX = Convert.ToInt32(NumericUpDown_overlapX.Value)
-        My.Settings.gmap_OverlapX = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX
-        eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY = Convert.ToInt32(NumericUpDown_overlapY.Value)
-        My.Settings.gmap_OverlapY = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY
+        GlobalState.GlobalModule.TileWaitSeconds = Convert.ToInt32(NumericUpDown_Map_Tiles_transaction_time_wait.Value)
+        My.Settings.gmap_TransWait = GlobalState.GlobalModule.TileWaitSeconds
+        GlobalState.GlobalModule.TileOverlapX = Convert.ToInt32(NumericUpDown_overlapX.Value)
+        My.Settings.gmap_OverlapX = GlobalState.GlobalModule.TileOverlapX
+        GlobalState.GlobalModule.TileOverlapY = Convert.ToInt32(NumericUpDown_overlapY.Value)
+        My.Settings.gmap_OverlapY = GlobalState.GlobalModule.TileOverlapY
 
 
         If RB_mapWithIcons.Checked = True Then

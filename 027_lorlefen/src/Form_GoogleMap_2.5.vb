@@ -171,13 +171,13 @@ Partial Public Class Form_GoogleMap_2
 
             ' Total span of the tile row, with each extra tile overlapping the previous one.
             ' Example: tile width 500, three tiles, 20% overlap gives 500*2*0.8+500 = 1300.
-            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX / 100) + map_width
+            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - GlobalState.GlobalModule.TileOverlapX / 100) + map_width
             ' Half of the gap between the tile span and the selection width goes on each side, so
             ' the grid sits centred over the selection.
             Dim Range_X As Double = Math.Abs(tiles_Width - sel_Width)
             Dim halfRange_X As Double = Range_X / 2
 
-            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY / 100) + map_height
+            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - GlobalState.GlobalModule.TileOverlapY / 100) + map_height
             Dim Range_Y As Double = Math.Abs(tiles_Height - sel_Height)
             Dim halfRange_Y As Double = Range_Y / 2
 
@@ -195,8 +195,8 @@ Partial Public Class Form_GoogleMap_2
                     Dim tileCntr_EastNorth As New Class_acadApplication_er_cogo
                     ' Neighbouring centres are one tile minus the overlap apart. Example: width
                     ' 500 at 20% overlap puts them 400 apart.
-                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapX / 100)
-                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileOverlapY / 100)
+                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - GlobalState.GlobalModule.TileOverlapX / 100)
+                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - GlobalState.GlobalModule.TileOverlapY / 100)
                     e_form_location_EastNorth.Add(tileCntr_EastNorth)
                 Next
             Next

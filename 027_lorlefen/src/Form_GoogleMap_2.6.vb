@@ -167,8 +167,8 @@ Partial Public Class Form_GoogleMap_2
 
             ' These use the same spans as the import: horizontal along the top edge, vertical
             ' along the left edge.
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWidth = dx2.X - dy1.X
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileHeight = dx1.Y - dx2.Y
+            GlobalState.GlobalModule.TileWidth = dx2.X - dy1.X
+            GlobalState.GlobalModule.TileHeight = dx1.Y - dx2.Y
         Catch ex As Exception
         End Try
     End Sub

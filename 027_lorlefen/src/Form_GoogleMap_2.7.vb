@@ -29,8 +29,8 @@ Partial Public Class Form_GoogleMap_2
                 TimerCalcMapTiles.Stop()
 
 
-                ' eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds is in seconds, so 3 gives a 3000 ms gap between tiles.
-                TimerImportMapTiles.Interval = eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.TileWaitSeconds * 1000
+                ' GlobalState.GlobalModule.TileWaitSeconds is in seconds, so 3 gives a 3000 ms gap between tiles.
+                TimerImportMapTiles.Interval = GlobalState.GlobalModule.TileWaitSeconds * 1000
 
                 ToolStrip1.Enabled = False
                 GroupBox_mapTiles.Show()

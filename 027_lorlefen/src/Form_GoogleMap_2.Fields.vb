@@ -1,5 +1,5 @@
 ' Fields, types and helpers of Form_GoogleMap_2 that its pieces use and no other file declares.
-Imports Area = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D
+Imports Area = lorlefen.GlobalState.GlobalModule
 
 Partial Public Class Form_GoogleMap_2
 

@@ -2,9 +2,9 @@ Imports netDxf
 Imports netDxf.Entities
 Imports netDxf.Tables
 Imports System.Threading
-Imports edvsIxE9aMNBoSaqOW
-Imports Shmeio = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
-Imports SectionLine = edvsIxE9aMNBoSaqOW.CrossSections.CrossSectionLine
+Imports CrossSectionTools
+Imports Shmeio = lorlefen.GlobalState.GlobalModule.Point3D
+Imports SectionLine = CrossSectionTools.CrossSections.CrossSectionLine
 
 Public Class Form_xomatismoi
     ' The axis vertices, the two surfaces and the per-section points and profiles of one run.

@@ -34,7 +34,7 @@ Namespace FormsEx
         End Property
 
         Public Shared Sub ShowMessage(text As String, caption As String)
-            eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.ShowMessage(text, caption)
+            GlobalState.GlobalModule.ShowMessage(text, caption)
         End Sub
 
         ''' <summary>

@@ -34,7 +34,7 @@ Public Class ConverterTests
 
     <Fact>
     Public Sub BoxQueryHoldsTheWgsCornersOfTheView()
-        Dim center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Dim center As GlobalState.GlobalModule.Point3D
         center.X = East
         center.Y = North
         Dim query = Common.Globals.GetBoxQuery(New System.Drawing.Size(800, 600), center, 2)

@@ -112,7 +112,7 @@ Public Class EarthworksTests
             Click(form, "Button4_Click")
             Field(form, "Epifaneia_Yo").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfTrigono(TinDxf(-10, 110, 0, 40, Function(x, y) 100)))
             Field(form, "Epifaneia_Ypo").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfTrigono(TinDxf(-10, 110, 0, 40, Function(x, y) 101)))
-            edvsIxE9aMNBoSaqOW.CrossSections.Flag2 = True : edvsIxE9aMNBoSaqOW.CrossSections.Flag3 = True
+            CrossSectionTools.CrossSections.Flag2 = True : CrossSectionTools.CrossSections.Flag3 = True
             form.TextBox5.Text = "20"
             form.TextBox3.Text = "10"
             form.TextBox4.Text = "10"

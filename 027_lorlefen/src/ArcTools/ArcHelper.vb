@@ -5,9 +5,9 @@ Module ArcHelper
         ' 几何剖面上的点 横坐标x 纵坐标y
         Public Distance As Double
         '圆上的点对应原始断面上起始横坐标  X和Y
-        Public StartPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Public StartPoint As GlobalState.GlobalModule.Point3D
         '圆上的点对应原始断面上终止横坐标 X和Y
-        Public EndPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Public EndPoint As GlobalState.GlobalModule.Point3D
     End Structure
 
     ''' <summary>
@@ -15,16 +15,16 @@ Module ArcHelper
     ''' </summary>
     Public Structure Segment
         '计算开始段       开始点     和       终止点
-        Public StartPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
-        Public EndPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Public StartPoint As GlobalState.GlobalModule.Point3D
+        Public EndPoint As GlobalState.GlobalModule.Point3D
     End Structure
     ''' <summary>
     ''' Linearly interpolates designElevation between the two end elevations. The result is not
     ''' clamped: a design elevation outside that range lands beyond EndPoint or behind StartPoint.
     ''' </summary>
     Public Function FindPointAtElevation(ByVal span As ArcHelper.Segment,
-                                         ByVal designElevation As System.Double) As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
-        Dim result As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+                                         ByVal designElevation As System.Double) As GlobalState.GlobalModule.Point3D
+        Dim result As GlobalState.GlobalModule.Point3D
         Dim startZ As Double
         Dim endZ As Double
         Dim heightDiff As Double
@@ -35,7 +35,7 @@ Module ArcHelper
 
         ' 计算视距差
 
-        distance = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(span.StartPoint.X, span.StartPoint.Y, span.EndPoint.X, span.EndPoint.Y)
+        distance = Delaunay.DelaunayHelper.Distance(span.StartPoint.X, span.StartPoint.Y, span.EndPoint.X, span.EndPoint.Y)
         startZ = span.StartPoint.Z
         endZ = span.EndPoint.Z
         If startZ = designElevation Then
@@ -82,7 +82,7 @@ Module ArcHelper
         Return result
     End Function
 '【功能】：计算point2相对于point1的方向
-    Public Function GetAzimuth(ByVal fromPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D, ByVal toPoint As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D) As System.Double
+    Public Function GetAzimuth(ByVal fromPoint As GlobalState.GlobalModule.Point3D, ByVal toPoint As GlobalState.GlobalModule.Point3D) As System.Double
         Dim dx, dy, angle As Double
         dx = toPoint.X - fromPoint.X
         dy = toPoint.Y - fromPoint.Y

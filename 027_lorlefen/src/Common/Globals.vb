@@ -1,10 +1,10 @@
 Imports lorlefen
 Namespace Global.Common
 Module Globals
-    Public PointA As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
-    Public PointB As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+    Public PointA As GlobalState.GlobalModule.Point3D
+    Public PointB As GlobalState.GlobalModule.Point3D
     Public ScaleValue As Double
-    Public PointC As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+    Public PointC As GlobalState.GlobalModule.Point3D
     Public StartScreenPoint As Point
     Public EndScreenPoint As Point
     Public MaxImageSize As Integer = 800
@@ -19,11 +19,11 @@ Module Globals
     ''' The box spans viewSize pixels, each counted as scale units, around center; a 800x600 view at
     ''' scale 0.5 covers 400x300. Both corners are converted to WGS84 before being written.
     ''' </summary>
-    Public Function GetBoxQuery(ByVal viewSize As System.Drawing.Size, ByVal center As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D, ByVal scale As System.Double) As String
+    Public Function GetBoxQuery(ByVal viewSize As System.Drawing.Size, ByVal center As GlobalState.GlobalModule.Point3D, ByVal scale As System.Double) As String
         Dim converter As gs2wg.Class1 = New gs2wg.Class1()
 
-        Dim minCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
-        Dim maxCorner As eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+        Dim minCorner As GlobalState.GlobalModule.Point3D
+        Dim maxCorner As GlobalState.GlobalModule.Point3D
         Dim minCornerWgs As GMap.NET.PointLatLng
         minCorner.X = center.X - (viewSize.Width / 2) * scale
         minCorner.Y = center.Y - (viewSize.Height / 2) * scale

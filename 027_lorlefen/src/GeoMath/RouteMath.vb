@@ -1,5 +1,5 @@
 Imports lorlefen
-Imports Point3D = lorlefen.eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.Point3D
+Imports Point3D = lorlefen.GlobalState.GlobalModule.Point3D
 Namespace Global.GeoMath
     Module RouteMath
         Public Structure Bounds
@@ -24,7 +24,7 @@ Namespace Global.GeoMath
             Dim deltaZ As Double
             Dim distance As Double
             Dim offset As Double
-            distance = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(line.Start.X, line.Start.Y, line.[End].X, line.[End].Y)
+            distance = Delaunay.DelaunayHelper.Distance(line.Start.X, line.Start.Y, line.[End].X, line.[End].Y)
             startZ = line.Start.Z
             endZ = line.[End].Z
             If elevation = startZ Then

@@ -1,7 +1,7 @@
 ' Members of the one global module that the DTM and contour files need.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>The message shown when no CAD drawing answers.</summary>
         Public NoCadConnectionMessage As String = "Δεν υπάρχει σύνδεση με το CAD."

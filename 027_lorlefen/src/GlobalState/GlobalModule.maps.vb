@@ -1,6 +1,6 @@
 ' Members of the global module that the map and image jobs use.
-Namespace eUIVtVlgrPQRY70rTx
-    Partial Module edjyOpXl0bkauU3G8D
+Namespace GlobalState
+    Partial Module GlobalModule
         ''' <summary>Georeferencing (Form1.GeoreferenceImage): image points and true points, x,y per pair.</summary>
         Public GeorefImagePoints As New List(Of Double)
         Public GeorefTruePoints As New List(Of Double)

@@ -2,9 +2,9 @@
 ' Form_addText_2_UserInput, Form_sxediasiGrammisApoSimia, Form_Layers, Form_ToKml.
 Imports Microsoft.Win32
 
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>Opens the editor of the custom texts list (Form_addText_2_UserInput) only when set.</summary>
         Public RunInTestMode As Boolean

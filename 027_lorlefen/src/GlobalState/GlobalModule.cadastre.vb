@@ -1,7 +1,7 @@
 ' The global module's members for the cadastre jobs.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>The two corners picked in the CAD for the parcel import (Form1.13 as lorlefen_auto.NW/SE).</summary>
         Public NW() As Double

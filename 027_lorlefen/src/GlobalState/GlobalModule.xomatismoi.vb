@@ -1,7 +1,7 @@
 ' Members of the one global module that the earthworks and long-section files need.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>A file name from the current time, without spaces (Form_mikotomi's temporary files).</summary>
         Public Sub Current_time_Without_space_char(ByRef fileName As String)

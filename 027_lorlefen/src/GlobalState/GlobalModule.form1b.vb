@@ -1,7 +1,7 @@
 ' The global module's members that the Form1 menu pieces 1.8-1.13 use.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>A CAD has been chosen: selectCadVersion has made its connector.</summary>
         Public Function is_cad_selected() As Boolean

@@ -1,7 +1,7 @@
 ' Members of the one global module that the orthophoto view form (Form_TheasiOrtofotoxarton) needs.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>A request to move the orthophoto map: (0) = 1 when new, (1) X, (2) Y in EGSA87.</summary>
         Public arrayOfOptions(2) As Double

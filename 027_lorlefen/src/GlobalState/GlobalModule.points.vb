@@ -1,7 +1,7 @@
 ' Members of the one global module that the points, property and grid files need.
-Namespace eUIVtVlgrPQRY70rTx
+Namespace GlobalState
 
-    Partial Module edjyOpXl0bkauU3G8D
+    Partial Module GlobalModule
 
         ''' <summary>One row of the point import grid (form_import_points).</summary>
         Public Structure classDataGridViewimport

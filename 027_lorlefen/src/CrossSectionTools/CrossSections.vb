@@ -1,8 +1,8 @@
 Imports lorlefen
-Imports eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D
-Imports eMeGRTCKkN3xPCpUMM
+Imports GlobalState.GlobalModule
+Imports Delaunay
 
-Namespace Global.edvsIxE9aMNBoSaqOW
+Namespace Global.CrossSectionTools
 Module CrossSections
 
     Public DataList1 As ArrayList = New ArrayList
@@ -891,12 +891,12 @@ Module CrossSections
         k = list_1.Count - 1
         farStart = list_1.Item(0)
         farEnd = list_1.Item(1)
-        a1 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
+        a1 = Delaunay.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         For i = 0 To list_1.Count - 1
             apostasi_1 = CType(list_1.Item(i), Point3D)
             For j = 0 To list_1.Count - 1
                 apostasi_2 = CType(list_1.Item(j), Point3D)
-                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(apostasi_1.X, apostasi_1.Y, apostasi_2.X, apostasi_2.Y)
+                a2 = Delaunay.DelaunayHelper.Distance(apostasi_1.X, apostasi_1.Y, apostasi_2.X, apostasi_2.Y)
                 If a1 < a2 Then
                     a1 = a2
                     farStart = apostasi_1
@@ -907,13 +907,13 @@ Module CrossSections
         list_2.Add(farStart)
         list_1.Remove(farStart)
         points_1 = New Point3D
-        Dim apostasi As Double = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
+        Dim apostasi As Double = Delaunay.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         ' k is the original count minus one, so the loop stops once list_2 holds every point.
         While list_2.Count - 1 <> k
             lastPoint = CType(list_2.Item(list_2.Count - 1), Point3D)
             For i = 0 To list_1.Count - 1
                 apostasi_2 = CType(list_1.Item(i), Point3D)
-                a2 = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(lastPoint.X, lastPoint.Y, apostasi_2.X, apostasi_2.Y)
+                a2 = Delaunay.DelaunayHelper.Distance(lastPoint.X, lastPoint.Y, apostasi_2.X, apostasi_2.Y)
                 If a2 < apostasi AndAlso a2 <> 0 Then
                     apostasi = a2
                     points_1 = apostasi_2
@@ -922,7 +922,7 @@ Module CrossSections
             list_2.Add(points_1)
             list_1.Remove(points_1)
             ' The search bound is reset to the largest pair value before each step.
-            apostasi = eMeGRTCKkN3xPCpUMM.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
+            apostasi = Delaunay.DelaunayHelper.Distance(farStart.X, farStart.Y, farEnd.X, farEnd.Y)
         End While
 
         points.Clear()

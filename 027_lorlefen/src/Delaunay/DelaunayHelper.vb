@@ -1,7 +1,7 @@
 Imports lorlefen
-Imports lorlefen.eUIVtVlgrPQRY70rTx
+Imports lorlefen.GlobalState
 
-Namespace Global.eMeGRTCKkN3xPCpUMM
+Namespace Global.Delaunay
 Module DelaunayHelper
 
     ''' <summary>
@@ -33,7 +33,7 @@ Module DelaunayHelper
     ''' <param name="p1">first point</param>
     ''' <param name="p2">second point</param>
     ''' <param name="p3">third point</param>
-    Function CircumCircle(ByVal p1 As edjyOpXl0bkauU3G8D.Point3D, ByVal p2 As edjyOpXl0bkauU3G8D.Point3D, ByVal p3 As edjyOpXl0bkauU3G8D.Point3D) As Triangle
+    Function CircumCircle(ByVal p1 As GlobalModule.Point3D, ByVal p2 As GlobalModule.Point3D, ByVal p3 As GlobalModule.Point3D) As Triangle
         Dim squareDiff1 As Double
         Dim squareDiff2 As Double
         Dim det As Double
@@ -84,7 +84,7 @@ Module DelaunayHelper
     ''' </summary>
     ''' <param name="point">point</param>
     ''' <param name="tri">triangle with its circle</param>
-    Function IsPointInCircle(ByVal point As edjyOpXl0bkauU3G8D.Point3D, ByVal tri As Triangle) _
+    Function IsPointInCircle(ByVal point As GlobalModule.Point3D, ByVal tri As Triangle) _
              As Boolean
 
         Dim dist As Double
@@ -105,10 +105,10 @@ Module DelaunayHelper
     ''' </summary>
     ''' <param name="points">points to sort</param>
     ''' <param name="center">center point</param>
-    Function SortByAngle(ByVal points As ArrayList, ByVal center As edjyOpXl0bkauU3G8D.Point3D) As ArrayList
+    Function SortByAngle(ByVal points As ArrayList, ByVal center As GlobalModule.Point3D) As ArrayList
 
         Dim result As ArrayList
-        Dim pts() As edjyOpXl0bkauU3G8D.Point3D
+        Dim pts() As GlobalModule.Point3D
         Dim angles() As Double
         Dim i As Integer
 
@@ -141,8 +141,8 @@ Module DelaunayHelper
     ''' <param name="startPoint">start of the segment</param>
     ''' <param name="endPoint">end of the segment</param>
     ''' <param name="tri">triangle</param>
-    Function IsSegmentCrossingTriangle(ByVal startPoint As edjyOpXl0bkauU3G8D.Point3D, _
-             ByVal endPoint As edjyOpXl0bkauU3G8D.Point3D, _
+    Function IsSegmentCrossingTriangle(ByVal startPoint As GlobalModule.Point3D, _
+             ByVal endPoint As GlobalModule.Point3D, _
              ByVal tri As Triangle) As Boolean
 
         Dim vertices As ArrayList
@@ -165,8 +165,8 @@ Module DelaunayHelper
         y2 = Math.Round(endPoint.Y, 3)
 
         For i = 0 To 2
-            Dim aP1 As edjyOpXl0bkauU3G8D.Point3D
-            Dim aP2 As edjyOpXl0bkauU3G8D.Point3D
+            Dim aP1 As GlobalModule.Point3D
+            Dim aP2 As GlobalModule.Point3D
             aP2 = Nothing
             aP1 = Nothing
             aP1 = vertices(i)
@@ -217,9 +217,9 @@ Module DelaunayHelper
     ''' <param name="lineStart">start of the line</param>
     ''' <param name="lineEnd">end of the line</param>
     ''' <param name="point">point to test</param>
-    Function IsPointOnLeft(ByVal lineStart As edjyOpXl0bkauU3G8D.Point3D, _
-             ByVal lineEnd As edjyOpXl0bkauU3G8D.Point3D, _
-             ByVal point As edjyOpXl0bkauU3G8D.Point3D) As Boolean
+    Function IsPointOnLeft(ByVal lineStart As GlobalModule.Point3D, _
+             ByVal lineEnd As GlobalModule.Point3D, _
+             ByVal point As GlobalModule.Point3D) As Boolean
 
         ' A zero cross product means the point lies on the line, and that returns False. Example:
         ' for the line (0,0) to (1,0), the point (0,1) gives 1, so it is on the left.
@@ -237,11 +237,11 @@ Module DelaunayHelper
     ''' Centroid of a triangle
     ''' </summary>
     ''' <param name="tri">triangle</param>
-    Function TriangleCentroid(ByVal tri As Triangle) As edjyOpXl0bkauU3G8D.Point3D
-        Dim aP1 As edjyOpXl0bkauU3G8D.Point3D
-        Dim aP2 As edjyOpXl0bkauU3G8D.Point3D
-        Dim aP3 As edjyOpXl0bkauU3G8D.Point3D
-        Dim aResult As edjyOpXl0bkauU3G8D.Point3D
+    Function TriangleCentroid(ByVal tri As Triangle) As GlobalModule.Point3D
+        Dim aP1 As GlobalModule.Point3D
+        Dim aP2 As GlobalModule.Point3D
+        Dim aP3 As GlobalModule.Point3D
+        Dim aResult As GlobalModule.Point3D
 
         aP1 = Nothing
         aP2 = Nothing
@@ -265,7 +265,7 @@ Module DelaunayHelper
     Sub AddEnclosingPoints(ByVal points As ArrayList)
         Dim maxX As Double
         Dim maxY As Double
-        Dim aP As edjyOpXl0bkauU3G8D.Point3D
+        Dim aP As GlobalModule.Point3D
         Dim i As Integer
 
         aP = Nothing
@@ -307,13 +307,13 @@ Module DelaunayHelper
     '''<summary>Triangle with its circumscribed circle</summary>
     Public Structure Triangle
         '''<summary>First vertex</summary>
-        Public P1 As edjyOpXl0bkauU3G8D.Point3D
+        Public P1 As GlobalModule.Point3D
         '''<summary>Second vertex</summary>
-        Public P2 As edjyOpXl0bkauU3G8D.Point3D
+        Public P2 As GlobalModule.Point3D
         '''<summary>Third vertex</summary>
-        Public P3 As edjyOpXl0bkauU3G8D.Point3D
+        Public P3 As GlobalModule.Point3D
         '''<summary>Center of the circumscribed circle</summary>
-        Public Center As edjyOpXl0bkauU3G8D.Point3D
+        Public Center As GlobalModule.Point3D
         '''<summary>Radius</summary>
         Public Radius As Double
     End Structure

@@ -1,6 +1,6 @@
 ' Members of the global module that Form_GoogleMap_2 and Form_Gmap_Settings use.
-Namespace eUIVtVlgrPQRY70rTx
-    Partial Module edjyOpXl0bkauU3G8D
+Namespace GlobalState
+    Partial Module GlobalModule
 
         ''' <summary>A point in geographic degrees: latitude and longitude.</summary>
         Public Structure LatLng
