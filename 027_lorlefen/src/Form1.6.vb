@@ -163,14 +163,14 @@ Partial Public Class Form1
                 GlobalData.AreaWidth = southWestCoord.x - northWestCoord.x
                 GlobalData.AreaHeight = northEastCoord.y - northWestCoord.y
 
-                GlobalData.BottomLeftLatLng.Lat = CType(GE.latwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.BottomLeftLatLng.Lng = CType(GE.lonwgs(northWestCoord.x, northWestCoord.y), Double)
-                GlobalData.TopLeftLatLng.Lat = CType(GE.latwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.TopLeftLatLng.Lng = CType(GE.lonwgs(northEastCoord.x, northEastCoord.y), Double)
-                GlobalData.TopRightLatLng.Lat = CType(GE.latwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.TopRightLatLng.Lng = CType(GE.lonwgs(southEastCoord.x, southEastCoord.y), Double)
-                GlobalData.BottomRightLatLng.Lat = CType(GE.latwgs(southWestCoord.x, southWestCoord.y), Double)
-                GlobalData.BottomRightLatLng.Lng = CType(GE.lonwgs(southWestCoord.x, southWestCoord.y), Double)
+                GlobalData.BottomLeftLatLng.Lat = GE.latwgs(northWestCoord.x, northWestCoord.y)
+                GlobalData.BottomLeftLatLng.Lng = GE.lonwgs(northWestCoord.x, northWestCoord.y)
+                GlobalData.TopLeftLatLng.Lat = GE.latwgs(northEastCoord.x, northEastCoord.y)
+                GlobalData.TopLeftLatLng.Lng = GE.lonwgs(northEastCoord.x, northEastCoord.y)
+                GlobalData.TopRightLatLng.Lat = GE.latwgs(southEastCoord.x, southEastCoord.y)
+                GlobalData.TopRightLatLng.Lng = GE.lonwgs(southEastCoord.x, southEastCoord.y)
+                GlobalData.BottomRightLatLng.Lat = GE.latwgs(southWestCoord.x, southWestCoord.y)
+                GlobalData.BottomRightLatLng.Lng = GE.lonwgs(southWestCoord.x, southWestCoord.y)
 
                 ' Both flags are set only after all eight conversions have succeeded.
                 GlobalData.AreaIsSet = True

@@ -219,14 +219,14 @@ Partial Public Class Form_GoogleMap_2
 
                 ' Each corner is converted on its own and all four are passed on, so the outline
                 ' follows the four grid corners rather than a box built from two converted points.
-                GlobalState.GlobalModule.BottomLeftLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y))
-                GlobalState.GlobalModule.BottomLeftLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y))
-                GlobalState.GlobalModule.TopLeftLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y))
-                GlobalState.GlobalModule.TopLeftLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y))
-                GlobalState.GlobalModule.TopRightLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y))
-                GlobalState.GlobalModule.TopRightLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y))
-                GlobalState.GlobalModule.BottomRightLatLng.Lat = CDbl(woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y))
-                GlobalState.GlobalModule.BottomRightLatLng.Lng = CDbl(woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y))
+                GlobalState.GlobalModule.BottomLeftLatLng.Lat = woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y)
+                GlobalState.GlobalModule.BottomLeftLatLng.Lng = woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y)
+                GlobalState.GlobalModule.TopLeftLatLng.Lat = woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y)
+                GlobalState.GlobalModule.TopLeftLatLng.Lng = woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y)
+                GlobalState.GlobalModule.TopRightLatLng.Lat = woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y)
+                GlobalState.GlobalModule.TopRightLatLng.Lng = woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y)
+                GlobalState.GlobalModule.BottomRightLatLng.Lat = woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y)
+                GlobalState.GlobalModule.BottomRightLatLng.Lng = woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y)
                 ' This is set only after all four corners are converted.
                 ' gotoLocationWhenMapBrowserStarts reads it to redraw the area after a page load.
                 GlobalState.GlobalModule.AreaIsSet = True
