@@ -91,7 +91,7 @@ Partial Public Class Form_GoogleMap_2
             'mylat
             e_form_googleMap_gotoPoint_ID_LAT = Math.Round(WGS84Point_xy(1), 9)
             'εμφανίζεται το σημείο στο window googlemaps στην θέση που όρισε ο χρήστης με τον cad
-            esMZvhUf3p.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
+            webCommands.gotoLaocationWithMarker(MapBrowser, e_form_googleMap_gotoPoint_ID_LON, e_form_googleMap_gotoPoint_ID_LAT)
             Me.Show()
             Me.WindowState = FormWindowState.Maximized
             Me.Activate()
@@ -120,7 +120,7 @@ Partial Public Class Form_GoogleMap_2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        esMZvhUf3p.deleteSelectedPolylines(MapBrowser)
+        webCommands.deleteSelectedPolylines(MapBrowser)
     End Sub
 
 
@@ -149,7 +149,7 @@ Partial Public Class Form_GoogleMap_2
             cnt_EastNorth.North_Y = e_Form_topOrio_X_Y.North_Y + (e_form_lefttopOrio_X_Y.North_Y - e_Form_topOrio_X_Y.North_Y) / 2
             e_form_location_EastNorth.Add(cnt_EastNorth)
         Else
-            Dim s_bounds As String = Await esMZvhUf3p.getMapBounds(MapBrowser)
+            Dim s_bounds As String = Await webCommands.getMapBounds(MapBrowser)
             ' getMapBounds is expected to return four numbers joined by "@", as lat and lng of one
             ' corner followed by lat and lng of the opposite corner.
             Dim results_bounds As String() = s_bounds.Split(New Char() {"@"c})
@@ -171,13 +171,13 @@ Partial Public Class Form_GoogleMap_2
 
             ' Total span of the tile row, with each extra tile overlapping the previous one.
             ' Example: tile width 500, three tiles, 20% overlap gives 500*2*0.8+500 = 1300.
-            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ / 100) + map_width
+            Dim tiles_Width As Double = map_width * (Me.XimageCount - 1) * (1 - GlobalState.GlobalModule.TileOverlapX / 100) + map_width
             ' Half of the gap between the tile span and the selection width goes on each side, so
             ' the grid sits centred over the selection.
             Dim Range_X As Double = Math.Abs(tiles_Width - sel_Width)
             Dim halfRange_X As Double = Range_X / 2
 
-            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio / 100) + map_height
+            Dim tiles_Height As Double = map_height * (Me.YimageCount - 1) * (1 - GlobalState.GlobalModule.TileOverlapY / 100) + map_height
             Dim Range_Y As Double = Math.Abs(tiles_Height - sel_Height)
             Dim halfRange_Y As Double = Range_Y / 2
 
@@ -195,8 +195,8 @@ Partial Public Class Form_GoogleMap_2
                     Dim tileCntr_EastNorth As New Class_acadApplication_er_cogo
                     ' Neighbouring centres are one tile minus the overlap apart. Example: width
                     ' 500 at 20% overlap puts them 400 apart.
-                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eMi1FAAZXQ / 100)
-                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - eUIVtVlgrPQRY70rTx.edjyOpXl0bkauU3G8D.eti1v7Bmio / 100)
+                    tileCntr_EastNorth.East_X = top_left_X_Y.East_X + xx * map_width * (1 - GlobalState.GlobalModule.TileOverlapX / 100)
+                    tileCntr_EastNorth.North_Y = top_left_X_Y.North_Y - yy * map_height * (1 - GlobalState.GlobalModule.TileOverlapY / 100)
                     e_form_location_EastNorth.Add(tileCntr_EastNorth)
                 Next
             Next
