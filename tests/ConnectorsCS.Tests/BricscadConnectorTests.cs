@@ -4,7 +4,7 @@ using System.IO;
 using CadStandIn;
 using Xunit;
 using Brics = bricscad_2023.bricscad_2023.Class_CadCommands;
-using static CadRunH5;
+using static CadStandInHelpers;
 
 public class BricscadConnectorTests
 {

@@ -7,7 +7,7 @@ using System.IO;
 using System.Linq;
 using CadStandIn;
 using Xunit;
-using static CadRunH5;
+using static CadStandInHelpers;
 using ElmeTo = elmeTo2020.elmeTo2020x64.Class_CadCommands_elmeTo;
 using PelvoDex = pelvodex2019.pelvodex2019_x64.Class_CadCommands_Pelvodex;
 

@@ -7,7 +7,7 @@ using System.Text.RegularExpressions;
 using CadStandIn;
 using Microsoft.VisualBasic.CompilerServices;
 using Xunit;
-using static CadRunH5;
+using static CadStandInHelpers;
 using Zw2023 = zwcad2023_x64_23_10_2022_08_18.zwcad2023_x64_23_10_2022_08_18.Class_CadCommands_Zwcad;
 using Brics = bricscad_2023.bricscad_2023.Class_CadCommands;
 

@@ -5,7 +5,7 @@ using System.Collections.Generic;
 using System.Linq;
 using CadStandIn;
 using Xunit;
-using static CadRunH5;
+using static CadStandInHelpers;
 using Zw2023 = zwcad2023_x64_23_10_2022_08_18.zwcad2023_x64_23_10_2022_08_18.Class_CadCommands_Zwcad;
 using Zw005 = ClassLibrary1.CadAddInHost.Class_CadCommands_Zwcad;
 using Gc019 = ClassLibrary1.MivaRio.Class_CadCommands_GstarCAD;

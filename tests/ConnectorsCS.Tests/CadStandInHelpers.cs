@@ -5,7 +5,7 @@ using System.IO;
 using System.Linq;
 using CadStandIn;
 
-static class CadRunH5
+static class CadStandInHelpers
 {
     /// <summary>An empty drawing; the given lines are the user's answers, in order (none left = Esc).</summary>
     public static void Fresh(params string[] answers)

@@ -2,7 +2,7 @@
 ' with the user's answers queued for the prompts.
 Imports System.Reflection
 
-Friend Module CadRunH6
+Friend Module CadStandInHelpers
 
     ''' <summary>An empty drawing; the given lines are the user's answers, in order (none left = Esc).</summary>
     Sub Fresh(ParamArray answers() As String)
