@@ -1,7 +1,7 @@
 Imports lorlefen
 
-''' <summary>Menu items joined by Form1.3 and Form1.7 open their screens through Form1's own handlers.</summary>
-Public Class MenuTests3
+''' <summary>The grid, property and layer manager menu items open their screens through Form1's own handlers.</summary>
+Public Class GridPropertyAndLayerMenuTests
 
     ''' <summary>A CAD that is open and has no drawing to read.</summary>
     Public Class OpenCad

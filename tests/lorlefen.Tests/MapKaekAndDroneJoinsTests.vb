@@ -3,7 +3,7 @@ Imports System.IO
 Imports lorlefen
 
 ''' <summary>More jobs that stopped on a join: the map area pick, the point sent to the web map, the KAEK messages, the drone MRK export, the multi-parcel cancel.</summary>
-Public Class JoinsTests2
+Public Class MapKaekAndDroneJoinsTests
 
     Private Const X0 As Double = 476000, Y0 As Double = 4206000
 
