@@ -250,8 +250,8 @@ Module createZipForTORVONO
                 doc.Form.Fields.AddSignature(doc.Pages(0), 36, 36, 260, 80)
 
                 Dim signer As New PdfSigner(cert) With {
-                .SignatureFormat = CType(4, PdfSignatureFormat),
-                .HashAlgorithm = CType(6, PdfHashAlgorithm)
+                .SignatureFormat = PdfSignatureFormat.CAdES,
+                .HashAlgorithm = PdfHashAlgorithm.SHA512
             }
                 sigField.Sign(signer)
                 doc.Save(outputPdf)
@@ -490,8 +490,8 @@ Module createZipForTORVONO
                 doc.Form.Fields.AddSignature(doc.Pages(0), 36, 36, 260, 80)
 
                 Dim signer As New PdfSigner(cert) With {
-                .SignatureFormat = CType(4, PdfSignatureFormat),
-                .HashAlgorithm = CType(6, PdfHashAlgorithm)
+                .SignatureFormat = PdfSignatureFormat.CAdES,
+                .HashAlgorithm = PdfHashAlgorithm.SHA512
             }
 
                 sField.Sign(signer)
