@@ -72,7 +72,6 @@ Public Class scMath
         ipointTrian.Add(triangle.vertex1)
 
         Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
-        Dim isIntersects As Boolean
 
         ix1 = Math.Round(line.p1.x, 3)
         iy1 = Math.Round(line.p1.y, 3)
@@ -125,12 +124,10 @@ Public Class scMath
                 ' the ends returns True.
                 If ipi_X = ix1 And ipi_Y = iy1 Or _
                     ipi_X = ix2 And ipi_Y = iy2 Then
-                    isIntersects = False
                     Continue For
                 Else
                     Return True
                 End If
-                isIntersects = False
             End If
 
         Next
@@ -154,7 +151,6 @@ Public Class scMath
         ipointTrian.Add(triangle.vertex1)
 
         Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
-        Dim isIntersects As Boolean
 
         ix1 = Math.Round(p1.x, 3)
         iy1 = Math.Round(p1.y, 3)
@@ -198,12 +194,10 @@ Public Class scMath
 
                 If ipi_X = ix1 And ipi_Y = iy1 Or _
                     ipi_X = ix2 And ipi_Y = iy2 Then
-                    isIntersects = False
                     Continue For
                 Else
                     Return True
                 End If
-                isIntersects = False
             End If
 
         Next
@@ -505,7 +499,6 @@ Public Class scMath
         End If
 
         Dim ua, ub As Double
-        Dim isIntersects As Boolean
 
         iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
         iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
@@ -529,13 +522,11 @@ Public Class scMath
 
             If ipi_X = Math.Round(ix1, 3) And ipi_Y = Math.Round(iy1, 3) Or _
                 ipi_X = Math.Round(ix2, 3) And ipi_Y = Math.Round(iy2, 3) Then
-                isIntersects = False
                 Return False
             Else
                 Return True
 
             End If
-            isIntersects = False
         End If
 
         Return False
@@ -568,7 +559,6 @@ Public Class scMath
         End If
 
         Dim ua, ub As Double
-        Dim isIntersects As Boolean
 
         iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
         iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
@@ -592,13 +582,11 @@ Public Class scMath
 
             If ipi_X = Math.Round(ix1, 3) And ipi_Y = Math.Round(iy1, 3) Or _
                 ipi_X = Math.Round(ix2, 3) And ipi_Y = Math.Round(iy2, 3) Then
-                isIntersects = False
                 Return False
             Else
                 Return True
 
             End If
-            isIntersects = False
         End If
 
         Return False
