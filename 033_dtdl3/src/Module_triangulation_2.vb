@@ -50,7 +50,7 @@ Module Module_triangulation_2
     ''' </summary>
     Function create_trigono(ByVal A As Module_triangulation_2.simio, ByVal B As Module_triangulation_2.simio, ByVal C As Module_triangulation_2.simio) As Module_triangulation_2.trigono
         'ypologismos kentrou kai aktinas kiklou kataskevasmenou trigonou
-        Dim d, a_x, b_y, c_z As Double
+        Dim d, a_x, c_z As Double
 
         Dim temp_trigono As New Module_triangulation_2.trigono
         c_z = ((A.x) ^ 2) + ((A.y) ^ 2) - ((B.x) ^ 2) - ((B.y) ^ 2)
@@ -139,7 +139,6 @@ Module Module_triangulation_2
         Dim a As Double
         Dim b As Double
         Dim c As Double
-        Dim d As Double
 
         Dim e As Double
         Dim f As Double

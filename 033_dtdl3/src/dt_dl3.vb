@@ -17,16 +17,12 @@ Public Class dt_dl3
         Dim thesi2 As Integer
         Dim thesi3 As Integer
         Dim pinakas_simion_temp As ArrayList
-        Dim pinakas_trigono_temp As ArrayList
         Dim temp_brk As ArrayList
-        Dim k, i, j, l As Integer
+        Dim k, j, l As Integer
         Dim omoiomorfia_kai As Boolean
 
-        Dim pinakas_contour_triangles As New List(Of Class_Contours.ContourTriangle)
-        Dim pinakas_contour_lines As New List(Of Class_Contours.ContourLine)
 
         pinakas_simion_temp = New ArrayList
-        pinakas_trigono_temp = New ArrayList
         temp_brk = New ArrayList
 
         pinakas_simion_temp.Clear()
@@ -105,7 +101,6 @@ Public Class dt_dl3
 
         Next
 
-        Dim t3 As New Module_triangulation_2.trigono
         If temp_brk.Count > 0 Then
             Dim br1 As New Module_triangulation_2.breakline
 
