@@ -27,10 +27,10 @@ namespace icad_renrefen_2023
                     f.addPath(new Path { name = "", styleName = "#" + p.Style, altitudeMode = altitudeMode, tessellate = tessellate.ToString(), coordinates = p.Coordinates });
                 }
                 // One folder a line: the writer ends a folder with no line break.
-                return new eX2IsFOktogkrIKBPt().edaAQiKMOD(f) + "\r\n";
+                return new KmlWriter().createFoldersContent(f) + "\r\n";
             }
 
-            internal static string eBCuut70I(double myNumber)
+            internal static string doubleToString(double myNumber)
             {
                 string space = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
                 if (space == ".") return myNumber.ToString();

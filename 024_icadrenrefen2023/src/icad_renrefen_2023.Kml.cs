@@ -10,14 +10,14 @@ namespace icad_renrefen_2023
         public partial class Class_CadCommands_icad
         {
             [LicenseProvider(typeof(eHlo7tPSxnT0STqo5V.ePD5qYvgRqdqhTNPDc))]
-            private class eX2IsFOktogkrIKBPt
+            private class KmlWriter
             {
                 /// <summary>
                 /// Builds the markup for one point marker. The name and style reference are emitted
                 /// before the coordinate block, and the description element is written only when
                 /// the description is non-empty.
                 /// </summary>
-                public string eoJA4EGce9(icad_renrefen_2023.Class_CadCommands_icad.Placemark e)
+                public string createPlacemark(icad_renrefen_2023.Class_CadCommands_icad.Placemark e)
                 {
                     string kml = default;
                     if(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.eWVHxdvdya(132)) {
@@ -39,7 +39,7 @@ namespace icad_renrefen_2023
                     // Coordinates are written longitude first, then latitude, then height, which
                     // is the order the coordinate element expects. Swapping lat and lng would put
                     // every marker in the wrong place.
-                    kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14366) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lng) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14398) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lat) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14404) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.z) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14410);
+                    kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14366) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.lng) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14398) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.lat) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14404) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.z) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14410);
                     kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14448);
                     kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14472);
                     return kml;
@@ -48,7 +48,7 @@ namespace icad_renrefen_2023
                 /// Builds the markup for one path. The coordinate list is read as flat triples of
                 /// x, y, height.
                 /// </summary>
-                public string efNAkUlQva(icad_renrefen_2023.Class_CadCommands_icad.Path e)
+                public string createPath(icad_renrefen_2023.Class_CadCommands_icad.Path e)
                 {
                     string kml = default;
                     int index = default, lastIndex = default;
@@ -73,9 +73,9 @@ namespace icad_renrefen_2023
                     // values gives passes at index 0 and 3, which is two vertices.
                     for (; index <= lastIndex; index = checked(index + 3))
                     {
-                        string x = icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.coordinates[index]);
-                        string y = icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.coordinates[checked(index + 1)]);
-                        string height = icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.coordinates[checked(index + 2)]);
+                        string x = icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.coordinates[index]);
+                        string y = icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.coordinates[checked(index + 1)]);
+                        string height = icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.coordinates[checked(index + 2)]);
                         // Each vertex is closed by its trailing separator, so consecutive triples
                         // stay apart inside one coordinates element.
                         kml = kml + x + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14826) + y + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14832) + height + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14838);
@@ -89,23 +89,23 @@ namespace icad_renrefen_2023
                 /// Emits one shared marker style, covering icon scale, icon path, colour and text
                 /// height. Markers refer to it through styleName, so the names must match exactly.
                 /// </summary>
-                public string ehtA56EasN(icad_renrefen_2023.Class_CadCommands_icad.placemarkStyle e)
+                public string createPlacemarkStyle(icad_renrefen_2023.Class_CadCommands_icad.placemarkStyle e)
                 {
-                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14948) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14974) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14986) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15016) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15034) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15058) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15078) + e.iconPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15094) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15116) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15138) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15170) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15202) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15220) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15244) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15262) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15286) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15320);
+                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14948) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14974) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14986) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15016) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15034) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15058) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15078) + e.iconPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15094) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15116) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15138) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15170) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15202) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15220) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15244) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15262) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15286) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15320);
                 }
                 /// <summary>
                 /// Emits one shared line style from colour and width. Paths refer to it through
                 /// styleName.
                 /// </summary>
-                public string eHVAtrTuQ8(icad_renrefen_2023.Class_CadCommands_icad.pathStyle e)
+                public string createPathStyle(icad_renrefen_2023.Class_CadCommands_icad.pathStyle e)
                 {
-                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15344) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15370) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15382) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15412) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15430) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15454) + icad_renrefen_2023.Class_CadCommands_icad.eBCuut70I(e.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15472) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15496) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15528);
+                    return "" + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15344) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15370) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15382) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15412) + e.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15430) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15454) + icad_renrefen_2023.Class_CadCommands_icad.doubleToString(e.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15472) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15496) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15528);
                 }
                 /// <summary>
                 /// Writes one folder. All styles come first, then markers, then paths. Styles
                 /// precede the features that reference them by name.
                 /// </summary>
-                public string edaAQiKMOD(icad_renrefen_2023.Class_CadCommands_icad.folder e)
+                public string createFoldersContent(icad_renrefen_2023.Class_CadCommands_icad.folder e)
                 {
                     string kml = default;
                     System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.Placemark> placemarks = default;
@@ -121,25 +121,25 @@ namespace icad_renrefen_2023
                         kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15576) + e.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15592);
                         for (int i = 0; i < placemarkStyles.Count; i++)
                         {
-                            icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
-                            kml += builder.ehtA56EasN(placemarkStyles[i]);
+                            icad_renrefen_2023.Class_CadCommands_icad.KmlWriter builder = new icad_renrefen_2023.Class_CadCommands_icad.KmlWriter();
+                            kml += builder.createPlacemarkStyle(placemarkStyles[i]);
                         }
                         for (int i = 0; i < pathStyles.Count; i++)
                         {
-                            icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
-                            kml += builder.eHVAtrTuQ8(pathStyles[i]);
+                            icad_renrefen_2023.Class_CadCommands_icad.KmlWriter builder = new icad_renrefen_2023.Class_CadCommands_icad.KmlWriter();
+                            kml += builder.createPathStyle(pathStyles[i]);
                         }
                     }
                     // An empty folder still produces its opening and closing elements.
                     for (int i = 0; i < placemarks.Count; i++)
                     {
-                        icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
-                        kml += builder.eoJA4EGce9(placemarks[i]);
+                        icad_renrefen_2023.Class_CadCommands_icad.KmlWriter builder = new icad_renrefen_2023.Class_CadCommands_icad.KmlWriter();
+                        kml += builder.createPlacemark(placemarks[i]);
                     }
                     for (int i = 0; i < paths.Count; i++)
                     {
-                        icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt builder = new icad_renrefen_2023.Class_CadCommands_icad.eX2IsFOktogkrIKBPt();
-                        kml += builder.efNAkUlQva(paths[i]);
+                        icad_renrefen_2023.Class_CadCommands_icad.KmlWriter builder = new icad_renrefen_2023.Class_CadCommands_icad.KmlWriter();
+                        kml += builder.createPath(paths[i]);
                     }
                     kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15614);
                     return kml;
