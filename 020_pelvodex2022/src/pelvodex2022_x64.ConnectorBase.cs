@@ -33,7 +33,7 @@ namespace pelvodex2022
                 return new KmlWriter().getFolderKml(f) + "\r\n";
             }
 
-            private static string eXjgPlmat(double myNumber)
+            private static string doubleToString(double myNumber)
             {
                 string space = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
                 if (space == ".") return myNumber.ToString();

@@ -37,11 +37,11 @@ namespace pelvodex2022 {
 					{
 						text,
 						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13798),
-						eXjgPlmat(placemark.lng),
+						doubleToString(placemark.lng),
 						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13830),
-						eXjgPlmat(placemark.lat),
+						doubleToString(placemark.lat),
 						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13836),
-						eXjgPlmat(placemark.z),
+						doubleToString(placemark.z),
 						e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13842)
 					};
 					text = string.Concat(array);
@@ -73,9 +73,9 @@ namespace pelvodex2022 {
 					// written.
 					for (int i = num; i <= num2; i = checked(i + 3))
 					{
-						string text2 = eXjgPlmat(path.coordinates[i]);
-						string text3 = eXjgPlmat(path.coordinates[checked(i + 1)]);
-						string text4 = eXjgPlmat(path.coordinates[checked(i + 2)]);
+						string text2 = doubleToString(path.coordinates[i]);
+						string text3 = doubleToString(path.coordinates[checked(i + 1)]);
+						string text4 = doubleToString(path.coordinates[checked(i + 2)]);
 						string[] array = new string[]
 						{
 							text,
@@ -103,14 +103,14 @@ namespace pelvodex2022 {
 					text = "";
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14380) + style.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14406);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14418);
-					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14448) + eXjgPlmat(style.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14466);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14448) + doubleToString(style.iconScale) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14466);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14490);
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14510) + style.iconPath + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14526);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14548);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14570);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14602);
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14634) + style.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14652);
-					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14676) + eXjgPlmat(style.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14694);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14676) + doubleToString(style.textHeight) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14694);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14718);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14752);
 					return text;
@@ -125,7 +125,7 @@ namespace pelvodex2022 {
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14776) + style.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14802);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14814);
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14844) + style.color + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14862);
-					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14886) + eXjgPlmat(style.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14904);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14886) + doubleToString(style.lineWidth) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14904);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14928);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14960);
 					return text;
