@@ -18,29 +18,29 @@ namespace bricscad_2023 {
         public partial class Class_CadCommands {
 
             /// <summary>
-            /// Rebuilds the entity lists from the set selectEntitiesToExportToKml filled, then list2: the layers of list1
-            /// that at least one entity uses, in list1 order.
+            /// Rebuilds the entity lists from the set selectEntitiesToExportToKml filled, then usedLayerList: the layers of
+            /// layerList that at least one entity uses, in layerList order.
             /// </summary>
             public void IndexAllEntities() {
                 Face3DArrayList.Clear();
                 Lines3dArrayList.Clear();
                 CirclesArrayList.Clear();
-                list2.Clear();
-                LinesArrayList2.Clear();
+                usedLayerList.Clear();
                 LinesArrayList.Clear();
+                PolylinesArrayList.Clear();
                 MTextsArrayList.Clear();
                 PointsArrayList.Clear();
                 TextsArrayList.Clear();
                 List<string> usedLayers = new List<string>();
 
-                for (int i = 0; i <= NewPointTextSelectionSet.Count - 1; i++) {
-                    BricscadDb.AcadEntity entity = NewPointTextSelectionSet.Item(i);
+                for (int i = 0; i <= EntitiesSelectionSet.Count - 1; i++) {
+                    BricscadDb.AcadEntity entity = EntitiesSelectionSet.Item(i);
                     string color = entity.TrueColor.ColorIndex.ToString();
                     string lineweight = Conversions.ToString((int)entity.Lineweight);
                     switch (entity.ObjectName) {
                         case "AcDbPolyline":
                             BricscadDb.AcadLWPolyline lwEntity = (BricscadDb.AcadLWPolyline)entity;
-                            LinesArrayList.Add(new mylwPoliline { Closed = lwEntity.Closed, Coordinates = (double[])lwEntity.Coordinates, Elevation = lwEntity.Elevation, LayerName = entity.Layer, lineweight = lineweight, Color = color });
+                            PolylinesArrayList.Add(new mylwPoliline { Closed = lwEntity.Closed, Coordinates = (double[])lwEntity.Coordinates, Elevation = lwEntity.Elevation, LayerName = entity.Layer, lineweight = lineweight, Color = color });
                             break;
                         case "AcDbPoint":
                             double[] p = (double[])((BricscadDb.AcadPoint)entity).Coordinates;
@@ -52,7 +52,7 @@ namespace bricscad_2023 {
                             break;
                         case "AcDbLine":
                             double[] s = (double[])((BricscadDb.AcadLine)entity).StartPoint, f = (double[])((BricscadDb.AcadLine)entity).EndPoint;
-                            LinesArrayList2.Add(new myLine { x1 = s[0], y1 = s[1], z1 = s[2], x2 = f[0], y2 = f[1], z2 = f[2], LayerName = entity.Layer, Color = color });
+                            LinesArrayList.Add(new myLine { x1 = s[0], y1 = s[1], z1 = s[2], x2 = f[0], y2 = f[1], z2 = f[2], LayerName = entity.Layer, Color = color });
                             break;
                         case "AcDbText":
                             BricscadDb.AcadText textEntity = (BricscadDb.AcadText)entity;
@@ -77,17 +77,17 @@ namespace bricscad_2023 {
                     }
                 }
 
-                foreach (mylwPoliline x in LinesArrayList) usedLayers.Add(x.LayerName);
+                foreach (mylwPoliline x in PolylinesArrayList) usedLayers.Add(x.LayerName);
                 foreach (myPoint x in PointsArrayList) usedLayers.Add(x.LayerName);
                 foreach (my3dPolyline x in Lines3dArrayList) usedLayers.Add(x.LayerName);
-                foreach (myLine x in LinesArrayList2) usedLayers.Add(x.LayerName);
+                foreach (myLine x in LinesArrayList) usedLayers.Add(x.LayerName);
                 foreach (myText x in TextsArrayList) usedLayers.Add(x.LayerName);
                 foreach (myMText x in MTextsArrayList) usedLayers.Add(x.LayerName);
                 foreach (myCircle x in CirclesArrayList) usedLayers.Add(x.LayerName);
                 foreach (my3dFace x in Face3DArrayList) usedLayers.Add(x.LayerName);
-                foreach (mylayer layer in list1) {
-                    if (usedLayers.Contains(layer.LayerName) && !list2.Contains(layer)) {
-                        list2.Add(layer);
+                foreach (mylayer layer in layerList) {
+                    if (usedLayers.Contains(layer.LayerName) && !usedLayerList.Contains(layer)) {
+                        usedLayerList.Add(layer);
                     }
                 }
             }
@@ -115,7 +115,7 @@ namespace bricscad_2023 {
                 Document m_Doc = new Document();
                 m_Doc.name(KmlFileSavePath);
 
-                foreach (mylayer layer1 in list2) {
+                foreach (mylayer layer1 in usedLayerList) {
                     if (!layer1.LayerOn || layer1.layerFreeze) {
                         continue;
                     }
@@ -147,7 +147,7 @@ namespace bricscad_2023 {
                         }
                     }
                     if (CheckBoxExpLines) {
-                        foreach (myLine ln in LinesArrayList2) {
+                        foreach (myLine ln in LinesArrayList) {
                             if (ln.LayerName == layer1.LayerName) {
                                 path("pathstyle1" + j++, ln.LayerName, ln.Color, new[] { ln.x1, ln.y1, ln.z1, ln.x2, ln.y2, ln.z2 }, 3, 0);
                             }
@@ -173,7 +173,7 @@ namespace bricscad_2023 {
                                 path("3dpolyline" + j++, pl.LayerName, pl.Color, pl.Coordinates, 3, 0);
                             }
                         }
-                        foreach (mylwPoliline pl in LinesArrayList) {
+                        foreach (mylwPoliline pl in PolylinesArrayList) {
                             if (pl.LayerName == layer1.LayerName) {
                                 // A closed lwpolyline repeats its first vertex at the end so the path draws the closing segment.
                                 double[] vertices = pl.Coordinates;
@@ -243,7 +243,7 @@ namespace bricscad_2023 {
 
             /// <summary>The colour of a layer as selectEntitiesToExportToKml read it; "white" for an unknown layer.</summary>
             public string findMylayerColor(string layerName) {
-                foreach (mylayer TempLayer in list1) {
+                foreach (mylayer TempLayer in layerList) {
                     if (TempLayer.LayerName == layerName) {
                         return TempLayer.LayerColor;
                     }

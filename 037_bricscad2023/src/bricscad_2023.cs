@@ -19,17 +19,17 @@ namespace bricscad_2023 {
             private string LayerNameString;
             private string LayerColorString;
 
-            private List<mylayer> list1 = new List<mylayer>();
-            private List<mylayer> list2 = new List<mylayer>();
-            private List<mylwPoliline> LinesArrayList = new List<mylwPoliline>();
+            private List<mylayer> layerList = new List<mylayer>();
+            private List<mylayer> usedLayerList = new List<mylayer>();
+            private List<mylwPoliline> PolylinesArrayList = new List<mylwPoliline>();
             private List<myPoint> PointsArrayList = new List<myPoint>();
             private List<my3dPolyline> Lines3dArrayList = new List<my3dPolyline>();
-            private List<myLine> LinesArrayList2 = new List<myLine>();
+            private List<myLine> LinesArrayList = new List<myLine>();
             private List<myText> TextsArrayList = new List<myText>();
             private List<myMText> MTextsArrayList = new List<myMText>();
             private List<myCircle> CirclesArrayList = new List<myCircle>();
             private List<my3dFace> Face3DArrayList = new List<my3dFace>();
-            private BricscadApp.AcadSelectionSet NewPointTextSelectionSet;
+            private BricscadApp.AcadSelectionSet EntitiesSelectionSet;
 
             public Class_CadCommands() {
                 this.cadmiss = "";
@@ -75,20 +75,20 @@ namespace bricscad_2023 {
                 // over from an earlier run, Add throws, so the stale set is deleted and added
                 // again. The pauses give the CAD session time to finish each COM call.
                 try {
-                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
+                    EntitiesSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
                 } catch (Exception ex) {
                     Thread.Sleep(500);
                     CadApplication.ActiveDocument.SelectionSets.Item("Select_Export").Delete();
                     Thread.Sleep(500);
-                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
+                    EntitiesSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("Select_Export");
                 }
-                ((BricscadApp.IAcadSelectionSet)NewPointTextSelectionSet).Select(BricscadDb.AcSelect.acSelectionSetAll, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+                ((BricscadApp.IAcadSelectionSet)EntitiesSelectionSet).Select(BricscadDb.AcSelect.acSelectionSetAll, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value);
                 // The last four characters are assumed to be the extension, such as ".dxf",
                 // because Export appends the extension itself. A path shorter than four characters
                 // makes Substring throw.
                 int num = filepath.Length - 4;
                 string file_name = filepath.Substring(0, num);
-                CadApplication.ActiveDocument.Export(file_name, "dxf", NewPointTextSelectionSet);
+                CadApplication.ActiveDocument.Export(file_name, "dxf", EntitiesSelectionSet);
             }
 
             public void exportSelectionDwgToDxf(string filePath, int timeToWaitCad) {
@@ -400,9 +400,9 @@ namespace bricscad_2023 {
             public void selectEntitiesToExportToKml() {
                 this.Prompt("V\u00e1 para o cad, selecione as entidades que deseja converter para kml e pressione enter:");
                 this.Prompt("\n");
-                // list1 is rebuilt on every call. Each layer's name, color index, on/freeze state
+                // layerList is rebuilt on every call. Each layer's name, color index, on/freeze state
                 // and lineweight are captured before the user picks the entities.
-                list1.Clear();
+                layerList.Clear();
                 IEnumerator enumerator = null;
                 try {
                     enumerator = CadApplication.ActiveDocument.Layers.GetEnumerator();
@@ -414,7 +414,7 @@ namespace bricscad_2023 {
                         mylayer.LayerOn = l.LayerOn;
                         mylayer.layerFreeze = l.Freeze;
                         mylayer.Layerlineweight = Conversions.ToString((int)l.Lineweight);
-                        list1.Add(mylayer);
+                        layerList.Add(mylayer);
                     }
                 } finally {
                     if (enumerator is IDisposable) {
@@ -422,14 +422,14 @@ namespace bricscad_2023 {
                     }
                 }
                 try {
-                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
+                    EntitiesSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
                 } catch (Exception ex) {
                     // When a leftover "SIS_BricsCad-PAR" set makes Add throw, it is deleted and
-                    // recreated. The selection stays in NewPointTextSelectionSet for later use.
+                    // recreated. The selection stays in EntitiesSelectionSet for later use.
                     CadApplication.ActiveDocument.SelectionSets.Item("SIS_BricsCad-PAR").Delete();
-                    NewPointTextSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
+                    EntitiesSelectionSet = CadApplication.ActiveDocument.SelectionSets.Add("SIS_BricsCad-PAR");
                 }
-                ((BricscadApp.IAcadSelectionSet)NewPointTextSelectionSet).SelectOnScreen(System.Reflection.Missing.Value, System.Reflection.Missing.Value);
+                ((BricscadApp.IAcadSelectionSet)EntitiesSelectionSet).SelectOnScreen(System.Reflection.Missing.Value, System.Reflection.Missing.Value);
             }
         }
     }
