@@ -462,9 +462,9 @@ namespace ClassLibrary1
             /// </summary>
             public void AddLightWeightPolyline(double[] PinakasSyntetagmenon, bool closed = false, double elevation = 0, bool zoomToLine = false)
             {
-                dynamic form1 = cad.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon);
-                form1.Closed = closed;
-                form1.Update();
+                dynamic Polyline = cad.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon);
+                Polyline.Closed = closed;
+                Polyline.Update();
                 double[] getAWindow1 = { };
                 double[] getAWindow2 = { };
                 // The view is zoomed to the bounding box of the new polyline only on request,
@@ -473,7 +473,7 @@ namespace ClassLibrary1
                 {
                     object boxMinPoint = getAWindow1;
                     object boxMaxPoint = getAWindow2;
-                    form1.GetBoundingBox(out boxMinPoint, out boxMaxPoint);
+                    Polyline.GetBoundingBox(out boxMinPoint, out boxMaxPoint);
                     getAWindow2 = (double[])boxMaxPoint;
                     getAWindow1 = (double[])boxMinPoint;
                     cad.ZoomWindow(getAWindow1, getAWindow2);
@@ -499,7 +499,7 @@ namespace ClassLibrary1
             /// </summary>
             public void Add3DFace(double[] p1, double[] p2, double[] p3, double[] p4)
             {
-                dynamic mypolyline3d = cad.ActiveDocument.ModelSpace.Add3DFace(p1, p2, p3, p4);
+                dynamic Face3d = cad.ActiveDocument.ModelSpace.Add3DFace(p1, p2, p3, p4);
                 myCadUpdate();
             }
 
