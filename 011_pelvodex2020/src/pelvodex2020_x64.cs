@@ -461,7 +461,7 @@ namespace pelvodex2020
 
                     IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("6fca29fa-1c58-11d5-9f7a-006067325eac")));
 
-                    IntelliCAD.Utility utility = (IntelliCAD.Utility)_cadApp_pelvodex.ActiveDocument.Utility;
+                    IntelliCAD.Utility utility = _cadApp_pelvodex.ActiveDocument.Utility;
                     utility.GetEntity(ref   entities, ref   point, "Pick entity to get coordinates: ");
 
                     IntelliCAD.Entity pickedEntity = (IntelliCAD.Entity)entities;
@@ -537,16 +537,13 @@ namespace pelvodex2020
 
 
 
-                IntelliCAD.Layer layer;
-
                 // The layer snapshot is rebuilt on every call, so only the layers of the current
                 // drawing remain.
                 layers2Dxf.Clear();
 
 
-                foreach (Layer layer_loopVariable in _cadApp_pelvodex.ActiveDocument.Layers)
+                foreach (Layer layer in _cadApp_pelvodex.ActiveDocument.Layers)
                 {
-                    layer = layer_loopVariable;
                     mylayer layerItem = new mylayer();
                     layerItem.LayerName = layer.Name;
                     // The colour is stored as its colour index and the lineweight as the integer
