@@ -142,7 +142,7 @@ namespace pelvodex2025
 
             public void exportDwgToDxf(String filepath)
             {
-                string NamePerfil = (string)intelli.ActiveDocument.Name;
+                string NamePerfil = intelli.ActiveDocument.Name;
                 // Passing null as the selection exports the whole drawing.
                 intelli.ActiveDocument.Export(filepath, "DXF", null);  
             }
@@ -477,7 +477,7 @@ namespace pelvodex2025
                 {
                     IntelliCAD.Point oPoint = (IntelliCAD.Point)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("{2F35DFE0-BA54-11CF-9DA5-00AA0062F248}")));
                     object Obj;
-                    Obj = (object)oEntity;
+                    Obj = oEntity;
                     intelli.ActiveDocument.Utility.GetEntity(ref Obj, ref oPoint, "Selecione uma polyline ou linha:");
                     oEntity = (IntelliCAD.Entity)Obj;
                     if (oEntity.EntityName == "AcDbPolyline")
