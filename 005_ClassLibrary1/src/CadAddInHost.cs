@@ -235,7 +235,7 @@ namespace ClassLibrary1
 					if (Operators.CompareString(entity.ObjectName, "AcDbRasterImage", false) == 0)
 					{
 						returnedMessage = "image";
-						ZALDELIX.ZcadRasterImage image = (ZALDELIX.ZcadRasterImage)(object)entity;
+						ZALDELIX.ZcadRasterImage image = (ZALDELIX.ZcadRasterImage)entity;
 						imageWidth = image.Width;
 						imageHeight = image.Height;
 						imagePath = image.ImageFile;
@@ -443,7 +443,7 @@ namespace ClassLibrary1
 				// an empty list.
 				if (Operators.CompareString(entity.ObjectName, "AcDbPolyline", false) == 0)
 				{
-					ZALDELIX.ZcadLWPolyline polyline = (ZALDELIX.ZcadLWPolyline)(object)entity;
+					ZALDELIX.ZcadLWPolyline polyline = (ZALDELIX.ZcadLWPolyline)entity;
 					double[] coordinates = (double[])polyline.Coordinates;
 					int upper = Information.UBound(coordinates, 1);
 					// Coordinates is a flat X,Y array, so the loop steps by two. An array of 6
@@ -457,7 +457,7 @@ namespace ClassLibrary1
 				}
 				else if (Operators.CompareString(entity.ObjectName, "AcDbLine", false) == 0)
 				{
-					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)(object)entity;
+					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)entity;
 					double[] array2 = (double[])line.StartPoint;
 					double[] array = (double[])line.EndPoint;
 					result.Add(Conversions.ToString(Math.Round(array2[0], 3)) + " , " + Conversions.ToString(Math.Round(array2[1], 3)));
@@ -486,7 +486,7 @@ namespace ClassLibrary1
 				ZALDELIX.ZcadEntity entity = (ZALDELIX.ZcadEntity)picked;
 				if (Operators.CompareString(entity.ObjectName, "AcDbPolyline", false) == 0)
 				{
-					ZALDELIX.ZcadLWPolyline polyline = (ZALDELIX.ZcadLWPolyline)(object)entity;
+					ZALDELIX.ZcadLWPolyline polyline = (ZALDELIX.ZcadLWPolyline)entity;
 					double[] array = (double[])polyline.Coordinates;
 					int num = Information.UBound(array, 1);
 					for (int i = 0; i <= num; i = checked(i + 2))
@@ -503,7 +503,7 @@ namespace ClassLibrary1
 				}
 				else if (Operators.CompareString(entity.ObjectName, "AcDbLine", false) == 0)
 				{
-					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)(object)entity;
+					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)entity;
 					double[] array3 = (double[])line.StartPoint;
 					double[] array2 = (double[])line.EndPoint;
 					result.Add(Conversions.ToString(Math.Round(array3[0], 3)) + " , " + Conversions.ToString(Math.Round(array3[1], 3)));
