@@ -553,7 +553,7 @@ namespace pelvodex2022
 					entity = (IntelliCAD.Entity)miss;
 					if (Operators.CompareString(entity.EntityName, "AcDbPolyline", TextCompare: false) == 0)
 					{
-						IntelliCAD.LWPolyline LWPLoc = (IntelliCAD.LWPolyline)(object)entity;
+						IntelliCAD.LWPolyline LWPLoc = (IntelliCAD.LWPolyline)entity;
 						double[] coords = (double[])cad0.Library.ConvertPointsToArray(LWPLoc.Coordinates, false);
 						checked
 						{
@@ -573,7 +573,7 @@ namespace pelvodex2022
 					}
 					else if (Operators.CompareString(entity.EntityName, "AcDbLine", TextCompare: false) == 0)
 					{
-						IntelliCAD.Line InsLine02 = (IntelliCAD.Line)(object)entity;
+						IntelliCAD.Line InsLine02 = (IntelliCAD.Line)entity;
 						IntelliCAD.Point stpt = InsLine02.StartPoint;
 						IntelliCAD.Point endpt = InsLine02.EndPoint;
 						LineCoords.Add(stpt.x);
