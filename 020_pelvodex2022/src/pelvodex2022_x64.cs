@@ -125,8 +125,7 @@ namespace pelvodex2022
 				checked
 				{
 					string strNewName = Docfilepath;
-					string styleName = strNewName;
-					string[] array = styleName.Split('\\');
+					string[] array = strNewName.Split('\\');
 					string Docfilepath2 = array[array.Length - 1];
 					string[] array2 = Docfilepath2.Split('.');
 					strNewName = array2[0];
