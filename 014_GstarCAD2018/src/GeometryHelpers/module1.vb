@@ -1,6 +1,6 @@
 Option Explicit On
 Imports GstarCAD_2018
-Namespace Global.e78lBMRyS1UK3k6a7m
+Namespace Global.GeometryHelpers
 
 Module Module1
 
