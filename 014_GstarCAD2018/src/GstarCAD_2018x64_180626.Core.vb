@@ -31,16 +31,16 @@ Partial Public Class GstarCAD_2018x64_180626
         ''' </summary>
         Public Sub New()
             ' The pieces name the entity lists in several ways: they are these same lists.
-            eITX5aKe6 = myLayer1 : LayerList = myLayer1
-            e1OeGEwZP = myLayer2 : UsedLayerList = myLayer2
-            eWbCxbx8C = myLw : LwPolylineList = myLw : lstLWPolyline = myLw
-            e6Mqd9caP = myPoint1 : PointList = myPoint1 : lstPoint = myPoint1
-            eXo47dBt9 = myPolylineLw1 : Polyline3dList = myPolylineLw1 : lst3dPolyline = myPolylineLw1
-            eFxTa3dSS = myLine1 : LineList = myLine1 : lstLine = myLine1
-            eHVPpGUoj = myText1 : TextList = myText1 : lstText = myText1
-            eYs7h3xee = myMtext1 : MTextList = myMtext1 : lstMText = myMtext1
-            eGFf8W4PB = myCircle1 : CircleList = myCircle1 : lstCircle = myCircle1
-            ebY9pLgQO = myfaces1 : Face3dList = myfaces1 : lst3dFace = myfaces1
+            _xTempListOfLayers = myLayer1 : LayerList = myLayer1
+            _listOfSelectedLayers = myLayer2 : UsedLayerList = myLayer2
+            _listOfSelectedLwPolylines = myLw : LwPolylineList = myLw : lstLWPolyline = myLw
+            _listOfSelectedPoints = myPoint1 : PointList = myPoint1 : lstPoint = myPoint1
+            _listOfSelected3dPolylines = myPolylineLw1 : Polyline3dList = myPolylineLw1 : lst3dPolyline = myPolylineLw1
+            _listOfSelectedLines = myLine1 : LineList = myLine1 : lstLine = myLine1
+            _listOfSelectedTexts = myText1 : TextList = myText1 : lstText = myText1
+            _listOfSelectedMTexts = myMtext1 : MTextList = myMtext1 : lstMText = myMtext1
+            _listOfSelectedCircles = myCircle1 : CircleList = myCircle1 : lstCircle = myCircle1
+            _listOfSelected3dFaces = myfaces1 : Face3dList = myfaces1 : lst3dFace = myfaces1
         End Sub
         Public Function connect2Cad() As Boolean
 

@@ -9,22 +9,22 @@ Imports GstarCAD_2018.e6Md9cVaPXo7dBt9Fx.ee61OGMEwZPWbxbx8C
 Partial Public Class GstarCAD_2018x64_180626
     Partial Public Class Class_CadCommands_GstarCAD
 
-        Private eITX5aKe6 As List(Of mylayer)
-        Private e1OeGEwZP As List(Of mylayer)
+        Private _xTempListOfLayers As List(Of mylayer)
+        Private _listOfSelectedLayers As List(Of mylayer)
 
-        Private eWbCxbx8C As List(Of mylwPoliline)
-        Private e6Mqd9caP As List(Of myPoint)
+        Private _listOfSelectedLwPolylines As List(Of mylwPoliline)
+        Private _listOfSelectedPoints As List(Of myPoint)
 
-        Private eXo47dBt9 As List(Of my3dPolyline)
-        Private eFxTa3dSS As List(Of myLine)
+        Private _listOfSelected3dPolylines As List(Of my3dPolyline)
+        Private _listOfSelectedLines As List(Of myLine)
 
-        Private eHVPpGUoj As List(Of myText)
-        Private eYs7h3xee As List(Of myMText)
+        Private _listOfSelectedTexts As List(Of myText)
+        Private _listOfSelectedMTexts As List(Of myMText)
 
-        Private eGFf8W4PB As List(Of myCircle)
-        Private ebY9pLgQO As List(Of my3dFace)
+        Private _listOfSelectedCircles As List(Of myCircle)
+        Private _listOfSelected3dFaces As List(Of my3dFace)
         ' The pieces' selection: one set, thisSelection1, whichever piece selects.
-        Private Property eEgEaoukA As GcadVbaLib.GcadSelectionSet
+        Private Property windowSelectionSet As GcadVbaLib.GcadSelectionSet
             Get
                 Return thisSelection1
             End Get
@@ -47,9 +47,9 @@ Partial Public Class GstarCAD_2018x64_180626
             Try
                 ' A set with this name left by an earlier run is removed first. Errors here are
                 ' ignored so the new set can still be added.
-                For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
+                For Each selection As GcadVbaLib.GcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
                     If selection.Name = ekyHrWWdEQ(5670) Then
-                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(5722)).Delete()
+                        cadApplication.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(5722)).Delete()
                         Exit For
                     End If
 
@@ -60,7 +60,7 @@ Partial Public Class GstarCAD_2018x64_180626
             End Try
 
             System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim ss As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(5774))
+            Dim ss As GcadVbaLib.GcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(5774))
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim myfilterType(0) As Int16
@@ -127,9 +127,9 @@ Partial Public Class GstarCAD_2018x64_180626
             Next
 
             Try
-                For Each selection As GcadVbaLib.GcadSelectionSet In eo6ttpbsl.ActiveDocument.SelectionSets
+                For Each selection As GcadVbaLib.GcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
                     If selection.Name = ekyHrWWdEQ(6100) Then
-                        eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6154)).Delete()
+                        cadApplication.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6154)).Delete()
                         Exit For
                     End If
 
@@ -140,7 +140,7 @@ Partial Public Class GstarCAD_2018x64_180626
             End Try
 
             System.Threading.Thread.Sleep(time_wait_order_execute)
-            Dim ss_p As GcadVbaLib.GcadSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6208))
+            Dim ss_p As GcadVbaLib.GcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6208))
             System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim myfilterType_p(0) As Int16
@@ -184,14 +184,14 @@ Partial Public Class GstarCAD_2018x64_180626
         ''' callers holding them see them emptied too.
         ''' </summary>
         Private Sub ClearSelectedEntityLists()
-            ebY9pLgQO.Clear()
-            eXo47dBt9.Clear()
-            eGFf8W4PB.Clear()
-            eFxTa3dSS.Clear()
-            eWbCxbx8C.Clear()
-            eYs7h3xee.Clear()
-            e6Mqd9caP.Clear()
-            eHVPpGUoj.Clear()
+            _listOfSelected3dFaces.Clear()
+            _listOfSelected3dPolylines.Clear()
+            _listOfSelectedCircles.Clear()
+            _listOfSelectedLines.Clear()
+            _listOfSelectedLwPolylines.Clear()
+            _listOfSelectedMTexts.Clear()
+            _listOfSelectedPoints.Clear()
+            _listOfSelectedTexts.Clear()
         End Sub
 
         Public ReadOnly Property XTempListOfLayers() As List(Of mylayer)
@@ -199,7 +199,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Get
                 ' Returns the field itself, not a copy. Changes made by callers affect this
                 ' class's list.
-                Return eITX5aKe6
+                Return _xTempListOfLayers
             End Get
 
         End Property
@@ -207,7 +207,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelectedLayers() As List(Of mylayer)
 
             Get
-                Return e1OeGEwZP
+                Return _listOfSelectedLayers
             End Get
 
         End Property
@@ -215,7 +215,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelectedLwPolylines() As List(Of mylwPoliline)
 
             Get
-                Return eWbCxbx8C
+                Return _listOfSelectedLwPolylines
             End Get
 
         End Property
@@ -223,7 +223,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelectedPoints() As List(Of myPoint)
 
             Get
-                Return e6Mqd9caP
+                Return _listOfSelectedPoints
             End Get
 
         End Property
@@ -231,7 +231,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelected3dPolylines() As List(Of my3dPolyline)
 
             Get
-                Return eXo47dBt9
+                Return _listOfSelected3dPolylines
             End Get
 
         End Property
@@ -239,7 +239,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelectedLines() As List(Of myLine)
 
             Get
-                Return eFxTa3dSS
+                Return _listOfSelectedLines
             End Get
 
         End Property
@@ -248,21 +248,21 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelectedTexts() As List(Of myText)
 
             Get
-                Return eHVPpGUoj
+                Return _listOfSelectedTexts
             End Get
 
         End Property
         Public ReadOnly Property ListOfSelectedMTexts() As List(Of myMText)
 
             Get
-                Return eYs7h3xee
+                Return _listOfSelectedMTexts
             End Get
 
         End Property
         Public ReadOnly Property ListOfSelectedCircles() As List(Of myCircle)
 
             Get
-                Return eGFf8W4PB
+                Return _listOfSelectedCircles
             End Get
 
         End Property
@@ -271,7 +271,7 @@ Partial Public Class GstarCAD_2018x64_180626
         Public ReadOnly Property ListOfSelected3dFaces() As List(Of my3dFace)
 
             Get
-                Return ebY9pLgQO
+                Return _listOfSelected3dFaces
             End Get
 
         End Property
@@ -296,9 +296,9 @@ Partial Public Class GstarCAD_2018x64_180626
                 Prompt(ekyHrWWdEQ(6446))
 
                 ' Cleared before refilling, so repeated calls do not duplicate layers.
-                eITX5aKe6.Clear()
+                _xTempListOfLayers.Clear()
 
-                For Each layer_i As GcadVbaLib.GcadLayer In eo6ttpbsl.ActiveDocument.Layers
+                For Each layer_i As GcadVbaLib.GcadLayer In cadApplication.ActiveDocument.Layers
 
                     Dim templayer As New mylayer
 
@@ -313,28 +313,28 @@ Partial Public Class GstarCAD_2018x64_180626
 
                     templayer.Layerlineweight = layer_i.Lineweight
 
-                    eITX5aKe6.Add(templayer)
+                    _xTempListOfLayers.Add(templayer)
 
                 Next
 
                 Dim LLcorner(2) As Double
                 Dim URcorner(2) As Double
 
-                LLcorner = eo6ttpbsl.ActiveDocument.Utility.GetPoint(, ekyHrWWdEQ(6454))
-                URcorner = eo6ttpbsl.ActiveDocument.Utility.GetCorner(LLcorner, ekyHrWWdEQ(6530))
+                LLcorner = cadApplication.ActiveDocument.Utility.GetPoint(, ekyHrWWdEQ(6454))
+                URcorner = cadApplication.ActiveDocument.Utility.GetCorner(LLcorner, ekyHrWWdEQ(6530))
 
 
                 Try
                     ' If Add throws, the existing set is deleted and Add is retried. A second
                     ' failure is not caught.
-                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6606))
+                    windowSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6606))
                 Catch ex As Exception
-                    eo6ttpbsl.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6646)).Delete()
-                    eEgEaoukA = eo6ttpbsl.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6686))
+                    cadApplication.ActiveDocument.SelectionSets.Item(ekyHrWWdEQ(6646)).Delete()
+                    windowSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(ekyHrWWdEQ(6686))
                 End Try
 
                 ' No filter is given, so every entity type crossing the window is selected.
-                eEgEaoukA.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner)
+                windowSelectionSet.Select(GcadVbaLib.GcSelect.gcSelectionSetCrossing, LLcorner, URcorner)
 
             End If
 

@@ -3,7 +3,7 @@ Partial Public Class GstarCAD_2018x64_180626
     Partial Public Class Class_CadCommands_GstarCAD
 
         ' The CAD application that connect2Cad attaches to (thisDrawing).
-        Private ReadOnly Property eo6ttpbsl As GcadVbaLib.GcadApplication
+        Private ReadOnly Property cadApplication As GcadVbaLib.GcadApplication
             Get
                 Return thisDrawing
             End Get
@@ -25,7 +25,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Try
                 ' GetEntity throws when nothing is picked or the user cancels. The array is
                 ' then left unchanged and only the message is set.
-                eo6ttpbsl.ActiveDocument.Utility.GetEntity(eGcadEntity, varPoint, myPrompt) 'Select LWPolyline
+                cadApplication.ActiveDocument.Utility.GetEntity(eGcadEntity, varPoint, myPrompt) 'Select LWPolyline
             Catch ex As Exception
                 returnedMessage = PA.ekyHrWWdEQ(2954)
                 Exit Sub
@@ -63,10 +63,10 @@ Partial Public Class GstarCAD_2018x64_180626
             ' Add fails when a set of this name is left from an earlier run. The handler
             ' deletes that set and adds it again; a second failure is not caught.
             Try
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3032))
+                axrlSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3032))
             Catch ex As Exception
-                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3056)).Delete()
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3080))
+                cadApplication.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3056)).Delete()
+                axrlSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3080))
             End Try
 
             Prompt(PA.ekyHrWWdEQ(3104))
@@ -132,8 +132,8 @@ Partial Public Class GstarCAD_2018x64_180626
             Dim codestring As String
             Dim ind As Integer
             Dim lw_Polyline_index As Double()
-            Dim lw_Polyline_int_m4XeiLifa As Double
-            Dim lw_Polyline_ine4XeiLifa As Double
+            Dim lw_Polyline_endX As Double
+            Dim lw_Polyline_endY As Double
             Dim currentElevationCoord As Double()
             Dim currentElevation As Double
 
@@ -155,7 +155,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 For i = 0 To 100000
                     ' The pick point comes back in currentElevationCoord. It is both the text
                     ' position and the point measured against each segment.
-                    eo6ttpbsl.ActiveDocument.Utility.GetEntity(eGcadEntity, currentElevationCoord, PA.ekyHrWWdEQ(3560))
+                    cadApplication.ActiveDocument.Utility.GetEntity(eGcadEntity, currentElevationCoord, PA.ekyHrWWdEQ(3560))
 
                     ' Entities on other layers or of another type are ignored, and the next
                     ' pick is requested.
@@ -190,8 +190,8 @@ Partial Public Class GstarCAD_2018x64_180626
                                     codeLine4smallestDist = Dimx
                                     LwPolyCurrentElevationX = lw_Polyline_index(ind - 2)
                                     LwPolyCurrentElevationY = lw_Polyline_index(ind - 1)
-                                    lw_Polyline_int_m4XeiLifa = lw_Polyline_index(ind)
-                                    lw_Polyline_ine4XeiLifa = lw_Polyline_index(ind + 1)
+                                    lw_Polyline_endX = lw_Polyline_index(ind)
+                                    lw_Polyline_endY = lw_Polyline_index(ind + 1)
 
 
                                 End If
@@ -201,7 +201,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             ' The rotation is derived only from the nearest segment's
                             ' endpoints, passed in stored vertex order, so the order of the
                             ' polyline's vertices affects it.
-                            RotAngle = Azimuth(LwPolyCurrentElevationX, LwPolyCurrentElevationY, lw_Polyline_int_m4XeiLifa, lw_Polyline_ine4XeiLifa)
+                            RotAngle = Azimuth(LwPolyCurrentElevationX, LwPolyCurrentElevationY, lw_Polyline_endX, lw_Polyline_endY)
                             ' The label is placed at the pick point, not snapped onto the
                             ' polyline.
                             AddText(currentElevation, currentElevationCoord, TextHeight, PA.ekyHrWWdEQ(3744), RotAngle, Nothing, 0)
@@ -229,18 +229,18 @@ Partial Public Class GstarCAD_2018x64_180626
             Dim attr_dist As GcadVbaLib.GcadAttribute
             Dim attr_elevat As GcadVbaLib.GcadAttribute
             Dim attr_lorlefenCode As GcadVbaLib.GcadAttribute
-            Dim ppsa_tso_tca() As Object
-            Dim asd_rar2_tca() As Short
+            Dim FilterData() As Object
+            Dim FilterType() As Short
             Dim axrlSelectionSet As GcadVbaLib.GcadSelectionSet
-            Dim i_ythrl As Integer
-            Dim eyth_index_synolou_ydessewn_blocks As Integer
-            Dim epipldTrBl As GcadVbaLib.GcadBlock
+            Dim blockIndex As Integer
+            Dim index_block As Integer
+            Dim currentBlock As GcadVbaLib.GcadBlock
             Dim lorlefenCode As String
             Dim x_coord As Double
             Dim y_coord As Double
             Dim z_coord As Double
             Dim current_lorlefen_Block_ref As GcadVbaLib.GcadBlockReference
-            Dim ppsa_attr_tso_tca As Object
+            Dim blockAttributes As Object
 
             Dim ypoloipes_diamoiraseis As String()
             Dim x_c_s As Double
@@ -249,7 +249,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Dim strm_att As String
 
             Dim textblockAttribute As GcadVbaLib.GcadAttributeReference
-            Dim i_en_en_ppsa_attr_tso_tca As Integer
+            Dim attrIndex As Integer
             Dim i_en_en_ares As Integer
             Dim codeLORLEFEN_ATT As GcadVbaLib.GcadAttributeReference
             Dim Att_elevatValStr As GcadVbaLib.GcadAttributeReference
@@ -261,24 +261,24 @@ Partial Public Class GstarCAD_2018x64_180626
 
             Try
                 ' This uses the same recovery as the break-line selection set.
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3780))
+                axrlSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3780))
             Catch ex As Exception
-                eo6ttpbsl.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3798)).Delete()
-                axrlSelectionSet = eo6ttpbsl.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3816))
+                cadApplication.ActiveDocument.SelectionSets.Item(PA.ekyHrWWdEQ(3798)).Delete()
+                axrlSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add(PA.ekyHrWWdEQ(3816))
             End Try
 
             ' Group code 2 filters on block name, so the select below gathers every reference
             ' to that block in the drawing without asking the user.
-            asd_rar2_tca = New Short(0) {}
-            asd_rar2_tca(0) = CType(2, Short)
-            ppsa_tso_tca = New Object(0) {}
-            ppsa_tso_tca(0) = PA.ekyHrWWdEQ(3834)
+            FilterType = New Short(0) {}
+            FilterType(0) = CType(2, Short)
+            FilterData = New Object(0) {}
+            FilterData(0) = PA.ekyHrWWdEQ(3834)
 
             ' These pauses block the calling thread.
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
-            axrlSelectionSet.Select(GcadVbaLib.GcSelect.gcSelectionSetAll, , , asd_rar2_tca, ppsa_tso_tca)
+            axrlSelectionSet.Select(GcadVbaLib.GcSelect.gcSelectionSetAll, , , FilterType, FilterData)
             If time_wait_order_execute > 0 Then
                 System.Threading.Thread.Sleep(time_wait_order_execute)
             End If
@@ -288,10 +288,10 @@ Partial Public Class GstarCAD_2018x64_180626
             ' reference instead.
             If axrlSelectionSet.Count = 0 Then
 
-                For i_ythrl = 0 To eo6ttpbsl.ActiveDocument.Blocks.Count - 1
-                    epipldTrBl = eo6ttpbsl.ActiveDocument.Blocks.Item(i_ythrl)
-                    If epipldTrBl.Name = PA.ekyHrWWdEQ(3856) Then
-                        eyth_index_synolou_ydessewn_blocks = i_ythrl
+                For blockIndex = 0 To cadApplication.ActiveDocument.Blocks.Count - 1
+                    currentBlock = cadApplication.ActiveDocument.Blocks.Item(blockIndex)
+                    If currentBlock.Name = PA.ekyHrWWdEQ(3856) Then
+                        index_block = blockIndex
                         Exit For
                     End If
                 Next
@@ -299,7 +299,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                eo6ttpbsl.ActiveDocument.Blocks.Item(eyth_index_synolou_ydessewn_blocks).Delete()
+                cadApplication.ActiveDocument.Blocks.Item(index_block).Delete()
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -353,7 +353,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 End If
                 ' The block's base point is the origin, so the attribute offsets below are
                 ' relative to the inserted point.
-                lorlefenReferencePointBlock = eo6ttpbsl.ActiveDocument.Blocks.Add(o_pr_p_p, PA.ekyHrWWdEQ(4066))
+                lorlefenReferencePointBlock = cadApplication.ActiveDocument.Blocks.Add(o_pr_p_p, PA.ekyHrWWdEQ(4066))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -391,7 +391,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                eo6ttpbsl.ActiveDocument.ActiveLayer = eo6ttpbsl.ActiveDocument.Layers.Item(PA.ekyHrWWdEQ(4222))
+                cadApplication.ActiveDocument.ActiveLayer = cadApplication.ActiveDocument.Layers.Item(PA.ekyHrWWdEQ(4222))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -443,19 +443,19 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(o_pr_p_p, PA.ekyHrWWdEQ(4314), 1, 1, 1, 0)
+                    cadApplication.ActiveDocument.ModelSpace.InsertBlock(o_pr_p_p, PA.ekyHrWWdEQ(4314), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4336) & (lth + 1) & PA.ekyHrWWdEQ(4364))
+                    cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4336) & (lth + 1) & PA.ekyHrWWdEQ(4364))
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
                     myCadUpdate()
 
                 Next lth
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4384))
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4462))
+                cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4384))
+                cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4462))
 
                 Try
                     ' A failure to bring the application forward is ignored.
@@ -507,17 +507,17 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    tempBlockRef = eo6ttpbsl.ActiveDocument.ModelSpace.InsertBlock(attPnt2, PA.ekyHrWWdEQ(4494), 1, 1, 1, 0)
+                    tempBlockRef = cadApplication.ActiveDocument.ModelSpace.InsertBlock(attPnt2, PA.ekyHrWWdEQ(4494), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
 
-                    ppsa_attr_tso_tca = tempBlockRef.GetAttributes()
+                    blockAttributes = tempBlockRef.GetAttributes()
 
                     ' The existing definition must carry all three tags, because the writes
                     ' below assume each one was found on this reference.
-                    For i_en_en_ppsa_attr_tso_tca = 0 To UBound(ppsa_attr_tso_tca)
-                        textblockAttribute = ppsa_attr_tso_tca(i_en_en_ppsa_attr_tso_tca)
+                    For attrIndex = 0 To UBound(blockAttributes)
+                        textblockAttribute = blockAttributes(attrIndex)
                         Select Case textblockAttribute.TagString
                             Case PA.ekyHrWWdEQ(4516)
                                 codeLORLEFEN_ATT = textblockAttribute
@@ -526,7 +526,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             Case PA.ekyHrWWdEQ(4546)
                                 AttDesriptionVal = textblockAttribute
                         End Select
-                    Next i_en_en_ppsa_attr_tso_tca
+                    Next attrIndex
 
                     codeLORLEFEN_ATT.TextString = strm_att
                     Att_elevatValStr.TextString = z_coord.ToString
@@ -535,7 +535,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4564) & (i_en_en_ares + 1) & PA.ekyHrWWdEQ(4592))
+                    cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4564) & (i_en_en_ares + 1) & PA.ekyHrWWdEQ(4592))
 
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -545,8 +545,8 @@ Partial Public Class GstarCAD_2018x64_180626
                 Next i_en_en_ares
 
 
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4612))
-                eo6ttpbsl.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4690))
+                cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4612))
+                cadApplication.ActiveDocument.Utility.Prompt(PA.ekyHrWWdEQ(4690))
 
                 Try
                     myAppActivate()
