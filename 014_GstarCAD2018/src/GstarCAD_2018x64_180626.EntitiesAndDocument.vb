@@ -235,14 +235,14 @@ Partial Public Class GstarCAD_2018x64_180626
                     Dim scy As Double
                     For pp = 0 To Eselt.mypolylinepont - 1
                         Dim fok As Double = kulon * pp
-                        eptextsaroka(Me.x, Me.y, Me.Radius, fok, scx, scy)
+                        pointOnCircle(Me.x, Me.y, Me.Radius, fok, scx, scy)
                         Vertices.Add(scx)
                         Vertices.Add(scy)
                         Vertices.Add(Me.z)
                     Next
                     ' The start point at angle 0 is added again so the ring ends where it began;
                     ' with 4 segments the list holds 5 points, 15 doubles.
-                    eptextsaroka(Me.x, Me.y, Me.Radius, 0, scx, scy)
+                    pointOnCircle(Me.x, Me.y, Me.Radius, 0, scx, scy)
                     Vertices.Add(scx)
                     Vertices.Add(scy)
                     Vertices.Add(Me.z)
@@ -254,7 +254,7 @@ Partial Public Class GstarCAD_2018x64_180626
             ''' and growing angles run clockwise; centre (10, 20), radius 5 and angle π/2 give (15,
             ''' 20).
             ''' </summary>
-            Private Sub eptextsaroka(ByVal ax As Double, ByVal ay As Double, ByVal Sugar As Double, ByVal pfok As Double, ByRef ptx As Double, ByRef pty As Double)
+            Private Sub pointOnCircle(ByVal ax As Double, ByVal ay As Double, ByVal Sugar As Double, ByVal pfok As Double, ByRef ptx As Double, ByRef pty As Double)
                 ptx = ax + Sugar * Sin(pfok)
                 pty = ay + Sugar * Math.Cos(pfok)
             End Sub
