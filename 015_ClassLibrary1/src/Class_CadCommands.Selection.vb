@@ -10,17 +10,17 @@ Partial Public Class acad2021_x64_300
 
 Partial Public Class Class_CadCommands
 
-    Private eviidcLZV As List(Of mylayer)
-    Private e98bUGjJa As List(Of mylayer)
-    Private eBemniRWj As List(Of mylwPoliline)
-    Private eSo5hJasf As List(Of myPoint)
-    Private eiT3DibPj As List(Of my3dPolyline)
-    Private eenUHYjID As List(Of myLine)
-    Private eGRaVfoD1 As List(Of myText)
-    Private ePM2rWJib As List(Of myMText)
-    Private eHTBLkmXe As List(Of myCircle)
-    Private eWv1auAw0 As List(Of my3dFace)
-    Private Property e7D9mKnsW As AutoCAD.AcadSelectionSet
+    Private _xTempListOfLayers As List(Of mylayer)
+    Private _listOfSelectedLayers As List(Of mylayer)
+    Private _listOfSelectedLwPolylines As List(Of mylwPoliline)
+    Private _listOfSelectedPoints As List(Of myPoint)
+    Private _listOfSelected3dPolylines As List(Of my3dPolyline)
+    Private _listOfSelectedLines As List(Of myLine)
+    Private _listOfSelectedTexts As List(Of myText)
+    Private _listOfSelectedMTexts As List(Of myMText)
+    Private _listOfSelectedCircles As List(Of myCircle)
+    Private _listOfSelected3dFaces As List(Of my3dFace)
+    Private Property windowSelectionSet As AutoCAD.AcadSelectionSet
         Get
             Return exportSset
         End Get
@@ -40,9 +40,9 @@ Partial Public Class Class_CadCommands
         Dim result_list_of_records As List(Of String) = New List(Of String)
 
         '    Deletes first the selection set
-        For Each sel As AutoCAD.AcadSelectionSet In edqpykxBM.ActiveDocument.SelectionSets
+        For Each sel As AutoCAD.AcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
             If sel.Name = "LORLEFEN_DTM" Then
-                edqpykxBM.ActiveDocument.SelectionSets.Item("LORLEFEN_DTM").Delete()
+                cadApplication.ActiveDocument.SelectionSets.Item("LORLEFEN_DTM").Delete()
                 Exit For
             End If
         Next
@@ -52,7 +52,7 @@ Partial Public Class Class_CadCommands
 
         Dim SelText As AutoCAD.AcadSelectionSet
 
-        SelText = edqpykxBM.ActiveDocument.SelectionSets.Add("LORLEFEN_DTM")
+        SelText = cadApplication.ActiveDocument.SelectionSets.Add("LORLEFEN_DTM")
 
         Thread.Sleep(time_wait_order_execute)
 
@@ -137,9 +137,9 @@ Partial Public Class Class_CadCommands
         ' Create a selection set.
 
         '   Deletes first the selection set
-        For Each sel As AutoCAD.AcadSelectionSet In edqpykxBM.ActiveDocument.SelectionSets
+        For Each sel As AutoCAD.AcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
             If sel.Name = "LORLEFEN_DTM_POINTS" Then
-                edqpykxBM.ActiveDocument.SelectionSets.Item("LORLEFEN_DTM_POINTS").Delete()
+                cadApplication.ActiveDocument.SelectionSets.Item("LORLEFEN_DTM_POINTS").Delete()
                 Exit For
             End If
         Next
@@ -148,7 +148,7 @@ Partial Public Class Class_CadCommands
 
         Dim SelText1 As AutoCAD.AcadSelectionSet
 
-        SelText1 = edqpykxBM.ActiveDocument.SelectionSets.Add("LORLEFEN_DTM_POINTS")
+        SelText1 = cadApplication.ActiveDocument.SelectionSets.Add("LORLEFEN_DTM_POINTS")
 
         Thread.Sleep(time_wait_order_execute)
 
@@ -189,61 +189,61 @@ Partial Public Class Class_CadCommands
 
     Public ReadOnly Property XTempListOfLayers As List(Of mylayer)
         Get
-            Return eviidcLZV
+            Return _xTempListOfLayers
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedLayers As List(Of mylayer)
         Get
-            Return e98bUGjJa
+            Return _listOfSelectedLayers
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedLwPolylines As List(Of mylwPoliline)
         Get
-            Return eBemniRWj
+            Return _listOfSelectedLwPolylines
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedPoints As List(Of myPoint)
         Get
-            Return eSo5hJasf
+            Return _listOfSelectedPoints
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelected3dPolylines As List(Of my3dPolyline)
         Get
-            Return eiT3DibPj
+            Return _listOfSelected3dPolylines
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedLines As List(Of myLine)
         Get
-            Return eenUHYjID
+            Return _listOfSelectedLines
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedTexts As List(Of myText)
         Get
-            Return eGRaVfoD1
+            Return _listOfSelectedTexts
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedMTexts As List(Of myMText)
         Get
-            Return ePM2rWJib
+            Return _listOfSelectedMTexts
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelectedCircles As List(Of myCircle)
         Get
-            Return eHTBLkmXe
+            Return _listOfSelectedCircles
         End Get
     End Property
 
     Public ReadOnly Property ListOfSelected3dFaces As List(Of my3dFace)
         Get
-            Return eWv1auAw0
+            Return _listOfSelected3dFaces
         End Get
     End Property
 
@@ -261,9 +261,9 @@ Partial Public Class Class_CadCommands
             Prompt("Select elements for parsing...")
 
             ' Clears the list so repeated calls don't pile up duplicate layer records.
-            eviidcLZV.Clear()
+            _xTempListOfLayers.Clear()
 
-            For Each lyr As AutoCAD.AcadLayer In edqpykxBM.ActiveDocument.Layers
+            For Each lyr As AutoCAD.AcadLayer In cadApplication.ActiveDocument.Layers
 
                 Dim new_mylayer As New mylayer
 
@@ -277,26 +277,26 @@ Partial Public Class Class_CadCommands
 
                 new_mylayer.Layerlineweight = lyr.Lineweight
 
-                eviidcLZV.Add(new_mylayer)
+                _xTempListOfLayers.Add(new_mylayer)
             Next
 
             Dim P1(2), P2(2) As Double
 
-            P1 = edqpykxBM.ActiveDocument.Utility.GetPoint(, "Select a point: ")
-            P2 = edqpykxBM.ActiveDocument.Utility.GetCorner(P1, "Select the second corner: ")
+            P1 = cadApplication.ActiveDocument.Utility.GetPoint(, "Select a point: ")
+            P2 = cadApplication.ActiveDocument.Utility.GetCorner(P1, "Select the second corner: ")
 
             Try
-                e7D9mKnsW = edqpykxBM.ActiveDocument.SelectionSets.Add("TEMP_SELECTION_FOR_PARSING")
+                windowSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add("TEMP_SELECTION_FOR_PARSING")
             Catch ex As Exception
                 ' The selection set already exists
-                edqpykxBM.ActiveDocument.SelectionSets.Item("TEMP_SELECTION_FOR_PARSING").Delete()
-                e7D9mKnsW = edqpykxBM.ActiveDocument.SelectionSets.Add("TEMP_SELECTION_FOR_PARSING")
+                cadApplication.ActiveDocument.SelectionSets.Item("TEMP_SELECTION_FOR_PARSING").Delete()
+                windowSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add("TEMP_SELECTION_FOR_PARSING")
             End Try
 
 
             ' No filter is given, so every entity type touching the window is kept in the set for
             ' parsing.
-            e7D9mKnsW.Select(AutoCAD.AcSelect.acSelectionSetCrossing, P1, P2)
+            windowSelectionSet.Select(AutoCAD.AcSelect.acSelectionSetCrossing, P1, P2)
 
         End If
     End Sub

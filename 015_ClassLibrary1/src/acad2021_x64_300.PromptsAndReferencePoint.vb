@@ -14,7 +14,7 @@ Imports System.Management
 
 Partial Public Class acad2021_x64_300
 	Partial Public Class Class_CadCommands
-        Private ReadOnly Property edqpykxBM As AutoCAD.AcadApplication
+        Private ReadOnly Property cadApplication As AutoCAD.AcadApplication
             Get
                 Return acadApp
             End Get
@@ -22,7 +22,7 @@ Partial Public Class acad2021_x64_300
 		Sub AddRaster(ByVal ImagePath As String, ByVal InsertionPoint As Double(), ByVal klimaka As Double, ByVal rotation As Double)
 			Dim imageObj As AutoCAD.AcadRasterImage
 
-			Dim ModelSpace As AutoCAD.AcadModelSpace = edqpykxBM.ActiveDocument.ModelSpace
+			Dim ModelSpace As AutoCAD.AcadModelSpace = cadApplication.ActiveDocument.ModelSpace
 
 			' rotation is in radians and klimaka is the scale factor.
 			imageObj = ModelSpace.AddRaster(ImagePath, InsertionPoint, klimaka, rotation)
@@ -30,12 +30,12 @@ Partial Public Class acad2021_x64_300
 
 		End Sub
         Sub Prompt(ByVal myPrompt As String)
-            edqpykxBM.ActiveDocument.Utility.Prompt(myPrompt)
+            cadApplication.ActiveDocument.Utility.Prompt(myPrompt)
             myCadUpdate()
         End Sub
 
         Function myCadPath() As String
-			Return edqpykxBM.ActiveDocument.Path
+			Return cadApplication.ActiveDocument.Path
 		End Function
 
 		Function GetReal(ByVal myPromt As String) As Double
@@ -43,7 +43,7 @@ Partial Public Class acad2021_x64_300
 			Dim myReal As Double
 
 			' There is no handler here, so ESC throws to the caller.
-			myReal = edqpykxBM.ActiveDocument.Utility.GetReal(myPromt)
+			myReal = cadApplication.ActiveDocument.Utility.GetReal(myPromt)
 
 			Return myReal
 
@@ -54,9 +54,9 @@ Partial Public Class acad2021_x64_300
 			Try
 				' Flag 0 puts no restriction on input, and myPromt1 holds the keywords GetKeyword
 				' will accept.
-				edqpykxBM.ActiveDocument.Utility.InitializeUserInput(0, myPromt1)
+				cadApplication.ActiveDocument.Utility.InitializeUserInput(0, myPromt1)
 				' The "[" opens the keyword list, which the prompt text is expected to complete.
-				Dim resp As String = edqpykxBM.ActiveDocument.Utility.GetKeyword("[" & myPromt2)
+				Dim resp As String = cadApplication.ActiveDocument.Utility.GetKeyword("[" & myPromt2)
 				Return resp
 			Catch ex As Exception
 				GetKeyWord = "Cancel Command"
@@ -68,7 +68,7 @@ Partial Public Class acad2021_x64_300
 
 
 			' The 0 means a space ends the input, so the returned string never contains spaces.
-			Dim resp As String = edqpykxBM.ActiveDocument.Utility.GetString(0, myPromt)
+			Dim resp As String = cadApplication.ActiveDocument.Utility.GetString(0, myPromt)
 
 			Return resp
 
@@ -85,7 +85,7 @@ Partial Public Class acad2021_x64_300
 				Dim entNew As AutoCAD.AcadEntity
 				Dim pointNewSelection As New Object
 				Try
-					edqpykxBM.ActiveDocument.Utility.GetEntity(entNew, pointNewSelection, myPrompt)
+					cadApplication.ActiveDocument.Utility.GetEntity(entNew, pointNewSelection, myPrompt)
 				Catch ex As Exception
 					returnedMessage = "Command was cancelled"
 					Exit Sub
@@ -125,14 +125,14 @@ Partial Public Class acad2021_x64_300
 
 			' Add throws when the name is already in use, so an existing set of that name is
 			' deleted first.
-			For Each myPickedSelectionSet In edqpykxBM.ActiveDocument.SelectionSets
+			For Each myPickedSelectionSet In cadApplication.ActiveDocument.SelectionSets
 				If myPickedSelectionSet.Name = "SELECTION_SET_1" Then
-					edqpykxBM.ActiveDocument.SelectionSets.Item("SELECTION_SET_1").Delete()
+					cadApplication.ActiveDocument.SelectionSets.Item("SELECTION_SET_1").Delete()
 					Exit For
 				End If
 			Next
 
-			myPickedSelectionSet = edqpykxBM.ActiveDocument.SelectionSets.Add("SELECTION_SET_1")
+			myPickedSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add("SELECTION_SET_1")
 			Prompt("Select points for DTM Planar Triangles and press " & vbLf)
 			myPickedSelectionSet.SelectOnScreen()
 
@@ -194,7 +194,7 @@ Partial Public Class acad2021_x64_300
                         Dim pickedContourLwpolyline As AutoCAD.AcadLWPolyline
                         Dim entNew As AutoCAD.AcadEntity
                         Dim pointNewSelection As Double()
-                        edqpykxBM.ActiveDocument.Utility.GetEntity(entNew, pointNewSelection, "Select Contour Line:")
+                        cadApplication.ActiveDocument.Utility.GetEntity(entNew, pointNewSelection, "Select Contour Line:")
 
                         ' Layer names compare case-sensitively. On "CONTOUR" any picked entity
                         ' passes, but on "contour" only an AcDbPolyline does. A non-polyline on
@@ -255,9 +255,9 @@ Partial Public Class acad2021_x64_300
                 Dim myPickedSelectionSet As AutoCAD.AcadSelectionSet
                 ' An existing set of this name is deleted first, because Add throws on a name
                 ' already in use.
-                For Each myPickedSelectionSet In edqpykxBM.ActiveDocument.SelectionSets
+                For Each myPickedSelectionSet In cadApplication.ActiveDocument.SelectionSets
                     If myPickedSelectionSet.Name = "SELECTION_SET_1" Then
-                        edqpykxBM.ActiveDocument.SelectionSets.Item("SELECTION_SET_1").Delete()
+                        cadApplication.ActiveDocument.SelectionSets.Item("SELECTION_SET_1").Delete()
                         Exit For
                     End If
                 Next
@@ -267,7 +267,7 @@ Partial Public Class acad2021_x64_300
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                Dim SelectionSet As AutoCAD.AcadSelectionSet = edqpykxBM.ActiveDocument.SelectionSets.Add("SELECTION_SET_1")
+                Dim SelectionSet As AutoCAD.AcadSelectionSet = cadApplication.ActiveDocument.SelectionSets.Add("SELECTION_SET_1")
 
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -293,8 +293,8 @@ Partial Public Class acad2021_x64_300
                 ' No LORLEFEN insert exists, so any leftover definition can be deleted and rebuilt
                 ' with the current text height.
                 If SelectionSet.Count = 0 Then
-                    For i = 0 To edqpykxBM.ActiveDocument.Blocks.Count - 1
-                        myBlk = edqpykxBM.ActiveDocument.Blocks.Item(i)
+                    For i = 0 To cadApplication.ActiveDocument.Blocks.Count - 1
+                        myBlk = cadApplication.ActiveDocument.Blocks.Item(i)
 
                         If myBlk.Name = "LORLEFEN" Then
                             blockIndex = i
@@ -305,7 +305,7 @@ Partial Public Class acad2021_x64_300
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
                     If blockIndex >= 0 Then
-                        edqpykxBM.ActiveDocument.Blocks.Item(blockIndex).Delete()
+                        cadApplication.ActiveDocument.Blocks.Item(blockIndex).Delete()
                     End If
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -356,7 +356,7 @@ Partial Public Class acad2021_x64_300
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    myBlk = edqpykxBM.ActiveDocument.Blocks.Add(point, "LORLEFEN")
+                    myBlk = cadApplication.ActiveDocument.Blocks.Add(point, "LORLEFEN")
 
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -400,7 +400,7 @@ Partial Public Class acad2021_x64_300
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    edqpykxBM.ActiveDocument.ActiveLayer = edqpykxBM.ActiveDocument.Layers.Item("Lorlefen_N")
+                    cadApplication.ActiveDocument.ActiveLayer = cadApplication.ActiveDocument.Layers.Item("Lorlefen_N")
 
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -461,12 +461,12 @@ Partial Public Class acad2021_x64_300
                         idt_N.Height = textHeight
 
 
-                        edqpykxBM.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN", 1, 1, 1)
+                        cadApplication.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN", 1, 1, 1)
                         If time_wait_order_execute > 0 Then
                             System.Threading.Thread.Sleep(time_wait_order_execute)
                         End If
 
-                        edqpykxBM.ActiveDocument.Utility.Prompt("Created " & (i + 1) & " Points " & vbLf)
+                        cadApplication.ActiveDocument.Utility.Prompt("Created " & (i + 1) & " Points " & vbLf)
 
                         If time_wait_order_execute > 0 Then
                             System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -477,8 +477,8 @@ Partial Public Class acad2021_x64_300
                             System.Threading.Thread.Sleep(time_wait_order_execute)
                         End If
                     Next
-                    edqpykxBM.ActiveDocument.Utility.Prompt("Command was Completed" & vbLf)
-                    edqpykxBM.ActiveDocument.Utility.Prompt("Create Reference Point from Utilities Tab and Project the Points" & vbLf)
+                    cadApplication.ActiveDocument.Utility.Prompt("Command was Completed" & vbLf)
+                    cadApplication.ActiveDocument.Utility.Prompt("Create Reference Point from Utilities Tab and Project the Points" & vbLf)
                     ' A failure to switch back to the application is ignored and does not undo the
                     ' inserted points.
                     Try
@@ -529,7 +529,7 @@ Partial Public Class acad2021_x64_300
                         If time_wait_order_execute > 0 Then
                             System.Threading.Thread.Sleep(time_wait_order_execute)
                         End If
-                        myBlkRef = edqpykxBM.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN", 1, 1, 1)
+                        myBlkRef = cadApplication.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN", 1, 1, 1)
                         If time_wait_order_execute > 0 Then
                             System.Threading.Thread.Sleep(time_wait_order_execute)
                         End If
@@ -554,7 +554,7 @@ Partial Public Class acad2021_x64_300
                         idtRef_E.TextString = ItemCodeName
                         idtRef_N.TextString = ItemElevation.ToString
                         idtRef_Code.TextString = ItemPointNotes
-                        edqpykxBM.ActiveDocument.Utility.Prompt("Add Coordinates to " & (ii + 1) & " Points " & vbLf)
+                        cadApplication.ActiveDocument.Utility.Prompt("Add Coordinates to " & (ii + 1) & " Points " & vbLf)
 
                         If time_wait_order_execute > 0 Then
                             System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -566,8 +566,8 @@ Partial Public Class acad2021_x64_300
                         End If
                     Next
 
-                    edqpykxBM.ActiveDocument.Utility.Prompt("Command was Completed" & vbLf)
-                    edqpykxBM.ActiveDocument.Utility.Prompt("Create Reference Point from Utilities Tab and Project the Points" & vbLf)
+                    cadApplication.ActiveDocument.Utility.Prompt("Command was Completed" & vbLf)
+                    cadApplication.ActiveDocument.Utility.Prompt("Create Reference Point from Utilities Tab and Project the Points" & vbLf)
                     Try
                         myAppActivate()
                     Catch ex As Exception

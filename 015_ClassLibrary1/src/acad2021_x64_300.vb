@@ -56,15 +56,15 @@ Partial Public Class acad2021_x64_300
             face3dList = New List(Of my3dFace)
             ' One set of lists for the whole KML pipeline: the layers the selections read and the entities
             ' IndexAllEntities collects are what ListOfSelected*, XTempListOfLayers and checkEgsa give back.
-            eviidcLZV = layerList : layer_List = layerList : layer_List_clone = layerList2 : e98bUGjJa = layerList2
-            all_mylwPoliline_List = lwPolylineList : eBemniRWj = lwPolylineList : mSelectedLwPolylines = lwPolylineList
-            all_myPoint_List = pointList : eSo5hJasf = pointList : mSelectedPoints = pointList
-            all_3dPolyline_List = polyline3dList : eiT3DibPj = polyline3dList : mSelected3dPolylines = polyline3dList
-            all_Line_List = lineList : eenUHYjID = lineList : mSelectedLines = lineList
-            all_Text_List = textList : eGRaVfoD1 = textList : mSelectedTexts = textList
-            all_MText_List = mtextList : ePM2rWJib = mtextList : mSelectedMTexts = mtextList
-            all_Circle_List = circleList : eHTBLkmXe = circleList : mSelectedCircles = circleList
-            all_3dface_List = face3dList : eWv1auAw0 = face3dList : mSelected3dFaces = face3dList
+            _xTempListOfLayers = layerList : layer_List = layerList : layer_List_clone = layerList2 : _listOfSelectedLayers = layerList2
+            all_mylwPoliline_List = lwPolylineList : _listOfSelectedLwPolylines = lwPolylineList : mSelectedLwPolylines = lwPolylineList
+            all_myPoint_List = pointList : _listOfSelectedPoints = pointList : mSelectedPoints = pointList
+            all_3dPolyline_List = polyline3dList : _listOfSelected3dPolylines = polyline3dList : mSelected3dPolylines = polyline3dList
+            all_Line_List = lineList : _listOfSelectedLines = lineList : mSelectedLines = lineList
+            all_Text_List = textList : _listOfSelectedTexts = textList : mSelectedTexts = textList
+            all_MText_List = mtextList : _listOfSelectedMTexts = mtextList : mSelectedMTexts = mtextList
+            all_Circle_List = circleList : _listOfSelectedCircles = circleList : mSelectedCircles = circleList
+            all_3dface_List = face3dList : _listOfSelected3dFaces = face3dList : mSelected3dFaces = face3dList
         End Sub
 
         ''' <summary>
