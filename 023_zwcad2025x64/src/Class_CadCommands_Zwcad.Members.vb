@@ -20,14 +20,14 @@ Partial Public Class zwcad2025_x64
         Public Sub New()
             ListOfLayers = mylayerslist : allLayouts = mylayerslist
             _ListOfSelectedLayers = mylayerslist2 : allLayers = mylayerslist2
-            _ListOfSelectedLwPolylines = mylineslist : pplines = mylineslist : e1ZDyvTss = mylineslist
-            _ListOfSelectedPoints = mypointlist : pts = mypointlist : eeNWa3U3k = mypointlist
-            _ListOfSelected3dPolylines = myPolylines3dlist : Polines3d = myPolylines3dlist : ePUbrpJkh = myPolylines3dlist
-            _ListOfSelectedLines = mylineslist3d : lines = mylineslist3d : eNcjNtBsi = mylineslist3d
-            _ListOfSelectedTexts = myTextlist : texts = myTextlist : eSaYdoUvQ = myTextlist
-            _ListOfSelectedMTexts = myMTextlist : mtexts = myMTextlist : egJkf7hRc = myMTextlist
-            _ListOfSelectedCircles = myCirclelist : circles = myCirclelist : eMpLUrokb = myCirclelist
-            _ListOfSelected3dFaces = my3dFacelist : faces3d = my3dFacelist : e3HUdF4Ze = my3dFacelist
+            _ListOfSelectedLwPolylines = mylineslist : pplines = mylineslist : selectedLwPolylines = mylineslist
+            _ListOfSelectedPoints = mypointlist : pts = mypointlist : selectedPoints = mypointlist
+            _ListOfSelected3dPolylines = myPolylines3dlist : Polines3d = myPolylines3dlist : selected3dPolylines = myPolylines3dlist
+            _ListOfSelectedLines = mylineslist3d : lines = mylineslist3d : selectedLines = mylineslist3d
+            _ListOfSelectedTexts = myTextlist : texts = myTextlist : selectedTexts = myTextlist
+            _ListOfSelectedMTexts = myMTextlist : mtexts = myMTextlist : selectedMTexts = myMTextlist
+            _ListOfSelectedCircles = myCirclelist : circles = myCirclelist : selectedCircles = myCirclelist
+            _ListOfSelected3dFaces = my3dFacelist : faces3d = my3dFacelist : selected3dFaces = my3dFacelist
         End Sub
 
         Partial Public Class myCircle

@@ -5,7 +5,7 @@ Partial Public Class zwcad2025_x64
     Partial Public Class Class_CadCommands_Zwcad
 
         ' The CAD application that connect2Cad attaches to (mycad).
-        Private ReadOnly Property eJcmTtogg As ZALDELIX.ZcadApplication
+        Private ReadOnly Property cadApplication As ZALDELIX.ZcadApplication
             Get
                 Return mycad
             End Get
@@ -23,9 +23,9 @@ Partial Public Class zwcad2025_x64
             Dim ss1 As ZALDELIX.ZcadSelectionSet
 
 
-            For Each sset As ZALDELIX.ZcadSelectionSet In eJcmTtogg.ActiveDocument.SelectionSets
+            For Each sset As ZALDELIX.ZcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
                 If sset.Name = "EFO" Then
-                    eJcmTtogg.ActiveDocument.SelectionSets.Item("EFO").Delete()
+                    cadApplication.ActiveDocument.SelectionSets.Item("EFO").Delete()
                     Exit For
                 End If
             Next
@@ -37,7 +37,7 @@ Partial Public Class zwcad2025_x64
             Dim type(0) As Short
             Dim Data(0) As Object
 
-            ss1 = eJcmTtogg.ActiveDocument.SelectionSets.Add("EFO")
+            ss1 = cadApplication.ActiveDocument.SelectionSets.Add("EFO")
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
             End If
@@ -57,8 +57,8 @@ Partial Public Class zwcad2025_x64
             ' as it is and each new reference is filled in the Else branch.
             If ss1.Count = 0 Then
                 Dim i As Integer
-                For i = 0 To eJcmTtogg.ActiveDocument.Blocks.Count - 1
-                    If eJcmTtogg.ActiveDocument.Blocks.Item(i).Name = "LORLEFEN_REFERENCE_POINT" Then
+                For i = 0 To cadApplication.ActiveDocument.Blocks.Count - 1
+                    If cadApplication.ActiveDocument.Blocks.Item(i).Name = "LORLEFEN_REFERENCE_POINT" Then
                         locked = i
                         Exit For
                     End If
@@ -67,7 +67,7 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
                 If locked >= 0 Then
-                    eJcmTtogg.ActiveDocument.Blocks.Item(locked).Delete()
+                    cadApplication.ActiveDocument.Blocks.Item(locked).Delete()
                 End If
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
@@ -132,7 +132,7 @@ Partial Public Class zwcad2025_x64
 
                 ' The base point is the origin, so InsertBlock at a survey coordinate places
                 ' the point object exactly there, at scale 1 and rotation 0.
-                bd = eJcmTtogg.ActiveDocument.Blocks.Add(point2, "LORLEFEN_REFERENCE_POINT")
+                bd = cadApplication.ActiveDocument.Blocks.Add(point2, "LORLEFEN_REFERENCE_POINT")
                 bd.AddPoint(point2)
                 ' Attribute offsets are multiples of textHeight from the base point. With
                 ' textHeight 2, LORLEFEN_POINT_COORD sits at (1, 2.6), LORLEFEN_POINT_GRAD at (1, 0)
@@ -176,7 +176,7 @@ Partial Public Class zwcad2025_x64
 
                 ' Sets the layer through Layers.Item directly, which relies on LORLEFEN_POINT_NAME
                 ' existing from the LayerAdd call above.
-                eJcmTtogg.ActiveDocument.ActiveLayer = eJcmTtogg.ActiveDocument.Layers.Item("LORLEFEN_POINT_NAME")
+                cadApplication.ActiveDocument.ActiveLayer = cadApplication.ActiveDocument.Layers.Item("LORLEFEN_POINT_NAME")
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
@@ -229,13 +229,13 @@ Partial Public Class zwcad2025_x64
                     If time_wait_order_execute > 0 Then
                         Thread.Sleep(time_wait_order_execute)
                     End If
-                    eJcmTtogg.ActiveDocument.ModelSpace.InsertBlock(point2, "LORLEFEN_REFERENCE_POINT", 1, 1, 1, 0)
+                    cadApplication.ActiveDocument.ModelSpace.InsertBlock(point2, "LORLEFEN_REFERENCE_POINT", 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         Thread.Sleep(time_wait_order_execute)
                     End If
 
                     ' Shows a 1-based running count on the CAD command line.
-                    eJcmTtogg.ActiveDocument.Utility.Prompt("Εισαγωγή " & i + 1 & ". Σημείο(ο) \n")
+                    cadApplication.ActiveDocument.Utility.Prompt("Εισαγωγή " & i + 1 & ". Σημείο(ο) \n")
                     If time_wait_order_execute > 0 Then
                         Thread.Sleep(time_wait_order_execute)
                     End If
@@ -244,9 +244,9 @@ Partial Public Class zwcad2025_x64
                         Thread.Sleep(time_wait_order_execute)
                     End If
                 Next
-                eJcmTtogg.ActiveDocument.Utility.Prompt(vbCrLf)
+                cadApplication.ActiveDocument.Utility.Prompt(vbCrLf)
 
-                eJcmTtogg.ActiveDocument.Utility.Prompt("Εισάγονται τα Cad Σημεία. Παρακαλώ περιμένετε ..... \n")
+                cadApplication.ActiveDocument.Utility.Prompt("Εισάγονται τα Cad Σημεία. Παρακαλώ περιμένετε ..... \n")
 
                 ' Any failure to bring the window forward is ignored, since the points are
                 ' already in the drawing.
@@ -296,7 +296,7 @@ Partial Public Class zwcad2025_x64
                     End If
                     ' In this branch the definition's defaults are left alone, and the three
                     ' attributes of each new reference are found by tag and overwritten.
-                    block = eJcmTtogg.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN_REFERENCE_POINT", 1, 1, 1, 0)
+                    block = cadApplication.ActiveDocument.ModelSpace.InsertBlock(point, "LORLEFEN_REFERENCE_POINT", 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         Thread.Sleep(time_wait_order_execute)
                     End If
@@ -319,13 +319,13 @@ Partial Public Class zwcad2025_x64
                     Text12.TextString = name_code
                     Text21.TextString = grad_Z.ToString
                     Name21.TextString = name_code_description
-                    eJcmTtogg.ActiveDocument.Utility.Prompt("Ενημέρωση " & i + 1 & ". Σημείο(ο) \n")
+                    cadApplication.ActiveDocument.Utility.Prompt("Ενημέρωση " & i + 1 & ". Σημείο(ο) \n")
                     myCadUpdate()
                 Next
 
-                eJcmTtogg.ActiveDocument.Utility.Prompt(vbCrLf)
+                cadApplication.ActiveDocument.Utility.Prompt(vbCrLf)
 
-                eJcmTtogg.ActiveDocument.Utility.Prompt("Ενημέρωση των CAD Σημείων ολοκληρώθηκε. \n")
+                cadApplication.ActiveDocument.Utility.Prompt("Ενημέρωση των CAD Σημείων ολοκληρώθηκε. \n")
 
                 Try
                     myAppActivate()
@@ -365,7 +365,7 @@ Partial Public Class zwcad2025_x64
 
             ' The definition has its base point at the origin, so each later insert places the
             ' point object at the row's coordinates.
-            bd = eJcmTtogg.ActiveDocument.Blocks.Add(point2, "LORLEFEN_POINT_BLOCK")
+            bd = cadApplication.ActiveDocument.Blocks.Add(point2, "LORLEFEN_POINT_BLOCK")
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
             End If
@@ -468,11 +468,11 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
 
-                eJcmTtogg.ActiveDocument.ModelSpace.InsertBlock(point2, "LORLEFEN_POINT_BLOCK", 1, 1, 1, 0)
+                cadApplication.ActiveDocument.ModelSpace.InsertBlock(point2, "LORLEFEN_POINT_BLOCK", 1, 1, 1, 0)
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
-                eJcmTtogg.ActiveDocument.Utility.Prompt("Εισαγωγή " & i + 1 & ". Σημείο(ο) \n")
+                cadApplication.ActiveDocument.Utility.Prompt("Εισαγωγή " & i + 1 & ". Σημείο(ο) \n")
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
@@ -481,9 +481,9 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
             Next
-            eJcmTtogg.ActiveDocument.Utility.Prompt(vbCrLf)
+            cadApplication.ActiveDocument.Utility.Prompt(vbCrLf)
 
-            eJcmTtogg.ActiveDocument.Utility.Prompt("Εισάγονται τα Cad Σημεία. Παρακαλώ περιμένετε ..... \n")
+            cadApplication.ActiveDocument.Utility.Prompt("Εισάγονται τα Cad Σημεία. Παρακαλώ περιμένετε ..... \n")
 
             Try
                 myAppActivate()
@@ -505,9 +505,9 @@ Partial Public Class zwcad2025_x64
 
             Dim ss1 As ZALDELIX.ZcadSelectionSet
 
-            For Each sset As ZALDELIX.ZcadSelectionSet In eJcmTtogg.ActiveDocument.SelectionSets
+            For Each sset As ZALDELIX.ZcadSelectionSet In cadApplication.ActiveDocument.SelectionSets
                 If sset.Name = "EFO" Then
-                    eJcmTtogg.ActiveDocument.SelectionSets.Item("EFO").Delete()
+                    cadApplication.ActiveDocument.SelectionSets.Item("EFO").Delete()
                     Exit For
                 End If
             Next
@@ -518,7 +518,7 @@ Partial Public Class zwcad2025_x64
             Dim type(0) As Short
             Dim Data(0) As Object
 
-            ss1 = eJcmTtogg.ActiveDocument.SelectionSets.Add("EFO")
+            ss1 = cadApplication.ActiveDocument.SelectionSets.Add("EFO")
             ' DXF group code 0 filters on entity type, so only POINT entities are selected
             ' from the whole drawing.
             type(0) = 0

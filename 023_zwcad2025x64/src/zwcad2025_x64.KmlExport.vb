@@ -9,17 +9,17 @@ Partial Public Class zwcad2025_x64
         ''''ΛΙΣΤΕΣ ΤΩΝ ΕΠΙΛΕΓΜΕΝΩΝ ΑΝΤΙΚΕΙΜΕΝΩΝ ΑΠΟ ΤΟ ΔΙΑΓΡΑΜΜΑ ΠΟΥ ΔΙΑΤΗΡΟΥΜΕ ΣΤΟ ΠΡΟΣΚΗΝΙΟ
 
         'χρησιμοποιούνται για να αποθηκεύσουν το πλήθος τχν επιλεγμένων αντικειμένων που δίνει ο χρήστης
-        Private ePUbrpJkh As List(Of Class_CadCommands_Zwcad.my3dPolyline)
+        Private selected3dPolylines As List(Of Class_CadCommands_Zwcad.my3dPolyline)
         ''' <summary>
         ''' checkEgsa reads these lists, while the export below reads the ListOfSelected lists.
         ''' </summary>
-        Private e1ZDyvTss As List(Of Class_CadCommands_Zwcad.mylwPoliline)
-        Private eSaYdoUvQ As List(Of Class_CadCommands_Zwcad.myText)
-        Private egJkf7hRc As List(Of Class_CadCommands_Zwcad.myMText)
-        Private eeNWa3U3k As List(Of Class_CadCommands_Zwcad.myPoint)
-        Private eNcjNtBsi As List(Of Class_CadCommands_Zwcad.myLine)
-        Private eMpLUrokb As List(Of Class_CadCommands_Zwcad.myCircle)
-        Private e3HUdF4Ze As List(Of Class_CadCommands_Zwcad.my3dFace)
+        Private selectedLwPolylines As List(Of Class_CadCommands_Zwcad.mylwPoliline)
+        Private selectedTexts As List(Of Class_CadCommands_Zwcad.myText)
+        Private selectedMTexts As List(Of Class_CadCommands_Zwcad.myMText)
+        Private selectedPoints As List(Of Class_CadCommands_Zwcad.myPoint)
+        Private selectedLines As List(Of Class_CadCommands_Zwcad.myLine)
+        Private selectedCircles As List(Of Class_CadCommands_Zwcad.myCircle)
+        Private selected3dFaces As List(Of Class_CadCommands_Zwcad.my3dFace)
 
         ''' <summary>
         ''' The function controls if x and y coordinates are at Greek Grid Format
@@ -31,7 +31,7 @@ Partial Public Class zwcad2025_x64
             ' Returns False at the first x or y outside the grid range; z is never checked. Empty
             ' lists pass, so an empty selection gives True, but every list must be assigned or For
             ' Each throws.
-            For Each point As [myPoint] In Me.eeNWa3U3k
+            For Each point As [myPoint] In Me.selectedPoints
                 If IsXegsaNumber(point.x) = False Then
                     Return False
                 ElseIf IsYegsaNumber(point.y) = False Then
@@ -39,7 +39,7 @@ Partial Public Class zwcad2025_x64
                 End If
             Next
 
-            For Each line As [myLine] In Me.eNcjNtBsi
+            For Each line As [myLine] In Me.selectedLines
                 If IsXegsaNumber(line.x1) = False Then
                     Return False
                 ElseIf IsYegsaNumber(line.y1) = False Then
@@ -51,7 +51,7 @@ Partial Public Class zwcad2025_x64
                 End If
             Next
 
-            For Each p3d As [my3dPolyline] In Me.ePUbrpJkh
+            For Each p3d As [my3dPolyline] In Me.selected3dPolylines
                 ' Coordinates is a flat x, y, z array, so only every third value is an x. UBound
                 ' of an empty array is -1, so the loop is skipped. The length must be a multiple
                 ' of 3 or i + 1 can fall past the end.
@@ -64,7 +64,7 @@ Partial Public Class zwcad2025_x64
                 Next
             Next
 
-            For Each polyline As mylwPoliline In Me.e1ZDyvTss
+            For Each polyline As mylwPoliline In Me.selectedLwPolylines
                 ' Here Coordinates holds x, y pairs, hence Step 2. An odd length makes
                 ' Coordinates(i + 1) read past the end.
                 For i = 0 To UBound(polyline.Coordinates) Step 2
@@ -76,7 +76,7 @@ Partial Public Class zwcad2025_x64
                 Next
             Next
 
-            For Each text As myText In eSaYdoUvQ
+            For Each text As myText In selectedTexts
                 If IsXegsaNumber(text.x) = False Then
                     Return False
                 ElseIf IsYegsaNumber(text.y) = False Then
@@ -84,7 +84,7 @@ Partial Public Class zwcad2025_x64
                 End If
             Next
 
-            For Each mtext As myMText In egJkf7hRc
+            For Each mtext As myMText In selectedMTexts
                 If IsXegsaNumber(mtext.x) = False Then
                     Return False
                 ElseIf IsYegsaNumber(mtext.y) = False Then
@@ -92,7 +92,7 @@ Partial Public Class zwcad2025_x64
                 End If
             Next
 
-            For Each face3d As my3dFace In e3HUdF4Ze
+            For Each face3d As my3dFace In selected3dFaces
                 If IsXegsaNumber(face3d.x1) = False Then
                     Return False
                 ElseIf IsYegsaNumber(face3d.y1) = False Then
@@ -114,7 +114,7 @@ Partial Public Class zwcad2025_x64
 
             ' Only the centre is checked, so a circle whose centre is in range passes whatever its
             ' radius.
-            For Each circle As [myCircle] In eMpLUrokb
+            For Each circle As [myCircle] In selectedCircles
                 If IsXegsaNumber(circle.x) = False Then
                     Return False
                 ElseIf IsYegsaNumber(circle.y) = False Then
