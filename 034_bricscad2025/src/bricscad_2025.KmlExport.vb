@@ -1,21 +1,21 @@
 Partial Public Class bricscad_2025
 
     Partial Public Class Class_CadCommands
-        Private eIM1ZD4ml As System.Collections.Generic.List(Of my3dPolyline)
+        Private selected3dPolylines As System.Collections.Generic.List(Of my3dPolyline)
 
-        Private erY8LWhmd As System.Collections.Generic.List(Of myText)
+        Private selectedTexts As System.Collections.Generic.List(Of myText)
 
-        Private e9WSuASDx As System.Collections.Generic.List(Of myMText)
+        Private selectedMTexts As System.Collections.Generic.List(Of myMText)
 
-        Private eoTZcsEk6 As System.Collections.Generic.List(Of myPoint)
+        Private selectedPoints As System.Collections.Generic.List(Of myPoint)
 
-        Private eR4P5Sc5T As System.Collections.Generic.List(Of myLine)
+        Private selectedLines As System.Collections.Generic.List(Of myLine)
 
-        Private efNNCY5S5 As System.Collections.Generic.List(Of myCircle)
+        Private selectedCircles As System.Collections.Generic.List(Of myCircle)
 
-        Private e0bMuFACa As System.Collections.Generic.List(Of my3dFace)
+        Private selected3dFaces As System.Collections.Generic.List(Of my3dFace)
 
-        Private ebyJGZqVs As System.Collections.Generic.List(Of mylwPoliline)
+        Private selectedLwPolylines As System.Collections.Generic.List(Of mylwPoliline)
 
         ''' <summary>
         ''' Returns False at the first coordinate outside the grid range, without looking
@@ -23,17 +23,17 @@ Partial Public Class bricscad_2025
         ''' above.
         ''' </summary>
         Public Function checkEgsa() As Boolean
-            For Each e As myPoint In eoTZcsEk6
+            For Each e As myPoint In selectedPoints
                 If Not IsXegsaNumber(e.x) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y) Then checkEgsa = False : Exit Function
             Next
-            For Each e As myLine In eR4P5Sc5T
+            For Each e As myLine In selectedLines
                 If Not IsXegsaNumber(e.x1) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y1) Then checkEgsa = False : Exit Function
                 If Not IsXegsaNumber(e.x2) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y2) Then checkEgsa = False : Exit Function
             Next
-            For Each e As my3dPolyline In eIM1ZD4ml
+            For Each e As my3dPolyline In selected3dPolylines
                 ' Coordinates is a flat x, y, z array, so the loop steps by 3 and checks x and
                 ' y only; heights are never range-checked. An empty array has UBound -1 and
                 ' the loop does nothing. The length must be a multiple of 3, or Coordinates(c
@@ -43,7 +43,7 @@ Partial Public Class bricscad_2025
                     If Not IsYegsaNumber(e.Coordinates(c + 1)) Then checkEgsa = False : Exit Function
                 Next
             Next
-            For Each e As mylwPoliline In ebyJGZqVs
+            For Each e As mylwPoliline In selectedLwPolylines
                 ' These coordinates are x, y pairs, so the loop steps by 2 and the length must
                 ' be even.
                 For c = 0 To UBound(e.Coordinates) Step 2
@@ -51,15 +51,15 @@ Partial Public Class bricscad_2025
                     If Not IsYegsaNumber(e.Coordinates(c + 1)) Then checkEgsa = False : Exit Function
                 Next
             Next
-            For Each e As myText In erY8LWhmd
+            For Each e As myText In selectedTexts
                 If Not IsXegsaNumber(e.x) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y) Then checkEgsa = False : Exit Function
             Next
-            For Each e As myMText In e9WSuASDx
+            For Each e As myMText In selectedMTexts
                 If Not IsXegsaNumber(e.x) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y) Then checkEgsa = False : Exit Function
             Next
-            For Each e As my3dFace In e0bMuFACa
+            For Each e As my3dFace In selected3dFaces
                 If Not IsXegsaNumber(e.x1) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y1) Then checkEgsa = False : Exit Function
                 If Not IsXegsaNumber(e.x2) Then checkEgsa = False : Exit Function
@@ -69,7 +69,7 @@ Partial Public Class bricscad_2025
                 If Not IsXegsaNumber(e.x4) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y4) Then checkEgsa = False : Exit Function
             Next
-            For Each e As myCircle In efNNCY5S5
+            For Each e As myCircle In selectedCircles
                 If Not IsXegsaNumber(e.x) Then checkEgsa = False : Exit Function
                 If Not IsYegsaNumber(e.y) Then checkEgsa = False : Exit Function
             Next

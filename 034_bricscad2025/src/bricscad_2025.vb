@@ -84,14 +84,14 @@ Partial Public Class bricscad_2025
             ' One set of lists for the whole KML pipeline: the layers the selections read and the entities
             ' IndexAllEntities collects are what ListOfSelected*, XTempListOfLayers and checkEgsa give back.
             _XTempListOfLayers = my_layers : layerlist = my_layers : usedLayerList = my_layersFrom : _ListOfSelectedLayers = my_layersFrom
-            lwPolilinelist = myPolilines : _ListOfSelectedLwPolylines = myPolilines : ebyJGZqVs = myPolilines
-            PointList = myPoints : _ListOfSelectedPoints = myPoints : eoTZcsEk6 = myPoints
-            PolylineList = my3dPolilines : _ListOfSelected3dPolylines = my3dPolilines : eIM1ZD4ml = my3dPolilines
-            LineList = myLines : _ListOfSelectedLines = myLines : eR4P5Sc5T = myLines
-            TextList = myTexts : _ListOfSelectedTexts = myTexts : erY8LWhmd = myTexts
-            MTextList = myMTexts : _ListOfSelectedMTexts = myMTexts : e9WSuASDx = myMTexts
-            CircleList = mycircles : _ListOfSelectedCircles = mycircles : efNNCY5S5 = mycircles
-            FaceList = my3dFaces : _ListOfSelected3dFaces = my3dFaces : e0bMuFACa = my3dFaces
+            lwPolilinelist = myPolilines : _ListOfSelectedLwPolylines = myPolilines : selectedLwPolylines = myPolilines
+            PointList = myPoints : _ListOfSelectedPoints = myPoints : selectedPoints = myPoints
+            PolylineList = my3dPolilines : _ListOfSelected3dPolylines = my3dPolilines : selected3dPolylines = my3dPolilines
+            LineList = myLines : _ListOfSelectedLines = myLines : selectedLines = myLines
+            TextList = myTexts : _ListOfSelectedTexts = myTexts : selectedTexts = myTexts
+            MTextList = myMTexts : _ListOfSelectedMTexts = myMTexts : selectedMTexts = myMTexts
+            CircleList = mycircles : _ListOfSelectedCircles = mycircles : selectedCircles = mycircles
+            FaceList = my3dFaces : _ListOfSelected3dFaces = my3dFaces : selected3dFaces = my3dFaces
         End Sub
 
         ''' <summary>
