@@ -1,5 +1,5 @@
 ' The KML writer pieces and KML classes that this connector uses and its own files lack,
-' as the same family's connector 035_valdaVik/src/Modul_1.vb writes them under the same names.
+' as the same family's connector 035_valdaVik/src/Class_CadCommands_elmeTo.KmlWriter.vb writes them under the same names.
 Partial Public Class pelvodex2020_build_200617
 Partial Public Class Class_CadCommands_Pelvodex
 #Region "kmz      export"
