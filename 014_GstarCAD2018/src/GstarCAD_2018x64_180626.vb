@@ -270,7 +270,7 @@ Partial Public Class GstarCAD_2018x64_180626
             ' Group code 2 filters on block name, so the select below gathers every reference
             ' to that block in the drawing without asking the user.
             FilterType = New Short(0) {}
-            FilterType(0) = CType(2, Short)
+            FilterType(0) = 2
             FilterData = New Object(0) {}
             FilterData(0) = PA.ekyHrWWdEQ(3834)
 

@@ -44,7 +44,7 @@ Partial Public Class ixneNex
             Dim flter(0) As Object
             ' DXF group code 2 filters on block name; the wildcard matches any block whose
             ' name contains ACT_DCADPOINT.
-            vData(0) = CType(2, Short)
+            vData(0) = 2
             flter(0) = "*ACT_DCADPOINT*"
 
             If time_wait_order_execute > 0 Then
@@ -118,7 +118,7 @@ Partial Public Class ixneNex
             Dim vData(0) As Short
             Dim flter(0) As Object
 
-            vData(0) = CType(2, Short)
+            vData(0) = 2
             flter(0) = "*ACT_DCADPOINT*"
 
             textHeightStations.Select(SelectionSetType.vicSelectionSetAll, Nothing, Nothing, vData, flter)
@@ -248,7 +248,7 @@ Partial Public Class ixneNex
 
             Dim vData(0) As Short
             Dim flter(0) As Object
-            vData(0) = CType(2, Short)
+            vData(0) = 2
             flter(0) = "*ACT_DCADPOINT*"
 
             Dim oFirstCorner_X As Double()
@@ -333,7 +333,7 @@ Partial Public Class ixneNex
             Dim flterVision(0) As Object
             ' DXF group code 0 filters on entity type, so this second set holds only plain
             ' POINT entities.
-            vDataVision(0) = CType(0, Short)
+            vDataVision(0) = 0
             flterVision(0) = "POINT"
             System.Threading.Thread.Sleep(time_wait_order_execute)
             ' Reuses the same two corners, so block points and POINT entities come from one
