@@ -3,11 +3,11 @@ Namespace GlobalState
 
     Partial Module GlobalModule
 
-        ''' <summary>The two corners picked in the CAD for the parcel import (Form1.13 as lorlefen_auto.NW/SE).</summary>
+        ''' <summary>The two corners picked in the CAD for the parcel import (Form1.CadastreParcels as lorlefen_auto.NW/SE).</summary>
         Public NW() As Double
         Public SE() As Double
 
-        ''' <summary>The two corners picked for the older parcel import (Form1.8).</summary>
+        ''' <summary>The two corners picked for the older parcel import (Form1.PerpendicularLineAndCadastre).</summary>
         Public FirstPoint() As Double
         Public SecondPoint() As Double
 
