@@ -127,7 +127,6 @@ namespace pelvodex2022
 					string strNewName = Docfilepath;
 					string[] array = strNewName.Split('\\');
 					string Docfilepath2 = array[array.Length - 1];
-					string[] array2 = Docfilepath2.Split('.');
 					strNewName = System.IO.Path.GetFileNameWithoutExtension(Docfilepath2);
 					// Point objects are created directly from this COM class id; the same id is
 					// used wherever a point is built in this class.
