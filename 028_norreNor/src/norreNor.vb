@@ -56,7 +56,6 @@ Partial Public Class norreNor
             ' "C:\maps\plan.v2.dxf" gives "plan.v2"; the block filter below relies on this name.
             Dim tokens As String() = Docfilepath.Split(New Char() {CChar("\")})
             Dim FileName As String = tokens(tokens.Length - 1)
-            Dim tokenstoDelete As String() = FileName.Split(New Char() {CChar(".")})
             Dim FileNameWhithOutTimeStampAndDot As String = IO.Path.GetFileNameWithoutExtension(FileName)
 
 

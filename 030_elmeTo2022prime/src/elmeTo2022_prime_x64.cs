@@ -112,8 +112,6 @@ namespace elmeTo2022_prime
                 string text2 = text;
                 string[] array = text2.Split(new char[] { '\\' });
                 string text3 = array[array.Length - 1];
-                char[] separators = new char[] { '.' };
-                string[] array2 = text3.Split(separators);
                 // The block name is the file name without its extension, because the CAD
                 // application names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg"
                 // gives "site.v2".
