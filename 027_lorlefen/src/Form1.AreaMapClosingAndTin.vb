@@ -137,40 +137,40 @@ Partial Public Class Form1
                 arr1.Sort()
                 arr2.Sort()
 
-                ' Each corner pairs one sorted x with one sorted y. Northwest takes both smaller
-                ' values, southeast both larger, and the other two mix them.
-                Dim northWestCoord As New PointPtr
-                Dim northEastCoord As New PointPtr
-                Dim southEastCoord As New PointPtr
-                Dim southWestCoord As New PointPtr
+                ' Each corner pairs one sorted x with one sorted y. The bottom-left corner takes both
+                ' smaller values, the top-right both larger, and the other two mix them.
+                Dim bottomLeftCoord As New PointPtr
+                Dim topLeftCoord As New PointPtr
+                Dim topRightCoord As New PointPtr
+                Dim bottomRightCoord As New PointPtr
 
-                northWestCoord.x = CType(arr1(0), Double)
-                northWestCoord.y = CType(arr2(0), Double)
-                GlobalData.BottomLeftEgsa = New GlobalData.Point3D With {.X = northWestCoord.x, .Y = northWestCoord.y}
-                northEastCoord.x = CType(arr1(0), Double)
-                northEastCoord.y = CType(arr2(1), Double)
-                GlobalData.TopLeftEgsa = New GlobalData.Point3D With {.X = northEastCoord.x, .Y = northEastCoord.y}
-                southEastCoord.x = CType(arr1(1), Double)
-                southEastCoord.y = CType(arr2(1), Double)
-                southWestCoord.x = CType(arr1(1), Double)
-                southWestCoord.y = CType(arr2(0), Double)
-                GlobalData.BottomRightEgsa = New GlobalData.Point3D With {.X = southWestCoord.x, .Y = southWestCoord.y}
+                bottomLeftCoord.x = CType(arr1(0), Double)
+                bottomLeftCoord.y = CType(arr2(0), Double)
+                GlobalData.BottomLeftEgsa = New GlobalData.Point3D With {.X = bottomLeftCoord.x, .Y = bottomLeftCoord.y}
+                topLeftCoord.x = CType(arr1(0), Double)
+                topLeftCoord.y = CType(arr2(1), Double)
+                GlobalData.TopLeftEgsa = New GlobalData.Point3D With {.X = topLeftCoord.x, .Y = topLeftCoord.y}
+                topRightCoord.x = CType(arr1(1), Double)
+                topRightCoord.y = CType(arr2(1), Double)
+                bottomRightCoord.x = CType(arr1(1), Double)
+                bottomRightCoord.y = CType(arr2(0), Double)
+                GlobalData.BottomRightEgsa = New GlobalData.Point3D With {.X = bottomRightCoord.x, .Y = bottomRightCoord.y}
 
 
                 ' Width is the larger x minus the smaller, and height the larger y minus the
                 ' smaller, so neither can be negative. For example, x 420000/450000 and y
                 ' 4200000/4210000 give 30000 by 10000.
-                GlobalData.AreaWidth = southWestCoord.x - northWestCoord.x
-                GlobalData.AreaHeight = northEastCoord.y - northWestCoord.y
+                GlobalData.AreaWidth = bottomRightCoord.x - bottomLeftCoord.x
+                GlobalData.AreaHeight = topLeftCoord.y - bottomLeftCoord.y
 
-                GlobalData.BottomLeftLatLng.Lat = GE.latwgs(northWestCoord.x, northWestCoord.y)
-                GlobalData.BottomLeftLatLng.Lng = GE.lonwgs(northWestCoord.x, northWestCoord.y)
-                GlobalData.TopLeftLatLng.Lat = GE.latwgs(northEastCoord.x, northEastCoord.y)
-                GlobalData.TopLeftLatLng.Lng = GE.lonwgs(northEastCoord.x, northEastCoord.y)
-                GlobalData.TopRightLatLng.Lat = GE.latwgs(southEastCoord.x, southEastCoord.y)
-                GlobalData.TopRightLatLng.Lng = GE.lonwgs(southEastCoord.x, southEastCoord.y)
-                GlobalData.BottomRightLatLng.Lat = GE.latwgs(southWestCoord.x, southWestCoord.y)
-                GlobalData.BottomRightLatLng.Lng = GE.lonwgs(southWestCoord.x, southWestCoord.y)
+                GlobalData.BottomLeftLatLng.Lat = GE.latwgs(bottomLeftCoord.x, bottomLeftCoord.y)
+                GlobalData.BottomLeftLatLng.Lng = GE.lonwgs(bottomLeftCoord.x, bottomLeftCoord.y)
+                GlobalData.TopLeftLatLng.Lat = GE.latwgs(topLeftCoord.x, topLeftCoord.y)
+                GlobalData.TopLeftLatLng.Lng = GE.lonwgs(topLeftCoord.x, topLeftCoord.y)
+                GlobalData.TopRightLatLng.Lat = GE.latwgs(topRightCoord.x, topRightCoord.y)
+                GlobalData.TopRightLatLng.Lng = GE.lonwgs(topRightCoord.x, topRightCoord.y)
+                GlobalData.BottomRightLatLng.Lat = GE.latwgs(bottomRightCoord.x, bottomRightCoord.y)
+                GlobalData.BottomRightLatLng.Lng = GE.lonwgs(bottomRightCoord.x, bottomRightCoord.y)
 
                 ' Both flags are set only after all eight conversions have succeeded.
                 GlobalData.AreaIsSet = True
