@@ -86,7 +86,7 @@ Public Class Class_Contours
                     Helpline.elevation = H
 
                     HelpLines.Add(Helpline)
-                    Exit For
+                    Continue For
                 ElseIf Ctriangle.vertex2.z = H And Ctriangle.vertex3.z = H Then
                     Helpline.p1.x = Ctriangle.vertex3.x
                     Helpline.p1.y = Ctriangle.vertex3.y
@@ -99,8 +99,8 @@ Public Class Class_Contours
                     Helpline.elevation = H
 
                     HelpLines.Add(Helpline)
-                    Exit For
-                ElseIf Ctriangle.vertex2.z = H And Ctriangle.vertex3.z = H Then
+                    Continue For
+                ElseIf Ctriangle.vertex3.z = H And Ctriangle.vertex1.z = H Then
                     Helpline.p1.x = Ctriangle.vertex3.x
                     Helpline.p1.y = Ctriangle.vertex3.y
                     Helpline.p1.z = H
@@ -112,7 +112,7 @@ Public Class Class_Contours
                     Helpline.elevation = H
 
                     HelpLines.Add(Helpline)
-                    Exit For
+                    Continue For
                 ElseIf Ctriangle.vertex1.z = H Then
                     Dim ContourpointSpared As ContourPoint
                     Dim triangleSideSparred As TriangleSide

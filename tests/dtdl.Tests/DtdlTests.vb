@@ -157,4 +157,31 @@ Public Class DtdlTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub Dtdl3_CalculateContourLines_ConeAndPitWithRimOnAContour_GiveClosedRingsAtEachMultiple()
+        ' A centre point and a rim of 12 points 30 m around it: a cone (centre 9, rim 0) and a pit (centre 0, rim 9).
+        Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+        For Each zs In {({9.0, 0.0}), ({0.0, 9.0})}
+            Dim pts As New ArrayList From {"50,50," & zs(0)}
+            For k = 0 To 11
+                pts.Add((50 + 30 * Math.Cos(k * Math.PI / 6)) & "," & (50 + 30 * Math.Sin(k * Math.PI / 6)) & "," & zs(1))
+            Next
+            Dim tris As New List(Of Class_Contours.ContourTriangle)
+            For Each t As String In New dt_dl3.dt_dl3().triangulation2(pts, New ArrayList)
+                Dim f = t.Split(","c).Select(Function(v) CDbl(v)).ToArray()
+                Dim c As New Class_Contours.ContourTriangle
+                c.vertex1 = New Class_Contours.ContourPoint With {.x = f(0), .y = f(1), .z = f(2)}
+                c.vertex2 = New Class_Contours.ContourPoint With {.x = f(3), .y = f(4), .z = f(5)}
+                c.vertex3 = New Class_Contours.ContourPoint With {.x = f(6), .y = f(7), .z = f(8)}
+                tris.Add(c)
+            Next
+            Dim lines = New Class_Contours().CalculateContourLines(3, tris)
+            Assert.Equal(3, lines.Count)
+            For Each l In lines
+                Assert.Equal(l.ContourVertices.First, l.ContourVertices.Last)
+                Assert.True(l.ContourVertices.Count > 4)
+            Next
+        Next
+    End Sub
+
 End Class
