@@ -268,11 +268,11 @@ Partial Public Class zwcad2025_x64
                 datenkette = datenkette & "</Icon>"
                 datenkette = datenkette & "</IconStyle>"
 
-                datenkette = datenkette & "<TextStyle>"
+                datenkette = datenkette & "<LabelStyle>"
                 ' The color is written unchanged, so it must already be in KML aabbggrr hex form.
                 datenkette = datenkette & "<color>" & e.color & "</color>"
                 datenkette = datenkette & "<scale>" & GetNumberDecimalSeparator(e.textHeight) & "</scale>"
-                datenkette = datenkette & "</TextStyle>"
+                datenkette = datenkette & "</LabelStyle>"
 
 
                 datenkette = datenkette & "</Style>"

@@ -122,4 +122,16 @@ Public Class ZwcadConnectorTests
         Assert.Matches("<coordinates>\s*23\.\d+,37\.\d+", text)
     End Sub
 
+    <Fact>
+    Public Sub Kml_text_placemark_gets_its_colour_and_height_in_a_label_style()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.AddText("K1", {476010.0, 4206010.0, 0.0}, 2.5, "centertop", 0)
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2.0, "clampToGround", "", 1.0, True, True, True, True, True, True, True, False, kml, 1.5)
+        Assert.Matches("<LabelStyle><color>\w{8}</color><scale>1\.5</scale></LabelStyle>", File.ReadAllText(kml))
+    End Sub
+
 End Class
