@@ -329,7 +329,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 						// Inside a folder: placemark styles, path styles, placemarks, paths. Values are not XML-escaped.
 						datei.Append("<Folder><name>" + e.name + "</name>");
 						foreach (placemarkStyle s in e.placemarkStyles)
-							datei.Append("<Style id=\"" + s.styleName + "\"><IconStyle><scale>" + GetNumberDecimalSeparator(s.iconScale) + "</scale><Icon><href>" + s.iconPath + "</href></Icon></IconStyle><TextStyle><color>" + s.color + "</color><scale>" + GetNumberDecimalSeparator(s.textHeight) + "</scale></TextStyle></Style>");
+							datei.Append("<Style id=\"" + s.styleName + "\"><IconStyle><scale>" + GetNumberDecimalSeparator(s.iconScale) + "</scale><Icon><href>" + s.iconPath + "</href></Icon></IconStyle><LabelStyle><color>" + s.color + "</color><scale>" + GetNumberDecimalSeparator(s.textHeight) + "</scale></LabelStyle></Style>");
 						foreach (pathStyle s in e.pathStyles)
 							datei.Append("<Style id=\"" + s.styleName + "\"><LineStyle><color>" + s.color + "</color><width>" + GetNumberDecimalSeparator(s.lineWidth) + "</width></LineStyle></Style>");
 						foreach (Placemark p in e.placemarks)

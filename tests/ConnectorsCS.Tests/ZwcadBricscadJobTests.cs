@@ -47,4 +47,18 @@ public class ZwcadBricscadJobTests
 
     [Fact]
     public void Bricscad2023_exports_the_drawings_polylines_and_texts_to_kml() => ExportsThePolylineAndTheText(new Brics());
+
+    [Fact]
+    public void Zwcad2023_writes_a_text_placemarks_colour_and_height_in_a_label_style()
+    {
+        object cadCommands = new Zw2023();
+        Fresh("all", "");
+        Assert.True((bool)Call(cadCommands, "connect2Cad"));
+        Drawing.Add("TEXT", 476010, 4206010, 0).Text = "K1";
+        string kml = TempFile(".kml");
+        Call(cadCommands, "selectEntitiesToExportToKml");
+        Call(cadCommands, "IndexAllEntities");
+        Call(cadCommands, "FromAutocadEntitiesToKmlEntities", 1, 2.0, "clampToGround", "-t", 1.0, true, true, true, true, true, true, true, false, kml, 1.5);
+        Assert.Matches(@"<LabelStyle><color>\w{8}</color><scale>1\.5</scale></LabelStyle>", File.ReadAllText(kml));
+    }
 }
