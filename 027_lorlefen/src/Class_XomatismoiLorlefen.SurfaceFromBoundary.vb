@@ -54,7 +54,7 @@ Partial Public Class Class_XomatismoiLorlefen
                           End Function
 
         Dim pointInTriangleOrTouch = Function(a As xPoint, b As xPoint, c As xPoint, p As xPoint) As Boolean
-                                         Const EPS As Double = -0.000000001
+                                         Const EPS As Double = 0.000000001
                                          Dim area As Double = signedArea2(a, b, c) ' = 2*area(ab×ac)
                                          If Math.Abs(area) < EPS Then Return False
 

@@ -154,6 +154,21 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub FlatSurfaceOnANotchedOutlineCoversOnlyTheOutline()
+        ' A 40 m square with a V notch from (10,40) and (30,40) down to (20,20), whose tip lies on the diagonal (0,40)-(40,0).
+        Dim P = Function(x As Double, y As Double) New xPoint With {.X = X0 + x, .Y = Y0 + y, .Z = 100}
+        Dim ground As New List(Of xTriangle)
+        For Each t In {({0, 0, 40, 0, 20, 20}), ({40, 0, 40, 40, 30, 40}), ({40, 0, 30, 40, 20, 20}), ({0, 0, 20, 20, 10, 40}), ({0, 0, 10, 40, 0, 40})}
+            ground.Add(New xTriangle With {.Vertice1 = P(t(0), t(1)), .Vertice2 = P(t(2), t(3)), .Vertice3 = P(t(4), t(5))})
+        Next
+
+        Dim flat = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 101)
+
+        ' By hand: 1600 m2 less the notch's 200 m2.
+        Assert.Equal(1400, flat.Sum(Function(t) Math.Abs((t.Vertice2.X - t.Vertice1.X) * (t.Vertice3.Y - t.Vertice1.Y) - (t.Vertice2.Y - t.Vertice1.Y) * (t.Vertice3.X - t.Vertice1.X)) / 2), 6)
+    End Sub
+
+    <Fact>
     Public Sub FewerThanThreeOrTwoPointsAreRefused()
         Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
