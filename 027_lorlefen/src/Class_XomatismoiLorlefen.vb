@@ -482,7 +482,7 @@ Partial Public Class Class_XomatismoiLorlefen
             ' Υπολογισμός ΧΙΛΙΟΜΕΤΡΙΚΗΣ ΘΕΣΗΣ --------------------------------------------------------
             Dim xrM As Integer = CInt(Math.Floor(dVal / 1000.0))
             Dim xrM2 As Double = dVal - xrM * 1000.0
-            Dim xiliometriki As String = xrM.ToString() & "+" & xrM2.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture).PadLeft(6, "0"c)
+            Dim xiliometriki As String = xrM.ToString() & "+" & xrM2.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture).PadLeft(7, "0"c)
 
             ' Υπολογισμός περιστροφής κειμένου
             Dim dX As Double = rightPt.X - leftPt.X

@@ -169,6 +169,13 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub StationsUnderAHundredMetresHaveThreeMetreDigits()
+        Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
+
+        Assert.Equal({"0+000.000", "0+020.000", "0+040.000", "0+060.000", "0+080.000", "0+100.000"}, lines.Select(Function(l) l.xiliometrikiThesi))
+    End Sub
+
+    <Fact>
     Public Sub FewerThanThreeOrTwoPointsAreRefused()
         Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
