@@ -532,11 +532,11 @@ Partial Public Class Class_DxfToCad
                     Dim rp2vec As New Vector2()
 
                     rp1vec.X = yperbasiKlimakas.X + updatedDistanceMod / 2 + telikiEpikefalidisLista(i).X
-                    ' The 11 here matches the third band line (3h + d*h + 2h, with h = textHeight
-                    ' and d = maxPlithosPsifionIpsometrou) only when d is 6. For example, h = 1
+                    ' The ticks start on the third band line (3h + d*h + 2h, with h = textHeight
+                    ' and d = maxPlithosPsifionIpsometrou). For example, h = 1
                     ' and d = 6 put the band lines at -3, -5, -11, -13 and -19, and these ticks
                     ' span -11 to -13.
-                    rp1vec.Y = yperbasiKlimakas.Y - (11 * textHeight)
+                    rp1vec.Y = yperbasiKlimakas.Y - (3 * textHeight) - yShiftMerosdys(2)
 
                     rp2vec.X = rp1vec.X
                     rp2vec.Y = rp1vec.Y - (2 * textHeight)

@@ -176,6 +176,25 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub GroundTicksUnderEachSectionStartOnABandLine()
+        ' Ground at 100 and design at 101: three-digit elevations, so the bands' elevation rows are 3 text heights.
+        Dim ground = DxfToTriangles(TinDxf(-10, 110, 0, 40, Function(x, y) 100))
+        Dim design = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 101)
+        Dim orio = calculateKoinoOrio2Epifaneion(ground, design)
+        Dim lines = calculateGrammesDiatomon(Axis, 50, 30, 30, False)
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+
+        Assert.True(Class_DxfToCad.DrawDiatomesFromXomatismoiLorlefen({X0, Y0 - 200}, file, lines, calculateDiatomes(ground, design, orio, lines), orio, 1, New List(Of pinakasdiatomis)))
+
+        Dim segments = DxfDocument.Load(file).LwPolylines.Where(Function(l) l.Vertexes.Count = 2).Select(Function(l) l.Vertexes.Select(Function(v) v.Position).ToArray()).ToList()
+        Dim bands = segments.Where(Function(s) s(0).Y = s(1).Y).Select(Function(s) s(0).Y).ToList()
+        ' Ticks run 2 text heights down from their top: the existing and the final ground's, for each section.
+        Dim ticks = segments.Where(Function(s) s(0).X = s(1).X AndAlso s(0).Y - s(1).Y = 2).ToList()
+        Assert.NotEmpty(ticks)
+        Assert.All(ticks, Sub(s) Assert.Contains(s(0).Y, bands))
+    End Sub
+
+    <Fact>
     Public Sub FewerThanThreeOrTwoPointsAreRefused()
         Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
