@@ -154,6 +154,47 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub FlatSurfaceOnANotchedOutlineCoversOnlyTheOutline()
+        ' A 40 m square with a V notch from (10,40) and (30,40) down to (20,20), whose tip lies on the diagonal (0,40)-(40,0).
+        Dim P = Function(x As Double, y As Double) New xPoint With {.X = X0 + x, .Y = Y0 + y, .Z = 100}
+        Dim ground As New List(Of xTriangle)
+        For Each t In {({0, 0, 40, 0, 20, 20}), ({40, 0, 40, 40, 30, 40}), ({40, 0, 30, 40, 20, 20}), ({0, 0, 20, 20, 10, 40}), ({0, 0, 10, 40, 0, 40})}
+            ground.Add(New xTriangle With {.Vertice1 = P(t(0), t(1)), .Vertice2 = P(t(2), t(3)), .Vertice3 = P(t(4), t(5))})
+        Next
+
+        Dim flat = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 101)
+
+        ' By hand: 1600 m2 less the notch's 200 m2.
+        Assert.Equal(1400, flat.Sum(Function(t) Math.Abs((t.Vertice2.X - t.Vertice1.X) * (t.Vertice3.Y - t.Vertice1.Y) - (t.Vertice2.Y - t.Vertice1.Y) * (t.Vertice3.X - t.Vertice1.X)) / 2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub StationsUnderAHundredMetresHaveThreeMetreDigits()
+        Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
+
+        Assert.Equal({"0+000.000", "0+020.000", "0+040.000", "0+060.000", "0+080.000", "0+100.000"}, lines.Select(Function(l) l.xiliometrikiThesi))
+    End Sub
+
+    <Fact>
+    Public Sub GroundTicksUnderEachSectionStartOnABandLine()
+        ' Ground at 100 and design at 101: three-digit elevations, so the bands' elevation rows are 3 text heights.
+        Dim ground = DxfToTriangles(TinDxf(-10, 110, 0, 40, Function(x, y) 100))
+        Dim design = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 101)
+        Dim orio = calculateKoinoOrio2Epifaneion(ground, design)
+        Dim lines = calculateGrammesDiatomon(Axis, 50, 30, 30, False)
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+
+        Assert.True(Class_DxfToCad.DrawDiatomesFromXomatismoiLorlefen({X0, Y0 - 200}, file, lines, calculateDiatomes(ground, design, orio, lines), orio, 1, New List(Of pinakasdiatomis)))
+
+        Dim segments = DxfDocument.Load(file).LwPolylines.Where(Function(l) l.Vertexes.Count = 2).Select(Function(l) l.Vertexes.Select(Function(v) v.Position).ToArray()).ToList()
+        Dim bands = segments.Where(Function(s) s(0).Y = s(1).Y).Select(Function(s) s(0).Y).ToList()
+        ' Ticks run 2 text heights down from their top: the existing and the final ground's, for each section.
+        Dim ticks = segments.Where(Function(s) s(0).X = s(1).X AndAlso s(0).Y - s(1).Y = 2).ToList()
+        Assert.NotEmpty(ticks)
+        Assert.All(ticks, Sub(s) Assert.Contains(s(0).Y, bands))
+    End Sub
+
+    <Fact>
     Public Sub FewerThanThreeOrTwoPointsAreRefused()
         Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
