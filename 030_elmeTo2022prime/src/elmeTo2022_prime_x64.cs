@@ -140,10 +140,9 @@ namespace elmeTo2022_prime
                     global::System.IDisposable disposable = enumerator as global::System.IDisposable;
                     disposable?.Dispose();
                 }
-                // This method adds a set named "SSeT1" but only clears "Selection1", so calling it
-                // twice in one session depends on how the application handles a duplicate set
-                // name.
-                global::IntelliCAD.SelectionSet selectionSet2 = cadApp.ActiveDocument.SelectionSets.Add("SSeT1");
+                // The set is added under the name cleared above, so a second import in one session
+                // finds that name free.
+                global::IntelliCAD.SelectionSet selectionSet2 = cadApp.ActiveDocument.SelectionSets.Add("Selection1");
                 // Group code 2 filters on block name, so only inserts of the block just created
                 // are selected and exploded.
                 short[] array3 = new short[1] { 2 };
