@@ -403,9 +403,9 @@ namespace zwcad2023_x64_23_10_2022_08_18
 					ZcadApp.ActiveDocument.Utility.GetEntity(out pickedEntity, out pickedpoint, "Επέλεξτε γραμμή  ");
 					tempEntnr = (ZcadEntity)pickedEntity;
 					
-					// Both tests compare against the object type names, so an entity whose
-					// EntityName is reported in another form falls through to the return of 2.
-					if (Operators.CompareString(tempEntnr.EntityName, "ZcadLWPolyline", false) == 0)
+					// Both tests compare against the CAD's class names (EntityName), so an entity
+					// of any other type falls through to the return of 2.
+					if (Operators.CompareString(tempEntnr.EntityName, "AcDbPolyline", false) == 0)
 					{
 						ZcadLWPolyline tempPline;
 						tempPline = ((ZcadLWPolyline)(tempEntnr));
@@ -422,7 +422,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 						// was neither type, and 3 means the pick failed or was cancelled.
 						return 1;
 					}
-					else if (Operators.CompareString(tempEntnr.EntityName, "ZcadLine", false) == 0)
+					else if (Operators.CompareString(tempEntnr.EntityName, "AcDbLine", false) == 0)
 					{
 						ZcadLine tempPline;
 						tempPline = ((ZcadLine)(tempEntnr));

@@ -48,6 +48,20 @@ public class ZwcadGstarcadConnectorTests
     }
 
     [Fact]
+    public void Zwcad2023_reads_a_picked_polyline_and_a_picked_line()
+    {
+        Fresh("pick 5,0", "pick 0,9");
+        var c = new Zw2023();
+        c.connect2Cad();
+        Drawing.Add("LWPOLYLINE", 0, 0, 0, 10, 0, 0, 10, 5, 0);
+        Drawing.Add("LINE", 0, 9, 1, 4, 9, 2);
+        var coords = new List<double>();
+        Assert.Equal(1, c.GetLineCoordinates3(ref coords));
+        Assert.Equal(1, c.GetLineCoordinates3(ref coords));
+        Assert.Equal(new double[] { 0, 0, 10, 0, 10, 5, 0, 9, 4, 9 }, coords);
+    }
+
+    [Fact]
     public void Connector005_cannot_connect_its_progid_is_hidden()
     {
         Fresh();
