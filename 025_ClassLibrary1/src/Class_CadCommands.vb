@@ -81,7 +81,7 @@ Partial Public Class acad2009_x32_300
             Catch ex As Exception : System.Threading.Thread.Sleep(500)
                 acad.ActiveDocument.SelectionSets.Item(Chr(74) & Chr(115) & Chr(79) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(68) & Chr(120) & Chr(102)).Delete()
                 System.Threading.Thread.Sleep(500)
-                dxfSelectionSet = acad.ActiveDocument.SelectionSets.Add(Chr(84) & Chr(101) & Chr(109) & Chr(108) & Chr(83) & Chr(101))
+                dxfSelectionSet = acad.ActiveDocument.SelectionSets.Add(Chr(74) & Chr(115) & Chr(79) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(68) & Chr(120) & Chr(102))
             End Try
 
             dxfSelectionSet.Select(AcSelect.acSelectionSetAll)

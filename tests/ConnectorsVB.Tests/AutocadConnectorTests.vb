@@ -117,6 +117,20 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Autocad2009_exports_the_whole_drawing_four_times_in_a_row()
+        Fresh()
+        Dim c As New Acad09
+        Assert.True(c.connect2Cad())
+        c.AddLine({0.0, 0.0, 0.0}, {3.0, 4.0, 0.0})
+        Dim dxf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        For i = 1 To 4
+            File.Delete(dxf)
+            c.exportDwgToDxf(dxf)
+            Assert.Contains("LINE", File.ReadAllLines(dxf))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Kml_export_writes_the_picked_entities_in_wgs84()
         Fresh("all", "")
         Dim c As New Acad09
