@@ -81,9 +81,9 @@ Partial Public Class Form1
                 polar2 = polar2 + (2.0 * Math.PI)
             End If
 
-            ' The order B, C, A decides whether a quarter turn is added to or taken from the bend
-            ' direction. Swapping the arguments flips the side the line is drawn on.
-            clockWise = GeometryUtils.IsClockwise(pB, pC, pA)
+            ' The path B, A, C turns clockwise when A lies left of BC: the quarter turn is then added
+            ' to the bend direction, so the line is drawn on A's side of BC.
+            clockWise = GeometryUtils.IsClockwise(pB, pA, pC)
 
             If clockWise Then
                 AngleTmimatoskaybi2 = polar2 + (Math.PI / 2.0)

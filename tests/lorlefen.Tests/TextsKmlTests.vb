@@ -165,6 +165,44 @@ Public Class TextsKmlTests
         Assert.Equal({X0 + 12.5, Y0 + 7.25, X0 + 50, Y0 + 29, X0 + 87.5, Y0 + 50.75}, xy)
     End Sub
 
+    ''' <summary>A CAD whose members the handler names by hidden strings: each reads True, each call is kept with its arguments.</summary>
+    Public Class HiddenNamesCad
+        Inherits Dynamic.DynamicObject
+        Public Picks As New Queue(Of Double())
+        Public Calls As New List(Of Object())
+        Public Function GetPoint(prompt As String) As Double()
+            Return Picks.Dequeue()
+        End Function
+        Public Function GetPoint2(prompt As String, basePoint As Double()) As Double()
+            Return Picks.Dequeue()
+        End Function
+        Public Overrides Function TryGetMember(binder As Dynamic.GetMemberBinder, ByRef result As Object) As Boolean
+            result = True
+            Return True
+        End Function
+        Public Overrides Function TryInvokeMember(binder As Dynamic.InvokeMemberBinder, args As Object(), ByRef result As Object) As Boolean
+            Calls.Add(args)
+            result = True
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub PerpendicularLineIsDrawnOnTheSideOfTheCheckedPoint()
+        ' Checked point A = (3,4), vertex B = (0,0), direction C = (10,0): the line runs from B to (0,5), |AB| long.
+        Dim cad As New HiddenNamesCad()
+        For Each p In {New Double() {3, 4, 0}, New Double() {0, 0, 0}, New Double() {10, 0, 0}}
+            cad.Picks.Enqueue(p)
+        Next
+        Module_global.cadCommands = cad
+        Using main As New Form1()
+            Click(main, "ΣχεδίασηΚάθετηςΓραμμήςToolStripMenuItem_Click")
+        End Using
+        Dim line = cad.Calls.Single(Function(a) a.Length = 2)
+        Assert.Equal({0.0, 5.0, 0.0}, CType(line(0), Double()).Select(Function(v) Math.Round(v, 9)))
+        Assert.Equal({0.0, 0.0, 0.0}, line(1))
+    End Sub
+
     <Fact>
     Public Sub PickedPolylineVerticesAreSavedToATextFile()
         Cad("pick " & (X0 + 100) & "," & Y0)
