@@ -42,8 +42,8 @@ Public Class Form_AnixiKtimatologioy
         End If
 
         Dim c As Double
-        ' Any other text, including typed text, falls to the urban value c = 2.
-        If cb_perioxi.Text = "Μη Αστική" Then
+        ' Any other text, including typed text, falls to the non-urban value c = 2.
+        If cb_perioxi.Text = "Αστική" Then
             c = 0.5
         Else
             c = 2

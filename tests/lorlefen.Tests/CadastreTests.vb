@@ -80,20 +80,20 @@ Public Class CadastreTests
     End Function
 
     <Fact>
-    Public Sub ToleranceIsComputedForNonUrbanAndUrbanParcels()
-        ' Non-urban, c = 0.5: ((100 + 1)^2 - 10000) * 400 / 400 = 201.
-        Dim r = Tolerance(10000D, 400D, "Μη Αστική")
+    Public Sub ToleranceIsComputedForUrbanAndNonUrbanParcels()
+        ' Urban, c = 0.5: ((100 + 1)^2 - 10000) * 400 / 400 = 201.
+        Dim r = Tolerance(10000D, 400D, "Αστική")
         Assert.Equal({"201", "10201", "9799"}, r.Take(3))
-        ' Urban, c = 2: ((200 + 4)^2 - 40000) * 1000 / 800 = 2020, under 7 % of 40000.
-        r = Tolerance(40000D, 1000D, "Αστική")
+        ' Non-urban, c = 2: ((200 + 4)^2 - 40000) * 1000 / 800 = 2020, under 7 % of 40000.
+        r = Tolerance(40000D, 1000D, "Μη Αστική")
         Assert.Equal({"2020", "42020", "37980"}, r.Take(3))
         Assert.Empty(r(4))
     End Sub
 
     <Fact>
     Public Sub ToleranceIsCappedAtSevenPercentAndAnEmptyFieldIsAskedFor()
-        ' Urban 10000 / 400 gives 816, above 7 % of the area: 700 is shown, with the reason.
-        Dim r = Tolerance(10000D, 400D, "Αστική")
+        ' Non-urban 10000 / 400 gives 816, above 7 % of the area: 700 is shown, with the reason.
+        Dim r = Tolerance(10000D, 400D, "Μη Αστική")
         Assert.Equal({"700", "10700", "9300"}, r.Take(3))
         Assert.Contains("7%", r(3))
         ' An empty perimeter computes nothing and asks for the value.
