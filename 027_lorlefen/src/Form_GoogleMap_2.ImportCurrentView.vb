@@ -106,12 +106,12 @@ Partial Public Class Form_GoogleMap_2
             moImg.Dispose()
 
             Dim curCenter_mid_dist, curAngle As Double
-            ' The top edge length is passed as the image width, and the top-right corner is the
+            ' The top edge length is passed as the image width, and the bottom-left corner is the
             ' insertion point with Z set to 0.
             curCenter_mid_dist = DistanceAngle.Dist(dx2.X, dx2.Y, dy1.X, dy1.Y)
             Dim newDxy As Double() = New Double(2) {}
-            newDxy(0) = dy1.X
-            newDxy(1) = dy1.Y
+            newDxy(0) = dx1.X
+            newDxy(1) = dx1.Y
             newDxy(2) = 0
 
             Dim deltaX As Double = dx2.X - dy1.X
