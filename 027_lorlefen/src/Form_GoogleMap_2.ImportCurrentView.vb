@@ -121,12 +121,13 @@ Partial Public Class Form_GoogleMap_2
             ' error cannot push it past 1, where Asin returns NaN. For example, 3 / 5 = 0.6 gives
             ' about 0.6435 radians.
             Dim angleCos As Double = Math.Round(deltaY / lineDist, 15)
-            ' The sign follows whether the top-left point lies above or below the top-right point,
-            ' and equal heights give no rotation.
+            ' The sign follows the top edge's direction: a top-left point above the top-right one
+            ' turns the raster clockwise (negative), below it counterclockwise, and equal heights
+            ' give no rotation.
             If dx2.Y - dy1.Y > 0 Then
-                curAngle = Math.Asin(angleCos)
-            ElseIf dx2.Y - dy1.Y < 0 Then
                 curAngle = -Math.Asin(angleCos)
+            ElseIf dx2.Y - dy1.Y < 0 Then
+                curAngle = Math.Asin(angleCos)
             Else
                 curAngle = 0
             End If
