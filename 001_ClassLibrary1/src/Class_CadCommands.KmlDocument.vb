@@ -69,8 +69,8 @@ Partial Public Class acad2025_x64
                 End Sub
 
                 ''' <summary>
-                ''' Output order is the fixed StyleMap, then placemark styles, then placemarks, then
-                ''' folders. Each group keeps the order in which it was added.
+                ''' Output order is the fixed StyleMap, then placemark styles, then path styles, then
+                ''' placemarks, then paths, then folders. Each group keeps the order in which it was added.
                 ''' </summary>
                 Public Sub save()
 
@@ -109,6 +109,14 @@ Partial Public Class acad2025_x64
                         Next
                     End If
 
+                    If pathStyles.Count > 0 Then
+                        Dim i As Integer
+                        For i = 0 To pathStyles.Count - 1 Step 1
+                            Dim newWritePathStyle As New KmlWriter
+                            writer.Write(newWritePathStyle.pathStyleToKml(pathStyles(i)))
+                        Next
+                    End If
+
                     If placemarks.Count > 0 Then
                         Dim i As Integer
                         For i = 0 To placemarks.Count - 1 Step 1
@@ -117,6 +125,14 @@ Partial Public Class acad2025_x64
                         Next
 
 
+                    End If
+
+                    If paths.Count > 0 Then
+                        Dim i As Integer
+                        For i = 0 To paths.Count - 1 Step 1
+                            Dim newWritePath As New KmlWriter
+                            writer.Write(newWritePath.pathToKml(paths(i)))
+                        Next
                     End If
 
                     If folders.Count > 0 Then
