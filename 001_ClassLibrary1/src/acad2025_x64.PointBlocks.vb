@@ -447,6 +447,10 @@ Partial Public Class acad2025_x64
             'Now create a block called myBlock with 0 ,0 insertionPoint
             Dim myBlock As AutoCAD.AcadBlock
             myBlock = myAcadApp.ActiveDocument.Blocks.Add(myArrayCoordinates, "New_Point_Block")
+            ' Blocks.Add returns the existing definition if the name is taken, so its contents are cleared first.
+            For Counter = myBlock.Count - 1 To 0 Step -1
+                myBlock.Item(Counter).Delete()
+            Next
 
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
