@@ -54,6 +54,12 @@ Partial Public Class acad2025_x64
                     Dim Thichness As Double = pline.Thickness
                     Dim Closed As Boolean = pline.Closed
                     Dim LinetypeGeneration As Boolean = pline.LinetypeGeneration
+                    Dim plineElevation As Double = pline.Elevation
+                    Dim vertexCount As Integer = pinakas.Length \ 2
+                    Dim bulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        bulges(b) = pline.GetBulge(b)
+                    Next
 
                     ' Every property needed later is read above this line, because the entity
                     ' cannot be read once it is deleted.
@@ -86,6 +92,11 @@ Partial Public Class acad2025_x64
                     ' points alone.
                     pline1.Closed = Closed
                     pline1.LinetypeGeneration = LinetypeGeneration
+                    pline1.Elevation = plineElevation
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        pline1.SetBulge(b, -bulges(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
                     pline1.Update()
                 ElseIf SelReverseLines.Item(domfx).ObjectName = "AcDbLine" Then
                     Dim pointStart(2) As Double

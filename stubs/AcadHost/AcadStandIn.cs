@@ -594,6 +594,8 @@ namespace CadStandIn.Acad
         }
         public double Length { get { return Length2(E.Closed); } }
         public bool LinetypeGeneration { get; set; }
+        public double GetBulge(int Index) { double b; return E.Bulges.TryGetValue(Index, out b) ? b : 0; }
+        public void SetBulge(int Index, double bulge) { E.Bulges[Index] = bulge; }
     }
 
     public class Acad3DPolylineClass : AcadEntityClass, Acad3DPolyline

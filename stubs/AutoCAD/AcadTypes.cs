@@ -59,7 +59,7 @@ namespace AutoCAD
     }
 
     public interface AcadLine : AcadEntity { object StartPoint { get; set; } object EndPoint { get; set; } double Length { get; } }
-    public interface AcadLWPolyline : AcadEntity { object Coordinates { get; set; } bool Closed { get; set; } double Elevation { get; set; } double Length { get; } bool LinetypeGeneration { get; set; } }
+    public interface AcadLWPolyline : AcadEntity { object Coordinates { get; set; } bool Closed { get; set; } double Elevation { get; set; } double Length { get; } bool LinetypeGeneration { get; set; } double GetBulge(int Index); void SetBulge(int Index, double bulge); }
     public interface Acad3DPolyline : AcadEntity { object Coordinates { get; set; } bool Closed { get; set; } double Length { get; } }
     public interface Acad3DFace : AcadEntity { object Coordinates { get; set; } }
     public interface AcadCircle : AcadEntity { object Center { get; set; } double Radius { get; set; } }

@@ -28,6 +28,8 @@ namespace CadStandIn
         public Dictionary<string, string> Attributes = new Dictionary<string, string>();
         /// <summary>An INSERT's attributes' text heights, by tag; a tag not held here has the insert's Height.</summary>
         public Dictionary<string, double> AttributeHeights = new Dictionary<string, double>();
+        /// <summary>An LWPOLYLINE's bulges, by vertex index; a vertex not held here has bulge 0.</summary>
+        public Dictionary<int, double> Bulges = new Dictionary<int, double>();
 
         public double AttributeHeight(string tag) { double h; return AttributeHeights.TryGetValue(tag, out h) ? h : Height; }
 
