@@ -80,11 +80,11 @@ Partial Public Class acad2025_x64
                     ' 1000.5,2000.25 101.3 A".
                     If IsNumeric(No1) Then
                         Dim PointString As String
-                        PointString = No1 & " " & myPointVar(0) & "," & myPointVar(1) & " " & Tomos & " " & Seira
+                        PointString = No1 & " " & Convert.ToString(myPointVar(0), System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(myPointVar(1), System.Globalization.CultureInfo.InvariantCulture) & " " & Tomos & " " & Seira
                         ListofTaximetrikon.Add(PointString)
                     Else
                         Dim PointString As String
-                        PointString = No1 & " " & myPointVar(0) & "," & myPointVar(1) & " " & Tomos & " " & Seira
+                        PointString = No1 & " " & Convert.ToString(myPointVar(0), System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(myPointVar(1), System.Globalization.CultureInfo.InvariantCulture) & " " & Tomos & " " & Seira
                         listofStaseon.Add(PointString)
                     End If
                     'scan atts
@@ -223,8 +223,8 @@ Partial Public Class acad2025_x64
                 'scan atts
                 Dim projString As String
                 ' One "x,y,z" entry per point, e.g. "1000.5,2000.25,101.3". The numbers are
-                ' written with the current culture's decimal separator.
-                projString = myPointVar(0) & "," & myPointVar(1) & "," & Tomos
+                ' written with the invariant culture, so the decimal separator is always a point.
+                projString = myPointVar(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myPointVar(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Tomos.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                 listOfStrings.Add(projString)
 
@@ -257,7 +257,7 @@ Partial Public Class acad2025_x64
                 Dim myPointVar(2) As Double
                 myPointVar = Ent.Coordinates
                 Dim projString As String
-                projString = myPointVar(0) & "," & myPointVar(1) & "," & myPointVar(2)
+                projString = myPointVar(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myPointVar(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myPointVar(2).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 listOfStrings.Add(projString)
 
                 i = i + 1
