@@ -225,6 +225,7 @@ Partial Public Class acad2025_x64
                         Dim tagfound As Boolean = False
 
                         Dim T1, T2, T3 As AutoCAD.AcadAttributeReference
+                        T1 = Nothing : T2 = Nothing : T3 = Nothing
 
                         ' If a tag occurs more than once, the later attribute is the one kept.
                         For k = 0 To UBound(res)
@@ -242,8 +243,8 @@ Partial Public Class acad2025_x64
                         Next
 
                         ' One of the three tags is enough to mark the block. Each tagged block
-                        ' adds one point on BOROR and three texts on KOTA_BOROR_T, read from T1,
-                        ' T2 and T3 in that order.
+                        ' adds one point on BOROR and one text on KOTA_BOROR_T for each of T1,
+                        ' T2 and T3 that was found, in that order.
                         If tagfound = True Then
 
                             point = New myPoint
@@ -263,6 +264,7 @@ Partial Public Class acad2025_x64
 
                             m_list_points.Add(point)
 
+                            If T1 IsNot Nothing Then
                             'Get T1 ------------------
 
                             Mytext = New myText
@@ -280,7 +282,9 @@ Partial Public Class acad2025_x64
                             Mytext.TextString = CleanTextString(T1.TextString)
 
                             m_list_text.Add(Mytext)
+                            End If
 
+                            If T2 IsNot Nothing Then
                             'Get T2 ------------------
 
                             Mytext = New myText
@@ -298,7 +302,9 @@ Partial Public Class acad2025_x64
                             Mytext.TextString = CleanTextString(T2.TextString)
 
                             m_list_text.Add(Mytext)
+                            End If
 
+                            If T3 IsNot Nothing Then
                             'Get T3 ------------------
 
                             Mytext = New myText
@@ -315,6 +321,7 @@ Partial Public Class acad2025_x64
                             Mytext.TextString = CleanTextString(T3.TextString)
 
                             m_list_text.Add(Mytext)
+                            End If
 
                         End If
 
