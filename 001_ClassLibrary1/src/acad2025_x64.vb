@@ -190,6 +190,7 @@ Partial Public Class acad2025_x64
             MsgBox(selectiona.Count)
 
             myAcadApp.ActiveDocument.Export(myPathFileName, "DXF 2004 ASCII", selectiona)
+            selectiona.Delete()
 
         End Sub
 
