@@ -1678,6 +1678,7 @@ Public Class nanocad_5
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
+                LayerAdd("Lorlefen_Point")
                 LayerActive("Lorlefen_Point")
 
                 If time_wait_order_execute > 0 Then
@@ -2631,9 +2632,11 @@ Public Class nanocad_5
                         Dim attributesVariant As Object = blockRef.GetAttributes
                         Dim isLorlefenPoint As Boolean = False
                         ' A block counts as a Lorlefen point if it carries at least one of the
-                        ' three tags. All three attributes are read below, though. The reference
-                        ' variables are declared outside the loop, so a block missing a tag reuses
-                        ' the one from an earlier block, or meets Nothing on the first block.
+                        ' three tags. The reference variables are cleared for every block, and a
+                        ' text is added below only for a tag that this block carries.
+                        attributeAA = Nothing
+                        attributeIpsometro = Nothing
+                        attributeKodikos = Nothing
                         For j As Integer = 0 To UBound(attributesVariant)
                             Dim attribute As OdaX.AcadAttributeReference = attributesVariant(j)
                             If attribute.TagString = "AA" Then
@@ -2660,45 +2663,51 @@ Public Class nanocad_5
                         ' layers is missing, all four colours fall back to "acWhite".
                         getLorlefenPointLayersColor()
                         lorlefenPoint.Color = LayerColorSimio
-                        ' These layer names carry no "Lorlefen_" prefix. The KML export walks only
-                        ' the layers that appear in ListOfSelectedLayers, which are built from the
-                        ' drawing's layers. So these points and texts are exported only if the
-                        ' drawing has layers with exactly these names.
-                        lorlefenPoint.LayerName = "ΣΗΜΕΙΟ"
+                        ' These layer names carry the "Lorlefen_" prefix used by the point import.
+                        ' The KML export walks only the layers that appear in ListOfSelectedLayers,
+                        ' which are built from the drawing's layers. So these points and texts are
+                        ' exported only if the drawing has layers with exactly these names.
+                        lorlefenPoint.LayerName = "Lorlefen_ΣΗΜΕΙΟ"
                         myListOfPoints.Add(lorlefenPoint)
 
-                        Dim aaText As New myText
-                        Dim aaInsertion As Object = attributeAA.InsertionPoint
-                        aaText.x = aaInsertion(0)
-                        aaText.y = aaInsertion(1)
-                        aaText.z = aaInsertion(2)
-                        aaText.Height = attributeAA.Height
-                        aaText.Color = LayerColorArithmisiSimiou
-                        aaText.LayerName = "ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
-                        aaText.TextString = regexMystring(attributeAA.TextString)
-                        myListOfTexts.Add(aaText)
+                        If attributeAA IsNot Nothing Then
+                            Dim aaText As New myText
+                            Dim aaInsertion As Object = attributeAA.InsertionPoint
+                            aaText.x = aaInsertion(0)
+                            aaText.y = aaInsertion(1)
+                            aaText.z = aaInsertion(2)
+                            aaText.Height = attributeAA.Height
+                            aaText.Color = LayerColorArithmisiSimiou
+                            aaText.LayerName = "Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
+                            aaText.TextString = regexMystring(attributeAA.TextString)
+                            myListOfTexts.Add(aaText)
+                        End If
 
-                        Dim ipsometroText As New myText
-                        Dim ipsometroInsertion As Object = attributeIpsometro.InsertionPoint
-                        ipsometroText.x = ipsometroInsertion(0)
-                        ipsometroText.y = ipsometroInsertion(1)
-                        ipsometroText.z = ipsometroInsertion(2)
-                        ipsometroText.Height = attributeIpsometro.Height
-                        ipsometroText.Color = LayerColorIpsometroSimiou
-                        ipsometroText.LayerName = "ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
-                        ipsometroText.TextString = regexMystring(attributeIpsometro.TextString)
-                        myListOfTexts.Add(ipsometroText)
+                        If attributeIpsometro IsNot Nothing Then
+                            Dim ipsometroText As New myText
+                            Dim ipsometroInsertion As Object = attributeIpsometro.InsertionPoint
+                            ipsometroText.x = ipsometroInsertion(0)
+                            ipsometroText.y = ipsometroInsertion(1)
+                            ipsometroText.z = ipsometroInsertion(2)
+                            ipsometroText.Height = attributeIpsometro.Height
+                            ipsometroText.Color = LayerColorIpsometroSimiou
+                            ipsometroText.LayerName = "Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
+                            ipsometroText.TextString = regexMystring(attributeIpsometro.TextString)
+                            myListOfTexts.Add(ipsometroText)
+                        End If
 
-                        Dim kodikosText As New myText
-                        Dim kodikosInsertion As Object = attributeKodikos.InsertionPoint
-                        kodikosText.x = kodikosInsertion(0)
-                        kodikosText.y = kodikosInsertion(1)
-                        kodikosText.z = kodikosInsertion(2)
-                        kodikosText.Height = attributeKodikos.Height
-                        kodikosText.Color = LayerColorKodikosSimiou
-                        kodikosText.LayerName = "ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
-                        kodikosText.TextString = regexMystring(attributeKodikos.TextString)
-                        myListOfTexts.Add(kodikosText)
+                        If attributeKodikos IsNot Nothing Then
+                            Dim kodikosText As New myText
+                            Dim kodikosInsertion As Object = attributeKodikos.InsertionPoint
+                            kodikosText.x = kodikosInsertion(0)
+                            kodikosText.y = kodikosInsertion(1)
+                            kodikosText.z = kodikosInsertion(2)
+                            kodikosText.Height = attributeKodikos.Height
+                            kodikosText.Color = LayerColorKodikosSimiou
+                            kodikosText.LayerName = "Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
+                            kodikosText.TextString = regexMystring(attributeKodikos.TextString)
+                            myListOfTexts.Add(kodikosText)
+                        End If
 
                 End Select
             Next i
@@ -2813,10 +2822,10 @@ Public Class nanocad_5
                 connect2Cad()
                 ' Only these four layer names are read. If any of them is missing, the Catch
                 ' resets all four colours, not just the missing one.
-                LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
-                LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-                LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-                LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+                LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
+                LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+                LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+                LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
             Catch ex As Exception
                 LayerColorSimio = "acWhite"
                 LayerColorArithmisiSimiou = "acWhite"
@@ -3824,7 +3833,7 @@ Public Class nanocad_5
 
 
                 xstr = xstr & "<Folder>" & vbCrLf
-                xstr = xstr & "<name>" + myfolder.getName + "</name>" & vbCrLf
+                xstr = xstr & "<name>" + System.Security.SecurityElement.Escape(myfolder.getName) + "</name>" & vbCrLf
 
                 Dim i As Integer
 
