@@ -331,7 +331,8 @@ Public Class scMath
             If ua >= 0 AndAlso _
                 ua <= 1 AndAlso _
                 ub >= 0 AndAlso _
-                ub <= 1.0 Then
+                ub <= 1.0 AndAlso _
+                (iy3 > iy1) <> (ye > iy1) Then
                 numOfIntersections = numOfIntersections + 1
             End If
 
@@ -702,9 +703,11 @@ Public Class scMath
         ' πραγματική τιμή του z
 
         Dim templist As New List(Of scLine)
-        Dim tempBreakLine As scLine
 
         For Each abrkline As scLine In brakeLines
+            Dim tempBreakLine As New scLine
+            tempBreakLine.p1.z = abrkline.p1.z
+            tempBreakLine.p2.z = abrkline.p2.z
             tempBreakLine.p1.x = abrkline.p1.x
             tempBreakLine.p1.y = abrkline.p1.y
             tempBreakLine.p2.x = abrkline.p2.x
