@@ -157,9 +157,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             attr = b.GetAttributes()
                             flag = False
 
-                            Dim atr As GcadVbaLib.GcadAttributeReference
-                            Dim ca As GcadVbaLib.GcadAttributeReference
-                            Dim ja As GcadVbaLib.GcadAttributeReference
+                            Dim atr As GcadVbaLib.GcadAttributeReference = Nothing
+                            Dim ca As GcadVbaLib.GcadAttributeReference = Nothing
+                            Dim ja As GcadVbaLib.GcadAttributeReference = Nothing
                             ' Each attribute is checked against the three tags. If two attributes
                             ' share a tag, the later one in the array wins.
                             For j = 0 To UBound(attr)
@@ -174,8 +174,8 @@ Partial Public Class GstarCAD_2018x64_180626
                                 End If
                             Next
                             ' A block reference without any of the three tags adds nothing. One
-                            ' matching tag is enough to set flag, and then the point and all three
-                            ' labels below are built.
+                            ' matching tag is enough to set flag, and then the point and a label
+                            ' for each matched tag below are built.
                             If Not flag Then Continue For
                             Dim p As New myPoint
                             p.x = inspoint(0) : p.y = inspoint(1) : p.z = inspoint(2)
@@ -190,6 +190,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             PointList.Add(p)
 
 
+                            If atr IsNot Nothing Then
                             Dim te As New myText
                             Dim inspoint1 As Object = atr.InsertionPoint
                             te.x = inspoint1(0)
@@ -202,7 +203,9 @@ Partial Public Class GstarCAD_2018x64_180626
                             te.LayerName = Protector.ekyHrWWdEQ(7018)
                             te.TextString = CLEAN_TEXT(atr.TextString)
                             TextList.Add(te)
+                            End If
 
+                            If ca IsNot Nothing Then
                             Dim te2 As New myText
                             Dim inspoint2 As Object = ca.InsertionPoint
                             te2.x = inspoint2(0)
@@ -213,8 +216,10 @@ Partial Public Class GstarCAD_2018x64_180626
                             te2.LayerName = Protector.ekyHrWWdEQ(7054)
                             te2.TextString = CLEAN_TEXT(ca.TextString)
                             TextList.Add(te2)
+                            End If
 
 
+                            If ja IsNot Nothing Then
                             Dim te3 As New myText
                             Dim inspoint3 As Object = ja.InsertionPoint
                             te3.x = inspoint3(0)
@@ -225,6 +230,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             te3.LayerName = Protector.ekyHrWWdEQ(7090)
                             te3.TextString = CLEAN_TEXT(ja.TextString)
                             TextList.Add(te3)
+                            End If
                     End Select
 
                 Next
