@@ -85,7 +85,9 @@ Partial Public Class GstarCAD_2018x64_180626
 
                 LayerRGB = acadApp.ActiveDocument.Layers.Add(layerName)
 
-                LayerRGB.TrueColor.EntityColor = GcAcColor.gcGreen
+                Dim layerColor As GcadVbaLib.GcadAcCmColor = LayerRGB.TrueColor
+                layerColor.SetRGB(CInt(rgb(0)), CInt(rgb(1)), CInt(rgb(2)))
+                LayerRGB.TrueColor = layerColor
 
                 ' Lineweight 30 maps to 0.30 and every other non-zero value maps to ByLayer. Zero
                 ' leaves the new layer's lineweight as created.
@@ -332,6 +334,8 @@ Partial Public Class GstarCAD_2018x64_180626
             myPol = acadApp.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon)
 
             myPol.Closed = closed
+
+            myPol.Elevation = elevation
 
             myPol.Update()
 
