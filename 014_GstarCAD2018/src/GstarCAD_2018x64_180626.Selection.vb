@@ -95,6 +95,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 System.Threading.Thread.Sleep(time_wait_order_execute)
 
                 point_coor_list = entity_gr.InsertionPoint
+                myZpoint = 0
 
                 Dim attribs As Object = entity_gr.GetAttributes
 
