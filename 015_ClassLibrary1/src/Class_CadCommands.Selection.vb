@@ -102,6 +102,7 @@ Partial Public Class Class_CadCommands
             Dim pt As Double()
             pt = blk.InsertionPoint
 
+            Z_ = 0
             Dim varAtts = blk.GetAttributes
             Dim varAtt As AutoCAD.AcadAttributeReference
             Thread.Sleep(time_wait_order_execute)
@@ -123,7 +124,7 @@ Partial Public Class Class_CadCommands
             Next i
             ' Builds a line such as "1000.5,2000.25,123.4" from insertion X, insertion Y and the
             ' attribute elevation.
-            str1 = pt(0).ToString & "," & pt(1).ToString & "," & Z_.ToString
+            str1 = pt(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pt(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Z_.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             result_list_of_records.Add(str1)
 
@@ -175,7 +176,7 @@ Partial Public Class Class_CadCommands
 
             Dim ptr(2) As Double
             ptr = apoint.Coordinates
-            str1 = ptr(0).ToString & "," & ptr(1).ToString & "," & ptr(2).ToString
+            str1 = ptr(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ptr(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ptr(2).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             result_list_of_records.Add(str1)
 
