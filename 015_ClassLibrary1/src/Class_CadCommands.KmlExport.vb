@@ -99,10 +99,11 @@ Partial Public Class acad2021_x64_300
         ''' ShowDialog is modal, so the caller waits here until the form is closed.
         ''' </summary>
         Public Sub lorlefen_message(ByVal msg1 As String, ByVal msg2 As String)
-            Dim msg As New Form_msg
-            msg.Label1.Text = msg1
-            msg.Label2.Text = msg2
-            msg.ShowDialog()
+            Using msg As New Form_msg
+                msg.Label1.Text = msg1
+                msg.Label2.Text = msg2
+                msg.ShowDialog()
+            End Using
         End Sub
 
 
