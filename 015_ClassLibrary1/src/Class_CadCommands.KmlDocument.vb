@@ -34,6 +34,7 @@ Partial Public Class acad2021_x64_300
                 ' False overwrites any existing file. StreamWriter writes UTF-8 without a byte
                 ' order mark by default, which matches the encoding declared in the header.
                 Dim file As New System.IO.StreamWriter(mapFile, False)
+                Try
                 file.AutoFlush = True
                 file.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 file.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
@@ -80,8 +81,10 @@ Partial Public Class acad2021_x64_300
                 file.WriteLine("</Document>")
                 file.WriteLine("</kml>")
 
+                Finally
                 file.Close()
                 file.Dispose()
+                End Try
 
             End Sub
 
@@ -97,11 +100,11 @@ Partial Public Class acad2021_x64_300
 
                 Dim kmlPlacemark As String = ""
                 kmlPlacemark += "<Placemark>"
-                kmlPlacemark += "<name>" & e.name & "</name>"
+                kmlPlacemark += "<name>" & System.Security.SecurityElement.Escape(e.name) & "</name>"
                 ' In Visual Basic a Nothing string compares equal to "", so a null description is
                 ' left out just like an empty one.
                 If Not e.description = "" Then
-                    kmlPlacemark += "<description>" & e.description & "</description>"
+                    kmlPlacemark += "<description>" & System.Security.SecurityElement.Escape(e.description) & "</description>"
                 End If
                 kmlPlacemark += "<styleUrl>#" & e.styleName & "</styleUrl>"
                 kmlPlacemark += "<ExtendedData>"
