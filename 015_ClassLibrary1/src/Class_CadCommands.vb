@@ -472,6 +472,11 @@ Partial Public Class acad2021_x64_300
                     paxos = pl.Thickness
                     kleisti = pl.Closed
                     ri_eidos = pl.LinetypeGeneration
+                    Dim kampyles(coordinates.Length \ 2 - 1) As Double, ypsos As Double
+                    ypsos = pl.Elevation
+                    For k As Integer = 0 To kampyles.Length - 1
+                        kampyles(k) = pl.GetBulge(k)
+                    Next
                     ' The reversed copy is a new entity with its own handle; only the properties
                     ' read above are carried over to it.
                     pl.Delete()
@@ -502,6 +507,13 @@ Partial Public Class acad2021_x64_300
                     pl2.Thickness = paxos
                     pl2.Closed = kleisti
                     pl2.LinetypeGeneration = ri_eidos
+                    pl2.Elevation = ypsos
+                    ' Segment k of the reversed line is old segment n-2-k run backwards, so its
+                    ' bulge changes sign; the closing segment keeps its index.
+                    For k As Integer = 0 To kampyles.Length - 2
+                        pl2.SetBulge(k, -kampyles(kampyles.Length - 2 - k))
+                    Next
+                    pl2.SetBulge(kampyles.Length - 1, -kampyles(kampyles.Length - 1))
                     pl2.Update()
                 ElseIf selectionset.Item(counter).ObjectName = "AcDbLine" Then
                     Dim point_1(2) As Double, point_2(2) As Double
