@@ -543,17 +543,17 @@ Partial Public Class acad2021_x64_300
                             ' Tags are compared case-sensitively. When the current insert lacks a
                             ' tag, the reference found on an earlier insert is still the one
                             ' written to.
-                            If idt.TagString = "E" Then
+                            If idt.TagString = "Point_Easting" Then
                                 idtRef_E = idt
-                            ElseIf idt.TagString = "N" Then
+                            ElseIf idt.TagString = "Point_Northing" Then
                                 idtRef_N = idt
-                            ElseIf idt.TagString = "id" Then
+                            ElseIf idt.TagString = "Point_id" Then
                                 idtRef_Code = idt
                             End If
                         Next j
-                        idtRef_E.TextString = ItemCodeName
-                        idtRef_N.TextString = ItemElevation.ToString
-                        idtRef_Code.TextString = ItemPointNotes
+                        idtRef_Code.TextString = ItemCodeName
+                        idtRef_E.TextString = ItemElevation.ToString
+                        idtRef_N.TextString = ItemPointNotes
                         cadApplication.ActiveDocument.Utility.Prompt("Add Coordinates to " & (ii + 1) & " Points " & vbLf)
 
                         If time_wait_order_execute > 0 Then
