@@ -197,9 +197,9 @@ Partial Public Class acad2021_x64_300
                             ' above.
                             insertionPoint = thisBlockReference.InsertionPoint
                             Dim Attributes As Object = thisBlockReference.GetAttributes
-                            Dim attributeDC As AutoCAD.AcadAttributeReference
-                            Dim attributeTEXT As AutoCAD.AcadAttributeReference
-                            Dim attributeLINEOWNER As AutoCAD.AcadAttributeReference
+                            Dim attributeDC As AutoCAD.AcadAttributeReference = Nothing
+                            Dim attributeTEXT As AutoCAD.AcadAttributeReference = Nothing
+                            Dim attributeLINEOWNER As AutoCAD.AcadAttributeReference = Nothing
                             Dim hasAttributes As Boolean = False
 
                             ' GetAttributes returns one reference per attribute, and UBound gives
@@ -240,6 +240,7 @@ Partial Public Class acad2021_x64_300
                                 symbolPoint.LayerName = ekyHrWWdEQ(7158)
                                 Me.all_myPoint_List.Add(symbolPoint)
 
+                                If attributeTEXT IsNot Nothing Then
                                 Dim thistext As New myText
                                 ' Uses the attribute's own insertion point, not the block's, so
                                 ' the text sits where the attribute was placed.
@@ -253,8 +254,10 @@ Partial Public Class acad2021_x64_300
                                 thistext.LayerName = ekyHrWWdEQ(7174)
                                 thistext.TextString = FixTextString(attributeTEXT.TextString)
                                 Me.all_Text_List.Add(thistext)
+                                End If
 
 
+                                If attributeLINEOWNER IsNot Nothing Then
                                 Dim thistext2 As New myText
                                 Dim insertionPointLINEOWNER As Object = attributeLINEOWNER.InsertionPoint
                                 thistext2.x = insertionPointLINEOWNER(0)
@@ -265,7 +268,9 @@ Partial Public Class acad2021_x64_300
                                 thistext2.LayerName = ekyHrWWdEQ(7210)
                                 thistext2.TextString = FixTextString(attributeLINEOWNER.TextString)
                                 Me.all_Text_List.Add(thistext2)
+                                End If
 
+                                If attributeDC IsNot Nothing Then
                                 Dim thistext3 As New myText
                                 Dim insertionPointDC As Object = attributeDC.InsertionPoint
                                 thistext3.x = insertionPointDC(0)
@@ -276,6 +281,7 @@ Partial Public Class acad2021_x64_300
                                 thistext3.LayerName = ekyHrWWdEQ(7246)
                                 thistext3.TextString = FixTextString(attributeDC.TextString)
                                 Me.all_Text_List.Add(thistext3)
+                                End If
 
                             End If
                     End Select
