@@ -152,7 +152,7 @@ Partial Public Class acad2021_x64_300
             myrandom6 = myNum1.Next(0, 35)
             myChar6 = PossChars.Substring(myrandom6, 1)
             ' Timestamp plus six random characters gives each call its own set name, so Add does
-            ' not clash with sets from earlier calls; these sets are not deleted here.
+            ' not clash with sets from earlier calls; the set is deleted after the export.
             SsetPrefix = todayString & myChar1 & myChar2 & myChar3 & myChar4 & myChar5 & myChar6
 
 
@@ -167,6 +167,7 @@ Partial Public Class acad2021_x64_300
             dxfName = filePath.Substring(0, dwgNameLength)
             MsgBox(simb.Count)
             acadApp.ActiveDocument.Export(dxfName, "dxf", simb)
+            simb.Delete()
 
         End Sub
 
@@ -200,19 +201,19 @@ Partial Public Class acad2021_x64_300
                     newText.Alignment = AcAlignment.acAlignmentMiddleCenter
                     newText.TextAlignmentPoint = inpoint
                 Case "fit"
-                    newText.Alignment = AcAlignment.acAlignmentMiddleRight
+                    newText.Alignment = AcAlignment.acAlignmentFit
                     newText.TextAlignmentPoint = inpoint
                 Case "align"
-                    newText.Alignment = AcAlignment.acAlignmentMiddleLeft
+                    newText.Alignment = AcAlignment.acAlignmentAligned
                     newText.TextAlignmentPoint = inpoint
                 Case "middle right"
-                    newText.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentRight
+                    newText.Alignment = AcAlignment.acAlignmentMiddleRight
                     newText.TextAlignmentPoint = inpoint
                 Case "middle center"
-                    newText.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentCenter
+                    newText.Alignment = AcAlignment.acAlignmentMiddleCenter
                     newText.TextAlignmentPoint = inpoint
                 Case "middle left"
-                    newText.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentLeft
+                    newText.Alignment = AcAlignment.acAlignmentMiddleLeft
                     newText.TextAlignmentPoint = inpoint
                 Case "right middle"
                     newText.HorizontalAlignment = AcHorizontalAlignment.acHorizontalAlignmentRight
