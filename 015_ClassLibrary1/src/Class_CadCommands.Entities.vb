@@ -240,8 +240,8 @@ Partial Public Class acad2021_x64_300
                         Case "magenta" : myColorIndex = 5
                         Case "white" : myColorIndex = 6
                         Case "grey" : myColorIndex = 7
-                        ' There is no "ByLayer" case here, so that value reaches CInt as text and
-                        ' throws.
+                        ' "ByLayer" leaves myColorIndex as it was, as in myPoint.
+                        Case "ByLayer"
                         Case Else : myColorIndex = Color
                     End Select
                     myIndex = Math.Abs(CInt(myColorIndex))
