@@ -7,8 +7,8 @@ Public Class Form1
     ' Πεδίο για το Hash Code (SHA-512)
     Dim myHashCode As String = String.Empty
     ''' <summary>
-    ''' Both fields are set by a successful DXF pick. The hash reflects the file as it was at that
-    ''' moment and is not recomputed when packing.
+    ''' Both fields are set by a successful DXF pick. The hash is recomputed from the file when
+    ''' packing.
     ''' </summary>
     Dim myDxfPath As String = String.Empty
 
@@ -96,6 +96,9 @@ Public Class Form1
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
+
+            myHashCode = ComputeSHA512FileHex(myDxfPath)
+            TbHashCode.Text = myHashCode
 
             Dim dxfDir As String = Path.GetDirectoryName(myDxfPath)
             Dim baseName As String = Path.GetFileNameWithoutExtension(myDxfPath)
