@@ -38,6 +38,7 @@ Public Module SignPdfModule
 
         ' --- Υπογραφή PDF ---
         Dim reader As New PdfReader(inputPdf)
+        Try
         Using fs As New FileStream(outputPdf, FileMode.Create, FileAccess.Write)
             ' The null char keeps the input file's PDF version.
             Dim signer As PdfStamper = PdfStamper.CreateSignature(reader, fs, ControlChars.NullChar)
@@ -56,7 +57,9 @@ Public Module SignPdfModule
             ' 0 lets iTextSharp estimate the reserved space.
             MakeSignature.SignDetached(app, signature, bcChain, Nothing, Nothing, Nothing, 0, CryptoStandard.CADES)
         End Using
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
 
         ' Signing errors propagate as exceptions, so True only follows a completed signature.
         Return True
