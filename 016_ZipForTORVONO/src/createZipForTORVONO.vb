@@ -214,15 +214,19 @@ Module createZipForTORVONO
         ' under the buttons.
         f.Controls.Add(panel)
 
-        If f.ShowDialog(owner) <> DialogResult.OK Then
-            Return Nothing
-        End If
-        ' The user can clear the selection and still press OK, so an empty selection returns
-        ' Nothing.
-        If lv.SelectedItems.Count = 0 Then
-            Return Nothing
-        End If
-        Return TryCast(lv.SelectedItems(0).Tag, X509Certificates.X509Certificate2)
+        Try
+            If f.ShowDialog(owner) <> DialogResult.OK Then
+                Return Nothing
+            End If
+            ' The user can clear the selection and still press OK, so an empty selection returns
+            ' Nothing.
+            If lv.SelectedItems.Count = 0 Then
+                Return Nothing
+            End If
+            Return TryCast(lv.SelectedItems(0).Tag, X509Certificates.X509Certificate2)
+        Finally
+            f.Dispose()
+        End Try
     End Function
 
     ''' <summary>
