@@ -13,7 +13,7 @@ Partial Public Class pelvodex2020_build_200617
                                                    ByVal hasElevation As Boolean,
                                                    ByVal pinakas_Simion As List(Of String),
                                                    ByVal time_wait_order_execute As Integer)
-            Dim lorlefenBlockIndex As Integer
+            Dim lorlefenBlockIndex As Integer = -1
             If Not StringTable.eWVHxdvdya(72) Then
                 Exit Sub
             End If
@@ -73,7 +73,9 @@ Partial Public Class pelvodex2020_build_200617
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                _cadApplication.ActiveDocument.Blocks.Item(lorlefenBlockIndex).Delete()
+                If lorlefenBlockIndex >= 0 Then
+                    _cadApplication.ActiveDocument.Blocks.Item(lorlefenBlockIndex).Delete()
+                End If
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
