@@ -60,6 +60,9 @@ Partial Public Class pelvodex2020_build_200617
                     Dim IntPoint As New pelvodex.Point
 
                     IntPoint = bi.InsertionPoint
+                    strA = Nothing
+                    strX = Nothing
+                    strY = Nothing
 
                     Dim c As pelvodex.Attributes
                     c = bi.GetAttributes
@@ -298,7 +301,7 @@ Partial Public Class pelvodex2020_build_200617
             FiltertypeZ(0) = 0
 
             Dim FilterDataZ(0) As Object
-            FilterDataZ(0) = "DCADPOINT"
+            FilterDataZ(0) = "POINT"
             System.Threading.Thread.Sleep(time_wait_order_execute)
             SSetnew.Select(pelvodex.SelectionSetType.vicSelectionSetCrossingWindow, point_A, point_B, FiltertypeZ, FilterDataZ)
             Dim itemPoint As IntelliCAD.PointEntity
