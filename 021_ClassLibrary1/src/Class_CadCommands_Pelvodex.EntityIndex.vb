@@ -178,12 +178,12 @@ Partial Public Class pelvodex2020_build_200617
                         insertPoint = myinsert.InsertionPoint
                         Dim attrs As IntelliCAD.Attributes = myinsert.GetAttributes()
 
-                        Dim fvixos As String
-                        Dim ETM As String
-                        Dim ymos As String
-                        Dim fvixoHeight As Double
-                        Dim ymosHeight As Double
-                        Dim ETMHeight As Double
+                        Dim fvixos As String = Nothing
+                        Dim ETM As String = Nothing
+                        Dim ymos As String = Nothing
+                        Dim fvixoHeight As Double = 0
+                        Dim ymosHeight As Double = 0
+                        Dim ETMHeight As Double = 0
                         Dim isAttribute As Boolean
 
                         isAttribute = False
