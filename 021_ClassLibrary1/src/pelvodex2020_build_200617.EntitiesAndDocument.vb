@@ -102,6 +102,7 @@ Partial Public Class pelvodex2020_build_200617
                 Get
                     Select Case Color
                         Case "BLACK"
+                            _colorIndex = "7"
                         ' UNF1 maps to the same index as WHITE.
                         Case "UNF1"
                             _colorIndex = "7"
@@ -392,6 +393,7 @@ Partial Public Class pelvodex2020_build_200617
                 ' False overwrites any existing file. The default UTF-8 encoding of StreamWriter
                 ' matches the declaration written below.
                 sw = New IO.StreamWriter(Me._filePath, False)
+                Try
                 ' Each write reaches the file at once, so a failure midway leaves the lines
                 ' written so far on disk.
                 sw.AutoFlush = True
@@ -446,8 +448,10 @@ Partial Public Class pelvodex2020_build_200617
 
                 sw.WriteLine("</Document>")
                 sw.WriteLine("</kml>")
+                Finally
                 sw.Close()
                 sw.Dispose()
+                End Try
             End Sub
         End Class
 
