@@ -16,7 +16,7 @@ Public Class Class_Dxf2Ktima
                 End Using
             End Using
         Catch
-            Return True
+            Return False
         End Try
     End Function
 
@@ -32,6 +32,7 @@ Public Class Class_Dxf2Ktima
         Dim collection1 As System.Security.Cryptography.X509Certificates.X509Certificate2Collection = collection.Find(System.Security.Cryptography.X509Certificates.X509FindType.FindByTimeValid, DateTime.Now, False)
         If collection1.Count = 0 Then
             noCerArePresent = True
+            store.Close()
             Return
         End If
 
@@ -40,6 +41,7 @@ Public Class Class_Dxf2Ktima
         ' Set before the dialog, so that a cancelled or empty selection leaves it True.
         cerIsNotSelected = True
         If collectionSigner.Count = 0 Then
+            store.Close()
             Return
         End If
 
@@ -607,13 +609,10 @@ Public Class Class_Dxf2Ktima
             'If the numbers of line in the new list is equal to the original lwpoly then everuthing is done
             If ListaForVGProbem.Count = Listapleuros1.Count Then
                 Return True
-
-            Else
-                Return False
             End If
 
         End While
-        Return True
+        Return False
     End Function
 
 
@@ -859,7 +858,7 @@ Public Class Class_Dxf2Ktima
 
     ''' <summary>
     ''' Overlap means the same bearing, rounded to 4 decimals, plus an end of the shorter segment at
-    ''' distance 0 from the line through the longer one.
+    ''' distance 0 from the line through the longer one and lying between the longer one's ends.
     ''' </summary>
     Private Function MATH_compare_2_pleures_epikaliptontai(pl1 As pleura, pl2 As pleura) As Boolean
 
@@ -920,14 +919,14 @@ Public Class Class_Dxf2Ktima
         distancePointFromLine = Math.Round(MATH_distancePointFromLine(plOne.arxiX, plOne.arxiY, plTwo.arxiX, plTwo.arxiY, plTwo.telosX, plTwo.telosY), 4)
 
         'If the point have a geometric distance 0 from the line we therminate
-        If distancePointFromLine = 0 Then
+        If distancePointFromLine = 0 AndAlso MATH_point_projects_inside_segment(plOne.arxiX, plOne.arxiY, plTwo.arxiX, plTwo.arxiY, plTwo.telosX, plTwo.telosY) Then
             Return True
         End If
 
         distancePointFromLine = Math.Round(MATH_distancePointFromLine(plOne.telosX, plOne.telosY, plTwo.arxiX, plTwo.arxiY, plTwo.telosX, plTwo.telosY), 4)
 
         'If the point have a geometric distance 0 from the line we therminate
-        If distancePointFromLine = 0 Then
+        If distancePointFromLine = 0 AndAlso MATH_point_projects_inside_segment(plOne.telosX, plOne.telosY, plTwo.arxiX, plTwo.arxiY, plTwo.telosX, plTwo.telosY) Then
             Return True
         End If
 
@@ -980,6 +979,14 @@ Public Class Class_Dxf2Ktima
 
         Return goinia
 
+    End Function
+
+    Private Function MATH_point_projects_inside_segment(pointX As Double, pointY As Double, lineStrX As Double, lineStrY As Double, lineEndX As Double, lineEndY As Double) As Boolean
+        'The projection of the point falls between the two ends of the segment
+        Dim dx As Double = lineEndX - lineStrX
+        Dim dy As Double = lineEndY - lineStrY
+        Dim t As Double = ((pointX - lineStrX) * dx + (pointY - lineStrY) * dy) / (dx * dx + dy * dy)
+        Return t >= 0 And t <= 1
     End Function
 
     Private Function MATH_distance2points(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As Double
@@ -1215,9 +1222,10 @@ Public Class Class_Dxf2Ktima
             tB = nB / d
 
             '' If both parameters are between zero and one, then there is an intersection.
-            If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1) Then
-                ' The bounds are inclusive, so a ray passing exactly through a vertex meets both
-                ' edges that share it. Example: square (0,0),(10,0),(10,10),(0,10) with point
+            If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1 And ((y1 > ya) <> (y2 > ya))) Then
+                ' An edge counts only when its ends lie on opposite sides of the ray, an end on the
+                ' ray taken as below it, so a vertex on the ray is counted once when the boundary
+                ' crosses there. Example: square (0,0),(10,0),(10,10),(0,10) with point
                 ' (5,5). Only the right edge x = 10 lies ahead of the point, so edge = 1 and the
                 ' point is inside.
                 edge = edge + 1
@@ -1252,7 +1260,7 @@ Public Class Class_Dxf2Ktima
                     tB = nB / d
 
                     '' If both parameters are between zero and one, then there is an intersection.
-                    If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1) Then
+                    If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1 And ((y1 > ya) <> (y2 > ya))) Then
                         edge = edge + 1
                     End If
 
