@@ -39,6 +39,12 @@ Partial Public Class zwcad2025_x64
                     Dim myThickness As Double = palio_polygwni.Thickness
                     Dim myClosed As Boolean = palio_polygwni.Closed
                     Dim myLinetypeGeneration As Boolean = palio_polygwni.LinetypeGeneration
+                    Dim myElevation As Double = palio_polygwni.Elevation
+                    Dim vertexCount As Integer = PinakasSyntetagmenonP.Length \ 2
+                    Dim myBulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        myBulges(b) = palio_polygwni.GetBulge(b)
+                    Next
                     ' Every property is read into locals before Delete, because the entity
                     ' cannot be read once it is deleted.
                     palio_polygwni.Delete()
@@ -73,6 +79,12 @@ Partial Public Class zwcad2025_x64
                     new_pline.Thickness = myThickness
                     new_pline.Closed = myClosed
                     new_pline.LinetypeGeneration = myLinetypeGeneration
+                    new_pline.Elevation = myElevation
+                    ' Each segment runs the other way now, so its bulge moves to the mirrored
+                    ' index and changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        new_pline.SetBulge(b, -myBulges((vertexCount * 2 - 2 - b) Mod vertexCount))
+                    Next
                     new_pline.Update()
                 ElseIf m_set.Item(i).ObjectName = "AcDbLine" Then
                     Dim startpoint(2) As Double
@@ -203,6 +215,7 @@ Partial Public Class zwcad2025_x64
                     Prompt("You did not select Line(s).")
                     Prompt("This command is cancelled.")
                     myCadUpdate()
+                    file_data.Clear()
                     Return file_data
                 End If
             Next
