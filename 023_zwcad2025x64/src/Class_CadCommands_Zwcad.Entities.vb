@@ -213,6 +213,7 @@ Partial Public Class zwcad2025_x64
                         Case "ByLayer"
                             _mycolor = 7
                         Case "ByBlock"
+                            _mycolor = 7
                         Case "red"
                             _mycolor = 1
                         Case "yellow"
@@ -271,6 +272,8 @@ Partial Public Class zwcad2025_x64
                     Select Case Color
 
                         Case "ByLayer"
+                            _mycolor = 7
+                        Case "ByBlock"
                             _mycolor = 7
                         Case "red"
                             _mycolor = 1
