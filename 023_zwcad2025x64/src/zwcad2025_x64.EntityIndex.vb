@@ -193,7 +193,7 @@ Partial Public Class zwcad2025_x64
                         Dim vAttributes = sb.GetAttributes()
                         Dim j As Integer
                         Dim bFoundAttributeBlock As Boolean = False
-                        Dim attribute1, attribute2, attribute3 As ZcadAttributeReference
+                        Dim attribute1 As ZcadAttributeReference = Nothing, attribute2 As ZcadAttributeReference = Nothing, attribute3 As ZcadAttributeReference = Nothing
 
                         ' If a block carries the same tag twice, the last one read wins.
                         For j = 0 To UBound(vAttributes)
@@ -218,7 +218,7 @@ Partial Public Class zwcad2025_x64
                         Next j
 
                         ' This is set when any one of the three tags is present. The block
-                        ' becomes one point plus three texts, all placed on LEOBLOCKS_ENTITIES
+                        ' becomes one point plus one text per tag present, all placed on LEOBLOCKS_ENTITIES
                         ' whatever the block's own layer is. Only their colours come from the
                         ' separate per-tag layers.
                         If bFoundAttributeBlock = True Then
@@ -238,6 +238,7 @@ Partial Public Class zwcad2025_x64
                             pt.LayerName = "LEOBLOCKS_ENTITIES"
                             pts.Add(pt)
 
+                            If attribute1 IsNot Nothing Then
                             Dim txt1 As New myText
 
                             Dim ptxt As Object = attribute1.InsertionPoint
@@ -251,7 +252,9 @@ Partial Public Class zwcad2025_x64
                             txt1.TextString = cleanText(attribute1.TextString)
 
                             texts.Add(txt1)
+                            End If
 
+                            If attribute2 IsNot Nothing Then
                             Dim txt2 As New myText
 
                             Dim ptxt2 As Object = attribute2.InsertionPoint
@@ -265,7 +268,9 @@ Partial Public Class zwcad2025_x64
                             txt2.TextString = cleanText(attribute2.TextString)
 
                             texts.Add(txt2)
+                            End If
 
+                            If attribute3 IsNot Nothing Then
                             Dim txt3 As New myText
 
                             Dim ptxt3 As Object = attribute3.InsertionPoint
@@ -279,6 +284,7 @@ Partial Public Class zwcad2025_x64
                             txt3.TextString = cleanText(attribute3.TextString)
 
                             texts.Add(txt3)
+                            End If
 
                         End If
 
