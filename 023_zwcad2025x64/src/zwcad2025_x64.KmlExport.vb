@@ -203,7 +203,6 @@ Partial Public Class zwcad2025_x64
             Dim myGreekGrid As New gs2wg.Class1
 
             'counters for a unique pointStyles id
-            Dim pointStyleID As Integer = 1
             Dim TextStyleId As Integer = 1
             Dim PolylineStyleID As Integer = 1
 
@@ -228,10 +227,10 @@ Partial Public Class zwcad2025_x64
                                 Dim tmpKmlPointType As New placemarkStyle
                                 ' Every entity gets its own style even when colours repeat, so
                                 ' there is one style per exported entity. Points number their
-                                ' styles with their own counter, separate from the text and path
-                                ' counters.
-                                myKmlPointStyleID = Riza.ToString & pointStyleID.ToString
-                                pointStyleID = pointStyleID + 1
+                                ' styles with the same counter as texts, separate from the path
+                                ' counter.
+                                myKmlPointStyleID = Riza.ToString & TextStyleId.ToString
+                                TextStyleId = TextStyleId + 1
                                 tmpKmlPointType.styleName = myKmlPointStyleID
                                 tmpKmlPointType.color = rgbKMLcolor(myPoint.LayerName, myPoint.Color)
                                 tmpKmlPointType.iconScale = IconSize
