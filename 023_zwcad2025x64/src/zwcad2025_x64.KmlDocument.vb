@@ -143,12 +143,18 @@ Partial Public Class zwcad2025_x64
                 datei.WriteLine("<altitudeMode>absolute</altitudeMode>")
                 datei.WriteLine("</LookAt>")
 
-                ' save writes only placemark styles, placemarks and folders. Paths and path styles
-                ' reach the file only when they are added to a folder.
+                ' save writes placemark styles, path styles, placemarks, paths and folders.
                 If (myPlacemarkStyles.Count > 0) Then
                     For i As Integer = 0 To myPlacemarkStyles.Count - 1
                         Dim output1 As KmlWriter = New KmlWriter()
                         datei.Write(output1.PlacemarkStyleToKml(myPlacemarkStyles(i)))
+                    Next
+                End If
+
+                If (myPathStyles.Count > 0) Then
+                    For i As Integer = 0 To myPathStyles.Count - 1
+                        Dim output2 As KmlWriter = New KmlWriter()
+                        datei.Write(output2.PathStyleToKml(myPathStyles(i)))
                     Next
                 End If
 
@@ -157,6 +163,13 @@ Partial Public Class zwcad2025_x64
                         Dim output3 As KmlWriter = New KmlWriter()
                         datei.Write(output3.PlacemarkToKml(myPlacemarks(i)))
 
+                    Next
+                End If
+
+                If (myPaths.Count > 0) Then
+                    For i As Integer = 0 To myPaths.Count - 1
+                        Dim output4 As KmlWriter = New KmlWriter()
+                        datei.Write(output4.PathToKml(myPaths(i)))
                     Next
                 End If
 
