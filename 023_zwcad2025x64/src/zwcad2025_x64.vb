@@ -83,7 +83,7 @@ Partial Public Class zwcad2025_x64
 
 		Public Sub LayerAddWithColorAndLineWeight(layerName As String, CadVersion As String, Optional RGB_color As String = "", Optional AC_color As String = "", Optional Lineweight As Integer = 0)
 			' A layer is only added when RGB_color is not empty. A lineweight of 30 gives 0.30 mm,
-			' any other non-zero value gives ByLayer, and 0 keeps the layer default.
+			' any other non-zero value gives the default lineweight, and 0 keeps the layer default.
 			If RGB_color <> "" Then
 				Dim temp_layer As ZALDELIX.ZcadLayer = app.ActiveDocument.Layers.Add(layerName)
 				If Lineweight <> 0 Then
@@ -91,7 +91,7 @@ Partial Public Class zwcad2025_x64
 						Case 30
 							temp_layer.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWt030
 						Case Else
-							temp_layer.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWtByLayer
+							temp_layer.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWtByLwDefault
 					End Select
 				End If
 			End If

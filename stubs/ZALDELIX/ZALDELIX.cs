@@ -43,7 +43,7 @@ namespace ZALDELIX
     public class ZcadRasterImage : ZcadEntity { }
     public class ZcadAttributeReference : AttRef { }
 
-    public enum ZCAD_LWEIGHT { zcLnWtByLayer = -1, zcLnWt030 = 30 }
+    public enum ZCAD_LWEIGHT { zcLnWtByLwDefault = -3, zcLnWtByLayer = -1, zcLnWt030 = 30 }
 }
 
 namespace ZwCad
