@@ -68,6 +68,9 @@ Partial Public Class acad2009_x32_300
 
             If ss.Count > 0 Then
                 For Each item As AcadBlockReference In ss
+                    pID = Nothing
+                    pidKef = Nothing
+                    pidLorlefen = Nothing
                     Dim insertionPndIn3dCoord As Object = item.InsertionPoint
                     Dim attr As Object = item.GetAttributes
                     For i = 0 To UBound(attr)
@@ -256,6 +259,7 @@ Partial Public Class acad2009_x32_300
 
                 InsertPointAs3dCoord = item.InsertionPoint
                 attr = item.GetAttributes
+                z = 0
 
                 Thread.Sleep(time_wait_order_execute)
                 For i = 0 To UBound(attr)
