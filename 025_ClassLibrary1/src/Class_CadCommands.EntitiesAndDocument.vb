@@ -29,25 +29,24 @@ Partial Public Class acad2009_x32_300
 
             If zero_layer_color = "ByLayer" Then
 
-                ' Layer colour names use this table, which differs from the one used for entity
-                ' colour names below. Names are matched exactly; any other text is taken as a
-                ' number.
+                ' Layer colour names use the same table as entity colour names below, plus
+                ' "white". Names are matched exactly; any other text is taken as a number.
                 Dim lColor As String = findMylayerColor(layername)
 
                 If lColor = "Red" Then
-                    realColor = 7
-                ElseIf lColor = "Yellow" Then
                     realColor = 1
-                ElseIf lColor = "Green" Then
+                ElseIf lColor = "Yellow" Then
                     realColor = 2
-                ElseIf lColor = "Cyan" Then
+                ElseIf lColor = "Green" Then
                     realColor = 3
-                ElseIf lColor = "Blue" Then
+                ElseIf lColor = "Cyan" Then
                     realColor = 4
-                ElseIf lColor = "Magenta" Then
+                ElseIf lColor = "Blue" Then
                     realColor = 5
-                ElseIf lColor = "Gray" Then
+                ElseIf lColor = "Magenta" Then
                     realColor = 6
+                ElseIf lColor = "Gray" Then
+                    realColor = 7
                 ElseIf lColor = "white" Then
                     realColor = 7
                 Else
@@ -91,10 +90,10 @@ Partial Public Class acad2009_x32_300
             Dim separator As String
             separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-            ' The text is left as ToString gives it when the current culture's decimal separator
-            ' is a comma. Otherwise that separator is swapped for a period.
+            ' The current culture's decimal separator is swapped for a period, whether or not it
+            ' is a comma.
             If separator = "," Then
-                formatDecimal = alru.ToString
+                formatDecimal = alru.ToString.Replace(separator, ".")
             Else
                 formatDecimal = alru.ToString.Replace(separator, ".")
             End If
@@ -131,19 +130,19 @@ Partial Public Class acad2009_x32_300
                     ' The same name table as for layers in EvalLayerColor. A name it lacks must be
                     ' a number, or CInt below throws.
                     If LayerColor = "Red" Then
-                        realColor = 7
-                    ElseIf LayerColor = "Yellow" Then
                         realColor = 1
-                    ElseIf LayerColor = "Green" Then
+                    ElseIf LayerColor = "Yellow" Then
                         realColor = 2
-                    ElseIf LayerColor = "Cyan" Then
+                    ElseIf LayerColor = "Green" Then
                         realColor = 3
-                    ElseIf LayerColor = "Blue" Then
+                    ElseIf LayerColor = "Cyan" Then
                         realColor = 4
-                    ElseIf LayerColor = "Magenta" Then
+                    ElseIf LayerColor = "Blue" Then
                         realColor = 5
-                    ElseIf LayerColor = "Gray" Then
+                    ElseIf LayerColor = "Magenta" Then
                         realColor = 6
+                    ElseIf LayerColor = "Gray" Then
+                        realColor = 7
                     ElseIf LayerColor = "White" Then
                         realColor = 7
                     Else
@@ -210,19 +209,19 @@ Partial Public Class acad2009_x32_300
                     Dim ndx As Integer
 
                     If Color = "Red" Then
-                        realColor = 7
-                    ElseIf Color = "Yellow" Then
                         realColor = 1
-                    ElseIf Color = "Green" Then
+                    ElseIf Color = "Yellow" Then
                         realColor = 2
-                    ElseIf Color = "Cyan" Then
+                    ElseIf Color = "Green" Then
                         realColor = 3
-                    ElseIf Color = "Blue" Then
+                    ElseIf Color = "Cyan" Then
                         realColor = 4
-                    ElseIf Color = "Magenta" Then
+                    ElseIf Color = "Blue" Then
                         realColor = 5
-                    ElseIf Color = "Gray" Then
+                    ElseIf Color = "Magenta" Then
                         realColor = 6
+                    ElseIf Color = "Gray" Then
+                        realColor = 7
                     ElseIf Color = "White" Then
                         realColor = 7
                     Else
@@ -262,19 +261,19 @@ Partial Public Class acad2009_x32_300
                     Dim ndx As Integer
 
                     If Color = "Red" Then
-                        realColor = 7
-                    ElseIf Color = "Yellow" Then
                         realColor = 1
-                    ElseIf Color = "Green" Then
+                    ElseIf Color = "Yellow" Then
                         realColor = 2
-                    ElseIf Color = "Cyan" Then
+                    ElseIf Color = "Green" Then
                         realColor = 3
-                    ElseIf Color = "Blue" Then
+                    ElseIf Color = "Cyan" Then
                         realColor = 4
-                    ElseIf Color = "Magenta" Then
+                    ElseIf Color = "Blue" Then
                         realColor = 5
-                    ElseIf Color = "Gray" Then
+                    ElseIf Color = "Magenta" Then
                         realColor = 6
+                    ElseIf Color = "Gray" Then
+                        realColor = 7
                     ElseIf Color = "White" Then
                         realColor = 7
                     Else
