@@ -35,6 +35,7 @@ Partial Public Class acad2009_x32_300
                 Dim kml As System.IO.StreamWriter
 
                 kml = New System.IO.StreamWriter(kmlFileName, False)
+                Try
 
                 kml.AutoFlush = True
 
@@ -104,8 +105,10 @@ Partial Public Class acad2009_x32_300
                 kml.WriteLine("</kml>")
 
 
+                Finally
                 kml.Close()
                 kml.Dispose()
+                End Try
 
 
             End Sub
