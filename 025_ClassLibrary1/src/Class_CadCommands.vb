@@ -149,6 +149,7 @@ Partial Public Class acad2009_x32_300
             ' The message box blocks until it is dismissed, so the export runs only after that.
             MsgBox(dxfSelectionSet.Count)
             acad.ActiveDocument.Export(fornattedFilePath, Chr(68) & Chr(88) & Chr(70), dxfSelectionSet)
+            dxfSelectionSet.Delete()
 
         End Sub
 
