@@ -60,7 +60,7 @@ Partial Public Class acad2009_x32_300
                 Dim ftiaximo_i(0) As Short
                 ftiaximo_i(0) = 2
                 Dim ftiaximo_s(0) As Object
-                ftiaximo_s(0) = "AcDbText,AcDbEntity"
+                ftiaximo_s(0) = "test_lorlefenPoint"
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 phdrawSelSst.Select(AcadTC.AcSelect.acSelectionSetAll, , , ftiaximo_i, ftiaximo_s)
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -131,7 +131,7 @@ Partial Public Class acad2009_x32_300
                     ' AddAttribute takes height, mode, prompt, insertion point, tag and default
                     ' value, in that order. The height of 1 is replaced by textHeight for every
                     ' point in the loop below.
-                    pointCodeAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_CODE")
+                    pointCodeAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_CODE", "AcDbText,AcDbEntity")
 
                     BasePt2(0) = BasePt(0) + textHeight / 2
                     BasePt2(1) = BasePt(1)
@@ -139,7 +139,7 @@ Partial Public Class acad2009_x32_300
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                     Me.LayerActive("test_LorlefenPointZLayer")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    pointZAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_Z")
+                    pointZAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_Z", "AcDbText,AcDbEntity")
 
                     BasePt2(0) = BasePt(0) + textHeight / 2
                     BasePt2(1) = BasePt(1) - textHeight * 1.3
@@ -149,7 +149,7 @@ Partial Public Class acad2009_x32_300
                     ' createLorlefenPointBlockAndAddPoints, which uses test_LorlefenPointNoLayer.
                     acadApp.ActiveDocument.ActiveLayer = acadApp.ActiveDocument.Layers.Item("0")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    pointNoAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_NO")
+                    pointNoAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_NO", "AcDbText,AcDbEntity")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                     ' Switching back before the loop leaves the inserted block references on the
                     ' point layer.
@@ -262,10 +262,10 @@ Partial Public Class acad2009_x32_300
                             End Select
                         Next AttrIt
 
-                        pointAttr_no.TextString = clone_A0
+                        pointAttr_no.TextString = clone_A1
                         pointAttr_z.TextString = d_z.ToString
 
-                        pointAttr_code.TextString = clone_A1
+                        pointAttr_code.TextString = clone_A0
                         acadApp.ActiveDocument.Utility.Prompt("create  LorlefenPoint: " & (k + 1) & "...successfully" & vbLf)
                         If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                         Me.myCadUpdate()
@@ -320,7 +320,7 @@ Partial Public Class acad2009_x32_300
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                     Me.LayerActive("test_LorlefenPointCodeLayer")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    pointCodeAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_CODE")
+                    pointCodeAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_CODE", "AcDbText,AcDbEntity")
 
                     BasePt2(0) = BasePt(0) + textHeight / 2
                     BasePt2(1) = BasePt(0)
@@ -328,7 +328,7 @@ Partial Public Class acad2009_x32_300
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                     Me.LayerActive("test_LorlefenPointZLayer")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    pointZAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_Z")
+                    pointZAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_Z", "AcDbText,AcDbEntity")
 
                     BasePt2(0) = BasePt(0) + textHeight / 2
                     BasePt2(1) = BasePt(0) - textHeight * 1.3
@@ -337,7 +337,7 @@ Partial Public Class acad2009_x32_300
                     ' Here the number label goes on test_LorlefenPointNoLayer.
                     Me.LayerActive("test_LorlefenPointNoLayer")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                    pointNoAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "AcDbText,AcDbEntity", "TEST_NO")
+                    pointNoAttr = pointBlockDef.AddAttribute(1, AcadTC.AcAttributeMode.acAttributeModeNormal, "", BasePt2, "TEST_NO", "AcDbText,AcDbEntity")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                     Me.LayerActive("test_LorlefenPointPointLayer")
                     If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -418,7 +418,7 @@ Partial Public Class acad2009_x32_300
                 ftiaximo_i(0) = 0
 
                 Dim ftiaximo_s(0) As Object
-                ftiaximo_s(0) = "AcDbPoint"
+                ftiaximo_s(0) = "POINT"
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 phdrawSelSst.Select(AcadTC.AcSelect.acSelectionSetAll, , , ftiaximo_i, ftiaximo_s)
 
