@@ -71,6 +71,12 @@ Partial Public Class acad2009_x32_300
                     Dim thickness = obj_polyline.Thickness
                     Dim Closed = obj_polyline.Closed
                     Dim LinetypeGeneration = obj_polyline.LinetypeGeneration
+                    Dim polylineElevation = obj_polyline.Elevation
+                    Dim vertexCount As Integer = point_coor.Length \ 2
+                    Dim bulges(vertexCount - 1) As Double
+                    For k As Integer = 0 To vertexCount - 1
+                        bulges(k) = obj_polyline.GetBulge(k)
+                    Next
                     obj_polyline.Delete() 'katastrofi polyline'
                     Dim addedPoint As gs2wgFinalise.typePoint_Coordinates3D = Nothing
                     Dim reversedPoints As New ArrayList
@@ -101,6 +107,16 @@ Partial Public Class acad2009_x32_300
                     ' Restoring Closed keeps the closing segment for closed polylines.
                     obj_polylineNew.Closed = Closed
                     obj_polylineNew.LinetypeGeneration = LinetypeGeneration
+                    obj_polylineNew.Elevation = polylineElevation
+                    ' Each segment runs the other way, so its bulge changes sign; the closing
+                    ' segment keeps its place at the last vertex.
+                    For k As Integer = 0 To vertexCount - 1
+                        If k < vertexCount - 1 Then
+                            obj_polylineNew.SetBulge(k, -bulges(vertexCount - 2 - k))
+                        Else
+                            obj_polylineNew.SetBulge(k, -bulges(vertexCount - 1))
+                        End If
+                    Next
                     obj_polylineNew.Update()
 
                 ElseIf selSet.Item(i).ObjectName = "AcDbLine" Then 'lines'
