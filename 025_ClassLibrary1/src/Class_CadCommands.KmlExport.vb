@@ -44,6 +44,7 @@ Partial Public Class acad2009_x32_300
             dialog.Label1.Text = msg1
             dialog.Label2.Text = msg2
             dialog.ShowDialog()
+            dialog.Dispose()
         End Sub
         ''' <summary>
         ''' Returns False at the first x or y outside the accepted ranges. Returns True when every
