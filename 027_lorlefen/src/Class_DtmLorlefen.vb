@@ -1784,6 +1784,7 @@ As Boolean
 
             ' Κάθε element είναι ένα segment που περνάει από το τρίγωνο σε αυτό το z 
             Dim isoipsiiSegments As New List(Of Tuple(Of DtmPoint, DtmPoint))
+            Dim onLevelEdgeKeys As New HashSet(Of String)()
 
             For Each Τρίγωνο In TrianglesFromselectedPointsForDtm
 
@@ -1809,8 +1810,12 @@ As Boolean
                         endPoint.Z = ari8moszIsoyWxos
 
                         ' Αποφυγή zero-length
-                        If Not SamePointXY(start, endPoint, 0.000001) Then _
-                        isoipsiiSegments.Add(Tuple.Create(start, endPoint))
+                        If Not SamePointXY(start, endPoint, 0.000001) Then
+                            Dim kS As String = ContourPointKey(start.X, start.Y, 1000000.0)
+                            Dim kE As String = ContourPointKey(endPoint.X, endPoint.Y, 1000000.0)
+                            Dim onLevelKey As String = If(String.CompareOrdinal(kS, kE) < 0, kS & "#" & kE, kE & "#" & kS)
+                            If onLevelEdgeKeys.Add(onLevelKey) Then isoipsiiSegments.Add(Tuple.Create(start, endPoint))
+                        End If
                     Next
 
                 Else
@@ -1937,7 +1942,7 @@ As Boolean
             Dim evo123k As Integer = Math.Max(0, Math.Min(2, eksomalinsi))
             If evo123k > 0 Then
                 For pi As Integer = 0 To ClosedPolygons.Count - 1
-                    Dim closed As Boolean = IsClosedPolyline(ClosedPolygons(pi), 1000000.0)
+                    Dim closed As Boolean = IsClosedPolyline(ClosedPolygons(pi), 1000000.0) OrElse EndsJoinedBySegment(ClosedPolygons(pi), isoipsiiSegments, 1000000.0)
                     ClosedPolygons(pi) = SmoothPolyline(ClosedPolygons(pi), evo123k, closed, ari8moszIsoyWxos)
                 Next
             End If
@@ -2166,6 +2171,18 @@ As Boolean
         Dim endKey As String = ContourPointKey(poly(poly.Count - 1).X, poly(poly.Count - 1).Y, tol)
 
         Return startKey = endKey
+    End Function
+
+    Private Shared Function EndsJoinedBySegment(poly As List(Of DtmPoint), segs As List(Of Tuple(Of DtmPoint, DtmPoint)), tolScale As Double) As Boolean
+        If poly Is Nothing OrElse poly.Count < 3 OrElse segs Is Nothing Then Return False
+        Dim headKey As String = ContourPointKey(poly(0).X, poly(0).Y, tolScale)
+        Dim tailKey As String = ContourPointKey(poly(poly.Count - 1).X, poly(poly.Count - 1).Y, tolScale)
+        For Each seg In segs
+            Dim k1 As String = ContourPointKey(seg.Item1.X, seg.Item1.Y, tolScale)
+            Dim k2 As String = ContourPointKey(seg.Item2.X, seg.Item2.Y, tolScale)
+            If (k1 = headKey AndAlso k2 = tailKey) OrElse (k1 = tailKey AndAlso k2 = headKey) Then Return True
+        Next
+        Return False
     End Function
 
     Private Shared Function SmoothPolyline(
