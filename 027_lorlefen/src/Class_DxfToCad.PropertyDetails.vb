@@ -199,10 +199,10 @@ Partial Public Class Class_DxfToCad
             ' The direction column is at least 12 characters wide. The loop below can only widen
             ' it.
             Dim platosStilisKeimenoDiefthinsis As Integer = 12
-            For ix = 0 To syntetagmenesFinal.Count - 2 Step 2
+            For ix = 0 To syntetagmenesFinal.Count - 2 Step 1
                 Dim dieuthynsi As Double = GeometryMath.Distance(syntetagmenesFinal(ix).x, syntetagmenesFinal(ix).y, syntetagmenesFinal(ix + 1).x, syntetagmenesFinal(ix + 1).y)
                 dieuthynsi = Math.Round(dieuthynsi, 2)
-                Dim diefthinsiNoumerikoStoixeio As Integer = dieuthynsi.ToString.Length
+                Dim diefthinsiNoumerikoStoixeio As Integer = (syntetagmenesFinal(ix).aa & "-" & syntetagmenesFinal(ix + 1).aa & "-" & dieuthynsi.ToString("F2")).Length
                 If diefthinsiNoumerikoStoixeio > platosStilisKeimenoDiefthinsis Then
                     platosStilisKeimenoDiefthinsis = diefthinsiNoumerikoStoixeio
                 End If
@@ -932,7 +932,10 @@ Partial Public Class Class_DxfToCad
             End If
             If perimetro = True Then
                 Dim txt As New netDxf.Entities.Text
-                Dim embadonStoxeidwmenisApotmisis = embadonIdioktisias(syntetagmenesFinal)
+                Dim embadonStoxeidwmenisApotmisis As Double = 0
+                For ix2 = 0 To syntetagmenesFinal.Count - 2
+                    embadonStoxeidwmenisApotmisis += Math.Sqrt((syntetagmenesFinal(ix2 + 1).x - syntetagmenesFinal(ix2).x) ^ 2 + (syntetagmenesFinal(ix2 + 1).y - syntetagmenesFinal(ix2).y) ^ 2)
+                Next
                 Dim optV As String
 
                 optV =
