@@ -250,7 +250,7 @@ Partial Public Class Class_DxfToCad
             ' The distance column is at least 12 characters wide and grows to the longest rounded
             ' side length it sees.
             Dim emvadonMax As Integer = 12
-            For i As Integer = 0 To listWithData.Count - 2 Step 2
+            For i As Integer = 0 To listWithData.Count - 2
                 Dim tempDis As Double = GeometryMath.Distance(listWithData(i).x, listWithData(i).y, listWithData(i + 1).x, listWithData(i + 1).y)
                 tempDis = Math.Round(tempDis, 2)
                 ' ToString without a format drops trailing zeros, so 12.50 counts as "12.5", which
