@@ -210,8 +210,8 @@ Partial Public Class Class_DxfToCad
                     textXtext = System.Math.Round(listOfPoints.Item(i).x, 2).ToString("0.00")
                     textYText = System.Math.Round(listOfPoints.Item(i).y, 2).ToString("0.00")
                 Else
-                    textXtext = System.Math.Round(listOfPoints.Item(i).x, 2).ToString("0.00")
-                    textYText = System.Math.Round(listOfPoints.Item(i).y, 2).ToString("0.00")
+                    textXtext = System.Math.Round(listOfPoints.Item(i).x, dekadika_psifia).ToString("F" & dekadika_psifia)
+                    textYText = System.Math.Round(listOfPoints.Item(i).y, dekadika_psifia).ToString("F" & dekadika_psifia)
                 End If
 
                 'Katoxi aa-pin
