@@ -49,7 +49,7 @@ Partial Public Class Class_DxfToCad
             'get length of char x pos from string st lists onther list
             Dim olistOfPointsLinearLenghtStringMaxLength As Integer = 12
 
-            For i = 0 To listOfPoints.Count - 2 Step 2
+            For i = 0 To listOfPoints.Count - 2
                 Dim olistOfPointsLinearLenght As Double
                 olistOfPointsLinearLenght = GeometryMath.Distance(listOfPoints(i).x, listOfPoints(i).y, listOfPoints(i + 1).x, listOfPoints(i + 1).y)
 
@@ -192,15 +192,14 @@ Partial Public Class Class_DxfToCad
                         Dim pointXString As String
                         Dim pointYString As String
 
-                        ' Coordinates are rounded to 2 decimals whatever dekadika_psifia is; only
-                        ' the format string differs. "F" without a precision takes its decimal
-                        ' count from the current culture.
+                        ' Coordinates are rounded to dekadika_psifia decimals and printed with
+                        ' that many decimals.
                         If dekadika_psifia = 2 Then
                             pointXString = Math.Round(listOfPoints(i).x, 2).ToString("#0.00")
                             pointYString = Math.Round(listOfPoints(i).y, 2).ToString("#0.00")
                         Else
-                            pointXString = Math.Round(listOfPoints(i).x, 2).ToString("F")
-                            pointYString = Math.Round(listOfPoints(i).y, 2).ToString("F")
+                            pointXString = Math.Round(listOfPoints(i).x, dekadika_psifia).ToString("F" & dekadika_psifia.ToString())
+                            pointYString = Math.Round(listOfPoints(i).y, dekadika_psifia).ToString("F" & dekadika_psifia.ToString())
                         End If
 
                         pointAaTextStartPoint.X = importX + (pointsNumberBig3 * chcw * 3) / 2
