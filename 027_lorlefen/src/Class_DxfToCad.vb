@@ -462,7 +462,7 @@ Partial Public Class Class_DxfToCad
             End If
             ''''' do for xilimetriseis !!!
 
-            If XiliometrisiGrammis = True Then
+            If XiliometrisiGrammis = True AndAlso CInt(apostaseisXiliometrisis) > 0 Then
                 Dim shmeioxekiniseosXkarta0 As New dxfLorlefenPoint
                 Dim shmeioxekiniseosXkarta1 As New dxfLorlefenPoint
 
