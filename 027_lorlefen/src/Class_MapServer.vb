@@ -12,8 +12,10 @@ Public Class Class_MapServer
     Function CheckForInternetConnection(ByVal myurl As String) As Boolean
         Dim result As Boolean
         Try
-            Dim request As WebClient = New WebClient()
-            Dim reply As Object = request.OpenRead(myurl)
+            Using request As WebClient = New WebClient()
+                Using reply As IO.Stream = request.OpenRead(myurl)
+                End Using
+            End Using
             result = True
         Catch myexe As Exception
             result = False
@@ -81,11 +83,14 @@ Public Class Class_MapServer
         ' is captured too.
         Dim printscreen As New Bitmap(mywebbrowser.ClientRectangle.Width, mywebbrowser.ClientRectangle.Height)
         Dim grafika As Graphics = Graphics.FromImage(printscreen)
-        grafika.CopyFromScreen(mywebbrowser.PointToScreen(New System.Drawing.Point(0, 0)), New System.Drawing.Point(0, 0), New System.Drawing.Size(mywebbrowser.Width, mywebbrowser.Height))
-        ' Always written as JPEG, whatever extension the path has.
-        printscreen.Save(MapTileSavePath, Imaging.ImageFormat.Jpeg)
-        grafika.Dispose()
-        printscreen.Dispose()
+        Try
+            grafika.CopyFromScreen(mywebbrowser.PointToScreen(New System.Drawing.Point(0, 0)), New System.Drawing.Point(0, 0), New System.Drawing.Size(mywebbrowser.Width, mywebbrowser.Height))
+            ' Always written as JPEG, whatever extension the path has.
+            printscreen.Save(MapTileSavePath, Imaging.ImageFormat.Jpeg)
+        Finally
+            grafika.Dispose()
+            printscreen.Dispose()
+        End Try
     End Sub
 
 End Class
