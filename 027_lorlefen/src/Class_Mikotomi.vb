@@ -141,8 +141,8 @@ Public Class Class_Mikotomi
                     Next
 
                     ' The axis end is added only when the last station did not land on it. The
-                    ' comparison is exact, with no rounding.
-                    If mPoint_temp_end.x <> output(output.Count - 1).x Or mPoint_temp_end.y <> output(output.Count - 1).y Then
+                    ' comparison is in plan at 3 decimals.
+                    If Math.Round(mPoint_temp_end.x, 3) <> Math.Round(output(output.Count - 1).x, 3) Or Math.Round(mPoint_temp_end.y, 3) <> Math.Round(output(output.Count - 1).y, 3) Then
                         Dim v As New mikPoint
                         v.x = mPoint_temp_end.x
                         v.y = mPoint_temp_end.y
@@ -666,7 +666,7 @@ Public Class Class_Mikotomi
             Dim d1 = Math.Round(dist2points(strLine, endLine, -1), 3)
             Dim d2 = Math.Round(dist2points(strLine, mpoint, -1), 3)
             Dim d3 = Math.Round(dist2points(endLine, mpoint, -1), 3)
-            If d1 = d2 + d3 Then
+            If d1 = Math.Round(d2 + d3, 3) Then
                 Return True
             Else
                 Return False
@@ -1319,12 +1319,12 @@ Public Class Class_Mikotomi
             ElseIf a >= 0 And a <= 1 Then
                 toReturn(0) = CStr(x)
                 toReturn(1) = CStr(y)
-                toReturn(2) = "intersect"
+                toReturn(2) = "do not intersect"
                 Return toReturn
             ElseIf b >= 0 And b <= 1 Then
                 toReturn(0) = CStr(x)
                 toReturn(1) = CStr(y)
-                toReturn(2) = "intersect"
+                toReturn(2) = "do not intersect"
                 Return toReturn
             Else
                 toReturn(0) = CStr(x)
