@@ -40,7 +40,7 @@ Public Class Class_Varius
             ' This centers the form on the screen showing Form_Main. Example: a 1920 x 1080 screen
             ' at 0,0 and a 400 x 300 form give 960 - 200 = 760 and 540 - 150 = 390.
             bounds_1_right = CInt(boundsVar.Bounds.Left + (boundsVar.Bounds.Right - boundsVar.Bounds.Left) / 2)
-            bounds_1_bottom = CInt(boundsVar.Bounds.Bottom / 2)
+            bounds_1_bottom = CInt(boundsVar.Bounds.Top + (boundsVar.Bounds.Bottom - boundsVar.Bounds.Top) / 2)
 
             startPntX = CInt(bounds_1_right - currentForm.Width / 2)
             startPntY = CInt(bounds_1_bottom - currentForm.Height / 2)
@@ -95,7 +95,7 @@ Public Class Class_Varius
             Dim boundsY = boundsVar.Bounds.Height
 
             Dim ober = sizeForm1.Y - boundsVar.Bounds.Y
-            Dim unten = boundsY - (sizeForm1.Y + form1_Height)
+            Dim unten = boundsVar.Bounds.Y + boundsY - (sizeForm1.Y + form1_Height)
 
             ' Exactly one of the two branches below runs. The form goes above Form_ObjectInfo1
             ' when there is at least as much room above it as below, otherwise below it, always
@@ -151,9 +151,10 @@ Public Class Class_Varius
             frm.StartPosition = FormStartPosition.CenterScreen
             ' ShowDialog blocks the caller until the message box is closed.
             frm.ShowDialog()
+            frm.Dispose()
         Else
             bounds_1_right = CInt(boundsVar.Bounds.Left + (boundsVar.Bounds.Right - boundsVar.Bounds.Left) / 2)
-            bounds_1_bottom = CInt(boundsVar.Bounds.Bottom / 2)
+            bounds_1_bottom = CInt(boundsVar.Bounds.Top + (boundsVar.Bounds.Bottom - boundsVar.Bounds.Top) / 2)
             ' The fixed offsets 210 and 75 are used instead of the dialog's measured size.
             startPntX = CInt(bounds_1_right - 210)
             startPntY = CInt(bounds_1_bottom - 75)
@@ -164,6 +165,7 @@ Public Class Class_Varius
             frm.StartPosition = FormStartPosition.Manual
             frm.Location = New Point(startPntX, startPntY)
             frm.ShowDialog()
+            frm.Dispose()
         End If
 
     End Sub
@@ -199,10 +201,11 @@ Public Class Class_Varius
 
             frm.StartPosition = FormStartPosition.CenterScreen
             frm.ShowDialog()
+            frm.Dispose()
 
         Else
             bounds_1_right = CInt(boundsVar.Bounds.Left + (boundsVar.Bounds.Right - boundsVar.Bounds.Left) / 2)
-            bounds_1_bottom = CInt(boundsVar.Bounds.Bottom / 2)
+            bounds_1_bottom = CInt(boundsVar.Bounds.Top + (boundsVar.Bounds.Bottom - boundsVar.Bounds.Top) / 2)
 
             startPntX = CInt(bounds_1_right - 210)
             startPntY = CInt(bounds_1_bottom - 75)
@@ -219,6 +222,7 @@ Public Class Class_Varius
             frm.Location = New Point(startPntX, startPntY)
 
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -419,6 +423,8 @@ Public Class Class_Varius
         Catch
             Varia.msg_from_server = ""
         Finally
+            If reader2 IsNot Nothing Then reader2.Close()
+            If reader1 IsNot Nothing Then reader1.Close()
         End Try
 
         Dim msg_from_serverClear = msg_from_server.Replace("#", "")
