@@ -12,12 +12,10 @@ Public Class Class_WebControlCommands_
     Public Sub zoomToSelectedPolyline(ByVal webcontrol2 As CefSharp.WinForms.ChromiumWebBrowser, ByVal korifes As List(Of Double), ByVal latMin As Double, ByVal lngMin As Double, ByVal latMax As Double, ByVal lngMax As Double)
         Dim korifesString As String = ""
         ' An empty list throws here, before any script is sent.
-        korifesString = CStr(korifes(0))
+        korifesString = CStr(korifes(0)).Replace(",", ".")
         For i As Integer = 1 To korifes.Count - 1
-            korifesString = korifesString & "," & CStr(korifes(i))
+            korifesString = korifesString & "," & CStr(korifes(i)).Replace(",", ".")
         Next
-
-        korifesString = korifesString.ToString.Replace(",", ".")
 
         ' CefSharp encodes the arguments and calls the page function zoomAndSelectPolyline with
         ' them.
@@ -64,7 +62,7 @@ Public Class Class_WebControlCommands_
 
     Public Sub zoomToSelectedAreaWithoutRectangle(ByVal webcontrol2 As CefSharp.WinForms.ChromiumWebBrowser, ByVal lat1 As Double, ByVal lng1 As Double, ByVal lat2 As Double, ByVal lng2 As Double, ByVal lat3 As Double, ByVal lng3 As Double, ByVal lat4 As Double, ByVal lng4 As Double)
         Dim stmt As String
-        stmt = "var  lat1_1=" & lat1 & ",lng1_1=" & lng1 & ",lat1_2=" & lat2 & ",lng1_2=" & lng2 & ",lat2_1=" & lat3 & ",lng2_1=" & lng3 & ",lat2_2=" & lat4 & ",lng2_2=" & lng4 & ";zoomAndDrawSelectedArea_Without_Rectangle(lat1_1, lng1_1, lat1_2, lng1_2, lat2_1, lng2_1, lat2_2, lng2_2);"
+        stmt = "var  lat1_1=" & lat1.ToString.Replace(",", ".") & ",lng1_1=" & lng1.ToString.Replace(",", ".") & ",lat1_2=" & lat2.ToString.Replace(",", ".") & ",lng1_2=" & lng2.ToString.Replace(",", ".") & ",lat2_1=" & lat3.ToString.Replace(",", ".") & ",lng2_1=" & lng3.ToString.Replace(",", ".") & ",lat2_2=" & lat4.ToString.Replace(",", ".") & ",lng2_2=" & lng4.ToString.Replace(",", ".") & ";zoomAndDrawSelectedArea_Without_Rectangle(lat1_1, lng1_1, lat1_2, lng1_2, lat2_1, lng2_1, lat2_2, lng2_2);"
         CefSharp.WebBrowserExtensions.ExecuteScriptAsync(webcontrol2, stmt)
     End Sub
 
@@ -91,7 +89,7 @@ Public Class Class_WebControlCommands_
 
     Public Sub gotoLaocationWithoutMarker(ByVal webcontrol2 As CefSharp.WinForms.ChromiumWebBrowser, ByVal lat As Double, ByVal Lng As Double)
         Dim stmt As String
-        stmt = "var lat2 = " & lat & ";var lng2 = " & Lng & ";goToLocation2(lat2,lng2);"
+        stmt = "var lat2 = " & lat.ToString.Replace(",", ".") & ";var lng2 = " & Lng.ToString.Replace(",", ".") & ";goToLocation2(lat2,lng2);"
 
 
         CefSharp.WebBrowserExtensions.ExecuteScriptAsync(webcontrol2, stmt)
