@@ -69,16 +69,17 @@ Public Class Class_Xomatismoi3D
        "scene.add(new THREE.AmbientLight(0xffffff,0.9)); var dl=new THREE.DirectionalLight(0xffffff,0.8); dl.position.set(120,200,90); scene.add(dl);" &
         "var ry=window.devicePixelRatio||1; renderer.setPixelRatio(ry);" &
        "camera.lookAt(0,0,0); controls.target=new THREE.Vector3(0,0,0); controls.update();" &
+       "function loop(){ requestAnimationFrame(loop); controls.update(); renderer.render(scene,camera); } loop();" &
        "var viewRadius=250; function setView(r){ viewRadius=Math.max(10,r); }" &
        "var A_state=null,B_state=null,NORMALS_ENABLED=true,SHADING_ENABLED=true,MESH_OPACITY=0.45,DOUBLE_SIDE=true,AXES_VISIBLE=true;var A_vStart=0,B_vStart=0;var A_vCount=0,B_vCount=0;" &
        "function makeMesh(geom, col){" &
          "var g=new THREE.BufferGeometry();" &
          "g.setAttribute('position',new THREE.BufferAttribute(geom.positions,3));" &
-         "g.setIndex(new THREE.BufferAttribute(geom.indices,1));" &
+         "if(geom.indices) g.setIndex(new THREE.BufferAttribute(geom.indices,1));" &
          "if(geom.normals) g.setAttribute('normal', new THREE.BufferAttribute(geom.normals,3));" &
          "var m=new THREE.MeshStandardMaterial({color:col,transparent:true,opacity:MESH_OPACITY,side:DOUBLE_SIDE?THREE.DoubleSide:THREE.FrontSide,metalness:0.05,roughness:0.8,flatShading:!SHADING_ENABLED});" &
          "var mesh=new THREE.Mesh(g,m); return mesh; }" &
-       "function updateMaterials(){ scene.traverse(function(o){ if(o.isMesh && o.material){ o.material.opacity=MESH_OPACITY; o.material.needsUpdate=true; } }); }" &
+       "function updateMaterials(){ scene.traverse(function(o){ if(o.isMesh && o.material){ o.material.opacity=MESH_OPACITY; o.material.flatShading=!SHADING_ENABLED; o.material.side=DOUBLE_SIDE?THREE.DoubleSide:THREE.FrontSide; o.material.needsUpdate=true; } }); }" &
        "function setShading(m){ SHADING_ENABLED=!!m; updateMaterials(); }" &
        "function setDoubleSide(m){ DOUBLE_SIDE=!!m; updateMaterials(); }" &
        "function toggleAxes(){" &
@@ -102,9 +103,9 @@ Public Class Class_Xomatismoi3D
             "var u=new Float32Array(nVerts); ark[t]=u; u[i]+=ax; arr[i]+=ay; arr[i+1]+=az; }" &
         "var ark={};" &
         "for(var k=0;k<idx.length;k+=3){ ia=idx[k], ib=idx[k+1], ic=idx[k+2];" &
-            "ax=pos[ia*3]], ay=pos[ia*3+1], az=pos[ia*3+2];" &
-            "bx=pos[ib*3]], by=pos[ib*3+1], bz=pos[ib*3+2];" &
-            "cx=pos[ic*3]], cy=pos[ic*3+1], cz=pos[ic*3+2];" &
+            "ax=pos[ia*3], ay=pos[ia*3+1], az=pos[ia*3+2];" &
+            "bx=pos[ib*3], by=pos[ib*3+1], bz=pos[ib*3+2];" &
+            "cx=pos[ic*3], cy=pos[ic*3+1], cz=pos[ic*3+2];" &
             "ux=bx-ax, uy=by-ay, uz=bz-az;" &
             "vx=cx-ax, vy=cy-ay, vz=cz-az;" &
             "add(nx,ux,uy,uz); add(ny,ux,uy,uz); add(nz,ux,uy,uz);" &
@@ -120,9 +121,15 @@ Public Class Class_Xomatismoi3D
            "disposeGroup(A_group); disposeGroup(MESH_A_GROUP);" &
            "disposeGroup(B_group); disposeGroup(MESH_B_GROUP_LINES);" &
            "A_state=A_obj; B_state=B_obj;" &
+           "refreshOverlays();" &
        "}" &
        "function setEdgesOverMeshesEnabled(on, offset){ EDGES_OVER_MESHES_ENABLED = !!on; if(typeof offset==='number') EDGES_OVER_MESHES_OFFSET=offset; }" &
        "window.setEdgesOverMeshesEnabled = setEdgesOverMeshesEnabled;" &
+       "var A_group=null,B_group=null,MESH_A_GROUP=null,MESH_B_GROUP_LINES=null;" &
+       "function refreshOverlays(){ disposeGroup(A_group); disposeGroup(B_group); A_group=null; B_group=null;" &
+           "var ga=processMeshGeom(A_state), gb=processMeshGeom(B_state);" &
+           "if(ga){ A_group=new THREE.Group(); A_group.add(makeMesh(ga,0x3399ff)); scene.add(A_group); }" &
+           "if(gb){ B_group=new THREE.Group(); B_group.add(makeMesh(gb,0xff9933)); scene.add(B_group); } }" &
 " function drawAxes(n){ if(AXES){ scene.remove(AXES); var L=(n|0)||AXES.geometry.getAttribute('position').count/2; scene.add(AXES);} }" &
 "window.drawAxes=drawAxes;" &
        "function setMeshesFromFloats(A_pos, A_idx, B_pos, B_idx){" &
@@ -132,7 +139,8 @@ Public Class Class_Xomatismoi3D
            "B_state=(B_pos&&B_idx)?{positions:B_pos,indices:B_idx}:null;" &
            "refreshOverlays();" &
        "}" &
-       "var AXES=drawAxesFixed thw thn gwriso apo pera"
+       "var AXES=new THREE.AxesHelper(viewRadius); AXES.visible=AXES_VISIBLE; scene.add(AXES);" &
+       "</script></body></html>"
     End Function
 
     ''' <summary>
