@@ -763,8 +763,7 @@ Partial Public Class Class_XomatismoiLorlefen
                 Clipper2Lib.JoinType.Miter,
                 Clipper2Lib.EndType.Polygon,
                 miterLimit,
-                CInt(arcTolerance),
-                0.0)
+                arcTolerance:=arcTolerance)
 
             ' Shrinking by more than the ring's half-width leaves no path, which gives an empty
             ' list.
