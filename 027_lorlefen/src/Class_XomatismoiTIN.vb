@@ -640,6 +640,11 @@ Public Class Class_XomatismoiTIN
                     Dim hi = Double.NegativeInfinity
 
                     For Each t In used
+                        lo = Math.Min(lo, Math.Min(H - t.P0.Z, Math.Min(H - t.P1.Z, H - t.P2.Z)))
+                        hi = Math.Max(hi, Math.Max(H - t.P0.Z, Math.Max(H - t.P1.Z, H - t.P2.Z)))
+                    Next
+
+                    For Each t In used
                         Dim d0 = H - t.P0.Z
                         Dim d1 = H - t.P1.Z
                         Dim d2 = H - t.P2.Z
@@ -730,6 +735,11 @@ Public Class Class_XomatismoiTIN
                     Dim hi = Double.NegativeInfinity
 
                     For Each pr In pairs
+                        lo = Math.Min(lo, Math.Min(pr.Item2.P0.Z - pr.Item1.P0.Z, Math.Min(pr.Item2.P1.Z - pr.Item1.P1.Z, pr.Item2.P2.Z - pr.Item1.P2.Z)))
+                        hi = Math.Max(hi, Math.Max(pr.Item2.P0.Z - pr.Item1.P0.Z, Math.Max(pr.Item2.P1.Z - pr.Item1.P1.Z, pr.Item2.P2.Z - pr.Item1.P2.Z)))
+                    Next
+
+                    For Each pr In pairs
                         Dim ta As Tri = pr.Item1
                         Dim tb As Tri = pr.Item2
                         ' Colour follows B - A at shared vertex positions. Geometry and shading
@@ -811,6 +821,8 @@ Public Class Class_XomatismoiTIN
         nx = uy * vz - uz * vy
         ny = uz * vx - ux * vz
         nz = ux * vy - uy * vx
+        ' The normal is turned to face upward whatever the vertex order in plan.
+        If nz < 0 Then nx = -nx : ny = -ny : nz = -nz
         Dim norm = Math.Sqrt(nx * nx + ny * ny + nz * nz)
         ' A triangle with zero area keeps a zero normal, which Shade turns into the minimum
         ' brightness factor.
