@@ -186,7 +186,7 @@ Public Class Class_importPointsViewMap
         ' event.
         If webView.CoreWebView2 Is Nothing Then Await webView.EnsureCoreWebView2Async(Nothing)
         webView.DefaultBackgroundColor = Color.White
-        webView.NavigateToString(GenerateLocalXYHtml())
+        webView.NavigateToString(aerialJsAndCss(GenerateLocalXYHtml()))
         Await WaitForNavCompleted()
 
         Dim json As String = Await webView.ExecuteScriptAsync("JSON.stringify({status:'ok'});")
@@ -204,13 +204,13 @@ Public Class Class_importPointsViewMap
         End If
 
         Dim script As String = GeneratePointsScript(points)
-        ' Clearing first removes points left from earlier calls. This overload passes no drawPath
-        ' flag, so renderMapPoints gets three arguments.
+        ' Clearing first removes points left from earlier calls. This overload takes no drawPath
+        ' flag, so the default true is passed as drawPath.
         Await webView.ExecuteScriptAsync("if(window.clearMap) window.clearMap();")
 
         Dim renderScript As String = String.Format("(function(){{" &
             "const scene=JSON.parse('{0}');" &
-            "if(window.renderMapPoints) window.renderMapPoints(scene,{1},{2});" &
+            "if(window.renderMapPoints) window.renderMapPoints(scene,true,{1},{2});" &
             "}})();", EscapeJs(script), showNames.ToString().ToLowerInvariant(), showCodes.ToString().ToLowerInvariant())
 
         Await webView.ExecuteScriptAsync(renderScript)
@@ -296,6 +296,7 @@ Public Class Class_importPointsViewMap
         End If
 
         webView.NavigateToString(html)
+        Await WaitForNavCompleted()
         isReady = True
 
     End Function
