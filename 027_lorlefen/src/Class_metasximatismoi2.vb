@@ -97,23 +97,20 @@ Public Class Class_metasximatismoi2
 
         ' coordinate points to calculate the transformation
         Public Sub StartCoordsCalculation(StartCoordsCalculation As List(Of Double))
-            ' Clear acts on the list held before. After an earlier call that is the caller's own
-            ' list, so that list is emptied. The new list is stored by reference, not copied.
-            Me.startCoords.Clear()
+            ' The list held before is dropped, not emptied, so a list handed in earlier stays
+            ' intact. The new list is stored by reference, not copied.
             Me.startCoords = StartCoordsCalculation
         End Sub
 
         ' the tranformation points of the calculation
         Public Sub EndCoordsCalculation(EndCoordsCalculation As List(Of Double))
-            Me.endCoords.Clear()
             Me.endCoords = EndCoordsCalculation
         End Sub
 
         ' coords to be transformed
         Public Sub CoordsToTransform(CoordsToTransform As List(Of Double))
             ' to be transformed coords
-            Me.coordsToTrans.Clear()
-            ' calculate_parameteres clears this list, so set it after fitting, not before.
+            ' calculate_parameteres replaces this list, so set it after fitting, not before.
             Me.coordsToTrans = CoordsToTransform
         End Sub
 
@@ -316,7 +313,7 @@ Public Class Class_metasximatismoi2
             Me.meanYs = 0.0
             Me.rmsX = 0.0
             Me.rmsY = 0.0
-            Me.coordsToTrans.Clear()
+            Me.coordsToTrans = New List(Of Double)
             Me.transCoords.Clear()
             Me.dxdyList.Clear()
             ' calculates the means of the input x_,y_, xr_, yr_
@@ -359,12 +356,10 @@ Public Class Class_metasximatismoi2
                 Return
             End If
 
-            Me.startCoords.Clear()
             ' The input lists are kept by reference. A caller changing them before the next call
             ' changes the fit.
             Me.startCoords = StartCoordsCalculation
 
-            Me.endCoords.Clear()
             Me.endCoords = EndCoordsCalculation
 
             Me.a_param = 0
@@ -377,7 +372,7 @@ Public Class Class_metasximatismoi2
             Me.rmsX = 0.0
             Me.rmsY = 0.0
 
-            Me.coordsToTrans.Clear()
+            Me.coordsToTrans = New List(Of Double)
             Me.transCoords.Clear()
             Me.dxdyList.Clear()
 
@@ -454,19 +449,16 @@ Public Class Class_metasximatismoi2
 
         ' coordinate points to calculate the transformation
         Public Sub StartCoordsCalculation(StartCoordsCalculation As List(Of Double))
-            Me.startCoords.Clear()
             Me.startCoords = StartCoordsCalculation
         End Sub
 
         ' the tranformation points of the calculation
         Public Sub EndCoordsCalculation(EndCoordsCalculation As List(Of Double))
-            Me.endCoords.Clear()
             Me.endCoords = EndCoordsCalculation
         End Sub
 
         ' points to be transformed
         Public Sub CoordsToTransform(CoordsToTransform As List(Of Double))
-            Me.coordsToTrans.Clear()
             Me.coordsToTrans = CoordsToTransform
         End Sub
 
@@ -582,7 +574,7 @@ Public Class Class_metasximatismoi2
             rmsX = 0
             rmsY = 0
 
-            Me.coordsToTrans.Clear()
+            Me.coordsToTrans = New List(Of Double)
             Me.transCoords.Clear()
             Me.dxdyList.Clear()
 
@@ -714,13 +706,11 @@ Public Class Class_metasximatismoi2
                 Return
             End If
 
-            Me.startCoords.Clear()
             Me.startCoords = StartCoordsCalculation
 
-            Me.endCoords.Clear()
             Me.endCoords = EndCoordsCalculation
 
-            Me.coordsToTrans.Clear()
+            Me.coordsToTrans = New List(Of Double)
             Me.transCoords.Clear()
             Me.dxdyList.Clear()
 
