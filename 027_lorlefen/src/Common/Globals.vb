@@ -38,7 +38,7 @@ Module Globals
 
         ' BOX lists longitude before latitude for each corner, min corner first. W and H come from
         ' GetImageSize, not from viewSize.
-        Return "&BOX=" + minCornerWgs.Lng.ToString + "," + minCornerWgs.Lat.ToString + "," + maxCornerWgs.Lng.ToString + "," + maxCornerWgs.Lat.ToString + "&W=" + imageSize.Width.ToString + "&H=" + imageSize.Height.ToString + "&DPI=304.8"
+        Return "&BOX=" + minCornerWgs.Lng.ToString(System.Globalization.CultureInfo.InvariantCulture) + "," + minCornerWgs.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) + "," + maxCornerWgs.Lng.ToString(System.Globalization.CultureInfo.InvariantCulture) + "," + maxCornerWgs.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) + "&W=" + imageSize.Width.ToString + "&H=" + imageSize.Height.ToString + "&DPI=304.8"
     End Function
     ''' <summary>
     ''' The longer side becomes MaxImageSize and the other keeps the aspect ratio: 1200x600 gives
@@ -61,8 +61,12 @@ Module Globals
         ' InvalidCastException here.
         Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(url)
         Dim response As System.Net.HttpWebResponse = request.GetResponse
-        Dim image As System.Drawing.Image = System.Drawing.Image.FromStream(response.GetResponseStream)
-        response.Close()
+        Dim image As System.Drawing.Image
+        Try
+            image = System.Drawing.Image.FromStream(response.GetResponseStream)
+        Finally
+            response.Close()
+        End Try
         Return image
     End Function
 End Module
