@@ -37,7 +37,7 @@ Partial Public Class Form1
                 ' Errors while closing an existing viewer are ignored, so the new selection still
                 ' goes ahead.
                 If Application.OpenForms.OfType(Of Form_GoogleMap_2)().Any() Then
-                    For Each frm As Form In My.Application.OpenForms
+                    For Each frm As Form In My.Application.OpenForms.Cast(Of Form)().ToList()
                         If frm.Name = "" Then frm.Close()
                     Next
                 End If
@@ -288,6 +288,7 @@ Partial Public Class Form1
             wmsForm.WindowState = FormWindowState.Maximized
             wmsForm.Show()
         Catch ex As Exception
+            CadGlobals.ShowMessage(ex.Message, "")
         End Try
     End Sub
 
