@@ -60,33 +60,32 @@ Partial Public Class Form1
                 y = clsVar.MinY
                 xText = x.ToString().Replace("", "")
                 yText = y.ToString().Replace("", "")
-                ' Concatenating a Double with & formats it using the current thread culture, so
-                ' the written decimal separator depends on that culture.
-                line = x & "" & y
+                ' The values are written in the invariant culture, not in the current thread culture.
+                line = x.ToString(CultureInfo.InvariantCulture) & "" & y.ToString(CultureInfo.InvariantCulture)
                 writer.WriteLine(line)
                 x = clsVar.MinX
                 y = clsVar.MaxY
                 xText = x.ToString().Replace("", "")
                 yText = y.ToString().Replace("", "")
-                line = x & "" & y
+                line = x.ToString(CultureInfo.InvariantCulture) & "" & y.ToString(CultureInfo.InvariantCulture)
                 writer.WriteLine(line)
                 x = clsVar.MaxX
                 y = clsVar.MaxY
                 xText = x.ToString().Replace("", "")
                 yText = y.ToString().Replace("", "")
-                line = x & "" & y
+                line = x.ToString(CultureInfo.InvariantCulture) & "" & y.ToString(CultureInfo.InvariantCulture)
                 writer.WriteLine(line)
                 x = clsVar.MaxX
                 y = clsVar.MinY
                 xText = x.ToString().Replace("", "")
                 yText = y.ToString().Replace("", "")
-                line = x & "" & y
+                line = x.ToString(CultureInfo.InvariantCulture) & "" & y.ToString(CultureInfo.InvariantCulture)
                 writer.WriteLine(line)
                 x = clsVar.MinX
                 y = clsVar.MinY
                 xText = x.ToString().Replace("", "")
                 yText = y.ToString().Replace("", "")
-                line = x & "" & y
+                line = x.ToString(CultureInfo.InvariantCulture) & "" & y.ToString(CultureInfo.InvariantCulture)
                 writer.WriteLine(line)
                 writer.Close()
                 Try
