@@ -132,7 +132,7 @@ Partial Public Class Form1
                 newPoint.Y = Math.Round(onePoint.Y, 2)
 
                 ' Προσθέτω μόνο αν δεν υπάρχει ήδη το ίδιο X, Y
-                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) p.X = newPoint.X AndAlso p.Y = newPoint.Y) Then
+                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) Math.Round(p.X, 2) = newPoint.X AndAlso Math.Round(p.Y, 2) = newPoint.Y) Then
                     Class_DtmLorlefen.TempPointsForDtm.Add(onePoint)
                 End If
 
@@ -155,7 +155,7 @@ Partial Public Class Form1
                 newPoint.Y = Math.Round(onePoint.Y, 2)
 
                 ' Προσθέτω μόνο αν δεν υπάρχει ήδη το ίδιο X, Y
-                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) p.X = newPoint.X AndAlso p.Y = newPoint.Y) Then
+                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) Math.Round(p.X, 2) = newPoint.X AndAlso Math.Round(p.Y, 2) = newPoint.Y) Then
                     Class_DtmLorlefen.TempPointsForDtm.Add(onePoint)
                 End If
 
@@ -179,7 +179,7 @@ Partial Public Class Form1
                 newPoint.Y = Math.Round(onePoint.Y, 2)
 
                 ' Προσθέτω μόνο αν δεν υπάρχει ήδη το ίδιο X, Y
-                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) p.X = newPoint.X AndAlso p.Y = newPoint.Y) Then
+                If Not Class_DtmLorlefen.TempPointsForDtm.Any(Function(p) Math.Round(p.X, 2) = newPoint.X AndAlso Math.Round(p.Y, 2) = newPoint.Y) Then
                     Class_DtmLorlefen.TempPointsForDtm.Add(onePoint)
                 End If
 
@@ -261,7 +261,7 @@ Partial Public Class Form1
 
         Try
 
-            ' The loop ends only through the key check below or an exception. An exception skips
+            ' The loop ends through the key check below, the "[]" entry or an exception. An exception skips
             ' the total-count message and reports a user cancel.
             While True  'αυτό είναι ένα infinite loop
 
@@ -280,9 +280,9 @@ Partial Public Class Form1
                 If Not (Not String.IsNullOrEmpty(kwd_BreakLine) AndAlso kwd_BreakLine <> "") Then
                     Continue While
                 End If
-                ' An entry of "[]" also restarts the prompt. It does not end the loop.
+                ' An entry of "[]" ends the loop.
                 If kwd_BreakLine = "[]" Then
-                    Continue While
+                    Exit While
                 End If
 
                 ' Only an even, non-empty count forms whole X,Y pairs. Other input adds nothing
@@ -395,7 +395,7 @@ Partial Public Class Form1
         End If
 
         'έλεγχος αν βρέθηκαν τουλάχιστον 3 σημέια στον αυτοκαντ ώστε να έχει νόημα η πολυγωνική γραμμή
-        If UBound(Kovw) < 5 Then
+        If Kovw Is Nothing OrElse UBound(Kovw) < 5 Then
             ' UBound below 5 means fewer than 6 values, i.e. fewer than three X,Y vertices. Three
             ' vertices fill indices 0 to 5.
             Class_Varius.lorlefen_message5(version, "Λίγα σημεία στην πολυγωνική γραμμή για να έχει νόημα να υπάρχει.", "Επιλέξτε Σημεία για το DTM")
@@ -403,7 +403,7 @@ Partial Public Class Form1
         End If
 
         ' Values are read as consecutive X,Y pairs, and Z is not set on boundary vertices.
-        For i As Integer = 0 To Kovw.Length - 1 Step 2
+        For i As Integer = 0 To Kovw.Length - 2 Step 2
 
             Dim OnePoint As New Class_DtmLorlefen.DtmPoint()
             OnePoint.X = Kovw(i)
