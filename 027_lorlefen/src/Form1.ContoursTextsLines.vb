@@ -344,14 +344,14 @@ Partial Public Class Form1
                     w.Close()
                 End Try
             End If
-            ' This block runs even when the selection was empty or nothing was written.
+            ' This block runs after every selection, but the file is opened only when the selection returned coordinates.
             ' Process.Start then receives whatever FileName the dialog holds, and any exception it
             ' raises is ignored.
             Try
                 ' There is a pause of time_message milliseconds before the saved file is opened
                 ' with the program associated with .txt.
                 System.Threading.Thread.Sleep(time_message)
-                System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
+                If s7.Count > 0 Then System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
             Catch ex As Exception
 
             End Try
