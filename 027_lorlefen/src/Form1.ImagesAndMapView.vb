@@ -52,7 +52,8 @@ Partial Public Class Form1
                 Loop
             End If
         Catch ex As Exception
-            ' Exits silently; the lists stay cleared and no form opens.
+            ' Shows the error and exits; the lists stay cleared and no form opens.
+            GlobalState.GlobalModule.ShowMessage(ex.Message, "")
             Exit Sub
         End Try
 
