@@ -52,7 +52,8 @@ Public Class Form_AnixiKtimatologioy
         ' (diplP). Example: area 10000, perimeter 400, c 0.5 gives (100 + 1)^2 - 10000 = 201.
         Dim anoxi As Double = ((Math.Sqrt(embadon) + 2.0 * c) ^ 2 - embadon) * (perimetros / diplP)
         anoxi = Math.Round(anoxi, 2)
-        ' The status text is set only here, so it stays after later uncapped results.
+        ' The status text is cleared on each calculation and set only when the cap applies.
+        ToolStripStatusLabel2.Text = ""
         If anoxi > embadon * 0.07 Then
             anoxi = Math.Round(embadon * 0.07, 2)
             ToolStripStatusLabel2.Text = "Η ανοχή δεν μπορεί να είναι μεγαλύτερη από το 7% του εμβαδού."
