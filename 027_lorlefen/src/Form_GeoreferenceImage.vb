@@ -61,6 +61,10 @@ Public Class Form_GeoreferenceImage
         SaveFileDialog1.ShowDialog(Me)
         ' An empty name means the dialog was dismissed, and the worker is not started.
         If SaveFileDialog1.FileName = "" Then
+            Bt_cancel.Enabled = False
+            Btn_calculate_parameters.Enabled = True
+            Btn_epilogi_tmimatos_eikonas.Enabled = True
+            Btn_georef_image.Enabled = True
             Exit Sub
         Else
             filename_Transformed_image = SaveFileDialog1.FileName
@@ -96,7 +100,7 @@ Public Class Form_GeoreferenceImage
 
         ' Xstart, Ystart, XEnd , Yend, DX, DY,
         ' Adding a row to our grid and setting its values
-        DataGridView1.Rows.Add(ControlPoints_ImageToGcp.Count - 1)
+        DataGridView1.Rows.Add(ControlPoints_ImageToGcp.Count \ 2)
         ' The point lists are flat x,y sequences, so each two entries make one row. For example,
         ' index 4 is row 2 and is labelled pair 3.
         For index = 0 To ControlPoints_ImageToGcp.Count - 1 Step 2
@@ -504,7 +508,7 @@ Public Class Form_GeoreferenceImage
             Next
         End If
         Dim name As String = filename_Transformed_image
-        transformedImage.Save(name)
+        transformedImage.Save(name, System.Drawing.Imaging.ImageFormat.Tiff)
         Dim length As Double = length_x
         ' The image is placed at the lower-left corner of the bounding box, with length_x giving
         ' its width in drawing units.
@@ -696,6 +700,8 @@ Public Class Form_GeoreferenceImage
             ' On any failure both crop lists are emptied, so a partial crop is never left behind.
             CoordsOfImageToGeoref.Clear()
             TransformedCoordsOfImageToGeoref.Clear()
+            Me.Show()
+            MsgBox(ex.Message)
         End Try
 #Enable Warning
     End Sub
