@@ -46,7 +46,7 @@ Public Class Form_InsertKaek2
             For Each pattern In patterns
                 Dim m As Match = Regex.Match(html, pattern, RegexOptions.IgnoreCase Or RegexOptions.Singleline)
                 If m.Success Then
-                    coordMatch = m.Groups(2).Value
+                    coordMatch = m.Groups(1).Value
                     Exit For
                 End If
             Next
@@ -55,7 +55,7 @@ Public Class Form_InsertKaek2
 
             ' Παράδειγμα: srid=-2100192~-2100300~...~-2100192@@4232473~4232473~...~4232473
             Dim lastEq As Integer = coordMatch.LastIndexOf("="c)
-            Dim part = If(lastEq > -1, coordMatch.Substring(0, lastEq), coordMatch)
+            Dim part = If(lastEq > -1, coordMatch.Substring(lastEq + 1), coordMatch)
             ' Βρίσκουμε το δεύτερο @
             Dim atCount As Integer = 0
             Dim secondAtIdx As Integer = -1
