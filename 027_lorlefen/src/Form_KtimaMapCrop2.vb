@@ -79,11 +79,11 @@ Public Class form_KtimaMapCrop2
     End Sub
 
     ''' <summary>
-    ''' Loads the file at once but leaves ImagePath unchanged. BtnSave_Click finds the sidecar from
-    ''' ImagePath, not from the file shown.
+    ''' Loads the file at once and, when it loads, sets ImagePath to it. BtnSave_Click finds the
+    ''' sidecar from ImagePath.
     ''' </summary>
     Public Sub OpenImageFromHost(ByVal filePath As String)
-        LoadImageToPictureBox(filePath)
+        If LoadImageToPictureBox(filePath) Then Me.ImagePath = filePath
     End Sub
     Public Property ImagePath As String
 
