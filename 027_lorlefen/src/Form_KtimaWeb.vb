@@ -37,14 +37,17 @@ Public Class Form_KtimaWeb
         Try
             Dim url As String = CES_SERVER & "/WebServiceCadastreWB.asmx/getMbr?id=" & inputRegCode
             Dim request As WebRequest = WebRequest.Create(url)
-            Dim response As WebResponse = request.GetResponse()
-            dataStream = response.GetResponseStream()
-            reader = New StreamReader(dataStream)
-            responseFromServer = reader.ReadToEnd()
-            reader.Close()
-            dataStream.Close()
-            Return responseFromServer
+            Using response As WebResponse = request.GetResponse()
+                dataStream = response.GetResponseStream()
+                reader = New StreamReader(dataStream)
+                responseFromServer = reader.ReadToEnd()
+                reader.Close()
+                dataStream.Close()
+                Return responseFromServer
+            End Using
         Catch ex As Exception
+            If reader IsNot Nothing Then reader.Dispose()
+            If dataStream IsNot Nothing Then dataStream.Dispose()
             responseFromServer = ""
             Return responseFromServer
         End Try
@@ -176,6 +179,10 @@ Public Class Form_KtimaWeb
             fullfn = userProjectResultFolder & "\" & fn
             Dim im As Bitmap = New Bitmap(bitmapCropped)
             im.Save(fullfn, ImageFormat.Jpeg)
+            im.Dispose()
+            g.Dispose()
+            bitmapCropped.Dispose()
+            destImage.Dispose()
 
             ' tbx4/tbx1 hold the maximum and minimum X, and tby2/tby1 the maximum and minimum Y,
             ' following the corner order set in ToolStripButton1_Click. The text is converted to
@@ -280,7 +287,9 @@ Public Class Form_KtimaWeb
                 HeightY_ = Math.Abs(e.Y - startY_)
                 startX1_ = Math.Min(e.X, startX_)
                 startY1_ = Math.Min(e.Y, startY_)
-                PictureBoxKtimaWeb2.CreateGraphics.DrawRectangle(cropPen, startX1_, startY1_, WidthX_, HeightY_)
+                Using gr As Graphics = PictureBoxKtimaWeb2.CreateGraphics()
+                    gr.DrawRectangle(cropPen, startX1_, startY1_, WidthX_, HeightY_)
+                End Using
             End If
             GC.Collect()
 
@@ -354,12 +363,11 @@ Public Class Form_KtimaWeb
             dwgFn = ""
             SaveFileDialog1.Title = "Αποθήκευση Διορθωμένων Ορθογωνικων Συντεταγμένων"
             SaveFileDialog1.Filter = "text file |*.txt"
-            SaveFileDialog1.ShowDialog(Me)
+            Dim saveResult As DialogResult = SaveFileDialog1.ShowDialog(Me)
             Try
-                If Not SaveFileDialog1.FileName = "" Then
+                If saveResult = DialogResult.OK AndAlso Not SaveFileDialog1.FileName = "" Then
                     userTransfromFileName = SaveFileDialog1.FileName
-                    ' Overwrites any existing file. Cancelling the dialog leaves FileName empty,
-                    ' and nothing is written.
+                    ' Overwrites any existing file. Cancelling the dialog writes nothing.
                     Dim filePt0 As New System.IO.StreamWriter(SaveFileDialog1.FileName, False)
                     filePt0.WriteLine(Math.Round(p1.X, 3) & "," & Math.Round(p1.Y, 3))
                     filePt0.WriteLine(Math.Round(p2.X, 3) & "," & Math.Round(p2.Y, 3))
@@ -368,7 +376,7 @@ Public Class Form_KtimaWeb
                     filePt0.Close()
                 End If
             Catch ex As Exception
-                MsgBox("")
+                MessageBox.Show(ex.Message, "error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
 
@@ -382,6 +390,7 @@ Public Class Form_KtimaWeb
             PictureBoxKtimaWeb.BringToFront()
             PictureBoxKtimaWeb2.SendToBack()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
