@@ -125,9 +125,11 @@ Check Information from Help Button", "Coordinate Error")
                         ShowMessage("Your selection does not correspond proportionally or there is an Error in Coordinate Transformation Library or in Values input in text boxes
 Επιλέξατε περιοχή αποκοπής {0:f} Χ {1:f}
 Συμβουλή: Μετακινήστε το ορθογώνιο αποκοπής ώστε να είναι σε περιοχή που φαίνεται οτι προορίζεται να εξαχθεί", "Error in Script Language Support")
+                        Me.Show()
                         Exit Sub
                     End If
                 Catch ex As Exception
+                    Me.Show()
                     Exit Sub
                 End Try
 
@@ -232,9 +234,13 @@ Check Information from Help Button", "Coordinate Error")
         ' TopMost is set for the capture so no other window covers the web view in the screenshot.
         Me.TopMost = True
         Me.BringToFront()
+        Dim oldZoomArea As Bitmap = SelectedZoomArea
+        Dim oldImage As Image = PB_KtimaImage.Image
         SelectedZoomArea = Screenshot(WebViewKtimaWeb)
         ' The PictureBox gets its own copy of the screenshot.
         PB_KtimaImage.Image = New Bitmap(SelectedZoomArea)
+        If oldZoomArea IsNot Nothing Then oldZoomArea.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PB_KtimaImage.BringToFront()
         Me.TopMost = False
     End Sub
@@ -248,6 +254,8 @@ Check Information from Help Button", "Coordinate Error")
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 x1 = e.X
                 y1 = e.Y
+                DWidth = 0
+                DHeight = 0
                 cropPen = New Pen(cropPenColor, cropPenSize)
                 cropPen.DashStyle = cropDashStyle
             End If
@@ -263,7 +271,7 @@ Check Information from Help Button", "Coordinate Error")
     Private Sub Me_PB_KtimaImage_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PB_KtimaImage.MouseUp
         Try
             PB_KtimaImage.Cursor = Cursors.Default
-            isSelectable = True
+            isSelectable = e.Button = System.Windows.Forms.MouseButtons.Left AndAlso DWidth > 0 AndAlso DHeight > 0
         Catch ex As Exception
         End Try
     End Sub
@@ -284,7 +292,9 @@ Check Information from Help Button", "Coordinate Error")
                 DHeight = Math.Abs(e.Y - y1)
                 rectangleX = Math.Min(e.X, x1)
                 rectangleY = Math.Min(e.Y, y1)
-                PB_KtimaImage.CreateGraphics().DrawRectangle(cropPen, rectangleX, rectangleY, DWidth, DHeight)
+                Using pbGraphics As Graphics = PB_KtimaImage.CreateGraphics()
+                    pbGraphics.DrawRectangle(cropPen, rectangleX, rectangleY, DWidth, DHeight)
+                End Using
             End If
 
             GC.Collect()
@@ -322,6 +332,8 @@ Check Information from Help Button", "Coordinate Error")
 
         Dim g As Graphics = Graphics.FromImage(cropArea)
         g.DrawImage(bitmap2Crop, 0, 0, cropRectangle, GraphicsUnit.Pixel)
+        g.Dispose()
+        bitmap2Crop.Dispose()
         Dim SaveImage As String = Nothing
         ' The JPEG is saved beside the current drawing as Map_<name>.jpg, and a later import
         ' overwrites it.
@@ -335,6 +347,8 @@ Check Information from Help Button", "Coordinate Error")
 
 
         bmp1.Save(SaveImage, System.Drawing.Imaging.ImageFormat.Jpeg)
+        bmp1.Dispose()
+        cropArea.Dispose()
 
 
         Dim XDista As Double = WCSMaxX - WCSMinX
@@ -432,7 +446,7 @@ Check Information from Help Button", "Coordinate Error")
             System.IO.Directory.CreateDirectory(userProfileCache)
         End If
         ' Initialize WebView2
-        Dim env As CoreWebView2Environment = Await CoreWebView2Environment.CreateAsync(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory), Nothing, Nothing)
+        Dim env As CoreWebView2Environment = Await CoreWebView2Environment.CreateAsync(Nothing, userProfileCache, Nothing)
         Dim FrmWebview As Microsoft.Web.WebView2.WinForms.WebView2 = Me.WebViewKtimaWeb
         ' Source is assigned only after this completes, so the control uses env and not a default
         ' environment.
