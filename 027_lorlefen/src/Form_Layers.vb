@@ -27,11 +27,12 @@ Public Class Form_Layers
         Try
             Form_main.cadCommands.exportDwgToDxf(dxfPath)
         Catch e As Exception
-
+            Form_main.ShowMessage(e.Message, "")
+            Return
         End Try
 
-        ' This waits for the DXF to be written. A failed save is swallowed, and the read then
-        ' leaves the list empty.
+        ' This waits for the DXF to be written. A failed save is reported, and the read is
+        ' skipped.
         Threading.Thread.Sleep(My.Settings.time_wait_order_execute_value_2)
         Try
             Class_DxfToCad.GetLayersListFromDxf(dxfPath, listOflayers)
@@ -132,6 +133,7 @@ Public Class Form_Layers
             ' This is set only when every step above succeeded.
             initsLayerCompleted = True
         Catch ex As Exception
+            Form_main.ShowMessage(ex.Message, "")
         End Try
         ' This runs even after a failure, so the user can always retry.
         Button1.Enabled = True
@@ -176,11 +178,13 @@ Public Class Form_Layers
                 Try
                     Dim text As String = GetDrawingName()
                     ' A failed set-current reloads the layers only when the drawing name has
-                    ' changed; otherwise the list is left as it is.
+                    ' changed; otherwise the list is left as it is and a picked layer's error is shown.
                     If text <> drawingName Then
                         InsertListOfLayersToListBox()
                         drawingName = text
                         TBDrawingName.Text = drawingName
+                    ElseIf LB_layers.SelectedItem IsNot Nothing Then
+                        Form_main.ShowMessage(ex.Message, "")
                     End If
                 Catch ex2 As Exception
                 End Try
