@@ -150,7 +150,7 @@ Partial Class Form_Settings
         ' 
         ' NumericUpDown_ScriptTimes
         ' 
-        NumericUpDown_ScriptTimes.Increment = New Decimal(New Integer() {500, 0, 0, 0})
+        NumericUpDown_ScriptTimes.Increment = New Decimal(New Integer() {1, 0, 0, 0})
         NumericUpDown_ScriptTimes.Location = New System.Drawing.Point(176, 115)
         NumericUpDown_ScriptTimes.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
         NumericUpDown_ScriptTimes.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
