@@ -31,6 +31,10 @@ Public Class Form_TheasiOrtofotoxarton
     ''' further effect.
     ''' </summary>
     Public Sub mapBroswerLoaded()
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(AddressOf mapBroswerLoaded))
+            Return
+        End If
         Timer1.Start()
     End Sub
     Private Sub Form_ShowMapoforos_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -195,8 +199,8 @@ Public Class Form_TheasiOrtofotoxarton
         Dim LocationScript1 As String = "document.getElementsByClassName('EditShape').item(0).click()"
         MapBrowser.ExecuteScriptAsync(LocationScript1)
 
-        Dim LocationScript2a As String = "document.getElementsByClassName('Xlist').item(0).value = """ & XcoordEgsa & """"
-        Dim LocationScript2b As String = "document.getElementsByClassName('Ylist').item(0).value = """ & YcoordEgsa & """"
+        Dim LocationScript2a As String = "document.getElementsByClassName('Xlist').item(0).value = """ & XcoordEgsa.ToString(System.Globalization.CultureInfo.InvariantCulture) & """"
+        Dim LocationScript2b As String = "document.getElementsByClassName('Ylist').item(0).value = """ & YcoordEgsa.ToString(System.Globalization.CultureInfo.InvariantCulture) & """"
 
         MapBrowser.ExecuteScriptAsync(LocationScript2a)
         MapBrowser.ExecuteScriptAsync(LocationScript2b)
