@@ -336,15 +336,15 @@ Public Class Form_Tools
     Private Sub BtnEpoleodomia_Click(sender As Object, e As EventArgs) Handles BtnEpoleodomia.Click
         ' The ktimanet URL takes coord_x from longitude and coord_y from latitude. This is the
         ' reverse of the lat,lon order used in the Google URLs.
-        Process.Start("https://search.ktimanet.gr/?view=neo_ktimato&coord_x=" & longitudeText & "&coord_y=" & latitudeText & "&zoomf=20")
+        Process.Start("https://search.ktimanet.gr/?view=neo_ktimato&coord_x=" & longitudeText.Replace(",", ".") & "&coord_y=" & latitudeText.Replace(",", ".") & "&zoomf=20")
     End Sub
 
     Private Sub BtnGoogleMaps_Click(sender As Object, e As EventArgs) Handles BtnGoogleMaps.Click
-        Process.Start("https://www.google.com/maps/place/" & latitudeText & "," & longitudeText)
+        Process.Start("https://www.google.com/maps/place/" & latitudeText.Replace(",", ".") & "," & longitudeText.Replace(",", "."))
     End Sub
 
     Private Sub BtnStreetView_Click(sender As Object, e As EventArgs) Handles BtnStreetView.Click
-        Process.Start("https://www.google.com/maps?q=&layer=c&cbll=" & latitudeText & "," & longitudeText & "&cbp=11,0,0,0,0")
+        Process.Start("https://www.google.com/maps?q=&layer=c&cbll=" & latitudeText.Replace(",", ".") & "," & longitudeText.Replace(",", ".") & "&cbp=11,0,0,0,0")
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)
@@ -1165,7 +1165,7 @@ Public Class Form_Tools
             Dim info_1 As String = "EGSA87: X: " & Math.Round(coords.X, 3)
             Dim info_2 As String = "EGSA87: Y: " & Math.Round(coords.Y, 3)
             Dim info_3 As String = "EGSA87: X: " & Math.Round(coords.X, 3) & " Y: " & Math.Round(coords.Y, 3)
-            Dim info_4 As String = "WGS84: X: " & Math.Round(coords.X, 3) & " Y: " & Math.Round(coords.Y, 3)
+            Dim info_4 As String = "WGS84: X: " & longitudeText & " Y: " & latitudeText
             rtb_1.AppendText(info_1 & Environment.NewLine)
             rtb_1.AppendText(info_2 & Environment.NewLine)
             rtb_1.AppendText(info_3 & Environment.NewLine)
@@ -1250,7 +1250,7 @@ Public Class Form_Tools
         Dim row_row39_1 As String = "EGSA87: X: " & Math.Round(coords.X, 3)
         Dim row_row39_2 As String = "EGSA87: Y: " & Math.Round(coords.Y, 3)
         Dim row_row39_3 As String = "EGSA87: X: " & Math.Round(coords.X, 3) & " Y: " & Math.Round(coords.Y, 3)
-        Dim row_row39_4 As String = "WGS84: X: " & Math.Round(coords.X, 3) & " Y: " & Math.Round(coords.Y, 3)
+        Dim row_row39_4 As String = "WGS84: X: " & longitudeText & " Y: " & latitudeText
         rtb_1.AppendText(row_row39_1 & Environment.NewLine)
         rtb_1.AppendText(row_row39_2 & Environment.NewLine)
         rtb_1.AppendText(row_row39_3 & Environment.NewLine)
@@ -1281,7 +1281,7 @@ Public Class Form_Tools
     ''' </summary>
     Public Async Function GetAddressFromCoordinates(lat As Double, lon As Double) As Task(Of String)
         ' Create URL for Reverse Geocoding API
-        Dim url As String = $"https://nominatim.openstreetmap.org/reverse?lat={lat}&lon={lon}&format=json&zoom=50&addressdetails=1"
+        Dim url As String = $"https://nominatim.openstreetmap.org/reverse?lat={lat.ToString(System.Globalization.CultureInfo.InvariantCulture)}&lon={lon.ToString(System.Globalization.CultureInfo.InvariantCulture)}&format=json&zoom=50&addressdetails=1"
 
         ' A new HttpClient is created and disposed for each call.
         Using client As New HttpClient()
