@@ -471,6 +471,9 @@ Public Class Form_anagrafi_ispometron_NEW
 
                 '---------------------------------------------------
 
+                ' A closed polyline gets its closing side (last vertex back to the first) as well.
+                If infoReadVerify = "[Πολύγωνο]" Then crossPointer = crossPointer.Concat(crossPointer.Take(2)).ToArray()
+
                 Dim isoLabels As New List(Of Form_anagrafi_ispometron_NEW.IsoLabel)
                 ' A selection with fewer than two points or an odd count yields no labels. The
                 ' lists passed to the draw call are then empty.
