@@ -239,7 +239,7 @@ Public Class Form_dimiourgia_Dxf_Gia_Ktimatologio
 
                 ' Explorer failing to launch must not turn a written file into an error.
                 Try
-                    Process.Start("explorer.exe", String.Format("/select,""{0}""", FolderPath))
+                    Process.Start("explorer.exe", String.Format("/select,""{0}""", SaveFileDialog1.FileName))
                 Catch ex As Exception
                     ' Ignore exceptions if explorer can't be launched
                 End Try
