@@ -57,8 +57,14 @@ Public Class Form_import_georef_image
         import_georef_image.my_Global_Path = ""
 
         ' The image is opened before the world file is looked for. A file Magick.NET cannot read
-        ' fails here, outside the Try blocks.
-        loadedImage = New MagickImage(import_georef_image.m_ImagePath)
+        ' is reported here and the dialog closes.
+        Try
+            loadedImage = New MagickImage(import_georef_image.m_ImagePath)
+        Catch ex As Exception
+            Call import_georef_image.showMessage("Error while reading selected image!", "")
+            Me.Close()
+            Exit Sub
+        End Try
 
 
         Dim attValue As String
@@ -73,12 +79,12 @@ Public Class Form_import_georef_image
             TB_imageWithGeorefPath.Text = import_georef_image.m_ImagePath
             attValuessplit_array = (import_georef_image.m_ImagePath).Split("."c)
             ' The extension is the text after the last dot.
-            attValue = attValuessplit_array(UBound(attValuessplit_array))
+            attValue = attValuessplit_array(UBound(attValuessplit_array)).ToLowerInvariant()
             Select Case attValue
-                Case "jgw"
+                Case "jpg"
 
                     lll_kurz = import_georef_image.m_ImagePath.Length
-                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 5)
+                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 3)
                     pfad = pfad & "jpw"
                     If IO.File.Exists(pfad) Then
                         import_georef_image.my_Global_Path = pfad
@@ -87,7 +93,7 @@ Public Class Form_import_georef_image
                 Case "tif"
 
                     lll_kurz = import_georef_image.m_ImagePath.Length
-                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 4)
+                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 3)
                     pfad = pfad & "tfw"
                     If IO.File.Exists(pfad) Then
                         import_georef_image.my_Global_Path = pfad
@@ -96,7 +102,7 @@ Public Class Form_import_georef_image
                 Case "png"
 
                     lll_kurz = import_georef_image.m_ImagePath.Length
-                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 5)
+                    pfad = import_georef_image.m_ImagePath.Substring(0, lll_kurz - 3)
                     pfad = pfad & "pgw"
                     If IO.File.Exists(pfad) Then
                         import_georef_image.my_Global_Path = pfad
@@ -166,8 +172,8 @@ Public Class Form_import_georef_image
 
                 Catch ex As Exception
                     Call import_georef_image.showMessage("Error while reading data from jgw/jpw/tfw/pgw/tif-worldfile!", "")
-                    st_reader.Close()
-                    st_reader.Dispose()
+                    If st_reader IsNot Nothing Then st_reader.Close()
+                    If st_reader IsNot Nothing Then st_reader.Dispose()
                     Me.Close()
                     Exit Sub
 
@@ -226,8 +232,8 @@ Public Class Form_import_georef_image
         Catch ex As Exception
             ' dh error while reading image...!
             Call import_georef_image.showMessage("Error while reading selected image!", "")
-            st_reader.Close()
-            st_reader.Dispose()
+            If st_reader IsNot Nothing Then st_reader.Close()
+            If st_reader IsNot Nothing Then st_reader.Dispose()
             Me.Close()
         End Try
 
@@ -235,6 +241,13 @@ Public Class Form_import_georef_image
 
     Private Sub Button2_Click(sender As Object, e As EventArgs)
         Me.Close()
+    End Sub
+
+    Private Sub Form_import_georef_image_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If loadedImage IsNot Nothing Then
+            loadedImage.Dispose()
+            loadedImage = Nothing
+        End If
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -288,8 +301,8 @@ Public Class Form_import_georef_image
 
             Catch ex As Exception
                 Call import_georef_image.showMessage("Error while reading data from jgw/jpw/tfw/pgw/tif-worldfile!", "")
-                st_reader.Close()
-                st_reader.Dispose()
+                If st_reader IsNot Nothing Then st_reader.Close()
+                If st_reader IsNot Nothing Then st_reader.Dispose()
                 Me.Close()
                 Exit Sub
 
@@ -338,8 +351,8 @@ Public Class Form_import_georef_image
 
         Catch ex As Exception
             Call import_georef_image.showMessage("Error while reading selected image!", "")
-            st_reader.Close()
-            st_reader.Dispose()
+            If st_reader IsNot Nothing Then st_reader.Close()
+            If st_reader IsNot Nothing Then st_reader.Dispose()
             Me.Close()
         End Try
     End Sub

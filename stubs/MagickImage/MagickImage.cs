@@ -1,15 +1,17 @@
 // Replacement for Magick.NET's MagickImage (the served package aborts Mono once System.Drawing is loaded). Only the
-// member the program calls: the constructor reads the image through System.Drawing and fails as the original
-// does when the file is not a readable image.
+// members the program calls: the constructor reads the image through System.Drawing and fails as the original
+// does when the file is not a readable image; Dispose holds nothing to free.
 using System.Drawing;
 
 namespace ImageMagick
 {
-    public class MagickImage
+    public class MagickImage : System.IDisposable
     {
         public MagickImage(string fileName)
         {
             using (Image.FromFile(fileName)) { }
         }
+
+        public void Dispose() { }
     }
 }
