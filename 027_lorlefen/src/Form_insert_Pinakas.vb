@@ -55,7 +55,7 @@ Public Class Form_insert_Pinakas
         '################### GET MAXIMUM COLOUMS AND ROWS #################################
         Try
             Dim DELIMITER As String = TextBox1.Text
-            Dim sr As New System.IO.StreamReader(filenameToOpen)
+            Using sr As New System.IO.StreamReader(filenameToOpen)
             Do While sr.Peek() > -1
 
                 Dim LineTxt As String = sr.ReadLine()
@@ -66,7 +66,7 @@ Public Class Form_insert_Pinakas
                 Dim numberOFElements As Integer = UBound(patithmata)
                 If numberOFElements > maximumColoumns Then maximumColoumns = numberOFElements
             Loop
-            sr.Close()
+            End Using
             ' Unbind first, because clearing rows on a bound grid throws.
             DataGridView1.DataSource = Nothing
             DataGridView1.Rows.Clear()
@@ -78,7 +78,7 @@ Public Class Form_insert_Pinakas
             '##################################################################################
             'NOW READ THE DATA
             '##################################################################################
-            Dim sr2 As New System.IO.StreamReader(filenameToOpen)
+            Using sr2 As New System.IO.StreamReader(filenameToOpen)
             Dim currentRow As Integer = 0
             Do While sr2.Peek() > -1
                 Dim LineTxt As String = sr2.ReadLine()
@@ -92,7 +92,7 @@ Public Class Form_insert_Pinakas
                 Next
                 currentRow += 1
             Loop
-            sr2.Close()
+            End Using
             ' Drawing is only offered once a file has loaded without error.
             Button3.Enabled = True
         Catch ex As Exception
