@@ -59,7 +59,7 @@ Public Class Form_ktimaLayers
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        If Me.ListBox_Telika.SelectedItem <> Nothing Then
+        If Me.ListBox_Telika.SelectedItem IsNot Nothing Then
             Me.ListBox_Telika.Items.Remove(ListBox_Telika.SelectedItem)
         End If
     End Sub
