@@ -253,7 +253,7 @@ Public Class Form_mikotomi
 
             If no_problem = False Then
                 ModuleGuiForms.ShowMessage("Πρόβαλμα !!!", "")
-
+                Show()
                 Exit Sub
             End If
 
