@@ -23,6 +23,7 @@ Public Class Form_polygonaKtimatologioy
     Private Url As String
     Private liness As New List(Of String)
     Private LoadCompleted As Boolean
+    Private TextSaveStarted As Boolean
     Private Array_GeT_BordersCoordinates As List(Of Class_DxfToCad.ktima_polygon) = New List(Of Class_DxfToCad.ktima_polygon)
 
     Public Sub New()
@@ -97,7 +98,9 @@ Public Class Form_polygonaKtimatologioy
 
         MapBrowser = New CefSharp.WinForms.ChromiumWebBrowser(Url)
         Panel1.Controls.Add(MapBrowser)
-        AddHandler MapBrowser.FrameLoadEnd, AddressOf Me.MapBrowserFrameLoadEnd
+        AddHandler MapBrowser.FrameLoadEnd, Sub(s As Object, ev As FrameLoadEndEventArgs)
+                                                If ev.Frame.IsMain Then MapBrowserFrameLoadEnd()
+                                            End Sub
 
 
     End Sub
@@ -278,6 +281,10 @@ Public Class Form_polygonaKtimatologioy
 
 
     Public Async Sub MapBrowserFrameLoadEnd()
+
+        ' The page text is saved once only, from the first main-frame load.
+        If Me.TextSaveStarted Then Exit Sub
+        Me.TextSaveStarted = True
 
         ' This path must be set before LoadCompleted turns True, because the timer reads the same
         ' file.

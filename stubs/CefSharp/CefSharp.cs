@@ -17,6 +17,7 @@ namespace CefSharp
     public interface IFrame
     {
         Task<string> GetTextAsync();
+        bool IsMain { get; }
     }
 
     public interface IBrowser
@@ -42,6 +43,7 @@ namespace CefSharp
     {
         public string Url { get; set; }
         public int HttpStatusCode { get; set; }
+        public IFrame Frame { get; set; }
     }
 
     public class JavascriptResponse
@@ -86,6 +88,7 @@ namespace CefSharp.WinForms
         sealed class BlankFrame : IFrame
         {
             public Task<string> GetTextAsync() => Task.FromResult(string.Empty);
+            public bool IsMain => true;
         }
 
         sealed class BlankBrowser : IBrowser
