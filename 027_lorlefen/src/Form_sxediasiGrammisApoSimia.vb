@@ -61,8 +61,7 @@ Public Class Form_sxediasiGrammisApoSimia
 
             End If
 
-            ' Only an entirely empty box is rejected. A blank line reaches the parser, fails on
-            ' words(1) and ends in the outer handler.
+            ' Only an entirely empty box is rejected. Blank lines are skipped by the parser.
             If TextBox1.Text = "" Then
                 ShowMessage("Δεν εχετε καταχωρησει συντεταγμενες!", "")
                 Return
@@ -71,11 +70,13 @@ Public Class Form_sxediasiGrammisApoSimia
             ' only when the option is first checked, not after later edits.
             If RB_other.Checked Then coordsSplitter = TextBoxCoordsSpliter.Text
             For Each line As String In TextBox1.Lines
+                If line.Trim() = "" Then Continue For
                 Dim egsaPoint1 As New Class_DxfToCad.EgsaPoint
                 ' Split gets a String where it takes Char values, so VB passes only the first
-                ' character of the separator. Consecutive separators, such as two spaces, give
-                ' empty fields and shift every later column.
+                ' character of the separator. Consecutive separators give empty fields; for the
+                ' space separator these are dropped so aligned columns stay in place.
                 Dim words As String() = line.Split(coordsSplitter)
+                If coordsSplitter = " " Then words = line.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
                 ' The defaults come from the designer setting Checked on RB_komma and
                 ' RB_AAXYZCODE, which raises their handlers. So the style starts as aa_x_y_z_code
