@@ -170,7 +170,7 @@ Public Class Form_xartisKtimatologiou_Theasi
             If String.IsNullOrEmpty(json) Then Return
 
             ' 1) Πολύγωνο
-            If json.IndexOf("false_GreekGovToPolygona", StringComparison.OrdinalIgnoreCase) >= 0 Then
+            If json.IndexOf("false_GreekGovToPolygona", StringComparison.OrdinalIgnoreCase) >= 0 AndAlso json.IndexOf("false_GreekGovToPolygonak", StringComparison.OrdinalIgnoreCase) < 0 Then
                 ' Nothing here means the field was missing or was not valid Base64.
                 Dim decoded = DecodeBase64FromJson(json)
                 If String.IsNullOrEmpty(decoded) Then Return
@@ -495,11 +495,11 @@ Public Class Form_xartisKtimatologiou_Theasi
         Dim PolygonPoints As Double()
 
         Dim myCultureInfo2 As CultureInfo
-        ' From here the thread uses comma decimals and point grouping, which overrides the culture
+        ' From here the thread uses point decimals and comma grouping, the same as the culture
         ' set in Load for all later parsing on this thread.
         myCultureInfo2 = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        myCultureInfo2.NumberFormat.NumberGroupSeparator = "."
-        myCultureInfo2.NumberFormat.NumberDecimalSeparator = ","
+        myCultureInfo2.NumberFormat.NumberGroupSeparator = ","
+        myCultureInfo2.NumberFormat.NumberDecimalSeparator = "."
         Thread.CurrentThread.CurrentCulture = myCultureInfo2
         Thread.CurrentThread.CurrentUICulture = myCultureInfo2
 
@@ -645,7 +645,7 @@ Public Class Form_xartisKtimatologiou_Theasi
         Dim maxY As Double = Double.NegativeInfinity
 
         ' Values are written in the invariant culture, so the script always gets point decimals
-        ' even though the calling handler switched the thread to comma decimals.
+        ' whatever culture the calling handler set on the thread.
         For i As Integer = 0 To temp_pinakas.Length - 1 Step 2
             Dim x As Double = temp_pinakas(i)
             Dim y As Double = temp_pinakas(i + 1)
@@ -705,7 +705,7 @@ Public Class Form_xartisKtimatologiou_Theasi
 
     Private Async Sub Btn_goToPoint_Click(sender As Object, e As EventArgs) Handles Btn_goToPoint.Click
         ' IsNumeric and CType read the text in the thread culture. That is point decimals after
-        ' Load, but comma decimals once a select button has run.
+        ' Load and after any select button.
         If IsNumeric(TB_egsa_X.Text) = True Then
         Else
             Class_Varius.lorlefen_message5("", "Λάθος συντεταγμένη Χ", "")
@@ -745,8 +745,8 @@ Public Class Form_xartisKtimatologiou_Theasi
 
         Dim myCultureInfo2 As CultureInfo
         myCultureInfo2 = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        myCultureInfo2.NumberFormat.NumberGroupSeparator = "."
-        myCultureInfo2.NumberFormat.NumberDecimalSeparator = ","
+        myCultureInfo2.NumberFormat.NumberGroupSeparator = ","
+        myCultureInfo2.NumberFormat.NumberDecimalSeparator = "."
         Thread.CurrentThread.CurrentCulture = myCultureInfo2
         Thread.CurrentThread.CurrentUICulture = myCultureInfo2
 
@@ -847,8 +847,8 @@ Public Class Form_xartisKtimatologiou_Theasi
 
         Dim myCultureInfo2 As CultureInfo
         myCultureInfo2 = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
-        myCultureInfo2.NumberFormat.NumberGroupSeparator = "."
-        myCultureInfo2.NumberFormat.NumberDecimalSeparator = ","
+        myCultureInfo2.NumberFormat.NumberGroupSeparator = ","
+        myCultureInfo2.NumberFormat.NumberDecimalSeparator = "."
         Thread.CurrentThread.CurrentCulture = myCultureInfo2
         Thread.CurrentThread.CurrentUICulture = myCultureInfo2
 
