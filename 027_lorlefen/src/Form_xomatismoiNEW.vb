@@ -293,29 +293,31 @@ Public Class Form_xomatismoiNEW
 
             ' The flat initial surface is built on the outer boundary of the final surface. The
             ' check at 643 ensures that surface was loaded from a file.
+            Dim arxikiTriangles As List(Of xTriangle) = arxikiEpifaneiaTriangles
+            Dim telikiTriangles As List(Of xTriangle) = telikiEpifaneiaTriangles
             If RB_ArxikiEpifaneiaEpipedo.Checked Then
                 Dim orioEpifaneias As New List(Of xPoint)
-                orioEpifaneias = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(telikiEpifaneiaTriangles, 0)
-                arxikiEpifaneiaTriangles.Clear()
+                orioEpifaneias = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(telikiTriangles, 0)
+                arxikiTriangles = New List(Of xTriangle)
                 'localy horizontal plane surface 
-                arxikiEpifaneiaTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(orioEpifaneias, CDbl(Tb_IpsometroArxikisEpipedisEpifaneias.Text))
+                arxikiTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(orioEpifaneias, CDbl(Tb_IpsometroArxikisEpipedisEpifaneias.Text))
             End If
 
             ' The flat final surface is built on the outer boundary of the initial surface. It
             ' runs after the block above, but both blocks never run together.
             If RB_TelikiEpifaneiaEpipedo.Checked Then
                 Dim der As New List(Of xPoint)
-                der = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(arxikiEpifaneiaTriangles, 0)
-                telikiEpifaneiaTriangles.Clear()
+                der = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(arxikiTriangles, 0)
+                telikiTriangles = New List(Of xTriangle)
                 'localy horizontal plane surface 
-                telikiEpifaneiaTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(der, CDbl(Tb_IpsometroTelikisEpipedisEpifaneias.Text))
+                telikiTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(der, CDbl(Tb_IpsometroTelikisEpipedisEpifaneias.Text))
             End If
 
 
             Me.Hide()
 
 
-            koinoOrio = calculateKoinoOrio2Epifaneion(arxikiEpifaneiaTriangles, telikiEpifaneiaTriangles, 0D, JoinType.Round, 4D, 0.2, 0D)
+            koinoOrio = calculateKoinoOrio2Epifaneion(arxikiTriangles, telikiTriangles, 0D, JoinType.Round, 4D, 0.2, 0D)
 
             ' The two branches are exclusive. With the box checked, the left and right widths are
             ' ignored and each line is limited by koinoOrio instead.
@@ -326,7 +328,7 @@ Public Class Form_xomatismoiNEW
                 grammesDiatomon = calculateGrammesDiatomonEosToKoinoOrio(akonasPoints, CDbl(TB_ApostasiDiatomon.Text), koinoOrio, CB_diatomeStousKomvous.Checked)
             End If
 
-            diatomes = calculateDiatomes(arxikiEpifaneiaTriangles, telikiEpifaneiaTriangles, koinoOrio, grammesDiatomon)
+            diatomes = calculateDiatomes(arxikiTriangles, telikiTriangles, koinoOrio, grammesDiatomon)
             pinakasDiatomon.Clear()
             Dim nea As pinakasdiatomis
             nea = New pinakasdiatomis()
