@@ -467,6 +467,7 @@ Public Class Form_xomatismoiTIN
     Private Async Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' CoreWebView2 is Nothing until initialization has finished, so this needs InitViewerAsync
         ' to have completed.
+        If WebView21.CoreWebView2 Is Nothing Then Return
         WebView21.CoreWebView2.OpenDevToolsWindow()
     End Sub
 
