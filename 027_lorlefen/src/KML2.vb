@@ -1,5 +1,5 @@
 ''' <summary>
-''' Text fields are copied into the XML as given. Numbers pass through toKmlNumber so the output
+''' Names and descriptions are escaped for XML; other text fields are copied as given. Numbers pass through toKmlNumber so the output
 ''' does not depend on the machine's locale.
 ''' </summary>
 Public Class KML2
@@ -64,7 +64,7 @@ Public Class KML2
 
         ''' <summary>
         ''' Every part is written directly to the file, in this order: header, fixed style,
-        ''' placemark styles, placemarks, folders.
+        ''' placemark styles, path styles, placemarks, paths, folders.
         ''' </summary>
         Public Sub save()
 
@@ -74,6 +74,7 @@ Public Class KML2
             ' The False argument overwrites any existing file. name() must run first, because a
             ' Nothing path makes the constructor throw.
             Dim objWriter As New System.IO.StreamWriter(mySaveDest, False)
+            Try
             objWriter.AutoFlush = True
 
 
@@ -82,8 +83,8 @@ Public Class KML2
             objWriter.WriteLine("<Document>")
             ' The document name shown in viewers is the file name only. For example,
             ' "C:\jobs\site.kml" gives "site.kml".
-            objWriter.WriteLine("<name>" + System.IO.Path.GetFileName(mySaveDest) + "</name>")
-            objWriter.WriteLine("<visibility>74</visibility>")
+            objWriter.WriteLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(mySaveDest)) + "</name>")
+            objWriter.WriteLine("<visibility>1</visibility>")
             objWriter.WriteLine("<open>1</open>")
 
             ' This built-in style is always written, whatever styles the caller adds, so its id is
@@ -107,11 +108,27 @@ Public Class KML2
                 Next
             End If
 
+            If (myPathStyles.Count > 0) Then
+                For x = 0 To myPathStyles.Count - 1
+                    Dim mykmlplacemark As New KML2.kmlAssembly
+                    objWriter.Write(mykmlplacemark.writePathStyle(myPathStyles(x)))
+                Next
+            End If
+
             If (myPlacemarks.Count > 0) Then
                 For x = 0 To myPlacemarks.Count - 1
 
                     Dim myKMLPlacemark As New KML2.kmlAssembly
                     objWriter.Write(myKMLPlacemark.writePlacemark(myPlacemarks(x)))
+
+                Next
+            End If
+
+            If (myPaths.Count > 0) Then
+                For x = 0 To myPaths.Count - 1
+
+                    Dim myKMLPlacemark As New KML2.kmlAssembly
+                    objWriter.Write(myKMLPlacemark.writePath(myPaths(x)))
 
                 Next
             End If
@@ -127,8 +144,10 @@ Public Class KML2
             objWriter.WriteLine("</Document>")
             objWriter.WriteLine("</kml>")
 
+            Finally
             objWriter.Close()
             objWriter.Dispose()
+            End Try
 
 
         End Sub
@@ -150,11 +169,11 @@ Public Class KML2
 
             returnStr = returnStr & "<Placemark>"
 
-            returnStr = returnStr & "<name>" & myPlacemark.name & "</name>"
+            returnStr = returnStr & "<name>" & System.Security.SecurityElement.Escape(myPlacemark.name) & "</name>"
 
             ' An empty description writes no element at all, rather than an empty one.
             If Not myPlacemark.description = "" Then
-                returnStr = returnStr & "<description>" & myPlacemark.description & "</description>"
+                returnStr = returnStr & "<description>" & System.Security.SecurityElement.Escape(myPlacemark.description) & "</description>"
             End If
 
 
@@ -183,7 +202,7 @@ Public Class KML2
 
             returnStr = returnStr & "<Placemark>"
 
-            returnStr = returnStr & "<name>" & myPath.name & "</name>"
+            returnStr = returnStr & "<name>" & System.Security.SecurityElement.Escape(myPath.name) & "</name>"
 
             returnStr = returnStr & "<styleUrl>" & myPath.styleName & "</styleUrl>"
 
@@ -288,7 +307,7 @@ Public Class KML2
             myPathStyles = myFolder.getMyPathStyles
 
             returnstr = returnstr & "<Folder>"
-            returnstr = returnstr & "<name>" & myFolder.getName & "</name>"
+            returnstr = returnstr & "<name>" & System.Security.SecurityElement.Escape(myFolder.getName) & "</name>"
 
             If (myPlacemarkStyles.Count > 0) Then
                 For x = 0 To myPlacemarkStyles.Count - 1
