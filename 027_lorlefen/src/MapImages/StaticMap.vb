@@ -66,9 +66,15 @@ Namespace Global.MapImages
             ' GetResponse throws on HTTP errors and nothing here catches it, so the caller
             ' receives the exception.
             Dim response As System.Net.HttpWebResponse = request.GetResponse()
-            Dim stream As Stream = response.GetResponseStream()
-            Dim picture As Image = Image.FromStream(stream)
-            response.Close()
+            Dim stream As Stream = New MemoryStream()
+            Dim picture As Image
+            Try
+                response.GetResponseStream().CopyTo(stream)
+                stream.Position = 0
+                picture = Image.FromStream(stream)
+            Finally
+                response.Close()
+            End Try
 
             Return picture
         End Function
