@@ -865,7 +865,7 @@ Module CrossSections
 
     ''' <summary>
     ''' Needs at least two points. Starts at one end of the pair with the largest Distance value.
-    ''' It then keeps appending the remaining point with the smallest nonzero value from the last
+    ''' It then keeps appending the remaining point with the smallest value from the last
     ''' appended point. At the end the list is reversed if needed so the first point's x is not
     ''' greater than the last's.
     ''' </summary>
@@ -914,7 +914,7 @@ Module CrossSections
             For i = 0 To list_1.Count - 1
                 apostasi_2 = CType(list_1.Item(i), Point3D)
                 a2 = Delaunay.DelaunayHelper.Distance(lastPoint.X, lastPoint.Y, apostasi_2.X, apostasi_2.Y)
-                If a2 < apostasi AndAlso a2 <> 0 Then
+                If a2 <= apostasi Then
                     apostasi = a2
                     points_1 = apostasi_2
                 End If
