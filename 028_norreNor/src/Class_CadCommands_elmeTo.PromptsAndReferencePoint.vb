@@ -453,7 +453,7 @@ Partial Public Class norreNor
             gc(0) = 2 'group code 2 για όνομα
             dv(0) = "LorlefenPoint" 'φιλτράρισμα με "LorlefenPoint"
             Dim i As Integer
-            Dim blockindex As Integer
+            Dim blockindex As Integer = -1
 
             ''3. Επιλογή στην προσθήκη της ομάδας όλων των block με όνομα "LorlefenPoint"
             My_ss.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, Nothing, Nothing, gc, dv)
@@ -477,7 +477,9 @@ Partial Public Class norreNor
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
 
-                my_autocad.ActiveDocument.Blocks.Item(blockindex).Delete()
+                If blockindex >= 0 Then
+                    my_autocad.ActiveDocument.Blocks.Item(blockindex).Delete()
+                End If
 
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
