@@ -405,25 +405,25 @@ Partial Public Class norreNor
                     Exit For
                 End If
             Next
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             'create a new selection set, such as Test
             Dim mySS3 As IntelliCAD.SelectionSet = my_autocad.ActiveDocument.SelectionSets.Add("simia gia dimiourgia DTM3")
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             Dim myscodes3 As Short() = New Short(0) {}
             myscodes3(0) = Convert.ToInt16(0)
             Dim mydatacodes3 As Object() = New Object(0) {}
             mydatacodes3(0) = "Point"
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
             ' Same corners as the first pass, but filtered on entity type Point (group code 0).
             mySS3.Select(IntelliCAD.SelectionSetType.vicSelectionSetCrossingWindow,
                                   mypoint1, mypoint2, myscodes3, mydatacodes3)
 
             ' si carries over from the first pass, so the prompt counts both kinds together.
             For Each myItem As IntelliCAD.PointEntity In mySS3
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Prompt(vbCrLf & "Σημεία που επιλέχθηκαν: " & (si + 1).ToString)
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
                 Dim myptcoords(2) As Double
                 myptcoords = my_autocad.Library.ConvertPointsToArray(myItem.Coordinates, True)
                 Dim item As String = myptcoords(0) & "@" & myptcoords(1) & "@" & myptcoords(2)
