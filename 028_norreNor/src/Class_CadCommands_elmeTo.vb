@@ -35,7 +35,6 @@ Partial Public Class norreNor
                     imageHeight = objImage.Height
                     imagePath = objImage.ImageFile
                     imageScale = CObj(objImage).ScaleFactor
-                    imageScale = 1
                     Dim insertPoint As IntelliCAD.Point = New IntelliCAD.Point
 
                     insertPoint = objImage.Origin
