@@ -158,6 +158,8 @@ Partial Public Class Class_CadCommands_elmeTo
                     Dim att = bmyblockinsert.GetAttributes()
                     Dim c As Integer
                     Dim aaa As Boolean = False
+                    Value1 = "" : Value2 = "" : Value3 = ""
+                    Value1Height = 0 : Value2Height = 0 : Value3Height = 0
                     ' Tags are compared exactly as "AA", "IPSOMETRO" and "KODIKOS", and any other
                     ' attribute is ignored. If a tag appears twice, the later one wins.
                     For c = 0 To att.Count - 1
