@@ -66,8 +66,7 @@ Partial Public Class norreNor
             Public ReadOnly Property rgbKMLcolor() As String
                 Get
                     Select Case Color
-                        Case "acByLayer"
-                        Case "acByBlock"
+                        Case "acByLayer", "acByBlock"
                             returncolor = 7
                         Case "acRed"
                             returncolor = 1
@@ -262,11 +261,11 @@ Partial Public Class norreNor
                 sw.WriteLine("<href>http://www.kml-overlay.example/egsa2kml/lg.png</href>")
                 sw.WriteLine("</Icon>")
                 ' Anchors the overlay image's top-left corner at the screen's top-left corner.
-                sw.WriteLine("<overlayXY x=" & Chr(34) & "0" & Chr(34) & " y=" & Chr(34) & "1" & Chr(34) & " xuntis=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
-                sw.WriteLine("<screenXY x=" & Chr(34) & "0" & Chr(34) & " y=" & Chr(34) & "1" & Chr(34) & " xuntis=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
+                sw.WriteLine("<overlayXY x=" & Chr(34) & "0" & Chr(34) & " y=" & Chr(34) & "1" & Chr(34) & " xunits=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
+                sw.WriteLine("<screenXY x=" & Chr(34) & "0" & Chr(34) & " y=" & Chr(34) & "1" & Chr(34) & " xunits=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
                 sw.WriteLine("<rotation>0</rotation>")
                 ' In KML a size of -1 keeps the image's own width and height.
-                sw.WriteLine("<size x=" & Chr(34) & "-1" & Chr(34) & " y=" & Chr(34) & "-1" & Chr(34) & " xuntis=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
+                sw.WriteLine("<size x=" & Chr(34) & "-1" & Chr(34) & " y=" & Chr(34) & "-1" & Chr(34) & " xunits=" & Chr(34) & "fraction" & Chr(34) & " yunits=" & Chr(34) & "fraction" & Chr(34) & "/>")
                 sw.WriteLine("</ScreenOverlay>")
                 Dim i As Integer
                 ' Styles are written before the placemarks that refer to them by styleUrl.
@@ -276,10 +275,22 @@ Partial Public Class norreNor
                         sw.Write(k.writePlacemarkStyle(myPlacemarkStyles(i)))
                     Next
                 End If
+                If mypathStyles.Count > 0 Then
+                    For i = 0 To mypathStyles.Count - 1
+                        Dim k As New writeKml
+                        sw.Write(k.writePathStyle(mypathStyles(i)))
+                    Next
+                End If
                 If myPlacemarks.Count > 0 Then
                     For i = 0 To myPlacemarks.Count - 1
                         Dim k As New writeKml
                         sw.Write(k.writePlacemark(myPlacemarks(i)))
+                    Next
+                End If
+                If myPaths.Count > 0 Then
+                    For i = 0 To myPaths.Count - 1
+                        Dim k As New writeKml
+                        sw.Write(k.writePath(myPaths(i)))
                     Next
                 End If
                 ' Each folder is written in full, including its own styles and paths.
@@ -299,7 +310,7 @@ Partial Public Class norreNor
             Public Function writePlacemark(ByVal myPlacemark As Placemark) As String
                 Dim a As String = ""
                 a += "<Placemark>" & Chr(13) & Chr(10)
-                a += "<name>" & myPlacemark.name & "</name>" & Chr(13) & Chr(10)
+                a += "<name>" & System.Security.SecurityElement.Escape(myPlacemark.name) & "</name>" & Chr(13) & Chr(10)
                 ' In VB a Nothing string compares equal to "", so both empty and unset
                 ' descriptions are left out.
                 If myPlacemark.description <> "" Then
@@ -392,7 +403,7 @@ Partial Public Class norreNor
                 itmypathStyles = myfolder.getMyPathStyles
 
                 a += "<Folder>" & Chr(13) & Chr(10)
-                a += "<name>" & myfolder.getName & "</name>" & Chr(13) & Chr(10)
+                a += "<name>" & System.Security.SecurityElement.Escape(myfolder.getName) & "</name>" & Chr(13) & Chr(10)
                 ' Order inside a folder: placemark styles, path styles, placemarks, then paths.
                 If itMyPlacemarkStyles.Count > 0 Then
                     For i = 0 To itMyPlacemarkStyles.Count - 1
