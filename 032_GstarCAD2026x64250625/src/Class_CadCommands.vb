@@ -40,7 +40,7 @@ Partial Public Class Class_CadCommands_GstarCAD 'AutoCAD κλάση εντολώ
 			tempMyPathStyles = myfolder.getMyPathStyles
 
 			tempString += "<Folder>" & vbCrLf
-			tempString += "<name>" & myfolder.getName & "</name>" & vbCrLf
+			tempString += "<name>" & System.Security.SecurityElement.Escape(myfolder.getName) & "</name>" & vbCrLf
 
 
 			If tempMyPlacemarkStyles.Count > 0 Then
