@@ -89,6 +89,7 @@ Partial Public Class GstarCAD2026_x64_250625
             ' PinakasSyntetagmenon is a flat x,y array with an even length, one pair per vertex.
             acadLwPolyline = my_autocad.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon)
             acadLwPolyline.Closed = closed
+            acadLwPolyline.Elevation = elevation
             acadLwPolyline.Update()
             Dim p1() As Double
             Dim p2() As Double
