@@ -38,7 +38,7 @@ Partial Public Class GstarCAD2026_x64_250625
             ' scratch. With at least one reference, the existing definition is reused as it is.
             If oselectionSets.Count = 0 Then
                 Dim i As Integer
-                Dim index_block As Integer
+                Dim index_block As Integer = -1
                 For i = 0 To my_autocad.ActiveDocument.Blocks.Count - 1
                     If my_autocad.ActiveDocument.Blocks.Item(i).Name = "LorlefenPoint" Then
                         index_block = i
@@ -49,7 +49,9 @@ Partial Public Class GstarCAD2026_x64_250625
                 If time_wait_order_execute > 0 Then
                     Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                my_autocad.ActiveDocument.Blocks.Item(index_block).Delete()
+                If index_block >= 0 Then
+                    my_autocad.ActiveDocument.Blocks.Item(index_block).Delete()
+                End If
 
                 If time_wait_order_execute > 0 Then
                     Threading.Thread.Sleep(time_wait_order_execute)
