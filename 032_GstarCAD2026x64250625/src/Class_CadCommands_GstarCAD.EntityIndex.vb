@@ -158,6 +158,9 @@ Partial Public Class Class_CadCommands_GstarCAD
                     ' This flag is declared outside the loop, so it must be reset for each block.
                     ' Otherwise one survey block would mark every later block as one too.
                     isThisHead = False
+                    headOfArtiaNumber = Nothing
+                    headOfHeight = Nothing
+                    headOfCode = Nothing
                     Dim BuildingPoint As myPoint
                     ' If the block has no attributes, a zero-length array gives UBound -1. The
                     ' loop then does not run and the block is skipped.
@@ -176,8 +179,8 @@ Partial Public Class Class_CadCommands_GstarCAD
                             isThisHead = True
                         End If
                     Next
-                    ' Once any tag has matched, all three head references are read below. The head
-                    ' variables are declared outside the block loop and are not reset here.
+                    ' Once any tag has matched, each head reference that was found is read below. The head
+                    ' variables are declared outside the block loop and are reset for each block above.
                     If isThisHead Then
                         BuildingPoint = New myPoint
                         BuildingPoint.x = insertionCoords(0)
@@ -193,6 +196,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                         ' will not be found.
                         BuildingPoint.LayerName = "ΣΗΜΕΙΟ"
                         myListOfPoints.Add(BuildingPoint)
+                        If headOfArtiaNumber IsNot Nothing Then
                         numberText = New myText
                         numberText.x = headOfArtiaNumber.InsertionPoint(0)
                         numberText.y = headOfArtiaNumber.InsertionPoint(1)
@@ -202,6 +206,8 @@ Partial Public Class Class_CadCommands_GstarCAD
                         numberText.LayerName = "ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
                         numberText.TextString = regexMystring(headOfArtiaNumber.TextString)
                         myListOfTexts.Add(numberText)
+                        End If
+                        If headOfHeight IsNot Nothing Then
                         elevationText = New myText
                         elevationText.x = headOfHeight.InsertionPoint(0)
                         elevationText.y = headOfHeight.InsertionPoint(1)
@@ -211,6 +217,8 @@ Partial Public Class Class_CadCommands_GstarCAD
                         elevationText.LayerName = "ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
                         elevationText.TextString = regexMystring(headOfHeight.TextString)
                         myListOfTexts.Add(elevationText)
+                        End If
+                        If headOfCode IsNot Nothing Then
                         codeText = New myText
                         codeText.x = headOfCode.InsertionPoint(0)
                         codeText.y = headOfCode.InsertionPoint(1)
@@ -220,6 +228,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                         codeText.LayerName = "ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
                         codeText.TextString = regexMystring(headOfCode.TextString)
                         myListOfTexts.Add(codeText)
+                        End If
                     End If
             End Select
         Next
