@@ -512,15 +512,17 @@ Partial Public Class GstarCAD2026_x64_250625
 
                 'AutoCAD layer colors are defined in a drawing, regardless which CTB file is attached to the layout.
 
-                oLayer.TrueColor.EntityColor = 3
+                Dim layerColor = oLayer.TrueColor
+                layerColor.SetRGB(CInt(rgb(0)), CInt(rgb(1)), CInt(rgb(2)))
+                oLayer.TrueColor = layerColor
                 If Not Lineweight = 0 Then
                     ' Only 30 maps to a fixed 0.30 mm weight. Any other non-zero value becomes
-                    ' ByLayer, and 0 leaves the lineweight untouched.
+                    ' the default lineweight, and 0 leaves the lineweight untouched.
                     Select Case Lineweight
                         Case 30
                             oLayer.Lineweight = GCAD_LWEIGHT.gcLnWt030
                         Case Else
-                            oLayer.Lineweight = GCAD_LWEIGHT.gcLnWtByLayer
+                            oLayer.Lineweight = GCAD_LWEIGHT.gcLnWtByLwDefault
                     End Select
                 End If
             End If
