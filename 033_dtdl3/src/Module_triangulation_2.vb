@@ -260,8 +260,8 @@ Module Module_triangulation_2
     End Function
 
     ''' <summary>
-    ''' Appends three points named "super" to the caller's list at three times the largest absolute
-    ''' x and y. Example: maxima 10 and 5 give (30,0), (0,15), (-30,-15). Needs at least one point,
+    ''' Appends three points named "super" to the caller's list, scaled from the largest absolute
+    ''' x and y. Example: maxima 10 and 5 give (30,0), (0,15), (-60,-30). Needs at least one point,
     ''' since an empty list throws at index 0.
     ''' </summary>
     Sub synt_super_trigonou_dll(ByVal pinakas_simion_for_dtm_input As ArrayList)
@@ -297,8 +297,8 @@ Module Module_triangulation_2
         pinakas_simion_for_dtm_input.Add(simio_temp)
 
         simio_temp.onoma_simiou = "super"
-        simio_temp.x = -3 * max_x
-        simio_temp.y = -3 * max_y
+        simio_temp.x = -6 * max_x
+        simio_temp.y = -6 * max_y
         simio_temp.z = 0
         pinakas_simion_for_dtm_input.Add(simio_temp)
 
