@@ -205,7 +205,8 @@ Partial Public Class bricscad_2025
                     coord0 = acadLine.StartPoint
                     coord1 = acadLine.EndPoint
                     ' Each line becomes one string, "x0,y0,z0,x1,y1,z1", with start point first.
-                    line0 = coord0(0) & "," & coord0(1) & "," & coord0(2) & "," & coord1(0) & "," & coord1(1) & "," & coord1(2)
+                    Dim inv As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+                    line0 = coord0(0).ToString("R", inv) & "," & coord0(1).ToString("R", inv) & "," & coord0(2).ToString("R", inv) & "," & coord1(0).ToString("R", inv) & "," & coord1(1).ToString("R", inv) & "," & coord1(2).ToString("R", inv)
                     dialogCollection.Add(line0)
                 Else
                     lorlefen_message("No Line is selected, Type up if you want to cancel", "")
