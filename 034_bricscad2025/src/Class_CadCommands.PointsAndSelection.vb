@@ -53,11 +53,12 @@ Partial Public Class bricscad_2025
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
             If (sset.Count > 0) Then
-                ' These are declared outside the block loop and never reset, so a block missing
-                ' one of the three attributes reuses the value read from the block before it.
+                ' These are declared outside the block loop and reset for each block, so a block
+                ' missing one of the three attributes leaves that value empty.
                 Dim xtext As String, xtaxi As String, xstase As String
                 For Each bref As BricscadDb.AcadBlockReference In sset
                     Dim InsertionPoint, BlockAttributes
+                    xtext = Nothing : xtaxi = Nothing : xstase = Nothing
                     InsertionPoint = bref.InsertionPoint
                     BlockAttributes = bref.GetAttributes()
                     For i = 0 To UBound(BlockAttributes)
@@ -205,28 +206,28 @@ Partial Public Class bricscad_2025
                 Dim instapoint() As Double = bref.InsertionPoint
                 Dim BlockAttributes = bref.GetAttributes()
                 System.Threading.Thread.Sleep(time_wait_order_execute)
-                ' VB keeps this local's value across loop passes because it has no initializer, so
-                ' a block without KMDA_QUOTA gets the previous block's altitude, and the first
-                ' such block gets 0.
-                Dim myAlt As Double
+                ' The initializer resets this local on every loop pass, so a block without
+                ' KMDA_QUOTA gets altitude 0.
+                Dim myAlt As Double = 0.0
+                Dim altOk As Boolean = True
                 For i = 0 To UBound(BlockAttributes)
                     Dim temp_BlockAttributes As BricscadDb.AcadAttributeReference
                     temp_BlockAttributes = BlockAttributes(i)
                     If temp_BlockAttributes.TagString = "KMDA_QUOTA" Then
                         Try
                             ' The attribute text is converted to Double using the current culture.
-                            ' Text that cannot be parsed throws here and is recorded as altitude
-                            ' 0.0 instead of skipping the point.
+                            ' Text that cannot be parsed throws here and the point is skipped.
                             myAlt = temp_BlockAttributes.TextString
                         Catch ex As Exception
                             myAlt = 0.0
+                            altOk = False
                         End Try
                     End If
                 Next
                 ' For blocks, Z comes from the KMDA_QUOTA attribute rather than the insertion
                 ' point's Z. For POINT entities, Z comes from their own coordinates.
                 Dim mystasi As String = instapoint(0) & " " & instapoint(1) & " " & myAlt
-                ListOfcoord.Add(mystasi)
+                If altOk Then ListOfcoord.Add(mystasi)
                 ' The counter continues into the POINT loop, so the prompt numbers run on from the
                 ' blocks.
                 X = X + 1
