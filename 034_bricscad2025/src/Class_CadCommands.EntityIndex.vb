@@ -179,6 +179,9 @@ Partial Public Class bricscad_2025
                         insertionPoint = CType(blockRef.InsertionPoint, Double())
                         Dim attributes As Object = blockRef.GetAttributes
                         Dim found As Boolean = False
+                        attribute1 = Nothing
+                        attribute2 = Nothing
+                        attribute3 = Nothing
                         ' When a tag occurs more than once, the last matching attribute overwrites
                         ' the earlier ones.
                         For j As Integer = 0 To UBound(attributes)
@@ -195,7 +198,7 @@ Partial Public Class bricscad_2025
                             End If
                         Next
                         ' found is set if at least one tag matched. A matching block then gives
-                        ' one point and three texts, each coloured from a different layer.
+                        ' one point and a text for each matched tag, each coloured from a different layer.
                         If found Then
                             Dim blockPoint As New myPoint
                             blockPoint.x = insertionPoint(0)
@@ -210,6 +213,7 @@ Partial Public Class bricscad_2025
                             blockPoint.LayerName = ""
                             PointList.Add(blockPoint)
 
+                            If attribute1 IsNot Nothing Then
                             Dim text1 As New myText
                             Dim position1 As Object = attribute1.InsertionPoint
                             text1.x = CDbl(position1(0))
@@ -220,7 +224,9 @@ Partial Public Class bricscad_2025
                             text1.LayerName = ""
                             text1.TextString = convert_text(attribute1.TextString)
                             TextList.Add(text1)
+                            End If
 
+                            If attribute2 IsNot Nothing Then
                             Dim text2 As New myText
                             Dim position2 As Object = attribute2.InsertionPoint
                             text2.x = CDbl(position2(0))
@@ -231,7 +237,9 @@ Partial Public Class bricscad_2025
                             text2.LayerName = ""
                             text2.TextString = convert_text(attribute2.TextString)
                             TextList.Add(text2)
+                            End If
 
+                            If attribute3 IsNot Nothing Then
                             Dim text3 As New myText
                             Dim position3 As Object = attribute3.InsertionPoint
                             text3.x = CDbl(position3(0))
@@ -242,6 +250,7 @@ Partial Public Class bricscad_2025
                             text3.LayerName = ""
                             text3.TextString = convert_text(attribute3.TextString)
                             TextList.Add(text3)
+                            End If
                         End If
                 End Select
             Next
