@@ -105,7 +105,7 @@ Partial Public Class bricscad_2025
 
                 ' m_name is the full output path and must be set through name() before saving.
                 ' False means an existing file is overwritten.
-                Dim objWriter As New System.IO.StreamWriter(m_name, False)
+                Using objWriter As New System.IO.StreamWriter(m_name, False)
                 objWriter.AutoFlush = True
 
                 objWriter.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
@@ -154,11 +154,19 @@ Partial Public Class bricscad_2025
                 '---- SCRIVI LO STILE DEI PLACEMARK PER LA CARTELLA
                 If myPlacemarkStyles.Count > 0 Then
                     ' The file order is fixed: the two built-in styles, then document placemark
-                    ' styles, then document placemarks, then folders.
+                    ' styles, then document path styles, then document placemarks, then document
+                    ' paths, then folders.
                     For i = 0 To myPlacemarkStyles.Count - 1
                         Dim kmlPlacemarkStyle As New kmlWriter
                         objWriter.Write(kmlPlacemarkStyle.placemarkStyleToKml(myPlacemarkStyles(i)))
 
+                    Next
+                End If
+
+                If myPathStyles.Count > 0 Then
+                    For i = 0 To myPathStyles.Count - 1
+                        Dim kmlPathStyle As New kmlWriter
+                        objWriter.Write(kmlPathStyle.pathStyleToKml(myPathStyles(i)))
                     Next
                 End If
 
@@ -170,6 +178,13 @@ Partial Public Class bricscad_2025
                     Next
                 End If
 
+
+                If myPaths.Count > 0 Then
+                    For i = 0 To myPaths.Count - 1
+                        Dim kmlPath As New kmlWriter
+                        objWriter.Write(kmlPath.pathToKml(myPaths(i)))
+                    Next
+                End If
 
                 '--- SCRIVI IL FOLDER
                 If myFolders.Count > 0 Then
@@ -184,6 +199,7 @@ Partial Public Class bricscad_2025
                 objWriter.WriteLine("</kml>")
                 objWriter.Close()
                 objWriter.Dispose()
+                End Using
             End Sub
 
             Shared Sub New()
