@@ -127,7 +127,7 @@ Partial Public Class bricscad_2025
             Select Case CadVersion
 
                 Case "Bricscad"
-                    ' With "Bricscad" and an empty RGB_color, no layer is created.
+                    ' With "Bricscad" and an empty RGB_color, the layer is created without a colour.
                     If RGB_color <> "" Then
 
                         Dim tmpColor As BricscadDb.AcadAcCmColor
@@ -154,6 +154,8 @@ Partial Public Class bricscad_2025
 
                         myCadUpdate()
                         Exit Sub
+                    Else
+                        cadApp.ActiveDocument.Layers.Add(layerName)
                     End If
                 Case Else
                     cadApp.ActiveDocument.Layers.Add(layerName)
@@ -263,7 +265,7 @@ Partial Public Class bricscad_2025
                     newText.TextAlignmentPoint = inpoint
 
                 Case "midmid"
-                    newText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight
+                    newText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter
                     newText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle
                     newText.TextAlignmentPoint = inpoint
 
