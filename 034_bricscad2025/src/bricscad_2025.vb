@@ -209,6 +209,7 @@ Partial Public Class bricscad_2025
 
             Dim Selset2 As BricscadApp.AcadSelectionSet
             Selset2 = Me.myBricsCad.ActiveDocument.SelectionSets.Add(randSelset)
+            Try
 
             'add thread sleeper in order to let window focus on CAD
             Thread.Sleep(timeToWaitCad)
@@ -228,6 +229,9 @@ Partial Public Class bricscad_2025
 
             '1)Parameter#1=File name excluding extension,2)Format Type,3)Selset which is Selection Set
             Me.myBricsCad.ActiveDocument.Export(savefilename, "DXF", Selset2)
+            Finally
+                Selset2.Delete()
+            End Try
         End Sub
 
         ''' <summary>
@@ -465,10 +469,11 @@ Partial Public Class bricscad_2025
                     Dim I As Integer
                     Dim Count As Integer = Selset.Count - 1
                     For I = 0 To Count
+                        If Not TypeOf Selset(I) Is BricscadDb.AcadBlockReference Then Continue For
                         Dim objBlockRef As BricscadDb.AcadBlockReference = Selset(I)
+                        If Not objBlockRef.HasAttributes Then Continue For
                         ' The height of the first attribute is taken as the current text
-                        ' height. This means every selected block must be a block reference
-                        ' with at least one attribute.
+                        ' height. Other entities and blocks without attributes are skipped.
                         Dim CurrentTextHeight As Double = CType(objBlockRef.GetAttributes()(0), BricscadDb.AcadAttributeReference).Height
 
                         ' An optional pause before each block is scaled, for when CAD needs

@@ -695,6 +695,7 @@ namespace CadStandIn.Acad
         public string Name { get { return E.BlockName; } }
         public object InsertionPoint { get { return E.Coords.ToArray(); } set { E.Coords = U.Pt(value); } }
         public double Rotation { get { return E.Rotation; } set { E.Rotation = value; } }
+        public bool HasAttributes { get { return E.Attributes.Count > 0; } }
         public object GetAttributes() { return E.Attributes.Keys.Select(k => (object)new AcadAttributeReferenceClass(E, k)).ToArray(); }
         public object Explode()
         {

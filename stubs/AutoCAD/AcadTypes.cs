@@ -78,7 +78,7 @@ namespace AutoCAD
     public interface AcadMText : AcadEntity { string TextString { get; set; } object InsertionPoint { get; set; } double Height { get; set; } double Width { get; set; } double Rotation { get; set; } }
     public interface AcadAttribute : AcadEntity { string TagString { get; set; } string TextString { get; set; } string PromptString { get; set; } object InsertionPoint { get; set; } double Height { get; set; } }
     public interface AcadAttributeReference : AcadEntity { string TagString { get; set; } string TextString { get; set; } object InsertionPoint { get; set; } double Height { get; set; } double Rotation { get; set; } }
-    public interface AcadBlockReference : AcadEntity { string Name { get; } object InsertionPoint { get; set; } double Rotation { get; set; } object GetAttributes(); object Explode(); }
+    public interface AcadBlockReference : AcadEntity { string Name { get; } object InsertionPoint { get; set; } double Rotation { get; set; } bool HasAttributes { get; } object GetAttributes(); object Explode(); }
     public interface AcadRasterImage : AcadEntity { string ImageFile { get; set; } object Origin { get; set; } double Width { get; } double Height { get; } double ScaleFactor { get; set; } double Rotation { get; set; } }
 
     public interface AcadLayer
