@@ -49,7 +49,7 @@ Partial Public Class bricscad_2025
          If gSelectionSet.Count = 0 Then
 
             ' The index of the definition named gs.ekyHrWWdEQ(4142) is kept for the delete below.
-            Dim blockIndex = 0
+            Dim blockIndex = -1
             Dim gBlock As BricscadDb.AcadBlock
             For pointIndex = 0 To cadApplication.ActiveDocument.Blocks.Count - 1
                gBlock = cadApplication.ActiveDocument.Blocks.Item(pointIndex)
@@ -58,7 +58,7 @@ Partial Public Class bricscad_2025
 
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-            cadApplication.ActiveDocument.Blocks.Item(blockIndex).Delete()
+            If blockIndex >= 0 Then cadApplication.ActiveDocument.Blocks.Item(blockIndex).Delete()
 
             If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
 
