@@ -10,6 +10,7 @@ Partial Public Class ixneNex
             aPoints = _cadApplication.Library.ConvertArrayToPoints(PinakasSyntetagmenon, False)
             aLwPline = _cadApplication.ActiveDocument.ModelSpace.AddLightWeightPolyline(aPoints)
             aLwPline.Closed = closed
+            aLwPline.Elevation = elevation
             aLwPline.Update()
 
             ' The view is fitted to the bounding box of the new polyline.
