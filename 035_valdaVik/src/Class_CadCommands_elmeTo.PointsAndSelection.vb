@@ -66,6 +66,7 @@ Partial Public Class ixneNex
                     Point_ = bm_block.InsertionPoint
 
                     Dim Attribs As Attributes = bm_block.GetAttributes()    'get all attributes
+                    xName = "" : yName = "" : ZName = ""
 
                     'loop through all attributes
                     For axloop = 0 To Attribs.Count - 1
@@ -295,6 +296,7 @@ Partial Public Class ixneNex
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
+                ZName = 0
                 For axloop = 0 To Attribs.Count - 1
                     Dim atb As IntelliCAD.Attribute = Attribs.Item(axloop)
                     If atb.TagString = "act_lorlefen_point_name" Then
@@ -312,7 +314,7 @@ Partial Public Class ixneNex
 
                 ' Each entry is "x,y,z" with z from the name attribute, e.g. a block at (10,
                 ' 20) named "35.5" gives "10,20,35.5".
-                full_attribute = oPnt_incert.x & "," & oPnt_incert.y & "," & ZName
+                full_attribute = oPnt_incert.x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & oPnt_incert.y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ZName.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 scl_List.Add(full_attribute)
                 n_counter = n_counter + 1
 
@@ -325,32 +327,42 @@ Partial Public Class ixneNex
                     Exit For
                 End If
             Next
-            ' These waits run whatever the value, with no check for zero or less.
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            ' These waits are skipped when the value is zero or less, as above.
+            If time_wait_order_execute > 0 Then
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+            End If
             Dim oCurrentSelectionSetVision As IntelliCAD.SelectionSet = _cadApplication.ActiveDocument.SelectionSets.Add("act_LORLEFEN_POINT_vis_set2")
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            If time_wait_order_execute > 0 Then
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+            End If
             Dim vDataVision(0) As Short
             Dim flterVision(0) As Object
             ' DXF group code 0 filters on entity type, so this second set holds only plain
             ' POINT entities.
             vDataVision(0) = 0
             flterVision(0) = "POINT"
-            System.Threading.Thread.Sleep(time_wait_order_execute)
+            If time_wait_order_execute > 0 Then
+                System.Threading.Thread.Sleep(time_wait_order_execute)
+            End If
             ' Reuses the same two corners, so block points and POINT entities come from one
             ' window into one list.
             Call oCurrentSelectionSetVision.Select(SelectionSetType.vicSelectionSetCrossingWindow, oFirstCorner, oSecondCorner, vDataVision, flterVision)
 
             For Each entity As PointEntity In oCurrentSelectionSetVision
 
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                If time_wait_order_execute > 0 Then
+                    System.Threading.Thread.Sleep(time_wait_order_execute)
+                End If
                 Prompt("Selecting Vision point No : " & n_counter + 1)
-                System.Threading.Thread.Sleep(time_wait_order_execute)
+                If time_wait_order_execute > 0 Then
+                    System.Threading.Thread.Sleep(time_wait_order_execute)
+                End If
 
                 Dim points(2) As Double
                 ' Coordinates come back as x, y, z; the array declared above is replaced by
                 ' the converted one.
                 points = CType(_cadApplication.Library.ConvertPointsToArray(entity.Coordinates, True), Double())
-                full_attribute = points(0) & "," & points(1) & "," & points(2)
+                full_attribute = points(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & points(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & points(2).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 scl_List.Add(full_attribute)
                 n_counter = n_counter + 1
 
