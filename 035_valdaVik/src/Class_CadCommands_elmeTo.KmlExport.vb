@@ -27,7 +27,7 @@ ByVal CheckBoxExp3dFaces As Boolean, ByVal CheckBoxExpCircles As Boolean,
             Dim pointstyleCount As Integer = 1
             Dim linestyleCount As Integer = 1
             ' Text and MText styles share this counter with each other, separate from the point
-            ' counter, but under the same "placemarkstyle" prefix.
+            ' counter, under their own "textstyle" prefix.
             Dim styleCount As Integer = 1
 
             Dim doc As New Document
@@ -126,7 +126,7 @@ ByVal CheckBoxExp3dFaces As Boolean, ByVal CheckBoxExpCircles As Boolean,
                                 Dim Tstyle As String = ""
 
 
-                                Tstyle = "placemarkstyle" + styleCount.ToString
+                                Tstyle = "textstyle" + styleCount.ToString
                                 styleCount = styleCount + 1
 
 
@@ -168,7 +168,7 @@ ByVal CheckBoxExp3dFaces As Boolean, ByVal CheckBoxExpCircles As Boolean,
                                 Dim Tstyle As String = ""
 
 
-                                Tstyle = "placemarkstyle" + styleCount.ToString
+                                Tstyle = "textstyle" + styleCount.ToString
                                 styleCount = styleCount + 1
 
 
