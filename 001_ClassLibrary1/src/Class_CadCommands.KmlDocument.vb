@@ -78,6 +78,7 @@ Partial Public Class acad2025_x64
 
                     ' Append is False, so an existing file at this path is overwritten.
                     writer = New StreamWriter(fileName, False)
+                    Try
 
                     ' Each write goes straight to the file rather than waiting for Close.
                     writer.AutoFlush = True
@@ -144,8 +145,10 @@ Partial Public Class acad2025_x64
                     writer.WriteLine("</Document>")
                     writer.WriteLine("</kml>")
 
+                    Finally
                     writer.Close()
                     writer.Dispose()
+                    End Try
                 End Sub
             End Class
             ''' <summary>
@@ -154,17 +157,16 @@ Partial Public Class acad2025_x64
             Private Class KmlWriter
 
                 ''' <summary>
-                ''' Values are inserted without XML escaping, so names and descriptions must not
-                ''' contain "&amp;" or "&lt;".
+                ''' Names and descriptions are XML-escaped, so "&amp;" or "&lt;" in them is kept as text.
                 ''' </summary>
                 Public Function placemarkToKml(ByVal e As Placemark) As String
                     placemarkToKml = ""
                     placemarkToKml = placemarkToKml & "<Placemark>"
-                    placemarkToKml = placemarkToKml & "<name>" & e.name & "</name>"
+                    placemarkToKml = placemarkToKml & "<name>" & System.Security.SecurityElement.Escape(e.name) & "</name>"
 
                     ' In VB, Nothing compares equal to "", so a null description is also left out.
                     If e.description <> "" Then
-                        placemarkToKml = placemarkToKml & "<description>" & e.description & "</description>"
+                        placemarkToKml = placemarkToKml & "<description>" & System.Security.SecurityElement.Escape(e.description) & "</description>"
                     End If
                     ' The value is written verbatim; KML resolves a style in the same file as "#"
                     ' followed by its id.
