@@ -207,6 +207,7 @@ Partial Public Class acad2025_x64
                 Dim AttArray As Object
                 AttArray = Ent.GetAttributes()
                 System.Threading.Thread.Sleep(time_wait_order_execute)
+                Tomos = 0
                 For ii = 0 To UBound(AttArray)
                     Dim AttRef As AutoCAD.AcadAttributeReference
                     AttRef = AttArray(ii)
