@@ -334,7 +334,7 @@ nextAlignment:
                         Dim pontoInicial As Double() = myEntity.StartPoint
                         Dim pontoFinal As Double() = myEntity.EndPoint
 
-                        Dim NyEntity As String = pontoInicial(0) & "," & pontoInicial(1) & "," & pontoInicial(2) & "," & pontoFinal(0) & "," & pontoFinal(1) & "," & pontoFinal(2)
+                        Dim NyEntity As String = pontoInicial(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pontoInicial(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pontoInicial(2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pontoFinal(0).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pontoFinal(1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & pontoFinal(2).ToString(System.Globalization.CultureInfo.InvariantCulture)
                         strList.Add(NyEntity)
                     Else
                         Prompt("Must select only Lines !")
