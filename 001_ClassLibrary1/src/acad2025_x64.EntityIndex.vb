@@ -484,10 +484,11 @@ Partial Public Class acad2025_x64
         ''' </summary>
         Public Sub lorlefen_message(ByVal msg1 As String, ByVal msg2 As String)
 
-            Dim Msg As New Form_msg
-            Msg.Label1.Text = msg1
-            Msg.Label2.Text = msg2
-            Msg.ShowDialog()
+            Using Msg As New Form_msg
+                Msg.Label1.Text = msg1
+                Msg.Label2.Text = msg2
+                Msg.ShowDialog()
+            End Using
         End Sub
 
     End Class
