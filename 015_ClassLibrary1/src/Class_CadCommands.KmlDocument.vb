@@ -64,6 +64,9 @@ Partial Public Class acad2021_x64_300
                         file.Write(p.placemarkStyleToKml(allPlacemarksStyles(i)))
                     Next
                 End If
+                For Each ps As pathStyle In PathStyleList
+                    file.Write(New KmlBuilder().pathStyleToKml(ps))
+                Next
                 If allPlacemarks.Count > 0 Then
                     Dim i As Integer
                     For i = 0 To allPlacemarks.Count - 1
@@ -71,6 +74,9 @@ Partial Public Class acad2021_x64_300
                         file.Write(p.placemarkToKml(allPlacemarks(i)))
                     Next
                 End If
+                For Each pth As Path In PathList
+                    file.Write(New KmlBuilder().pathToKml(pth))
+                Next
                 If allFolders.Count > 0 Then
                     For Each f As folder In allFolders
                         Dim fold As New KmlBuilder
