@@ -29,6 +29,10 @@ Partial Public Class acad2021_x64_300
                 LayerActive(ekyHrWWdEQ(986))
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 pintLorlefenBlock = mAcadApp.ActiveDocument.Blocks.Add(pointLorlefen, ekyHrWWdEQ(1010))
+                ' Blocks.Add returns the existing definition if the name is taken, so its contents are cleared first.
+                For j As Integer = pintLorlefenBlock.Count - 1 To 0 Step -1
+                    pintLorlefenBlock.Item(j).Delete()
+                Next
                 If time_wait_order_execute > 0 Then Sleep(time_wait_order_execute)
                 pintLorlefenBlock.AddPoint(pointLorlefen)
 
