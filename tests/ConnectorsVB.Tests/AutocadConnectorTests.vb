@@ -79,6 +79,48 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Point_block_made_twice_keeps_one_set_of_attribute_definitions()
+        Fresh()
+        Dim c = Connected()
+        For Each l In {"new_point_block", "reference_point_name", "reference_point_elevation_title", "reference_point_elevation_value"}
+            c.LayerAdd(l)
+        Next
+        c.createLorlefenPointBlockAndAddPoints(2.0, True, New List(Of String) From {"P7@480100@4200200@35.5@CORNER"}, 0)
+        c.createLorlefenPointBlockAndAddPoints(2.0, True, New List(Of String) From {"P8@480110@4200210@36.5@WELL"}, 0)
+        Assert.Equal(3, Drawing.Blocks("New_Point_Block").Where(Function(e) e.Type = "ATTDEF").Count())
+    End Sub
+
+    <Fact>
+    Public Sub Reversing_a_contour_keeps_its_elevation_and_arcs()
+        Fresh("pick 5,0", "", "pick 5,0", "")
+        Dim c = Connected()
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, False, 120.0)
+        Only("LWPOLYLINE").Bulges(0) = 0.5
+        c.ReverseLines()
+        Dim p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {10, 5, 120, 10, 0, 120, 0, 0, 120}, p.Coords)
+        Assert.Equal(-0.5, p.Bulges(1))
+        Dim c21 As New Acad21
+        Assert.True(c21.connect2Cad())
+        c21.ReverseLines()
+        p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {0, 0, 120, 10, 0, 120, 10, 5, 120}, p.Coords)
+        Assert.Equal(0.5, p.Bulges(0))
+    End Sub
+
+    <Fact>
+    Public Sub Indexing_takes_a_block_with_only_one_of_the_three_tags()
+        Fresh("all", "")
+        Dim c = Connected()
+        Dim b = Drawing.Add("INSERT", 480000.0, 4200000.0, 0.0)
+        b.BlockName = "KOTA"
+        b.Attributes("GRUND1") = "12.5"
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Assert.Equal({"12.5"}, c.ListOfSelectedTexts.Select(Function(t) t.TextString).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Reads_the_vertices_of_a_picked_polyline()
         Fresh("pick 5,0")
         Dim c = Connected()
