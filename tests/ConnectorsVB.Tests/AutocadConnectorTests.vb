@@ -109,6 +109,23 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Dtm_points_get_a_decimal_point_and_each_block_its_own_elevation()
+        Fresh("0,0", "10,10")
+        Dim c As New Acad21
+        Assert.True(c.connect2Cad())
+        Dim b1 = Drawing.Add("INSERT", 1.5, 2.0, 0.0), b2 = Drawing.Add("INSERT", 3.0, 4.0, 0.0)
+        b1.BlockName = "GA_ELEVATION" : b2.BlockName = "GA_ELEVATION"
+        b1.Attributes("GA_ELEVATION") = "35"
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("bg-BG")
+        Try
+            Assert.Equal({"1.5,2,35", "3,4,0"}, c.SelectLorlefenPointsForDtm(0).ToArray())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Indexing_takes_a_block_with_only_one_of_the_three_tags()
         Fresh("all", "")
         Dim c = Connected()
