@@ -208,6 +208,45 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Autocad2009_kml_coordinates_keep_the_period_under_a_comma_culture()
+        Dim before = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
+        Try
+            Kml_export_writes_the_picked_entities_in_wgs84()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Autocad2009_point_blocks_keep_their_tags_and_points_are_read_back()
+        Fresh()
+        Dim c As New Acad09
+        Assert.True(c.connect2Cad())
+        c.createLorlefenReferencePointAndAddPoints(2.0, True, New List(Of String) From {"P7@480100@4200200@35@CORNER"}, 0)
+        c.createLorlefenReferencePointAndAddPoints(2.0, True, New List(Of String) From {"P8@480200@4200300@36@EDGE"}, 0)
+        Dim labels = Drawing.Entities.Where(Function(e) e.Type = "INSERT").Select(Function(e) String.Join("|", e.Attributes.OrderBy(Function(a) a.Key).Select(Function(a) a.Key & "=" & a.Value)))
+        Assert.Equal({"TEST_CODE=P7|TEST_NO=CORNER|TEST_Z=35", "TEST_CODE=P8|TEST_NO=EDGE|TEST_Z=36"}, labels.ToArray())
+        c.AddPoint({1.0, 2.0, 3.0})
+        Dim points As New ArrayList
+        c.getListOfCadPoints(points, 0)
+        Assert.Equal(New Double() {1, 2, 3}, points.Cast(Of Double()).Single())
+    End Sub
+
+    <Fact>
+    Public Sub Autocad2009_reversed_polyline_keeps_its_elevation_and_arcs()
+        Fresh("all")
+        Dim c As New Acad09
+        Assert.True(c.connect2Cad())
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, False, 12.0)
+        Only("LWPOLYLINE").Bulges(0) = 0.5
+        c.ReverseLines()
+        Dim p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {10, 5, 12, 10, 0, 12, 0, 0, 12}, p.Coords)
+        Assert.Equal(-0.5, p.Bulges(1))
+    End Sub
+
+    <Fact>
     Public Sub Kml_pipeline_runs_on_one_set_of_lists()
         Fresh("all", "")
         Dim c = Connected()
