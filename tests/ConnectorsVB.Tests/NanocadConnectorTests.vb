@@ -87,4 +87,21 @@ Public Class NanocadConnectorTests
         Assert.Matches("<coordinates>\s*23\.\d+,37\.\d+", File.ReadAllText(kml))
     End Sub
 
+    <Fact>
+    Public Sub Imported_points_go_to_kml_on_their_layer()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.createLorlefenReferencePointAndAddPoints(2.0, True, New List(Of String) From {"12@480000@4200000@35.5@well"}, 0)
+        c.LayerAdd("A&B")
+        c.LayerActive("A&B")
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480100.0, 4200100.0, 0.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Dim folders = Xml.Linq.XDocument.Load(kml).Descendants().Where(Function(e) e.Name.LocalName = "Folder")
+        Assert.Contains("Lorlefen_ΣΗΜΕΙΟ", folders.Select(Function(f) f.Elements().First().Value))
+        Assert.Contains("A&B", folders.Select(Function(f) f.Elements().First().Value))
+    End Sub
+
 End Class
