@@ -151,6 +151,7 @@ Public Class nanocad_5
 
             MsgBox(SelectFromScreenCadObjects.Count)
             my_autocad.ActiveDocument.Export(myfilepath, "dxf", SelectFromScreenCadObjects)
+            SelectFromScreenCadObjects.Delete()
 
         End Sub
         ' ***************************************************************************************
@@ -1156,6 +1157,12 @@ Public Class nanocad_5
                     ThicknessNumber = mypolyline.Thickness
                     Closed = mypolyline.Closed
                     LinetypeGeneration = mypolyline.LinetypeGeneration
+                    Dim polylineElevation As Double = mypolyline.Elevation
+                    Dim vertexCount As Integer = mypolyCoordinates.Length \ 2
+                    Dim bulges(vertexCount - 1) As Double
+                    For k As Integer = 0 To vertexCount - 1
+                        bulges(k) = mypolyline.GetBulge(k)
+                    Next
                     mypolyline.Delete()
 
                     Dim myPoint As New simio
@@ -1195,6 +1202,12 @@ Public Class nanocad_5
                     myNewPolyline.Thickness = ThicknessNumber
                     myNewPolyline.Closed = Closed
                     myNewPolyline.LinetypeGeneration = LinetypeGeneration
+                    myNewPolyline.Elevation = polylineElevation
+                    ' Each segment runs the other way, so its bulge changes sign; the closing
+                    ' segment keeps its place at the last vertex.
+                    For k As Integer = 0 To vertexCount - 1
+                        myNewPolyline.SetBulge(k, -bulges(If(k < vertexCount - 1, vertexCount - 2 - k, vertexCount - 1)))
+                    Next
 
                     myNewPolyline.Update()
 
@@ -2035,8 +2048,7 @@ Public Class nanocad_5
             Next
         End Sub
         Sub getListOfLorlefenPoints(ByRef ListofTaximetrikon As List(Of String), ByRef listofStaseon As List(Of String), Optional ByVal time_wait_order_execute As Integer = 100)
-            ' These are declared once for the whole method. A block missing a tag keeps the value
-            ' read from the previous block.
+            ' These are cleared for every block, so a block missing a tag gives an empty value.
             Dim AA As String
             Dim Ipsometro As String
             Dim Kodikos As String
@@ -2089,6 +2101,9 @@ Public Class nanocad_5
 
 
                     attributesVariant = xpoint.GetAttributes
+                    AA = Nothing
+                    Ipsometro = Nothing
+                    Kodikos = Nothing
                     For j As Integer = 0 To UBound(attributesVariant)
 
                         attribute = attributesVariant(j)
@@ -2301,10 +2316,8 @@ Public Class nanocad_5
                 pointCoords = xpoint.InsertionPoint
 
 
-                ' A local declared without an initializer inside a loop keeps its value from the
-                ' previous pass. A block with no IPSOMETRO tag therefore repeats the previous
-                ' point's elevation.
-                Dim Ipsometro As Double
+                ' A block with no IPSOMETRO tag gets elevation 0.
+                Dim Ipsometro As Double = 0
 
                 attributesVariant = xpoint.GetAttributes
                 System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -2842,6 +2855,7 @@ Public Class nanocad_5
             messageForm.Label1.Text = msg1
             messageForm.Label2.Text = msg2
             messageForm.ShowDialog()
+            messageForm.Dispose()
         End Sub
 
         ' ***************************************************************************************
@@ -3670,6 +3684,7 @@ Public Class nanocad_5
                 ' False overwrites any existing file. This StreamWriter constructor writes UTF-8,
                 ' which matches the declaration written on the first line.
                 Dim writer As New IO.StreamWriter(documentName, False)
+                Try
 
                 writer.AutoFlush = True
 
@@ -3717,8 +3732,10 @@ Public Class nanocad_5
 
                 writer.WriteLine("</Document>")
                 writer.WriteLine("</kml>")
+                Finally
                 writer.Close()
                 writer.Dispose()
+                End Try
 
 
             End Sub

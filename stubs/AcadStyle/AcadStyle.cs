@@ -563,6 +563,8 @@ namespace CadStandIn.AcadStyle
             }
         }
         public bool Closed { get => E.Closed; set { E.Closed = value; Changed(); } }
+        public double GetBulge(int Index) { double b; return E.Bulges.TryGetValue(Index, out b) ? b : 0; }
+        public void SetBulge(int Index, double bulge) { E.Bulges[Index] = bulge; Changed(); }
         public double Elevation
         {
             get => E.Elevation;
