@@ -41,6 +41,18 @@ Public Class NanocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Reversed_polyline_keeps_its_elevation_and_arcs()
+        Fresh("all")
+        Dim c = Connected()
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, False, 12.0)
+        Only("LWPOLYLINE").Bulges(0) = 0.5
+        c.ReverseLines()
+        Dim p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {10, 5, 12, 10, 0, 12, 0, 0, 12}, p.Coords)
+        Assert.Equal(-0.5, p.Bulges(1))
+    End Sub
+
+    <Fact>
     Public Sub Point_blocks_are_written_and_read_back()
         Fresh()
         Dim c = Connected()
