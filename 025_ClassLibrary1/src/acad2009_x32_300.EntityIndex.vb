@@ -158,9 +158,9 @@ Partial Public Class acad2009_x32_300
 
 					Case "AcDbBlockReference"
 
-						Dim SPODescr As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
-						Dim Repositioning As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
-						Dim SPO As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference
+						Dim SPODescr As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = Nothing
+						Dim Repositioning As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = Nothing
+						Dim SPO As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = Nothing
 						Dim insPoint(2) As Double
 						Dim bl As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = dxfSelectionSet.Item(i)
 						insPoint = bl.InsertionPoint
@@ -213,6 +213,7 @@ Partial Public Class acad2009_x32_300
 						Dim oldtext1 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = SPODescr
 						Dim oldtext2 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = Repositioning
 						Dim oldtext3 As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = SPO
+						If oldtext1 IsNot Nothing Then
 						Dim oldtext1ip As Object = oldtext1.InsertionPoint
 						newtext1.x = oldtext1ip(0)
 
@@ -225,7 +226,9 @@ Partial Public Class acad2009_x32_300
 						newtext1.TextString = Filter(oldtext1.TextString)
 
 						myTexts.Add(newtext1)
+						End If
 
+						If oldtext2 IsNot Nothing Then
 						Dim newtext2 As New myText
 						Dim oldtext2ip As Object = oldtext2.InsertionPoint
 						newtext2.x = oldtext2ip(0)
@@ -238,7 +241,9 @@ Partial Public Class acad2009_x32_300
 						newtext2.TextString = Filter(oldtext2.TextString)
 
 						myTexts.Add(newtext2)
+						End If
 
+						If oldtext3 IsNot Nothing Then
 						Dim newtext3 As New myText
 						Dim oldtext3ip As Object = oldtext3.InsertionPoint
 						newtext3.x = oldtext3ip(0)
@@ -251,6 +256,7 @@ Partial Public Class acad2009_x32_300
 						newtext3.TextString = Filter(oldtext3.TextString)
 
 						myTexts.Add(newtext3)
+						End If
 				End Select
 
 			Next
