@@ -259,7 +259,7 @@ Partial Public Class acad2009_x32_300
                 ' Inside a folder, styles are written before placemarks and paths, the same order
                 ' save uses.
                 s = s & "<Folder>"
-                s = s & "<name>" & e.getName & "</name>"
+                s = s & "<name>" & System.Security.SecurityElement.Escape(e.getName) & "</name>"
 
                 If myPlacemarkStyles.Count > 0 Then
 
