@@ -219,6 +219,17 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Autocad2009_indexes_a_change_block_that_carries_one_of_its_tags()
+        Fresh("all", "")
+        Dim c As New Acad09
+        Assert.True(c.connect2Cad())
+        Drawing.Add("INSERT", 480000.0, 4200000.0, 0.0).Attributes("attribute1") = "A1"
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Assert.True(c.checkEgsa())
+    End Sub
+
+    <Fact>
     Public Sub Autocad2009_point_blocks_keep_their_tags_and_points_are_read_back()
         Fresh()
         Dim c As New Acad09
