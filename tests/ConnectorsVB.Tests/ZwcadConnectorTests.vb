@@ -62,6 +62,19 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Reversing_a_polyline_keeps_its_arcs_and_elevation()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.AddContourLine({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, 120.0)
+        Only("LWPOLYLINE").Bulges(0) = 0.5
+        c.ReverseLines()
+        Dim p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {10, 5, 120}, p.Coords.Take(3).ToArray())
+        Assert.Equal(120.0, p.Elevation)
+        Assert.Equal(-0.5, p.Bulges(1))
+    End Sub
+
+    <Fact>
     Public Sub Takes_the_ends_of_a_picked_3d_polyline_as_a_break_line()
         Fresh("pick 0,0", "")
         Dim c = Connected()
@@ -120,6 +133,30 @@ Public Class ZwcadConnectorTests
         Dim text As String = File.ReadAllText(kml)
         Assert.Contains("<LineString>", text)
         Assert.Matches("<coordinates>\s*23\.\d+,37\.\d+", text)
+    End Sub
+
+    <Fact>
+    Public Sub Indexing_takes_a_block_that_carries_only_some_of_the_tags()
+        Fresh("all", "")
+        Dim c = Connected()
+        Drawing.Add("INSERT", 5, 5, 0).Attributes("Object") = "Gate"
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Assert.Equal({"Gate"}, c.ListOfSelectedTexts.Select(Function(t) t.TextString).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Kml_point_and_text_styles_get_ids_of_their_own()
+        Fresh("all", "")
+        Dim c = Connected()
+        Drawing.Add("POINT", 476000, 4206000, 0)
+        c.AddText("K1", {476010.0, 4206010.0, 0.0}, 2.5, "centertop", 0)
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2.0, "clampToGround", "", 1.0, True, True, True, True, True, True, True, False, kml)
+        Dim ids = Text.RegularExpressions.Regex.Matches(File.ReadAllText(kml), "<Style id=.(\w*).").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value)
+        Assert.Equal(2, ids.Distinct().Count())
     End Sub
 
     <Fact>
