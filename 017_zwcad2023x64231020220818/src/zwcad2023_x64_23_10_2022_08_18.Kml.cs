@@ -91,7 +91,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			}
 
 			/// <summary>
-			/// A block carrying any of the tags Object, ObjName, ObjCategory becomes a point and the three texts, all on
+			/// A block carrying any of the tags Object, ObjName, ObjCategory becomes a point and a text per tag it carries, all on
 			/// LEOBLOCKS_ENTITIES, coloured as the four LEOBLOCKS layers are (fixed colours when one is missing).
 			/// </summary>
 			private void IndexLeoBlock(dynamic block)
@@ -124,7 +124,8 @@ namespace zwcad2023_x64_23_10_2022_08_18
 				dynamic[] attributes = { attribute1, attribute2, attribute3 };
 				for (int i = 0; i < 3; i++)
 				{
-					// A block with only some of the tags fails here, as the VB connector's does.
+					if (attributes[i] == null)
+						continue;
 					double[] ptxt = (double[])attributes[i].InsertionPoint;
 					Texts.Add(new myText { x = ptxt[0], y = ptxt[1], z = ptxt[2], Height = attributes[i].Height, Color = colors[i + 1], LayerName = "LEOBLOCKS_ENTITIES", TextString = cleanText(attributes[i].TextString) });
 				}
@@ -150,8 +151,8 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			public void FromAutocadEntitiesToKmlEntities(int TessellateLine, double LineWidth, string AltitudeMode, string KmlIconPath, double IconSize, bool CheckBoxExpPoints, bool CheckBoxExpLines, bool CheckBoxExpText, bool CheckBoxExpMText, bool CheckBoxExpPolylines, bool CheckBoxExp3dFaces, bool CheckBoxExpCircles, bool KeepDwgHeight, string KmlFileSavePath, double KmlTextHeight = 1.0)
 			{
 				gs2wg.Class1 myGreekGrid = new gs2wg.Class1();
-				// counters for unique style ids: points, texts (with MTexts), and paths
-				int pointStyleID = 1, TextStyleId = 1, PolylineStyleID = 1;
+				// counters for unique style ids: points with texts (and MTexts), and paths
+				int TextStyleId = 1, PolylineStyleID = 1;
 				Document myKmlDoc = new Document();
 				myKmlDoc.name(KmlFileSavePath);
 
@@ -164,8 +165,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 					// a placemark with its style: a point's icon, or a text shown through its name (icon scale 0)
 					Action<string, string, double, double, double, double, string, string, double> placemark = (layer, color, x, y, z, iconScale, iconPath, name, textHeight) =>
 					{
-						bool isText = name != null;
-						string styleId = (isText ? TextStyleId++ : pointStyleID++).ToString();
+						string styleId = (TextStyleId++).ToString();
 						myKmlFolder.addPlacemarkStyle(new placemarkStyle { styleName = styleId, color = rgbKMLcolor(layer, color), iconScale = iconScale, iconPath = iconPath, textHeight = textHeight });
 						myKmlFolder.addPlacemark(new Placemark { lat = myGreekGrid.latwgs(x, y), lng = myGreekGrid.lonwgs(x, y), z = z, styleName = styleId, altitudeMode = AltitudeMode, name = name });
 					};
