@@ -109,7 +109,7 @@ namespace ClassLibrary1
 			/// <summary>
 			/// A layer is created only when RGB_color is not empty. CadVersion and AC_color are not
 			/// read. Only a lineweight of 30 maps to a fixed weight. Any other nonzero value gives
-			/// ByLayer, and 0 leaves the default.
+			/// the document default lineweight, and 0 leaves the layer as it is.
 			/// </summary>
 			public void LayerAddWithColorAndLineWeight(string layerName, string CadVersion, string RGB_color = "", string AC_color = "", int Lineweight = 0)
 			{
@@ -124,7 +124,7 @@ namespace ClassLibrary1
 							val.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWt030;
 							break;
 						default:
-							val.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWtByLayer;
+							val.Lineweight = ZALDELIX.ZCAD_LWEIGHT.zcLnWtByLwDefault;
 							break;
 						}
 					}
