@@ -181,8 +181,8 @@ namespace pelvodex2019
                     layer.color.SetRGB(Conversions.ToInteger(rgb[0]), Conversions.ToInteger(rgb[1]), Conversions.ToInteger(rgb[2]));
                     if (Lineweight != 0)
                     {
-                        // Only 30 maps to a specific weight, and any other non-zero value becomes
-                        // ByLayer. Zero leaves the layer's weight as the application set it.
+                        // Only 30 maps to a specific weight, and any other non-zero value becomes the
+                        // document default. Zero leaves the layer's weight as the application set it.
                         switch (Lineweight)
                         {
                             case 30:
@@ -192,7 +192,7 @@ namespace pelvodex2019
                                 }
                             default:
                                 {
-                                    layer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByLayer;
+                                    layer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByDefault;
                                     break;
                                 }
                         }

@@ -8,7 +8,7 @@ namespace IntelliCAD
 {
     public enum HorizontalAlignment { vicHorizontalAlignmentLeft, vicHorizontalAlignmentCenter, vicHorizontalAlignmentRight, vicHorizontalAlignmentMiddle }
     public enum SelectionSetType { vicSelectionSetAll, vicSelectionSetCrossingWindow }
-    public enum IcLineWeight { vicLnWtByLayer = -1, vicLnWt030 = 30 }
+    public enum IcLineWeight { vicLnWtByDefault = -3, vicLnWtByLayer = -1, vicLnWt030 = 30 }
     public enum AttributeMode { vicAttributeModeNormal }
 
     public class Point
