@@ -131,12 +131,12 @@ Partial Public Class pelvodex2020_build_200617
                 If Lineweight <> 0 Then
                     ' A Lineweight of 0 leaves the layer's weight untouched. 30 maps to vicLnWt030
                     ' (0.30). Every other nonzero value, even one from the list above such as 25,
-                    ' becomes vicLnWtByLayer.
+                    ' becomes vicLnWtByDefault.
                     Select Case Lineweight
                         Case 30
                             MyLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWt030
                         Case Else
-                            MyLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByLayer
+                            MyLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByDefault
                     End Select
                 End If
 
