@@ -429,6 +429,9 @@ Partial Public Class pelvodex2020_build_200617
                         sw.Write(myplacemarkstyle.WritePlacemarkStyle(Me._placemarkStyles(i1)))
                     Next
                 End If
+                For Each myPathStyle As pathStyle In Me._pathStyles
+                    sw.Write(New KmlWriter().WritePathStyle(myPathStyle))
+                Next
                 'aggiungo Placemark
                 Dim mypm As KmlWriter
                 If Me._placemarks.Count > 0 Then
@@ -437,6 +440,9 @@ Partial Public Class pelvodex2020_build_200617
                         sw.Write(mypm.FormatPlacemark(Me._placemarks(i)))
                     Next
                 End If
+                For Each myPath As Path In Me._paths
+                    sw.Write(New KmlWriter().WritePath(myPath))
+                Next
 
                 If Me._folders.Count > 0 Then
                     Dim myfoldercreator As KmlWriter
