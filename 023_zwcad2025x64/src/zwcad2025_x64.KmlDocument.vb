@@ -123,6 +123,7 @@ Partial Public Class zwcad2025_x64
                 ' path is overwritten. CreateText writes UTF-8, which matches the declaration on
                 ' the first line.
                 datei = System.IO.File.CreateText(Me.KoordinatensystemName)
+                Try
                 datei.AutoFlush = True
 
                 datei.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
@@ -183,8 +184,10 @@ Partial Public Class zwcad2025_x64
 
                 datei.WriteLine("</Document>")
                 datei.WriteLine("</kml>")
+                Finally
                 datei.Close()
                 datei.Dispose()
+                End Try
 
             End Sub
 
