@@ -56,9 +56,9 @@ gtSetP1:
                 For Each acBlkRef As ZALDELIX.ZcadBlockReference In SSet1
                     Dim insPnt
                     Dim TAttribs
-                    Dim cd As String
-                    Dim epifanio As String
-                    Dim ypsometro As String
+                    Dim cd As String = Nothing
+                    Dim epifanio As String = Nothing
+                    Dim ypsometro As String = Nothing
 
                     insPnt = acBlkRef.InsertionPoint
                     TAttribs = acBlkRef.GetAttributes()
@@ -239,7 +239,7 @@ gtSetP1:
                 Dim TAttribs = acBlkRef.GetAttributes()
                 Threading.Thread.Sleep(time_wait_order_execute)
 
-                Dim ypsometro As Double
+                Dim ypsometro As Double = 0
                 Dim totalString As String
 
                 For i = 0 To UBound(TAttribs)
