@@ -224,8 +224,7 @@ Partial Public Class pelvodex2020_build_200617
 
             Dim iti As Integer
             Dim myText As String
-            ' Assigning Nothing to a Double gives 0, so a block without the tag yields z = 0
-            ' unless an earlier block set N2.
+            ' N2 is set back to 0 for each block, so a block without the tag yields z = 0.
             Dim N2 As Double = Nothing
             Dim firstPoint = GetPoint("σημείο για το αριστερο κατώ σημείο του παραθύρου επιλογής των dcadpoints")
 
@@ -250,6 +249,7 @@ Partial Public Class pelvodex2020_build_200617
 
                 Dim IntPoint As New pelvodex.Point
                 IntPoint = BInsert.InsertionPoint
+                N2 = 0
 
                 Dim myAttributes As pelvodex.Attributes
                 myAttributes = BInsert.GetAttributes
