@@ -114,8 +114,8 @@ Partial Public Class pelvodex2020_build_200617
             A.Highlight(False)
 
             ' Each line or polyline is deleted and redrawn in the opposite direction. The result
-            ' is a new entity that copies color, layer, linetype, linetype scale, lineweight and
-            ' thickness. Other entity types are left untouched.
+            ' is a new entity that copies color, layer, linetype, linetype scale, lineweight,
+            ' thickness, elevation and arcs. Other entity types are left untouched.
             For c = 0 To A.Count - 1
 
                 If A.Item(c).EntityName = "LWPOLYLINE" Then
@@ -142,6 +142,12 @@ Partial Public Class pelvodex2020_build_200617
 
                     Dim isclosed As Boolean
                     isclosed = myPolyx.Closed
+                    Dim myElevation As Double = myPolyx.Elevation
+                    Dim vertexCount As Integer = pnt.Length \ 2
+                    Dim myBulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        myBulges(b) = myPolyx.GetBulge(b)
+                    Next
                     myPolyx.Delete()
                     Dim pointx As LabelRecord = Nothing
                     Dim myar As New ArrayList
@@ -174,6 +180,12 @@ Partial Public Class pelvodex2020_build_200617
                     lwPolywwx.Lineweight = ww
                     lwPolywwx.Thickness = eee
                     lwPolywwx.Closed = isclosed
+                    lwPolywwx.Elevation = myElevation
+                    ' Each segment runs the other way now, so its bulge moves to the mirrored
+                    ' index and changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        lwPolywwx.SetBulge(b, -myBulges((vertexCount * 2 - 2 - b) Mod vertexCount))
+                    Next
                     lwPolywwx.Update()
 
                 ElseIf A.Item(c).EntityName = "LINE" Then

@@ -181,7 +181,7 @@ namespace IntelliCAD
     }
 
     public interface Line : Entity { Point StartPoint { get; set; } Point EndPoint { get; set; } double Length { get; } }
-    public interface LWPolyline : Entity { Points Coordinates { get; set; } bool Closed { get; set; } double Elevation { get; set; } double Length { get; } }
+    public interface LWPolyline : Entity { Points Coordinates { get; set; } bool Closed { get; set; } double Elevation { get; set; } double Length { get; } double GetBulge(int Index); void SetBulge(int Index, double bulge); }
     public interface Polyline3D : Entity { Points Coordinates { get; set; } bool Closed { get; set; } }
     public interface Poly3d : Polyline3D { }
     public interface Face3D : Entity { Points Coordinates { get; set; } }

@@ -509,6 +509,8 @@ namespace IntelliCADStandIn
         public Points Coordinates { get => GetPoints(); set => SetPoints(value); }
         public bool Closed { get => E.Closed; set { E.Closed = value; Cad.Changed(); } }
         public double Elevation { get => E.Elevation; set { E.Elevation = value; for (int i = 2; i < E.Coords.Length; i += 3) E.Coords[i] = value; Cad.Changed(); } }
+        public double GetBulge(int Index) { double b; return E.Bulges.TryGetValue(Index, out b) ? b : 0; }
+        public void SetBulge(int Index, double bulge) { E.Bulges[Index] = bulge; Cad.Changed(); }
         public double Length
         {
             get
