@@ -122,6 +122,19 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_point_block_without_a_code_does_not_take_the_previous_blocks()
+        Fresh()
+        Dim c = Connected()
+        Dim b1 = Drawing.Add("INSERT", 1, 2, 0)
+        b1.Attributes("CD") = "12" : b1.Attributes("EPI") = "A" : b1.Attributes("YPS") = "35"
+        Drawing.Add("INSERT", 3, 4, 0).Attributes("EPI") = "S1"
+        Dim numbered As New List(Of String), stations As New List(Of String)
+        c.getListOfLorlefenPoints(numbered, stations, 0)
+        Assert.Equal({"12-1-2-A-35"}, numbered.ToArray())
+        Assert.Equal({"-3-4-S1-"}, stations.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Exports_the_window_selection_to_kml()
         Fresh("479000,4199000", "481000,4201000")
         Dim c = Connected()
