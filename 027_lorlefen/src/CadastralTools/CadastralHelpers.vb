@@ -593,7 +593,7 @@ Partial Module CadastralHelpers
 
 
     ''' <summary>
-    ''' There is no Try, so web and image-decoding errors reach the caller.
+    ''' There is no Catch, so web and image-decoding errors reach the caller.
     ''' </summary>
     Public Sub LoadImageFromUrl(ByRef s As String, ByVal aa As System.Windows.Forms.PictureBox)
         Dim myrequest As System.Net.HttpWebRequest
@@ -604,8 +604,11 @@ Partial Module CadastralHelpers
 
         Dim im As Image
 
-        im = Drawing.Image.FromStream(respons.GetResponseStream)
-        respons.Close()
+        Try
+            im = Drawing.Image.FromStream(respons.GetResponseStream)
+        Finally
+            respons.Close()
+        End Try
         aa.SizeMode = PictureBoxSizeMode.Zoom
         aa.Image = im
 
@@ -783,6 +786,7 @@ Partial Module CadastralHelpers
         Try
             Dim client As New System.Net.WebClient
             Dim stream = client.OpenRead(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(301706))
+            stream.Close() : client.Dispose()
             Return True
         Catch ex As Exception
             Return False
