@@ -183,6 +183,44 @@ Public Class DtmTests
         IO.File.Delete(inserted)
     End Sub
 
+    Private Shared Function Tri(a As DtmPoint, b As DtmPoint, c As DtmPoint) As DtmTriangle
+        Return New DtmTriangle With {.Vertice1 = a, .Vertice2 = b, .Vertice3 = c}
+    End Function
+
+    <Fact>
+    Public Sub ContourAlongSurveyPointsOnItsLevelIsOneLine()
+        ' The plane z = 100 + x / 10 on a 10 m grid: the points at x = 10 lie on level 101.
+        Dim g = Function(i As Integer, j As Integer) New DtmPoint With {.X = i * 10, .Y = j * 10, .Z = 100 + i}
+        Dim tris As New List(Of DtmTriangle)
+        For i = 0 To 1
+            For j = 0 To 1
+                tris.Add(Tri(g(i, j), g(i + 1, j), g(i + 1, j + 1)))
+                tris.Add(Tri(g(i, j), g(i + 1, j + 1), g(i, j + 1)))
+            Next
+        Next
+        Dim contours As List(Of Class_DtmLorlefen.Isoipsis) = Nothing
+        Class_DtmLorlefen.calculateIsoipsis(contours, tris, 0.5, 0)
+
+        Dim line = Assert.Single(contours, Function(c) c.elevation = 101)
+        Assert.Equal({0.0, 10, 20}, line.Vertices.Select(Function(v) v.Y).OrderBy(Function(y) y))
+    End Sub
+
+    <Fact>
+    Public Sub SmoothedClosedContourCutsAllItsCorners()
+        ' A pyramid with its apex 2 m above a 20 m square: level 101 is a closed ring through the
+        ' midpoints of the four slanted edges.
+        Dim top As New DtmPoint With {.X = 10, .Y = 10, .Z = 102}
+        Dim c = {New DtmPoint With {.X = 0, .Y = 0, .Z = 100}, New DtmPoint With {.X = 20, .Y = 0, .Z = 100},
+                 New DtmPoint With {.X = 20, .Y = 20, .Z = 100}, New DtmPoint With {.X = 0, .Y = 20, .Z = 100}}
+        Dim tris = Enumerable.Range(0, 4).Select(Function(k) Tri(c(k), c((k + 1) Mod 4), top)).ToList()
+        Dim contours As List(Of Class_DtmLorlefen.Isoipsis) = Nothing
+        Class_DtmLorlefen.calculateIsoipsis(contours, tris, 1, 1)
+
+        Dim ring = Assert.Single(contours, Function(l) l.elevation = 101)
+        Dim corners = {New DtmPoint With {.X = 5, .Y = 5}, New DtmPoint With {.X = 15, .Y = 5}, New DtmPoint With {.X = 15, .Y = 15}, New DtmPoint With {.X = 5, .Y = 15}}
+        Assert.DoesNotContain(ring.Vertices, Function(v) corners.Any(Function(k) Same(v, k)))
+    End Sub
+
     <Fact>
     Public Sub OlderContourFormLayersIndexContoursApart()
         Dim cad As New InsertingCad
