@@ -96,6 +96,19 @@ Public Class DxfToCadTests
     End Sub
 
     <Fact>
+    Public Sub CoordinateTableOfParcelsWritesTheRequestedDecimals()
+        Dim file = TempDxf()
+        Dim points As New List(Of Class_DxfToCad.dxfLorlefenPoint) From {Pt("1", 475000.125, 4203000.375, 0, ""), Pt("2", 475020.5, 4203000.25, 0, ""), Pt("3", 475010.75, 4203015.625, 0, "")}
+
+        Assert.True(Class_DxfToCad.pinakasSyntetagmenonPolaplonIdioktision(0, 0, file, points, 0.5, 3))
+
+        Dim texts = DxfDocument.Load(file).Texts.Select(Function(t) t.Value).ToList()
+        Assert.Contains(475000.125.ToString("F3"), texts)
+        Assert.Contains(4203015.625.ToString("F3"), texts)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub SurfaceTrianglesRoundTripAsThreeDFaces()
         Dim file = TempDxf()
         Dim tri As New Class_DtmLorlefen.DtmTriangle
