@@ -253,6 +253,15 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub SlantedAxisWhoseLengthIsAWholeNumberOfSpacingsEndsOnOneStation()
+        ' A 50 m axis along the direction 7 : 24, stations every 10 m.
+        Dim axisPoints As New List(Of Class_Mikotomi.mikPoint) From {New Class_Mikotomi.mikPoint With {.x = X0, .y = Y0}, New Class_Mikotomi.mikPoint With {.x = X0 + 14, .y = Y0 + 48}}
+        Dim stations As New List(Of Class_Mikotomi.mikPoint)
+        Assert.True(Class_Mikotomi.calculateDiatomesMikotomis(stations, axisPoints, New List(Of Class_Mikotomi.mikTriangle), Class_Mikotomi.diatomiType.anaEpilegmenoMikos, "", 1, 10))
+        Assert.Equal({0.0, 10, 20, 30, 40, 50}, stations.Select(Function(s) Math.Round(s.apostasiApoArxiAksona, 6)))
+    End Sub
+
+    <Fact>
     Public Sub LongSectionTakesTheStationsFromTheSurfaceAndDrawsTheTable()
         ' Ground rises 5 m over the 100 m axis.
         Dim ground = TinDxf(-10, 110, 0, 40, Function(x, y) 100 + 0.05 * x)
