@@ -109,6 +109,20 @@ Public Class DxfToCadTests
     End Sub
 
     <Fact>
+    Public Sub ParcelPerimeterNoteGivesTheLengthOfItsSides()
+        Dim file = TempDxf()
+        Dim points As New List(Of Class_DxfToCad.dxfLorlefenPoint) From {Pt("1", 475000, 4203000, 0, ""), Pt("2", 475020, 4203000, 0, ""), Pt("3", 475020, 4203010, 0, ""), Pt("4", 475000, 4203010, 0, "")}
+        ' A 20 x 10 m parcel with its coordinate table and the perimeter note.
+        Dim options As New ArrayList From {file, points, 0.5, False, 1.0, False, False, 0, 0.5, True, 475030.0, 4203010.0, 1.0, 1, "", False, True, 2}
+
+        Assert.True(Class_DxfToCad.stoixiaIdioktias2(options))
+
+        Dim note = Assert.Single(DxfDocument.Load(file).Texts, Function(t) t.Value.StartsWith("(Π)"))
+        Assert.EndsWith(" " & 60.0.ToString("F2") & " ΜΕΤΡΑ", note.Value)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub SurfaceTrianglesRoundTripAsThreeDFaces()
         Dim file = TempDxf()
         Dim tri As New Class_DtmLorlefen.DtmTriangle
