@@ -242,6 +242,26 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub HeatMapColoursEachTriangleByTheWholeSurfacesRange()
+        ' Ground rising 1 m per 10 m, 5 to 15 m above the plane: its first 10 m strip alone spans
+        ' only 5 to 6 m, so the same first triangle must come out paler in the whole map.
+        Dim colourOfFirstTriangle = Function(width As Double) As Drawing.Color
+                                        Dim png = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+                                        Assert.True(New Class_XomatismoiTIN().ExportHeatmap_TinVsPlane(TinDxf(0, width, 0, 40, Function(x, y) 100 + 0.1 * x), 95, png))
+                                        Dim c As Drawing.Color
+                                        Using bmp As New Drawing.Bitmap(png)
+                                            Dim scale = 1360 / width
+                                            c = bmp.GetPixel(CInt(20 + 20 / 3 * scale), CInt(20 + (40 - 10 / 3) * scale))
+                                        End Using
+                                        IO.File.Delete(png)
+                                        Return c
+                                    End Function
+        Dim inStrip = colourOfFirstTriangle(10), inWhole = colourOfFirstTriangle(100)
+
+        Assert.True(inWhole.G > inStrip.G + 40, $"{inStrip} {inWhole}")
+    End Sub
+
+    <Fact>
     Public Sub TinAgainstTinGivesCutFillAndTheCommonArea()
         ' The design TIN covers only x 0..50 of the ground, which falls 2 m across the strip through its level.
         Dim run As String = Nothing
