@@ -50,7 +50,7 @@ Partial Public Class Form1
                 ' Any map form already open is closed by name before a new one opens. Errors here
                 ' are ignored.
                 If Application.OpenForms.OfType(Of Form_GoogleMap_2)().Any Then
-                    For Each f As Form In My.Application.OpenForms
+                    For Each f As Form In My.Application.OpenForms.Cast(Of Form)().ToList()
                         If f.Name = Protector.ekyHrWWdEQ(144664) Then
                             f.Close()
                         End If
