@@ -467,7 +467,7 @@ Inherits Form
 
                 ' Process.Start on a file path opens it with the program associated with its
                 ' extension; failures here are ignored.
-                System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
+                If f.Count > 0 Then System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
             Catch ex As Exception
             End Try
 
