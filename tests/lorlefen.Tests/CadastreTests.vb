@@ -139,6 +139,7 @@ Public Class CadastreTests
                                          Loop
                                      End Sub)
             WebRequest.RegisterPrefix("https://gs.ktimanet.gr/", New SavedSite())
+            WebRequest.RegisterPrefix("https://geodesy.gov.gr/", New SavedSite())
         End Sub
     End Class
 
@@ -171,6 +172,14 @@ Public Class CadastreTests
         Assert.Equal("zoom 475990 4205990 0 476030 4206025 0", cad.Calls(1))
         Assert.False(Ctl(Of Button)(form, "BtnImportToCad").Enabled)
         form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub KaekParcelIsReadFromTheSridLinkOfThePage()
+        SavedSite.Page = "<html><a href=""https://geodesy.gov.gr/map?srid=2100@1@476000~476020~476020~476000@4206000~4206000~4206015~4206015"">map</a></html>"
+        Dim parcel As Class_DxfToCad.ktima_polygon = Nothing
+        Assert.True(New Form_InsertKaek2().GetKaekPolygon("050681503001", parcel))
+        Assert.Equal({"476000,4206015", "476000,4206000", "476020,4206000", "476020,4206015", "476000,4206015"}, parcel.points_egsa.Select(Function(p) p.x & "," & p.y))
     End Sub
 
     <Fact>
