@@ -120,6 +120,14 @@ Public Class MapsTests
     End Sub
 
     <Fact>
+    Public Sub GeoreferencingGridHasOneFilledRowPerPair()
+        Using form = Georeference(Square, Stretched, False)
+            Dim rows = Ctl(Of DataGridView)(form, "DataGridView1").Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow)
+            Assert.Equal({"1", "2", "3", "4"}, rows.Select(Function(r) CStr(r.Cells(0).Value)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TwoPairsAreTooFewForAffineSoSimilarityIsUsed()
         Using form = Georeference({0, 0, 10, 0}, {100, 200, 100, 190}, False)
             Assert.False(Ctl(Of RadioButton)(form, "RB_afinikos").Enabled)
