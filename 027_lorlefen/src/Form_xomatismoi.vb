@@ -1159,6 +1159,7 @@ Public Class Form_xomatismoi
             If CheckBox2.Checked Then
                 SaveFileDialog1.Title = "Αποθηκευση των δεδομενwn"
                 SaveFileDialog1.Filter = "Αρχεια txt (*.txt)|*.txt|All files (*.*)|*.*"
+                SaveFileDialog1.FileName = ""
                 SaveFileDialog1.ShowDialog(Me)
                 Try
                     ' An empty FileName skips writing. Process.Start still runs below, and its
