@@ -328,6 +328,21 @@ Public Class MapsTests
         Assert.Empty(closed.Rasters)
     End Sub
 
+    <Theory>
+    <InlineData(".jpg", ".jpw")>
+    <InlineData(".TIF", ".tfw")>
+    <InlineData(".png", ".pgw")>
+    Public Sub TheWorldFileBesideAJpgTifOrPngImageIsFound(extension As String, worldFile As String)
+        Dim image = Temp(extension)
+        Using picture As New Bitmap(200, 100)
+            picture.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllText(Path.ChangeExtension(image, worldFile), String.Join(vbLf, {"0.5", "0", "0", "-0.5", "476000.25", "4206049.75"}))
+        Dim cad As New RecordingCad
+        Assert.True(ImportGeoreferenced(image, cad))
+        Assert.Equal({476000.0, 4206000.0, 0.0}, CType(Assert.Single(cad.Rasters)(1), Double()))
+    End Sub
+
     <Fact>
     Public Sub RotatedOrNonSquarePixelWorldFilesAreRefused()
         Dim cad As New RecordingCad
