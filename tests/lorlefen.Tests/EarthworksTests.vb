@@ -103,6 +103,34 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub AFlatRunLeavesTheLoadedFinalSurfaceForTheNextRun()
+        Dim ground = TinDxf(-10, 110, 0, 40, Function(x, y) 100)
+        Dim design = TinDxf(-10, 110, 0, 40, Function(x, y) 102)
+        Module_global.cadCommands = New CadDouble With {.Axis = Axis}
+        Using form As New Form_xomatismoiNEW()
+            form.Show()
+            Click(form, "Btn_SelectAkosna_Click")
+            Field(form, "arxikiEpifaneiaFilePath").SetValue(form, ground)
+            Field(form, "arxikiEpifaneiaTriangles").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfXomatismoiTriangle(ground))
+            Field(form, "telikiEpifaneiaFilePath").SetValue(form, design)
+            Field(form, "telikiEpifaneiaTriangles").SetValue(form, Class_DxfToCad.DxfSurfaceFrom3dFacesTolistOfXomatismoiTriangle(design))
+            form.RB_SelectArxikiEpifaneia.Checked = True
+            form.RB_TelikiEpifaneiaEpipedo.Checked = True
+            form.Tb_IpsometroTelikisEpipedisEpifaneias.Text = "101"
+            form.TB_ApostasiDiatomon.Text = "20"
+            form.Tb_platosAristera.Text = "30"
+            form.Tb_platosDeksia.Text = "30"
+            Click(form, "Btn_OK_Click")
+            ' Back to the loaded final surface, 2 m above the ground: 2 m x 100 m x 40 m.
+            form.RB_TelikiEpifaneiaEpipedo.Checked = False
+            form.RB_SelectTelikiEpifaneia.Checked = True
+            Click(form, "Btn_OK_Click")
+            Dim table = CType(Field(form, "pinakasDiatomon").GetValue(form), List(Of pinakasdiatomis))
+            Assert.Equal(8000, table.Sum(Function(r) r.epixomaOgos), 1)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OldEarthworksScreenDrawsTheSectionsOfTwoFaceSurfaces()
         Dim cad As New CadDouble With {.Axis = Axis}
         Module_global.cadCommands = cad
