@@ -368,6 +368,7 @@ Public Class TextsKmlTests
     <Theory>
     <InlineData("aa_x_y_z_code", ",", "1,476000,4206000,10,K1|2,476030,4206000,11,K2|3,476030,4206040,12,K3")>
     <InlineData("x_y", " ", "476000 4206000|476030 4206000|476030 4206040")>
+    <InlineData("x_y", " ", "476000   4206000|476030  4206000||476030 4206040|")>
     Public Sub PastedCoordinatesAreDrawnAsAPolylineOnTheCurrentLayer(layout As String, splitter As String, pasted As String)
         Cad()
         SampleDrawing()
