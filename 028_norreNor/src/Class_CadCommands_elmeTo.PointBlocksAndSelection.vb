@@ -208,9 +208,9 @@ Partial Public Class norreNor
                     mainpoint = myBlockInsert.InsertionPoint
                     Dim myAttColl As IntelliCAD.Attributes = myBlockInsert.GetAttributes()
                     Dim myAtt As IntelliCAD.Attribute
-                    Dim txt As String
-                    Dim txt_Ipsometro As String
-                    Dim koty As String
+                    Dim txt As String = ""
+                    Dim txt_Ipsometro As String = ""
+                    Dim koty As String = ""
                     For jj = 0 To myAttColl.Count - 1
                         myAtt = myAttColl.Item(jj)
                         If myAtt.TagString = "AA" Then
@@ -378,7 +378,7 @@ Partial Public Class norreNor
 
                 Dim myAttColl As IntelliCAD.Attributes = myItem.GetAttributes()
                 If time_wait_order_execute > 0 Then System.Threading.Thread.Sleep(time_wait_order_execute)
-                Dim z_Ipsometro As Double
+                Dim z_Ipsometro As Double = 0
                 For jj = 0 To myAttColl.Count - 1
                     Dim myAtt As IntelliCAD.Attribute
                     myAtt = myAttColl.Item(jj)
