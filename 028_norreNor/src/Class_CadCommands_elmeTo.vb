@@ -338,12 +338,12 @@ Partial Public Class norreNor
         Sub AddLightWeightPolyline(PinakasSyntetagmenon() As Double, Optional closed As Boolean = False, Optional elevation As Double = 0, Optional zoomToLine As Boolean = False)
 
             Dim myPoints As IntelliCAD.Points = New IntelliCAD.Points
-            ' The input is a flat coordinate array converted in one call. The elevation parameter
-            ' is not applied here.
+            ' The input is a flat coordinate array converted in one call.
             myPoints = my_autocad.Library.ConvertArrayToPoints(PinakasSyntetagmenon, False)
             Dim polyline As IntelliCAD.LWPolyline
             polyline = my_autocad.ActiveDocument.ModelSpace.AddLightWeightPolyline(myPoints)
             polyline.Closed = closed
+            polyline.Elevation = elevation
             polyline.Update()
 
             ' Zooms to the polyline's bounding box, so a single-point or degenerate line gives a
