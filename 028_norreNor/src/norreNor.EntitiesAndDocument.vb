@@ -8,8 +8,7 @@ Partial Public Class norreNor
             Public ReadOnly Property rgbKMLcolor() As String
                 Get
                     Select Case Color
-                        Case "acByLayer"
-                        Case "acByBlock"
+                        Case "acByLayer", "acByBlock"
                             returncolor = 7
                         Case "acRed"
                             returncolor = 1
