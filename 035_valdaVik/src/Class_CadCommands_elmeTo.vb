@@ -254,7 +254,6 @@ Partial Public Class ixneNex
                     imageHeight = myRasterImage.Height
                     imagePath = myRasterImage.ImageFile
                     imageScale = CDbl(CObj(myRasterImage).ScaleFactor)
-                    imageScale = 1
 
                     Dim point As IntelliCAD.Point = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("0F14348D-C56A-11D0-B01F-0060B04777E3")))
                     point = myRasterImage.Origin
