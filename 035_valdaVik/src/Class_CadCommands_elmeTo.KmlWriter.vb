@@ -8,11 +8,11 @@ Partial Public Class Class_CadCommands_elmeTo
         'https://developers.google.com/kml/documentation/kml_tut
         'http://www.codeproject.com/Tips/555924/Convert-a-Shape-File-to-KML
         Public Function WritePlacemark(e As Placemark) As String
-            ' Text fields are inserted unchanged, so names, descriptions, style names and icon
-            ' paths must already be valid XML text.
+            ' The name is escaped; descriptions, style names and icon paths must already be valid
+            ' XML text.
             WritePlacemark = ""
             WritePlacemark = WritePlacemark + "<Placemark>"
-            WritePlacemark = WritePlacemark + "<name>" + e.name + "</name>"
+            WritePlacemark = WritePlacemark + "<name>" + System.Security.SecurityElement.Escape(e.name) + "</name>"
             ' VB compares Nothing equal to an empty string, so an unset description also leaves
             ' the element out.
             If e.description <> "" Then
@@ -92,7 +92,7 @@ Partial Public Class Class_CadCommands_elmeTo
 
             ' A folder with only empty lists still writes its Folder and name elements.
             WriteFolder = WriteFolder + "<Folder>"
-            WriteFolder = WriteFolder + "<name>" + e.getName + "</name>"
+            WriteFolder = WriteFolder + "<name>" + System.Security.SecurityElement.Escape(e.getName) + "</name>"
 
             ' Output order is fixed: placemark styles, then path styles, then placemarks, then
             ' paths, each in list order.
