@@ -310,7 +310,7 @@ namespace IntelliCadShared
                 var marks = new List<KmlMark>();
                 var paths = new List<KmlPath>();
                 Action<string, double, double, double, string, double, string, double> placemark = (name, x, y, z, color, iconScale, iconPath, labelScale) =>
-                    marks.Add(new KmlMark { Style = "placemarkstyle" + (name == null ? pointStyles++ : textStyles++), Name = name, Lon = gr.lonwgs(x, y), Lat = gr.latwgs(x, y), Z = z,
+                    marks.Add(new KmlMark { Style = name == null ? "placemarkstyle" + pointStyles++ : "textstyle" + textStyles++, Name = name, Lon = gr.lonwgs(x, y), Lat = gr.latwgs(x, y), Z = z,
                         Color = ColorHex(layer.LayerName, color), IconScale = iconScale, IconPath = iconPath, LabelScale = labelScale });
                 // xyz holds x, y, z triples of the drawing; the path holds lon, lat, z.
                 Action<IList<double>, string> path = (xyz, color) =>
@@ -362,14 +362,14 @@ namespace IntelliCadShared
         /// </summary>
         protected virtual string KmlFolder(string layerName, List<KmlMark> marks, List<KmlPath> paths, string altitudeMode, int tessellate, double lineWidth)
         {
-            var kml = new StringBuilder("<Folder><name>" + layerName + "</name>");
+            var kml = new StringBuilder("<Folder><name>" + System.Security.SecurityElement.Escape(layerName) + "</name>");
             foreach (var m in marks)
                 kml.Append("<Style id=\"" + m.Style + "\"><IconStyle><scale>" + Kml(m.IconScale) + "</scale><Icon><href>" + m.IconPath + "</href></Icon></IconStyle>"
                     + "<LabelStyle><color>" + m.Color + "</color><scale>" + Kml(m.LabelScale) + "</scale></LabelStyle></Style>");
             foreach (var p in paths)
                 kml.Append("<Style id=\"" + p.Style + "\"><LineStyle><color>" + p.Color + "</color><width>" + Kml(lineWidth) + "</width></LineStyle></Style>");
             foreach (var m in marks)
-                kml.Append("<Placemark><name>" + m.Name + "</name><styleUrl>#" + m.Style + "</styleUrl><Point><altitudeMode>" + altitudeMode + "</altitudeMode><coordinates>"
+                kml.Append("<Placemark><name>" + System.Security.SecurityElement.Escape(m.Name) + "</name><styleUrl>#" + m.Style + "</styleUrl><Point><altitudeMode>" + altitudeMode + "</altitudeMode><coordinates>"
                     + Kml(m.Lon) + "," + Kml(m.Lat) + "," + Kml(m.Z) + "</coordinates></Point></Placemark>");
             foreach (var p in paths)
             {
@@ -593,6 +593,7 @@ namespace IntelliCadShared
         {
             IntelliCAD.LWPolyline polyline = App.ActiveDocument.ModelSpace.AddLightWeightPolyline(App.Library.ConvertArrayToPoints(PinakasSyntetagmenon, false));
             polyline.Closed = closed;
+            polyline.Elevation = elevation;
             polyline.Update();
             if (zoomToLine)
             {
