@@ -395,6 +395,9 @@ Partial Public Class ixneNex
                         sw.Write(myPlacemarkStyleKMLWriter.WritePlacemarkStyle(_placemarkStyles.Item(i)))
                     Next i
                 End If
+                For Each s As pathStyle In myPathStyleCollection
+                    sw.Write(New KmlWriter().WritePathStyle(s))
+                Next
 
                 If _placemarks.Count > 0 Then
                     For i = 0 To _placemarks.Count - 1
@@ -402,6 +405,9 @@ Partial Public Class ixneNex
                         sw.Write(myPlacemarkKMLWriter.WritePlacemark(_placemarks.Item(i)))
                     Next i
                 End If
+                For Each p As Path In _paths
+                    sw.Write(New KmlWriter().WritePath(p))
+                Next
 
                 If _folders.Count > 0 Then
                     For Each fold As folder In _folders
