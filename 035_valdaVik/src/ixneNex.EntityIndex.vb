@@ -172,8 +172,8 @@ Partial Public Class ixneNex
                             ' carrying only some of the tags still yields a point and all three
                             ' texts.
                             Dim holdflag As Boolean = False
-                            Dim t1, t2, t3 As String
-                            Dim hr1, hr2, hr3 As Double
+                            Dim t1 As String = "", t2 As String = "", t3 As String = ""
+                            Dim hr1 As Double = 0, hr2 As Double = 0, hr3 As Double = 0
                             For j3 = 0 To attArr.Count - 1
                                 Dim ttt As IntelliCAD.Attribute = CType(attArr.Item(j3), IntelliCAD.Attribute)
                                 ' If a tag appears more than once, the last attribute with that
