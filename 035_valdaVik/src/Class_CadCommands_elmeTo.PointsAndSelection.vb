@@ -85,12 +85,12 @@ Partial Public Class ixneNex
                     ' list, anything else to the second. Both get the same record: X text,
                     ' insertion x, insertion y, Y text, name text.
                     If IsNumeric(xName) Then
-                        ' Numbers are joined with the current culture, so the comma separators
-                        ' only split cleanly where the decimal separator is a point.
-                        bm_attrib_Name = xName & "," & Point_.x & "," & Point_.y & "," & yName & "," & ZName
+                        ' Numbers are joined with a point as the decimal separator, so the commas
+                        ' split cleanly in any culture.
+                        bm_attrib_Name = xName & "," & Point_.x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Point_.y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & yName & "," & ZName
                         ListofTaximetrikon.Add(bm_attrib_Name)
                     Else
-                        bm_attrib_Name = xName & "," & Point_.x & "," & Point_.y & "," & yName & "," & ZName
+                        bm_attrib_Name = xName & "," & Point_.x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Point_.y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & yName & "," & ZName
                         listofStaseon.Add(bm_attrib_Name)
                     End If
 
