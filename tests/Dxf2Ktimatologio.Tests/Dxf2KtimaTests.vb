@@ -55,6 +55,17 @@ Public Class Dxf2KtimaTests
     End Sub
 
     <Fact>
+    Public Sub Continuity_JoinsOpenPolylinesListedOutOfChainOrder()
+        Dim polys As New List(Of LwPolyline) From {Poly("X", False, 0, 0, 10, 0), Poly("X", False, 10, 10, 0, 10), Poly("X", False, 10, 0, 10, 10)}
+        Assert.True(New Class_Dxf2Ktima().check_LWPolylines_For_Continiunity(polys))
+    End Sub
+
+    <Fact>
+    Public Sub CheckLWPolyline_PassesARingWithTwoCollinearSegmentsApart()
+        Assert.Equal(0, New Class_Dxf2Ktima().checkLWPolyline(Poly("X", True, 0, 0, 10, 0, 10, 5, 20, 5, 20, 0, 30, 0, 30, 10, 0, 10)))
+    End Sub
+
+    <Fact>
     Public Sub CheckLWPolyline_TellsCrossingAndOverlappingSegmentsFromAPlainRing()
         Dim k As New Class_Dxf2Ktima
         Assert.Equal(0, k.checkLWPolyline(Poly("X", True, 0, 0, 10, 0, 10, 10, 0, 10)))
