@@ -72,6 +72,21 @@ Public Class DtdlTests
     End Sub
 
     <Fact>
+    Public Sub Dtdl4_PointInPolygon_CountsARayThroughAVertexOnce()
+        Dim diamond As New List(Of scPoint) From {Pt(0, 20), Pt(20, 0), Pt(40, 20), Pt(20, 40), Pt(0, 20)}
+        Assert.True(scMath.is_a_point_inside_a_polygon(Pt(10, 20), diamond))
+    End Sub
+
+    <Fact>
+    Public Sub Dtdl4_BreaklineEndWithoutCheckPoint_KeepsItsOwnHeight()
+        Dim a As New scLine, b As New scLine
+        a.p1 = Pt(0, 0, 1) : a.p2 = Pt(10, 0, 1)
+        b.p1 = Pt(50, 50, 7) : b.p2 = Pt(60, 50, 7)
+        Dim res = scMath.replaceBrakeLineZvaluesWithRealValues(New List(Of scLine) From {a, b}, New List(Of scPoint) From {Pt(0, 0, 5), Pt(10, 0, 6)})
+        Assert.Equal({5.0, 6.0, 7.0, 7.0}, {res(0).p1.z, res(0).p2.z, res(1).p1.z, res(1).p2.z})
+    End Sub
+
+    <Fact>
     Public Sub Dtdl4_Contours_OnAPlane_AreStraightOpenLinesAtEachMultiple()
         Dim lines = Contours.CalculateContourLines2(PlaneGrid(), 2)
         Assert.Equal({2.0, 4.0, 6.0, 8.0}, lines.Select(Function(l) l.Elevation).ToArray())
