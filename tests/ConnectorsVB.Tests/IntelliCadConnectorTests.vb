@@ -56,6 +56,16 @@ Public Class IntelliCadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Polylines_are_drawn_at_the_given_elevation()
+        Fresh()
+        Connected().AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0}, False, 12.5)
+        Dim v As New Vv
+        Assert.True(v.connect2Cad())
+        v.AddLightWeightPolyline({0.0, 5.0, 10.0, 5.0}, False, 12.5)
+        Assert.All(Drawing.Entities, Sub(e) Assert.Equal(12.5, e.Coords(2)))
+    End Sub
+
+    <Fact>
     Public Sub Reads_the_points_of_the_drawing()
         Fresh()
         Dim c = Connected()
