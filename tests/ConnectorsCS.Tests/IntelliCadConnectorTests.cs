@@ -85,6 +85,14 @@ public class IntelliCadConnectorTests
     }
 
     [Fact]
+    public void ElmeTo_2020_draws_the_polyline_at_the_given_elevation()
+    {
+        Fresh();
+        ElmeTo().AddLightWeightPolyline(new[] { 0.0, 0.0, 10.0, 0.0 }, false, 12.5);
+        Assert.Equal(new double[] { 0, 0, 12.5, 10, 0, 12.5 }, Only("LWPOLYLINE").Coords);
+    }
+
+    [Fact]
     public void Reads_a_picked_polyline_or_line_and_the_breaklines()
     {
         Fresh("pick 5,0", "pick 0,9", "pick 20,20", "pick 0,9", "");
