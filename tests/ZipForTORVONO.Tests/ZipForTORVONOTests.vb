@@ -27,6 +27,27 @@ Public Class ZipForTORVONOTests
         End Using
     End Sub
 
+    ' The DXF is saved again after it was picked: the signed PDF holds the hash of the DXF in the zip.
+    <Fact>
+    Public Sub ZipJob_AfterTheDxfChanges_SignsTheHashOfTheZippedDxf()
+        Using store As New TestStore(withCertificate:=True)
+            Dim dxf = store.MakeDxf()
+            Ui.Answering(dxf, Sub()
+                                  Using form As New Form1()
+                                      form.Show()
+                                      CType(form.Controls("BtnSelectDxf"), Button).PerformClick()
+                                      File.AppendAllText(dxf, "999" & vbCrLf & "saved again" & vbCrLf)
+                                      CType(form.Controls("BtnCreateZIP"), Button).PerformClick()
+                                  End Using
+                              End Sub)
+
+            Using zip = ZipFile.OpenRead(Path.Combine(store.Dir, "lot12.zip"))
+                Dim content = Text.Encoding.ASCII.GetString(New PdfReader(Read(zip.GetEntry("lot12.pdf"))).GetPageContent(1))
+                Assert.Contains("(" & Sha512Hex(dxf).Substring(0, 64) & ")", content)
+            End Using
+        End Using
+    End Sub
+
     ' The token's signing (DigitalSignModule) on a PDF it is given: the certificate is picked in the program's own list.
     <Fact>
     Public Sub SignPdfWithUsbToken_SignsTheGivenPdf()
