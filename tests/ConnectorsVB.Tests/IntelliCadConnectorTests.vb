@@ -117,6 +117,16 @@ Public Class IntelliCadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Reference_points_go_into_a_drawing_with_no_block_defined()
+        Fresh()
+        Dim c = Connected()
+        c.PurgeDrawing()
+        c.LayerAdd("Lorlefen_Point")
+        c.createLorlefenReferencePointAndAddPoints(2.0, True, New List(Of String) From {"P7@480000@4200000@35.5@well"}, 0)
+        Assert.Equal(New Double() {480000, 4200000, 35.5}, Only("INSERT").Coords)
+    End Sub
+
+    <Fact>
     Public Sub Writes_the_kml_of_the_selected_layers()
         Fresh("pick 480000,4200000", "")
         Dim c = Connected()
