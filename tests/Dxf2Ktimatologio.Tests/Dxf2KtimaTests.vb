@@ -55,6 +55,15 @@ Public Class Dxf2KtimaTests
     End Sub
 
     <Fact>
+    Public Sub Check_PassesAKaekTextLevelWithAParcelCorner()
+        Dim doc As New DxfDocument
+        doc.AddEntity(Poly("TOPO_PROP", True, 0, 20, 20, 0, 40, 20, 20, 40))
+        doc.AddEntity(Poly("PST_KAEK", True, 0, 20, 20, 0, 40, 20, 20, 40))
+        doc.AddEntity(New Text With {.Layer = New Layer("PST_KAEK"), .Value = "050681726001", .Position = New Vector3(10, 20, 0)})
+        Assert.DoesNotContain("Στο layer", Check(doc))
+    End Sub
+
+    <Fact>
     Public Sub Continuity_JoinsOpenPolylinesListedOutOfChainOrder()
         Dim polys As New List(Of LwPolyline) From {Poly("X", False, 0, 0, 10, 0), Poly("X", False, 10, 10, 0, 10), Poly("X", False, 10, 0, 10, 10)}
         Assert.True(New Class_Dxf2Ktima().check_LWPolylines_For_Continiunity(polys))
