@@ -89,7 +89,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 layerColor.SetRGB(CInt(rgb(0)), CInt(rgb(1)), CInt(rgb(2)))
                 LayerRGB.TrueColor = layerColor
 
-                ' Lineweight 30 maps to 0.30 and every other non-zero value maps to ByLayer. Zero
+                ' Lineweight 30 maps to 0.30 and every other non-zero value maps to the default. Zero
                 ' leaves the new layer's lineweight as created.
                 If Not Lineweight = 0 Then
 
@@ -101,7 +101,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                         Case Else
 
-                            LayerRGB.Lineweight = GCAD_LWEIGHT.gcLnWtByLayer
+                            LayerRGB.Lineweight = GCAD_LWEIGHT.gcLnWtByLwDefault
 
                     End Select
 
