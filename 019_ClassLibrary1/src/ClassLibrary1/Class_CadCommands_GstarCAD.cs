@@ -162,7 +162,6 @@ namespace ClassLibrary1
             /// </summary>
             public void LayerAddWithColorAndLineWeight(string layerName, string CadVersion, string RGB_color = "", string AC_color = "", int Lineweight = 0)
             {
-                int Acolor = 3;
                 GcadLayer cLayer;
                 string[] buffer;
                 if (RGB_color != "")
@@ -170,9 +169,11 @@ namespace ClassLibrary1
                     string sorting = RGB_color;
                     buffer = sorting.Split(',');
                     cLayer = cad.ActiveDocument.Layers.Add(layerName);
-                    cLayer.TrueColor.EntityColor = Acolor;
+                    GcadAcCmColor layerColor = cLayer.TrueColor;
+                    layerColor.SetRGB(int.Parse(buffer[0]), int.Parse(buffer[1]), int.Parse(buffer[2]));
+                    cLayer.TrueColor = layerColor;
                     // A Lineweight of zero leaves the layer lineweight untouched; 30 maps to 0.30
-                    // and any other value to ByLayer.
+                    // and any other value to the default lineweight.
                     if (Lineweight != 0)
                     {
                         switch (Lineweight)
@@ -185,7 +186,7 @@ namespace ClassLibrary1
 
                             default:
                                 {
-                                    cLayer.Lineweight = GCAD_LWEIGHT.gcLnWtByLayer;
+                                    cLayer.Lineweight = GCAD_LWEIGHT.gcLnWtByLwDefault;
                                     break;
                                 }
                         }
