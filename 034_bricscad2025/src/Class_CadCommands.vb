@@ -142,13 +142,13 @@ Partial Public Class bricscad_2025
                         newLayer.TrueColor = tmpColor
 
                         ' Only 30 maps to a fixed 0.30 mm weight. Other non-zero values become
-                        ' ByLayer, and 0 leaves the new layer's default.
+                        ' the default lineweight, and 0 leaves the new layer's default.
                         If Lineweight <> 0 Then
                             Select Case Lineweight
                                 Case 30
                                     newLayer.Lineweight = BricscadDb.ACAD_LWEIGHT.acLnWt030
                                 Case Else
-                                    newLayer.Lineweight = BricscadDb.ACAD_LWEIGHT.acLnWtByLayer
+                                    newLayer.Lineweight = BricscadDb.ACAD_LWEIGHT.acLnWtByLwDefault
                             End Select
                         End If
 
