@@ -113,7 +113,7 @@ namespace bricscad_2023 {
                         newText.TextAlignmentPoint = inpoint;
                         break;
                     case "midmid":
-                        newText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight;
+                        newText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
                         newText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle;
                         newText.TextAlignmentPoint = inpoint;
                         break;
