@@ -95,8 +95,8 @@ namespace bricscad_2023 {
                 DateTime now = DateTime.Now;
                 // The set name is built from the current time down to milliseconds plus six
                 // characters drawn from a 36-character pool. This makes each name unique, so Add
-                // does not collide with a set left by an earlier call. The set is never deleted
-                // afterwards.
+                // does not collide with a set left by an earlier call. The set is deleted after
+                // the export.
                 string text = now.ToString("ddMMMyyy@HH-mm-ss~~fff");
                 Random random = new Random();
                 // Random.Next(0, 35) excludes its upper bound, so indexes 0..34 are used and the
@@ -121,6 +121,7 @@ namespace bricscad_2023 {
                 string text8 = text2.Substring(num6, 1);
                 string longSelectString = text + text3 + text4 + text5 + text6 + text7 + text8;
                 BricscadApp.AcadSelectionSet selectionSet = CadApplication.ActiveDocument.SelectionSets.Add(longSelectString);
+                try {
                 // The wait gives the user time to switch to the CAD window before the on-screen
                 // pick starts.
                 Thread.Sleep(timeToWaitCad);
@@ -130,6 +131,9 @@ namespace bricscad_2023 {
                 // The number of picked entities is shown to the user before export.
                 Interaction.MsgBox(selectionSet.Count, MsgBoxStyle.OkOnly, null);
                 CadApplication.ActiveDocument.Export(file_name, "dxf", selectionSet);
+                } finally {
+                    selectionSet.Delete();
+                }
             }
 
             public void GetActiveDrawingName(ref string ActiveDrawingName) {
