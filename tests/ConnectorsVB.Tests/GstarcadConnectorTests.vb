@@ -40,6 +40,13 @@ Public Class GstarcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_new_layer_takes_the_requested_colour_and_the_default_lineweight()
+        Fresh()
+        Connected().LayerAddWithColorAndLineWeight("WATER", "", "0,0,255", "", 50)
+        Assert.Equal({5, -3}, {Drawing.Layers("WATER").Color, Drawing.Layers("WATER").Lineweight})
+    End Sub
+
+    <Fact>
     Public Sub Draws_entities()
         Fresh()
         Dim c = Connected()
@@ -49,6 +56,16 @@ Public Class GstarcadConnectorTests
         Assert.Equal({"A1", "0"}, {Only("TEXT").Text, Only("TEXT").Layer})
         Assert.Equal(4.0, Only("CIRCLE").Radius)
         Assert.True(Only("LWPOLYLINE").Closed)
+    End Sub
+
+    <Fact>
+    Public Sub Polylines_are_drawn_at_the_given_elevation()
+        Fresh()
+        Connected().AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0}, False, 12.5)
+        Dim c2018 As New Gc2018
+        Assert.True(c2018.connect2Cad())
+        c2018.AddLightWeightPolyline({0.0, 5.0, 10.0, 5.0}, False, 7.0)
+        Assert.Equal({12.5, 7.0}, Drawing.Entities.Select(Function(e) e.Coords(5)).ToArray())
     End Sub
 
     <Fact>
@@ -86,6 +103,25 @@ Public Class GstarcadConnectorTests
         Drawing.Reset()
         c.LoadDxfTodWG_File(dxf)
         Assert.Equal(New Double() {0, 0, 1, 1, 0, 1, 1, 1, 2, 0, 1, 2}, Only("3DFACE").Coords)
+    End Sub
+
+    <Fact>
+    Public Sub Survey_blocks_with_some_of_their_tags_give_only_their_own_labels()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.LayerAdd("ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ")
+        For Each tags In {"AA=2", "AA=1 IPSOMETRO=10 KODIKOS=K", "AA=3"}
+            Dim b = Drawing.Add("INSERT", 480000.0, 4200000.0, 0.0)
+            b.BlockName = "LorlefenPoint"
+            For Each t In tags.Split(" "c)
+                b.Attributes(t.Split("="c)(0)) = t.Split("="c)(1)
+            Next
+        Next
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Assert.Single(Text.RegularExpressions.Regex.Matches(File.ReadAllText(kml), "<name>10</name>"))
     End Sub
 
     <Fact>
