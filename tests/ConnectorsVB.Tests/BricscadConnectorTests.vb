@@ -52,6 +52,13 @@ Public Class BricscadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_layer_without_a_colour_is_created()
+        Fresh()
+        Connected().LayerAddWithColorAndLineWeight("GRID", "Bricscad")
+        Assert.True(Drawing.Layers.ContainsKey("GRID"))
+    End Sub
+
+    <Fact>
     Public Sub Draws_entities_on_the_current_layer()
         Fresh()
         Dim c = Connected()
@@ -65,6 +72,23 @@ Public Class BricscadConnectorTests
         Assert.Equal(7, t.Alignment)
         Assert.Equal(New Double() {0, 0, 0, 3, 4, 5}, Only("LINE").Coords)
         Assert.Equal({"note", "DRAW"}, {Only("MTEXT").Text, Only("MTEXT").Layer})
+    End Sub
+
+    <Fact>
+    Public Sub Point_blocks_missing_an_attribute_take_none_from_the_block_before()
+        Fresh("0,0", "10,10")
+        Dim c = Connected()
+        For Each tags In {"1 KMDA_TAXIMIK=12 KMDA_QUOTA=35.5", "2 KMDA_STASIS=S1"}
+            Dim b = Drawing.Add("INSERT", CDbl(tags(0).ToString()), 1.0, 0.0)
+            b.BlockName = "lorlefen_PointBlock"
+            For Each t In tags.Substring(2).Split(" "c)
+                b.Attributes(t.Split("="c)(0)) = t.Split("="c)(1)
+            Next
+        Next
+        Dim points As New List(Of String), stations As New List(Of String)
+        c.getListOfLorlefenPoints(points, stations, 0)
+        Assert.Equal({1, 1}, {points.Count, stations.Count})
+        Assert.Equal({"1 1 35.5", "2 1 0"}, c.SelectLorlefenPointsForDtm(0).ToArray())
     End Sub
 
     <Fact>
