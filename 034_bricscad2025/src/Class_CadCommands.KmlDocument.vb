@@ -327,7 +327,7 @@ Partial Public Class bricscad_2025
 
                 ' Inside a folder the order is placemark styles, path styles, placemarks, then
                 ' paths. An unset name writes an empty name element.
-                re = re + "         <name>" + e.getName + "</name>"
+                re = re + "         <name>" + System.Security.SecurityElement.Escape(e.getName) + "</name>"
 
                 '---- SCRITURA DEGLI STILI DEI PLACEMARK NEL FOLDER
                 If myPlacemarkStyle.Count > 0 Then
