@@ -281,8 +281,8 @@ namespace bricscad_2023 {
                     w.AppendLine("<Style id=\"icon-503-2196F3\"><LabelStyle><color>ffF39621</color><scale>1</scale></LabelStyle><IconStyle><scale>0.8</scale><Icon><href>http://maps.google.com/mapfiles/kml/shapes/ranger_station.png</href></Icon></IconStyle></Style>");
                     w.AppendLine("<Style id=\"line-1DE7FF-4-4444ff\"><LineStyle><color>ffff4444</color><width>4</width></LineStyle></Style>");
                     foreach (folder e in myFolders) {
-                        // Inside a folder: placemark styles, path styles, placemarks, paths. Values are not XML-escaped.
-                        w.Append("      <Folder>         <name>" + e.name + "</name>");
+                        // Inside a folder: placemark styles, path styles, placemarks, paths. Values other than the folder name are not XML-escaped.
+                        w.Append("      <Folder>         <name>" + System.Security.SecurityElement.Escape(e.name) + "</name>");
                         foreach (placemarkStyle s in e.placemarkStyles) {
                             w.Append("      <Style id=\"" + s.styleName + "\">         <IconStyle>            <scale>" + PointDecimal(s.iconScale) + "</scale>            <Icon>               <href>" + s.iconPath + "</href>            </Icon>         </IconStyle>         <LabelStyle>            <color>" + s.color + "</color>            <scale>" + PointDecimal(s.textHeight) + "</scale>         </LabelStyle>      </Style>");
                         }
