@@ -109,7 +109,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 pathStyles = myFolder.getMyPathStyles
                 kml &= ""
                 ' The folder name is written even when all four lists are empty.
-                kml = kml & "" & myFolder.getName & ""
+                kml = kml & "" & System.Security.SecurityElement.Escape(myFolder.getName) & ""
                 If placemarkStyles.Count > 0 Then
                     For i = 0 To placemarkStyles.Count - 1
                         ' A new writer is made for each item; the output does not depend on
