@@ -346,7 +346,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Public Sub save()
                 ' False overwrites any existing file. filePathTo is set only by name(), so that
                 ' must be called before save.
-                Dim sw As New StreamWriter(filePathTo, False)
+                Using sw As New StreamWriter(filePathTo, False)
                 sw.AutoFlush = True
                 sw.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 sw.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"" xmlns:gx=""http://www.google.com/kml/ext/2.2"" xmlns:kml=""http://www.opengis.net/kml/2.2"" xmlns:atom=""http://www.w3.org/2005/Atom"">")
@@ -365,7 +365,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 sw.WriteLine("			<fill>1</fill>")
                 sw.WriteLine("		</PolyStyle>")
                 sw.WriteLine("	</Style>")
-                ' Output order is styles, then placemarks, then folders, all inside the one
+                ' Output order is styles, then placemarks and paths, then folders, all inside the one
                 ' Document element, so every style id is written before the placemarks and folders
                 ' that follow.
                 If myStyles.Count > 0 Then
@@ -374,12 +374,18 @@ Partial Public Class GstarCAD_2018x64_180626
                         sw.Write(myCad_Styles.PlacemarkStyleToKml(myStyles(i)))
                     Next
                 End If
+                For Each ps As pathStyle In myStyles1
+                    sw.Write(New KmlWriter().PathStyleToKml(ps))
+                Next
                 If myClasses.Count > 0 Then
                     For i = 0 To myClasses.Count - 1
                         Dim myCad_Placemark As New KmlWriter
                         sw.Write(myCad_Placemark.PlacemarkToKml(myClasses(i)))
                     Next
                 End If
+                For Each p As Path In myClasses1
+                    sw.Write(New KmlWriter().PathToKml(p))
+                Next
                 If myFolder.Count > 0 Then
                     For Each items As folder In myFolder
                         Dim myFolder1 As New KmlWriter
@@ -390,6 +396,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 sw.WriteLine("</kml>")
                 sw.Close()
                 sw.Dispose()
+                End Using
             End Sub
 
         End Class
