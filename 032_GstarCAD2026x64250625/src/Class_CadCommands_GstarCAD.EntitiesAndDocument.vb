@@ -391,7 +391,7 @@ Partial Public Class GstarCAD2026_x64_250625
             ''' name part is shown as the KML document name.
             ''' </summary>
             Public Sub save()
-                Dim sr As New StreamWriter(documentName, False)
+                Using sr As New StreamWriter(documentName, False)
                 sr.AutoFlush = True
                 sr.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 sr.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
@@ -417,6 +417,9 @@ Partial Public Class GstarCAD2026_x64_250625
                         sr.Write(myKml.writePlacemarkStyle(myPlacemarkStyles.Item(i)))
                     Next
                 End If
+                For Each ps As pathStyle In mypathStyles
+                    sr.Write(New writeKml().writePathStyle(ps))
+                Next
 
                 If myPlacemarks.Count > 0 Then
                     For i = 0 To myPlacemarks.Count - 1
@@ -424,6 +427,9 @@ Partial Public Class GstarCAD2026_x64_250625
                         sr.Write(myKml.writePlacemark(myPlacemarks.Item(i)))
                     Next
                 End If
+                For Each p As Path In myPaths
+                    sr.Write(New writeKml().writePath(p))
+                Next
 
 
                 ' Folders come last. Each one is turned into text by writeFolder.
@@ -441,6 +447,7 @@ Partial Public Class GstarCAD2026_x64_250625
                 sr.WriteLine("</kml>")
                 sr.Close()
                 sr.Dispose()
+                End Using
             End Sub
         End Class
 
