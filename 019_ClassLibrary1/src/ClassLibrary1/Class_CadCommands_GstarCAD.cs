@@ -465,6 +465,7 @@ namespace ClassLibrary1
             {
                 dynamic Polyline = cad.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon);
                 Polyline.Closed = closed;
+                Polyline.Elevation = elevation;
                 Polyline.Update();
                 double[] getAWindow1 = { };
                 double[] getAWindow2 = { };
