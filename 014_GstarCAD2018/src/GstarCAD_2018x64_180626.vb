@@ -233,7 +233,7 @@ Partial Public Class GstarCAD_2018x64_180626
             Dim FilterType() As Short
             Dim axrlSelectionSet As GcadVbaLib.GcadSelectionSet
             Dim blockIndex As Integer
-            Dim index_block As Integer
+            Dim index_block As Integer = -1
             Dim currentBlock As GcadVbaLib.GcadBlock
             Dim lorlefenCode As String
             Dim x_coord As Double
@@ -299,7 +299,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                cadApplication.ActiveDocument.Blocks.Item(index_block).Delete()
+                If index_block >= 0 Then cadApplication.ActiveDocument.Blocks.Item(index_block).Delete()
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
