@@ -525,9 +525,9 @@ Partial Public Class GstarCAD2026_x64_250625
                 For Each ReferencePoint In selSet
                     Dim attributes As Object
                     Dim coord As Object
-                    Dim id_att As String
-                    Dim ypsometro_att As String
-                    Dim kodikos_att As String
+                    Dim id_att As String = Nothing
+                    Dim ypsometro_att As String = Nothing
+                    Dim kodikos_att As String = Nothing
 
                     ' Any reference whose insertion point or attributes cannot be read is skipped
                     ' silently, and the loop goes on with the next one.
