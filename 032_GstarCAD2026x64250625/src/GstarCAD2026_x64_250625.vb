@@ -165,7 +165,8 @@ Partial Public Class GstarCAD2026_x64_250625
                 Dim insertion_point As Double()
                 insertion_point = SelLorlefenPoint.InsertionPoint
                 Dim Blocktag As Object
-                Dim ipsometro As Double
+                Dim ipsometro As Double = 0.0
+                Dim ipsometroOk As Boolean = True
                 Dim caden As String
 
 
@@ -176,17 +177,18 @@ Partial Public Class GstarCAD2026_x64_250625
                     If attr_tag.TagString = "IPSOMETRO" Then
                         Try
                             ' The elevation comes from the IPSOMETRO text, not from the block's Z.
-                            ' Text that cannot be converted to Double gives 0.0.
+                            ' Text that cannot be converted to Double skips the point.
                             ipsometro = attr_tag.TextString
                         Catch ex As Exception
                             ipsometro = 0.0
+                            ipsometroOk = False
                         End Try
 
                     End If
                 Next
 
                 caden = CStr(insertion_point(0)) & "@" & CStr(insertion_point(1)) & "@" & CStr(ipsometro)
-                kordes.Add(caden)
+                If ipsometroOk Then kordes.Add(caden)
                 i += 1
             Next
 
