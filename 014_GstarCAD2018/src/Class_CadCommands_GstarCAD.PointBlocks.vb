@@ -232,9 +232,9 @@ Partial Public Class Class_CadCommands_GstarCAD
                         Dim dontekse As String
                         Dim kathetos As String
                         Dim Insert_x_point As Object
-                        Dim descriptionOfPoint As String
-                        Dim yCoordinateOfPoint As String
-                        Dim codeOfPoint As String
+                        Dim descriptionOfPoint As String = Nothing
+                        Dim yCoordinateOfPoint As String = Nothing
+                        Dim codeOfPoint As String = Nothing
 
                         Insert_x_point = blockReference.InsertionPoint
                         attribs = blockReference.GetAttributes 'dose per arxh dimiourgoume to name tou block , an anhkei ontws sta dexidesia taksinomimeno as pw a mas do8ei mesw tou attribute "NAME" h "ONOMA"
