@@ -96,6 +96,7 @@ Partial Public Class GstarCAD_2018x64_180626
 
                 point_coor_list = entity_gr.InsertionPoint
                 myZpoint = 0
+                Dim zOk As Boolean = True
 
                 Dim attribs As Object = entity_gr.GetAttributes
 
@@ -105,10 +106,11 @@ Partial Public Class GstarCAD_2018x64_180626
 
                     If attr.TagString = ekyHrWWdEQ(6066) Then
                         Try
-                            ' Text that does not convert to Double gives an elevation of 0.
+                            ' Text that does not convert to Double skips the point.
                             myZpoint = attr.TextString
                         Catch ex As Exception
                             myZpoint = 0
+                            zOk = False
                         End Try
 
                     End If
@@ -120,7 +122,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' culture, 12.5 becomes "12,5".
                 Dim displayPolilineRow As String = point_coor_list(0) & ekyHrWWdEQ(6088) & point_coor_list(1) & ekyHrWWdEQ(6094) & myZpoint
 
-                ListOfLorlefenPoints.Add(displayPolilineRow)
+                If zOk Then ListOfLorlefenPoints.Add(displayPolilineRow)
 
                 pointName = pointName + 1
 
