@@ -366,7 +366,8 @@ Partial Public Class bricscad_2025
                         Dim ObjLine As BricscadDb.AcadLine = Selset(I)
                         Dim LLineData As Double() = ObjLine.StartPoint
                         Dim RLineData As Double() = ObjLine.EndPoint
-                        Dim Line_StringData As String = LLineData(0) & "," & LLineData(1) & "," & LLineData(2) & "," & RLineData(0) & "," & RLineData(1) & "," & RLineData(2)
+                        Dim inv As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+                        Dim Line_StringData As String = LLineData(0).ToString("R", inv) & "," & LLineData(1).ToString("R", inv) & "," & LLineData(2).ToString("R", inv) & "," & RLineData(0).ToString("R", inv) & "," & RLineData(1).ToString("R", inv) & "," & RLineData(2).ToString("R", inv)
                         PointList.Add(Line_StringData)
                     Else
                         Prompt("Some breaklines selected point are not pline; please try again")
