@@ -250,17 +250,17 @@ namespace bricscad_2023 {
                         double[] array = new double[]{ coords[0], coords[1], coords[2] };
                         double[] array2 = new double[]{ coords[coords.Length - 3], coords[coords.Length - 2], coords[coords.Length - 1] };
                         string item = string.Concat(new string[]{
-                            Conversions.ToString(array[0]),
+                            Conversions.ToString(array[0], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array[1]),
+                            Conversions.ToString(array[1], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array[2]),
+                            Conversions.ToString(array[2], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[0]),
+                            Conversions.ToString(array2[0], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[1]),
+                            Conversions.ToString(array2[1], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[2])
+                            Conversions.ToString(array2[2], System.Globalization.NumberFormatInfo.InvariantInfo)
                         });
                         list.Add(item);
                         j = checked(i + 1);
