@@ -125,6 +125,20 @@ Public Class GstarcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_layer_name_with_an_ampersand_gives_well_formed_kml()
+        Fresh("pick 480050,4200050", "")
+        Dim c = Connected()
+        c.LayerAdd("ROADS & PATHS")
+        c.LayerActive("ROADS & PATHS")
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480100.0, 4200100.0, 0.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Assert.Equal("ROADS & PATHS", Xml.Linq.XDocument.Load(kml).Descendants().First(Function(e) e.Name.LocalName = "Folder").Elements().First().Value)
+    End Sub
+
+    <Fact>
     Public Sub Exports_the_picked_entities_to_kml()
         Fresh("pick 480050,4200050", "")
         Dim c = Connected()
