@@ -38,11 +38,11 @@ Public Class Form_KtimaWeb3
             Catch ex As Exception
             End Try
             ' The loading form's top-left corner is placed at the horizontal middle of the screen
-            ' and at half its Bottom value. For example, a screen spanning 1920 to 3840 gives X
+            ' and at its vertical middle. For example, a screen spanning 1920 to 3840 gives X
             ' 2880. If no open form matches, currentScreen stays Nothing and the outer Catch skips
             ' showing it.
             Dim currentFormScreenWidth As Integer = CInt(currentScreen.Bounds.Left + (currentScreen.Bounds.Right - currentScreen.Bounds.Left) / 2)
-            Dim currentFormScreenHight As Integer = CInt(currentScreen.Bounds.Bottom / 2)
+            Dim currentFormScreenHight As Integer = CInt(currentScreen.Bounds.Top + (currentScreen.Bounds.Bottom - currentScreen.Bounds.Top) / 2)
 
             loadingForm.StartPosition = FormStartPosition.Manual
             loadingForm.Location = New Point(currentFormScreenWidth, currentFormScreenHight)
