@@ -260,7 +260,7 @@ Partial Public Class acad2025_x64
 
                     '' 先写文件夹名字
                     folderToKml = folderToKml & "<Folder>"
-                    folderToKml = folderToKml & "<name>" & e.getName & "</name>"
+                    folderToKml = folderToKml & "<name>" & System.Security.SecurityElement.Escape(e.getName) & "</name>"
 
 
                     If placemarkStyles.Count > 0 Then
