@@ -208,7 +208,7 @@ Partial Public Class acad2021_x64_300
                 myPathStyles = e.getMyPathStyles
 
                 kmlFolder += "<Folder>"
-                kmlFolder += "<name>" & e.getName & "</name>"
+                kmlFolder += "<name>" & System.Security.SecurityElement.Escape(e.getName) & "</name>"
 
                 ' A folder writes its own styles before its placemarks and paths, and all of them
                 ' stay inside the Folder element.
