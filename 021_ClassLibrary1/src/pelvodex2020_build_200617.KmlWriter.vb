@@ -94,7 +94,7 @@ Partial Public Class Class_CadCommands_Pelvodex
 
             ' A folder with only empty lists still writes its Folder and name elements.
             WriteFolder = WriteFolder + "<Folder>"
-            WriteFolder = WriteFolder + "<name>" + e.getName + "</name>"
+            WriteFolder = WriteFolder + "<name>" + System.Security.SecurityElement.Escape(e.getName) + "</name>"
 
             ' Output order is fixed: placemark styles, then path styles, then placemarks, then
             ' paths, each in list order.
