@@ -331,7 +331,7 @@ Partial Public Class zwcad2025_x64
                 pS = e.getMyPathStyles
 
                 datenkette = datenkette & "<Folder>"
-                datenkette = datenkette & "<name>" & e.getName & "</name>"
+                datenkette = datenkette & "<name>" & System.Security.SecurityElement.Escape(e.getName) & "</name>"
 
 
                 ' Inside a folder, placemark styles, then path styles, then placemarks, then paths
