@@ -258,6 +258,20 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Kml_of_a_layer_named_with_an_ampersand_is_well_formed()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.LayerAdd("A & B")
+        c.LayerActive("A & B")
+        c.AddPoint({480000.0, 4200000.0, 10.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 1.0, "absolute", "", 1.0, True, True, True, True, True, True, True, True, kml)
+        Assert.Contains("<name>A &amp; B</name>", Xml.Linq.XDocument.Load(kml).ToString())
+    End Sub
+
+    <Fact>
     Public Sub Kml_pipeline_runs_on_one_set_of_lists()
         Fresh("all", "")
         Dim c = Connected()
