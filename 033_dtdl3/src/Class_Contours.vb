@@ -74,6 +74,7 @@ Public Class Class_Contours
                 ' it ends here.
                 If Ctriangle.vertex1.z = Ctriangle.vertex2.z And Ctriangle.vertex2.z = Ctriangle.vertex3.z Then
                     Exit For
+                ' An edge with both ends on the level is shared by two triangles, so it is added once.
                 ElseIf Ctriangle.vertex1.z = H And Ctriangle.vertex2.z = H Then
                     Helpline.p1.x = Ctriangle.vertex1.x
                     Helpline.p1.y = Ctriangle.vertex1.y
@@ -85,7 +86,7 @@ Public Class Class_Contours
 
                     Helpline.elevation = H
 
-                    HelpLines.Add(Helpline)
+                    If Not HasHelpLine(HelpLines, Helpline) Then HelpLines.Add(Helpline)
                     Continue For
                 ElseIf Ctriangle.vertex2.z = H And Ctriangle.vertex3.z = H Then
                     Helpline.p1.x = Ctriangle.vertex3.x
@@ -98,7 +99,7 @@ Public Class Class_Contours
 
                     Helpline.elevation = H
 
-                    HelpLines.Add(Helpline)
+                    If Not HasHelpLine(HelpLines, Helpline) Then HelpLines.Add(Helpline)
                     Continue For
                 ElseIf Ctriangle.vertex3.z = H And Ctriangle.vertex1.z = H Then
                     Helpline.p1.x = Ctriangle.vertex3.x
@@ -111,7 +112,7 @@ Public Class Class_Contours
 
                     Helpline.elevation = H
 
-                    HelpLines.Add(Helpline)
+                    If Not HasHelpLine(HelpLines, Helpline) Then HelpLines.Add(Helpline)
                     Continue For
                 ElseIf Ctriangle.vertex1.z = H Then
                     Dim ContourpointSpared As ContourPoint
@@ -360,6 +361,13 @@ Public Class Class_Contours
     ''' length, and the two end points are kept. One pass turns n points into 2n, so with Epanalipsi
     ''' = 2 a polyline of 5 points ends with 20.
     ''' </summary>
+    ''' <summary>
+    ''' True when the list already holds a help line with these two ends, in either order, at this elevation.
+    ''' </summary>
+    Private Function HasHelpLine(ByVal HelpLines As List(Of HelpLine), ByVal Helpline As HelpLine) As Boolean
+        Return HelpLines.Exists(Function(h) h.elevation = Helpline.elevation AndAlso ((h.p1.Equals(Helpline.p1) AndAlso h.p2.Equals(Helpline.p2)) OrElse (h.p1.Equals(Helpline.p2) AndAlso h.p2.Equals(Helpline.p1))))
+    End Function
+
     Private Sub EksomalinsiGrammis(ByRef PointsOfPolyline As List(Of ContourPoint), ByVal Epanalipsi As Integer)
         For ex = 1 To Epanalipsi
             Dim pointsSmoothedPolyline As New List(Of ContourPoint)
