@@ -173,6 +173,24 @@ Public Class DtdlTests
     End Sub
 
     <Fact>
+    Public Sub Dtdl3_CalculateContourLines_AlongOnLevelInnerEdges_GiveOneLineThatDoesNotDoubleBack()
+        ' The plane z = x / 5 puts the contours 2, 4 and 6 on the grid's inner columns, whose edges two triangles share.
+        Dim tris As New List(Of Class_Contours.ContourTriangle)
+        For Each t In Triangulation.DelauneyTriangulation_1(PlaneGrid())
+            Dim c As New Class_Contours.ContourTriangle
+            c.vertex1 = New Class_Contours.ContourPoint With {.x = t.vertex1.x, .y = t.vertex1.y, .z = t.vertex1.z}
+            c.vertex2 = New Class_Contours.ContourPoint With {.x = t.vertex2.x, .y = t.vertex2.y, .z = t.vertex2.z}
+            c.vertex3 = New Class_Contours.ContourPoint With {.x = t.vertex3.x, .y = t.vertex3.y, .z = t.vertex3.z}
+            tris.Add(c)
+        Next
+        Dim inner = New Class_Contours().CalculateContourLines(2, tris).Where(Function(l) l.Elevation > 0 AndAlso l.Elevation < 8).ToList()
+        Assert.Equal({2.0, 4.0, 6.0}, inner.Select(Function(l) l.Elevation).OrderBy(Function(e) e).ToArray())
+        For Each l In inner
+            Assert.Equal(l.ContourVertices.Count, l.ContourVertices.Select(Function(v) Math.Round(v.y, 6)).Distinct().Count())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Dtdl3_CalculateContourLines_ConeAndPitWithRimOnAContour_GiveClosedRingsAtEachMultiple()
         ' A centre point and a rim of 12 points 30 m around it: a cone (centre 9, rim 0) and a pit (centre 0, rim 9).
         Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
