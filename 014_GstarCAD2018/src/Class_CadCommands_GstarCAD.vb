@@ -544,6 +544,12 @@ Partial Public Class GstarCAD_2018x64_180626
                     Dim lwpolyline_Thickness_c As Double = lwPolyline.Thickness
                     Dim lwpolyline_Closed_c As Boolean = lwPolyline.Closed
                     Dim lwpolyline_LinetypeGeneration_c As Boolean = lwPolyline.LinetypeGeneration
+                    Dim lwpolyline_Elevation_c As Double = lwPolyline.Elevation
+                    Dim vertexCount As Integer = dataPoints.Length \ 2
+                    Dim lwpolyline_Bulges_c(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        lwpolyline_Bulges_c(b) = lwPolyline.GetBulge(b)
+                    Next
 
                     ' The vertices and every copied property are read into locals above because
                     ' the entity cannot be read once it is deleted.
@@ -588,6 +594,11 @@ Partial Public Class GstarCAD_2018x64_180626
                     newPolyline1.Thickness = lwpolyline_Thickness_c
                     newPolyline1.Closed = lwpolyline_Closed_c
                     newPolyline1.LinetypeGeneration = lwpolyline_LinetypeGeneration_c
+                    newPolyline1.Elevation = lwpolyline_Elevation_c
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        newPolyline1.SetBulge(b, -lwpolyline_Bulges_c(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
 
                     newPolyline1.Update()
 
