@@ -287,6 +287,12 @@ Partial Public Class GstarCAD2026_x64_250625
                     u_lwThickness = myLwPolyline.Thickness
                     u_lwIsClosed = myLwPolyline.Closed
                     u_lwLineTypeGen = myLwPolyline.LinetypeGeneration
+                    Dim u_lwElevation As Double = myLwPolyline.Elevation
+                    Dim vertexCount As Integer = m_linecoordinates.Length \ 2
+                    Dim u_lwBulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        u_lwBulges(b) = myLwPolyline.GetBulge(b)
+                    Next
                     ' The original is deleted before its replacement is created, so every property
                     ' to be kept has to be read first.
                     myLwPolyline.Delete()
@@ -330,6 +336,11 @@ Partial Public Class GstarCAD2026_x64_250625
                     newlwPolyline.Thickness = u_lwThickness
                     newlwPolyline.Closed = u_lwIsClosed
                     newlwPolyline.LinetypeGeneration = u_lwLineTypeGen
+                    newlwPolyline.Elevation = u_lwElevation
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        newlwPolyline.SetBulge(b, -u_lwBulges(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
                     newlwPolyline.Update()
 
                 ElseIf acSset.Item(Entity).ObjectName = "AcDbLine" Then
