@@ -41,6 +41,12 @@ Partial Public Class bricscad_2025
                     Dim thik As Double = acadPolyline.Thickness
                     Dim isCl As Boolean = acadPolyline.Closed
                     Dim ltGen As Boolean = acadPolyline.LinetypeGeneration
+                    Dim elev As Double = acadPolyline.Elevation
+                    Dim vertexCount As Integer = tyxerMentas.Length \ 2
+                    Dim bulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        bulges(b) = acadPolyline.GetBulge(b)
+                    Next
 
                     ' Every property is read before Delete, since the entity can't be read
                     ' afterwards. Only the properties read above carry over to the new polyline.
@@ -74,6 +80,11 @@ Partial Public Class bricscad_2025
                     elem.Thickness = thik
                     elem.Closed = isCl
                     elem.LinetypeGeneration = ltGen
+                    elem.Elevation = elev
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        elem.SetBulge(b, -bulges(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
                     elem.Update()
 
                 Else
