@@ -48,6 +48,12 @@ Partial Public Class norreNor
                     Dim mylineweight As IntelliCAD.IcLineWeight = myLwp.Lineweight
                     Dim mythickness As Double = myLwp.Thickness
                     Dim myclosed As Boolean = myLwp.Closed
+                    Dim myelevation As Double = myLwp.Elevation
+                    Dim vertexCount As Integer = pinakas.Length \ 2
+                    Dim mybulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        mybulges(b) = myLwp.GetBulge(b)
+                    Next
 
                     ''Delete polyline
                     myLwp.Delete()
@@ -89,6 +95,11 @@ Partial Public Class norreNor
                     ' A closed polyline stays closed; only its starting vertex and direction
                     ' change.
                     myNewLightWeightPolyline.Closed = myclosed
+                    myNewLightWeightPolyline.Elevation = myelevation
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        myNewLightWeightPolyline.SetBulge(b, -mybulges(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
                     myNewLightWeightPolyline.Update()
                 ElseIf My_ss.Item(i).EntityName = "Line" Then
 
