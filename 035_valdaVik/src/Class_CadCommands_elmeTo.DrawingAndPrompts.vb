@@ -209,8 +209,14 @@ Partial Public Class ixneNex
                     Dim Lineweight As IcLineWeight = inputPolyline.Lineweight
                     Dim Thickness As Double = inputPolyline.Thickness
                     Dim Closed As Boolean = inputPolyline.Closed
+                    Dim Elevation As Double = inputPolyline.Elevation
+                    Dim vertexCount As Integer = coordinates.Length \ 2
+                    Dim Bulges(vertexCount - 1) As Double
+                    For b As Integer = 0 To vertexCount - 1
+                        Bulges(b) = inputPolyline.GetBulge(b)
+                    Next
                     ' Properties are read before Delete so the rebuilt polyline can take them
-                    ' over; only these seven carry over to the new entity.
+                    ' over; only these carry over to the new entity.
                     inputPolyline.Delete()
                     Dim tmpPoint As LabelRecord = New LabelRecord
                     Dim tmpPointsList As ArrayList = New ArrayList
@@ -241,6 +247,11 @@ Partial Public Class ixneNex
                     aLwPline.Lineweight = Lineweight
                     aLwPline.Thickness = Thickness
                     aLwPline.Closed = Closed
+                    aLwPline.Elevation = Elevation
+                    ' Each segment keeps its arc, run the other way, so its bulge changes sign.
+                    For b As Integer = 0 To vertexCount - 1
+                        aLwPline.SetBulge(b, -Bulges(If(b < vertexCount - 1, vertexCount - 2 - b, vertexCount - 1)))
+                    Next
                     aLwPline.Update()
                 ElseIf mySelectionSet.Item(j).EntityName = "AcDbLine" Then
                     Dim newStartPoint As IntelliCAD.Point = New IntelliCAD.Point
