@@ -665,12 +665,12 @@ Public Class nanocad_5
                     xlayer.TrueColor = RGBapp
                     If Lineweight <> 0 Then
                         ' Only 30 maps to a real weight. Every other non-zero value sets the layer
-                        ' to ByLayer.
+                        ' to the default lineweight.
                         Select Case Lineweight
                             Case 30
                                 xlayer.Lineweight = OdaX.ACAD_LWEIGHT.acLnWt030
                             Case Else
-                                xlayer.Lineweight = OdaX.ACAD_LWEIGHT.acLnWtByLayer
+                                xlayer.Lineweight = OdaX.ACAD_LWEIGHT.acLnWtByLwDefault
                         End Select
 
                     End If
