@@ -165,11 +165,11 @@ Partial Public Class acad2025_x64
                         If Lineweight <> Nothing Then
                             Select Case Lineweight
                                 ' Only 30 maps to a fixed weight of 0.30 mm. Every other non-zero
-                                ' value sets ByLayer.
+                                ' value sets the default lineweight.
                                 Case 30
                                     LayerObj.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWt030
                                 Case Else
-                                    LayerObj.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWtByLayer
+                                    LayerObj.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWtByLwDefault
                             End Select
                         End If
                         myCadUpdate()
