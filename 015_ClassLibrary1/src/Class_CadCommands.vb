@@ -136,12 +136,12 @@ Partial Public Class acad2021_x64_300
                         AddedLayer.TrueColor = colour
                         If Lineweight <> 0 Then
                             ' Only 30 maps to a fixed weight; any other non-zero value gives
-                            ' ByLayer, and 0 leaves the layer default.
+                            ' the default lineweight, and 0 leaves the layer default.
                             Select Case Lineweight
                                 Case 30
                                     AddedLayer.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWt030
                                 Case Else
-                                    AddedLayer.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWtByLayer
+                                    AddedLayer.Lineweight = AutoCAD.ACAD_LWEIGHT.acLnWtByLwDefault
                             End Select
                         End If
                         myCadUpdate()
