@@ -163,12 +163,12 @@ Partial Public Class acad2009_x32_300
                             newLayer.TrueColor = layerColor
                             If Lineweight <> 0 Then
                                 ' Only 30 maps to a fixed weight (0.30 mm). Any other nonzero
-                                ' value becomes ByLayer, and 0 leaves the layer's default.
+                                ' value becomes the default lineweight, and 0 leaves it as is.
                                 Select Case Lineweight
                                     Case 30
                                         newLayer.Lineweight = ACAD_LWEIGHT.acLnWt030
                                     Case Else
-                                        newLayer.Lineweight = ACAD_LWEIGHT.acLnWtByLayer
+                                        newLayer.Lineweight = ACAD_LWEIGHT.acLnWtByLwDefault
                                 End Select
                             End If
                             myCadUpdate()
