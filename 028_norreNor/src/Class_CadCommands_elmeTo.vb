@@ -84,12 +84,12 @@ Partial Public Class norreNor
                 layerCad.color.SetRGB(RGB(0), RGB(1), RGB(2))
                 If Lineweight <> 0 Then
                     ' Only 30 maps to a fixed weight (0.30). Any other non-zero value becomes
-                    ' ByLayer, and zero leaves the layer's default weight.
+                    ' the default weight, and zero leaves the layer's weight as is.
                     Select Case Lineweight
                         Case 30
                             layerCad.Lineweight = IntelliCAD.IcLineWeight.vicLnWt030
                         Case Else
-                            layerCad.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByLayer
+                            layerCad.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByDefault
                     End Select
                 End If
             End If
