@@ -317,7 +317,7 @@ Partial Public Class ixneNex
                         Case 30
                             myLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWt030
                         Case Else
-                            myLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByLayer
+                            myLayer.Lineweight = IntelliCAD.IcLineWeight.vicLnWtByDefault
 
                     End Select
                 End If
