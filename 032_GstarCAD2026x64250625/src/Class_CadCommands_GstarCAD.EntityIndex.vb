@@ -190,11 +190,12 @@ Partial Public Class Class_CadCommands_GstarCAD
                         ' so each block costs a connect2Cad call.
                         getLorlefenPointLayersColor()
                         BuildingPoint.Color = LayerColorSimio
-                        ' The point and its three texts go on these fixed layer names, whatever
-                        ' layer the block itself is on. These names must match the ones in
+                        ' The point and its three texts go on these fixed layer names, with the
+                        ' "Lorlefen_" prefix of the point import, whatever layer the block itself
+                        ' is on. These names must match the ones in
                         ' getLorlefenPointLayersColor and the names in TempListOfLayers, or the layers
                         ' will not be found.
-                        BuildingPoint.LayerName = "ΣΗΜΕΙΟ"
+                        BuildingPoint.LayerName = "Lorlefen_ΣΗΜΕΙΟ"
                         myListOfPoints.Add(BuildingPoint)
                         If headOfArtiaNumber IsNot Nothing Then
                         numberText = New myText
@@ -203,7 +204,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                         numberText.z = headOfArtiaNumber.InsertionPoint(2)
                         numberText.Height = headOfArtiaNumber.Height
                         numberText.Color = LayerColorArithmisiSimiou
-                        numberText.LayerName = "ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
+                        numberText.LayerName = "Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
                         numberText.TextString = regexMystring(headOfArtiaNumber.TextString)
                         myListOfTexts.Add(numberText)
                         End If
@@ -214,7 +215,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                         elevationText.z = headOfHeight.InsertionPoint(2)
                         elevationText.Height = headOfHeight.Height
                         elevationText.Color = LayerColorIpsometroSimiou
-                        elevationText.LayerName = "ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
+                        elevationText.LayerName = "Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
                         elevationText.TextString = regexMystring(headOfHeight.TextString)
                         myListOfTexts.Add(elevationText)
                         End If
@@ -225,7 +226,7 @@ Partial Public Class Class_CadCommands_GstarCAD
                         codeText.z = headOfCode.InsertionPoint(2)
                         codeText.Height = headOfCode.Height
                         codeText.Color = LayerColorKodikosSimiou
-                        codeText.LayerName = "ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
+                        codeText.LayerName = "Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
                         codeText.TextString = regexMystring(headOfCode.TextString)
                         myListOfTexts.Add(codeText)
                         End If
@@ -324,10 +325,10 @@ Partial Public Class Class_CadCommands_GstarCAD
     Private Sub getLorlefenPointLayersColor()
         Try
             connect2Cad()
-            LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
-            LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-            LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-            LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
+            LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
         Catch ex As Exception
             LayerColorSimio = "acWhite"
             LayerColorArithmisiSimiou = "acWhite"
