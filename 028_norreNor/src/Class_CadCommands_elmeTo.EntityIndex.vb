@@ -192,10 +192,11 @@ Partial Public Class Class_CadCommands_elmeTo
                         ' the layer colours afresh for every tagged block.
                         getLorlefenPointLayersColor()
                         SimeioStoLORLEFEN.Color = LayerColorSimio
-                        ' These layer names are fixed, so block-derived objects reach
+                        ' These layer names are fixed, with the "Lorlefen_" prefix of the point
+                        ' import, so block-derived objects reach
                         ' myListOfLayers only when TempListOfLayers holds layers of the same
                         ' names.
-                        SimeioStoLORLEFEN.LayerName = "ΣΗΜΕΙΟ"
+                        SimeioStoLORLEFEN.LayerName = "Lorlefen_ΣΗΜΕΙΟ"
                         myListOfPoints.Add(SimeioStoLORLEFEN)
 
                         Dim ArithmisiSimiouStoLORLEFEN As New myText
@@ -204,7 +205,7 @@ Partial Public Class Class_CadCommands_elmeTo
                         ArithmisiSimiouStoLORLEFEN.z = Antikat.z
                         ArithmisiSimiouStoLORLEFEN.Height = Value1Height
                         ArithmisiSimiouStoLORLEFEN.Color = LayerColorArithmisiSimiou
-                        ArithmisiSimiouStoLORLEFEN.LayerName = "ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
+                        ArithmisiSimiouStoLORLEFEN.LayerName = "Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ"
                         ArithmisiSimiouStoLORLEFEN.TextString = regexMystring(Value1)
                         myListOfTexts.Add(ArithmisiSimiouStoLORLEFEN)
 
@@ -214,7 +215,7 @@ Partial Public Class Class_CadCommands_elmeTo
                         ipsometroStoLORLEFEN.z = Ipsom.z
                         ipsometroStoLORLEFEN.Height = Value2Height
                         ipsometroStoLORLEFEN.Color = LayerColorIpsometroSimiou
-                        ipsometroStoLORLEFEN.LayerName = "ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
+                        ipsometroStoLORLEFEN.LayerName = "Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ"
                         ipsometroStoLORLEFEN.TextString = regexMystring(Value2)
                         myListOfTexts.Add(ipsometroStoLORLEFEN)
 
@@ -224,7 +225,7 @@ Partial Public Class Class_CadCommands_elmeTo
                         KodikosStoLORLEFEN.z = Kodikos.z
                         KodikosStoLORLEFEN.Height = Value3Height
                         KodikosStoLORLEFEN.Color = LayerColorKodikosSimiou
-                        KodikosStoLORLEFEN.LayerName = "ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
+                        KodikosStoLORLEFEN.LayerName = "Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ"
                         KodikosStoLORLEFEN.TextString = regexMystring(Value3)
                         myListOfTexts.Add(KodikosStoLORLEFEN)
 
@@ -342,10 +343,10 @@ Partial Public Class Class_CadCommands_elmeTo
     Private Sub getLorlefenPointLayersColor()
         Try
             connect2Cad()
-            LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
-            LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-            LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
-            LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorSimio = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΣΗΜΕΙΟ").TrueColor.ColorIndex.ToString
+            LayerColorArithmisiSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΑΡΙΘΜΗΣΗ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorIpsometroSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
+            LayerColorKodikosSimiou = my_autocad.ActiveDocument.Layers.Item("Lorlefen_ΚΩΔΙΚΟΣ ΣΗΜΕΙΟΥ").TrueColor.ColorIndex.ToString
         Catch ex As Exception
             ' Any failure, such as a missing layer or no connection, sets all four colours to
             ' "vicWhite", including those already read in the Try.
