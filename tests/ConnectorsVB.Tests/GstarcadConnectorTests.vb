@@ -109,7 +109,7 @@ Public Class GstarcadConnectorTests
     Public Sub Survey_blocks_with_some_of_their_tags_give_only_their_own_labels()
         Fresh("all", "")
         Dim c = Connected()
-        c.LayerAdd("ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ")
+        c.LayerAdd("Lorlefen_ΥΨΟΜΕΤΡΟ ΣΗΜΕΙΟΥ")
         For Each tags In {"AA=2", "AA=1 IPSOMETRO=10 KODIKOS=K", "AA=3"}
             Dim b = Drawing.Add("INSERT", 480000.0, 4200000.0, 0.0)
             b.BlockName = "LorlefenPoint"
