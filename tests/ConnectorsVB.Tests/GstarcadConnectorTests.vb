@@ -69,6 +69,24 @@ Public Class GstarcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Reversing_a_contour_keeps_its_elevation_and_arcs()
+        Fresh("pick 5,0", "", "pick 5,0", "")
+        Dim c = Connected()
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, False, 120.0)
+        Only("LWPOLYLINE").Bulges(0) = 0.5
+        c.ReverseLines()
+        Dim p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {10, 5, 120, 10, 0, 120, 0, 0, 120}, p.Coords)
+        Assert.Equal(-0.5, p.Bulges(1))
+        Dim c2018 As New Gc2018
+        Assert.True(c2018.connect2Cad())
+        c2018.ReverseLines()
+        p = Only("LWPOLYLINE")
+        Assert.Equal(New Double() {0, 0, 120, 10, 0, 120, 10, 5, 120}, p.Coords)
+        Assert.Equal(0.5, p.Bulges(0))
+    End Sub
+
+    <Fact>
     Public Sub Point_blocks_are_written_and_read_back()
         Fresh()
         Dim c = Connected()
