@@ -542,7 +542,7 @@ Partial Public Class ixneNex
 
                 Case "rightup"
                     mytext.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight
-                    mytext.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
+                    mytext.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
                     mytext.TextAlignmentPoint = mypoint
 
                 Case "centerup"
