@@ -359,7 +359,7 @@ Partial Public Class ixneNex
                 sw.WriteLine("<?xml version='1.0' encoding='utf-8'?>")
                 sw.WriteLine("<kml xmlns=""http://earth.google.com/kml/2.1"">")
                 sw.WriteLine("<Document>")
-                sw.WriteLine("<name>" & IO.Path.GetFileName(_filePath) & "</name>")
+                sw.WriteLine("<name>" & System.Security.SecurityElement.Escape(IO.Path.GetFileName(_filePath)) & "</name>")
                 sw.WriteLine("<visibility>1</visibility>")
                 sw.WriteLine("<open>1</open>")
                 sw.WriteLine("<description>converted with elmeTo2022 from calmenex electronics</description>")
