@@ -170,7 +170,7 @@ Imports System.ComponentModel
                 length = length - 4
                 Dim filepathWithoutDxf As String = filepath.Substring(0, length)
 
-                _cadApplication.ActiveDocument.Export(filepathWithoutDxf, "DXF", _entitySelection)
+                _cadApplication.ActiveDocument.Export(filepathWithoutDxf, "DXF", selection)
             End If
         End Sub
 
