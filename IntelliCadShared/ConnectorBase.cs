@@ -564,7 +564,8 @@ namespace IntelliCadShared
             {
                 case "VicCentered": case "center": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter; break;
                 case "middle": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle; break;
-                case "middleright": case "rightup": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle; break;
+                case "middleright": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle; break;
+                case "rightup": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop; break;
                 case "middleleft": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle; break;
                 case "right": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight; break;
                 case "centerup": h = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter; v = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop; break;
