@@ -197,14 +197,15 @@ namespace wellaNix
                 }
                 // Selection set names must be unique within a document, so the old set of this
                 // name is deleted by the loop above before it is added again.
-                this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(514)).Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, Missing.Value, Missing.Value);
+                IntelliCAD.SelectionSet selection = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(514));
+                selection.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, Missing.Value, Missing.Value);
                 int num = filepath.Length;
                 // This drops the last four characters, which assumes a dot plus a three-letter
                 // extension. For example, "D:\out\plan.dwg" becomes "D:\out\plan". A path shorter
                 // than four characters makes Substring throw.
                 num = checked(num - 4);
                 string fileName = filepath.Substring(0, num);
-                this.pCAD.ActiveDocument.Export(fileName, RuntimeHelper.ekyHrWWdEQ(556), this.pSelectionset);
+                this.pCAD.ActiveDocument.Export(fileName, RuntimeHelper.ekyHrWWdEQ(556), selection);
             }
             public void exportSelectionDwgToDxf(string filePath, int timeToWaitCad)
             {
