@@ -88,7 +88,7 @@ Partial Public Class acad2025_x64
                     writer.WriteLine("<Document>")
                     ' Only the file name part is shown as the document name: "out\site.kml"
                     ' becomes "site.kml".
-                    writer.WriteLine("<name>" & System.IO.Path.GetFileName(fileName) & "</name>")
+                    writer.WriteLine("<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(fileName)) & "</name>")
                     writer.WriteLine("<open>1</open>")
                     writer.WriteLine("<visibility>1</visibility>")
                     ' This map sends the normal state to the style with id sh_placemark_circle.
