@@ -3692,7 +3692,7 @@ Public Class nanocad_5
                 writer.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 writer.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
                 writer.WriteLine("<Document>")
-                writer.WriteLine("<name>" + IO.Path.GetFileName(documentName) + "</name>")
+                writer.WriteLine("<name>" + System.Security.SecurityElement.Escape(IO.Path.GetFileName(documentName)) + "</name>")
                 writer.WriteLine("<ScreenOverlay>")
                 writer.WriteLine("<name>ΕΓΣΑ2KML</name>")
                 writer.WriteLine("<description></description>")
