@@ -351,7 +351,7 @@ Partial Public Class GstarCAD_2018x64_180626
                 sw.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 sw.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"" xmlns:gx=""http://www.google.com/kml/ext/2.2"" xmlns:kml=""http://www.opengis.net/kml/2.2"" xmlns:atom=""http://www.w3.org/2005/Atom"">")
                 sw.WriteLine("<Document>")
-                sw.WriteLine("	<name>" & System.IO.Path.GetFileName(filePathTo) & ".kmz</name>")
+                sw.WriteLine("	<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(filePathTo)) & ".kmz</name>")
                 sw.WriteLine("	<open>1</open>")
                 sw.WriteLine("	<Style id=""sn_placeholder"">")
                 sw.WriteLine("		<LineStyle>")
