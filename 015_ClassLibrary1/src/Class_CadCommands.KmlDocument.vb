@@ -40,7 +40,7 @@ Partial Public Class acad2021_x64_300
                 file.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
                 file.WriteLine("<Document>")
                 ' Only the file name, without its directory, becomes the document name.
-                file.WriteLine("<name>" & System.IO.Path.GetFileName(mapFile) & "</name>")
+                file.WriteLine("<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(mapFile)) & "</name>")
                 file.WriteLine("<description/>")
                 file.WriteLine("<Style id=""downArrowIcon"">")
                 file.WriteLine("<IconStyle><Icon><href>http://maps.google.com/mapfiles/kml/shapes/arrow-down.png</href></Icon></IconStyle>")
