@@ -319,7 +319,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 					datei.AppendLine("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
 					datei.AppendLine("<kml xmlns=\"http://www.opengis.net/kml/2.2\">");
 					datei.AppendLine("<Document>");
-					datei.AppendLine("<name>" + System.IO.Path.GetFileName(KoordinatensystemName) + "</name>");
+					datei.AppendLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(KoordinatensystemName)) + "</name>");
 					datei.AppendLine("<open>1</open>");
 					datei.AppendLine("<description>Created with ZwCAD, www.cad-export.example</description>");
 					// The initial view is fixed and does not depend on the exported data.
