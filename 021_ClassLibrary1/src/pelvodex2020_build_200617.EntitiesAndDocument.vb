@@ -403,7 +403,7 @@ Partial Public Class pelvodex2020_build_200617
                 sw.WriteLine("<Document>")
 
                 ' Only the file name part of the path goes into the KML name.
-                sw.WriteLine("<name>" + System.IO.Path.GetFileName(Me._filePath) + "</name>")
+                sw.WriteLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(Me._filePath)) + "</name>")
                 sw.WriteLine("<open>0</open>")
                 sw.WriteLine("<description>Export of PelvoDex objects</description>")
                 ' Fixed starting view, the same for every export and not derived from the exported
