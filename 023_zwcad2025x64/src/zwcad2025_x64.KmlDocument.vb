@@ -130,7 +130,7 @@ Partial Public Class zwcad2025_x64
                 datei.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
                 datei.WriteLine("<Document>")
                 ' Only the file-name part of the path becomes the document name.
-                datei.WriteLine("<name>" & System.IO.Path.GetFileName(Me.KoordinatensystemName) & "</name>")
+                datei.WriteLine("<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(Me.KoordinatensystemName)) & "</name>")
                 datei.WriteLine("<open>1</open>")
                 datei.WriteLine("<description>Created with ZwCAD, www.cad-export.example</description>")
                 ' The initial view is fixed and does not depend on the exported data.
