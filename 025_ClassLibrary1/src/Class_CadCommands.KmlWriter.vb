@@ -44,7 +44,7 @@ Partial Public Class acad2009_x32_300
                 kml.WriteLine("<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "UTF-8" & Chr(34) & "?>")
                 kml.WriteLine("<kml xmlns=" & Chr(34) & "http://earth.google.com/kml/2.2" & Chr(34) & ">")
                 kml.WriteLine("<Document>")
-                kml.WriteLine("<name>" & System.IO.Path.GetFileName(kmlFileName) & "</name>")
+                kml.WriteLine("<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(kmlFileName)) & "</name>")
                 ' A value of 0 makes the viewer show the document collapsed.
                 kml.WriteLine("<open>0</open>")
                 kml.WriteLine("<LookAt>")
