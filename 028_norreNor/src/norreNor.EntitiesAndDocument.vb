@@ -252,7 +252,7 @@ Partial Public Class norreNor
                 sw.WriteLine("<Document>")
                 ' Only the file part of the path becomes the visible name. For example
                 ' "out\site.kml" is shown as "site.kml".
-                sw.WriteLine("<name>" & IO.Path.GetFileName(documentName) & "</name>")
+                sw.WriteLine("<name>" & System.Security.SecurityElement.Escape(IO.Path.GetFileName(documentName)) & "</name>")
                 sw.WriteLine("<ScreenOverlay>")
                 sw.WriteLine("<name>ΕΓΣΑ2KML</name>")
                 sw.WriteLine("<description></description>")
