@@ -396,7 +396,7 @@ Partial Public Class GstarCAD2026_x64_250625
                 sr.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                 sr.WriteLine("<kml xmlns=""http://www.opengis.net/kml/2.2"">")
                 sr.WriteLine("<Document>")
-                sr.WriteLine("<name>" & System.IO.Path.GetFileName(documentName) & "</name>")
+                sr.WriteLine("<name>" & System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(documentName)) & "</name>")
                 sr.WriteLine("<ScreenOverlay>")
                 sr.WriteLine("<name>ΕΓΣΑ2KML</name>")
                 sr.WriteLine("<description></description>")
