@@ -113,7 +113,7 @@ Partial Public Class bricscad_2025
                 '    '<Document>
                 objWriter.WriteLine("<Document>")
                 ' Only the file-name part of the path becomes the document name.
-                objWriter.WriteLine("<name>" + System.IO.Path.GetFileName(m_name) + "</name>")
+                objWriter.WriteLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(m_name)) + "</name>")
                 '        <!-- styles -->
                 objWriter.WriteLine("<!-- styles -->")
                 '        <Style id="icon-503-2196F3">
