@@ -276,7 +276,7 @@ namespace bricscad_2023 {
                     w.AppendLine("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
                     w.AppendLine("<kml xmlns=\"http://earth.google.com/kml/2.2\">");
                     w.AppendLine("<Document>");
-                    w.AppendLine("<name>" + System.IO.Path.GetFileName(m_name) + "</name>");
+                    w.AppendLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(m_name)) + "</name>");
                     w.AppendLine("<!-- styles -->");
                     w.AppendLine("<Style id=\"icon-503-2196F3\"><LabelStyle><color>ffF39621</color><scale>1</scale></LabelStyle><IconStyle><scale>0.8</scale><Icon><href>http://maps.google.com/mapfiles/kml/shapes/ranger_station.png</href></Icon></IconStyle></Style>");
                     w.AppendLine("<Style id=\"line-1DE7FF-4-4444ff\"><LineStyle><color>ffff4444</color><width>4</width></LineStyle></Style>");
