@@ -300,7 +300,7 @@ namespace IntelliCadShared
             int pointStyles = 1, lineStyles = 1, textStyles = 1;
             var kml = new StringBuilder();
             kml.AppendLine("<?xml version='1.0' encoding='utf-8'?>").AppendLine("<kml xmlns=\"http://earth.google.com/kml/2.1\">").AppendLine("<Document>")
-                .AppendLine("<name>" + System.IO.Path.GetFileName(KmlFileSavePath) + "</name>").AppendLine("<visibility>1</visibility>").AppendLine("<open>1</open>")
+                .AppendLine("<name>" + System.Security.SecurityElement.Escape(System.IO.Path.GetFileName(KmlFileSavePath)) + "</name>").AppendLine("<visibility>1</visibility>").AppendLine("<open>1</open>")
                 .AppendLine("<LookAt>").AppendLine("<longitude>0</longitude>").AppendLine("<latitude>0</latitude>").AppendLine("<altitude>0</altitude>")
                 .AppendLine("<range>10000000</range>").AppendLine("<tilt>0</tilt>").AppendLine("<heading>0</heading>").AppendLine("</LookAt>")
                 .AppendLine("<Style id=\"sh_noname_copy0\">").AppendLine("<IconStyle>").AppendLine("</IconStyle>").AppendLine("<LabelStyle>").AppendLine("</LabelStyle>")
