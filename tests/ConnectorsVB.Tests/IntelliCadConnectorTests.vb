@@ -152,4 +152,31 @@ Public Class IntelliCadConnectorTests
         Assert.Equal(New Double() {1, 2, 0}, Only("CIRCLE").Coords)
     End Sub
 
+    <Fact>
+    Public Sub ElmeTo_2025_exports_the_whole_drawing_after_a_window_export()
+        Fresh("-1,-1", "5,5")
+        Dim c As New Vv
+        Assert.True(c.connect2Cad())
+        Drawing.Add("LINE", 1, 2, 0, 3, 4, 0)
+        Drawing.Add("LINE", 100, 100, 0, 101, 101, 0)
+        c.exportSelectionDwgToDxf("window.dxf", 0)
+        c.exportDwgToDxf("all.dxf")
+        Drawing.Reset()
+        c.LoadDxfTodWG_File("all.dxf")
+        Assert.Equal(2, Drawing.Entities.Where(Function(e) e.Type = "LINE").Count())
+    End Sub
+
+    <Fact>
+    Public Sub ElmeTo_2025_kml_file_named_with_an_ampersand_is_well_formed()
+        Fresh("pick 480000,4200000", "")
+        Dim c As New Vv
+        Assert.True(c.connect2Cad())
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480100.0, 4200100.0, 0.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & " A & B.kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 2, "clampToGround", "", 1, True, True, True, True, True, True, True, False, kml)
+        Assert.Contains("A &amp; B.kml</name>", Xml.Linq.XDocument.Load(kml).ToString())
+    End Sub
+
 End Class
