@@ -440,7 +440,7 @@ Partial Public Class pelvodex2020_build_200617
                         ' the smallest TriangleInequalityGap value wins. With fewer than two
                         ' vertices no segment is checked, and xa, ya, xb, yb stay zero.
                         For b = 3 To UBound(mape) Step 3
-                            xd = ComputeTriangleArea(mape(b - 3), mape(b - 2),
+                            xd = TriangleInequalityGap(mape(b - 3), mape(b - 2),
                                                 mape(b), mape(b + 1),
                                             point1.x, point1.y)
 

@@ -92,10 +92,10 @@ Partial Public Class ixneNex
                             ' pick, or zero on the first pick.
                             For jj = 3 To UBound(coords) Step 3
 
-                                ' Segments are ranked by the value ComputeTriangleArea gives for
+                                ' Segments are ranked by the value TriangleInequalityGap gives for
                                 ' the two segment ends and the picked point. The smallest value
                                 ' wins.
-                                dist_to_Anagnostis_point = GeometryHelpers.GeometryUtils.ComputeTriangleArea(coords(jj - 3), coords(jj - 2), coords(jj), coords(jj + 1), Cad3Point.x, Cad3Point.y)
+                                dist_to_Anagnostis_point = GeometryHelpers.GeometryUtils.TriangleInequalityGap(coords(jj - 3), coords(jj - 2), coords(jj), coords(jj + 1), Cad3Point.x, Cad3Point.y)
 
                                 ' Strict less-than keeps the first segment on a tie. The 10^17
                                 ' start value only has to exceed any real result so that the first

@@ -186,7 +186,7 @@ Partial Public Class ixneNex
                         ' never runs and the bearing is computed from zeros.
                         For k = 3 To UBound(myArray) Step 3
                             'gets 2 contour line points
-                            distance1 = GeometryHelpers.GeometryUtils.ComputeTriangleArea(myArray(k - 3), myArray(k - 2), myArray(k), myArray(k + 1), myPoint.x, myPoint.y)
+                            distance1 = GeometryHelpers.GeometryUtils.TriangleInequalityGap(myArray(k - 3), myArray(k - 2), myArray(k), myArray(k + 1), myPoint.x, myPoint.y)
                             If distance1 < MinDistance Then
                                 MinDistance = distance1
                                 minX = myArray(k - 3)

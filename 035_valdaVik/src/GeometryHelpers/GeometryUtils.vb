@@ -8,7 +8,7 @@ Namespace Global.GeometryHelpers
         ''' point 3 lies on the segment from 1 to 2. Example: (0,0), (4,0), (1,3) gives |4 -
         ''' 7.40492| = 3.40492.
         ''' </summary>
-        Public Function ComputeTriangleArea(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x3 As Double, y3 As Double) As Double
+        Public Function TriangleInequalityGap(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x3 As Double, y3 As Double) As Double
             Dim rx1 As Double = Math.Round(x1, 3)
             Dim rx2 As Double
             Dim ry1 As Double = Math.Round(y1, 3)
