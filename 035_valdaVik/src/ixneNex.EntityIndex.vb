@@ -217,7 +217,7 @@ Partial Public Class ixneNex
                                 mytxt1.y = txtpnt.y
                                 mytxt1.z = txtpnt.z
                                 mytxt1.Height = hr1
-                                mytxt1.Color = CStr(_polylineLayerName)
+                                mytxt1.Color = CStr(_textLayerColor1)
                                 mytxt1.LayerName = ResourceStrings.ekyHrWWdEQ(11292)
                                 mytxt1.TextString = FilterTextString(t1)
                                 _texts.Add(mytxt1)
@@ -237,7 +237,7 @@ Partial Public Class ixneNex
                                 mytxt3.y = j3pnt2.y
                                 mytxt3.z = j3pnt2.z
                                 mytxt3.Height = hr3
-                                mytxt3.Color = _circleLayerName
+                                mytxt3.Color = _textLayerColor3
                                 mytxt3.LayerName = ResourceStrings.ekyHrWWdEQ(11364)
                                 mytxt3.TextString = FilterTextString(t3)
                                 _texts.Add(mytxt3)
@@ -360,19 +360,18 @@ Partial Public Class ixneNex
                     ' Connects first so that _cadApplication refers to the running application
                     ' before its layers are read.
                     connect2Cad()
-                    ' Each value is a colour index in text form, even though two of the fields
-                    ' carry layer-like names.
+                    ' Each value is a colour index in text form.
                     _pointLayerColor = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11398)).TrueColor.ColorIndex.ToString
-                    _polylineLayerName = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11414)).TrueColor.ColorIndex.ToString
+                    _textLayerColor1 = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11414)).TrueColor.ColorIndex.ToString
                     _textLayerColor2 = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11450)).TrueColor.ColorIndex.ToString
-                    _circleLayerName = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11486)).TrueColor.ColorIndex.ToString
+                    _textLayerColor3 = _cadApplication.ActiveDocument.Layers.Item(ResourceStrings.ekyHrWWdEQ(11486)).TrueColor.ColorIndex.ToString
 
                 Catch ex As Exception
 
                     _pointLayerColor = ResourceStrings.ekyHrWWdEQ(11520)
-                    _polylineLayerName = ResourceStrings.ekyHrWWdEQ(11540)
+                    _textLayerColor1 = ResourceStrings.ekyHrWWdEQ(11540)
                     _textLayerColor2 = ResourceStrings.ekyHrWWdEQ(11560)
-                    _circleLayerName = ResourceStrings.ekyHrWWdEQ(11580)
+                    _textLayerColor3 = ResourceStrings.ekyHrWWdEQ(11580)
 
                 End Try
             End If

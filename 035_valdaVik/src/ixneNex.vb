@@ -25,9 +25,9 @@ Imports System.ComponentModel
         Dim _cadApplication As IntelliCAD.Application
         Dim _selectionCache As IntelliCAD.SelectionSet
         Dim _pointLayerColor As Object
-        Dim _polylineLayerName As Object
+        Dim _textLayerColor1 As Object
         Dim _textLayerColor2 As String
-        Dim _circleLayerName As String
+        Dim _textLayerColor3 As String
 
 
 
@@ -59,9 +59,9 @@ Imports System.ComponentModel
 
 
             _pointLayerColor = ""
-            _polylineLayerName = ""
+            _textLayerColor1 = ""
             _textLayerColor2 = "actcom"
-            _circleLayerName = "actcom"
+            _textLayerColor3 = "actcom"
 
 
             _layerList = New List(Of mylayer)
