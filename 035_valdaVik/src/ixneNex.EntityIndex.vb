@@ -33,37 +33,37 @@ Partial Public Class ixneNex
 
                         Case ResourceStrings.ekyHrWWdEQ(10756)
                             Dim mylwp As New mylwPoliline
-                            Dim item1 As IntelliCAD.LWPolyline
-                            item1 = _entitySelection.Item(i)
-                            mylwp.Closed = item1.Closed
+                            Dim cadLwPolyline As IntelliCAD.LWPolyline
+                            cadLwPolyline = _entitySelection.Item(i)
+                            mylwp.Closed = cadLwPolyline.Closed
                             Dim tmpPts As Double()
                             ' This array and the one on the next line both come from the same
                             ' vertices. The code reads index 2 of this one as z. checkEgsa walks
                             ' the other one in x,y pairs, so it relies on the second array holding
                             ' two values per vertex.
-                            tmpPts = _cadApplication.Library.ConvertPointsToArray(item1.Coordinates, True)
-                            mylwp.Coordinates = _cadApplication.Library.ConvertPointsToArray(item1.Coordinates, False)
+                            tmpPts = _cadApplication.Library.ConvertPointsToArray(cadLwPolyline.Coordinates, True)
+                            mylwp.Coordinates = _cadApplication.Library.ConvertPointsToArray(cadLwPolyline.Coordinates, False)
                             ' The elevation is the z of the first vertex. This needs at least one
                             ' vertex in the polyline.
                             mylwp.Elevation = tmpPts(2)
-                            mylwp.LayerName = item1.Layer
-                            mylwp.lineweight = CInt(item1.Lineweight)
+                            mylwp.LayerName = cadLwPolyline.Layer
+                            mylwp.lineweight = CInt(cadLwPolyline.Lineweight)
                             ' The colour is stored as the colour index in text form, so index 7
                             ' becomes "7".
-                            mylwp.Color = item1.color.ColorIndex.ToString
+                            mylwp.Color = cadLwPolyline.color.ColorIndex.ToString
                             _lightweightPolylines.Add(mylwp)
 
 
                         Case ResourceStrings.ekyHrWWdEQ(10798)
                             Dim MyPt As New myPoint
-                            Dim item2 As IntelliCAD.PointEntity
-                            item2 = _entitySelection.Item(i)
-                            Dim mpnt As Double() = _cadApplication.Library.ConvertPointsToArray(item2.Coordinates, True)
+                            Dim cadPoint As IntelliCAD.PointEntity
+                            cadPoint = _entitySelection.Item(i)
+                            Dim mpnt As Double() = _cadApplication.Library.ConvertPointsToArray(cadPoint.Coordinates, True)
                             MyPt.x = mpnt(0)
                             MyPt.y = mpnt(1)
                             MyPt.z = mpnt(2)
-                            MyPt.Color = item2.color.ColorIndex.ToString
-                            MyPt.LayerName = item2.Layer
+                            MyPt.Color = cadPoint.color.ColorIndex.ToString
+                            MyPt.LayerName = cadPoint.Layer
                             _points.Add(MyPt)
 
                         Case ResourceStrings.ekyHrWWdEQ(10812)
@@ -82,55 +82,55 @@ Partial Public Class ixneNex
 
                         Case ResourceStrings.ekyHrWWdEQ(10828)
                             Dim mylne As New myLine
-                            Dim item4 As IntelliCAD.Line
-                            item4 = _entitySelection.Item(i)
-                            mylne.x1 = item4.StartPoint.x
-                            mylne.y1 = item4.StartPoint.y
-                            mylne.z1 = item4.StartPoint.z
-                            mylne.x2 = item4.EndPoint.x
-                            mylne.y2 = item4.EndPoint.y
-                            mylne.z2 = item4.EndPoint.z
-                            mylne.LayerName = item4.Layer
-                            mylne.Color = item4.color.ColorIndex.ToString
+                            Dim cadLine As IntelliCAD.Line
+                            cadLine = _entitySelection.Item(i)
+                            mylne.x1 = cadLine.StartPoint.x
+                            mylne.y1 = cadLine.StartPoint.y
+                            mylne.z1 = cadLine.StartPoint.z
+                            mylne.x2 = cadLine.EndPoint.x
+                            mylne.y2 = cadLine.EndPoint.y
+                            mylne.z2 = cadLine.EndPoint.z
+                            mylne.LayerName = cadLine.Layer
+                            mylne.Color = cadLine.color.ColorIndex.ToString
                             _lines.Add(mylne)
 
                         Case ResourceStrings.ekyHrWWdEQ(10840)
                             Dim mytxt As New myText
-                            Dim item5 As IntelliCAD.Text
-                            item5 = _entitySelection.Item(i)
-                            mytxt.x = item5.InsertionPoint.x
-                            mytxt.y = item5.InsertionPoint.y
-                            mytxt.z = item5.InsertionPoint.z
-                            mytxt.Height = item5.Height
-                            mytxt.Color = item5.color.ColorIndex.ToString
-                            mytxt.LayerName = item5.Layer
-                            mytxt.TextString = FilterTextString(item5.TextString)
+                            Dim cadText As IntelliCAD.Text
+                            cadText = _entitySelection.Item(i)
+                            mytxt.x = cadText.InsertionPoint.x
+                            mytxt.y = cadText.InsertionPoint.y
+                            mytxt.z = cadText.InsertionPoint.z
+                            mytxt.Height = cadText.Height
+                            mytxt.Color = cadText.color.ColorIndex.ToString
+                            mytxt.LayerName = cadText.Layer
+                            mytxt.TextString = FilterTextString(cadText.TextString)
                             _texts.Add(mytxt)
 
                         Case ResourceStrings.ekyHrWWdEQ(10852)
                             Dim mymtxt As New myMText
-                            Dim item6 As IntelliCAD.MText
-                            item6 = _entitySelection.Item(i)
-                            mymtxt.x = item6.InsertionPoint.x
-                            mymtxt.y = item6.InsertionPoint.y
-                            mymtxt.z = item6.InsertionPoint.z
-                            mymtxt.Height = item6.Height
-                            mymtxt.Color = item6.color.ColorIndex.ToString
-                            mymtxt.LayerName = item6.Layer
-                            mymtxt.TextString = FilterTextString(item6.TextString)
+                            Dim cadMText As IntelliCAD.MText
+                            cadMText = _entitySelection.Item(i)
+                            mymtxt.x = cadMText.InsertionPoint.x
+                            mymtxt.y = cadMText.InsertionPoint.y
+                            mymtxt.z = cadMText.InsertionPoint.z
+                            mymtxt.Height = cadMText.Height
+                            mymtxt.Color = cadMText.color.ColorIndex.ToString
+                            mymtxt.LayerName = cadMText.Layer
+                            mymtxt.TextString = FilterTextString(cadMText.TextString)
                             _mTexts.Add(mymtxt)
 
                         Case ResourceStrings.ekyHrWWdEQ(10866)
                             Dim mycrl As New myCircle
-                            Dim item7 As IntelliCAD.Circle
-                            item7 = _entitySelection.Item(i)
-                            mycrl.x = item7.Center.x
-                            mycrl.y = item7.Center.y
-                            mycrl.z = item7.Center.z
-                            mycrl.Radius = item7.Radius
-                            mycrl.Color = item7.color.ColorIndex.ToString
-                            mycrl.LayerName = item7.Layer
-                            mycrl.lineweight = CInt(item7.Lineweight)
+                            Dim cadCircle As IntelliCAD.Circle
+                            cadCircle = _entitySelection.Item(i)
+                            mycrl.x = cadCircle.Center.x
+                            mycrl.y = cadCircle.Center.y
+                            mycrl.z = cadCircle.Center.z
+                            mycrl.Radius = cadCircle.Radius
+                            mycrl.Color = cadCircle.color.ColorIndex.ToString
+                            mycrl.LayerName = cadCircle.Layer
+                            mycrl.lineweight = CInt(cadCircle.Lineweight)
                             _circles.Add(mycrl)
 
                         Case ResourceStrings.ekyHrWWdEQ(10882)
@@ -397,47 +397,47 @@ Partial Public Class ixneNex
                     Return myegsa
                 End If
             Next
-            For Each item1 As myLine In _lines
-                If Not IsXegsaNumber(item1.x1) Then
+            For Each storedLine As myLine In _lines
+                If Not IsXegsaNumber(storedLine.x1) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item1.y1) Then
+                If Not IsYegsaNumber(storedLine.y1) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsXegsaNumber(item1.x2) Then
+                If Not IsXegsaNumber(storedLine.x2) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item1.y2) Then
+                If Not IsYegsaNumber(storedLine.y2) Then
                     myegsa = False
                     Return myegsa
                 End If
             Next
-            For Each item3 As my3dPolyline In _polyline3Ds
+            For Each storedPolyline3d As my3dPolyline In _polyline3Ds
                 ' The values are taken as x,y,z triples; index i+2 (z) is skipped. The array
                 ' length has to be a multiple of 3, or i + 1 can run past the end.
-                For i As Integer = 0 To UBound(item3.Coordinates) Step 3
-                    If Not IsXegsaNumber(item3.Coordinates(i)) Then
+                For i As Integer = 0 To UBound(storedPolyline3d.Coordinates) Step 3
+                    If Not IsXegsaNumber(storedPolyline3d.Coordinates(i)) Then
                         myegsa = False
                         Return myegsa
                     End If
-                    If Not IsYegsaNumber(item3.Coordinates(i + 1)) Then
+                    If Not IsYegsaNumber(storedPolyline3d.Coordinates(i + 1)) Then
                         myegsa = False
                         Return myegsa
                     End If
                 Next
             Next
-            For Each item4 As mylwPoliline In _lightweightPolylines
+            For Each storedLwPolyline As mylwPoliline In _lightweightPolylines
                 ' The values are taken as x,y pairs, matching the two-values-per-vertex array
                 ' stored in IndexAllEntities. The length has to be even.
-                For i As Integer = 0 To UBound(item4.Coordinates) Step 2
-                    If Not IsXegsaNumber(item4.Coordinates(i)) Then
+                For i As Integer = 0 To UBound(storedLwPolyline.Coordinates) Step 2
+                    If Not IsXegsaNumber(storedLwPolyline.Coordinates(i)) Then
                         myegsa = False
                         Return myegsa
                     End If
-                    If Not IsYegsaNumber(item4.Coordinates(i + 1)) Then
+                    If Not IsYegsaNumber(storedLwPolyline.Coordinates(i + 1)) Then
                         myegsa = False
                         Return myegsa
                     End If
@@ -445,68 +445,68 @@ Partial Public Class ixneNex
             Next
             ' For texts and multiline texts, only the insertion point is tested, not the extent of
             ' the text.
-            For Each item5 In _texts
-                If Not IsXegsaNumber(item5.x) Then
+            For Each storedText In _texts
+                If Not IsXegsaNumber(storedText.x) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item5.y) Then
-                    myegsa = False
-                    Return myegsa
-                End If
-            Next
-            For Each item6 In _mTexts
-                If Not IsXegsaNumber(item6.x) Then
-                    myegsa = False
-                    Return myegsa
-                End If
-                If Not IsYegsaNumber(item6.y) Then
+                If Not IsYegsaNumber(storedText.y) Then
                     myegsa = False
                     Return myegsa
                 End If
             Next
-            For Each item7 As my3dFace In _faces3D
-                If Not IsXegsaNumber(item7.x1) Then
+            For Each storedMText In _mTexts
+                If Not IsXegsaNumber(storedMText.x) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item7.y1) Then
+                If Not IsYegsaNumber(storedMText.y) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsXegsaNumber(item7.x2) Then
+            Next
+            For Each storedFace As my3dFace In _faces3D
+                If Not IsXegsaNumber(storedFace.x1) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item7.y2) Then
+                If Not IsYegsaNumber(storedFace.y1) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsXegsaNumber(item7.x3) Then
+                If Not IsXegsaNumber(storedFace.x2) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item7.y3) Then
+                If Not IsYegsaNumber(storedFace.y2) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsXegsaNumber(item7.x4) Then
+                If Not IsXegsaNumber(storedFace.x3) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item7.y4) Then
+                If Not IsYegsaNumber(storedFace.y3) Then
+                    myegsa = False
+                    Return myegsa
+                End If
+                If Not IsXegsaNumber(storedFace.x4) Then
+                    myegsa = False
+                    Return myegsa
+                End If
+                If Not IsYegsaNumber(storedFace.y4) Then
                     myegsa = False
                     Return myegsa
                 End If
             Next
             ' Only the centre is tested. A circle whose centre is in range passes even if its
             ' radius reaches outside.
-            For Each item8 As myCircle In _circles
-                If Not IsXegsaNumber(item8.x) Then
+            For Each storedCircle As myCircle In _circles
+                If Not IsXegsaNumber(storedCircle.x) Then
                     myegsa = False
                     Return myegsa
                 End If
-                If Not IsYegsaNumber(item8.y) Then
+                If Not IsYegsaNumber(storedCircle.y) Then
                     myegsa = False
                     Return myegsa
                 End If
