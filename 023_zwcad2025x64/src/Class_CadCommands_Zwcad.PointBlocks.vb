@@ -151,7 +151,7 @@ Partial Public Class zwcad2025_x64
 
                 ' Created with height 1.0. The real height and text are assigned per row in
                 ' the loop below.
-                Dim text As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_COORD", "LORLEFEN_POINT_COORD")
+                Dim nameAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_COORD", "LORLEFEN_POINT_COORD")
 
                 point(0) = point2(0) + (textHeight / 2)
                 point(1) = point2(1)
@@ -165,7 +165,7 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
 
-                Dim text11X11 As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_GRAD", "LORLEFEN_POINT_GRAD")
+                Dim elevationAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_GRAD", "LORLEFEN_POINT_GRAD")
 
                 point(0) = point2(0) + (textHeight / 2)
                 point(1) = point2(1) - (textHeight * 1.3)
@@ -181,7 +181,7 @@ Partial Public Class zwcad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
 
-                Dim text11X11_1 As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_NAME_DESCRIPTION", "LORLEFEN_POINT_NAME_DESCRIPTION")
+                Dim descriptionAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "LORLEFEN_POINT_NAME_DESCRIPTION", "LORLEFEN_POINT_NAME_DESCRIPTION")
 
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
@@ -216,15 +216,15 @@ Partial Public Class zwcad2025_x64
                     ' InsertBlock, so the new reference takes them as its attribute defaults.
                     ' The order matters: text set after the insert would only reach the next
                     ' point.
-                    text.TextString = name_code
-                    text.Height = textHeight
+                    nameAttribute.TextString = name_code
+                    nameAttribute.Height = textHeight
 
-                    text11X11.TextString = grad_Z.ToString
-                    text11X11.Height = textHeight
+                    elevationAttribute.TextString = grad_Z.ToString
+                    elevationAttribute.Height = textHeight
 
 
-                    text11X11_1.TextString = name_code_description
-                    text11X11_1.Height = textHeight
+                    descriptionAttribute.TextString = name_code_description
+                    descriptionAttribute.Height = textHeight
 
                     If time_wait_order_execute > 0 Then
                         Thread.Sleep(time_wait_order_execute)
@@ -393,7 +393,7 @@ Partial Public Class zwcad2025_x64
             End If
 
 
-            Dim text As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTNAME", "CADPOINTNAME")
+            Dim nameAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTNAME", "CADPOINTNAME")
 
             point(0) = point2(0) + (textHeight / 2)
             point(1) = point2(0)
@@ -407,7 +407,7 @@ Partial Public Class zwcad2025_x64
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
             End If
-            Dim text11X11 As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTALT", "CADPOINTALT")
+            Dim elevationAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTALT", "CADPOINTALT")
 
             point(0) = point2(0) + (textHeight / 2)
             point(1) = point2(0) - (textHeight * 1.3)
@@ -419,7 +419,7 @@ Partial Public Class zwcad2025_x64
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
             End If
-            Dim text11X11_1 As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTTEXT", "CADPOINTTEXT")
+            Dim descriptionAttribute As ZALDELIX.ZcadAttribute = bd.AddAttribute(1.0, ZALDELIX.ZcAttributeMode.zcAttributeModeNormal, "", point, "CADPOINTTEXT", "CADPOINTTEXT")
 
             If time_wait_order_execute > 0 Then
                 Thread.Sleep(time_wait_order_execute)
@@ -454,16 +454,16 @@ Partial Public Class zwcad2025_x64
 
                 ' The attribute definitions are updated before each insert so that the new
                 ' reference takes these values as its defaults.
-                text.TextString = name_code
-                text.Height = textHeight
+                nameAttribute.TextString = name_code
+                nameAttribute.Height = textHeight
 
 
-                text11X11.TextString = grad_Z.ToString
-                text11X11.Height = textHeight
+                elevationAttribute.TextString = grad_Z.ToString
+                elevationAttribute.Height = textHeight
 
 
-                text11X11_1.TextString = name_code_description
-                text11X11_1.Height = textHeight
+                descriptionAttribute.TextString = name_code_description
+                descriptionAttribute.Height = textHeight
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
