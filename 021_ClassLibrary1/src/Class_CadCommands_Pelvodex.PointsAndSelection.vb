@@ -420,13 +420,13 @@ Partial Public Class pelvodex2020_build_200617
             _allLayers.Clear()
             Dim Layer As pelvodex.Layer
             For Each Layer In _cadApplication.ActiveDocument.Layers
-                Dim xx As New mylayer
-                xx.LayerName = Layer.Name
-                xx.LayerColor = Layer.color.ColorIndex.ToString
-                xx.LayerOn = Layer.LayerOn
-                xx.layerFreeze = Layer.Freeze
-                xx.Layerlineweight = Layer.Lineweight
-                _allLayers.Add(xx)
+                Dim mylayerobject As New mylayer
+                mylayerobject.LayerName = Layer.Name
+                mylayerobject.LayerColor = Layer.color.ColorIndex.ToString
+                mylayerobject.LayerOn = Layer.LayerOn
+                mylayerobject.layerFreeze = Layer.Freeze
+                mylayerobject.Layerlineweight = Layer.Lineweight
+                _allLayers.Add(mylayerobject)
             Next
 
 
