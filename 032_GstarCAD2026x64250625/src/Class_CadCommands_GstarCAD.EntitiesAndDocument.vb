@@ -457,49 +457,49 @@ Partial Public Class GstarCAD2026_x64_250625
             ''' so the decimal point stays a dot.
             ''' </summary>
             Public Function writePlacemark(ByVal myPlacemark As Placemark) As String
-                Dim xx As String = ""
-                xx = xx & "<Placemark>" & vbCrLf
-                xx = xx & "<name>" & myPlacemark.name & "</name>" & vbCrLf
+                Dim returnString As String = ""
+                returnString = returnString & "<Placemark>" & vbCrLf
+                returnString = returnString & "<name>" & myPlacemark.name & "</name>" & vbCrLf
                 ' In VB, Nothing compares equal to "", so a missing description and an empty one
                 ' both omit the element.
                 If Not myPlacemark.description = "" Then
-                    xx = xx & "<description>" & myPlacemark.description & "</description>" & vbCrLf
+                    returnString = returnString & "<description>" & myPlacemark.description & "</description>" & vbCrLf
                 End If
                 ' The "#" prefix makes this a reference to a Style in the same file. styleName
                 ' must equal a styleName written by writePlacemarkStyle.
-                xx = xx & "<styleUrl>#" & myPlacemark.styleName & "</styleUrl>" & vbCrLf
-                xx = xx & "<Point>" & vbCrLf
-                xx = xx & "<altitudeMode>" & myPlacemark.altitudeMode & "</altitudeMode>" & vbCrLf
-                xx = xx & " <coordinates>" & CtString(myPlacemark.lng) & "," & CtString(myPlacemark.lat) & "," & CtString(myPlacemark.z) & " </coordinates>" & vbCrLf
-                xx = xx & "</Point>" & vbCrLf
-                xx = xx & "</Placemark>" & vbCrLf
-                Return xx
+                returnString = returnString & "<styleUrl>#" & myPlacemark.styleName & "</styleUrl>" & vbCrLf
+                returnString = returnString & "<Point>" & vbCrLf
+                returnString = returnString & "<altitudeMode>" & myPlacemark.altitudeMode & "</altitudeMode>" & vbCrLf
+                returnString = returnString & " <coordinates>" & CtString(myPlacemark.lng) & "," & CtString(myPlacemark.lat) & "," & CtString(myPlacemark.z) & " </coordinates>" & vbCrLf
+                returnString = returnString & "</Point>" & vbCrLf
+                returnString = returnString & "</Placemark>" & vbCrLf
+                Return returnString
             End Function
 
             ''' <summary>
             ''' Builds a LineString Placemark from a flat coordinate list.
             ''' </summary>
             Public Function writePath(ByVal myPath As Path) As String
-                Dim xx As String = ""
-                xx = xx & "<Placemark>" & vbCrLf
-                xx = xx & "<name>" & myPath.name & "</name>" & vbCrLf
-                xx = xx & "<styleUrl>#" & myPath.styleName & "</styleUrl>" & vbCrLf
-                xx = xx & "<LineString>" & vbCrLf
-                xx = xx & "<tessellate>" & myPath.tessellate & "</tessellate>" & vbCrLf
-                xx = xx & "<altitudeMode>" & myPath.altitudeMode & "</altitudeMode>" & vbCrLf
-                xx = xx & "<coordinates>" & vbCrLf
+                Dim returnString As String = ""
+                returnString = returnString & "<Placemark>" & vbCrLf
+                returnString = returnString & "<name>" & myPath.name & "</name>" & vbCrLf
+                returnString = returnString & "<styleUrl>#" & myPath.styleName & "</styleUrl>" & vbCrLf
+                returnString = returnString & "<LineString>" & vbCrLf
+                returnString = returnString & "<tessellate>" & myPath.tessellate & "</tessellate>" & vbCrLf
+                returnString = returnString & "<altitudeMode>" & myPath.altitudeMode & "</altitudeMode>" & vbCrLf
+                returnString = returnString & "<coordinates>" & vbCrLf
                 ' Reads three values per vertex. A count that is not a multiple of 3 raises an
                 ' index error at i + 1 or i + 2. For example, 6 values give two coordinate lines.
                 For i As Integer = 0 To myPath.coordinates.Count - 1 Step 3
                     Dim lng As String = CtString(myPath.coordinates(i))
                     Dim lat As String = CtString(myPath.coordinates(i + 1))
                     Dim z As String = CtString(myPath.coordinates(i + 2))
-                    xx = xx & lng & "," & lat & "," & z & vbCrLf
+                    returnString = returnString & lng & "," & lat & "," & z & vbCrLf
                 Next
-                xx = xx & "</coordinates>" & vbCrLf
-                xx = xx & "</LineString>" & vbCrLf
-                xx = xx & "</Placemark>" & vbCrLf
-                Return xx
+                returnString = returnString & "</coordinates>" & vbCrLf
+                returnString = returnString & "</LineString>" & vbCrLf
+                returnString = returnString & "</Placemark>" & vbCrLf
+                Return returnString
             End Function
 
             ''' <summary>
