@@ -157,7 +157,7 @@ Partial Public Class Class_CadCommands_elmeTo
                     InsertPoint = bmyblockinsert.InsertionPoint
                     Dim att = bmyblockinsert.GetAttributes()
                     Dim c As Integer
-                    Dim aaa As Boolean = False
+                    Dim bFoundAttributeBlock As Boolean = False
                     Value1 = "" : Value2 = "" : Value3 = ""
                     Value1Height = 0 : Value2Height = 0 : Value3Height = 0
                     ' Tags are compared exactly as "AA", "IPSOMETRO" and "KODIKOS", and any other
@@ -168,22 +168,22 @@ Partial Public Class Class_CadCommands_elmeTo
                             Value1 = att1.TextString
                             Value1Height = att1.Height
                             Antikat = att1.InsertionPoint
-                            aaa = True
+                            bFoundAttributeBlock = True
                         ElseIf att1.TagString = "IPSOMETRO" Then
                             Value2 = att1.TextString
                             Ipsom = att1.InsertionPoint
                             Value2Height = att1.Height
-                            aaa = True
+                            bFoundAttributeBlock = True
                         ElseIf att1.TagString = "KODIKOS" Then
                             Value3 = att1.TextString
                             Value3Height = att1.Height
                             Kodikos = att1.InsertionPoint
-                            aaa = True
+                            bFoundAttributeBlock = True
                         End If
                     Next
                     ' One matching tag is enough. The block then always yields a point and all
                     ' three texts, whatever tags it lacks.
-                    If aaa = True Then
+                    If bFoundAttributeBlock = True Then
                         Dim SimeioStoLORLEFEN As New myPoint
                         SimeioStoLORLEFEN.x = InsertPoint.x
                         SimeioStoLORLEFEN.y = InsertPoint.y
