@@ -153,8 +153,8 @@ Partial Public Class GstarCAD2026_x64_250625
                             Dim Placemark As New Placemark
                             ' The converter takes grid x first and then y. latwgs and lonwgs are
                             ' called separately on the same pair.
-                            Placemark.lat = CType(gtCol2wgs.latwgs(myPoint.x, myPoint.y), Double)
-                            Placemark.lng = CType(gtCol2wgs.lonwgs(myPoint.x, myPoint.y), Double)
+                            Placemark.lat = gtCol2wgs.latwgs(myPoint.x, myPoint.y)
+                            Placemark.lng = gtCol2wgs.lonwgs(myPoint.x, myPoint.y)
                             Placemark.z = myPoint.z
                             Placemark.styleName = pointStyleName
                             Placemark.altitudeMode = AltitudeMode 'USER INPUT FOR ALTITUDE !!
@@ -181,11 +181,11 @@ Partial Public Class GstarCAD2026_x64_250625
                             ' KML coordinates run longitude, latitude, altitude, so each vertex
                             ' adds three doubles in that order. The converter is called once per
                             ' component with the same grid x and y.
-                            listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(ThisLine.x1, ThisLine.y1), Double)) 'longitude 1
-                            listOfCoordinates.Add(CType(gtCol2wgs.latwgs(ThisLine.x1, ThisLine.y1), Double)) 'latitude 1
+                            listOfCoordinates.Add(gtCol2wgs.lonwgs(ThisLine.x1, ThisLine.y1)) 'longitude 1
+                            listOfCoordinates.Add(gtCol2wgs.latwgs(ThisLine.x1, ThisLine.y1)) 'latitude 1
                             listOfCoordinates.Add(ThisLine.z1) 'Altitude 1
-                            listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(ThisLine.x2, ThisLine.y2), Double)) 'longitude 2
-                            listOfCoordinates.Add(CType(gtCol2wgs.latwgs(ThisLine.x2, ThisLine.y2), Double)) 'latitude 2
+                            listOfCoordinates.Add(gtCol2wgs.lonwgs(ThisLine.x2, ThisLine.y2)) 'longitude 2
+                            listOfCoordinates.Add(gtCol2wgs.latwgs(ThisLine.x2, ThisLine.y2)) 'latitude 2
                             listOfCoordinates.Add(ThisLine.z2) 'Altitude 2
 
                             myPath.coordinates = listOfCoordinates
@@ -227,8 +227,8 @@ Partial Public Class GstarCAD2026_x64_250625
                             myFolder.addPlacemarkStyle(TextForPlaceMarkStyle)
 
                             Dim Placemark As New Placemark
-                            Placemark.lat = CType(gtCol2wgs.latwgs(thisText.x, thisText.y), Double)
-                            Placemark.lng = CType(gtCol2wgs.lonwgs(thisText.x, thisText.y), Double)
+                            Placemark.lat = gtCol2wgs.latwgs(thisText.x, thisText.y)
+                            Placemark.lng = gtCol2wgs.lonwgs(thisText.x, thisText.y)
                             Placemark.z = thisText.z
                             Placemark.styleName = styleTextName
                             Placemark.altitudeMode = AltitudeMode 'USER INPUT FOR ALTITUDE !!
@@ -265,8 +265,8 @@ Partial Public Class GstarCAD2026_x64_250625
                             myFolder.addPlacemarkStyle(TextForPlaceMarkStyle)
 
                             Dim Placemark As New Placemark
-                            Placemark.lat = CType(gtCol2wgs.latwgs(thisTextAsMText.x, thisTextAsMText.y), Double)
-                            Placemark.lng = CType(gtCol2wgs.lonwgs(thisTextAsMText.x, thisTextAsMText.y), Double)
+                            Placemark.lat = gtCol2wgs.latwgs(thisTextAsMText.x, thisTextAsMText.y)
+                            Placemark.lng = gtCol2wgs.lonwgs(thisTextAsMText.x, thisTextAsMText.y)
                             Placemark.z = thisTextAsMText.z
                             Placemark.styleName = styleTextName
                             Placemark.altitudeMode = AltitudeMode 'USER INPUT FOR ALTITUDE !!
@@ -300,9 +300,9 @@ Partial Public Class GstarCAD2026_x64_250625
                             ' 3 for j + 1 and j + 2 to stay inside the list. The z value passes
                             ' through unchanged as altitude.
                             For j = 0 To (thisPolyLine.Vertices.Count - 1) Step 3
-                                listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(thisPolyLine.Vertices(j), thisPolyLine.Vertices(j + 1)), Double)) 'longitude
-                                listOfCoordinates.Add(CType(gtCol2wgs.latwgs(thisPolyLine.Vertices(j), thisPolyLine.Vertices(j + 1)), Double)) 'latitude
-                                listOfCoordinates.Add(CType(thisPolyLine.Vertices(j + 2), Double)) 'Altitude
+                                listOfCoordinates.Add(gtCol2wgs.lonwgs(thisPolyLine.Vertices(j), thisPolyLine.Vertices(j + 1))) 'longitude
+                                listOfCoordinates.Add(gtCol2wgs.latwgs(thisPolyLine.Vertices(j), thisPolyLine.Vertices(j + 1))) 'latitude
+                                listOfCoordinates.Add(thisPolyLine.Vertices(j + 2)) 'Altitude
                             Next
                             myPath.coordinates = listOfCoordinates
                             myPath.tessellate = CStr(TessellateLine)
@@ -331,19 +331,19 @@ Partial Public Class GstarCAD2026_x64_250625
                             ' why the step is 2, and why every vertex takes the polyline's single
                             ' Elevation as its altitude.
                             For j = 0 To (thislwPolyLine.Vertices.Count - 1) Step 2
-                                listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(thislwPolyLine.Vertices(j), thislwPolyLine.Vertices(j + 1)), Double)) 'longitude
-                                listOfCoordinates.Add(CType(gtCol2wgs.latwgs(thislwPolyLine.Vertices(j), thislwPolyLine.Vertices(j + 1)), Double)) 'latitude
+                                listOfCoordinates.Add(gtCol2wgs.lonwgs(thislwPolyLine.Vertices(j), thislwPolyLine.Vertices(j + 1))) 'longitude
+                                listOfCoordinates.Add(gtCol2wgs.latwgs(thislwPolyLine.Vertices(j), thislwPolyLine.Vertices(j + 1))) 'latitude
                                 ' Every vertex repeats the same elevation, so the whole path sits
                                 ' at one altitude.
-                                listOfCoordinates.Add(CType(thislwPolyLine.Elevation, Double)) 'Altitude elevation
+                                listOfCoordinates.Add(thislwPolyLine.Elevation) 'Altitude elevation
                             Next
                             ' A KML path does not close itself, so a closed polyline repeats its
                             ' first vertex at the end. A closed square with 4 vertices (8 values
                             ' in Vertices) gives 5 coordinate triples, or 15 doubles.
                             If thislwPolyLine.Closed = True Then
-                                listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(thislwPolyLine.Vertices(0), thislwPolyLine.Vertices(1)), Double)) 'longitude
-                                listOfCoordinates.Add(CType(gtCol2wgs.latwgs(thislwPolyLine.Vertices(0), thislwPolyLine.Vertices(1)), Double)) 'latitude
-                                listOfCoordinates.Add(CType(thislwPolyLine.Elevation, Double)) 'Altitude elevation
+                                listOfCoordinates.Add(gtCol2wgs.lonwgs(thislwPolyLine.Vertices(0), thislwPolyLine.Vertices(1))) 'longitude
+                                listOfCoordinates.Add(gtCol2wgs.latwgs(thislwPolyLine.Vertices(0), thislwPolyLine.Vertices(1))) 'latitude
+                                listOfCoordinates.Add(thislwPolyLine.Elevation) 'Altitude elevation
                             End If
                             myPath.coordinates = listOfCoordinates
                             myPath.tessellate = CStr(TessellateLine)
@@ -374,9 +374,9 @@ Partial Public Class GstarCAD2026_x64_250625
                             ' Face vertices are read as x,y,z triples, like 3D polyline vertices,
                             ' and the path follows them in their stored order.
                             For j = 0 To (thisFace.Vertices.Count - 1) Step 3
-                                listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(thisFace.Vertices(j), thisFace.Vertices(j + 1)), Double)) 'longitude
-                                listOfCoordinates.Add(CType(gtCol2wgs.latwgs(thisFace.Vertices(j), thisFace.Vertices(j + 1)), Double)) 'latitude
-                                listOfCoordinates.Add(CType(thisFace.Vertices(j + 2), Double)) 'Altitude
+                                listOfCoordinates.Add(gtCol2wgs.lonwgs(thisFace.Vertices(j), thisFace.Vertices(j + 1))) 'longitude
+                                listOfCoordinates.Add(gtCol2wgs.latwgs(thisFace.Vertices(j), thisFace.Vertices(j + 1))) 'latitude
+                                listOfCoordinates.Add(thisFace.Vertices(j + 2)) 'Altitude
                             Next
                             myPath.coordinates = listOfCoordinates
                             myPath.tessellate = CStr(TessellateLine)
@@ -410,9 +410,9 @@ Partial Public Class GstarCAD2026_x64_250625
                             ' Circle vertices are read as x,y,z triples, and only these stored
                             ' points reach the path.
                             For j = 0 To (thisCircle.Vertices.Count - 1) Step 3
-                                listOfCoordinates.Add(CType(gtCol2wgs.lonwgs(thisCircle.Vertices(j), thisCircle.Vertices(j + 1)), Double)) 'longitude
-                                listOfCoordinates.Add(CType(gtCol2wgs.latwgs(thisCircle.Vertices(j), thisCircle.Vertices(j + 1)), Double)) 'latitude
-                                listOfCoordinates.Add(CType(thisCircle.Vertices(j + 2), Double)) 'Altitude
+                                listOfCoordinates.Add(gtCol2wgs.lonwgs(thisCircle.Vertices(j), thisCircle.Vertices(j + 1))) 'longitude
+                                listOfCoordinates.Add(gtCol2wgs.latwgs(thisCircle.Vertices(j), thisCircle.Vertices(j + 1))) 'latitude
+                                listOfCoordinates.Add(thisCircle.Vertices(j + 2)) 'Altitude
                             Next
                             myPath.coordinates = listOfCoordinates
                             myPath.tessellate = CStr(TessellateLine)
