@@ -94,14 +94,14 @@ Partial Public Class acad2021_x64_300
                     Dim z As Double = pinakas_temp(3)
                     Dim kodikos As String = pinakas_temp(4)
 
-                    pointLorlefen(0) = CType(x, Double)
-                    pointLorlefen(1) = CType(y, Double)
+                    pointLorlefen(0) = x
+                    pointLorlefen(1) = y
 
                     ' Without elevation, points are placed on z = 0.
                     If hasElevation = False Then
                         pointLorlefen(2) = 0
                     Else
-                        pointLorlefen(2) = CType(z, Double)
+                        pointLorlefen(2) = z
                     End If
 
                     ' The attribute definitions' default values and heights are rewritten before
