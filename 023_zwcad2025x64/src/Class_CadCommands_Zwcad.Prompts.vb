@@ -65,8 +65,8 @@ Partial Public Class zwcad2025_x64
                     ReDim pinakas(PinakasSyntetagmenonP.Length - 1)
                     For f = 0 To arr.Count - 1
                         plsyntm = arr(f)
-                        pinakas(f * 2) = CType(plsyntm.X, Double)
-                        pinakas(f * 2 + 1) = CType(plsyntm.Y, Double)
+                        pinakas(f * 2) = plsyntm.X
+                        pinakas(f * 2 + 1) = plsyntm.Y
                     Next
                     ' The replacement is always added to ModelSpace, whatever space the
                     ' original was in.
