@@ -257,7 +257,7 @@ Partial Public Class ixneNex
                     Dim counter As Integer
                     Dim arc_step = (2 * Math.PI) / GeometryHelpers.GeometryUtils.DefaultPrecision
                     Dim tmp, tmpx, tmpy As Double
-                    For counter = 0 To CType(GeometryHelpers.GeometryUtils.DefaultPrecision, Integer) - 1
+                    For counter = 0 To GeometryHelpers.GeometryUtils.DefaultPrecision - 1
                         tmp = arc_step * counter
                         PointOnCircle(x, y, Radius, tmp, tmpx, tmpy)
                         circlevertex.Add(tmpx)
