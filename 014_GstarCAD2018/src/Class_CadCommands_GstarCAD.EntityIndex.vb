@@ -179,11 +179,11 @@ Partial Public Class GstarCAD_2018x64_180626
                             If Not flag Then Continue For
                             Dim p As New myPoint
                             p.x = inspoint(0) : p.y = inspoint(1) : p.z = inspoint(2)
-                            ' Settings are reloaded for each tagged block, so PointColor and the
-                            ' attribute text colours always reflect the current settings rather
+                            ' The layer colours are read again for each tagged block, so the point
+                            ' and text colours always reflect the current layers rather
                             ' than values cached before the loop.
-                            checkIfLayersLocked()
-                            p.Color = CStr(f3One)
+                            LoadLayerColors()
+                            p.Color = CStr(pointLayerColor)
                             ' The synthesized point goes on a fixed layer with the configured
                             ' colour. The block's own layer and colour are not used.
                             p.LayerName = Protector.ekyHrWWdEQ(7002)
@@ -197,7 +197,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             te.y = inspoint1(1)
                             te.z = inspoint1(2)
                             te.Height = atr.Height
-                            te.Color = CStr(fvDim33)
+                            te.Color = CStr(textLayerColor1)
                             ' Each of the three tags gets its own fixed layer and colour setting,
                             ' so the labels can be filtered apart by layer.
                             te.LayerName = Protector.ekyHrWWdEQ(7018)
@@ -212,7 +212,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             te2.y = inspoint2(1)
                             te2.z = inspoint2(2)
                             te2.Height = ca.Height
-                            te2.Color = flwPoly
+                            te2.Color = textLayerColor2
                             te2.LayerName = Protector.ekyHrWWdEQ(7054)
                             te2.TextString = CLEAN_TEXT(ca.TextString)
                             TextList.Add(te2)
@@ -226,7 +226,7 @@ Partial Public Class GstarCAD_2018x64_180626
                             te3.y = inspoint3(1)
                             te3.z = inspoint3(2)
                             te3.Height = ja.Height
-                            te3.Color = fModels
+                            te3.Color = textLayerColor3
                             te3.LayerName = Protector.ekyHrWWdEQ(7090)
                             te3.TextString = CLEAN_TEXT(ja.TextString)
                             TextList.Add(te3)

@@ -12,10 +12,10 @@ Partial Public Class GstarCAD_2018x64_180626
                 Return thisDrawing
             End Get
         End Property
-        Private f3One As Object 'this is the First 3 charachters {BOQ}
-        Private fvDim33 As Object 'this is the First 3 charachters {Dim}
-        Private flwPoly As String
-        Private fModels As String
+        Private pointLayerColor As Object
+        Private textLayerColor1 As Object
+        Private textLayerColor2 As String
+        Private textLayerColor3 As String
         Private lstLWPolyline As List(Of mylwPoliline)
         Private lstPoint As List(Of myPoint)
         Private lst3dPolyline As List(Of my3dPolyline)
@@ -38,21 +38,21 @@ Partial Public Class GstarCAD_2018x64_180626
             Return sb.ToString()
         End Function
 
-        Private Sub checkIfLayersLocked()
+        Private Sub LoadLayerColors()
             Try
                 connect2Cad()
-                f3One = gca.ActiveDocument.Layers.Item("BOQ").TrueColor.ColorIndex.ToString
-                fvDim33 = gca.ActiveDocument.Layers.Item("Dim3-3Dfaces").TrueColor.ColorIndex.ToString
-                flwPoly = gca.ActiveDocument.Layers.Item("LWPolyline").TrueColor.ColorIndex.ToString
-                fModels = gca.ActiveDocument.Layers.Item("Model_Text").TrueColor.ColorIndex.ToString
+                pointLayerColor = gca.ActiveDocument.Layers.Item("BOQ").TrueColor.ColorIndex.ToString
+                textLayerColor1 = gca.ActiveDocument.Layers.Item("Dim3-3Dfaces").TrueColor.ColorIndex.ToString
+                textLayerColor2 = gca.ActiveDocument.Layers.Item("LWPolyline").TrueColor.ColorIndex.ToString
+                textLayerColor3 = gca.ActiveDocument.Layers.Item("Model_Text").TrueColor.ColorIndex.ToString
             Catch ex As Exception
                 ' Any failure on any of the four layers overwrites all four fields, including
                 ' values already read, so callers see either four colour indexes or four
                 ' "Layer_Locked" markers, never a mix.
-                f3One = "Layer_Locked"
-                fvDim33 = "Layer_Locked"
-                flwPoly = "Layer_Locked"
-                fModels = "Layer_Locked"
+                pointLayerColor = "Layer_Locked"
+                textLayerColor1 = "Layer_Locked"
+                textLayerColor2 = "Layer_Locked"
+                textLayerColor3 = "Layer_Locked"
 
             End Try
         End Sub
