@@ -175,7 +175,7 @@ Partial Public Class acad2025_x64
                     placemarkToKml = placemarkToKml & "<altitudeMode>" & e.altitudeMode & "</altitudeMode>"
                     ' KML wants longitude first, then latitude, then altitude, which is why lng
                     ' comes before lat.
-                    placemarkToKml = placemarkToKml & "<coordinates>" & adusanumber(e.lng) & "," & adusanumber(e.lat) & "," & adusanumber(e.z) & "</coordinates>"
+                    placemarkToKml = placemarkToKml & "<coordinates>" & PointDecimal(e.lng) & "," & PointDecimal(e.lat) & "," & PointDecimal(e.z) & "</coordinates>"
                     placemarkToKml = placemarkToKml & "</Point>"
                     placemarkToKml = placemarkToKml & "</Placemark>"
 
@@ -199,9 +199,9 @@ Partial Public Class acad2025_x64
                     ' of 3. Six values give two vertices; seven values make i + 1 run past the end
                     ' and throw.
                     For i As Integer = 0 To e.coordinates.Count - 1 Step 3
-                        Dim xTxt As String = adusanumber(e.coordinates(i))
-                        Dim yTxt As String = adusanumber(e.coordinates(i + 1))
-                        Dim zTxt As String = adusanumber(e.coordinates(i + 2))
+                        Dim xTxt As String = PointDecimal(e.coordinates(i))
+                        Dim yTxt As String = PointDecimal(e.coordinates(i + 1))
+                        Dim zTxt As String = PointDecimal(e.coordinates(i + 2))
                         ' KML separates tuples with whitespace; the trailing space before the
                         ' closing tag is harmless.
                         pathToKml = pathToKml & xTxt & "," & yTxt & "," & zTxt & " "
@@ -218,7 +218,7 @@ Partial Public Class acad2025_x64
                     ' The id is written without "#"; styleUrl references must add it.
                     placemarkStyleToKml = placemarkStyleToKml & "<Style id='" & e.styleName & "'>"
                     placemarkStyleToKml = placemarkStyleToKml & "<IconStyle>"
-                    placemarkStyleToKml = placemarkStyleToKml & "<scale>" & adusanumber(e.iconScale) & "</scale>"
+                    placemarkStyleToKml = placemarkStyleToKml & "<scale>" & PointDecimal(e.iconScale) & "</scale>"
                     placemarkStyleToKml = placemarkStyleToKml & "<Icon>"
                     placemarkStyleToKml = placemarkStyleToKml & "<href>" & e.iconPath & "</href>"
                     placemarkStyleToKml = placemarkStyleToKml & "</Icon>"
@@ -227,7 +227,7 @@ Partial Public Class acad2025_x64
                     ' This colour applies to the label text, not the icon; KML reads it as
                     ' aabbggrr hex.
                     placemarkStyleToKml = placemarkStyleToKml & "<color>" & e.color & "</color>"
-                    placemarkStyleToKml = placemarkStyleToKml & "<height>" & adusanumber(e.textHeight) & "</height>"
+                    placemarkStyleToKml = placemarkStyleToKml & "<height>" & PointDecimal(e.textHeight) & "</height>"
                     placemarkStyleToKml = placemarkStyleToKml & "</LabelStyle>"
                     placemarkStyleToKml = placemarkStyleToKml & "</Style>"
                 End Function
@@ -237,7 +237,7 @@ Partial Public Class acad2025_x64
                     pathStyleToKml = pathStyleToKml & "<LineStyle>"
                     pathStyleToKml = pathStyleToKml & "<color>" & e.color & "</color>"
                     ' KML measures the line width in pixels.
-                    pathStyleToKml = pathStyleToKml & "<width>" & adusanumber(e.lineWidth) & "</width>"
+                    pathStyleToKml = pathStyleToKml & "<width>" & PointDecimal(e.lineWidth) & "</width>"
                     pathStyleToKml = pathStyleToKml & "</LineStyle>"
                     pathStyleToKml = pathStyleToKml & "</Style>"
                 End Function

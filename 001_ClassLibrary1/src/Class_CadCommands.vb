@@ -100,11 +100,11 @@ Partial Public Class acad2025_x64
             Return retval
         End Function
         ''' <summary>
-        ''' provides a decimal separator string for the current regional settings
+        ''' the number as text with a point as decimal separator, whatever the regional settings
         ''' </summary>
-        ''' <param name="sep"></param>
+        ''' <param name="dValue"></param>
         ''' <returns></returns>
-        Private Shared Function adusanumber(sep As Double) As String
+        Private Shared Function PointDecimal(dValue As Double) As String
             Dim currsep As String
             Dim rval As String
             ' The separator comes from the current culture, so the same number can format
@@ -112,12 +112,12 @@ Partial Public Class acad2025_x64
             currsep = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
             If currsep = "." Then
-                rval = sep.ToString
+                rval = dValue.ToString
             Else
                 ' Forces a dot as decimal separator for the map file. With a comma culture,
                 ' 3.5 formats as "3,5" and is returned as "3.5". The default format adds no
                 ' group separators, so only the decimal separator is replaced.
-                rval = sep.ToString.Replace(currsep, ".")
+                rval = dValue.ToString.Replace(currsep, ".")
             End If
 
             Return rval
