@@ -156,7 +156,7 @@ Partial Public Class acad2025_x64
             ''' property overwrites them.
             ''' </summary>
             Dim rHexKml As String
-            Dim etmp As String
+            Dim acadcolor As String
 
             ''' <summary>
             ''' Retrieve kml color of retrieved Layer color
@@ -168,27 +168,27 @@ Partial Public Class acad2025_x64
                     Dim hexcolors() As String
                     Select Case LayerColor
                         Case ""
-                            etmp = 7
+                            acadcolor = 7
                         Case "green"
-                            etmp = 3
+                            acadcolor = 3
                         Case "blue"
-                            etmp = 5
+                            acadcolor = 5
                         Case "red"
-                            etmp = 1
+                            acadcolor = 1
                         Case "yellow"
-                            etmp = 2
+                            acadcolor = 2
                         Case "magenta"
-                            etmp = 6
+                            acadcolor = 6
                         Case "cyan"
-                            etmp = 4
+                            acadcolor = 4
                         Case "white"
-                            etmp = 7
+                            acadcolor = 7
                         Case Else
-                            etmp = LayerColor
+                            acadcolor = LayerColor
                     End Select
                     ' Same rules as rgbkmlcolor: negative indexes read their positive entry,
                     ' and indexes above 255 read entry 0.
-                    inum = Math.Abs(CInt(etmp))
+                    inum = Math.Abs(CInt(acadcolor))
                     If inum > 255 Then inum = 0
                     ' The resource is split again on every read, so each call works on a fresh
                     ' array.
@@ -237,7 +237,7 @@ Partial Public Class acad2025_x64
             Public Color As String
 
             Dim rHexKml As String
-            Dim etmp As String
+            Dim acadcolor As String
             ''' <summary>
             ''' Retrieve kml color of retrieved Layer color
             ''' </summary>
@@ -248,26 +248,26 @@ Partial Public Class acad2025_x64
                     Dim hexcolors() As String
                     Select Case Color
                         Case ""
-                            etmp = 7
+                            acadcolor = 7
                         Case "green"
-                            etmp = 3
+                            acadcolor = 3
                         Case "blue"
-                            etmp = 5
+                            acadcolor = 5
                         Case "red"
-                            etmp = 1
+                            acadcolor = 1
                         Case "yellow"
-                            etmp = 2
+                            acadcolor = 2
                         Case "magenta"
-                            etmp = 6
+                            acadcolor = 6
                         Case "cyan"
-                            etmp = 4
+                            acadcolor = 4
                         Case "white"
-                            etmp = 7
+                            acadcolor = 7
                         Case "byLayer"
                         Case Else
-                            etmp = Color
+                            acadcolor = Color
                     End Select
-                    inum = Math.Abs(CInt(etmp))
+                    inum = Math.Abs(CInt(acadcolor))
                     If inum > 255 Then inum = 0
                     hexcolors = My.Resources.hexcolors.Split(vbCrLf)
                     rHexKml = hexcolors(inum)
@@ -289,7 +289,7 @@ Partial Public Class acad2025_x64
             Public LayerName As String
             Public Color As String
             Dim rHexKml As String
-            Dim etmp As String
+            Dim acadcolor As String
             ''' <summary>
             ''' Retrieve kml color of retrieved Layer color
             ''' </summary>
@@ -300,25 +300,25 @@ Partial Public Class acad2025_x64
                     Dim hexcolors() As String
                     Select Case Color
                         Case ""
-                            etmp = 7
+                            acadcolor = 7
                         Case "green"
-                            etmp = 3
+                            acadcolor = 3
                         Case "blue"
-                            etmp = 5
+                            acadcolor = 5
                         Case "red"
-                            etmp = 1
+                            acadcolor = 1
                         Case "yellow"
-                            etmp = 2
+                            acadcolor = 2
                         Case "magenta"
-                            etmp = 6
+                            acadcolor = 6
                         Case "cyan"
-                            etmp = 4
+                            acadcolor = 4
                         Case "white"
-                            etmp = 7
+                            acadcolor = 7
                         Case Else
-                            etmp = Color
+                            acadcolor = Color
                     End Select
-                    inum = Math.Abs(CInt(etmp))
+                    inum = Math.Abs(CInt(acadcolor))
                     If inum > 255 Then inum = 0
                     hexcolors = My.Resources.hexcolors.Split(vbCrLf)
                     rHexKml = hexcolors(inum)
