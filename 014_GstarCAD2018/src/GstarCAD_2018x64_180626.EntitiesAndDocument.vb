@@ -235,12 +235,12 @@ Partial Public Class GstarCAD_2018x64_180626
                     ' Step angle in radians for one full turn split into Eselt.mypolylinepont
                     ' segments; with 4 the angles are 0, π/2, π and 3π/2. If that value is 0 the
                     ' loop below runs no times and only the closing point is added.
-                    Dim kulon As Double = 2 * PI / Eselt.mypolylinepont
+                    Dim arc_step As Double = 2 * PI / Eselt.mypolylinepont
                     Dim scx As Double
                     Dim scy As Double
                     For pp = 0 To Eselt.mypolylinepont - 1
-                        Dim fok As Double = kulon * pp
-                        pointOnCircle(Me.x, Me.y, Me.Radius, fok, scx, scy)
+                        Dim arcAngle As Double = arc_step * pp
+                        pointOnCircle(Me.x, Me.y, Me.Radius, arcAngle, scx, scy)
                         Vertices.Add(scx)
                         Vertices.Add(scy)
                         Vertices.Add(Me.z)
@@ -255,13 +255,13 @@ Partial Public Class GstarCAD_2018x64_180626
             End Property
 
             ''' <summary>
-            ''' The angle is measured from the +Y axis toward +X, so angle 0 gives (ax, ay+Sugar)
+            ''' The angle is measured from the +Y axis toward +X, so angle 0 gives (ax, ay+circleRadius)
             ''' and growing angles run clockwise; centre (10, 20), radius 5 and angle π/2 give (15,
             ''' 20).
             ''' </summary>
-            Private Sub pointOnCircle(ByVal ax As Double, ByVal ay As Double, ByVal Sugar As Double, ByVal pfok As Double, ByRef ptx As Double, ByRef pty As Double)
-                ptx = ax + Sugar * Sin(pfok)
-                pty = ay + Sugar * Math.Cos(pfok)
+            Private Sub pointOnCircle(ByVal ax As Double, ByVal ay As Double, ByVal circleRadius As Double, ByVal angleInRadians As Double, ByRef ptx As Double, ByRef pty As Double)
+                ptx = ax + circleRadius * Sin(angleInRadians)
+                pty = ay + circleRadius * Math.Cos(angleInRadians)
             End Sub
         End Class
 
