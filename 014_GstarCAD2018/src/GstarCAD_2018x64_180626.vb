@@ -342,10 +342,10 @@ Partial Public Class GstarCAD_2018x64_180626
 
 
                 Dim attPnt(2) As Double
-                Dim o_pr_p_p(2) As Double
-                o_pr_p_p(0) = 0
-                o_pr_p_p(1) = 0
-                o_pr_p_p(2) = 0
+                Dim blockPoint(2) As Double
+                blockPoint(0) = 0
+                blockPoint(1) = 0
+                blockPoint(2) = 0
 
                 LayerActive(PA.ekyHrWWdEQ(4040))
                 If time_wait_order_execute > 0 Then
@@ -353,11 +353,11 @@ Partial Public Class GstarCAD_2018x64_180626
                 End If
                 ' The block's base point is the origin, so the attribute offsets below are
                 ' relative to the inserted point.
-                lorlefenReferencePointBlock = cadApplication.ActiveDocument.Blocks.Add(o_pr_p_p, PA.ekyHrWWdEQ(4066))
+                lorlefenReferencePointBlock = cadApplication.ActiveDocument.Blocks.Add(blockPoint, PA.ekyHrWWdEQ(4066))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
-                lorlefenReferencePointBlock.AddPoint(o_pr_p_p)
+                lorlefenReferencePointBlock.AddPoint(blockPoint)
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -366,18 +366,18 @@ Partial Public Class GstarCAD_2018x64_180626
                 ' The three attributes sit half a text height right of the base point and
                 ' stack at +1.3, 0 and -1.3 text heights. For textHeight 2 that gives (1,
                 ' 2.6), (1, 0) and (1, -2.6).
-                attPnt(0) = o_pr_p_p(0) + textHeight / 2
-                attPnt(1) = o_pr_p_p(1) + textHeight * 1.3
-                attPnt(2) = o_pr_p_p(2)
+                attPnt(0) = blockPoint(0) + textHeight / 2
+                attPnt(1) = blockPoint(1) + textHeight * 1.3
+                attPnt(2) = blockPoint(2)
                 LayerActive(PA.ekyHrWWdEQ(4088))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
                 attr_dist = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.ekyHrWWdEQ(4134), PA.ekyHrWWdEQ(4142))
 
-                attPnt(0) = o_pr_p_p(0) + textHeight / 2
-                attPnt(1) = o_pr_p_p(1)
-                attPnt(2) = o_pr_p_p(2)
+                attPnt(0) = blockPoint(0) + textHeight / 2
+                attPnt(1) = blockPoint(1)
+                attPnt(2) = blockPoint(2)
                 LayerActive(PA.ekyHrWWdEQ(4148))
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
@@ -385,9 +385,9 @@ Partial Public Class GstarCAD_2018x64_180626
                 attr_elevat = lorlefenReferencePointBlock.AddAttribute(1, GcadVbaLib.GcAttributeMode.gcAttributeModeNormal, "", attPnt, PA.ekyHrWWdEQ(4194), PA.ekyHrWWdEQ(4216))
 
 
-                attPnt(0) = o_pr_p_p(0) + textHeight / 2
-                attPnt(1) = o_pr_p_p(1) - textHeight * 1.3
-                attPnt(2) = o_pr_p_p(2)
+                attPnt(0) = blockPoint(0) + textHeight / 2
+                attPnt(1) = blockPoint(1) - textHeight * 1.3
+                attPnt(2) = blockPoint(2)
                 If time_wait_order_execute > 0 Then
                     System.Threading.Thread.Sleep(time_wait_order_execute)
                 End If
@@ -423,14 +423,14 @@ Partial Public Class GstarCAD_2018x64_180626
                     y_coord = ypoloipes_diamoiraseis(2)
                     z_coord = ypoloipes_diamoiraseis(3)
                     lorlefenCode = ypoloipes_diamoiraseis(4)
-                    o_pr_p_p(0) = x_coord
-                    o_pr_p_p(1) = y_coord
+                    blockPoint(0) = x_coord
+                    blockPoint(1) = y_coord
                     ' With hasElevation False the block is inserted at Z 0, but the elevation
                     ' attribute still shows the entry's z.
                     If hasElevation = False Then
-                        o_pr_p_p(2) = 0
+                        blockPoint(2) = 0
                     Else
-                        o_pr_p_p(2) = z_coord
+                        blockPoint(2) = z_coord
                     End If
 
                     attr_dist.TextString = code
@@ -443,7 +443,7 @@ Partial Public Class GstarCAD_2018x64_180626
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
-                    cadApplication.ActiveDocument.ModelSpace.InsertBlock(o_pr_p_p, PA.ekyHrWWdEQ(4314), 1, 1, 1, 0)
+                    cadApplication.ActiveDocument.ModelSpace.InsertBlock(blockPoint, PA.ekyHrWWdEQ(4314), 1, 1, 1, 0)
                     If time_wait_order_execute > 0 Then
                         System.Threading.Thread.Sleep(time_wait_order_execute)
                     End If
