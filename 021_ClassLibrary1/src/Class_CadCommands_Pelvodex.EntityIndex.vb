@@ -229,7 +229,7 @@ Partial Public Class pelvodex2020_build_200617
                             ' texts take the colour of the layer they are put on, not the
                             ' attribute's own colour.
                             LoadLayerColors()
-                            mypoint1.Color = _optionalArgA
+                            mypoint1.Color = _pointLayerColor
                             mypoint1.LayerName = "0"
                             _points.Add(mypoint1)
 
@@ -239,7 +239,7 @@ Partial Public Class pelvodex2020_build_200617
                             mytext1.y = volumesPoint.y
                             mytext1.z = volumesPoint.z
                             mytext1.Height = fvixoHeight
-                            mytext1.Color = _optionalArgB
+                            mytext1.Color = _textLayerColor1
                             mytext1.LayerName = "TYYolon"
                             ' A missing tag leaves its string Nothing and its height 0.
                             ' StripUnsafeChars turns Nothing into String.Empty, so the text is
@@ -253,7 +253,7 @@ Partial Public Class pelvodex2020_build_200617
                             mytext2.y = BMSPoint.y
                             mytext2.z = BMSPoint.z
                             mytext2.Height = ETMHeight
-                            mytext2.Color = _optionalTextC
+                            mytext2.Color = _textLayerColor2
                             mytext2.LayerName = "TYETM"
                             mytext2.TextString = StripUnsafeChars(ETM)
                             _texts.Add(mytext2)
@@ -381,14 +381,14 @@ Partial Public Class pelvodex2020_build_200617
         Private Sub LoadLayerColors()
             Try
                 connect2Cad()
-                _optionalArgA = _cadApplication.ActiveDocument.Layers.Item("0").TrueColor.ColorIndex.ToString
-                _optionalArgB = _cadApplication.ActiveDocument.Layers.Item("TYYolon").TrueColor.ColorIndex.ToString
-                _optionalTextC = _cadApplication.ActiveDocument.Layers.Item("TYETM").TrueColor.ColorIndex.ToString
+                _pointLayerColor = _cadApplication.ActiveDocument.Layers.Item("0").TrueColor.ColorIndex.ToString
+                _textLayerColor1 = _cadApplication.ActiveDocument.Layers.Item("TYYolon").TrueColor.ColorIndex.ToString
+                _textLayerColor2 = _cadApplication.ActiveDocument.Layers.Item("TYETM").TrueColor.ColorIndex.ToString
                 _lowerTextLayerColor = _cadApplication.ActiveDocument.Layers.Item("TYERRANDAM").TrueColor.ColorIndex.ToString
             Catch ex As Exception
-                _optionalArgA = "Bylayer"
-                _optionalArgB = "Bylayer"
-                _optionalTextC = "Bylayer"
+                _pointLayerColor = "Bylayer"
+                _textLayerColor1 = "Bylayer"
+                _textLayerColor2 = "Bylayer"
                 _lowerTextLayerColor = "Bylayer"
             End Try
 

@@ -14,11 +14,11 @@ Partial Public Class pelvodex2020_build_200617
 
         Private _selectionSet2 As IntelliCAD.SelectionSet
 
-        Private _optionalArgA As Object = ""
+        Private _pointLayerColor As Object = ""
 
-        Private _optionalArgB As Object = ""
+        Private _textLayerColor1 As Object = ""
 
-        Private _optionalTextC As String = ""
+        Private _textLayerColor2 As String = ""
 
         Private _lowerTextLayerColor As String = ""
 
