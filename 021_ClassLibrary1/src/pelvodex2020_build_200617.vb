@@ -135,10 +135,10 @@ Partial Public Class pelvodex2020_build_200617
 
                     Dim mylinetypeScale As Double
                     mylinetypeScale = myPolyx.LinetypeScale
-                    Dim ww As IntelliCAD.IcLineWeight
+                    Dim mylineweight As IntelliCAD.IcLineWeight
 
-                    ww = myPolyx.Lineweight
-                    Dim eee As Double = myPolyx.Thickness
+                    mylineweight = myPolyx.Lineweight
+                    Dim mythickness As Double = myPolyx.Thickness
 
                     Dim isclosed As Boolean
                     isclosed = myPolyx.Closed
@@ -177,8 +177,8 @@ Partial Public Class pelvodex2020_build_200617
                     lwPolywwx.Layer = mylayer
                     lwPolywwx.Linetype = mylinetype
                     lwPolywwx.LinetypeScale = mylinetypeScale
-                    lwPolywwx.Lineweight = ww
-                    lwPolywwx.Thickness = eee
+                    lwPolywwx.Lineweight = mylineweight
+                    lwPolywwx.Thickness = mythickness
                     lwPolywwx.Closed = isclosed
                     lwPolywwx.Elevation = myElevation
                     ' Each segment runs the other way now, so its bulge moves to the mirrored
@@ -199,9 +199,9 @@ Partial Public Class pelvodex2020_build_200617
                     Dim mylinetype As String
 
                     Dim mylinetypeScale As Double
-                    Dim ww As IntelliCAD.IcLineWeight
+                    Dim mylineweight As IntelliCAD.IcLineWeight
 
-                    Dim eee As Double
+                    Dim mythickness As Double
                     Dim myL As IntelliCAD.Line
 
                     myL = A.Item(c)
@@ -210,9 +210,9 @@ Partial Public Class pelvodex2020_build_200617
                     mylinetype = myL.Linetype
 
                     mylinetypeScale = myL.LinetypeScale
-                    ww = myL.Lineweight
+                    mylineweight = myL.Lineweight
 
-                    eee = myL.Thickness
+                    mythickness = myL.Thickness
 
                     P1 = myL.StartPoint
                     P2 = myL.EndPoint
@@ -224,8 +224,8 @@ Partial Public Class pelvodex2020_build_200617
                     myNewLine.Layer = mylayer
                     myNewLine.Linetype = mylinetype
                     myNewLine.LinetypeScale = mylinetypeScale
-                    myNewLine.Lineweight = ww
-                    myNewLine.Thickness = eee
+                    myNewLine.Lineweight = mylineweight
+                    myNewLine.Thickness = mythickness
                     myNewLine.Update()
                 End If
 
