@@ -282,8 +282,8 @@ Partial Public Class acad2021_x64_300
             For Each lay As mylayer In ListOfSelectedLayers
                 ' Layers that are off or frozen produce no folder and none of their entities.
                 If lay.LayerOn = True And lay.layerFreeze = False Then
-                    Dim hflayer As New Class_CadCommands.folder
-                    hflayer.setName(lay.LayerName)
+                    Dim layerFolder As New Class_CadCommands.folder
+                    layerFolder.setName(lay.LayerName)
 
                     If CheckBoxExpPoints = True Then
                         Dim opoint As New myPoint
@@ -297,7 +297,7 @@ Partial Public Class acad2021_x64_300
                                 sty.color = layerHexColor(opoint.LayerName, opoint.Color)
                                 sty.iconScale = IconSize
                                 sty.iconPath = KmlIconPath
-                                hflayer.addPlacemarkStyle(sty)
+                                layerFolder.addPlacemarkStyle(sty)
 
                                 Dim plmrc As New Placemark
 
@@ -308,7 +308,7 @@ Partial Public Class acad2021_x64_300
                                 plmrc.z = opoint.z
                                 plmrc.styleName = stylename
                                 plmrc.altitudeMode = AltitudeMode
-                                hflayer.addPlacemark(plmrc)
+                                layerFolder.addPlacemark(plmrc)
                             End If
                         Next
                     End If
@@ -323,7 +323,7 @@ Partial Public Class acad2021_x64_300
                                 st.styleName = stName
                                 st.color = layerHexColor(ln.LayerName, ln.Color)
                                 st.lineWidth = LineWidth
-                                hflayer.addPathStyle(st)
+                                layerFolder.addPathStyle(st)
 
                                 Dim newp As New Path
                                 Dim coords As New List(Of Double)
@@ -342,7 +342,7 @@ Partial Public Class acad2021_x64_300
                                 newp.tessellate = TessellateLine
                                 newp.styleName = stName
                                 newp.altitudeMode = AltitudeMode
-                                hflayer.addPath(newp)
+                                layerFolder.addPath(newp)
 
                             End If
                         Next
@@ -368,7 +368,7 @@ Partial Public Class acad2021_x64_300
                                 Else
                                     sty.textHeight = KmlTextHeight
                                 End If
-                                hflayer.addPlacemarkStyle(sty)
+                                layerFolder.addPlacemarkStyle(sty)
 
                                 Dim plmrc As New Placemark
                                 plmrc.lat = coordinateTransform.latwgs(oxt.x, oxt.y)
@@ -377,7 +377,7 @@ Partial Public Class acad2021_x64_300
                                 plmrc.styleName = stylename
                                 plmrc.altitudeMode = AltitudeMode
                                 plmrc.name = oxt.TextString
-                                hflayer.addPlacemark(plmrc)
+                                layerFolder.addPlacemark(plmrc)
                             End If
                         Next
                     End If
@@ -399,7 +399,7 @@ Partial Public Class acad2021_x64_300
                                 Else
                                     sty.textHeight = KmlTextHeight
                                 End If
-                                hflayer.addPlacemarkStyle(sty)
+                                layerFolder.addPlacemarkStyle(sty)
 
                                 Dim plmrc As New Placemark
                                 plmrc.lat = coordinateTransform.latwgs(oxt.x, oxt.y)
@@ -408,7 +408,7 @@ Partial Public Class acad2021_x64_300
                                 plmrc.styleName = stylename
                                 plmrc.altitudeMode = AltitudeMode
                                 plmrc.name = oxt.TextString
-                                hflayer.addPlacemark(plmrc)
+                                layerFolder.addPlacemark(plmrc)
                             End If
                         Next
                     End If
@@ -423,7 +423,7 @@ Partial Public Class acad2021_x64_300
                                 st.styleName = stName
                                 st.color = layerHexColor(ln.LayerName, ln.Color)
                                 st.lineWidth = LineWidth
-                                hflayer.addPathStyle(st)
+                                layerFolder.addPathStyle(st)
 
                                 Dim newp As New Path
                                 Dim coords As New List(Of Double)
@@ -439,7 +439,7 @@ Partial Public Class acad2021_x64_300
                                 newp.tessellate = TessellateLine
                                 newp.styleName = stName
                                 newp.altitudeMode = AltitudeMode
-                                hflayer.addPath(newp)
+                                layerFolder.addPath(newp)
                             End If
                         Next
 
@@ -452,7 +452,7 @@ Partial Public Class acad2021_x64_300
                                 st.styleName = stName
                                 st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
-                                hflayer.addPathStyle(st)
+                                layerFolder.addPathStyle(st)
 
                                 Dim newp As New Path
                                 Dim coords As New List(Of Double)
@@ -476,7 +476,7 @@ Partial Public Class acad2021_x64_300
                                 newp.tessellate = TessellateLine
                                 newp.styleName = stName
                                 newp.altitudeMode = AltitudeMode
-                                hflayer.addPath(newp)
+                                layerFolder.addPath(newp)
                             End If
                         Next
 
@@ -492,7 +492,7 @@ Partial Public Class acad2021_x64_300
                                 st.styleName = stName
                                 st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
-                                hflayer.addPathStyle(st)
+                                layerFolder.addPathStyle(st)
 
                                 Dim newp As New Path
                                 Dim coords As New List(Of Double)
@@ -508,7 +508,7 @@ Partial Public Class acad2021_x64_300
                                 newp.tessellate = TessellateLine
                                 newp.styleName = stName
                                 newp.altitudeMode = AltitudeMode
-                                hflayer.addPath(newp)
+                                layerFolder.addPath(newp)
                             End If
                         Next
                     End If
@@ -523,7 +523,7 @@ Partial Public Class acad2021_x64_300
                                 st.styleName = stName
                                 st.color = layerHexColor(cln.LayerName, cln.Color)
                                 st.lineWidth = LineWidth
-                                hflayer.addPathStyle(st)
+                                layerFolder.addPathStyle(st)
 
                                 Dim newp As New Path
                                 Dim coords As New List(Of Double)
@@ -538,13 +538,13 @@ Partial Public Class acad2021_x64_300
                                 newp.tessellate = TessellateLine
                                 newp.styleName = stName
                                 newp.altitudeMode = AltitudeMode
-                                hflayer.addPath(newp)
+                                layerFolder.addPath(newp)
                             End If
                         Next
                     End If
                     ' The folder is added for every exported layer, even when none of its entities
                     ' matched or every entity type was unchecked.
-                    mykml.addFolder(hflayer)
+                    mykml.addFolder(layerFolder)
                 End If
             Next
             ' The file is written once, after all layers. An exception anywhere earlier leaves
