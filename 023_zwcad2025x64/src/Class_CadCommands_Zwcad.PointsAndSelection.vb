@@ -85,11 +85,11 @@ gtSetP1:
                     ' for example "12-1000.5-2000.25-A-35.1". Coordinates are converted with the
                     ' current culture.
                     If IsNumeric(cd) Then
-                        Dim aadadada As String = cd & "-" & insPnt(0) & "-" & insPnt(1) & "-" & epifanio & "-" & ypsometro
-                        ListofTaximetrikon.Add(aadadada)
+                        Dim myvarTaximetrikon As String = cd & "-" & insPnt(0) & "-" & insPnt(1) & "-" & epifanio & "-" & ypsometro
+                        ListofTaximetrikon.Add(myvarTaximetrikon)
                     Else
-                        Dim aadadada2 As String = cd & "-" & insPnt(0) & "-" & insPnt(1) & "-" & epifanio & "-" & ypsometro
-                        listofStaseon.Add(aadadada2)
+                        Dim myvarStaseis As String = cd & "-" & insPnt(0) & "-" & insPnt(1) & "-" & epifanio & "-" & ypsometro
+                        listofStaseon.Add(myvarStaseis)
                     End If
 
                 Next
