@@ -229,8 +229,8 @@ Partial Public Class Class_CadCommands_GstarCAD
                         Dim x As Integer
                         Dim attribs As Object
                         Dim att As GcadAttributeReference
-                        Dim dontekse As String
-                        Dim kathetos As String
+                        Dim myvarTaximetrikon As String
+                        Dim myvarStaseis As String
                         Dim Insert_x_point As Object
                         Dim descriptionOfPoint As String = Nothing
                         Dim yCoordinateOfPoint As String = Nothing
@@ -256,11 +256,11 @@ Partial Public Class Class_CadCommands_GstarCAD
                         If IsNumeric(descriptionOfPoint) Then
                             ' Each entry is built as description, insertion X, insertion Y, the
                             ' second tag's text, then code, joined by separators from the store.
-                            dontekse = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5320) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5326) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5332) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5338) & codeOfPoint
-                            ListofTaximetrikon.Add(dontekse)
+                            myvarTaximetrikon = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5320) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5326) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5332) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5338) & codeOfPoint
+                            ListofTaximetrikon.Add(myvarTaximetrikon)
                         Else
-                            kathetos = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5344) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5350) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5356) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5362) & codeOfPoint
-                            listofStaseon.Add(kathetos)
+                            myvarStaseis = descriptionOfPoint & EncodedStrings.ekyHrWWdEQ(5344) & Insert_x_point(0) & EncodedStrings.ekyHrWWdEQ(5350) & Insert_x_point(1) & EncodedStrings.ekyHrWWdEQ(5356) & yCoordinateOfPoint & EncodedStrings.ekyHrWWdEQ(5362) & codeOfPoint
+                            listofStaseon.Add(myvarStaseis)
                         End If
                     Catch ex As Exception
 
