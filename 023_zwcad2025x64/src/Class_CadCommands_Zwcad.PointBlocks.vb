@@ -271,9 +271,9 @@ Partial Public Class zwcad2025_x64
 
                 Dim attributesArray
                 Dim name_code As String = ""
-                Dim Text12 As ZALDELIX.ZcadAttributeReference = Nothing
-                Dim Text21 As ZALDELIX.ZcadAttributeReference = Nothing
-                Dim Name21 As ZALDELIX.ZcadAttributeReference = Nothing
+                Dim nameAttributeRef As ZALDELIX.ZcadAttributeReference = Nothing
+                Dim elevationAttributeRef As ZALDELIX.ZcadAttributeReference = Nothing
+                Dim descriptionAttributeRef As ZALDELIX.ZcadAttributeReference = Nothing
 
 
                 For i = 0 To pinakas_Simion.Count - 1
@@ -306,19 +306,19 @@ Partial Public Class zwcad2025_x64
                         Dim q As ZALDELIX.ZcadAttributeReference
                         q = attributesArray(pis)
                         If q.TagString = "LORLEFEN_POINT_COORD" Then
-                            Text12 = q
+                            nameAttributeRef = q
                         ElseIf q.TagString = "LORLEFEN_POINT_GRAD" Then
-                            Text21 = q
+                            elevationAttributeRef = q
                         ElseIf q.TagString = "LORLEFEN_POINT_NAME_DESCRIPTION" Then
-                            Name21 = q
+                            descriptionAttributeRef = q
                         End If
                     Next
 
                     ' LORLEFEN_POINT_COORD receives the point code, LORLEFEN_POINT_GRAD the elevation
                     ' text and LORLEFEN_POINT_NAME_DESCRIPTION the description.
-                    Text12.TextString = name_code
-                    Text21.TextString = grad_Z.ToString
-                    Name21.TextString = name_code_description
+                    nameAttributeRef.TextString = name_code
+                    elevationAttributeRef.TextString = grad_Z.ToString
+                    descriptionAttributeRef.TextString = name_code_description
                     cadApplication.ActiveDocument.Utility.Prompt("Ενημέρωση " & i + 1 & ". Σημείο(ο) \n")
                     myCadUpdate()
                 Next
