@@ -168,35 +168,35 @@ Partial Public Class ixneNex
 
                             Dim attArr As IntelliCAD.Attributes = binsrt.GetAttributes
                             Dim j3 As Integer
-                            ' holdflag turns True when any one of the three tags matches. A block
-                            ' carrying only some of the tags still yields a point and all three
-                            ' texts.
-                            Dim holdflag As Boolean = False
+                            ' bFoundAttributeBlock turns True when any one of the three tags
+                            ' matches. A block carrying only some of the tags still yields a point
+                            ' and all three texts.
+                            Dim bFoundAttributeBlock As Boolean = False
                             Dim t1 As String = "", t2 As String = "", t3 As String = ""
                             Dim hr1 As Double = 0, hr2 As Double = 0, hr3 As Double = 0
                             For j3 = 0 To attArr.Count - 1
-                                Dim ttt As IntelliCAD.Attribute = CType(attArr.Item(j3), IntelliCAD.Attribute)
+                                Dim blockAttribute As IntelliCAD.Attribute = CType(attArr.Item(j3), IntelliCAD.Attribute)
                                 ' If a tag appears more than once, the last attribute with that
                                 ' tag wins.
-                                If ttt.TagString = ResourceStrings.ekyHrWWdEQ(11228) Then
-                                    t1 = ttt.TextString
-                                    hr1 = ttt.Height
-                                    txtpnt = ttt.InsertionPoint
-                                    holdflag = True
-                                ElseIf ttt.TagString = ResourceStrings.ekyHrWWdEQ(11236) Then
-                                    t2 = ttt.TextString
-                                    j3pnt1 = ttt.InsertionPoint
-                                    hr2 = ttt.Height
-                                    holdflag = True
-                                ElseIf ttt.TagString = ResourceStrings.ekyHrWWdEQ(11258) Then
-                                    t3 = ttt.TextString
-                                    hr3 = ttt.Height
-                                    j3pnt2 = ttt.InsertionPoint
-                                    holdflag = True
+                                If blockAttribute.TagString = ResourceStrings.ekyHrWWdEQ(11228) Then
+                                    t1 = blockAttribute.TextString
+                                    hr1 = blockAttribute.Height
+                                    txtpnt = blockAttribute.InsertionPoint
+                                    bFoundAttributeBlock = True
+                                ElseIf blockAttribute.TagString = ResourceStrings.ekyHrWWdEQ(11236) Then
+                                    t2 = blockAttribute.TextString
+                                    j3pnt1 = blockAttribute.InsertionPoint
+                                    hr2 = blockAttribute.Height
+                                    bFoundAttributeBlock = True
+                                ElseIf blockAttribute.TagString = ResourceStrings.ekyHrWWdEQ(11258) Then
+                                    t3 = blockAttribute.TextString
+                                    hr3 = blockAttribute.Height
+                                    j3pnt2 = blockAttribute.InsertionPoint
+                                    bFoundAttributeBlock = True
                                 End If
 
                             Next
-                            If holdflag Then
+                            If bFoundAttributeBlock Then
                                 Dim dotp As New myPoint
                                 dotp.x = inspnt.x
                                 dotp.y = inspnt.y
