@@ -190,7 +190,7 @@ Partial Public Class acad2025_x64
                 End If
                 ' The height of 1 is only a start value; it is replaced by textHeight before every
                 ' insert.
-                myname_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "DRAWING_REFERENCE_POINT_NAME", "SAMPLE")
+                myname_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "DRAWING_REFERENCE_POINT_NAME", "SAMPLE")
 
                 myDatumPoint(0) = myArrayCoordinates(0) + textHeight / 2
                 myDatumPoint(1) = myArrayCoordinates(1)
@@ -206,7 +206,7 @@ Partial Public Class acad2025_x64
                     Thread.Sleep(time_wait_order_execute)
                 End If
 
-                myElevation_value_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_VALUE", "ΥΨΟΜΕΤΡΙΚΟ")
+                myElevation_value_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_VALUE", "ΥΨΟΜΕΤΡΙΚΟ")
 
                 myDatumPoint(0) = myArrayCoordinates(0) + textHeight / 2
                 myDatumPoint(1) = myArrayCoordinates(1) - textHeight * 1.3
@@ -222,7 +222,7 @@ Partial Public Class acad2025_x64
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
                 End If
-                myElevation_title_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_TITLE", "0")
+                myElevation_title_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_TITLE", "0")
 
                 If time_wait_order_execute > 0 Then
                     Thread.Sleep(time_wait_order_execute)
@@ -482,7 +482,7 @@ Partial Public Class acad2025_x64
             Dim myname_Attrib As AutoCAD.AcadAttribute
             ' This block's name tag is DRAWING_POINT_BLOCK_NAME, not DRAWING_REFERENCE_POINT_NAME,
             ' so code that reads tags by name must tell the two blocks apart.
-            myname_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "DRAWING_POINT_BLOCK_NAME", "SAMPLE")
+            myname_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "DRAWING_POINT_BLOCK_NAME", "SAMPLE")
 
 
             myDatumPoint(0) = myArrayCoordinates(0) + textHeight / 2
@@ -499,7 +499,7 @@ Partial Public Class acad2025_x64
             End If
 
             Dim myElevation_value_Attrib As AutoCAD.AcadAttribute
-            myElevation_value_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_VALUE", "")
+            myElevation_value_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_VALUE", "")
 
             myDatumPoint(0) = myArrayCoordinates(0) + textHeight / 2
             myDatumPoint(1) = myArrayCoordinates(0) - textHeight * 1.3
@@ -514,7 +514,7 @@ Partial Public Class acad2025_x64
                 Thread.Sleep(time_wait_order_execute)
             End If
             Dim myElevation_title_Attrib As AutoCAD.AcadAttribute
-            myElevation_title_Attrib = myBlock.AddAttribute(1, 0, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_TITLE", "ΥΨΟΜΕΤΡΙΚΟ")
+            myElevation_title_Attrib = myBlock.AddAttribute(1, AutoCAD.AcAttributeMode.acAttributeModeNormal, "", myDatumPoint, "ELEVATION_REFERENCE_POINT_TITLE", "ΥΨΟΜΕΤΡΙΚΟ")
 
 
             If time_wait_order_execute > 0 Then
