@@ -412,9 +412,7 @@ Partial Public Class GstarCAD_2018x64_180626
             ' 256 lines, or sss(intCol) throws.
             Dim bigstring As String = My.Resources.hexcolors
             Dim sss() As String = bigstring.Split(vbCrLf)
-            Dim rgbCol As String = sss(intCol)
-
-            Return rgbCol
+            Return sss(intCol)
         End Function
 
 
