@@ -68,8 +68,7 @@ Partial Public Class acad2021_x64_300
             Dim hexcolors As String
             hexcolors = My.Resources.hexcolors
             Dim colors() As String = hexcolors.Split(vbCrLf)
-            Dim hexColor As String = colors(myIndex)
-            Return hexColor
+            Return colors(myIndex)
 
         End Function
 

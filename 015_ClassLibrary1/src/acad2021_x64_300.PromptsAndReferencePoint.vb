@@ -56,8 +56,7 @@ Partial Public Class acad2021_x64_300
 				' will accept.
 				cadApplication.ActiveDocument.Utility.InitializeUserInput(0, myPromt1)
 				' The "[" opens the keyword list, which the prompt text is expected to complete.
-				Dim resp As String = cadApplication.ActiveDocument.Utility.GetKeyword("[" & myPromt2)
-				Return resp
+				Return cadApplication.ActiveDocument.Utility.GetKeyword("[" & myPromt2)
 			Catch ex As Exception
 				GetKeyWord = "Cancel Command"
 			End Try
@@ -68,9 +67,7 @@ Partial Public Class acad2021_x64_300
 
 
 			' The 0 means a space ends the input, so the returned string never contains spaces.
-			Dim resp As String = cadApplication.ActiveDocument.Utility.GetString(0, myPromt)
-
-			Return resp
+			Return cadApplication.ActiveDocument.Utility.GetString(0, myPromt)
 
 		End Function
 
