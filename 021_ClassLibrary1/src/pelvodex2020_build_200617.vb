@@ -266,9 +266,7 @@ Partial Public Class pelvodex2020_build_200617
         Public Sub myCadUpdate()
         End Sub
         Public Function myCadPath() As String
-            Dim mypath As String
-            mypath = _cadApplication.ActiveDocument.Path
-            Return mypath
+            Return _cadApplication.ActiveDocument.Path
         End Function
 
         Public Function GetKeyWord(ByVal myPromt1 As String, ByVal myPromt2 As String) As String
@@ -288,16 +286,12 @@ Partial Public Class pelvodex2020_build_200617
 
         Public Function GetString(ByVal myPromt As String) As String
 
-            Dim mystring As String
-            mystring = _cadApplication.ActiveDocument.Utility.GetString(, myPromt)
-            Return mystring
+            Return _cadApplication.ActiveDocument.Utility.GetString(, myPromt)
         End Function
 
         Public Function GetReal(ByVal myPromt As String) As Double
 
-            Dim myreal As Double
-            myreal = _cadApplication.ActiveDocument.Utility.GetReal(myPromt)
-            Return myreal
+            Return _cadApplication.ActiveDocument.Utility.GetReal(myPromt)
         End Function
 
         ''' <summary>
