@@ -372,15 +372,11 @@ Partial Public Class zwcad2025_x64
 		End Function
 
 		Public Function GetAngle(myPromt As String) As Double
-			Dim current_angle As Double
-			current_angle = app.ActiveDocument.Utility.GetAngle(, myPromt) 'no basepoint
-			Return current_angle
+			Return app.ActiveDocument.Utility.GetAngle(, myPromt) 'no basepoint
 		End Function
 
 		Public Function GetAngle2(myPromt As String, strpoint2() As Double) As Double
-			Dim current_angle As Double
-			current_angle = app.ActiveDocument.Utility.GetAngle(strpoint2, myPromt) 'with a basepoint
-			Return current_angle
+			Return app.ActiveDocument.Utility.GetAngle(strpoint2, myPromt) 'with a basepoint
 		End Function
 
 	End Class
