@@ -491,9 +491,7 @@ Partial Public Class acad2009_x32_300
         End Function
 
         Public Function GetAngle(ByVal myPromt As String) As Double
-            Dim angle As Double
-            angle = accadApp.ActiveDocument.Utility.GetAngle(, myPromt)
-            Return angle
+            Return accadApp.ActiveDocument.Utility.GetAngle(, myPromt)
         End Function
 
     End Class
