@@ -404,8 +404,7 @@ Partial Public Class norreNor
             'https://msdn.microsoft.com/en-us/library/windows/desktop/dd369814(v=vs.85).aspx#aqua
             If dwgColor > 255 Then dwgColor = 0
             'Converto il valore del colore per renderlo adatto a KML
-            Dim dwgColorHEX As String = My.Resources.hexcolors.Split(Chr(13))(dwgColor)
-            Return dwgColorHEX
+            Return My.Resources.hexcolors.Split(Chr(13))(dwgColor)
         End Function
 
         ''' <summary>
