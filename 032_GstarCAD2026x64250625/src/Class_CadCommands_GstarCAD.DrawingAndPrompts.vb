@@ -230,15 +230,11 @@ Partial Public Class GstarCAD2026_x64_250625
         End Function
 
         Public Function GetAngle(ByVal myPromt As String) As Double
-            Dim myangle As Double
-            myangle = my_autocad.ActiveDocument.Utility.GetAngle(, myPromt)
-            Return myangle
+            Return my_autocad.ActiveDocument.Utility.GetAngle(, myPromt)
         End Function
 
         Public Function GetAngle2(ByVal myPromt As String, ByVal strpoint2() As Double) As Double
-            Dim myangle As Double
-            myangle = my_autocad.ActiveDocument.Utility.GetAngle(strpoint2, myPromt)
-            Return myangle
+            Return my_autocad.ActiveDocument.Utility.GetAngle(strpoint2, myPromt)
         End Function
 
         Public Sub ReverseLines()
@@ -402,15 +398,11 @@ Partial Public Class GstarCAD2026_x64_250625
         End Sub
 
         Public Function myCadPath() As String
-            Dim pathstr As String
-            pathstr = my_autocad.ActiveDocument.Path
-            Return pathstr
+            Return my_autocad.ActiveDocument.Path
         End Function
 
         Function GetReal(ByVal myPromt As String) As Double
-            Dim myreal As Double
-            myreal = my_autocad.ActiveDocument.Utility.GetReal(myPromt)
-            Return myreal
+            Return my_autocad.ActiveDocument.Utility.GetReal(myPromt)
         End Function
 
         Function GetKeyWord(ByVal myPromt1 As String, ByVal myPromt2 As String) As String

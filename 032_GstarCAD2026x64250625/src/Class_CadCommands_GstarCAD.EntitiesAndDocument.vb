@@ -75,9 +75,7 @@ Partial Public Class GstarCAD2026_x64_250625
             ' lines. Index N selects line N.
             If decColor > 255 Then decColor = 0
             Dim Allcolors() As String = My.Resources.hexcolors.Split(vbCrLf)
-            Dim myRGBcolor As String = Allcolors(decColor)
-
-            Return myRGBcolor
+            Return Allcolors(decColor)
 
         End Function
 
