@@ -85,7 +85,7 @@ Partial Public Class acad2009_x32_300
         End Function
 
 
-        Private Shared Function formatDecimal(ByVal alru As Double) As String
+        Private Shared Function formatDecimal(ByVal aNumber As Double) As String
 
             Dim separator As String
             separator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
@@ -93,9 +93,9 @@ Partial Public Class acad2009_x32_300
             ' The current culture's decimal separator is swapped for a period, whether or not it
             ' is a comma.
             If separator = "," Then
-                formatDecimal = alru.ToString.Replace(separator, ".")
+                formatDecimal = aNumber.ToString.Replace(separator, ".")
             Else
-                formatDecimal = alru.ToString.Replace(separator, ".")
+                formatDecimal = aNumber.ToString.Replace(separator, ".")
             End If
 
 
