@@ -5,11 +5,11 @@ Partial Public Class acad2025_x64
     Partial Public Class Class_CadCommands
 
         ''' <summary>
-        ''' actColor and blackCol hold colour index strings set by GetLayerColors.
+        ''' pointLayerColor and textLayerColor1 hold colour index strings set by GetLayerColors.
         ''' </summary>
-        Dim actColor As Object, blackCol As Object
-        Dim wcsAlignPt1 As String
-        Dim wcsAlignPt2 As String
+        Dim pointLayerColor As Object, textLayerColor1 As Object
+        Dim textLayerColor2 As String
+        Dim textLayerColor3 As String
 
         Dim m_layvisibility As List(Of mylayer)
         Dim m_layinvisible As List(Of mylayer)
@@ -257,7 +257,7 @@ Partial Public Class acad2025_x64
                             ' from the fields it fills.
                             GetLayerColors()
 
-                            point.Color = actColor
+                            point.Color = pointLayerColor
 
                             ' The point goes on BOROR whatever layer the block itself is on.
                             point.LayerName = "BOROR"
@@ -274,9 +274,9 @@ Partial Public Class acad2025_x64
                             Mytext.z = tmpInsertionPt_(2)
                             Mytext.Height = T1.Height
 
-                            ' blackCol holds the colour string read from the GR_Alternative layer,
-                            ' or its fallback number.
-                            Mytext.Color = blackCol
+                            ' textLayerColor1 holds the colour string read from the GR_Alternative
+                            ' layer, or its fallback number.
+                            Mytext.Color = textLayerColor1
                             Mytext.LayerName = "KOTA_BOROR_T"
 
                             Mytext.TextString = CleanTextString(T1.TextString)
@@ -294,9 +294,8 @@ Partial Public Class acad2025_x64
                             Mytext.z = tmpInsertionPt(2)
                             Mytext.Height = T2.Height
 
-                            ' wcsAlignPt1 holds a colour index string set by GetLayerColors, not a
-                            ' point.
-                            Mytext.Color = wcsAlignPt1
+                            ' textLayerColor2 holds a colour index string set by GetLayerColors.
+                            Mytext.Color = textLayerColor2
                             Mytext.LayerName = "KOTA_BOROR_T"
 
                             Mytext.TextString = CleanTextString(T2.TextString)
@@ -314,8 +313,8 @@ Partial Public Class acad2025_x64
                             Mytext.z = tmpInsertionPt_M(2)
                             Mytext.Height = T3.Height
 
-                            ' wcsAlignPt2 also holds a colour index string set by GetLayerColors.
-                            Mytext.Color = wcsAlignPt2
+                            ' textLayerColor3 also holds a colour index string set by GetLayerColors.
+                            Mytext.Color = textLayerColor3
                             Mytext.LayerName = "KOTA_BOROR_T"
 
                             Mytext.TextString = CleanTextString(T3.TextString)
@@ -463,17 +462,17 @@ Partial Public Class acad2025_x64
             ' the fixed numbers below. This includes values already read before the failure.
             Try
                 connect2Cad()
-                actColor = cadApp.ActiveDocument.Layers.Item("BOROR").TrueColor.ColorIndex.ToString
-                blackCol = cadApp.ActiveDocument.Layers.Item("GR_Alternative").TrueColor.ColorIndex.ToString
-                wcsAlignPt1 = cadApp.ActiveDocument.Layers.Item("MurekspeksX").TrueColor.ColorIndex.ToString
-                wcsAlignPt2 = cadApp.ActiveDocument.Layers.Item("MurEksponeretY").TrueColor.ColorIndex.ToString
+                pointLayerColor = cadApp.ActiveDocument.Layers.Item("BOROR").TrueColor.ColorIndex.ToString
+                textLayerColor1 = cadApp.ActiveDocument.Layers.Item("GR_Alternative").TrueColor.ColorIndex.ToString
+                textLayerColor2 = cadApp.ActiveDocument.Layers.Item("MurekspeksX").TrueColor.ColorIndex.ToString
+                textLayerColor3 = cadApp.ActiveDocument.Layers.Item("MurEksponeretY").TrueColor.ColorIndex.ToString
 
             Catch ex As Exception
                 ' Fallback colour indexes, kept as strings like the values read from the layers.
-                actColor = "7"
-                blackCol = "3"
-                wcsAlignPt1 = "5"
-                wcsAlignPt2 = "11"
+                pointLayerColor = "7"
+                textLayerColor1 = "3"
+                textLayerColor2 = "5"
+                textLayerColor3 = "11"
             End Try
 
         End Sub
