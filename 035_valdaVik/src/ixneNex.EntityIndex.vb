@@ -161,8 +161,8 @@ Partial Public Class ixneNex
                         Case ResourceStrings.ekyHrWWdEQ(10898)
                             Dim inspnt As New IntelliCAD.Point
                             Dim txtpnt As New IntelliCAD.Point
-                            Dim j3pnt1 As New IntelliCAD.Point
-                            Dim j3pnt2 As New IntelliCAD.Point
+                            Dim txtpnt2 As New IntelliCAD.Point
+                            Dim txtpnt3 As New IntelliCAD.Point
                             Dim binsrt As IntelliCAD.BlockInsert = _entitySelection.Item(i)
                             inspnt = binsrt.InsertionPoint
 
@@ -185,13 +185,13 @@ Partial Public Class ixneNex
                                     bFoundAttributeBlock = True
                                 ElseIf blockAttribute.TagString = ResourceStrings.ekyHrWWdEQ(11236) Then
                                     t2 = blockAttribute.TextString
-                                    j3pnt1 = blockAttribute.InsertionPoint
+                                    txtpnt2 = blockAttribute.InsertionPoint
                                     hr2 = blockAttribute.Height
                                     bFoundAttributeBlock = True
                                 ElseIf blockAttribute.TagString = ResourceStrings.ekyHrWWdEQ(11258) Then
                                     t3 = blockAttribute.TextString
                                     hr3 = blockAttribute.Height
-                                    j3pnt2 = blockAttribute.InsertionPoint
+                                    txtpnt3 = blockAttribute.InsertionPoint
                                     bFoundAttributeBlock = True
                                 End If
 
@@ -223,9 +223,9 @@ Partial Public Class ixneNex
                                 _texts.Add(mytxt1)
 
                                 Dim mytxt2 As New myText
-                                mytxt2.x = j3pnt1.x
-                                mytxt2.y = j3pnt1.y
-                                mytxt2.z = j3pnt1.z
+                                mytxt2.x = txtpnt2.x
+                                mytxt2.y = txtpnt2.y
+                                mytxt2.z = txtpnt2.z
                                 mytxt2.Height = hr2
                                 mytxt2.Color = _textLayerColor2
                                 mytxt2.LayerName = ResourceStrings.ekyHrWWdEQ(11328)
@@ -233,9 +233,9 @@ Partial Public Class ixneNex
                                 _texts.Add(mytxt2)
 
                                 Dim mytxt3 As New myText
-                                mytxt3.x = j3pnt2.x
-                                mytxt3.y = j3pnt2.y
-                                mytxt3.z = j3pnt2.z
+                                mytxt3.x = txtpnt3.x
+                                mytxt3.y = txtpnt3.y
+                                mytxt3.z = txtpnt3.z
                                 mytxt3.Height = hr3
                                 mytxt3.Color = _textLayerColor3
                                 mytxt3.LayerName = ResourceStrings.ekyHrWWdEQ(11364)
