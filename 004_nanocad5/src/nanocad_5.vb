@@ -110,7 +110,7 @@ Public Class nanocad_5
         Sub exportSelectionDwgToDxf(ByVal filePath As String, ByVal timeToWaitCad As Integer)
 
             Dim myfilepath As String
-            Dim DrawingName As String
+            Dim selectionSetName As String
             Dim lista As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789"
             Dim SelectFromScreenCadObjects As nanoCAD.SelectionSet
             Dim chars1, chars2, chars3, chars4, chars5, chars6, chars7 As String
@@ -118,26 +118,26 @@ Public Class nanocad_5
             ' The timestamp has 14 digits and six characters follow it, giving a 20-character set
             ' name. That makes it unlikely that Add meets a name already in use.
             timeSting = Date.Now.ToString("yyyyMMddHHmmss")
-            Dim indance As Integer
+            Dim charIndex As Integer
             Dim random As New Random()
-            indance = random.Next(0, 35)
-            chars1 = lista.Substring(indance, 1)
+            charIndex = random.Next(0, 35)
+            chars1 = lista.Substring(charIndex, 1)
             Randomize()
-            indance = random.Next(0, 35)
-            chars2 = lista.Substring(indance, 1)
+            charIndex = random.Next(0, 35)
+            chars2 = lista.Substring(charIndex, 1)
             Randomize()
-            indance = random.Next(0, 35)
-            chars3 = lista.Substring(indance, 1)
+            charIndex = random.Next(0, 35)
+            chars3 = lista.Substring(charIndex, 1)
             Randomize()
-            indance = random.Next(0, 35)
-            chars4 = lista.Substring(indance, 1)
+            charIndex = random.Next(0, 35)
+            chars4 = lista.Substring(charIndex, 1)
             Randomize()
-            indance = random.Next(0, 35)
-            chars5 = lista.Substring(indance, 1)
-            indance = random.Next(0, 35)
-            chars6 = lista.Substring(indance, 1)
-            DrawingName = timeSting + chars1 + chars2 + chars3 + chars4 + chars5 + chars6
-            SelectFromScreenCadObjects = my_autocad.ActiveDocument.SelectionSets.Add(DrawingName)
+            charIndex = random.Next(0, 35)
+            chars5 = lista.Substring(charIndex, 1)
+            charIndex = random.Next(0, 35)
+            chars6 = lista.Substring(charIndex, 1)
+            selectionSetName = timeSting + chars1 + chars2 + chars3 + chars4 + chars5 + chars6
+            SelectFromScreenCadObjects = my_autocad.ActiveDocument.SelectionSets.Add(selectionSetName)
 
             ' The pause runs before the on-screen selection starts.
             System.Threading.Thread.Sleep(timeToWaitCad)
