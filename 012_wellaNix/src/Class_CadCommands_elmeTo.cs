@@ -213,16 +213,16 @@ namespace wellaNix
                 {
                     return;
                 }
-                double[] inPt = new double[3];
-                double[] basePoint = new double[3];
+                double[] firstPoint = new double[3];
+                double[] secondPoint = new double[3];
                 // Two user picks, a point and then the opposite corner, define the crossing
                 // window. A crossing window selects entities that lie inside it or touch its
                 // border.
-                inPt = this.GetPoint(RuntimeHelper.ekyHrWWdEQ(566));
+                firstPoint = this.GetPoint(RuntimeHelper.ekyHrWWdEQ(566));
                 // timeToWaitCad is in milliseconds and is reused for every pause in this method. A
                 // value of 0 removes the pauses.
                 Thread.Sleep(timeToWaitCad);
-                basePoint = this.GetCorner(inPt, RuntimeHelper.ekyHrWWdEQ(620));
+                secondPoint = this.GetCorner(firstPoint, RuntimeHelper.ekyHrWWdEQ(620));
                 try
                 {
                     // Add throws when a set of this name already exists. The catch deletes that
@@ -240,7 +240,7 @@ namespace wellaNix
                     ProjectData.ClearProjectError();
                 }
                 Thread.Sleep(timeToWaitCad);
-                this.pSelectionset.Select(IntelliCAD.SelectionSetType.vicSelectionSetCrossingWindow, this.pCAD.Library.ConvertArrayToPoint(inPt, true), this.pCAD.Library.ConvertArrayToPoint(basePoint, true), Missing.Value, Missing.Value);
+                this.pSelectionset.Select(IntelliCAD.SelectionSetType.vicSelectionSetCrossingWindow, this.pCAD.Library.ConvertArrayToPoint(firstPoint, true), this.pCAD.Library.ConvertArrayToPoint(secondPoint, true), Missing.Value, Missing.Value);
                 this.pCAD.ActiveDocument.Export(filePath, RuntimeHelper.ekyHrWWdEQ(792), this.pSelectionset);
             }
             public void GetActiveDrawingName(ref string ActiveDrawingName)
