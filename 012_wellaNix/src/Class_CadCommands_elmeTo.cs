@@ -399,7 +399,7 @@ namespace wellaNix
                     IntelliCAD.Line line;
                     // num advances only on the Line branch. The first entity that is not a line
                     // ends the method at once, returning the status and the lines gathered so far.
-                    while ((long)num <= (long)checked(checked(selectionSet.Count - 1)))
+                    while (num <= checked(selectionSet.Count - 1))
                     {
                         if (Operators.CompareString(((IntelliCAD.Entity)Enumerable.ElementAtOrDefault<object>(Enumerable.Cast<object>(selectionSet), num)).EntityName, RuntimeHelper.ekyHrWWdEQ(1494), false) == 0)
                         {
@@ -506,7 +506,7 @@ namespace wellaNix
                             return result;
                         }
                         int num = 0;
-                        while ((long)num <= (long)checked(checked(selectionSet.Count - 1)))
+                        while (num <= checked(selectionSet.Count - 1))
                         {
                             IntelliCAD.BlockInsert blockInsert = (IntelliCAD.BlockInsert)Enumerable.ElementAtOrDefault<object>(Enumerable.Cast<object>(selectionSet), num);
                             // Only attribute 0 is measured, and the whole block is scaled from it.
