@@ -43,7 +43,7 @@ namespace pelvodex2025
 
             // All segments except the last one (the file name) make up the folder. For example,
             // C:\a\b.dxf splits into 3 parts, lastFolderIndex is 1, and the result is C:\a\.
-            lastFolderIndex = checked(unchecked(buffer.Length)-2);
+            lastFolderIndex = checked(buffer.Length - 2);
             locLispPath_without_lispName = "";
             i = 0;
             for (; i <= lastFolderIndex; i = checked(i + 1))
