@@ -89,7 +89,6 @@ namespace pelvodex2022
 				catch (Exception ex)
 				{
 					ProjectData.SetProjectError(ex);
-					Exception ex0 = ex;
 					ProjectData.ClearProjectError();
 					return false;
 				}
@@ -106,7 +105,6 @@ namespace pelvodex2022
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception ex2 = ex;
 						ProjectData.ClearProjectError();
 					}
 
@@ -221,7 +219,6 @@ namespace pelvodex2022
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception ex2 = ex;
 						System.Threading.Thread.Sleep(timeToWaitCad);
 						cad0.ActiveDocument.SelectionSets.Item("SSSELECT1").Delete();
 						System.Threading.Thread.Sleep(timeToWaitCad);
@@ -250,7 +247,6 @@ namespace pelvodex2022
 				catch (Exception ex)
 				{
 					ProjectData.SetProjectError(ex);
-					Exception ex2 = ex;
 					ProjectData.ClearProjectError();
 				}
 			}
@@ -499,7 +495,6 @@ namespace pelvodex2022
 						catch (Exception ex)
 						{
 							ProjectData.SetProjectError(ex);
-							Exception ex2 = ex;
 							ProjectData.ClearProjectError();
 
 							return "0";
@@ -588,7 +583,6 @@ namespace pelvodex2022
 				catch (Exception ex)
 				{
 					ProjectData.SetProjectError(ex);
-					Exception ex2 = ex;
 					retvalue = 3;
 					ProjectData.ClearProjectError();
 				}
@@ -638,7 +632,6 @@ namespace pelvodex2022
 				catch (Exception ex2)
 				{
 					ProjectData.SetProjectError(ex2);
-					Exception ex = ex2;
 					cad0.ActiveDocument.SelectionSets.Item("SSSELECT1").Delete();
 					this.ss = cad0.ActiveDocument.SelectionSets.Add("SSSELECT1");
 					ProjectData.ClearProjectError();
