@@ -174,7 +174,7 @@ namespace pelvodex2022
 					int Index01 = 0;
 					// With an empty selection Index02 is -1 and the loop does not run. Each
 					// element is cast to BlockInsert, so any other entity type in the set throws.
-					int Index02 = (int)(objSelectionSet.Count - 1);
+					int Index02 = objSelectionSet.Count - 1;
 					int ForObjIndex1 = Index01;
 					while ((ForObjIndex1 <= Index02))
 					{
@@ -397,7 +397,7 @@ namespace pelvodex2022
 					else
 					{
 						int Index01 = 0;
-						int Index02 = (int)(breakSet.Count - 1);
+						int Index02 = breakSet.Count - 1;
 						int ForObjIndex1 = Index01;
 						while ((ForObjIndex1 <= Index02))
 						{
@@ -500,7 +500,7 @@ namespace pelvodex2022
 							return "0";
 						}
 						int Index01 = 0;
-						int Index02 = (int)(ssxdata.Count - 1);
+						int Index02 = ssxdata.Count - 1;
 						int ForObjIndex1 = Index01;
 						while ((ForObjIndex1 <= Index02))
 						{
