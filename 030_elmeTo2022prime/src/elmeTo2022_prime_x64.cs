@@ -80,7 +80,6 @@ namespace elmeTo2022_prime
                 catch (System.Exception projectError)
                 {
                     Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
-                    System.Exception ex = projectError;
                     flag = false;
                     Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                     return flag;
@@ -96,7 +95,6 @@ namespace elmeTo2022_prime
                 catch (System.Exception projectError2)
                 {
                     Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError2);
-                    System.Exception ex = projectError2;
                     Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                 }
                 return true;
@@ -222,7 +220,6 @@ namespace elmeTo2022_prime
                 catch (System.Exception projectError)
                 {
                     Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
-                    System.Exception ex = projectError;
                     global::System.Threading.Thread.Sleep(timeToWaitCad);
                     cadApp.ActiveDocument.SelectionSets.Item("exportSelectionSet").Delete();
                     global::System.Threading.Thread.Sleep(timeToWaitCad);
@@ -247,7 +244,6 @@ namespace elmeTo2022_prime
                 catch (System.Exception projectError)
                 {
                     Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
-                    System.Exception ex = projectError;
                     Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                 }
             }
@@ -480,7 +476,6 @@ namespace elmeTo2022_prime
                     catch (System.Exception projectError)
                     {
                         Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
-                        System.Exception ex = projectError;
                         result = "number format is wrong";
                         Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                         return result;
@@ -565,7 +560,6 @@ namespace elmeTo2022_prime
                 catch (System.Exception projectError)
                 {
                     Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
-                    System.Exception ex = projectError;
                     result = 3;
                     Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                 }
