@@ -81,7 +81,6 @@ namespace pelvodex2019
                 }
                 catch (Exception ex)
                 {
-                    Exception exception1 = ex;
                     return false;
                 }
                 try
@@ -94,7 +93,6 @@ namespace pelvodex2019
                 }
                 catch (Exception exception2)
                 {
-                    Exception exception3 = exception2;
                 }
                 return true;
             }
@@ -114,7 +112,6 @@ namespace pelvodex2019
                 }
                 catch (Exception ex5)
                 {
-                    Exception exception3 = ex5;
                     returnedMessage = "error: not selelct image";
                     return;
                 }
@@ -156,7 +153,6 @@ namespace pelvodex2019
                 }
                 catch (Exception ex6)
                 {
-                    Exception exception4 = ex6;
                     returnedMessage = "error: application not open or image not selelcted";
                 }
             }
