@@ -207,14 +207,14 @@ namespace pelvodex2019
             public List<string> GetListOfAllLayersName()
             {
                 List<string> allLayersNames = new List<string>();
-                IntelliCAD.Layers rows = myCad.ActiveDocument.Layers;
+                IntelliCAD.Layers layers = myCad.ActiveDocument.Layers;
                 // The subtraction is checked. With zero layers the bound is -1 and the loop does
                 // not run, giving an empty list.
-                int number1 = checked(rows.Count - 1);
-                for (int int1 = 0; int1 <= number1; int1 = checked(int1 + 1))
+                int lastIndex = checked(layers.Count - 1);
+                for (int i = 0; i <= lastIndex; i = checked(i + 1))
                 {
                     IntelliCAD.Layer layer;
-                    layer = rows.Item(int1);
+                    layer = layers.Item(i);
                     allLayersNames.Add(layer.Name.ToString());
                 }
                 return allLayersNames;
@@ -493,18 +493,18 @@ namespace pelvodex2019
                 IntelliCAD.Points myVertices;
                 Guid guid = new Guid("{26CE3DC3-23CC-11D1-BCE4-080009DC5D18}");
                 myVertices = new IntelliCAD.Points();
-                int index1 = 0;
+                int vertexIndex = 0;
                 // UBound returns the last index, and the loop steps two at a time, reading flat
-                // x,y pairs. The array length must be even, or reading int1 + 1 goes past the end.
+                // x,y pairs. The array length must be even, or reading i + 1 goes past the end.
                 // For example, {0, 0, 10, 5} with Elevation 3 gives the vertices (0,0,3) and
                 // (10,5,3) at indices 0 and 1.
-                int number = Information.UBound(PinakasSyntetagmenon, 1);
-                for (int int1 = 0; int1 <= number; int1 = checked(int1 + 2))
+                int lastIndex = Information.UBound(PinakasSyntetagmenon, 1);
+                for (int i = 0; i <= lastIndex; i = checked(i + 2))
                 {
                     // Every vertex takes the same z value, Elevation, so the 3D polyline lies flat
                     // at that height.
-                    myVertices.Add(PinakasSyntetagmenon[int1], PinakasSyntetagmenon[checked(int1 + 1)], Elevation, index1);
-                    index1 = checked(index1 + 1);
+                    myVertices.Add(PinakasSyntetagmenon[i], PinakasSyntetagmenon[checked(i + 1)], Elevation, vertexIndex);
+                    vertexIndex = checked(vertexIndex + 1);
                 }
                 my3dPoly = myCad.ActiveDocument.ModelSpace.Add3DPoly(myVertices);
                 my3dPoly.Update();
