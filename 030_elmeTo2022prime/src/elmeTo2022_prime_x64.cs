@@ -106,9 +106,7 @@ namespace elmeTo2022_prime
             /// </summary>
             public void LoadDxfTodWG_File(string Docfilepath)
             {
-                string text = Docfilepath;
-                string text2 = text;
-                string[] array = text2.Split(new char[] { '\\' });
+                string[] array = Docfilepath.Split(new char[] { '\\' });
                 string text3 = array[array.Length - 1];
                 // The block name is the file name without its extension, because the CAD
                 // application names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg"
