@@ -107,11 +107,11 @@ namespace elmeTo2022_prime
             public void LoadDxfTodWG_File(string Docfilepath)
             {
                 string[] array = Docfilepath.Split(new char[] { '\\' });
-                string text3 = array[array.Length - 1];
+                string fileName = array[array.Length - 1];
                 // The block name is the file name without its extension, because the CAD
                 // application names the inserted block after the file; e.g. "C:\jobs\site.v2.dwg"
                 // gives "site.v2".
-                string text4 = System.IO.Path.GetFileNameWithoutExtension(text3);
+                string blockName = System.IO.Path.GetFileNameWithoutExtension(fileName);
                 global::System.Guid clsid = new global::System.Guid("708C22AB-2ADD-11D3-95E9-006097466B5E");
                 global::IntelliCAD.Point point = (global::IntelliCAD.Point)global::Activator.CreateInstance(global::System.Type.GetTypeFromCLSID(clsid));
                 point.x = 0.0;
@@ -141,9 +141,9 @@ namespace elmeTo2022_prime
                 global::IntelliCAD.SelectionSet selectionSet2 = cadApp.ActiveDocument.SelectionSets.Add("Selection1");
                 // Group code 2 filters on block name, so only inserts of the block just created
                 // are selected and exploded.
-                short[] array3 = new short[1] { 2 };
-                object[] value = new object[1] { text4 };
-                ((global::IntelliCAD.IIcadSelectionSet)selectionSet2).Select(global::IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, array3, value);
+                short[] filterType = new short[1] { 2 };
+                object[] filterData = new object[1] { blockName };
+                ((global::IntelliCAD.IIcadSelectionSet)selectionSet2).Select(global::IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, filterType, filterData);
                 // A one-second pause before exploding gives the application time to populate the
                 // selection after the insert.
                 global::System.Threading.Thread.Sleep(1000);
