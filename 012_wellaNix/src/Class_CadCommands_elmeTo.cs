@@ -114,7 +114,7 @@ namespace wellaNix
                 });
                 // The block name is the file name without its extension. For example,
                 // "C:\work\site.v2.dxf" gives "site.v2".
-                string text = System.IO.Path.GetFileNameWithoutExtension(array[checked(array.Length - 1)]);
+                string blockName = System.IO.Path.GetFileNameWithoutExtension(array[checked(array.Length - 1)]);
                 IntelliCAD.Point point = (IntelliCAD.Point)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid(RuntimeHelper.ekyHrWWdEQ(318))));
                 point.x = 0.0;
                 point.y = 0.0;
@@ -149,13 +149,13 @@ namespace wellaNix
                 IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
                 object obj2 = null;
                 object obj3 = null;
-                short[] array2 = new short[1];
-                object[] array3 = new object[1];
+                short[] filterType = new short[1];
+                object[] filterData = new object[1];
                 // Group code 2 is the DXF block name. InsertBlock names the new block after the
                 // file, so this filter finds exactly the inserts of the file just loaded.
-                array2[0] = 2;
-                array3[0] = text;
-                icadSelectionSet.Select(type_, obj2, obj3, array2, array3);
+                filterType[0] = 2;
+                filterData[0] = blockName;
+                icadSelectionSet.Select(type_, obj2, obj3, filterType, filterData);
                 // The pause gives the CAD application time to finish the insert before the set is
                 // walked.
                 Thread.Sleep(1000);
@@ -469,13 +469,13 @@ namespace wellaNix
                 IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
                 object obj = null;
                 object obj2 = null;
-                short[] array = new short[1];
-                object[] array2 = new object[1];
+                short[] filterType = new short[1];
+                object[] filterData = new object[1];
                 // Filter group code 2 is the DXF block name, so only inserts of that one block
                 // name are collected.
-                array[0] = 2;
-                array2[0] = RuntimeHelper.ekyHrWWdEQ(1628);
-                icadSelectionSet.Select(type_, obj, obj2, array, array2);
+                filterType[0] = 2;
+                filterData[0] = RuntimeHelper.ekyHrWWdEQ(1628);
+                icadSelectionSet.Select(type_, obj, obj2, filterType, filterData);
                 string result;
                 if (selectionSet.Count == 0)
                 {
