@@ -9,7 +9,7 @@ namespace pelvodex2020
             protected override IntelliCAD.Application App => _cadApp_pelvodex;
             // Its own selectEntitiesToExportToKml fills these: the shared KML export reads them.
             protected override IntelliCAD.SelectionSet KmlSelection => _selSetEntities;
-            protected override System.Collections.Generic.List<mylayer> KmlLayers => layers2Dxf;
+            protected override System.Collections.Generic.List<mylayer> KmlLayers => kmlLayers;
         }
     }
 }

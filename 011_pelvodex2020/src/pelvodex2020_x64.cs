@@ -26,7 +26,7 @@ namespace pelvodex2020
             private string IdentifierString1;
             private string IdentifierString2;
 
-            private List<mylayer> layers2Dxf = new List<mylayer>();
+            private List<mylayer> kmlLayers = new List<mylayer>();
             private List<mylayer> _layersAsList = new List<mylayer>();
             private List<mylwPoliline> _lwPolylineEntity = new List<mylwPoliline>();
             private List<myPoint> _pointsEntity = new List<myPoint>();
@@ -539,7 +539,7 @@ namespace pelvodex2020
 
                 // The layer snapshot is rebuilt on every call, so only the layers of the current
                 // drawing remain.
-                layers2Dxf.Clear();
+                kmlLayers.Clear();
 
 
                 foreach (Layer layer in _cadApp_pelvodex.ActiveDocument.Layers)
@@ -552,7 +552,7 @@ namespace pelvodex2020
                     layerItem.LayerOn = layer.LayerOn;
                     layerItem.layerFreeze = layer.Freeze;
                     layerItem.Layerlineweight = Conversions.ToString((int)layer.Lineweight);
-                    layers2Dxf.Add(layerItem);
+                    kmlLayers.Add(layerItem);
 
                 }
 
