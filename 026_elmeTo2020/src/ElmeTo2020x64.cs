@@ -124,8 +124,7 @@ namespace elmeTo2020
                 foreach (object obj in this.cadApp.ActiveDocument.SelectionSets)
                 {
                     SelectionSet selectionSet = (SelectionSet)obj;
-                    bool flag2 = Operators.CompareString(selectionSet.Name, "tempSSet370", false) == 0;
-                    if (flag2)
+                    if (Operators.CompareString(selectionSet.Name, "tempSSet370", false) == 0)
                     {
                         this.cadApp.ActiveDocument.SelectionSets.Item("tempSSet370").Delete();
                         break;
@@ -265,16 +264,14 @@ namespace elmeTo2020
                     }
                 }
 
-                bool flag2 = rotation != 0.0;
-                if (flag2)
+                if (rotation != 0.0)
                 {
                     // Sets the text's own angle, while RotateAngle below turns the text about a
                     // separate base point.
                     text.Rotation = rotation;
                 }
 
-                bool flag3 = RotateAngle != 0.0;
-                if (flag3)
+                if (RotateAngle != 0.0)
                 {
                     Guid clsid2 = new Guid("708C22A1-2ADD-11D3-95E9-006097466B5E");
                     Point point2 = (Point)Activator.CreateInstance(Type.GetTypeFromCLSID(clsid2));
@@ -301,8 +298,7 @@ namespace elmeTo2020
                 foreach (object obj in this.cadApp.ActiveDocument.SelectionSets)
                 {
                     SelectionSet selectionSet = (SelectionSet)obj;
-                    bool flag = Operators.CompareString(selectionSet.Name, "ss1", false) == 0;
-                    if (flag)
+                    if (Operators.CompareString(selectionSet.Name, "ss1", false) == 0)
                     {
                         this.cadApp.ActiveDocument.SelectionSets.Item("ss1").Delete();
                         break;
@@ -313,9 +309,8 @@ namespace elmeTo2020
                 this.Prompt("Select breakline:");
                 ((IIcadSelectionSet)selectionSet2).SelectOnScreen(Missing.Value, Missing.Value);
                 // An empty pick returns "Nothing selected" with an empty list.
-                bool flag2 = selectionSet2.Count == 0;
                 string obj2;
-                if (flag2)
+                if (selectionSet2.Count == 0)
                 {
                     selectionSet2.Clear();
                     obj2 = "Nothing selected";
@@ -333,8 +328,7 @@ namespace elmeTo2020
                         // ElementAtOrDefault enumerates the set from its start on every pass, so
                         // the cost grows with the square of the selection size.
                         Entity entity = (Entity)selectionSet2.Cast<object>().ElementAtOrDefault(i);
-                        bool flag3 = Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0;
-                        if (flag3)
+                        if (Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0)
                         {
                             Line line = (Line)selectionSet2.Cast<object>().ElementAtOrDefault(i);
                             Point startPoint = line.StartPoint;
@@ -379,8 +373,7 @@ namespace elmeTo2020
                 foreach (object obj in this.cadApp.ActiveDocument.SelectionSets)
                 {
                     SelectionSet selectionSet = (SelectionSet)obj;
-                    bool flag = Operators.CompareString(selectionSet.Name, "tempSSet1352", false) == 0;
-                    if (flag)
+                    if (Operators.CompareString(selectionSet.Name, "tempSSet1352", false) == 0)
                     {
                         this.cadApp.ActiveDocument.SelectionSets.Item("tempSSet1352").Delete();
                         break;
@@ -398,14 +391,12 @@ namespace elmeTo2020
                     "ERWD_POINT"
                 };
                 ((IIcadSelectionSet)selectionSet2).Select(SelectionSetType.vicSelectionSetAll, null, null, filterType, filterData);
-                bool flag2 = selectionSet2.Count == 0;
-                if (flag2)
+                if (selectionSet2.Count == 0)
                 {
                     return "No Block with Name ERWD_POINT found.";
                 }
 
-                bool flag3 = selectionSet2.Count > 0;
-                if (flag3)
+                if (selectionSet2.Count > 0)
                 {
                     string text;
                     checked
@@ -416,8 +407,7 @@ namespace elmeTo2020
                             real = this.GetReal("Text Height New:");
                             // A zero height would make a scale factor of 0 and collapse every
                             // block, so it is refused before any insert is touched.
-                            bool flag4 = real == 0.0;
-                            if (flag4)
+                            if (real == 0.0)
                             {
                                 text = "Height can not be 0";
                                 return text;
@@ -443,8 +433,7 @@ namespace elmeTo2020
                             double height = attributes.Item(0).Height;
                             // The optional pause is taken before each insert is scaled, giving the
                             // application time between changes.
-                            bool flag5 = changePointsTextHeightWait;
-                            if (flag5)
+                            if (changePointsTextHeightWait)
                             {
                                 Thread.Sleep(timeWaitOrderExecute);
                             }
@@ -480,8 +469,7 @@ namespace elmeTo2020
                         object pickedObject = entity;
                         ((IIcadUtility)utility).GetEntity(ref pickedObject, ref point, "Select a LWPOLYLine or LINE!: ");
                         entity = (Entity)pickedObject;
-                        bool flag = Operators.CompareString(entity.EntityName, "AcDbPolyline", false) == 0;
-                        if (flag)
+                        if (Operators.CompareString(entity.EntityName, "AcDbPolyline", false) == 0)
                         {
                             LWPolyline lwpolyline = (LWPolyline)(object)entity;
                             // The polyline vertices arrive as a flat array, so the list gets them
@@ -498,8 +486,7 @@ namespace elmeTo2020
                         }
                         else
                         {
-                            bool flag2 = Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0;
-                            if (flag2)
+                            if (Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0)
                             {
                                 Line line = (Line)(object)entity;
                                 Point startPoint = line.StartPoint;
