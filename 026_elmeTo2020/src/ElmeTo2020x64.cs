@@ -309,12 +309,12 @@ namespace elmeTo2020
                 this.Prompt("Select breakline:");
                 ((IIcadSelectionSet)selectionSet2).SelectOnScreen(Missing.Value, Missing.Value);
                 // An empty pick returns "Nothing selected" with an empty list.
-                string obj2;
+                string status;
                 if (selectionSet2.Count == 0)
                 {
                     selectionSet2.Clear();
-                    obj2 = "Nothing selected";
-                    arrayList.Add(obj2);
+                    status = "Nothing selected";
+                    arrayList.Add(status);
                     arrayList.Add(list);
                     return arrayList;
                 }
@@ -346,15 +346,15 @@ namespace elmeTo2020
                             // before it.
                             this.Prompt("Only Lines are supported!");
                             this.myCadUpdate();
-                            obj2 = "Nothing selected";
-                            arrayList.Add(obj2);
+                            status = "Nothing selected";
+                            arrayList.Add(status);
                             arrayList.Add(list);
                             return arrayList;
                         }
                     }
 
-                    obj2 = "OK";
-                    arrayList.Add(obj2);
+                    status = "OK";
+                    arrayList.Add(status);
                     arrayList.Add(list);
                     return arrayList;
                 }
