@@ -310,7 +310,7 @@ namespace pelvodex2025
             public ArrayList SelectBreakLinesForDtm2()
             {
                 List<string> linePointsList = new List<string>();
-                string s1;
+                string status;
 
                 ArrayList returnList = new ArrayList();
 
@@ -333,9 +333,9 @@ namespace pelvodex2025
                 if(intelliSelectionSet.Count == 0)
                 {
                     intelliSelectionSet.Clear();
-                    s1 = "Nenhuma linha foi selecionada.";
+                    status = "Nenhuma linha foi selecionada.";
 
-                    returnList.Add(s1);
+                    returnList.Add(status);
                     returnList.Add(linePointsList);
                 }
                 else
@@ -365,8 +365,8 @@ namespace pelvodex2025
                         {
                             Prompt("Y");
                             myCadUpdate();
-                            s1 = "Erro: Ha selecoes de outros elementos";
-                            returnList.Add(s1);
+                            status = "Erro: Ha selecoes de outros elementos";
+                            returnList.Add(status);
                             returnList.Add(linePointsList);
                             return returnList;
                         }
@@ -374,8 +374,8 @@ namespace pelvodex2025
                     }
 
 
-                    s1 = "Y";
-                    returnList.Add(s1);
+                    status = "Y";
+                    returnList.Add(status);
                     returnList.Add(linePointsList); 
                     return returnList;
 
