@@ -354,7 +354,7 @@ namespace wellaNix
             public ArrayList SelectBreakLinesForDtm2()
             {
                 List<string> list = new List<string>();
-                string item;
+                string status;
                 ArrayList result = new ArrayList();
                 IEnumerator enumerator = this.pCAD.ActiveDocument.SelectionSets.GetEnumerator();
                 IntelliCAD.SelectionSet selectionSet;
@@ -388,8 +388,8 @@ namespace wellaNix
                 if (selectionSet.Count == 0)
                 {
                     selectionSet.Clear();
-                    item = RuntimeHelper.ekyHrWWdEQ(1482);
-                    result.Add(item);
+                    status = RuntimeHelper.ekyHrWWdEQ(1482);
+                    result.Add(status);
                     result.Add(list);
                     result2 = result;
                 }
@@ -418,15 +418,15 @@ namespace wellaNix
                         {
                             this.Prompt(RuntimeHelper.ekyHrWWdEQ(1536));
                             this.myCadUpdate();
-                            item = RuntimeHelper.ekyHrWWdEQ(1544);
-                            result.Add(item);
+                            status = RuntimeHelper.ekyHrWWdEQ(1544);
+                            result.Add(status);
                             result.Add(list);
                             result2 = result;
                             return result2;
                         }
                     }
-                    item = RuntimeHelper.ekyHrWWdEQ(1562);
-                    result.Add(item);
+                    status = RuntimeHelper.ekyHrWWdEQ(1562);
+                    result.Add(status);
                     result.Add(list);
                     result2 = result;
                 }
