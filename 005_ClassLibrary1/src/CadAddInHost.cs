@@ -458,10 +458,10 @@ namespace ClassLibrary1
 				else if (Operators.CompareString(entity.ObjectName, "AcDbLine", false) == 0)
 				{
 					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)entity;
-					double[] array2 = (double[])line.StartPoint;
-					double[] array = (double[])line.EndPoint;
-					result.Add(Conversions.ToString(Math.Round(array2[0], 3)) + " , " + Conversions.ToString(Math.Round(array2[1], 3)));
-					result.Add(Conversions.ToString(Math.Round(array[0], 3)) + " , " + Conversions.ToString(Math.Round(array[1], 3)));
+					double[] startPoint = (double[])line.StartPoint;
+					double[] endPoint = (double[])line.EndPoint;
+					result.Add(Conversions.ToString(Math.Round(startPoint[0], 3)) + " , " + Conversions.ToString(Math.Round(startPoint[1], 3)));
+					result.Add(Conversions.ToString(Math.Round(endPoint[0], 3)) + " , " + Conversions.ToString(Math.Round(endPoint[1], 3)));
 					LineLength = line.Length;
 				}
 				else
@@ -487,27 +487,27 @@ namespace ClassLibrary1
 				if (Operators.CompareString(entity.ObjectName, "AcDbPolyline", false) == 0)
 				{
 					ZALDELIX.ZcadLWPolyline polyline = (ZALDELIX.ZcadLWPolyline)entity;
-					double[] array = (double[])polyline.Coordinates;
-					int num = Information.UBound(array, 1);
-					for (int i = 0; i <= num; i = checked(i + 2))
+					double[] coordinates = (double[])polyline.Coordinates;
+					int upper = Information.UBound(coordinates, 1);
+					for (int i = 0; i <= upper; i = checked(i + 2))
 					{
-						string item = Conversions.ToString(Math.Round(array[i], 3)) + " , " + Conversions.ToString(Math.Round(array[checked(i + 1)], 3));
+						string item = Conversions.ToString(Math.Round(coordinates[i], 3)) + " , " + Conversions.ToString(Math.Round(coordinates[checked(i + 1)], 3));
 						result.Add(item);
 					}
 					// Closed polylines do not store the closing vertex in Coordinates, so it is
 					// appended here to close the ring.
 					if (polyline.Closed)
 					{
-						result.Add(Conversions.ToString(Math.Round(array[0], 3)) + " , " + Conversions.ToString(Math.Round(array[1], 3)));
+						result.Add(Conversions.ToString(Math.Round(coordinates[0], 3)) + " , " + Conversions.ToString(Math.Round(coordinates[1], 3)));
 					}
 				}
 				else if (Operators.CompareString(entity.ObjectName, "AcDbLine", false) == 0)
 				{
 					ZALDELIX.ZcadLine line = (ZALDELIX.ZcadLine)entity;
-					double[] array3 = (double[])line.StartPoint;
-					double[] array2 = (double[])line.EndPoint;
-					result.Add(Conversions.ToString(Math.Round(array3[0], 3)) + " , " + Conversions.ToString(Math.Round(array3[1], 3)));
-					result.Add(Conversions.ToString(Math.Round(array2[0], 3)) + " , " + Conversions.ToString(Math.Round(array2[1], 3)));
+					double[] startPoint = (double[])line.StartPoint;
+					double[] endPoint = (double[])line.EndPoint;
+					result.Add(Conversions.ToString(Math.Round(startPoint[0], 3)) + " , " + Conversions.ToString(Math.Round(startPoint[1], 3)));
+					result.Add(Conversions.ToString(Math.Round(endPoint[0], 3)) + " , " + Conversions.ToString(Math.Round(endPoint[1], 3)));
 				}
 				else
 				{
