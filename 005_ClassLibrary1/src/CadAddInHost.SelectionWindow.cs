@@ -42,15 +42,15 @@ namespace ClassLibrary1
                     // Cleared first so that the list holds only the layers of the current drawing,
                     // one entry per layer, in collection order.
                     layerList.Clear();
-                    foreach (ZcadLayer i in application.ActiveDocument.Layers)
+                    foreach (ZcadLayer layer in application.ActiveDocument.Layers)
                     {
-                        mylayer temp = new mylayer();
-                        temp.LayerName = i.Name;
-                        temp.LayerColor = i.TrueColor.ColorIndex.ToString();
-                        temp.LayerOn = i.LayerOn;
-                        temp.layerFreeze = i.Freeze;
-                        temp.Layerlineweight = ((int)i.Lineweight).ToString();
-                        layerList.Add(temp);
+                        mylayer layerItem = new mylayer();
+                        layerItem.LayerName = layer.Name;
+                        layerItem.LayerColor = layer.TrueColor.ColorIndex.ToString();
+                        layerItem.LayerOn = layer.LayerOn;
+                        layerItem.layerFreeze = layer.Freeze;
+                        layerItem.Layerlineweight = ((int)layer.Lineweight).ToString();
+                        layerList.Add(layerItem);
                     }
 
                     startpt = new double[3] {0, 0, 0};
