@@ -274,21 +274,21 @@ namespace zwcad2023_x64_23_10_2022_08_18
 					
 					for (i = 0; i <= Selset.Count - 1; i++)
 					{
-						ZcadEntity tempEntity;
-						tempEntity = ((ZcadEntity)(Selset.Cast<object>().ElementAtOrDefault(i)));
+						ZcadEntity entity;
+						entity = ((ZcadEntity)(Selset.Cast<object>().ElementAtOrDefault(i)));
 						// Only plain lines are collected; the first entity of any other type ends
 						// the loop and returns whatever was gathered up to that point.
-						if (Operators.CompareString(tempEntity.EntityName, "AcDbLine", false) == 0)
+						if (Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0)
 						{
-							ZcadLine tempPline;
-							tempPline = ((ZcadLine)(Selset.Cast<object>().ElementAtOrDefault(i)));
-							double[] tempointt;
-							tempointt = (double[])tempPline.StartPoint;
-							double[] point22;
-							point22 = (double[])tempPline.EndPoint;
+							ZcadLine line;
+							line = ((ZcadLine)(Selset.Cast<object>().ElementAtOrDefault(i)));
+							double[] startPoint;
+							startPoint = (double[])line.StartPoint;
+							double[] endPoint;
+							endPoint = (double[])line.EndPoint;
 							// Each line becomes one string "x1,y1,z1,x2,y2,z2", start point first,
 							// keeping the heights needed for the terrain model.
-							string tempstr = Conversions.ToString(tempointt[0]) + "," + Conversions.ToString(tempointt[1]) + "," + Conversions.ToString(tempointt[2]) + "," + Conversions.ToString(point22[0]) + "," + Conversions.ToString(point22[1]) + "," + Conversions.ToString(point22[2]);
+							string tempstr = Conversions.ToString(startPoint[0]) + "," + Conversions.ToString(startPoint[1]) + "," + Conversions.ToString(startPoint[2]) + "," + Conversions.ToString(endPoint[0]) + "," + Conversions.ToString(endPoint[1]) + "," + Conversions.ToString(endPoint[2]);
 							trd_breakLines.Add(tempstr);
 						}
 						else
@@ -395,47 +395,47 @@ namespace zwcad2023_x64_23_10_2022_08_18
 
 			public int GetLineCoordinates3(ref System.Collections.Generic.List<double> LineCoords)
 			{
-				ZcadEntity tempEntnr = default(ZcadEntity);
+				ZcadEntity entity = default(ZcadEntity);
 				try
 				{
 					object pickedpoint = new object();
 					object pickedEntity;
 					ZcadApp.ActiveDocument.Utility.GetEntity(out pickedEntity, out pickedpoint, "Επέλεξτε γραμμή  ");
-					tempEntnr = (ZcadEntity)pickedEntity;
+					entity = (ZcadEntity)pickedEntity;
 					
 					// Both tests compare against the CAD's class names (EntityName), so an entity
 					// of any other type falls through to the return of 2.
-					if (Operators.CompareString(tempEntnr.EntityName, "AcDbPolyline", false) == 0)
+					if (Operators.CompareString(entity.EntityName, "AcDbPolyline", false) == 0)
 					{
-						ZcadLWPolyline tempPline;
-						tempPline = ((ZcadLWPolyline)(tempEntnr));
-						double[] tempointt;
+						ZcadLWPolyline polyline;
+						polyline = ((ZcadLWPolyline)(entity));
+						double[] coordinates;
 						// A lightweight polyline gives a flat list of x,y pairs, e.g. three
 						// vertices give six values; these are appended to whatever the caller's
 						// list already holds.
-						tempointt = (double[])tempPline.Coordinates;
-						var loopTo = Information.UBound(tempointt, 1);
+						coordinates = (double[])polyline.Coordinates;
+						var loopTo = Information.UBound(coordinates, 1);
 						for (int i = 0; i <= loopTo; i++)
-							LineCoords.Add(tempointt[i]);
+							LineCoords.Add(coordinates[i]);
 						
 						// Return codes: 1 means coordinates were added, 2 means the picked entity
 						// was neither type, and 3 means the pick failed or was cancelled.
 						return 1;
 					}
-					else if (Operators.CompareString(tempEntnr.EntityName, "AcDbLine", false) == 0)
+					else if (Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0)
 					{
-						ZcadLine tempPline;
-						tempPline = ((ZcadLine)(tempEntnr));
-						double[] tempointt;
-						tempointt = (double[])tempPline.StartPoint;
-						double[] point22;
-						point22 = (double[])tempPline.EndPoint;
+						ZcadLine line;
+						line = ((ZcadLine)(entity));
+						double[] startPoint;
+						startPoint = (double[])line.StartPoint;
+						double[] endPoint;
+						endPoint = (double[])line.EndPoint;
 						// Only x and y are added for a line, so both branches give the caller the
 						// same flat x,y layout.
-						LineCoords.Add(tempointt[0]);
-						LineCoords.Add(tempointt[1]);
-						LineCoords.Add(point22[0]);
-						LineCoords.Add(point22[1]);
+						LineCoords.Add(startPoint[0]);
+						LineCoords.Add(startPoint[1]);
+						LineCoords.Add(endPoint[0]);
+						LineCoords.Add(endPoint[1]);
 						return 1;
 					}
 					else
