@@ -322,61 +322,60 @@ namespace pelvodex2019
                 pointInsert.y = inpoint[1];
                 pointInsert.z = inpoint[2];
                 IntelliCAD.Text Text = myCad.ActiveDocument.ModelSpace.AddText(TextString, pointInsert, textHeight);
-                string text2 = alignment;
                 // All alignment names are compared case-sensitively. The default argument
                 // "default" matches no branch, the same as "Default", so the text keeps its
                 // creation alignment. Unrecognised names also fall through unchanged.
-                if (Operators.CompareString(text2, "Default", false) == 0)
+                if (Operators.CompareString(alignment, "Default", false) == 0)
                 {
                 }
-                else if (Operators.CompareString(text2, "Left", false) == 0)
+                else if (Operators.CompareString(alignment, "Left", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     // After the horizontal alignment changes, the alignment point is set to the
                     // insertion point so the text stays anchored where the caller asked.
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "Center", false) == 0)
+                else if (Operators.CompareString(alignment, "Center", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "Right", false) == 0)
+                else if (Operators.CompareString(alignment, "Right", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "dContinueLeft", false) == 0)
+                else if (Operators.CompareString(alignment, "dContinueLeft", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "RightAlign", false) == 0)
+                else if (Operators.CompareString(alignment, "RightAlign", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "LeftAlign", false) == 0)
+                else if (Operators.CompareString(alignment, "LeftAlign", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "bAlignRight", false) == 0)
+                else if (Operators.CompareString(alignment, "bAlignRight", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "qBottomLeft", false) == 0)
+                else if (Operators.CompareString(alignment, "qBottomLeft", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop;
                     Text.TextAlignmentPoint = pointInsert;
                 }
-                else if (Operators.CompareString(text2, "qCenteredBottom", false) == 0)
+                else if (Operators.CompareString(alignment, "qCenteredBottom", false) == 0)
                 {
                     Text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     Text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
