@@ -272,60 +272,59 @@ namespace wellaNix
                 point.y = inpoint[1];
                 point.z = inpoint[2];
                 IntelliCAD.Text text = (IntelliCAD.Text)this.pCAD.ActiveDocument.ModelSpace.AddText(TextString, point, textHeight);
-                string text2 = alignment;
-                if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(896), false) == 0)
+                if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(896), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     // Setting the alignment point to the insertion point keeps the text anchored
                     // where the caller asked once the alignment changes from the default.
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(912), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(912), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(940), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(940), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(966), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(966), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(990), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(990), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1024), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(1024), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1060), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(1060), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1092), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(1092), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1152), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(1152), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Operators.CompareString(text2, RuntimeHelper.ekyHrWWdEQ(1210), false) == 0)
+                else if (Operators.CompareString(alignment, RuntimeHelper.ekyHrWWdEQ(1210), false) == 0)
                 {
                     text.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
