@@ -156,65 +156,64 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			{
 				ZcadText NewText = ZcadApp.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight);
 				
-				string argElmArray = alignment;
 				// Names are matched exactly and case-sensitively; an unknown name behaves like
 				// "default" and keeps the text's own alignment.
-				if (Operators.CompareString(argElmArray, "default", false) == 0)
+				if (Operators.CompareString(alignment, "default", false) == 0)
 				{
 				}
-				else if (Operators.CompareString(argElmArray, "middlecenter", false) == 0)
+				else if (Operators.CompareString(alignment, "middlecenter", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					// Once the alignment is not left-baseline the text is placed by its alignment
 					// point, so the insertion point has to be set again here.
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "middlemiddle", false) == 0)
+				else if (Operators.CompareString(alignment, "middlemiddle", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentMiddle;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "middleright", false) == 0)
+				else if (Operators.CompareString(alignment, "middleright", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "middleleft", false) == 0)
+				else if (Operators.CompareString(alignment, "middleleft", false) == 0)
 				{
 					NewText.Alignment = ZALDELIX.ZcAlignment.zcAlignmentLeft;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "bottomright", false) == 0)
+				else if (Operators.CompareString(alignment, "bottomright", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "bottomcenter", false) == 0)
+				else if (Operators.CompareString(alignment, "bottomcenter", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "bottomleft", false) == 0)
+				else if (Operators.CompareString(alignment, "bottomleft", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentLeft;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "toprightinsidetriangle", false) == 0)
+				else if (Operators.CompareString(alignment, "toprightinsidetriangle", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "topcenter", false) == 0)
+				else if (Operators.CompareString(alignment, "topcenter", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentTop;
 					NewText.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(argElmArray, "squaremiddlecenter", false) == 0)
+				else if (Operators.CompareString(alignment, "squaremiddlecenter", false) == 0)
 				{
 					NewText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					NewText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
