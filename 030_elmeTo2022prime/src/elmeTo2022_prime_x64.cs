@@ -260,60 +260,59 @@ namespace elmeTo2022_prime
                 global::IntelliCAD.Text text = cadApp.ActiveDocument.ModelSpace.AddText(TextString, point, textHeight);
                 // Names are compared exactly and case-sensitively; an unknown name, including
                 // "default", leaves the text at its default left-baseline alignment.
-                string text2 = alignment;
-                if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "Center", false) == 0)
+                if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "Center", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     // The alignment point is set after the alignment mode, so the text stays
                     // anchored at the given point under the new alignment.
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "MiddleCenter", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "MiddleCenter", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "BottomRight", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "BottomRight", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "MiddleLeft", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "MiddleLeft", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "MiddleRight", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "MiddleRight", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "TopCenter", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "TopCenter", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "BottomLeft", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "BottomLeft", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "TopRight", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "TopRight", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "BottomCenter", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "BottomCenter", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop;
                     text.TextAlignmentPoint = point;
                 }
-                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(text2, "BaselineCenter", false) == 0)
+                else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(alignment, "BaselineCenter", false) == 0)
                 {
                     text.HorizontalAlignment = global::IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
                     text.VerticalAlignment = global::IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
