@@ -279,56 +279,55 @@ namespace ClassLibrary1
 			public void AddText(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0)
 			{
 				dynamic val = application.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight);
-				string text = alignment;
-				if (Operators.CompareString(text, "default", false) == 0)
+				if (Operators.CompareString(alignment, "default", false) == 0)
 				{
 				}
-				else if (Operators.CompareString(text, "mid-bot", false) == 0)
+				else if (Operators.CompareString(alignment, "mid-bot", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "middle", false) == 0)
+				else if (Operators.CompareString(alignment, "middle", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentMiddle;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "v_c_right", false) == 0)
+				else if (Operators.CompareString(alignment, "v_c_right", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "v_m_left", false) == 0)
+				else if (Operators.CompareString(alignment, "v_m_left", false) == 0)
 				{
 					val.Alignment = ZALDELIX.ZcAlignment.zcAlignmentLeft;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "right", false) == 0)
+				else if (Operators.CompareString(alignment, "right", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "center", false) == 0)
+				else if (Operators.CompareString(alignment, "center", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "mr_v_center", false) == 0)
+				else if (Operators.CompareString(alignment, "mr_v_center", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "mid-top", false) == 0)
+				else if (Operators.CompareString(alignment, "mid-top", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentTop;
 					val.TextAlignmentPoint = inpoint;
 				}
-				else if (Operators.CompareString(text, "m-left", false) == 0)
+				else if (Operators.CompareString(alignment, "m-left", false) == 0)
 				{
 					val.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentLeft;
 					val.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle;
