@@ -267,11 +267,10 @@ namespace pelvodex2022
 					txtinpoint.y = inpoint[1];
 					txtinpoint.z = inpoint[2];
 					IntelliCAD.Text text1 = cad0.ActiveDocument.ModelSpace.AddText(TextString, txtinpoint, textHeight);
-					string text = alignment;
-					if ((Operators.CompareString(text, "ByLayer", TextCompare: false) == 0))
+					if ((Operators.CompareString(alignment, "ByLayer", TextCompare: false) == 0))
 					{
 					}
-					else if ((Operators.CompareString(text, "Center", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "Center", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						// Once the horizontal alignment is not left, the text is positioned by
@@ -279,52 +278,52 @@ namespace pelvodex2022
 						// point to keep the text where requested.
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "Middle", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "Middle", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentMiddle;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "BottomRight", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "BottomRight", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "BottomLeft", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "BottomLeft", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "BottomCenter", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "BottomCenter", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "MiddleCenter", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "MiddleCenter", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "MiddleLeft", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "MiddleLeft", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "MiddleRight", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "MiddleRight", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "TopCenter", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "TopCenter", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop;
 						text1.TextAlignmentPoint = txtinpoint;
 					}
-					else if ((Operators.CompareString(text, "TextCenter", TextCompare: false) == 0))
+					else if ((Operators.CompareString(alignment, "TextCenter", TextCompare: false) == 0))
 					{
 						text1.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter;
 						text1.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle;
