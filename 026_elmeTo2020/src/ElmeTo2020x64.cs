@@ -201,62 +201,61 @@ namespace elmeTo2020
                 point.y = inpoint[1];
                 point.z = inpoint[2];
                 Text text = this.cadApp.ActiveDocument.ModelSpace.AddText(TextString, point, textHeight);
-                string a = alignment;
-                if (Operators.CompareString(a, "default", false) != 0)
+                if (Operators.CompareString(alignment, "default", false) != 0)
                 {
-                    if (Operators.CompareString(a, "center1", false) == 0)
+                    if (Operators.CompareString(alignment, "center1", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentCenter;
                         // The alignment point is set after the alignment, so the text is placed by
                         // the same point it was inserted at.
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "center2", false) == 0)
+                    else if (Operators.CompareString(alignment, "center2", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentMiddle;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentMiddle;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "middleRight2", false) == 0)
+                    else if (Operators.CompareString(alignment, "middleRight2", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentRight;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentMiddle;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "middleLeft2", false) == 0)
+                    else if (Operators.CompareString(alignment, "middleLeft2", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentLeft;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentMiddle;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "middleRight1", false) == 0)
+                    else if (Operators.CompareString(alignment, "middleRight1", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentRight;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "center3", false) == 0)
+                    else if (Operators.CompareString(alignment, "center3", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentCenter;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "middleLeft1", false) == 0)
+                    else if (Operators.CompareString(alignment, "middleLeft1", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentLeft;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "middleRight3", false) == 0)
+                    else if (Operators.CompareString(alignment, "middleRight3", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentRight;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentMiddle;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "topCenter2", false) == 0)
+                    else if (Operators.CompareString(alignment, "topCenter2", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentCenter;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentTop;
                         text.TextAlignmentPoint = point;
                     }
-                    else if (Operators.CompareString(a, "center4", false) == 0)
+                    else if (Operators.CompareString(alignment, "center4", false) == 0)
                     {
                         text.HorizontalAlignment = HorizontalAlignment.vicHorizontalAlignmentCenter;
                         text.VerticalAlignment = VerticalAlignment.vicVerticalAlignmentMiddle;
