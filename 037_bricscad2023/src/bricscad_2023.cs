@@ -144,43 +144,42 @@ namespace bricscad_2023 {
 
             public void AddText2(string TextString, double[] inpoint, double textHeight, string alignment = "default", double rotation = 0.0, double[] RotateBasePoint = null, double RotateAngle = 0.0) {
                 BricscadDb.AcadText acadText = CadApplication.ActiveDocument.ModelSpace.AddText(TextString, inpoint, textHeight);
-                string key = alignment;
                 // Comparisons are ordinal and case-sensitive. Any key not matched below, including
                 // "default", leaves the text at the alignment AddText created it with.
-                if (Operators.CompareString(key, "default", false) != 0) {
-                    if (Operators.CompareString(key, "baseline_left", false) == 0) {
+                if (Operators.CompareString(alignment, "default", false) != 0) {
+                    if (Operators.CompareString(alignment, "baseline_left", false) == 0) {
                         acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleLeft;
                         // TextAlignmentPoint is set after Alignment on purpose. Once the text is
                         // no longer left-aligned, it is placed by this point rather than by the
                         // insertion point.
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "baseline_center", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "baseline_center", false) == 0) {
                         acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleCenter;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "baseline_right", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "baseline_right", false) == 0) {
                         acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleRight;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "baseline_left", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "baseline_left", false) == 0) {
                         acadText.Alignment = BricscadDb.AcAlignment.acAlignmentMiddleLeft;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "bottom_right", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "bottom_right", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "bottom_center", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "bottom_center", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "bottom_left", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "bottom_left", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentLeft;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "middle_right", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "middle_right", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentRight;
                         acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "top_center", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "top_center", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
                         acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentTop;
                         acadText.TextAlignmentPoint = inpoint;
-                    } else if (Operators.CompareString(key, "middle_center", false) == 0) {
+                    } else if (Operators.CompareString(alignment, "middle_center", false) == 0) {
                         acadText.HorizontalAlignment = BricscadDb.AcHorizontalAlignment.acHorizontalAlignmentCenter;
                         acadText.VerticalAlignment = BricscadDb.AcVerticalAlignment.acVerticalAlignmentMiddle;
                         acadText.TextAlignmentPoint = inpoint;
