@@ -227,11 +227,11 @@ namespace bricscad_2023 {
                 Thread.Sleep(200);
                 ArrayList arrayList = new ArrayList();
                 List<string> list = new List<string>();
-                string value;
+                string status;
                 if (acadSelectionSet2.Count == 0) {
                     acadSelectionSet2.Clear();
-                    value = "não selecionou";
-                    arrayList.Add(value);
+                    status = "não selecionou";
+                    arrayList.Add(status);
                     arrayList.Add(list);
                     return arrayList;
                 }
@@ -246,20 +246,20 @@ namespace bricscad_2023 {
                         // The first and last vertices of the 3D polyline's coordinates give the
                         // start and end points.
                         double[] coords = (double[])((BricscadDb.Acad3DPolyline)acadEntity).Coordinates;
-                        double[] array = new double[]{ coords[0], coords[1], coords[2] };
-                        double[] array2 = new double[]{ coords[coords.Length - 3], coords[coords.Length - 2], coords[coords.Length - 1] };
+                        double[] startPoint = new double[]{ coords[0], coords[1], coords[2] };
+                        double[] endPoint = new double[]{ coords[coords.Length - 3], coords[coords.Length - 2], coords[coords.Length - 1] };
                         string item = string.Concat(new string[]{
-                            Conversions.ToString(array[0], System.Globalization.NumberFormatInfo.InvariantInfo),
+                            Conversions.ToString(startPoint[0], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array[1], System.Globalization.NumberFormatInfo.InvariantInfo),
+                            Conversions.ToString(startPoint[1], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array[2], System.Globalization.NumberFormatInfo.InvariantInfo),
+                            Conversions.ToString(startPoint[2], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[0], System.Globalization.NumberFormatInfo.InvariantInfo),
+                            Conversions.ToString(endPoint[0], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[1], System.Globalization.NumberFormatInfo.InvariantInfo),
+                            Conversions.ToString(endPoint[1], System.Globalization.NumberFormatInfo.InvariantInfo),
                             ",",
-                            Conversions.ToString(array2[2], System.Globalization.NumberFormatInfo.InvariantInfo)
+                            Conversions.ToString(endPoint[2], System.Globalization.NumberFormatInfo.InvariantInfo)
                         });
                         list.Add(item);
                         j = checked(i + 1);
@@ -268,14 +268,14 @@ namespace bricscad_2023 {
                     } else {
                         this.Prompt("Objeto selecionado incompativel:");
                         this.myCadUpdate();
-                        value = "erro";
-                        arrayList.Add(value);
+                        status = "erro";
+                        arrayList.Add(status);
                         arrayList.Add(list);
                         return arrayList;
                     }
                 }
-                value = "selecionou";
-                arrayList.Add(value);
+                status = "selecionou";
+                arrayList.Add(status);
                 arrayList.Add(list);
                 return arrayList;
             }
@@ -373,23 +373,23 @@ namespace bricscad_2023 {
                         // LWPolyline coordinates are flat 2D pairs x0,y0,x1,y1,... with no Z. The
                         // LINE branch below keeps the same 2D layout by dropping Z.
                         object objectValue = RuntimeHelpers.GetObjectValue(acadLWPolyline.Coordinates);
-                        double[] array = (double[])objectValue;
+                        double[] coordinates = (double[])objectValue;
                         int num = 0;
-                        int num2 = Information.UBound(array, 1);
+                        int num2 = Information.UBound(coordinates, 1);
                         int i = num;
                         while (i <= num2) {
-                            LineCoords.Add(array[i]);
+                            LineCoords.Add(coordinates[i]);
                             i = checked(i + 1);
                         }
                         result = 1;
                     } else if (Operators.CompareString(acadEntity.EntityName, "AcDbLine", false) == 0) {
                         BricscadDb.AcadLine acadLine = (BricscadDb.AcadLine)acadEntity;
-                        double[] array = (double[])acadLine.StartPoint;
-                        double[] array2 = (double[])acadLine.EndPoint;
-                        LineCoords.Add(array[0]);
-                        LineCoords.Add(array[1]);
-                        LineCoords.Add(array2[0]);
-                        LineCoords.Add(array2[1]);
+                        double[] startPoint = (double[])acadLine.StartPoint;
+                        double[] endPoint = (double[])acadLine.EndPoint;
+                        LineCoords.Add(startPoint[0]);
+                        LineCoords.Add(startPoint[1]);
+                        LineCoords.Add(endPoint[0]);
+                        LineCoords.Add(endPoint[1]);
                         result = 1;
                     } else {
                         result = 2;
