@@ -49,8 +49,7 @@ namespace bricscad_2023 {
                     // property; if either call throws, the connection is reported as failed.
                     this.CadApplication.Application.Visible = true;
                 } catch (Exception ex) {
-                    bool result = false;
-                    return result;
+                    return false;
                 }
                 // Activating the window is best effort. A failure here is swallowed, so a
                 // connection that succeeded still returns true.
@@ -236,7 +235,6 @@ namespace bricscad_2023 {
                     return arrayList;
                 }
                 int num = acadSelectionSet2.Count - 1;
-                int j;
                 int i = 0;
                 while (i <= num) {
                     // ElementAtOrDefault walks the set from the start on each call, so the whole
@@ -262,8 +260,7 @@ namespace bricscad_2023 {
                             Conversions.ToString(endPoint[2], System.Globalization.NumberFormatInfo.InvariantInfo)
                         });
                         list.Add(item);
-                        j = checked(i + 1);
-                        i = j;
+                        i = checked(i + 1);
                         continue;
                     } else {
                         this.Prompt("Objeto selecionado incompativel:");
