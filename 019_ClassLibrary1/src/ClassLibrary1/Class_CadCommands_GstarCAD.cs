@@ -166,8 +166,7 @@ namespace ClassLibrary1
                 string[] buffer;
                 if (RGB_color != "")
                 {
-                    string sorting = RGB_color;
-                    buffer = sorting.Split(',');
+                    buffer = RGB_color.Split(',');
                     cLayer = cad.ActiveDocument.Layers.Add(layerName);
                     GcadAcCmColor layerColor = cLayer.TrueColor;
                     layerColor.SetRGB(int.Parse(buffer[0]), int.Parse(buffer[1]), int.Parse(buffer[2]));
@@ -238,8 +237,7 @@ namespace ClassLibrary1
             public bool IsLayerOn(string LayerName)
             {
                 // Like LayerActive, this throws when the named layer is absent.
-                bool IsLayerOn = cad.ActiveDocument.Layers.Item(LayerName).LayerOn;
-                return IsLayerOn;
+                return cad.ActiveDocument.Layers.Item(LayerName).LayerOn;
             }
 
             public void layerOnOff(string LayerName, bool OnOff)
@@ -646,8 +644,7 @@ namespace ClassLibrary1
             {
                 // Without a base point the user picks both points that define the angle; the value
                 // is returned in radians.
-                double Retangle = cad.ActiveDocument.Utility.GetAngle(System.Reflection.Missing.Value, myPromt);
-                return Retangle;
+                return cad.ActiveDocument.Utility.GetAngle(System.Reflection.Missing.Value, myPromt);
             }
 
 
@@ -661,8 +658,7 @@ namespace ClassLibrary1
             {
                 // With a base point given, only the second point is picked and the angle is
                 // measured from strpoint2.
-                double Retangle = cad.ActiveDocument.Utility.GetAngle(strpoint2, myPromt);
-                return Retangle;
+                return cad.ActiveDocument.Utility.GetAngle(strpoint2, myPromt);
             }
 
 
