@@ -521,14 +521,12 @@ namespace ClassLibrary1
 			/// </summary>
 			public double GetAngle(string myPromt)
 			{
-				double result = ((ZALDELIX.IZcadUtility)application.ActiveDocument.Utility).GetAngle(System.Reflection.Missing.Value, myPromt);
-				return result;
+				return ((ZALDELIX.IZcadUtility)application.ActiveDocument.Utility).GetAngle(System.Reflection.Missing.Value, myPromt);
 			}
 
 			public double GetAngle2(string myPromt, double[] strpoint2)
 			{
-				double result = ((ZALDELIX.IZcadUtility)application.ActiveDocument.Utility).GetAngle(strpoint2, myPromt);
-				return result;
+				return ((ZALDELIX.IZcadUtility)application.ActiveDocument.Utility).GetAngle(strpoint2, myPromt);
 			}
 		}
 	}
