@@ -64,14 +64,13 @@ namespace pelvodex2022 {
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14092) + path.tessellate + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14120);
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14154) + path.altitudeMode + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14186);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14224);
-					int num = 0;
 					int num2 = checked(path.coordinates.Count - 1);
 					// coordinates is a flat list read in groups of three, each group written in
 					// stored order as one tuple. Its Count must be a multiple of 3, or the last
 					// group reads past the end and throws ArgumentOutOfRangeException. With an
 					// empty list the bound is -1, so the loop is skipped and no tuples are
 					// written.
-					for (int i = num; i <= num2; i = checked(i + 3))
+					for (int i = 0; i <= num2; i = checked(i + 3))
 					{
 						string text2 = doubleToString(path.coordinates[i]);
 						string text3 = doubleToString(path.coordinates[checked(i + 1)]);
@@ -146,9 +145,8 @@ namespace pelvodex2022 {
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15008) + kmlFolder.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15024);
 					if (myPlacemarkStyles.Count > 0)
 					{
-						int num = 0;
 						int num2 = checked(myPlacemarkStyles.Count - 1);
-						for (int i = num; i <= num2; i = checked(i + 1))
+						for (int i = 0; i <= num2; i = checked(i + 1))
 						{
 							KmlWriter writer = new KmlWriter();
 							text += writer.getPlacemarkStyleKml(myPlacemarkStyles[i]);
@@ -156,9 +154,8 @@ namespace pelvodex2022 {
 					}
 					if (myPathStyles.Count > 0)
 					{
-						int num3 = 0;
 						int num4 = checked(myPathStyles.Count - 1);
-						for (int i = num3; i <= num4; i = checked(i + 1))
+						for (int i = 0; i <= num4; i = checked(i + 1))
 						{
 							KmlWriter writer2 = new KmlWriter();
 							text += writer2.getPathStyleKml(myPathStyles[i]);
@@ -166,9 +163,8 @@ namespace pelvodex2022 {
 					}
 					if (myPlacemarks.Count > 0)
 					{
-						int num5 = 0;
 						int num6 = checked(myPlacemarks.Count - 1);
-						for (int i = num5; i <= num6; i = checked(i + 1))
+						for (int i = 0; i <= num6; i = checked(i + 1))
 						{
 							KmlWriter writer3 = new KmlWriter();
 							text += writer3.getPlacemarkKml(myPlacemarks[i]);
@@ -176,9 +172,8 @@ namespace pelvodex2022 {
 					}
 					if (myPaths.Count > 0)
 					{
-						int num7 = 0;
 						int num8 = checked(myPaths.Count - 1);
-						for (int i = num7; i <= num8; i = checked(i + 1))
+						for (int i = 0; i <= num8; i = checked(i + 1))
 						{
 							KmlWriter writer4 = new KmlWriter();
 							text += writer4.getPathKml(myPaths[i]);
@@ -469,9 +464,8 @@ namespace pelvodex2022 {
 			// With no backslash the bound is -1, the loop does nothing, and the script lands in
 			// the current directory.
 			lispFolderPath = "";
-			int num = 0;
 			int num2 = checked(array.Length - 2);
-			for (int i = num; i <= num2; i = checked(i + 1))
+			for (int i = 0; i <= num2; i = checked(i + 1))
 			{
 				lispFolderPath = lispFolderPath + array[i] + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15072);
 			}
