@@ -320,9 +320,8 @@ namespace elmeTo2020
 
                 checked
                 {
-                    int num = 0;
                     int num2 = selectionSet2.Count - 1;
-                    for (int i = num; i <= num2; i++)
+                    for (int i = 0; i <= num2; i++)
                     {
                         // ElementAtOrDefault enumerates the set from its start on every pass, so
                         // the cost grows with the square of the selection size.
@@ -420,9 +419,8 @@ namespace elmeTo2020
                             return text;
                         }
 
-                        int num2 = 0;
                         int num3 = selectionSet2.Count - 1;
-                        for (int i = num2; i <= num3; i++)
+                        for (int i = 0; i <= num3; i++)
                         {
                             BlockInsert blockInsert = (BlockInsert)selectionSet2.Cast<object>().ElementAtOrDefault(i);
                             Attributes attributes = blockInsert.GetAttributes();
@@ -474,9 +472,8 @@ namespace elmeTo2020
                             // The polyline vertices arrive as a flat array, so the list gets them
                             // in the same order as the array.
                             double[] array = (double[])this.cadApp.Library.ConvertPointsToArray(lwpolyline.Coordinates, false);
-                            int num = 0;
                             int num2 = Information.UBound(array, 1);
-                            for (int i = num; i <= num2; i++)
+                            for (int i = 0; i <= num2; i++)
                             {
                                 LineCoords.Add(array[i]);
                             }
