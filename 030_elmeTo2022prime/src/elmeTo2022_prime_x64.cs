@@ -147,12 +147,11 @@ namespace elmeTo2022_prime
                 // A one-second pause before exploding gives the application time to populate the
                 // selection after the insert.
                 global::System.Threading.Thread.Sleep(1000);
-                int num = 0;
                 int num2 = selectionSet2.Count - 1;
                 // Each pass re-enumerates the set to reach item i, so cost grows with the square
                 // of the insert count, and the cast expects every selected item to be a block
                 // insert.
-                for (int i = num; i <= num2; i++)
+                for (int i = 0; i <= num2; i++)
                 {
                     ((global::IntelliCAD.BlockInsert)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), i)).Explode();
                 }
@@ -380,9 +379,8 @@ namespace elmeTo2022_prime
                     };
                 }
                 global::System.Collections.Generic.List<string> list = new global::System.Collections.Generic.List<string>();
-                int num = 0;
                 int num2 = selectionSet2.Count - 1;
-                for (int i = num; i <= num2; i++)
+                for (int i = 0; i <= num2; i++)
                 {
                     global::IntelliCAD.Entity entity = (global::IntelliCAD.Entity)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), i);
                     if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName,
