@@ -323,9 +323,8 @@ namespace bricscad_2023 {
                     } catch (Exception ex) {
                         return "nao selecionou altura de texto";
                     }
-                    int num = 0;
                     int num2 = acadSelectionSet2.Count - 1;
-                    int i = num;
+                    int i = 0;
                     while (i <= num2) {
                         BricscadDb.AcadBlockReference acadBlockReference = (BricscadDb.AcadBlockReference)(((IEnumerable)acadSelectionSet2).Cast<object>().ElementAtOrDefault(i));
                         // Each POINT block is assumed to have at least one attribute. Its first
@@ -371,9 +370,8 @@ namespace bricscad_2023 {
                         // LINE branch below keeps the same 2D layout by dropping Z.
                         object objectValue = RuntimeHelpers.GetObjectValue(acadLWPolyline.Coordinates);
                         double[] coordinates = (double[])objectValue;
-                        int num = 0;
                         int num2 = Information.UBound(coordinates, 1);
-                        int i = num;
+                        int i = 0;
                         while (i <= num2) {
                             LineCoords.Add(coordinates[i]);
                             i = checked(i + 1);
