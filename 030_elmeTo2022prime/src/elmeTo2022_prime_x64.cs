@@ -475,11 +475,10 @@ namespace elmeTo2022_prime
                         Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
                         return result;
                     }
-                    int num = 0;
                     int num2 = selectionSet2.Count - 1;
-                    for (int rowz = num; rowz <= num2; rowz++)
+                    for (int i = 0; i <= num2; i++)
                     {
-                        global::IntelliCAD.BlockInsert blockInsert = (global::IntelliCAD.BlockInsert)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), rowz);
+                        global::IntelliCAD.BlockInsert blockInsert = (global::IntelliCAD.BlockInsert)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), i);
                         // Only the first attribute's height is read, so every block of this name
                         // must carry at least one attribute, and that first one sets the scale for
                         // the whole insert.
@@ -524,13 +523,12 @@ namespace elmeTo2022_prime
                         // library converts them, so the caller must know the stride; a line, by
                         // contrast, adds exactly four values.
                         double[] array = (double[])cadApp.Library.ConvertPointsToArray(lWPolyline.Coordinates, false);
-                        int num = 0;
                         int num2 = Microsoft.VisualBasic.Information.UBound(array, 1);
-                        for (int num3 = num; num3 <= num2; num3++)
+                        for (int i = 0; i <= num2; i++)
                         {
                             // Coordinates are appended, not replaced, so values from earlier calls
                             // stay in LineCoords unless the caller clears it.
-                            LineCoords.Add(array[num3]);
+                            LineCoords.Add(array[i]);
                         }
                         result = 1;
                     }
