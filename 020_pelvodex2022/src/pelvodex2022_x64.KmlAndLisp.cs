@@ -72,17 +72,17 @@ namespace pelvodex2022 {
 					// written.
 					for (int i = 0; i <= num2; i = checked(i + 3))
 					{
-						string text2 = doubleToString(path.coordinates[i]);
-						string text3 = doubleToString(path.coordinates[checked(i + 1)]);
-						string text4 = doubleToString(path.coordinates[checked(i + 2)]);
+						string x = doubleToString(path.coordinates[i]);
+						string y = doubleToString(path.coordinates[checked(i + 1)]);
+						string height = doubleToString(path.coordinates[checked(i + 2)]);
 						string[] array = new string[]
 						{
 							text,
-							text2,
+							x,
 							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14258),
-							text3,
+							y,
 							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14264),
-							text4,
+							height,
 							e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14270)
 						};
 						text = string.Concat(array);
