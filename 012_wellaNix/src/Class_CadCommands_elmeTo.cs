@@ -145,17 +145,13 @@ namespace wellaNix
                     }
                 }
                 IntelliCAD.SelectionSet loadedSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(412));
-                IntelliCAD.IIcadSelectionSet icadSelectionSet = loadedSet;
-                IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
-                object obj2 = null;
-                object obj3 = null;
                 short[] filterType = new short[1];
                 object[] filterData = new object[1];
                 // Group code 2 is the DXF block name. InsertBlock names the new block after the
                 // file, so this filter finds exactly the inserts of the file just loaded.
                 filterType[0] = 2;
                 filterData[0] = blockName;
-                icadSelectionSet.Select(type_, obj2, obj3, filterType, filterData);
+                loadedSet.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, filterType, filterData);
                 // The pause gives the CAD application time to finish the insert before the set is
                 // walked.
                 Thread.Sleep(1000);
@@ -464,17 +460,13 @@ namespace wellaNix
                     }
                 }
                 IntelliCAD.SelectionSet selectionSet = this.pCAD.ActiveDocument.SelectionSets.Add(RuntimeHelper.ekyHrWWdEQ(1610));
-                IntelliCAD.IIcadSelectionSet icadSelectionSet = selectionSet;
-                IntelliCAD.SelectionSetType type_ = IntelliCAD.SelectionSetType.vicSelectionSetAll;
-                object obj = null;
-                object obj2 = null;
                 short[] filterType = new short[1];
                 object[] filterData = new object[1];
                 // Filter group code 2 is the DXF block name, so only inserts of that one block
                 // name are collected.
                 filterType[0] = 2;
                 filterData[0] = RuntimeHelper.ekyHrWWdEQ(1628);
-                icadSelectionSet.Select(type_, obj, obj2, filterType, filterData);
+                selectionSet.Select(IntelliCAD.SelectionSetType.vicSelectionSetAll, null, null, filterType, filterData);
                 string result;
                 if (selectionSet.Count == 0)
                 {
