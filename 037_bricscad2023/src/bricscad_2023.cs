@@ -96,29 +96,29 @@ namespace bricscad_2023 {
                 // characters drawn from a 36-character pool. This makes each name unique, so Add
                 // does not collide with a set left by an earlier call. The set is deleted after
                 // the export.
-                string text = now.ToString("ddMMMyyy@HH-mm-ss~~fff");
+                string timeStamp = now.ToString("ddMMMyyy@HH-mm-ss~~fff");
                 Random random = new Random();
                 // Random.Next(0, 35) excludes its upper bound, so indexes 0..34 are used and the
                 // last character of the pool is never picked. VBMath.Randomize seeds only the VB
                 // Rnd generator and has no effect on this Random instance.
                 int num = random.Next(0, 35);
-                string text2 = "AVHICXOZGSB5RE3034M26LQW79NFKTUDPJ18";
-                string text3 = text2.Substring(num, 1);
+                string pool = "AVHICXOZGSB5RE3034M26LQW79NFKTUDPJ18";
+                string text3 = pool.Substring(num, 1);
                 Microsoft.VisualBasic.VBMath.Randomize();
                 int num2 = random.Next(0, 35);
-                string text4 = text2.Substring(num2, 1);
+                string text4 = pool.Substring(num2, 1);
                 Microsoft.VisualBasic.VBMath.Randomize();
                 int num3 = random.Next(0, 35);
-                string text5 = text2.Substring(num3, 1);
+                string text5 = pool.Substring(num3, 1);
                 Microsoft.VisualBasic.VBMath.Randomize();
                 int num4 = random.Next(0, 35);
-                string text6 = text2.Substring(num4, 1);
+                string text6 = pool.Substring(num4, 1);
                 Microsoft.VisualBasic.VBMath.Randomize();
                 int num5 = random.Next(0, 35);
-                string text7 = text2.Substring(num5, 1);
+                string text7 = pool.Substring(num5, 1);
                 int num6 = random.Next(0, 35);
-                string text8 = text2.Substring(num6, 1);
-                string longSelectString = text + text3 + text4 + text5 + text6 + text7 + text8;
+                string text8 = pool.Substring(num6, 1);
+                string longSelectString = timeStamp + text3 + text4 + text5 + text6 + text7 + text8;
                 BricscadApp.AcadSelectionSet selectionSet = CadApplication.ActiveDocument.SelectionSets.Add(longSelectString);
                 try {
                 // The wait gives the user time to switch to the CAD window before the on-screen
