@@ -247,9 +247,9 @@ namespace bricscad_2023 {
 
             /// <summary>The picked entity, its vertices added to the list; null (and a prompt) for another kind.</summary>
             private BricscadDb.AcadEntity PickLineOrPolyline(List<string> SegmentDescriptionList) {
-                object tmpobj, tmpvariant;
-                this.CadApplication.ActiveDocument.Utility.GetEntity(out tmpobj, out tmpvariant, "Διάλεξε αντικείμενο.");
-                BricscadDb.AcadEntity SelectedEntity = (BricscadDb.AcadEntity)tmpobj;
+                object picked, pickedPoint;
+                this.CadApplication.ActiveDocument.Utility.GetEntity(out picked, out pickedPoint, "Διάλεξε αντικείμενο.");
+                BricscadDb.AcadEntity SelectedEntity = (BricscadDb.AcadEntity)picked;
                 double[] SelectedEntityPoints;
                 if (SelectedEntity.ObjectName == "AcDbPolyline") {
                     SelectedEntityPoints = (double[])((BricscadDb.AcadLWPolyline)SelectedEntity).Coordinates;
