@@ -465,18 +465,18 @@ namespace ClassLibrary1
                 Polyline.Closed = closed;
                 Polyline.Elevation = elevation;
                 Polyline.Update();
-                double[] getAWindow1 = { };
-                double[] getAWindow2 = { };
+                double[] minPoint = { };
+                double[] maxPoint = { };
                 // The view is zoomed to the bounding box of the new polyline only on request,
                 // leaving the current view untouched otherwise.
                 if (zoomToLine == true)
                 {
-                    object boxMinPoint = getAWindow1;
-                    object boxMaxPoint = getAWindow2;
+                    object boxMinPoint = minPoint;
+                    object boxMaxPoint = maxPoint;
                     Polyline.GetBoundingBox(out boxMinPoint, out boxMaxPoint);
-                    getAWindow2 = (double[])boxMaxPoint;
-                    getAWindow1 = (double[])boxMinPoint;
-                    cad.ZoomWindow(getAWindow1, getAWindow2);
+                    maxPoint = (double[])boxMaxPoint;
+                    minPoint = (double[])boxMinPoint;
+                    cad.ZoomWindow(minPoint, maxPoint);
                 }
             }
 
