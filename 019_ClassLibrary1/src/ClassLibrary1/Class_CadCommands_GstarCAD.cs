@@ -97,15 +97,15 @@ namespace ClassLibrary1
 
             public void getImageProperties(ref double[] minPoint, ref double[] maxPoint, ref double[] InsertionPoint, ref double imageWidth, ref double imageHeight, ref string imagePath, ref double imageScale, ref string returnedMessage, string myPrompt)
             {
-                object UserHasSelect;
-                UserHasSelect = new object();
+                object pickedPoint;
+                pickedPoint = new object();
                 GcadEntity AcadObj = default(GcadEntity);
                 try
                 {
                     // GetEntity fills its out parameters as plain objects, so the result goes
                     // through a temporary object and is cast back to GcadEntity afterwards.
                     object tempRefParam = AcadObj;
-                    cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out UserHasSelect, myPrompt);
+                    cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out pickedPoint, myPrompt);
                     AcadObj = (GcadEntity)tempRefParam;
                 }
                 catch (Exception ex)
@@ -534,9 +534,9 @@ namespace ClassLibrary1
                 GcadLWPolyline gcadLWPolyline = null;
                 GcadEntity ent = null;
                 linearPoints = new List<string>();
-                object UserHasSelect;
+                object pickedPoint;
                 object tempRefParam = ent;
-                cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out UserHasSelect, "Select a  Line or LWPolyline");
+                cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out pickedPoint, "Select a  Line or LWPolyline");
                 // GetEntity throws when the user picks nothing or cancels; this method does not
                 // catch it, so the exception reaches the caller.
                 ent = (GcadEntity)tempRefParam;
@@ -593,9 +593,9 @@ namespace ClassLibrary1
                 GcadEntity ent = null;
                 double[] polyPoints = default;
                 linearPoints = new List<string>();
-                object UserHasSelect;
+                object pickedPoint;
                 object tempRefParam = ent;
-                cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out UserHasSelect, "Select a  Line or LWPolyline");
+                cad.ActiveDocument.Utility.GetEntity(out tempRefParam, out pickedPoint, "Select a  Line or LWPolyline");
                 ent = (GcadEntity)tempRefParam;
 
                 if (string.Compare(ent.ObjectName, "AcDbPolyline", false) == 0)
