@@ -504,20 +504,20 @@ namespace pelvodex2022
 						while ((ForObjIndex1 <= Index02))
 						{
 							double currentTextHeight = default;
-							IntelliCAD.BlockInsert txt = (IntelliCAD.BlockInsert)(ssxdata.Cast<object>().ElementAtOrDefault(ForObjIndex1));
-							IntelliCAD.Attributes mtxt = txt.GetAttributes();
+							IntelliCAD.BlockInsert blockInsert = (IntelliCAD.BlockInsert)(ssxdata.Cast<object>().ElementAtOrDefault(ForObjIndex1));
+							IntelliCAD.Attributes attributes = blockInsert.GetAttributes();
 							// The scale factor is the requested height over the current one; for a
 							// current height of 0.5 and a request of 2.0 the insert is scaled by 4
 							// about its insertion point. Each insert must have at least one
 							// attribute.
-							currentTextHeight = mtxt.Item(0).Height;
+							currentTextHeight = attributes.Item(0).Height;
 							// The optional pause in milliseconds lets the application keep up
 							// between scale operations.
 							if ((changePointsTextHeightWait == true))
 							{
 								System.Threading.Thread.Sleep(timeWaitOrderExecute);
 							}
-							txt.ScaleEntity(txt.InsertionPoint, (txtHt / currentTextHeight));
+							blockInsert.ScaleEntity(blockInsert.InsertionPoint, (txtHt / currentTextHeight));
 							ForObjIndex1 += 1;
 						}
 					}
