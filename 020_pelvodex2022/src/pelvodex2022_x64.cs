@@ -400,11 +400,11 @@ namespace pelvodex2022
 						int ForObjIndex1 = Index01;
 						while ((ForObjIndex1 <= Index02))
 						{
-							IntelliCAD.Entity obj3 = (IntelliCAD.Entity)(breakSet.Cast<object>().ElementAtOrDefault(ForObjIndex1));
+							IntelliCAD.Entity entity = (IntelliCAD.Entity)(breakSet.Cast<object>().ElementAtOrDefault(ForObjIndex1));
 
 							// Any entity other than a line aborts the whole selection, and lines
 							// gathered so far are still returned alongside status "0".
-							if ((Operators.CompareString(obj3.EntityName, "AcDbLine", TextCompare: false) == 0))
+							if ((Operators.CompareString(entity.EntityName, "AcDbLine", TextCompare: false) == 0))
 							{
 								IntelliCAD.Line line02 = (IntelliCAD.Line)(breakSet.Cast<object>().ElementAtOrDefault(ForObjIndex1));
 								var pt01 = line02.StartPoint;
@@ -540,9 +540,9 @@ namespace pelvodex2022
 					IntelliCAD.Point p =
 						(IntelliCAD.Point)Activator.CreateInstance(Type.GetTypeFromCLSID(clsid));
 					var utility = cad0.ActiveDocument.Utility;
-					object miss = entity;
-					(utility as IntelliCAD.IIcadUtility).GetEntity(ref miss, ref p, "Select Line/Lwpoly ");
-					entity = (IntelliCAD.Entity)miss;
+					object pickedEntity = entity;
+					(utility as IntelliCAD.IIcadUtility).GetEntity(ref pickedEntity, ref p, "Select Line/Lwpoly ");
+					entity = (IntelliCAD.Entity)pickedEntity;
 					if (Operators.CompareString(entity.EntityName, "AcDbPolyline", TextCompare: false) == 0)
 					{
 						IntelliCAD.LWPolyline LWPLoc = (IntelliCAD.LWPolyline)entity;
