@@ -99,15 +99,15 @@ namespace pelvodex2019
             public void getImageProperties(ref double[] minPoint, ref double[] maxPoint, ref double[] InsertionPoint, ref double imageWidth, ref double imageHeight, ref string imagePath, ref double imageScale, ref string returnedMessage, string myPrompt)
             {
                 IntelliCAD.Entity imgEntity = null;
-                object imgEntity2 = null;
+                object imgPickPoint = null;
                 try
                 {
                     object entityObject = imgEntity;
-                    IntelliCAD.Point pickPoint = (IntelliCAD.Point)imgEntity2;
+                    IntelliCAD.Point pickPoint = (IntelliCAD.Point)imgPickPoint;
                     // GetEntity throws when the user cancels or picks nothing. The catch turns
                     // that into a message and leaves all other out values untouched.
                     myCad.ActiveDocument.Utility.GetEntity(ref entityObject, ref pickPoint, myPrompt);
-                    imgEntity2 = pickPoint;
+                    imgPickPoint = pickPoint;
                     imgEntity = (IntelliCAD.Entity)entityObject;
                 }
                 catch (Exception ex5)
