@@ -468,14 +468,14 @@ namespace pelvodex2020
 
                     if (pickedEntity.EntityName == "AcDbPolyline")
                     {
-                        IntelliCAD.LWPolyline selectedLine = (IntelliCAD.LWPolyline)entities;
+                        IntelliCAD.LWPolyline selectedPolyline = (IntelliCAD.LWPolyline)entities;
 
 
 
 
                         // The polyline vertices arrive as one flat array of numbers, which is
                         // copied into LineCoords in the same order.
-                        double[] CoordArray = (double[])_cadApp_pelvodex.Library.ConvertPointsToArray(selectedLine.Coordinates, false);
+                        double[] CoordArray = (double[])_cadApp_pelvodex.Library.ConvertPointsToArray(selectedPolyline.Coordinates, false);
 
 
                         for (int i = 0; (i <= Information.UBound(CoordArray, 1)); i++)
