@@ -75,13 +75,13 @@ Partial Public Class Class_XomatismoiLorlefen
 
         ' -- Local Functions --
 
-        Dim surfaceLookups As dc = SurfaceTools(coordEpsilon)
-        Dim xm_pointAddDetectingDoubles As Action(Of List(Of xPoint), Double, Double, Double) = AddressOf surfaceLookups.agk
+        Dim surfaceLookups As SurfaceLookup = SurfaceTools(coordEpsilon)
+        Dim xm_pointAddDetectingDoubles As Action(Of List(Of xPoint), Double, Double, Double) = AddressOf surfaceLookups.AddPointDetectingDoubles
 
         Dim localFunctionIntersectTriangleAndLine =
             Function(surface As List(Of xTriangle), startPoint As xPoint, dirX As Double, dirY As Double,
                      maxLength As Double, ByRef zValue As Double) As Boolean
-                Return surfaceLookups.ago(surface, startPoint, dirX, dirY, maxLength, zValue)
+                Return surfaceLookups.ElevationOnOrNextToSurface(surface, startPoint, dirX, dirY, maxLength, zValue)
             End Function
 
         ' Projection of a point on the grammi diatomis: X = distance along the line, Y = elevation

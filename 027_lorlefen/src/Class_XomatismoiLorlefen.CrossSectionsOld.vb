@@ -45,7 +45,7 @@ Partial Public Class Class_XomatismoiLorlefen
         ' within 1e-9 of either segment end out of the interior list.
         Dim eps_len As Double = 0.000000001
         Dim eps_param As Double = 0.000000001
-        Dim surfaceLookups As dc = SurfaceTools(eps_len)
+        Dim surfaceLookups As SurfaceLookup = SurfaceTools(eps_len)
 
         ' ------------------- Βήμα 1: ετοιμάζουμε polygon οριοθέτησης (closed polyline) -------------------
         ' Μορφή: closedPolyline = list of points; τελευταίο point ίσο με πρώτο
@@ -193,10 +193,10 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim paxisXarxikisModified As Double
 
             ' ---------------------------- Εντοπισμός I1 pIntersection1
-            Yep_arxikis_epifaneias = surfaceLookups.ago(arxikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXarxikis)
+            Yep_arxikis_epifaneias = surfaceLookups.ElevationOnOrNextToSurface(arxikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXarxikis)
             ' The existing profile starts at pIntersection1. If no elevation is found there, the
             ' point gets Z = 0.0 rather than being left out.
-            surfaceLookups.agk(coordListArxikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_arxikis_epifaneias, paxisXarxikis, 0.0))
+            surfaceLookups.AddPointDetectingDoubles(coordListArxikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_arxikis_epifaneias, paxisXarxikis, 0.0))
 
             ' Each entry is (s, X, Y, Z), so the hits can be ordered along the segment before
             ' being appended.
@@ -257,14 +257,14 @@ Partial Public Class Class_XomatismoiLorlefen
             outOfmerosIntList.Sort(Function(a, b) a.Item1.CompareTo(b.Item1))
             ' Προσθήκη τομών (χωρίς s)
             For Each pt In outOfmerosIntList
-                surfaceLookups.agk(coordListArxikisOffsetZ, pt.Item2, pt.Item3, pt.Item4)
+                surfaceLookups.AddPointDetectingDoubles(coordListArxikisOffsetZ, pt.Item2, pt.Item3, pt.Item4)
             Next
 
             ' ---------------------------- Εντοπισμός I2 pIntersection2
-            Yep_arxikis_epifaneias = surfaceLookups.ago(arxikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXarxikisModified)
+            Yep_arxikis_epifaneias = surfaceLookups.ElevationOnOrNextToSurface(arxikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXarxikisModified)
             ' The end point is looked up with the direction reversed, pointing back into the
             ' segment.
-            surfaceLookups.agk(coordListArxikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_arxikis_epifaneias, paxisXarxikisModified, 0.0))
+            surfaceLookups.AddPointDetectingDoubles(coordListArxikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_arxikis_epifaneias, paxisXarxikisModified, 0.0))
 
             ' ========================== Τελική επιφάνεια ===========================================
             Dim coordListTelikisOffsetZ As New List(Of xPoint)
@@ -273,10 +273,10 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim paxisXtelikisModified As Double
 
             ' ---------------------------- Εντοπισμός I2 pIntersection2
-            Yep_telikis_epifaneias = surfaceLookups.ago(telikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXtelikis)
+            Yep_telikis_epifaneias = surfaceLookups.ElevationOnOrNextToSurface(telikiEpifaneia, pIntersection2, -dx, -dy, segLen, paxisXtelikis)
             ' If no design elevation is found at pIntersection2, this point also falls back to Z =
             ' 0.0.
-            surfaceLookups.agk(coordListTelikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_telikis_epifaneias, paxisXtelikis, 0.0))
+            surfaceLookups.AddPointDetectingDoubles(coordListTelikisOffsetZ, pIntersection2.X, pIntersection2.Y, If(Yep_telikis_epifaneias, paxisXtelikis, 0.0))
 
 
             Dim outOfmerosIntListArxikis As New List(Of Tuple(Of Double, Double, Double, Double))
@@ -329,12 +329,12 @@ Partial Public Class Class_XomatismoiLorlefen
             ' 3. Προσθήκη με αντίστροφη σειρά (από I2 προς I1)
             For i As Integer = outOfmerosIntListArxikis.Count - 1 To 0 Step -1
                 Dim ptArxikis = outOfmerosIntListArxikis(i)
-                surfaceLookups.agk(coordListTelikisOffsetZ, ptArxikis.Item2, ptArxikis.Item3, ptArxikis.Item4)
+                surfaceLookups.AddPointDetectingDoubles(coordListTelikisOffsetZ, ptArxikis.Item2, ptArxikis.Item3, ptArxikis.Item4)
             Next
 
             ' --- Εντοπισμός I1 pIntersection1
-            Yep_telikis_epifaneias = surfaceLookups.ago(telikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXtelikisModified)
-            surfaceLookups.agk(coordListTelikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_telikis_epifaneias, paxisXtelikisModified, 0.0))
+            Yep_telikis_epifaneias = surfaceLookups.ElevationOnOrNextToSurface(telikiEpifaneia, pIntersection1, dx, dy, segLen, paxisXtelikisModified)
+            surfaceLookups.AddPointDetectingDoubles(coordListTelikisOffsetZ, pIntersection1.X, pIntersection1.Y, If(Yep_telikis_epifaneias, paxisXtelikisModified, 0.0))
 
             ' Προβολή των σημείων στο επίπεδο της διατομής και σχηματισμός περιγράμματος
             Dim PerigrammaDiatomis As New List(Of xPoint)

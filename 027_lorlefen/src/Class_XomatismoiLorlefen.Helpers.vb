@@ -8,14 +8,14 @@ Partial Public Class Class_XomatismoiLorlefen
     End Function
 
     ''' <summary>
-    ''' The surface look-ups of the section calculations (dc: point on or next to a triangle, point
+    ''' The surface look-ups of the section calculations (SurfaceLookup: point on or next to a triangle, point
     ''' append that skips doubles), with eps as the tolerance for coincident points and degenerate lengths.
     ''' </summary>
-    Private Shared Function SurfaceTools(eps As Double) As dc
-        Dim tools As New dc(Nothing) With {.age = eps, .agf = eps, .agh = eps}
-        tools.agg = AddressOf tools.agl
-        tools.agi = AddressOf tools.agm
-        tools.agj = AddressOf tools.agn
+    Private Shared Function SurfaceTools(eps As Double) As SurfaceLookup
+        Dim tools As New SurfaceLookup(Nothing) With {.duplicateTolerance = eps, .degenerateTolerance = eps, .edgeTolerance = eps}
+        tools.elevationInTriangle = AddressOf tools.TriangleElevation
+        tools.elevationOnSurface = AddressOf tools.SurfaceElevation
+        tools.projectionOnSegment = AddressOf tools.ProjectOnSegment
         Return tools
     End Function
 

@@ -13,12 +13,12 @@ Imports netDxf.Collections
 Partial Public Class Class_XomatismoiLorlefen
 
     ''' <summary>
-    ''' dc.agm matches this signature.
+    ''' SurfaceLookup.SurfaceElevation matches this signature.
     ''' </summary>
     Friend Delegate Function SurfaceElevationFinder(surface As List(Of xTriangle), qx As Double, qy As Double, ByRef outZ As Double) As Boolean
 
     ''' <summary>
-    ''' dc.agn matches this signature.
+    ''' SurfaceLookup.ProjectOnSegment matches this signature.
     ''' </summary>
     Friend Delegate Function SegmentProjectionTest(a As xPoint, b As xPoint, p As xPoint, ByRef u As Double) As Boolean
 
@@ -497,33 +497,33 @@ Partial Public Class Class_XomatismoiLorlefen
         End Function
     End Class
 
-    Friend NotInheritable Class dc
+    Friend NotInheritable Class SurfaceLookup
 
-        Public age As Double
-        Public agf As Double
-        Public agg As Func(Of xTriangle, Double, Double, Tuple(Of Boolean, Double))
-        Public agh As Double
-        Public agi As SurfaceElevationFinder
-        Public agj As SegmentProjectionTest
+        Public duplicateTolerance As Double
+        Public degenerateTolerance As Double
+        Public elevationInTriangle As Func(Of xTriangle, Double, Double, Tuple(Of Boolean, Double))
+        Public edgeTolerance As Double
+        Public elevationOnSurface As SurfaceElevationFinder
+        Public projectionOnSegment As SegmentProjectionTest
 
-        Public Sub New(other As dc)
+        Public Sub New(other As SurfaceLookup)
             If other IsNot Nothing Then
-                age = other.age
-                agf = other.agf
-                agg = other.agg
-                agh = other.agh
-                agi = other.agi
-                agj = other.agj
+                duplicateTolerance = other.duplicateTolerance
+                degenerateTolerance = other.degenerateTolerance
+                elevationInTriangle = other.elevationInTriangle
+                edgeTolerance = other.edgeTolerance
+                elevationOnSurface = other.elevationOnSurface
+                projectionOnSegment = other.projectionOnSegment
             End If
         End Sub
 
         ''' <summary>
-        ''' Skips the point when one already lies within age in both X and Y. The existing point's Z
+        ''' Skips the point when one already lies within duplicateTolerance in both X and Y. The existing point's Z
         ''' is kept.
         ''' </summary>
-        Friend Sub agk(lst As List(Of xPoint), x As Double, y As Double, z As Double)
+        Friend Sub AddPointDetectingDoubles(lst As List(Of xPoint), x As Double, y As Double, z As Double)
             For Each existing As xPoint In lst
-                If Math.Abs(existing.X - x) <= age AndAlso Math.Abs(existing.Y - y) <= age Then Return
+                If Math.Abs(existing.X - x) <= duplicateTolerance AndAlso Math.Abs(existing.Y - y) <= duplicateTolerance Then Return
             Next
             lst.Add(New xPoint With {.X = x, .Y = y, .Z = z})
         End Sub
@@ -531,7 +531,7 @@ Partial Public Class Class_XomatismoiLorlefen
         ''' <summary>
         ''' Barycentric test. det is twice the signed area, and a near-zero det counts as a miss.
         ''' </summary>
-        Friend Function agl(tr As xTriangle, qx As Double, qy As Double) As Tuple(Of Boolean, Double)
+        Friend Function TriangleElevation(tr As xTriangle, qx As Double, qy As Double) As Tuple(Of Boolean, Double)
             Dim x1 As Double = tr.Vertice1.X
             Dim y1 As Double = tr.Vertice1.Y
             Dim x2 As Double = tr.Vertice2.X
@@ -540,7 +540,7 @@ Partial Public Class Class_XomatismoiLorlefen
             Dim y3 As Double = tr.Vertice3.Y
             Dim det As Double = (y2 - y3) * (x1 - x3) + (x3 - x2) * (y1 - y3)
             Dim result As Tuple(Of Boolean, Double)
-            If Math.Abs(det) < agf Then
+            If Math.Abs(det) < degenerateTolerance Then
                 result = Tuple.Create(False, 0.0)
             Else
                 Dim w1 As Double = ((y2 - y3) * (qx - x3) + (x3 - x2) * (qy - y3)) / det
@@ -563,9 +563,9 @@ Partial Public Class Class_XomatismoiLorlefen
         ''' The first containing triangle in list order wins. outZ is left untouched when nothing is
         ''' found.
         ''' </summary>
-        Friend Function agm(surface As List(Of xTriangle), qx As Double, qy As Double, ByRef outZ As Double) As Boolean
+        Friend Function SurfaceElevation(surface As List(Of xTriangle), qx As Double, qy As Double, ByRef outZ As Double) As Boolean
             For Each tri As xTriangle In surface
-                Dim hit As Tuple(Of Boolean, Double) = agg.Invoke(tri, qx, qy)
+                Dim hit As Tuple(Of Boolean, Double) = elevationInTriangle.Invoke(tri, qx, qy)
                 If hit.Item1 Then
                     outZ = hit.Item2
                     Return True
@@ -575,39 +575,39 @@ Partial Public Class Class_XomatismoiLorlefen
         End Function
 
         ''' <summary>
-        ''' Same test as db.agb, but it also returns u. u is 0 for a segment shorter than agf, and
-        ''' otherwise may reach -agh or 1+agh.
+        ''' Same test as db.agb, but it also returns u. u is 0 for a segment shorter than degenerateTolerance, and
+        ''' otherwise may reach -edgeTolerance or 1+edgeTolerance.
         ''' </summary>
-        Friend Function agn(A As xPoint, B As xPoint, P As xPoint, ByRef u As Double) As Boolean
+        Friend Function ProjectOnSegment(A As xPoint, B As xPoint, P As xPoint, ByRef u As Double) As Boolean
             Dim segX As Double = B.X - A.X
             Dim segY As Double = B.Y - A.Y
             Dim relX As Double = P.X - A.X
             Dim relY As Double = P.Y - A.Y
             Dim lenSq As Double = segX * segX + segY * segY
             Dim result As Boolean
-            If lenSq < agf Then
+            If lenSq < degenerateTolerance Then
                 u = 0
-                result = Math.Sqrt((P.X - A.X) ^ 2 + (P.Y - A.Y) ^ 2) <= agh
+                result = Math.Sqrt((P.X - A.X) ^ 2 + (P.Y - A.Y) ^ 2) <= edgeTolerance
             Else
                 u = (relX * segX + relY * segY) / lenSq
-                If u < -agh OrElse u > 1 + agh Then
+                If u < -edgeTolerance OrElse u > 1 + edgeTolerance Then
                     result = False
                 Else
                     Dim projX As Double = A.X + u * segX
                     Dim projY As Double = A.Y + u * segY
-                    result = Math.Sqrt((P.X - projX) ^ 2 + (P.Y - projY) ^ 2) <= agh
+                    result = Math.Sqrt((P.X - projX) ^ 2 + (P.Y - projY) ^ 2) <= edgeTolerance
                 End If
             End If
             Return result
         End Function
 
         ''' <summary>
-        ''' Tries three lookups in order: inside a triangle via agi, then on any triangle edge via
-        ''' agj, then once more with the point nudged along the inward direction. The first success
+        ''' Tries three lookups in order: inside a triangle via elevationOnSurface, then on any triangle edge via
+        ''' projectionOnSegment, then once more with the point nudged along the inward direction. The first success
         ''' sets outZ.
         ''' </summary>
-        Friend Function ago(surface As List(Of xTriangle), P As xPoint, inwardUX As Double, inwardUY As Double, inwardMaxStep As Double, ByRef outZ As Double) As Boolean
-            If agi.Invoke(surface, P.X, P.Y, outZ) Then
+        Friend Function ElevationOnOrNextToSurface(surface As List(Of xTriangle), P As xPoint, inwardUX As Double, inwardUY As Double, inwardMaxStep As Double, ByRef outZ As Double) As Boolean
+            If elevationOnSurface.Invoke(surface, P.X, P.Y, outZ) Then
                 Return True
             Else
                 For Each tri As xTriangle In surface
@@ -617,8 +617,8 @@ Partial Public Class Class_XomatismoiLorlefen
                     edges(2) = Tuple.Create(tri.Vertice3, tri.Vertice1)
                     For k As Integer = 0 To 2
                         Dim param As Double = 0
-                        If agj.Invoke(edges(k).Item1, edges(k).Item2, P, param) Then
-                            ' param is not clamped to 0..1, so a point within agh beyond an edge
+                        If projectionOnSegment.Invoke(edges(k).Item1, edges(k).Item2, P, param) Then
+                            ' param is not clamped to 0..1, so a point within edgeTolerance beyond an edge
                             ' end gets a Z extrapolated slightly past that end.
                             outZ = edges(k).Item1.Z + param * (edges(k).Item2.Z - edges(k).Item1.Z)
                             Return True
@@ -634,7 +634,7 @@ Partial Public Class Class_XomatismoiLorlefen
                 nudged.X = P.X + inwardUX * stepSize
                 nudged.Y = P.Y + inwardUY * stepSize
                 nudged.Z = 0
-                If agi.Invoke(surface, nudged.X, nudged.Y, outZ) Then Return True Else Return False
+                If elevationOnSurface.Invoke(surface, nudged.X, nudged.Y, outZ) Then Return True Else Return False
             End If
         End Function
 
