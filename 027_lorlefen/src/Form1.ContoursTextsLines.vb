@@ -118,8 +118,8 @@ Partial Public Class Form1
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem_Click(sender As Object, e As EventArgs)
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-            If is_valid_version = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
@@ -148,10 +148,10 @@ Partial Public Class Form1
 
     Private Sub TestPointInTriangleToolStripMenuItem_Click(sender As Object, e As EventArgs)
         If cadCommands Is Nothing Then Exit Sub
-        Dim is_valid_version As Boolean = cadCommands.connect2Cad()
+        Dim connected As Boolean = cadCommands.connect2Cad()
         Dim trianglePoints As Double()
         Dim message As String
-        If is_valid_version = False Then
+        If connected = False Then
             ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
         Else
@@ -214,8 +214,8 @@ Partial Public Class Form1
     Private Sub LayerManagerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LayerManagerToolStripMenuItem.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-            If is_valid_version = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
@@ -237,8 +237,8 @@ Partial Public Class Form1
 
     Private Sub ΕισαγωγήTextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΕισαγωγήTextToolStripMenuItem.Click
         Try
-            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-            If is_valid_version = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
@@ -256,8 +256,8 @@ Partial Public Class Form1
     Private Sub ΛίσταTextΣχεδίουToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΛίσταTextΣχεδίουToolStripMenuItem1.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-            If is_valid_version = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
@@ -280,8 +280,8 @@ Partial Public Class Form1
     Private Sub ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣχεδίασηΓραμμήςΑπόΣημείαToolStripMenuItem.Click
         If cadCommands Is Nothing Then Exit Sub
         Try
-            Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-            If is_valid_version = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(unsupportedVersionMessage, "")
                 Exit Sub
             End If
@@ -312,8 +312,8 @@ Partial Public Class Form1
         Threading.Thread.CurrentThread.CurrentCulture = Culture
         Threading.Thread.CurrentThread.CurrentUICulture = Culture
 
-        Dim is_valid_version As Boolean = cadCommands.connect2Cad()
-        If is_valid_version = False Then
+        Dim connected As Boolean = cadCommands.connect2Cad()
+        If connected = False Then
             ShowMessage(unsupportedVersionMessage, "")
             Me.Show()
             Exit Sub

@@ -283,10 +283,10 @@ Inherits Form
     End Sub
 
     Private Sub CheckConnection_Click(sender As Object, e As EventArgs)
-        Dim ps As Boolean
-        ps = cadCommands.connect2Cad()
+        Dim connected As Boolean
+        connected = cadCommands.connect2Cad()
         ' MsgBox shows the Boolean as True or False.
-        MsgBox(ps)
+        MsgBox(connected)
     End Sub
 
     Private Sub EmptyClick22(sender As Object, e As EventArgs)

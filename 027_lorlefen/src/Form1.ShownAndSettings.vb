@@ -18,8 +18,8 @@ Partial Public Class Form1
             System.Threading.Thread.CurrentThread.CurrentUICulture = customCulture
             ' When the CAD program is busy or cannot be reached, the macro is not sent. The user
             ' gets the connection message instead.
-            Dim acadext1 As Boolean = cadCommands.connect2Cad()
-            If acadext1 = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(sConnectionLangDialog, "")
                 MyBase.Show()
             Else
@@ -55,8 +55,8 @@ Partial Public Class Form1
     Private Sub ΓραμμήνToolStripMenuItem_Click(sender As Object, e As EventArgs)
 
         Try
-            Dim acadext1 As Boolean = cadCommands.connect2Cad()
-            If acadext1 = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(sConnectionLangDialog, "")
             Else
                 ' Only one line window is allowed. A second click while it is open does nothing,

@@ -233,9 +233,9 @@ Partial Public Class Form_GoogleMap_2
         End Try
 
         Try
-            Dim Exist3 As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
-            If Exist3 = False Then
+            If connected = False Then
                 Class_Varius.lorlefen_message5(messageFormName, msg_no_active_document, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized

@@ -45,10 +45,10 @@ Partial Public Class Form_GoogleMap_2
             dx2.X = _wg2gs.xegsa(topLeft.X, topLeft.Y)
             dx2.Y = _wg2gs.yegsa(topLeft.X, topLeft.Y)
 
-            Dim btn As Boolean
-            btn = cadCommands.connect2Cad()
+            Dim connected As Boolean
+            connected = cadCommands.connect2Cad()
 
-            If btn = False Then
+            If connected = False Then
                 ShowMessage(saveOffMessage, "")
                 Me.Show()
                 Return

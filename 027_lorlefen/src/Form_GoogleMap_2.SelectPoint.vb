@@ -27,8 +27,8 @@ Partial Public Class Form_GoogleMap_2
         End Try
         Try
             'διαβάζω απο τον AutoCAD την γραμμή εντολών το πρώτο σημείο που επιλέχθηκε
-            Dim acDocument_Locked As Boolean = cadCommands.connect2Cad()
-            If acDocument_Locked = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 Class_Varius.lorlefen_message5(cad_version, string_errorReadingOfAcadCommandLinePoint, "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized

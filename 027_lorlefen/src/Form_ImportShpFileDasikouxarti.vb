@@ -234,11 +234,11 @@ Public Class Form_ImportShpFileDasikouxarti
 
 
             '-----Import Dxf arxeiou --------
-            Dim import_result As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
             ' A False result is reported as CAD not being found, and the form is shown again so
             ' the user can retry.
-            If import_result = False Then
+            If connected = False Then
                 ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Exit Sub

@@ -26,8 +26,8 @@ Public Class Form_SelectAnotherOrio
 
             ' False marks the neighbouring-office path; Button1 sets True.
             Form_stixia_idioktisias.brokewhile = False
-            Dim isAllowed As Boolean = cadCommands.connect2Cad()
-            If isAllowed = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 Module_Globals.ShowMessage(Module_Globals.CommandFailedText, "")
                 Module_Globals.stDrawBlock70Pressed = True
                 Me.Show()

@@ -84,9 +84,9 @@ Public Class Form_kannabos
 
 
             ' When no CAD answers, the form is shown again and nothing is drawn.
-            Dim red As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
-            If red = False Then
+            If connected = False Then
                 ShowMessage(NoCadConnectionMessage, "")
                 MyBase.Show()
                 Exit Sub

@@ -120,11 +120,11 @@ Public Class Form_ktimaLayers
 
             End If
 
-            Dim x1 As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
 
             ' Re-showing the form keeps the user's choices while they open a drawing.
-            If x1 = False Then
+            If connected = False Then
                 ShowMessage(NoCadConnectionMessage, "")
                 Me.Show()
                 Exit Sub

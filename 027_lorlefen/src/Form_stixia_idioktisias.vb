@@ -36,9 +36,9 @@ Public Class Form_stixia_idioktisias
             Me.Hide()
 
             ' A False result ends the pass before anything is selected.
-            Dim openForm As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
-            If openForm = False Then
+            If connected = False Then
 
                 ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 BrakeTheProgram = True
@@ -480,9 +480,9 @@ Public Class Form_stixia_idioktisias
             Form1.TopMost = True
             Me.Hide()
 
-            Dim openForm As Boolean = cadCommands.connect2Cad()
+            Dim connected As Boolean = cadCommands.connect2Cad()
 
-            If openForm = False Then
+            If connected = False Then
 
                 ShowMessageDialog(Userlogin_timirio_entoles_xrisis, "")
                 MyBase.Show()

@@ -81,8 +81,8 @@ Public Class isoipsis
             ' The dialog is hidden while the user selects in the CAD program. It is shown again if
             ' selection is not active.
             Me.Hide()
-            Dim cselect_activation As Boolean = cadCommands.connect2Cad()
-            If cselect_activation = False Then
+            Dim connected As Boolean = cadCommands.connect2Cad()
+            If connected = False Then
                 ShowMessage(textbox_print_minimenu_general, "")
                 Me.Show()
                 Exit Sub
