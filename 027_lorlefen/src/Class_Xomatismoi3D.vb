@@ -8,7 +8,7 @@ Public Class Class_Xomatismoi3D
     ''' The page loads three.js and OrbitControls from unpkg by script tag, so the viewer only works
     ''' when that host is reachable.
     ''' </summary>
-    Public Shared Function BuildViewerHtml_Step3() As String
+    Public Shared Function BuildViewerHtml() As String
         Return "<!DOCTYPE html><html><head><meta charset='utf-8'>" &
         "<script src='https://unpkg.com/three@0.158.0/build/three.min.js'></script>" &
         "<script src='https://unpkg.com/three@0.158.0/examples/js/controls/OrbitControls.js'></script>" &

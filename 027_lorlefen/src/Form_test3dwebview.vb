@@ -136,8 +136,8 @@ Public Class Form_test3dwebview
                     TextBox1.AppendText($"{DateTime.Now}: [WebView] {txtMsg}{Environment.NewLine}")
                 End If
             End Sub
-            ' Carica SEMPRE il viewer di step 3
-            WebView21.NavigateToString(Class_Xomatismoi3D.BuildViewerHtml_Step3())
+            ' Carica SEMPRE il viewer
+            WebView21.NavigateToString(Class_Xomatismoi3D.BuildViewerHtml())
             TextBox1.AppendText($"{DateTime.Now}: Step2 loaded{Environment.NewLine}")
             ' Messaggio di stato (solo TextBox1)
             If TextBox1 IsNot Nothing Then
