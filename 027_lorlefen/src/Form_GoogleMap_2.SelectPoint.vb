@@ -159,9 +159,9 @@ Partial Public Class Form_GoogleMap_2
             ' the first.
             Dim LtLt_pos As New Class_mapBounds_EastNorth With {.Lat = RtRt_pos.Lat, .Lng = LbLb_pos.Lng}
 
-            Dim BottomRight_EastNorth11 As New Class_acadApplication_er_cogo With {.East_X = CDbl(_wg2gs.xegsa(LbLb_pos.Lng, LbLb_pos.Lat)), .North_Y = CDbl(_wg2gs.yegsa(LbLb_pos.Lng, LbLb_pos.Lat))}
-            Dim RtRt_EastNorth45 As New Class_acadApplication_er_cogo With {.East_X = CDbl(_wg2gs.xegsa(RtRt_pos.Lng, RtRt_pos.Lat)), .North_Y = CDbl(_wg2gs.yegsa(RtRt_pos.Lng, RtRt_pos.Lat))}
-            Dim TleftTl_EastNorth6633 As New Class_acadApplication_er_cogo With {.East_X = CDbl(_wg2gs.xegsa(LtLt_pos.Lng, LtLt_pos.Lat)), .North_Y = CDbl(_wg2gs.yegsa(LtLt_pos.Lng, LtLt_pos.Lat))}
+            Dim BottomRight_EastNorth11 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LbLb_pos.Lng, LbLb_pos.Lat), .North_Y = _wg2gs.yegsa(LbLb_pos.Lng, LbLb_pos.Lat)}
+            Dim RtRt_EastNorth45 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(RtRt_pos.Lng, RtRt_pos.Lat), .North_Y = _wg2gs.yegsa(RtRt_pos.Lng, RtRt_pos.Lat)}
+            Dim TleftTl_EastNorth6633 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LtLt_pos.Lng, LtLt_pos.Lat), .North_Y = _wg2gs.yegsa(LtLt_pos.Lng, LtLt_pos.Lat)}
 
             Dim map_width As Double = TleftTl_EastNorth6633.East_X - RtRt_EastNorth45.East_X
             Dim map_height As Double = BottomRight_EastNorth11.North_Y - TleftTl_EastNorth6633.North_Y

@@ -334,8 +334,8 @@ Public Class Form_InsertKaek
         ' και δημιουργεί το string "x y" που θα χρησιμοποιηθεί για το JavaScript
         For i As Integer = 0 To kaekPolygon.points_egsa.Count - 1
             Dim p = kaekPolygon.points_egsa(i)
-            Dim latDeg As Double = CDbl(myObject.latwgs(p.x, p.y))
-            Dim lonDeg As Double = CDbl(myObject.lonwgs(p.x, p.y))
+            Dim latDeg As Double = myObject.latwgs(p.x, p.y)
+            Dim lonDeg As Double = myObject.lonwgs(p.x, p.y)
             If i = 0 Then firstX = latDeg : firstY = lonDeg
             lastX = latDeg : lastY = lonDeg
             Dim we = latDeg.ToString("F10", CultureInfo.InvariantCulture)

@@ -81,10 +81,10 @@ Public Class Form_polygonaKtimatologioy
 
         Dim go_g As New gs2wg.Class1
         ' Eight decimals of a degree is about a millimetre on the ground.
-        WGS84Point01.lat = CDbl(Math.Round(go_g.latwgs(ExtendGeoPoint01.x, ExtendGeoPoint01.y), 8))
-        WGS84Point01.lng = CDbl(Math.Round(go_g.lonwgs(ExtendGeoPoint01.x, ExtendGeoPoint01.y), 8))
-        WGS84Point02.lat = CDbl(Math.Round(go_g.latwgs(ExtendGeoPoint02.x, ExtendGeoPoint02.y), 8))
-        WGS84Point02.lng = CDbl(Math.Round(go_g.lonwgs(ExtendGeoPoint02.x, ExtendGeoPoint02.y), 8))
+        WGS84Point01.lat = Math.Round(go_g.latwgs(ExtendGeoPoint01.x, ExtendGeoPoint01.y), 8)
+        WGS84Point01.lng = Math.Round(go_g.lonwgs(ExtendGeoPoint01.x, ExtendGeoPoint01.y), 8)
+        WGS84Point02.lat = Math.Round(go_g.latwgs(ExtendGeoPoint02.x, ExtendGeoPoint02.y), 8)
+        WGS84Point02.lng = Math.Round(go_g.lonwgs(ExtendGeoPoint02.x, ExtendGeoPoint02.y), 8)
 
         Url = str_TextEditbox003_WebBrowser_MapPageUrlBase01 & WGS84Point01.lat & "/" & WGS84Point01.lng & "/" & WGS84Point02.lat & "/" & WGS84Point02.lng & str_TextEditbox002_WebBrowser_MapPageUrlBase02
         ' The timer ticks every 3000 ms but does nothing until the page text has been saved.
