@@ -823,8 +823,7 @@ Public Class Class_Mikotomi
             Dim dy = Yend - Ystr
 
             If dx > 0 And dy > 0 Then
-                Dim atan = Math.Atan(Math.Abs(dx / dy))
-                Return atan
+                Return Math.Atan(Math.Abs(dx / dy))
             ElseIf dx > 0 And dy < 0 Then
                 Dim atan = Math.Atan(Math.Abs(dx / dy))
                 Return 180 * Math.PI / 180 - atan

@@ -111,8 +111,7 @@ Public Class Class_WebControlCommands_
         Dim resp As CefSharp.JavascriptResponse = Await CefSharp.WebBrowserExtensions.EvaluateScriptAsync(webcontrol2, "getMapBounds_withouth_points" & "()")
         ' If the page script fails or returns nothing, resp.Result is Nothing and ToString throws.
         ' The string's format is whatever the page function returns.
-        Dim odometerHit As String = resp.Result.ToString()
-        Return odometerHit
+        Return resp.Result.ToString()
 
     End Function
 End Class

@@ -318,8 +318,7 @@ Public Class Form_ToKml
 
     Private Function GetDwgColorForKml(num As String) As String
 
-        Dim result As String = GlobalVars.GetAcadColor2(num)
-        Return result
+        Return GlobalVars.GetAcadColor2(num)
 
     End Function
 

@@ -514,8 +514,7 @@ Partial Module CadastralHelpers
         Dim ab As Double = GeometryMath.Distance(ax, ay, bx, by)
         Dim cb As Double = GeometryMath.Distance(cx, cy, bx, by)
         Dim ca As Double = GeometryMath.Distance(cx, cy, ax, ay)
-        Dim difference As Double = Math.Abs(ab - (ca + cb))
-        Return difference
+        Return Math.Abs(ab - (ca + cb))
     End Function
 
 

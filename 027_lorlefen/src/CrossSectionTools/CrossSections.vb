@@ -571,8 +571,7 @@ Module CrossSections
         axisPoint = New Point3D
         axisPoint = section.AxisPoint
         Dim gwn As Double = SectionRotationAngle(section)
-        Dim alti As Double = axisPoint.X * Math.Cos(gwn) + axisPoint.Y * Math.Sin(gwn)
-        Return alti
+        Return axisPoint.X * Math.Cos(gwn) + axisPoint.Y * Math.Sin(gwn)
     End Function
 
     ''' <summary>
@@ -631,8 +630,7 @@ Module CrossSections
         Dim gwn As Double = SectionRotationAngle(section)
         Dim alti As Double = axisPoint.X * Math.Cos(gwn) + axisPoint.Y * Math.Sin(gwn)
         Dim unit As Double = baseLevel + (Math.Ceiling(height / 5)) * 5 + 5
-        Dim d As Double = unit - alti
-        Return d
+        Return unit - alti
     End Function
 
     ''' <summary>
@@ -676,8 +674,7 @@ Module CrossSections
             If trent2.Y > max_alti Then max_alti = trent2.Y
             If trent2.Y < min_alti Then min_alti = trent2.Y
         Next
-        Dim w As Double = ((Math.Ceiling(max_alti / 5)) * 5 - (Math.Floor(min_alti / 5)) * 5) + 10
-        Return w
+        Return ((Math.Ceiling(max_alti / 5)) * 5 - (Math.Floor(min_alti / 5)) * 5) + 10
     End Function
 
     ''' <summary>
@@ -699,8 +696,7 @@ Module CrossSections
             point2 = CType(profil_sxedio.Item(metritis), Point3D)
             If point2.Y < min_altitude Then min_altitude = point2.Y
         Next
-        Dim w As Double = Math.Floor(min_altitude / 5) * 5
-        Return w
+        Return Math.Floor(min_altitude / 5) * 5
     End Function
 
     ''' <summary>
