@@ -1,4 +1,4 @@
-' The global module's members that the Form1 menu pieces 1.8-1.13 use.
+' The global module's members that Form1's map, cadastre-web and image menu pieces use.
 Namespace GlobalState
 
     Partial Module GlobalModule
