@@ -139,94 +139,94 @@ Partial Public Class Form_GoogleMap_2
                     Activate()
                     Exit Sub
                 End Try
-                Dim alist As New ArrayList
-                Dim blist As New ArrayList
-                Dim a1, b1, c1, d1 As Double
-                a1 = GlobalState.GlobalModule.gmapFirstPoint(0)
-                b1 = GlobalState.GlobalModule.gmapFirstPoint(1)
-                c1 = GlobalState.GlobalModule.gmapSecondPoint(0)
-                d1 = GlobalState.GlobalModule.gmapSecondPoint(1)
+                Dim eastings As New ArrayList
+                Dim northings As New ArrayList
+                Dim firstEast, firstNorth, secondEast, secondNorth As Double
+                firstEast = GlobalState.GlobalModule.gmapFirstPoint(0)
+                firstNorth = GlobalState.GlobalModule.gmapFirstPoint(1)
+                secondEast = GlobalState.GlobalModule.gmapSecondPoint(0)
+                secondNorth = GlobalState.GlobalModule.gmapSecondPoint(1)
                 ' Each coordinate is checked on its own against the accepted grid range before
                 ' anything shared is written, so a rejected pick leaves the previous selection and
                 ' its outline untouched.
-                If a1 < 80000 Or a1 > 1050000 Then
+                If firstEast < 80000 Or firstEast > 1050000 Then
                     GlobalState.GlobalModule.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181338), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181428))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
-                If c1 < 80000 Or c1 > 1050000 Then
+                If secondEast < 80000 Or secondEast > 1050000 Then
                     GlobalState.GlobalModule.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181502), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181592))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
-                If b1 < 3760000 Or b1 > 4660000 Then
+                If firstNorth < 3760000 Or firstNorth > 4660000 Then
                     GlobalState.GlobalModule.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181666), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181756))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
-                If d1 < 3760000 Or d1 > 4660000 Then
+                If secondNorth < 3760000 Or secondNorth > 4660000 Then
                     GlobalState.GlobalModule.ShowMessage(e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181830), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(181920))
                     Show()
                     WindowState = FormWindowState.Maximized
                     Activate()
                     Exit Sub
                 End If
-                alist.Add(a1)
-                alist.Add(c1)
-                blist.Add(b1)
-                blist.Add(d1)
+                eastings.Add(firstEast)
+                eastings.Add(secondEast)
+                northings.Add(firstNorth)
+                northings.Add(secondNorth)
                 ' Sorting eastings and northings separately makes the corners independent of which
                 ' two points the user picked, or in what order. Picking (500000, 4200000) then
                 ' (450000, 4100000) gives eastings 450000, 500000 and northings 4100000, 4200000.
-                alist.Sort()
-                blist.Sort()
-                ' The corners go round the area: mpoint1 is min east and min north, mpoint2 is min
-                ' east and max north, mpoint3 is max east and max north, and mpoint4 is max east
-                ' and min north. Only mpoint1, mpoint2 and mpoint4 are kept in shared fields;
-                ' mpoint3 survives only as its converted latitude and longitude.
-                Dim mpoint1, mpoint2, mpoint3, mpoint4 As GlobalState.GlobalModule.Point3D
-                mpoint1 = New GlobalState.GlobalModule.Point3D
-                mpoint2 = New GlobalState.GlobalModule.Point3D
-                mpoint3 = New GlobalState.GlobalModule.Point3D
-                mpoint4 = New GlobalState.GlobalModule.Point3D
+                eastings.Sort()
+                northings.Sort()
+                ' The corners go round the area: bottom-left is min east and min north, top-left is min
+                ' east and max north, top-right is max east and max north, and bottom-right is max east
+                ' and min north. Only bottom-left, top-left and bottom-right are kept in shared fields;
+                ' top-right survives only as its converted latitude and longitude.
+                Dim bottomLeftCorner, topLeftCorner, topRightCorner, bottomRightCorner As GlobalState.GlobalModule.Point3D
+                bottomLeftCorner = New GlobalState.GlobalModule.Point3D
+                topLeftCorner = New GlobalState.GlobalModule.Point3D
+                topRightCorner = New GlobalState.GlobalModule.Point3D
+                bottomRightCorner = New GlobalState.GlobalModule.Point3D
 
-                mpoint1.X = CDbl(alist(0))
-                mpoint1.Y = CDbl(blist(0))
-                GlobalState.GlobalModule.BottomLeftEgsa = mpoint1
+                bottomLeftCorner.X = CDbl(eastings(0))
+                bottomLeftCorner.Y = CDbl(northings(0))
+                GlobalState.GlobalModule.BottomLeftEgsa = bottomLeftCorner
 
-                mpoint2.X = CDbl(alist(0))
-                mpoint2.Y = CDbl(blist(1))
-                GlobalState.GlobalModule.TopLeftEgsa = mpoint2
+                topLeftCorner.X = CDbl(eastings(0))
+                topLeftCorner.Y = CDbl(northings(1))
+                GlobalState.GlobalModule.TopLeftEgsa = topLeftCorner
 
-                mpoint3.X = CDbl(alist(1))
-                mpoint3.Y = CDbl(blist(1))
+                topRightCorner.X = CDbl(eastings(1))
+                topRightCorner.Y = CDbl(northings(1))
 
-                mpoint4.X = CDbl(alist(1))
-                mpoint4.Y = CDbl(blist(0))
-                GlobalState.GlobalModule.BottomRightEgsa = mpoint4
+                bottomRightCorner.X = CDbl(eastings(1))
+                bottomRightCorner.Y = CDbl(northings(0))
+                GlobalState.GlobalModule.BottomRightEgsa = bottomRightCorner
 
                 ' Because of the sort, both extents are zero or positive. With the example above,
                 ' the width is 50000 and the height 100000 grid units, and these feed the tile
                 ' counts in calculate_TotalImageCount.
-                GlobalState.GlobalModule.AreaWidth = mpoint4.X - mpoint1.X
-                GlobalState.GlobalModule.AreaHeight = mpoint2.Y - mpoint1.Y
+                GlobalState.GlobalModule.AreaWidth = bottomRightCorner.X - bottomLeftCorner.X
+                GlobalState.GlobalModule.AreaHeight = topLeftCorner.Y - bottomLeftCorner.Y
 
                 ' Each corner is converted on its own and all four are passed on, so the outline
                 ' follows the four grid corners rather than a box built from two converted points.
-                GlobalState.GlobalModule.BottomLeftLatLng.Lat = woWgsCalculator.latwgs(mpoint1.X, mpoint1.Y)
-                GlobalState.GlobalModule.BottomLeftLatLng.Lng = woWgsCalculator.lonwgs(mpoint1.X, mpoint1.Y)
-                GlobalState.GlobalModule.TopLeftLatLng.Lat = woWgsCalculator.latwgs(mpoint2.X, mpoint2.Y)
-                GlobalState.GlobalModule.TopLeftLatLng.Lng = woWgsCalculator.lonwgs(mpoint2.X, mpoint2.Y)
-                GlobalState.GlobalModule.TopRightLatLng.Lat = woWgsCalculator.latwgs(mpoint3.X, mpoint3.Y)
-                GlobalState.GlobalModule.TopRightLatLng.Lng = woWgsCalculator.lonwgs(mpoint3.X, mpoint3.Y)
-                GlobalState.GlobalModule.BottomRightLatLng.Lat = woWgsCalculator.latwgs(mpoint4.X, mpoint4.Y)
-                GlobalState.GlobalModule.BottomRightLatLng.Lng = woWgsCalculator.lonwgs(mpoint4.X, mpoint4.Y)
+                GlobalState.GlobalModule.BottomLeftLatLng.Lat = woWgsCalculator.latwgs(bottomLeftCorner.X, bottomLeftCorner.Y)
+                GlobalState.GlobalModule.BottomLeftLatLng.Lng = woWgsCalculator.lonwgs(bottomLeftCorner.X, bottomLeftCorner.Y)
+                GlobalState.GlobalModule.TopLeftLatLng.Lat = woWgsCalculator.latwgs(topLeftCorner.X, topLeftCorner.Y)
+                GlobalState.GlobalModule.TopLeftLatLng.Lng = woWgsCalculator.lonwgs(topLeftCorner.X, topLeftCorner.Y)
+                GlobalState.GlobalModule.TopRightLatLng.Lat = woWgsCalculator.latwgs(topRightCorner.X, topRightCorner.Y)
+                GlobalState.GlobalModule.TopRightLatLng.Lng = woWgsCalculator.lonwgs(topRightCorner.X, topRightCorner.Y)
+                GlobalState.GlobalModule.BottomRightLatLng.Lat = woWgsCalculator.latwgs(bottomRightCorner.X, bottomRightCorner.Y)
+                GlobalState.GlobalModule.BottomRightLatLng.Lng = woWgsCalculator.lonwgs(bottomRightCorner.X, bottomRightCorner.Y)
                 ' This is set only after all four corners are converted.
                 ' gotoLocationWhenMapBrowserStarts reads it to redraw the area after a page load.
                 GlobalState.GlobalModule.AreaIsSet = True
