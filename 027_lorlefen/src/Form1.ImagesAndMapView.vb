@@ -35,20 +35,20 @@ Partial Public Class Form1
         GlobalState.GlobalModule.RasterPath = ""
         GlobalState.GlobalModule.RasterScale = 0
 
-        Dim success As Integer
+        Dim pointCount As Integer
 
 
         Try
             Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
 
-            success = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
+            pointCount = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150342), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150360))))
 
             ' The loop only ends once the value reaches 2 or a call throws, so at least two point
             ' pairs are always read below.
-            If success < 2 Then
-                Do While success <= 1
+            If pointCount < 2 Then
+                Do While pointCount <= 1
                     Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)
-                    success = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
+                    pointCount = CInt(CDbl(CallByName(GlobalState.GlobalModule.cadCommands, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150502), CallType.Get, e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(150520))))
                 Loop
             End If
         Catch ex As Exception
@@ -76,7 +76,7 @@ Partial Public Class Form1
             Dim i As Integer
             ' The names are 1-based (i + 1). Each pass adds two values to each list, so 3 points
             ' give 6 entries per list, in the order 0, 1 of each point.
-            For i = 0 To success - 1
+            For i = 0 To pointCount - 1
                 Dim point1(2) As Double
                 Dim point2(2) As Double
                 Thread.Sleep(GlobalState.GlobalModule.timeWaitOrderExecute)

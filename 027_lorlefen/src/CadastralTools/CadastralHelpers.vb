@@ -903,14 +903,14 @@ Partial Module CadastralHelpers
     Public Function FindNearestPointIndex(ByVal mylistOfpoints As List(Of SurveyPoint), ByVal a As SurveyPoint) As Integer
         Dim i As Integer
         Dim dist As Double
-        Dim step1 As Double
+        Dim pointDistance As Double
         'Return the index of the closest Vertice.
         dist = GeometryMath.Distance(a.X, a.Y, mylistOfpoints(0).X, mylistOfpoints(0).Y)
         Dim closest As Integer = 0
         For i = 1 To mylistOfpoints.Count - 1
-            step1 = GeometryMath.Distance(a.X, a.Y, mylistOfpoints(i).X, mylistOfpoints(i).Y)
-            If (step1 < dist) Then
-                dist = step1
+            pointDistance = GeometryMath.Distance(a.X, a.Y, mylistOfpoints(i).X, mylistOfpoints(i).Y)
+            If (pointDistance < dist) Then
+                dist = pointDistance
                 closest = i
             End If
         Next i
