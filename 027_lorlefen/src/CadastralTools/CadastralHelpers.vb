@@ -15,17 +15,17 @@ Partial Module CadastralHelpers
 
     ''' <summary>
     ''' Coordinates must match exactly, with no tolerance, and the first match wins. When nothing
-    ''' matches, b is left unchanged.
+    ''' matches, label is left unchanged.
     ''' </summary>
-    Public Function TryFindLabel(a As SurveyPoint, myListOfPoints As List(Of SurveyPoint), ByRef b As String) As Boolean
+    Public Function TryFindLabel(point As SurveyPoint, myListOfPoints As List(Of SurveyPoint), ByRef label As String) As Boolean
 
         TryFindLabel = False
         Dim p As SurveyPoint
 
         For Each p In myListOfPoints
-            If p.X = a.X And p.Y = a.Y Then
+            If p.X = point.X And p.Y = point.Y Then
                 TryFindLabel = True
-                b = p.aa
+                label = p.aa
 
 
                 Exit For
@@ -297,9 +297,9 @@ Partial Module CadastralHelpers
 
     End Function
 
-    Public Function IsPointInPolygon(a As ArrayList, b As SurveyPoint) As Boolean
+    Public Function IsPointInPolygon(polygon As ArrayList, testPoint As SurveyPoint) As Boolean
         Dim count As Integer = 0
-        Dim p1 As SurveyPoint = b
+        Dim p1 As SurveyPoint = testPoint
 
         Dim Y As Integer
         Dim c As SurveyPoint
@@ -315,10 +315,10 @@ Partial Module CadastralHelpers
 
         ' Only consecutive pairs are tested, so the polygon list must repeat its first vertex at
         ' the end to close the last edge. Items must be SurveyPoint values.
-        For Y = 0 To a.Count - 2
+        For Y = 0 To polygon.Count - 2
 
-            c = a(Y)
-            e = a(Y + 1)
+            c = polygon(Y)
+            e = polygon(Y + 1)
 
             Dim cx, cy, dx, dy As Double
             cx = c.X
@@ -386,18 +386,18 @@ Partial Module CadastralHelpers
     ''' Vertex1 is appended again so that the three pairs (1,2), (2,3) and (3,1) cover every edge of
     ''' the triangle.
     ''' </summary>
-    Public Function SegmentIntersectsTriangle(a As SurveyPoint, b As SurveyPoint, c As GeometryMath.TriangleVertices) As Boolean
+    Public Function SegmentIntersectsTriangle(segmentStart As SurveyPoint, segmentEnd As SurveyPoint, triangle As GeometryMath.TriangleVertices) As Boolean
         Dim edges As New ArrayList
-        edges.Add(c.Vertex1)
-        edges.Add(c.Vertex2)
-        edges.Add(c.Vertex3)
-        edges.Add(c.Vertex1)
+        edges.Add(triangle.Vertex1)
+        edges.Add(triangle.Vertex2)
+        edges.Add(triangle.Vertex3)
+        edges.Add(triangle.Vertex1)
 
         ' Only the segment is rounded to three decimals. The triangle vertices are used unrounded.
-        Dim a1 As Double = Math.Round(a.X, 3)
-        Dim b1 As Double = Math.Round(a.Y, 3)
-        Dim a2 As Double = Math.Round(b.X, 3)
-        Dim b2 As Double = Math.Round(b.Y, 3)
+        Dim a1 As Double = Math.Round(segmentStart.X, 3)
+        Dim b1 As Double = Math.Round(segmentStart.Y, 3)
+        Dim a2 As Double = Math.Round(segmentEnd.X, 3)
+        Dim b2 As Double = Math.Round(segmentEnd.Y, 3)
 
         For i As Integer = 0 To 2
             Dim p As New SurveyPoint
@@ -440,17 +440,17 @@ Partial Module CadastralHelpers
     End Function
 
     ''' <summary>
-    ''' Returns {min Z, max Z} over every vertex of every TriangleVertices in a. An empty list
+    ''' Returns {min Z, max Z} over every vertex of every TriangleVertices in triangles. An empty list
     ''' throws on values(0).
     ''' </summary>
-    Public Function GetMinMaxValues(a As ArrayList) As Double()
+    Public Function GetMinMaxValues(triangles As ArrayList) As Double()
         Dim result(1) As Double
         Dim values As New ArrayList
         Dim triangle As New GeometryMath.TriangleVertices
         Dim z1, z2, z3 As Double
 
-        For i As Integer = 0 To a.Count - 1
-            triangle = a(i)
+        For i As Integer = 0 To triangles.Count - 1
+            triangle = triangles(i)
             z1 = triangle.Vertex1.Z
             z2 = triangle.Vertex2.Z
             z3 = triangle.Vertex3.Z
@@ -573,14 +573,14 @@ Partial Module CadastralHelpers
     ''' The output is exactly the requested size, so the aspect ratio is not preserved. The caller
     ''' owns the new Bitmap and the source image is left untouched.
     ''' </summary>
-    Public Function ResizeImage(a As Image, resizeImageValue As Size) As Image
+    Public Function ResizeImage(sourceImage As Image, resizeImageValue As Size) As Image
         Dim x As Integer = resizeImageValue.Width
         Dim y As Integer = resizeImageValue.Height
 
         Dim smallImage As Image = New Bitmap(x, y)
         Using g As Graphics = Graphics.FromImage(smallImage)
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            g.DrawImage(a, 0, 0, x, y)
+            g.DrawImage(sourceImage, 0, 0, x, y)
         End Using
         Return smallImage
     End Function
@@ -594,9 +594,9 @@ Partial Module CadastralHelpers
     ''' <summary>
     ''' There is no Catch, so web and image-decoding errors reach the caller.
     ''' </summary>
-    Public Sub LoadImageFromUrl(ByRef s As String, ByVal aa As System.Windows.Forms.PictureBox)
+    Public Sub LoadImageFromUrl(ByRef url As String, ByVal pictureBox As System.Windows.Forms.PictureBox)
         Dim myrequest As System.Net.HttpWebRequest
-        myrequest = CType(System.Net.WebRequest.Create(s), System.Net.HttpWebRequest)
+        myrequest = CType(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
 
         Dim respons As System.Net.HttpWebResponse
         respons = CType(myrequest.GetResponse(), System.Net.HttpWebResponse)
@@ -608,8 +608,8 @@ Partial Module CadastralHelpers
         Finally
             respons.Close()
         End Try
-        aa.SizeMode = PictureBoxSizeMode.Zoom
-        aa.Image = im
+        pictureBox.SizeMode = PictureBoxSizeMode.Zoom
+        pictureBox.Image = im
 
     End Sub
 
