@@ -46,10 +46,9 @@ Public Class Class_Mikotomi
         ' Points are appended only in each case's final loop, so a failure during computation adds
         ' nothing.
         Try
-            ' Cases match on the numeric value of diatomiType, so the enum values must stay 0 to
-            ' 4. Any other value matches no case, adds nothing and still returns True.
+            ' Any other value matches no case, adds nothing and still returns True.
             Select Case tiposDiatomon
-                Case 0  'anaEpilegmenoMikos
+                Case diatomiType.anaEpilegmenoMikos
                     Dim output As New List(Of mikPoint)
 
                     Dim mPoint_init As mikPoint
@@ -195,7 +194,7 @@ Public Class Class_Mikotomi
                     Next
 
 
-                Case 1  'stisKorifesTouAksonaMikotomis
+                Case diatomiType.stisKorifesTouAksonaMikotomis
                     Dim output As New List(Of mikPoint)
                     Dim Dist_temp As Double
                     Dim apostasiApoArxiAksona As Double = 0
@@ -248,7 +247,7 @@ Public Class Class_Mikotomi
                     Next
 
 
-                Case 2  'anaEpilegmenoMikos_and_stisKorifesTouAksonaMikotomis
+                Case diatomiType.anaEpilegmenoMikos_and_stisKorifesTouAksonaMikotomis
                     Dim mPoint_temp As mikPoint = Nothing
                     Dim mPoints_temp As New List(Of mikPoint)
 
@@ -269,7 +268,7 @@ Public Class Class_Mikotomi
                     Dim apostasi_Kat As Double = 0
                     ' Here the spacing restarts at each vertex. Stations sit at whole multiples of
                     ' the spacing from the start of each segment, and a segment shorter than the
-                    ' spacing gets only its end vertex. Case 0 instead carries the leftover length
+                    ' spacing gets only its end vertex. anaEpilegmenoMikos instead carries the leftover length
                     ' across vertices.
                     For i = 0 To KorifesAksonaMikotomis.Count - 2
                         Dist_temp = mathMikotomi.dist2points(KorifesAksonaMikotomis(i), KorifesAksonaMikotomis(i + 1), 3)
@@ -371,7 +370,7 @@ Public Class Class_Mikotomi
                     Next
 
 
-                Case 3      'staSimiaTomisMeEpifaneia
+                Case diatomiType.staSimiaTomisMeEpifaneia
                     ' Vertices between the start and the end become stations only when a crossing
                     ' falls on them.
                     Dim output As New List(Of mikPoint)
@@ -508,7 +507,7 @@ Public Class Class_Mikotomi
                     Next
 
 
-                Case 4  'staSimiaTomisMeEpifaneia_and_stisKorifesTouAksonaMikotomis
+                Case diatomiType.staSimiaTomisMeEpifaneia_and_stisKorifesTouAksonaMikotomis
                     Dim output As New List(Of mikPoint)
 
                     Dim superKatathmisi As Double = 0
