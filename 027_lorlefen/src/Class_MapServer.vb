@@ -26,8 +26,8 @@ Public Class Class_MapServer
     ''' The URL is requested once as a probe, and the control navigates only if that request opened.
     ''' </summary>
     Public Sub Navigate2MapServer(ByVal myurl As String, ByVal myWebBrowser As System.Windows.Forms.WebBrowser)
-        Dim myb As Boolean = CheckForInternetConnection(myurl)
-        If myb Then
+        Dim serverAnswers As Boolean = CheckForInternetConnection(myurl)
+        If serverAnswers Then
             ' Keeps script errors in the map page from raising dialogs in the control.
             myWebBrowser.ScriptErrorsSuppressed = True
             myWebBrowser.Navigate(myurl)

@@ -367,11 +367,11 @@ Public Class Form_mikotomi
                         ModuleGuiForms.ShowMessage("Το ακόλουθο σημείο :" & ki & "   υπάρχει " & CStr(countItems) & "   φορές.", "")
                         Exit Sub
                     End If
-                    Dim naza As New mikPoint
-                    naza = Class_DxfToCad.getMikPointBynumberFromListOfDxfPoints(ki, listOfPointOfFile)
+                    Dim numberedPoint As New mikPoint
+                    numberedPoint = Class_DxfToCad.getMikPointBynumberFromListOfDxfPoints(ki, listOfPointOfFile)
                     ' Points are added in the typed order, and this order defines the profile and
                     ' the polyline.
-                    listOfMikotomiDistwAkron.Add(naza)
+                    listOfMikotomiDistwAkron.Add(numberedPoint)
 
 
                 End If
@@ -388,32 +388,32 @@ Public Class Form_mikotomi
                         ModuleGuiForms.ShowMessage("Καθόλα σωστό τρόπο σημειώσεις τα σημεία -- Π.χ 2, 5-4 , 10", "Λάθος Σύνταξη Σημείων")
                         Exit Sub
                     End Try
-                    Dim ask5 As New List(Of Integer)
-                    ask5.Add(m1)
-                    ask5.Add(m2)
+                    Dim rangeEnds As New List(Of Integer)
+                    rangeEnds.Add(m1)
+                    rangeEnds.Add(m2)
                     ' Sorting makes the range run upward whichever way it is typed: "5-4" yields
                     ' points 4 then 5, so a range never reverses the profile direction.
-                    ask5.Sort()
+                    rangeEnds.Sort()
 
-                    Dim sg, gb, ab As Integer
-                    sg = ask5(0)
-                    gb = ask5(1)
+                    Dim rangeStart, rangeEnd, pointNumber As Integer
+                    rangeStart = rangeEnds(0)
+                    rangeEnd = rangeEnds(1)
 
-                    For ab = sg To gb
+                    For pointNumber = rangeStart To rangeEnd
 
                         Dim countItems As Integer
-                        countItems = Class_DxfToCad.checkIfPointByNumberExistToListOfDxfPoints(CStr(ab), listOfPointOfFile)
+                        countItems = Class_DxfToCad.checkIfPointByNumberExistToListOfDxfPoints(CStr(pointNumber), listOfPointOfFile)
 
                         If countItems = 0 Then
-                            ModuleGuiForms.ShowMessage("Το ακόλουθο σημείο :" & CStr(ab), "")
+                            ModuleGuiForms.ShowMessage("Το ακόλουθο σημείο :" & CStr(pointNumber), "")
                             Exit Sub
                         ElseIf countItems > 1 Then
-                            ModuleGuiForms.ShowMessage("Το ακόλουθο σημείο :" & CStr(ab) & "   υπάρχει " & CStr(countItems) & "   φορές.", "")
+                            ModuleGuiForms.ShowMessage("Το ακόλουθο σημείο :" & CStr(pointNumber) & "   υπάρχει " & CStr(countItems) & "   φορές.", "")
                             Exit Sub
                         End If
-                        Dim naza As New mikPoint
-                        naza = Class_DxfToCad.getMikPointBynumberFromListOfDxfPoints(CStr(ab), listOfPointOfFile)
-                        listOfMikotomiDistwAkron.Add(naza)
+                        Dim numberedPoint As New mikPoint
+                        numberedPoint = Class_DxfToCad.getMikPointBynumberFromListOfDxfPoints(CStr(pointNumber), listOfPointOfFile)
+                        listOfMikotomiDistwAkron.Add(numberedPoint)
                     Next
 
                 End If

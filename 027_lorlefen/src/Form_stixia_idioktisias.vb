@@ -86,19 +86,19 @@ Public Class Form_stixia_idioktisias
             ' yields (10, 20) and (30, 40). A point is skipped only when it equals the previous
             ' kept point exactly; near-equal points are still kept.
             For i = 0 To UBound(oria) Step 2
-                Dim st2001 As New clsPointModel
-                st2001.x = oria(i)
-                st2001.y = oria(i + 1)
-                st2001.aa = ""
-                st2001.code = ""
+                Dim boundaryPoint As New clsPointModel
+                boundaryPoint.x = oria(i)
+                boundaryPoint.y = oria(i + 1)
+                boundaryPoint.aa = ""
+                boundaryPoint.code = ""
                 'this is to be sure that there arent extremly near or even equal points. in some cases on dxf file produce issues or even corrup in specific software (alf 3D)
                 If oriaList.Count > 0 Then
-                    If st2001.x = oriaList(oriaList.Count - 1).x And st2001.y = oriaList(oriaList.Count - 1).y Then
+                    If boundaryPoint.x = oriaList(oriaList.Count - 1).x And boundaryPoint.y = oriaList(oriaList.Count - 1).y Then
                         Continue For
                     End If
                 End If
 
-                oriaList.Add(st2001)
+                oriaList.Add(boundaryPoint)
 
             Next
 
@@ -544,19 +544,19 @@ Public Class Form_stixia_idioktisias
             ' oria is read as x,y pairs, and a point is dropped only on an exact match with the
             ' last kept point.
             For i = 0 To UBound(oria) Step 2
-                Dim st2001 As New clsPointModel
-                st2001.x = oria(i)
-                st2001.y = oria(i + 1)
-                st2001.aa = ""
-                st2001.code = ""
+                Dim boundaryPoint As New clsPointModel
+                boundaryPoint.x = oria(i)
+                boundaryPoint.y = oria(i + 1)
+                boundaryPoint.aa = ""
+                boundaryPoint.code = ""
                 'this is to be sure that there arent extremly near or even equal points. in some cases on dxf file produce issues or even corrup in specific software (alf 3D)
                 If oriaList.Count > 0 Then
-                    If st2001.x = oriaList(oriaList.Count - 1).x And st2001.y = oriaList(oriaList.Count - 1).y Then
+                    If boundaryPoint.x = oriaList(oriaList.Count - 1).x And boundaryPoint.y = oriaList(oriaList.Count - 1).y Then
                         Continue For
                     End If
                 End If
 
-                oriaList.Add(st2001)
+                oriaList.Add(boundaryPoint)
 
             Next
 

@@ -158,10 +158,10 @@ Public Class Form_sxediasiGrammisApoSimia
 
             Dim syntet_temp1 As String = System.Windows.Forms.Application.UserAppDataPath
 
-            Dim asas As String
-            Globals_.Current_time_Without_space_char(asas)
-            ' Example: if GetNextAA yields "7", the file is UserAppDataPath\7.gscad.
-            Dim syntet_ex1 As String = syntet_temp1 & "\" & asas & ".gscad"
+            Dim timeStampName As String
+            Globals_.Current_time_Without_space_char(timeStampName)
+            ' Example: at 10:20:30.1234567 on 1 May 2024 the file is UserAppDataPath\202405011020301234567.gscad.
+            Dim syntet_ex1 As String = syntet_temp1 & "\" & timeStampName & ".gscad"
             Dim res2 = Class_DxfToCad.DrawPolygonofromSyntetagmenes(syntet_ex1, egsaPoints1, tmp_layerName)
             If res2 = False Then
                 ShowMessage(Globals_.CommandFailedText, "")
