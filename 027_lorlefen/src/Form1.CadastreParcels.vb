@@ -51,11 +51,11 @@ Partial Public Class Form1
             Try
             Try
                 Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
-                lorlefen_auto.NW = lorlefen_auto.cadCommands.GetPoint("Select first point")
+                lorlefen_auto.ParcelAreaFirstCorner = lorlefen_auto.cadCommands.GetPoint("Select first point")
                 Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
-                ' The opposite corner is picked relative to NW, so this call must follow GetPoint.
+                ' The opposite corner is picked relative to the first, so this call must follow GetPoint.
                 ' The vbLf puts the prompt on a new line in the CAD command line.
-                lorlefen_auto.SE = lorlefen_auto.cadCommands.GetCorner(lorlefen_auto.NW, vbLf & "Select opposite corner: ")
+                lorlefen_auto.ParcelAreaSecondCorner = lorlefen_auto.cadCommands.GetCorner(lorlefen_auto.ParcelAreaFirstCorner, vbLf & "Select opposite corner: ")
                 Threading.Thread.Sleep(lorlefen_auto.timeWaitOrderExecute)
             Catch ex As Exception
                 Class_Varius.lorlefen_message5(messageFormName, "Something was wrong...", "")
@@ -65,12 +65,12 @@ Partial Public Class Form1
             Dim coll_lista_kaek As New ArrayList
             Dim lista_real_kaek As New ArrayList
             Dim x1, y1, x2, y2 As Double
-            ' NW and SE are just the first and second picks. Nothing orders them, so x1 may be
+            ' The two corners are just the first and second picks. Nothing orders them, so x1 may be
             ' larger than x2.
-            x1 = lorlefen_auto.NW(0)
-            y1 = lorlefen_auto.NW(1)
-            x2 = lorlefen_auto.SE(0)
-            y2 = lorlefen_auto.SE(1)
+            x1 = lorlefen_auto.ParcelAreaFirstCorner(0)
+            y1 = lorlefen_auto.ParcelAreaFirstCorner(1)
+            x2 = lorlefen_auto.ParcelAreaSecondCorner(0)
+            y2 = lorlefen_auto.ParcelAreaSecondCorner(1)
             ' Each coordinate of each corner is checked on its own against a fixed box: x from
             ' 80000 to 1050000 and y from 3760000 to 4660000, with the limits accepted. For
             ' example, (476000, 4200000) passes, but (476000, 420000) fails on y.

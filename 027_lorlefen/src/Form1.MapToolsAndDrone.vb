@@ -190,9 +190,9 @@ Partial Public Class Form1
                     ' Each pause blocks the UI thread for SleepTime milliseconds, three times in
                     ' all.
                     Thread.Sleep(clsVar.timeWaitOrderExecute)
-                    clsVar.NW = CType(CallByName(clsVar.cadCommands, "", CallType.Get, ""), Double())
+                    clsVar.ParcelAreaFirstCorner = CType(CallByName(clsVar.cadCommands, "", CallType.Get, ""), Double())
                     Thread.Sleep(clsVar.timeWaitOrderExecute)
-                    clsVar.SE = CType(CallByName(clsVar.cadCommands, "", CallType.Get, clsVar.NW, ""), Double())
+                    clsVar.ParcelAreaSecondCorner = CType(CallByName(clsVar.cadCommands, "", CallType.Get, clsVar.ParcelAreaFirstCorner, ""), Double())
                     Thread.Sleep(clsVar.timeWaitOrderExecute)
                 Catch ex As Exception
                     Class_Varius.lorlefen_message5(msgErrorTitle, "", "")
@@ -200,10 +200,10 @@ Partial Public Class Form1
                 End Try
                 xList = New System.Collections.ArrayList()
                 yList = New System.Collections.ArrayList()
-                x1 = clsVar.NW(0)
-                y1 = clsVar.NW(1)
-                x2 = clsVar.SE(0)
-                y2 = clsVar.SE(1)
+                x1 = clsVar.ParcelAreaFirstCorner(0)
+                y1 = clsVar.ParcelAreaFirstCorner(1)
+                x2 = clsVar.ParcelAreaSecondCorner(0)
+                y2 = clsVar.ParcelAreaSecondCorner(1)
                 ' Values exactly on a bound are accepted, because only strictly smaller or larger
                 ' values are rejected.
                 If x1 < 80000 Or x1 > 1050000 Then

@@ -437,10 +437,10 @@ Public Class Form_polygonaKtimatologioy_2
         ' -------------------------------
         ' BUILD BBOX IN WGS84
         ' -------------------------------
-        Dim lat188 As Double,
-            lng188 As Double,
-            lat187 As Double,
-            lng187 As Double,
+        Dim firstEast As Double,
+            firstNorth As Double,
+            secondEast As Double,
+            secondNorth As Double,
             p3BLat As Double,
             p3BLng As Double,
             p4BLat As Double,
@@ -451,11 +451,11 @@ Public Class Form_polygonaKtimatologioy_2
             boxBLngMax As Double
 
         ' Element 0 is passed to Egsa87_To_Etrs89 as the easting and element 1 as the northing.
-        lat188 = NW(0)
-        lng188 = NW(1)
+        firstEast = ParcelAreaFirstCorner(0)
+        firstNorth = ParcelAreaFirstCorner(1)
 
-        lat187 = SE(0)
-        lng187 = SE(1)
+        secondEast = ParcelAreaSecondCorner(0)
+        secondNorth = ParcelAreaSecondCorner(1)
 
         Try
             TB_polygon.Clear()
@@ -465,8 +465,8 @@ Public Class Form_polygonaKtimatologioy_2
             ' not only this request.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            CoordTransforms.Egsa87_To_Etrs89(lat188, lng188, p3BLat, p3BLng)
-            CoordTransforms.Egsa87_To_Etrs89(lat187, lng187, p4BLat, p4BLng)
+            CoordTransforms.Egsa87_To_Etrs89(firstEast, firstNorth, p3BLat, p3BLng)
+            CoordTransforms.Egsa87_To_Etrs89(secondEast, secondNorth, p4BLat, p4BLng)
 
             ' Min/Max make the box independent of which marked corner was the lower one.
             boxBLatMin = Math.Min(p3BLat, p4BLat)
