@@ -547,7 +547,7 @@ return (function(){
         If height = 0 Then height = 1.0
         Dim padX = width * padPercent
         Dim padY = height * padPercent
-        Dim newMinXY = (minX - padX).ToString(CultureInfo.InvariantCulture)
+        Dim newMinX = (minX - padX).ToString(CultureInfo.InvariantCulture)
         Dim newMinY = (minY - padY).ToString(CultureInfo.InvariantCulture)
         Dim newMaxX = (maxX + padX).ToString(CultureInfo.InvariantCulture)
         Dim newMaxY = (maxY + padY).ToString(CultureInfo.InvariantCulture)
@@ -584,7 +584,7 @@ return (function(){
         jsBuilder.AppendLine(String.Format("  var xBottomRight = {0};
   var yBottomRight = {1};
   var xTopRight = {2};
-  var yTopRight = {3};", newMinXY, newMinY, newMaxX, newMaxY))
+  var yTopRight = {3};", newMinX, newMinY, newMaxX, newMaxY))
         jsBuilder.AppendLine("  var coords = [];")
         jsBuilder.AppendLine("  for (var j = 0; j < coordsX.length; j++) {")
         jsBuilder.AppendLine("    const x = parseFloat(coordsX[j]);
@@ -662,7 +662,7 @@ return (function(){
         If height = 0 Then height = 1.0
         Dim padX = width * padPercent
         Dim padY = height * padPercent
-        Dim newMinXY = (minX - padX).ToString(CultureInfo.InvariantCulture)
+        Dim newMinX = (minX - padX).ToString(CultureInfo.InvariantCulture)
         Dim newMinY = (minY - padY).ToString(CultureInfo.InvariantCulture)
         Dim newMaxX = (maxX + padX).ToString(CultureInfo.InvariantCulture)
         Dim newMaxY = (maxY + padY).ToString(CultureInfo.InvariantCulture)
@@ -692,7 +692,7 @@ return (function(){
         jsBuilder.AppendLine(String.Format("  var xBottomRight = {0};
   var yBottomRight = {1};
   var xTopRight = {2};
-  var yTopRight = {3};", newMinXY, newMinY, newMaxX, newMaxY))
+  var yTopRight = {3};", newMinX, newMinY, newMaxX, newMaxY))
         jsBuilder.AppendLine("  var coords = [];")
         jsBuilder.AppendLine("  for (var j = 0; j < coordsX.length; j++) {")
         jsBuilder.AppendLine("    const x = parseFloat(coordsX[j]);
@@ -763,7 +763,7 @@ return (function(){
         If height = 0 Then height = 1.0
         Dim padX = width * padPercent
         Dim padY = height * padPercent
-        Dim newMinXY = (minX - padX).ToString(CultureInfo.InvariantCulture)
+        Dim newMinX = (minX - padX).ToString(CultureInfo.InvariantCulture)
         Dim newMinY = (minY - padY).ToString(CultureInfo.InvariantCulture)
         Dim newMaxX = (maxX + padX).ToString(CultureInfo.InvariantCulture)
         Dim newMaxY = (maxY + padY).ToString(CultureInfo.InvariantCulture)
@@ -793,7 +793,7 @@ return (function(){
         jsBuilder.AppendLine(String.Format("  var xBottomRight = {0};
   var yBottomRight = {1};
   var xTopRight = {2};
-  var yTopRight = {3};", newMinXY, newMinY, newMaxX, newMaxY))
+  var yTopRight = {3};", newMinX, newMinY, newMaxX, newMaxY))
         jsBuilder.AppendLine("  var coords = [];")
         jsBuilder.AppendLine("  for (var j = 0; j < coordsX.length; j++) {")
         jsBuilder.AppendLine("    const x = parseFloat(coordsX[j]);
@@ -863,7 +863,7 @@ return (function(){
         If height = 0 Then height = 1.0
         Dim padX = width * padPercent
         Dim padY = height * padPercent
-        Dim newMinXY = (minX - padX).ToString(CultureInfo.InvariantCulture)
+        Dim newMinX = (minX - padX).ToString(CultureInfo.InvariantCulture)
         Dim newMinY = (minY - padY).ToString(CultureInfo.InvariantCulture)
         Dim newMaxX = (maxX + padX).ToString(CultureInfo.InvariantCulture)
         Dim newMaxY = (maxY + padY).ToString(CultureInfo.InvariantCulture)
@@ -893,7 +893,7 @@ return (function(){
         jsBuilder.AppendLine(String.Format("  var xBottomRight = {0};
   var yBottomRight = {1};
   var xTopRight = {2};
-  var yTopRight = {3};", newMinXY, newMinY, newMaxX, newMaxY))
+  var yTopRight = {3};", newMinX, newMinY, newMaxX, newMaxY))
         jsBuilder.AppendLine("  var coords = [];")
         jsBuilder.AppendLine("  for (var j = 0; j < coordsX.length; j++) {")
         jsBuilder.AppendLine("    const x = parseFloat(coordsX[j]);
