@@ -128,14 +128,14 @@ Partial Public Class Form1
         ' Both values are set before the map form is created and shown.
         GlobalState.GlobalModule.SelectedTool = GlobalState.GlobalModule.ToolKind.Polygon
         GlobalState.GlobalModule.MapSource = GlobalState.GlobalModule.MapKind.Theasi1
-        Dim kie As Form = New Form_xartisKtimatologiou_Theasi2
-        kie.Show()
-        kie.BringToFront()
-        kie.Focus()
+        Dim viewerForm As Form = New Form_xartisKtimatologiou_Theasi2
+        viewerForm.Show()
+        viewerForm.BringToFront()
+        viewerForm.Focus()
         ' Setting TopMost on and straight off raises the window above other applications without
         ' keeping it pinned there.
-        kie.TopMost = True
-        kie.TopMost = False
+        viewerForm.TopMost = True
+        viewerForm.TopMost = False
 
         Return
 
@@ -143,8 +143,8 @@ Partial Public Class Form1
 
     Private Sub ΕισαγωγήShapeFileshpΔασικούΧάρτηToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ΕισαγωγήShapeFileshpΔασικούΧάρτηToolStripMenuItem1.Click
 
-        Dim kie As New Form_ImportShpFileDasikouxarti
-        kie.ShowDialog()
+        Dim shpForm As New Form_ImportShpFileDasikouxarti
+        shpForm.ShowDialog()
         Return
 
     End Sub
@@ -253,10 +253,10 @@ Partial Public Class Form1
             GlobalState.GlobalModule.SelectedPointData(1) = Math.Round(cord(0), 9).ToString()
             GlobalState.GlobalModule.SelectedPointData(2) = Math.Round(cord(1), 9).ToString()
 
-            Dim kie As New Form_GoogleMap_2
+            Dim mapForm As New Form_GoogleMap_2
             ' Show is non-modal, so this handler returns while the map stays open.
-            kie.Show()
-            kie.Activate()
+            mapForm.Show()
+            mapForm.Activate()
             Return
 
 
