@@ -156,8 +156,8 @@ Public Class Form_Tools
 
         End Try
         '--
-        Dim form1 As New Form_Xartes_Ktimatologiou
-        form1.Show()
+        Dim mapForm As New Form_Xartes_Ktimatologiou
+        mapForm.Show()
 
     End Sub
 
@@ -276,8 +276,8 @@ Public Class Form_Tools
         Catch ex As Exception
         End Try
         '--
-        Dim form1 As New Form_Xartes_Ktimatologiou
-        form1.Show()
+        Dim mapForm As New Form_Xartes_Ktimatologiou
+        mapForm.Show()
 
     End Sub
 
@@ -328,8 +328,8 @@ Public Class Form_Tools
 
         End Try
         '--
-        Dim form1 As New Form_GoogleMap_2
-        form1.Show()
+        Dim mapForm As New Form_GoogleMap_2
+        mapForm.Show()
 
     End Sub
 
