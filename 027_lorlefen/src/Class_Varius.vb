@@ -156,8 +156,8 @@ Public Class Class_Varius
             bounds_1_right = CInt(boundsVar.Bounds.Left + (boundsVar.Bounds.Right - boundsVar.Bounds.Left) / 2)
             bounds_1_bottom = CInt(boundsVar.Bounds.Top + (boundsVar.Bounds.Bottom - boundsVar.Bounds.Top) / 2)
             ' The fixed offsets 210 and 75 are used instead of the dialog's measured size.
-            startPntX = CInt(bounds_1_right - 210)
-            startPntY = CInt(bounds_1_bottom - 75)
+            startPntX = bounds_1_right - 210
+            startPntY = bounds_1_bottom - 75
             Dim frm As Form_Lorlefen_msg3
             frm = New Form_Lorlefen_msg3
             frm.LB1text.Text = msg1
@@ -207,8 +207,8 @@ Public Class Class_Varius
             bounds_1_right = CInt(boundsVar.Bounds.Left + (boundsVar.Bounds.Right - boundsVar.Bounds.Left) / 2)
             bounds_1_bottom = CInt(boundsVar.Bounds.Top + (boundsVar.Bounds.Bottom - boundsVar.Bounds.Top) / 2)
 
-            startPntX = CInt(bounds_1_right - 210)
-            startPntY = CInt(bounds_1_bottom - 75)
+            startPntX = bounds_1_right - 210
+            startPntY = bounds_1_bottom - 75
 
             Dim frm As Form_Lorlefen_msg3
             frm = New Form_Lorlefen_msg3

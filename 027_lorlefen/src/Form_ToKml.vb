@@ -112,7 +112,7 @@ Public Class Form_ToKml
 
         ' Without a KML file association the run is refused and the dialog is shown again
         ' unchanged.
-        Dim assocPresent As Boolean = CBool(GlobalVars.IsAssociatedWithExtension(".kml"))
+        Dim assocPresent As Boolean = GlobalVars.IsAssociatedWithExtension(".kml")
         If assocPresent = False Then
             GlobalVars.ShowMessage(GlobalVars.NoKmlAssociationText, "")
             Me.Show()
