@@ -319,10 +319,10 @@ Partial Public Class Form1
             Exit Sub
         End If
         Try
-            Dim s7 As New List(Of String)
-            s7 = cadCommands.GetLineCoordinates2()
+            Dim coordinateLines As New List(Of String)
+            coordinateLines = cadCommands.GetLineCoordinates2()
 
-            If s7.Count > 0 Then
+            If coordinateLines.Count > 0 Then
                 SaveFileDialog1.Title = "Αποθήκευση Αρχείου Συντεταγμένων(.txt format)"
                 SaveFileDialog1.Filter = "*.txt|*.txt"
                 ' Cancelling the save dialog exits before the file-opening step too.
@@ -331,9 +331,9 @@ Partial Public Class Form1
                 Dim w As New System.IO.StreamWriter(SaveFileDialog1.FileName, False)
                 Try
                     If SaveFileDialog1.FileName <> "" Then
-                        Dim as2 As Integer
-                        For as2 = 0 To s7.Count - 1
-                            w.WriteLine(s7(as2))
+                        Dim lineIndex As Integer
+                        For lineIndex = 0 To coordinateLines.Count - 1
+                            w.WriteLine(coordinateLines(lineIndex))
                         Next
                     End If
                     ' The writer is closed on both the success and the error path so the file is
@@ -351,7 +351,7 @@ Partial Public Class Form1
                 ' There is a pause of time_message milliseconds before the saved file is opened
                 ' with the program associated with .txt.
                 System.Threading.Thread.Sleep(time_message)
-                If s7.Count > 0 Then System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
+                If coordinateLines.Count > 0 Then System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
             Catch ex As Exception
 
             End Try

@@ -17,13 +17,13 @@ Inherits Form
                 Try
 
 
-                    Dim t22 As Point
-                    Dim t23 As Boolean = Class_Varius.calculateStartPosisionOfTheFormGlueToForm1(ff, t22)
+                    Dim gluedLocation As Point
+                    Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheFormGlueToForm1(ff, gluedLocation)
 
-                    If t23 Then
+                    If positionFound Then
 
                         ff.StartPosition = FormStartPosition.Manual
-                        ff.Location = t22
+                        ff.Location = gluedLocation
 
                     End If
 
