@@ -17,8 +17,8 @@ Public Class Form_AnixiKtimatologioy
         Dim point As Drawing.Point
         ' If positioning fails, the form keeps CenterScreen.
         Try
-            Dim b As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, point)
-            If b = True Then
+            Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, point)
+            If positionFound = True Then
                 Me.StartPosition = FormStartPosition.Manual
                 Me.Location = point
             End If

@@ -107,8 +107,8 @@ Public Class Form_Layers
         Try
 
             Dim startLocation As Point
-            Dim ee As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, startLocation)
-            If ee = True Then
+            Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, startLocation)
+            If positionFound = True Then
                 ' Manual is required, or the designer's CenterScreen overrides the computed
                 ' Location.
                 StartPosition = FormStartPosition.Manual

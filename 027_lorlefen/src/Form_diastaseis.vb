@@ -128,8 +128,8 @@ Public Class Form_diastaseis
 
             ' If no position is computed or the call throws, the form keeps its centre-screen
             ' start.
-            Dim responsse As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, location_form_start)
-            If responsse Then
+            Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, location_form_start)
+            If positionFound Then
 
                 Me.StartPosition = FormStartPosition.Manual
                 Me.Location = location_form_start

@@ -45,8 +45,8 @@ Public Class Form_polygonaKtimatologioy
         Dim point As Point
         Try
             ' If the helper returns False or throws, the form keeps CenterScreen.
-            Dim b_wPoint As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, point)
-            If b_wPoint Then
+            Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, point)
+            If positionFound Then
                 Me.StartPosition = FormStartPosition.Manual
                 Me.Location = point
             End If

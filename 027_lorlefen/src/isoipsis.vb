@@ -24,8 +24,8 @@ Public Class isoipsis
         Try
             Dim newTopLeft As Point
             ' Any positioning failure is ignored and the form keeps CenterScreen.
-            Dim ColidingOutputs As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, newTopLeft)
-            If ColidingOutputs = True Then
+            Dim positionFound As Boolean = Class_Varius.calculateStartPosisionOfTheForm2(Me, newTopLeft)
+            If positionFound = True Then
                 Me.StartPosition = FormStartPosition.Manual
                 Me.Location = newTopLeft
             End If
