@@ -45,8 +45,8 @@ Public Class Form_ListPoints
         End If
 
         Try
-            Dim test As Boolean = Module_Global.cadCommands.connect2Cad()
-            If test = False Then Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "") : Exit Sub
+            Dim connected As Boolean = Module_Global.cadCommands.connect2Cad()
+            If connected = False Then Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "") : Exit Sub
 
             Dim listpoints As New List(Of Class_DxfToCad.dxfLorlefenPoint)
             Dim listemissingcoordinatespoints As New List(Of Class_DxfToCad.dxfLorlefenPoint)

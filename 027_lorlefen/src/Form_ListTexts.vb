@@ -19,9 +19,9 @@ Public Class Form_ListTexts
         If rowClicked < 0 Then Return
         ' Skips the trailing empty row, whose index equals the item count.
         If rowClicked = TetxsListFromDxf.Count / 5 Then Return
-        Dim test As Boolean = Module_Global.cadCommands.connect2Cad()
+        Dim connected As Boolean = Module_Global.cadCommands.connect2Cad()
 
-        If test = False Then Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "") : Return
+        If connected = False Then Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "") : Return
 
         Dim p1(2) As Double
         Dim p2(2) As Double
@@ -43,8 +43,8 @@ Public Class Form_ListTexts
     End Sub
 
     Private Sub Form_ChangeProjection_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim test As Boolean = Module_Global.cadCommands.connect2Cad()
-        If test = False Then
+        Dim connected As Boolean = Module_Global.cadCommands.connect2Cad()
+        If connected = False Then
             Module_Global.ShowMessage(Module_Global.NoCadConnectionMessage, "")
             Me.Close() : Return
         End If
