@@ -83,12 +83,12 @@ Public Class Form_KtimaWms2
             Dim sizeImage As System.Drawing.Size
             sizeImage.Height = newHeight
             sizeImage.Width = Width
-            Dim test = CadastralTools.CadastralHelpers.ResizeImage(bmp_An, sizeImage)
+            Dim resizedImage = CadastralTools.CadastralHelpers.ResizeImage(bmp_An, sizeImage)
             ' Image.FromFile keeps the file open until the image is disposed, so it must be
             ' released before the resized copy is saved under the same path.
             bmp_An.Dispose()
-            test.Save(imgSavePath, Imaging.ImageFormat.Jpeg)
-            test.Dispose()
+            resizedImage.Save(imgSavePath, Imaging.ImageFormat.Jpeg)
+            resizedImage.Dispose()
             Dim scalePNG As Double
             ' The scale passed to InsertImage is the area's width along the lower edge in drawing
             ' units. The insertion point is the lower-left corner.

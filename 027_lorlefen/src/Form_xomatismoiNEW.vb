@@ -306,11 +306,11 @@ Public Class Form_xomatismoiNEW
             ' The flat final surface is built on the outer boundary of the initial surface. It
             ' runs after the block above, but both blocks never run together.
             If RB_TelikiEpifaneiaEpipedo.Checked Then
-                Dim der As New List(Of xPoint)
-                der = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(arxikiTriangles, 0)
+                Dim initialSurfaceBoundary As New List(Of xPoint)
+                initialSurfaceBoundary = Class_XomatismoiLorlefen.calculateEksoterikoOrioEpifaneias(arxikiTriangles, 0)
                 telikiTriangles = New List(Of xTriangle)
                 'localy horizontal plane surface 
-                telikiTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(der, CDbl(Tb_IpsometroTelikisEpipedisEpifaneias.Text))
+                telikiTriangles = createSurfaceFromOrioEpifaneiasKaiIpsometro(initialSurfaceBoundary, CDbl(Tb_IpsometroTelikisEpipedisEpifaneias.Text))
             End If
 
 
