@@ -112,15 +112,15 @@ Public Class Form_mikotomi
             ' the Catch turns that into the problem message.
             For index = 0 To paramsToCadCommand.Count - 1 Step 2
 
-                Dim zz As New mikPoint
-                With zz
+                Dim pickedPoint As New mikPoint
+                With pickedPoint
                     .x = paramsToCadCommand(index)
                     .y = paramsToCadCommand(index + 1)
                     ' Only plan coordinates come from the pick, so these points are marked as
                     ' having no height.
                     .hasZ = False
                 End With
-                mikPoints_OF_Grammi.Add(zz)
+                mikPoints_OF_Grammi.Add(pickedPoint)
             Next
 
 
@@ -451,14 +451,14 @@ Public Class Form_mikotomi
 
                 ' Only aa, x, y, z and the distance are carried over. Any other field takes the
                 ' default of a new mikPoint.
-                Dim zg As New mikPoint
-                zg.aa = listOfMikotomiDistwAkron(hk).aa
-                zg.x = listOfMikotomiDistwAkron(hk).x
-                zg.y = listOfMikotomiDistwAkron(hk).y
-                zg.z = listOfMikotomiDistwAkron(hk).z
-                zg.apostasiApoArxiAksona = distance1
+                Dim measuredPoint As New mikPoint
+                measuredPoint.aa = listOfMikotomiDistwAkron(hk).aa
+                measuredPoint.x = listOfMikotomiDistwAkron(hk).x
+                measuredPoint.y = listOfMikotomiDistwAkron(hk).y
+                measuredPoint.z = listOfMikotomiDistwAkron(hk).z
+                measuredPoint.apostasiApoArxiAksona = distance1
                 'replace the item
-                listOfMikotomiDistwAkron(hk) = zg
+                listOfMikotomiDistwAkron(hk) = measuredPoint
             Next
 
 
