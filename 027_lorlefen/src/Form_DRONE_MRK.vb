@@ -99,17 +99,17 @@ Public Class Form_DRONE_MRK
                 Dim gimbal = Integer.Parse(m.Groups(7).Value)
 
 
-                Dim isPoint As String
+                Dim shotKind As String
                 If gimbal = 50 Then
-                    isPoint = "Point"
+                    shotKind = "Point"
                 Else
-                    isPoint = "Strip"
+                    shotKind = "Strip"
                 End If
 
-                dtDrone.Rows.Add(fotoIme, X, Y, H, Roll, Pitch, Yaw, isPoint)
+                dtDrone.Rows.Add(fotoIme, X, Y, H, Roll, Pitch, Yaw, shotKind)
 
                 ' Če je point, dodaj ime v tPoint
-                If isPoint = "Point" Then
+                If shotKind = "Point" Then
                     tPoint.Add(fotoIme)
                 End If
             Else
