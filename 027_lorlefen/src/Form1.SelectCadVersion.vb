@@ -230,7 +230,7 @@ Partial Public Class Form1
         ElseIf cadVer = "PelvoDex 2021 64-bit" Then
             cadCommands = New pelvodex2020.pelvodex2020_x64.Class_CadCommands_Pelvodex
             CADinstallPath = cadVer
-            cadVerNum = offset27
+            cadVerNum = pelvodex2021ver
         ElseIf cadVer = "PelvoDex 2022 64-bit" Then
             cadCommands = New pelvodex2022.pelvodex2022_x64.Class_CadCommands_Pelvodex
             CADinstallPath = cadVer

@@ -52,9 +52,9 @@ Partial Public Class Form1
     Private unsupportedVersionMessage As String = "Η έκδοση του CAD δεν υποστηρίζεται ή το CAD δεν απαντά."
     ' The pause (ms) before a saved file is opened.
     Private time_message As Integer
-    ' The CAD numbers selectCadVersion gives the elmeTo 2020 and the 27th label (the sequence of cadVerNum).
+    ' The CAD numbers selectCadVersion gives the elmeTo 2020 and the PelvoDex 2021 labels (the sequence of cadVerNum).
     Private Const elmeto2020ver As Integer = 13
-    Private Const offset27 As Integer = 27
+    Private Const pelvodex2021ver As Integer = 27
 
     ''' <summary>
     ''' GetAsyncKeyState reads the global keyboard state, so it reports a key even when this form
