@@ -231,8 +231,8 @@ Public Class Form_ListPoints
                         If text_feld_1 = "" Then
                         Else
                             ' Each row becomes one line: Pol_Nr, X, Y, Z and Punktecode, joined by
-                            ' CommandeFromOpenE5.Chr23.
-                            ids = DataGridView1(0, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(1, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(2, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(3, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(4, i).Value
+                            ' PointListFormat.FieldSeparator.
+                            ids = DataGridView1(0, i).Value & PointListFormat.FieldSeparator & DataGridView1(1, i).Value & PointListFormat.FieldSeparator & DataGridView1(2, i).Value & PointListFormat.FieldSeparator & DataGridView1(3, i).Value & PointListFormat.FieldSeparator & DataGridView1(4, i).Value
                             exportsl.WriteLine(ids)
                         End If
                     Next
@@ -286,7 +286,7 @@ Public Class Form_ListPoints
                     ' The bound stops one row short, leaving out the trailing blank row that the
                     ' load step filled with empty strings.
                     For i = 0 To counts_rows - 2
-                        ids = DataGridView2(0, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(1, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(2, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(3, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(4, i).Value
+                        ids = DataGridView2(0, i).Value & PointListFormat.FieldSeparator & DataGridView2(1, i).Value & PointListFormat.FieldSeparator & DataGridView2(2, i).Value & PointListFormat.FieldSeparator & DataGridView2(3, i).Value & PointListFormat.FieldSeparator & DataGridView2(4, i).Value
                         exportsl.WriteLine(ids)
                     Next
                     exportsl.Close()
@@ -336,13 +336,13 @@ Public Class Form_ListPoints
                     Dim i As Integer
                     Dim ids As String
                     For i = 0 To counts_rows2 - 2
-                        ids = DataGridView2(0, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(1, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(2, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(3, i).Value & CommandeFromOpenE5.Chr23 & DataGridView2(4, i).Value
+                        ids = DataGridView2(0, i).Value & PointListFormat.FieldSeparator & DataGridView2(1, i).Value & PointListFormat.FieldSeparator & DataGridView2(2, i).Value & PointListFormat.FieldSeparator & DataGridView2(3, i).Value & PointListFormat.FieldSeparator & DataGridView2(4, i).Value
                         exportsl.WriteLine(ids)
                     Next
                     ' Missing polygon points are written first and then the first grid. Both loops
                     ' stop one row short of Rows.Count, so the last row of each grid is left out.
                     For i = 0 To counts_rows1 - 2
-                        ids = DataGridView1(0, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(1, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(2, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(3, i).Value & CommandeFromOpenE5.Chr23 & DataGridView1(4, i).Value
+                        ids = DataGridView1(0, i).Value & PointListFormat.FieldSeparator & DataGridView1(1, i).Value & PointListFormat.FieldSeparator & DataGridView1(2, i).Value & PointListFormat.FieldSeparator & DataGridView1(3, i).Value & PointListFormat.FieldSeparator & DataGridView1(4, i).Value
                         exportsl.WriteLine(ids)
                     Next
                     exportsl.Close()

@@ -53,7 +53,7 @@ Public Class Form_export_points
         If points.Count + stations.Count = 0 Then Return 0
         Using exportsl As New IO.StreamWriter(savefile, False)
             For Each p In points.OrderBy(Function(q) CDbl(q.aa)).Concat(stations)
-                exportsl.WriteLine(p.aa & CommandeFromOpenE5.Chr23 & p.x & CommandeFromOpenE5.Chr23 & p.y & CommandeFromOpenE5.Chr23 & p.z & CommandeFromOpenE5.Chr23 & p.code)
+                exportsl.WriteLine(p.aa & PointListFormat.FieldSeparator & p.x & PointListFormat.FieldSeparator & p.y & PointListFormat.FieldSeparator & p.z & PointListFormat.FieldSeparator & p.code)
             Next
         End Using
         Return points.Count + stations.Count
