@@ -3,7 +3,7 @@ Imports System.Math
 Public Class Form_diastasiologisi_polyline
 
     ''' <summary>A polyline vertex with the handle and note of its entity.</summary>
-    Private Structure PointF_29
+    Private Structure PlineVertex
         Dim X As Double
         Dim Y As Double
         Dim handleEntity As String
@@ -24,7 +24,7 @@ Public Class Form_diastasiologisi_polyline
 
         Dim kodikos As String = ""
 
-        Dim koryfes_pline As New List(Of PointF_29)
+        Dim koryfes_pline As New List(Of PlineVertex)
 
         Threading.Thread.Sleep(500)
 
@@ -50,7 +50,7 @@ Public Class Form_diastasiologisi_polyline
         ' start_pline is a flat X,Y array, two entries per vertex. A vertex equal to the one kept
         ' before it is skipped, so no zero-length segment gets a label.
         For a As Integer = 0 To UBound(start_pline) Step 2
-            Dim koryfi As New PointF_29
+            Dim koryfi As New PlineVertex
             koryfi.X = start_pline(a)
             koryfi.Y = start_pline(a + 1)
             koryfi.handleEntity = ""
@@ -63,8 +63,8 @@ Public Class Form_diastasiologisi_polyline
             koryfes_pline.Add(koryfi)
         Next
 
-        Dim proti_koryfi As New PointF_29
-        Dim teleutaia_koryfi As New PointF_29
+        Dim proti_koryfi As New PlineVertex
+        Dim teleutaia_koryfi As New PlineVertex
         proti_koryfi = koryfes_pline.Item(0)
         teleutaia_koryfi = koryfes_pline.Item(koryfes_pline.Count - 1)
 
