@@ -253,13 +253,13 @@ Partial Public Class Form_GoogleMap_2
             Dim pointsErr As String = ""
 
             Dim PolylineCadPointsEWS As New List(Of Double)
-            Dim TestNorth As New List(Of Double)
-            Dim TestEast As New List(Of Double)
+            Dim eastings As New List(Of Double)
+            Dim northings As New List(Of Double)
 
-            Dim iii As Integer
+            Dim vertexIndex As Integer
 
 
-            Dim gg As New gs2wg.Class1
+            Dim converter As New gs2wg.Class1
             Dim lat_sw, lng_sw As Double
             Dim lat_ne, lng_ne As Double
 
@@ -306,12 +306,12 @@ Partial Public Class Form_GoogleMap_2
 
             End If
 
-            ' points is a flat x,y sequence. An odd length throws at iii + 1 and ends in the outer
+            ' points is a flat x,y sequence. An odd length throws at vertexIndex + 1 and ends in the outer
             ' Catch.
-            For iii = 0 To UBound(points) Step 2
+            For vertexIndex = 0 To UBound(points) Step 2
                 Dim totalPoints1, totalPoints2 As Double
-                totalPoints1 = points(iii)
-                totalPoints2 = points(iii + 1)
+                totalPoints1 = points(vertexIndex)
+                totalPoints2 = points(vertexIndex + 1)
 
                 Dim newVertex As New VertexTable
                 newVertex.x = totalPoints1
@@ -321,30 +321,30 @@ Partial Public Class Form_GoogleMap_2
 
                 ' Adds latitude then longitude for each vertex, so the list passed to
                 ' zoomToSelectedPolyline alternates lat, lng.
-                PolylineCadPointsEWS.Add(gg.latwgs(newVertex.x, newVertex.y))
-                PolylineCadPointsEWS.Add(gg.lonwgs(newVertex.x, newVertex.y))
+                PolylineCadPointsEWS.Add(converter.latwgs(newVertex.x, newVertex.y))
+                PolylineCadPointsEWS.Add(converter.lonwgs(newVertex.x, newVertex.y))
 
-                TestNorth.Add(newVertex.x)
-                TestEast.Add(newVertex.y)
+                eastings.Add(newVertex.x)
+                northings.Add(newVertex.y)
 
             Next
 
             ' Sorting each axis separately gives the bounding-box corners rather than real
             ' vertices. Example: (100000, 4000000) and (120000, 3990000) give SW from (100000,
             ' 3990000) and NE from (120000, 4000000).
-            TestNorth.Sort()
-            TestEast.Sort()
+            eastings.Sort()
+            northings.Sort()
 
-            lat_sw = gg.latwgs(TestNorth.Item(0), TestEast.Item(0))
-            lng_sw = gg.lonwgs(TestNorth.Item(0), TestEast.Item(0))
+            lat_sw = converter.latwgs(eastings.Item(0), northings.Item(0))
+            lng_sw = converter.lonwgs(eastings.Item(0), northings.Item(0))
 
-            lat_ne = gg.latwgs(TestNorth.Item(TestNorth.Count - 1), TestEast.Item(TestEast.Count - 1))
-            lng_ne = gg.lonwgs(TestNorth.Item(TestNorth.Count - 1), TestEast.Item(TestEast.Count - 1))
+            lat_ne = converter.latwgs(eastings.Item(eastings.Count - 1), northings.Item(northings.Count - 1))
+            lng_ne = converter.lonwgs(eastings.Item(eastings.Count - 1), northings.Item(northings.Count - 1))
 
 
             ' Only the minimum and maximum of each axis are checked, so checking them covers every
             ' vertex.
-            If CDbl(TestNorth.Item(0)) < 80000 Or CDbl(TestNorth.Item(TestNorth.Count - 1)) > 1050000 Then
+            If CDbl(eastings.Item(0)) < 80000 Or CDbl(eastings.Item(eastings.Count - 1)) > 1050000 Then
                 Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
@@ -352,7 +352,7 @@ Partial Public Class Form_GoogleMap_2
                 Exit Sub
             End If
 
-            If CDbl(TestEast.Item(0)) < 3760000 Or CDbl(TestEast.Item(TestEast.Count - 1)) > 4660000 Then
+            If CDbl(northings.Item(0)) < 3760000 Or CDbl(northings.Item(northings.Count - 1)) > 4660000 Then
                 Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
