@@ -344,7 +344,7 @@ Partial Public Class Form_GoogleMap_2
 
             ' Only the minimum and maximum of each axis are checked, so checking them covers every
             ' vertex.
-            If CDbl(eastings.Item(0)) < 80000 Or CDbl(eastings.Item(eastings.Count - 1)) > 1050000 Then
+            If eastings.Item(0) < 80000 Or eastings.Item(eastings.Count - 1) > 1050000 Then
                 Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
@@ -352,7 +352,7 @@ Partial Public Class Form_GoogleMap_2
                 Exit Sub
             End If
 
-            If CDbl(northings.Item(0)) < 3760000 Or CDbl(northings.Item(northings.Count - 1)) > 4660000 Then
+            If northings.Item(0) < 3760000 Or northings.Item(northings.Count - 1) > 4660000 Then
                 Class_Varius.lorlefen_message5(messageFormName, "", "")
                 Me.Show()
                 Me.WindowState = FormWindowState.Maximized
