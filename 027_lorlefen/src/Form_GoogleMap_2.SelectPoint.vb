@@ -159,12 +159,12 @@ Partial Public Class Form_GoogleMap_2
             ' the first.
             Dim LtLt_pos As New Class_mapBounds_EastNorth With {.Lat = RtRt_pos.Lat, .Lng = LbLb_pos.Lng}
 
-            Dim BottomRight_EastNorth11 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LbLb_pos.Lng, LbLb_pos.Lat), .North_Y = _wg2gs.yegsa(LbLb_pos.Lng, LbLb_pos.Lat)}
-            Dim RtRt_EastNorth45 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(RtRt_pos.Lng, RtRt_pos.Lat), .North_Y = _wg2gs.yegsa(RtRt_pos.Lng, RtRt_pos.Lat)}
-            Dim TleftTl_EastNorth6633 As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LtLt_pos.Lng, LtLt_pos.Lat), .North_Y = _wg2gs.yegsa(LtLt_pos.Lng, LtLt_pos.Lat)}
+            Dim LbLb_EastNorth As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LbLb_pos.Lng, LbLb_pos.Lat), .North_Y = _wg2gs.yegsa(LbLb_pos.Lng, LbLb_pos.Lat)}
+            Dim RtRt_EastNorth As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(RtRt_pos.Lng, RtRt_pos.Lat), .North_Y = _wg2gs.yegsa(RtRt_pos.Lng, RtRt_pos.Lat)}
+            Dim LtLt_EastNorth As New Class_acadApplication_er_cogo With {.East_X = _wg2gs.xegsa(LtLt_pos.Lng, LtLt_pos.Lat), .North_Y = _wg2gs.yegsa(LtLt_pos.Lng, LtLt_pos.Lat)}
 
-            Dim map_width As Double = TleftTl_EastNorth6633.East_X - RtRt_EastNorth45.East_X
-            Dim map_height As Double = BottomRight_EastNorth11.North_Y - TleftTl_EastNorth6633.North_Y
+            Dim map_width As Double = LtLt_EastNorth.East_X - RtRt_EastNorth.East_X
+            Dim map_height As Double = LbLb_EastNorth.North_Y - LtLt_EastNorth.North_Y
 
             Dim sel_Width As Double = e_bRight_X_Y.East_X - e_Form_topOrio_X_Y.East_X
             Dim sel_Height As Double = e_form_lefttopOrio_X_Y.North_Y - e_Form_topOrio_X_Y.North_Y
@@ -185,8 +185,8 @@ Partial Public Class Form_GoogleMap_2
 
             ' The first centre is half a tile in from the selection's top-left corner, moved back
             ' by that half gap.
-            top_left_X_Y.East_X = e_form_lefttopOrio_X_Y.East_X + (TleftTl_EastNorth6633.East_X - RtRt_EastNorth45.East_X) / 2 - halfRange_X
-            top_left_X_Y.North_Y = e_form_lefttopOrio_X_Y.North_Y - (BottomRight_EastNorth11.North_Y - TleftTl_EastNorth6633.North_Y) / 2 + halfRange_Y
+            top_left_X_Y.East_X = e_form_lefttopOrio_X_Y.East_X + (LtLt_EastNorth.East_X - RtRt_EastNorth.East_X) / 2 - halfRange_X
+            top_left_X_Y.North_Y = e_form_lefttopOrio_X_Y.North_Y - (LbLb_EastNorth.North_Y - LtLt_EastNorth.North_Y) / 2 + halfRange_Y
 
             ' Rows step south and columns step east, so the list order is row-major from the top
             ' left.
