@@ -357,17 +357,17 @@ Public Class Class_Contours
     End Function
 
     ''' <summary>
-    ''' Corner-cutting smoothing. Each segment is replaced by its points at 1/4 and 3/4 of its
-    ''' length, and the two end points are kept. One pass turns n points into 2n, so with Epanalipsi
-    ''' = 2 a polyline of 5 points ends with 20.
-    ''' </summary>
-    ''' <summary>
     ''' True when the list already holds a help line with these two ends, in either order, at this elevation.
     ''' </summary>
     Private Function HasHelpLine(ByVal HelpLines As List(Of HelpLine), ByVal Helpline As HelpLine) As Boolean
         Return HelpLines.Exists(Function(h) h.elevation = Helpline.elevation AndAlso ((h.p1.Equals(Helpline.p1) AndAlso h.p2.Equals(Helpline.p2)) OrElse (h.p1.Equals(Helpline.p2) AndAlso h.p2.Equals(Helpline.p1))))
     End Function
 
+    ''' <summary>
+    ''' Corner-cutting smoothing. Each segment is replaced by its points at 1/4 and 3/4 of its
+    ''' length, and the two end points are kept. One pass turns n points into 2n, so with Epanalipsi
+    ''' = 2 a polyline of 5 points ends with 20.
+    ''' </summary>
     Private Sub EksomalinsiGrammis(ByRef PointsOfPolyline As List(Of ContourPoint), ByVal Epanalipsi As Integer)
         For ex = 1 To Epanalipsi
             Dim pointsSmoothedPolyline As New List(Of ContourPoint)
