@@ -595,20 +595,20 @@ Public Class scMath
     End Function
     ''' <summary>
     ''' Finds the plan point on edge p1-p2 where the linearly interpolated height equals elevation.
-    ''' Example: (0,0,10) and (3,4,20) at elevation 15 give length 5, xx = 5*5/10 = 2.5 and bearing
-    ''' 0.6435 rad, so the point is (1.5, 2.0).
+    ''' Example: (0,0,10) and (3,4,20) at elevation 15 give length 5, distanceofcontour = 5*5/10 = 2.5
+    ''' and bearing 0.6435 rad, so the point is (1.5, 2.0).
     ''' </summary>
     Public Shared Function CalculatePoint2dCoordsFromTriangleSideAndElevation(ByVal p1 As scPoint,
                                                                               ByVal p2 As scPoint,
                                                                               ByVal elevation As Double) As scPoint2d
 
-        Dim deltaZ, deltaL, deltaX, xx, gonia As Double
+        Dim deltaZ, deltaL, deltaX, distanceofcontour, gonia As Double
 
         Dim pointStart As New scPoint
         Dim pointend As New scPoint
 
-        ' Ordering the ends puts the start at the lower z, so xx is measured from the low end and
-        ' is positive for elevations above it.
+        ' Ordering the ends puts the start at the lower z, so distanceofcontour is measured from the low
+        ' end and is positive for elevations above it.
         If p1.z > p2.z Then
             pointStart.x = p2.x
             pointStart.y = p2.y
@@ -634,11 +634,11 @@ Public Class scMath
         ' Equal end heights make deltaZ zero, and Double division then gives infinity or NaN
         ' rather than an error. An elevation outside the two heights gives a point on the
         ' extension of the edge.
-        xx = deltaX * deltaL / deltaZ
+        distanceofcontour = deltaX * deltaL / deltaZ
         gonia = gonia_dieuthinsis2_(pointStart.x, pointStart.y, pointend.x, pointend.y)
 
 
-        Return CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis_(pointStart.x, pointStart.y, xx, gonia)
+        Return CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis_(pointStart.x, pointStart.y, distanceofcontour, gonia)
 
     End Function
     Public Shared Function distance_2_points_(ByVal x1 As Double, ByVal y1 As Double, _
@@ -656,26 +656,26 @@ Public Class scMath
 
         Dim a As Double
         Dim b As Double
-        Dim xx As Double
+        Dim gonia As Double
 
         a = Xend - Xstr
         b = Yend - Ystr
 
-        xx = Math.Atan2(b, a)
+        gonia = Math.Atan2(b, a)
 
         'Must make sure we get a positive angle between 0 and 360 metrimenh prwtas Y
         'Recall that the Atan2 function returns an angle between +180 - -180
-        If xx < 0 Then
-            xx = xx + 2 * Math.PI
+        If gonia < 0 Then
+            gonia = gonia + 2 * Math.PI
         End If
-        xx = 2.5 * Math.PI - xx 'διαφορά μετρημένη πρώτα από τον x και μετά απο τον Y
+        gonia = 2.5 * Math.PI - gonia 'διαφορά μετρημένη πρώτα από τον x και μετά απο τον Y
         ' The test is strict, so due north returns exactly 2π rather than 0. Sin and Cos give the
         ' same result for both.
-        If xx > 2 * Math.PI Then
-            xx = xx - 2 * Math.PI
+        If gonia > 2 * Math.PI Then
+            gonia = gonia - 2 * Math.PI
         End If
 
-        Return xx
+        Return gonia
 
     End Function
     Public Shared Function CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis_(ByVal x As Double, ByVal y As Double, _
