@@ -71,7 +71,7 @@ Public Class scMath
         ' vertex1.
         ipointTrian.Add(triangle.vertex1)
 
-        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
+        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, d, numeratorB, numeratorA As Double
 
         ix1 = Math.Round(line.p1.x, 3)
         iy1 = Math.Round(line.p1.y, 3)
@@ -86,18 +86,18 @@ Public Class scMath
             iy4 = ipointTrian(i + 1).y
             ' continue if parallel
 
-            iRgsdt = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
+            d = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
             ' Collinear edges also give zero here and are skipped. Skipping them also keeps the
             ' divisions below from dividing by zero.
-            If iRgsdt = 0 Then
+            If d = 0 Then
                 Continue For
             End If
 
-            iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
-            iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
+            numeratorA = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
+            numeratorB = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
 
             ' no intersection 
-            If iRgsdt = 0 And iNum = 0 And iRgshs = 0 Then
+            If d = 0 And numeratorA = 0 And numeratorB = 0 Then
                 Continue For
             End If
 
@@ -105,10 +105,10 @@ Public Class scMath
             Dim ua, ub As Double
 
             ' ua runs from 0 at line.p1 to 1 at line.p2, and ub does the same along the edge.
-            ' Example: segment (0,0)-(2,0) and edge (1,-1)-(1,1) give iRgsdt 4, iNum 2 and iRgshs
+            ' Example: segment (0,0)-(2,0) and edge (1,-1)-(1,1) give d 4, numeratorA 2 and numeratorB
             ' 2, so ua = ub = 0.5 and the hit is at (1,0).
-            ua = iNum / iRgsdt
-            ub = iRgshs / iRgsdt
+            ua = numeratorA / d
+            ub = numeratorB / d
 
             If ua >= 0 AndAlso _
                 ua <= 1 AndAlso _
@@ -150,7 +150,7 @@ Public Class scMath
         ipointTrian.Add(triangle.vertex3)
         ipointTrian.Add(triangle.vertex1)
 
-        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
+        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, d, numeratorB, numeratorA As Double
 
         ix1 = Math.Round(p1.x, 3)
         iy1 = Math.Round(p1.y, 3)
@@ -165,24 +165,24 @@ Public Class scMath
             iy4 = ipointTrian(i + 1).y
             ' continue if parallel
 
-            iRgsdt = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
-            If iRgsdt = 0 Then
+            d = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
+            If d = 0 Then
                 Continue For
             End If
 
-            iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
-            iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
+            numeratorA = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
+            numeratorB = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
 
             ' no intersection 
-            If iRgsdt = 0 And iNum = 0 And iRgshs = 0 Then
+            If d = 0 And numeratorA = 0 And numeratorB = 0 Then
                 Continue For
             End If
 
             ' μετράει το αν είναι η τομή μέσα στον ορισμό των δύο ευθειών
             Dim ua, ub As Double
 
-            ua = iNum / iRgsdt
-            ub = iRgshs / iRgsdt
+            ua = numeratorA / d
+            ub = numeratorB / d
 
             If ua >= 0 AndAlso _
                 ua <= 1 AndAlso _
@@ -288,7 +288,7 @@ Public Class scMath
                                                        ByVal AreaVertices As List(Of scPoint)) As Boolean
 
         Dim ii As Integer
-        Dim iRgsdt, iRgshs, iNum, xe, ye As Double
+        Dim d, numeratorB, numeratorA, xe, ye As Double
         Dim numOfIntersections As Integer
 
 
@@ -308,25 +308,25 @@ Public Class scMath
             ye = AreaVertices(ii + 1).y
 
             ' continue if parallel
-            iRgsdt = (ye - iy3) * (ix2 - ix1) - (xe - ix3) * (iy2 - iy1)
+            d = (ye - iy3) * (ix2 - ix1) - (xe - ix3) * (iy2 - iy1)
             ' Horizontal polygon edges are parallel to the ray and are never counted.
-            If iRgsdt = 0 Then
+            If d = 0 Then
                 Continue For
             End If
 
-            iNum = (xe - ix3) * (iy1 - iy3) - (ye - iy3) * (ix1 - ix3)
-            iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
+            numeratorA = (xe - ix3) * (iy1 - iy3) - (ye - iy3) * (ix1 - ix3)
+            numeratorB = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
 
             ' no intersection 
-            If iRgsdt = 0 And iNum = 0 And iRgshs = 0 Then
+            If d = 0 And numeratorA = 0 And numeratorB = 0 Then
                 Continue For
             End If
 
             ' μετράει το αν είναι η τομή μέσα στον ορισμό των δύο ευθειών
             Dim ua, ub As Double
 
-            ua = iNum / iRgsdt
-            ub = iRgshs / iRgsdt
+            ua = numeratorA / d
+            ub = numeratorB / d
 
             If ua >= 0 AndAlso _
                 ua <= 1 AndAlso _
@@ -482,7 +482,7 @@ Public Class scMath
     Public Shared Function Check_2_Lines_Intersection(ByVal line1 As scLine, _
                                                       ByVal line2 As scLine) As Boolean
 
-        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
+        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, d, numeratorB, numeratorA As Double
 
         ix1 = line1.p1.x
         iy1 = line1.p1.y
@@ -494,24 +494,24 @@ Public Class scMath
         iy4 = line2.p2.y
 
 
-        iRgsdt = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
-        If iRgsdt = 0 Then
+        d = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
+        If d = 0 Then
             Return False
         End If
 
         Dim ua, ub As Double
 
-        iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
-        iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
+        numeratorA = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
+        numeratorB = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
 
         ' no intersection 
-        If iRgsdt = 0 And iNum = 0 And iRgshs = 0 Then
+        If d = 0 And numeratorA = 0 And numeratorB = 0 Then
             Return False
         End If
 
         ' μετράει το αν είναι η τομή μέσα στον ορισμό των δύο ευθειών
-        ua = iNum / iRgsdt
-        ub = iRgshs / iRgsdt
+        ua = numeratorA / d
+        ub = numeratorB / d
 
         If ua >= 0 AndAlso _
             ua <= 1 AndAlso _
@@ -542,7 +542,7 @@ Public Class scMath
                                                       ByVal p3 As scPoint,
                                                       ByVal p4 As scPoint) As Boolean
 
-        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, iRgsdt, iRgshs, iNum As Double
+        Dim ipi_X, ipi_Y, ix1, iy1, ix2, iy2, ix3, iy3, ix4, iy4, d, numeratorB, numeratorA As Double
 
         ix1 = p1.x
         iy1 = p1.y
@@ -554,24 +554,24 @@ Public Class scMath
         iy4 = p4.y
 
 
-        iRgsdt = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
-        If iRgsdt = 0 Then
+        d = (iy4 - iy3) * (ix2 - ix1) - (ix4 - ix3) * (iy2 - iy1)
+        If d = 0 Then
             Return False
         End If
 
         Dim ua, ub As Double
 
-        iNum = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
-        iRgshs = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
+        numeratorA = (ix4 - ix3) * (iy1 - iy3) - (iy4 - iy3) * (ix1 - ix3)
+        numeratorB = (ix2 - ix1) * (iy1 - iy3) - (iy2 - iy1) * (ix1 - ix3)
 
         ' no intersection 
-        If iRgsdt = 0 And iNum = 0 And iRgshs = 0 Then
+        If d = 0 And numeratorA = 0 And numeratorB = 0 Then
             Return False
         End If
 
         ' μετράει το αν είναι η τομή μέσα στον ορισμό των δύο ευθειών
-        ua = iNum / iRgsdt
-        ub = iRgshs / iRgsdt
+        ua = numeratorA / d
+        ub = numeratorB / d
 
         If ua >= 0 AndAlso _
             ua <= 1 AndAlso _
