@@ -19,7 +19,7 @@ Public Class dt_dl3
         Dim pinakas_simion_temp As ArrayList
         Dim temp_brk As ArrayList
         Dim k, j, l As Integer
-        Dim omoiomorfia_kai As Boolean
+        Dim tempisnew As Boolean
 
 
         pinakas_simion_temp = New ArrayList
@@ -144,7 +144,7 @@ Public Class dt_dl3
 
                 ' Both side groups start with the breakline ends, so new triangles on either side
                 ' can use the breakline as an edge. It also means the duplicate loops below always
-                ' run at least once, so omoiomorfia_kai is set before it is read.
+                ' run at least once, so tempisnew is set before it is read.
                 ArrayPoints.Add(simio_temp_breakline_1)
                 ArrayPoints.Add(simio_temp_breakline_2)
 
@@ -178,15 +178,15 @@ Public Class dt_dl3
                             ' Duplicates are judged by x and y alone; of two points with the same
                             ' plan position, the one already in the group keeps its z.
                             If (x_temp_simeio_breakline.x = x_temp_koriifi_triginou.x) And (x_temp_simeio_breakline.y = x_temp_koriifi_triginou.y) Then
-                                omoiomorfia_kai = False
+                                tempisnew = False
                                 Exit For
                             Else
-                                omoiomorfia_kai = True
+                                tempisnew = True
 
                             End If
                         Next
 
-                        If omoiomorfia_kai = True Then
+                        If tempisnew = True Then
                             ArrayPoints.Add(ypopes_simeia_2(j))
                         Else
 
@@ -199,15 +199,15 @@ Public Class dt_dl3
                             x_temp_koriifi_triginou = ypopes_simeia_2(j)
 
                             If (x_temp_simeio_breakline.x = x_temp_koriifi_triginou.x) And (x_temp_simeio_breakline.y = x_temp_koriifi_triginou.y) Then
-                                omoiomorfia_kai = False
+                                tempisnew = False
                                 Exit For
                             Else
-                                omoiomorfia_kai = True
+                                tempisnew = True
 
                             End If
                         Next
 
-                        If omoiomorfia_kai = True Then
+                        If tempisnew = True Then
                             ArrayPoints2.Add(ypopes_simeia_2(j))
                         Else
 
