@@ -250,9 +250,9 @@ Public Class dt_dl3
                                 ' (20,8) give midpoint (15,6).
                                 kentro_varous_trigonou = Module_triangulation_2.synt_kentrou_varous_trigonou(temp_construct_triangle)
 
-                                Dim vector_prop As New Module_triangulation_2.simio
-                                vector_prop.x = simio_temp_breakline_1.x / 2 + simio_temp_breakline_2.x / 2
-                                vector_prop.y = simio_temp_breakline_1.y / 2 + simio_temp_breakline_2.y / 2
+                                Dim tempkentro As New Module_triangulation_2.simio
+                                tempkentro.x = simio_temp_breakline_1.x / 2 + simio_temp_breakline_2.x / 2
+                                tempkentro.y = simio_temp_breakline_1.y / 2 + simio_temp_breakline_2.y / 2
 
                                 Dim Is_intersects_breakline As Boolean
 
@@ -261,7 +261,7 @@ Public Class dt_dl3
                                 ' its value from the previous candidate, False the first time,
                                 ' since a Dim without initializer inside a loop is not reset.
                                 For jjj = 0 To pinakas_trigonon_dll.Count - 1
-                                    If test_breakline_trigono_temnontai(kentro_varous_trigonou, vector_prop, pinakas_trigonon_dll(jjj)) = True Then
+                                    If test_breakline_trigono_temnontai(kentro_varous_trigonou, tempkentro, pinakas_trigonon_dll(jjj)) = True Then
                                         Is_intersects_breakline = True
                                         Exit For
                                     Else
@@ -302,14 +302,14 @@ Public Class dt_dl3
 
                                 kentro_varous_trigonou = Module_triangulation_2.synt_kentrou_varous_trigonou(temp_construct_triangle)
 
-                                Dim vector_prop As New Module_triangulation_2.simio
-                                vector_prop.x = simio_temp_breakline_1.x / 2 + simio_temp_breakline_2.x / 2
-                                vector_prop.y = simio_temp_breakline_1.y / 2 + simio_temp_breakline_2.y / 2
+                                Dim tempkentro As New Module_triangulation_2.simio
+                                tempkentro.x = simio_temp_breakline_1.x / 2 + simio_temp_breakline_2.x / 2
+                                tempkentro.y = simio_temp_breakline_1.y / 2 + simio_temp_breakline_2.y / 2
 
                                 Dim Is_intersects_breakline As Boolean
 
                                 For jjj = 0 To pinakas_trigonon_dll.Count - 1
-                                    If test_breakline_trigono_temnontai(kentro_varous_trigonou, vector_prop, pinakas_trigonon_dll(jjj)) = True Then
+                                    If test_breakline_trigono_temnontai(kentro_varous_trigonou, tempkentro, pinakas_trigonon_dll(jjj)) = True Then
                                         Is_intersects_breakline = True
                                         Exit For
                                     Else
