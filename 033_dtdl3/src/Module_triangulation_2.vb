@@ -57,20 +57,20 @@ Module Module_triangulation_2
         a_x = (B.x) ^ 2 + (B.y) ^ 2 - (C.x) ^ 2 - (C.y) ^ 2
         d = (B.x - A.x) * (C.y - B.y) - (C.x - B.x) * (B.y - A.y)
 
-        Dim kxy As Double
-        kxy = (-1 * c_z * (C.y - B.y) + a_x * (B.y - A.y)) / (2 * d)
+        Dim kentro_kiklou_x As Double
+        kentro_kiklou_x = (-1 * c_z * (C.y - B.y) + a_x * (B.y - A.y)) / (2 * d)
 
-        Dim kyz As Double
-        kyz = (-1 * a_x * (B.x - A.x) + (c_z) * (C.x - B.x)) / (2 * d)
+        Dim kentro_kiklou_y As Double
+        kentro_kiklou_y = (-1 * a_x * (B.x - A.x) + (c_z) * (C.x - B.x)) / (2 * d)
 
         Dim aktina As Double
-        aktina = distance_2_points(kxy, kyz, A.x, A.y)
+        aktina = distance_2_points(kentro_kiklou_x, kentro_kiklou_y, A.x, A.y)
 
         temp_trigono.korifi1 = A
         temp_trigono.korifi2 = B
         temp_trigono.korifi3 = C
-        temp_trigono.kentro_kiklou.x = kxy
-        temp_trigono.kentro_kiklou.y = kyz
+        temp_trigono.kentro_kiklou.x = kentro_kiklou_x
+        temp_trigono.kentro_kiklou.y = kentro_kiklou_y
         temp_trigono.kentro_kiklou.z = 0
         temp_trigono.aktina_kiklou = aktina
 
