@@ -38,9 +38,7 @@ Module Module_triangulation_2
     ''' of a circumcircle therefore counts as on it.
     ''' </summary>
     Function distance_2_points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
-        Dim a As Double
-        a = Math.Round((Math.Sqrt(((x1 - x2) ^ 2) + ((y1 - y2) ^ 2))), 5)
-        Return a
+        Return Math.Round((Math.Sqrt(((x1 - x2) ^ 2) + ((y1 - y2) ^ 2))), 5)
     End Function
 
     ''' <summary>
@@ -74,9 +72,7 @@ Module Module_triangulation_2
         temp_trigono.kentro_kiklou.z = 0
         temp_trigono.aktina_kiklou = aktina
 
-        create_trigono = temp_trigono
-
-        Return create_trigono
+        Return temp_trigono
     End Function
 
     ''' <summary>
@@ -120,8 +116,7 @@ Module Module_triangulation_2
         For idx = 0 To UBound(tempSimeiaList)
             temp_sorted_list.Add(tempSimeiaList(idx))
         Next
-        sort_points_clockwise = temp_sorted_list
-        Return sort_points_clockwise
+        Return temp_sorted_list
     End Function
 
     ''' <summary>
@@ -254,9 +249,7 @@ Module Module_triangulation_2
         kentro_trigonou.x = (korifi_a.x + korifi_b.x + korifi_c.x) / 3
         kentro_trigonou.y = (korifi_a.y + korifi_b.y + korifi_c.y) / 3
 
-        synt_kentrou_varous_trigonou = kentro_trigonou
-
-        Return synt_kentrou_varous_trigonou
+        Return kentro_trigonou
     End Function
 
     ''' <summary>
