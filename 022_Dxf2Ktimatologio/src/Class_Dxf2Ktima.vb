@@ -746,13 +746,10 @@ Public Class Class_Dxf2Ktima
             ListaPl2.Add(pl)
         End If
 
-        Dim result As Integer
-
         For Each pl1 In ListaPl1
             For Each pl2 In ListaPl2
                 If compare_2_plueres(pl1, pl2) <> 0 Then
-                    result = compare_2_plueres(pl1, pl2)
-                    Return result
+                    Return compare_2_plueres(pl1, pl2)
                 End If
             Next
         Next
@@ -790,9 +787,7 @@ Public Class Class_Dxf2Ktima
 
     Function check_IF_text_Is_Inside_ClosedLWPolyline(x As Double, y As Double, cpoly As LwPolyline) As Boolean
 
-        Dim tst As Boolean = MATH_is_a_point_inside_a_polygon(cpoly, x, y)
-
-        Return tst
+        Return MATH_is_a_point_inside_a_polygon(cpoly, x, y)
     End Function
 
     ''' <summary>
@@ -991,8 +986,7 @@ Public Class Class_Dxf2Ktima
 
     Private Function MATH_distance2points(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As Double
         'Distance between two points
-        Dim distance As Double = Math.Sqrt((y2 - y1) ^ 2 + (x2 - x1) ^ 2)
-        Return distance
+        Return Math.Sqrt((y2 - y1) ^ 2 + (x2 - x1) ^ 2)
     End Function
 
 
@@ -1094,8 +1088,7 @@ Public Class Class_Dxf2Ktima
     Private Function MATH_distancePointFromLine(pointX As Double, pointY As Double, lineStrX As Double, lineStrY As Double, lineEndX As Double, lineEndY As Double) As Double
         'Distance of a point from the line through two points
         '|A*x0 +B*y0 +C|/sqrt(A^2+B^2)
-        Dim distancePointFromLine As Double = (Math.Abs((lineStrY - lineEndY) * pointX + (lineEndX - lineStrX) * pointY + (lineStrX * lineEndY - lineEndX * lineStrY))) / Math.Sqrt(Math.Pow((lineEndY - lineStrY), 2.0) + Math.Pow((lineEndX - lineStrX), 2.0))
-        Return distancePointFromLine
+        Return (Math.Abs((lineStrY - lineEndY) * pointX + (lineEndX - lineStrX) * pointY + (lineStrX * lineEndY - lineEndX * lineStrY))) / Math.Sqrt(Math.Pow((lineEndY - lineStrY), 2.0) + Math.Pow((lineEndX - lineStrX), 2.0))
     End Function
     Private Function MATH_point_inside_a_line_segment(xstart As Double, ystart As Double, xend As Double, yend As Double, pointx As Double, pointy As Double) As Boolean
 
