@@ -491,40 +491,40 @@ Public Class Class_Dxf2Ktima
             Listapleuros1.Add(plrpoly1)
         Next
 
-        Dim ListaForVGProbem As New List(Of pleura)
-        Dim newpureuras As Boolean = False
-        Dim hasPointX As Boolean
-        Dim hasPointY As Boolean
+        Dim chain As New List(Of pleura)
+        Dim noPleuraAdded As Boolean = False
+        Dim isListed As Boolean
+        Dim isListedReversed As Boolean
 
         'The first lwpoly is placed as the 0 element in List
-        ListaForVGProbem.Add(Listapleuros1(0))
+        chain.Add(Listapleuros1(0))
         'Πρωτά ψάχνουμε όλα τα ασυνεχή polyline, αρχή με αρχή και αρχή με τέλος
-        While newpureuras = False
-            newpureuras = True
+        While noPleuraAdded = False
+            noPleuraAdded = True
             'Starting from the second one
             For i As Integer = 1 To Listapleuros1.Count - 1
-                Dim pl1 = ListaForVGProbem(0)
+                Dim pl1 = chain(0)
                 Dim pl2 = Listapleuros1(i)
-                hasPointX = False
-                hasPointY = False
+                isListed = False
+                isListedReversed = False
                 'taking from the list one line at a time
-                For Each testPl In ListaForVGProbem
+                For Each testPl In chain
                     'if starting point and ending point is equal
                     If pl2.arxiX = testPl.arxiX And pl2.arxiY = testPl.arxiY And pl2.telosX = testPl.telosX And pl2.telosY = testPl.telosY Then
-                        hasPointX = True
+                        isListed = True
                         Exit For
                     End If
                 Next
                 'Comparing for reversed equality of the points (start -> end and end->start)
-                For Each testPl In ListaForVGProbem
+                For Each testPl In chain
                     'if starting point and ending point is equal
                     If pl2.arxiX = testPl.telosX And pl2.arxiY = testPl.telosY And pl2.telosX = testPl.arxiX And pl2.telosY = testPl.arxiY Then
-                        hasPointY = True
+                        isListedReversed = True
                         Exit For
                     End If
                 Next
                 'If The line is in the list, we don't process it.
-                If hasPointX = True Or hasPointY Then
+                If isListed = True Or isListedReversed Then
                     Continue For
                 End If
 
@@ -537,8 +537,8 @@ Public Class Class_Dxf2Ktima
                     pl.telosX = pl2.arxiX
                     pl.telosY = pl2.arxiY
                     'The line is inserted in the list at 0 position
-                    ListaForVGProbem.Insert(0, pl)
-                    newpureuras = False
+                    chain.Insert(0, pl)
+                    noPleuraAdded = False
                     'The plouros is checked if it is connected at the start of the chain (end to start)
                 ElseIf pl1.arxiX = pl2.telosX And pl1.arxiY = pl2.telosY AndAlso (pl1.telosX <> pl2.arxiX Or pl1.telosY <> pl2.arxiY) Then
                     Dim pl As New pleura()
@@ -547,36 +547,36 @@ Public Class Class_Dxf2Ktima
                     pl.telosX = pl2.telosX
                     pl.telosY = pl2.telosY
                     'The line is inserted in the list at 0 position
-                    ListaForVGProbem.Insert(0, pl)
-                    newpureuras = False
+                    chain.Insert(0, pl)
+                    noPleuraAdded = False
 
                 End If
             Next
             'Starting from the second one
             For i As Integer = 1 To Listapleuros1.Count - 1
-                Dim pl1 = ListaForVGProbem(ListaForVGProbem.Count - 1)
+                Dim pl1 = chain(chain.Count - 1)
                 Dim pl2 = Listapleuros1(i)
-                hasPointX = False
-                hasPointY = False
+                isListed = False
+                isListedReversed = False
                 'taking from the list one line at a time
-                For Each testPl In ListaForVGProbem
+                For Each testPl In chain
                     'if starting point and ending point is equal
                     If pl2.arxiX = testPl.arxiX And pl2.arxiY = testPl.arxiY And pl2.telosX = testPl.telosX And pl2.telosY = testPl.telosY Then
-                        hasPointX = True
+                        isListed = True
                         Exit For
                     End If
                 Next
                 'Comparing for reversed equality of the points (start -> end and end->start)
-                For Each testPl In ListaForVGProbem
+                For Each testPl In chain
                     'if starting point and ending point is equal
                     If pl2.arxiX = testPl.telosX And pl2.arxiY = testPl.telosY And pl2.telosX = testPl.arxiX And pl2.telosY = testPl.arxiY Then
-                        hasPointY = True
+                        isListedReversed = True
                         Exit For
                     End If
                 Next
 
                 'If The line is in the list, we don't process it.
-                If hasPointX = True Or hasPointY Then
+                If isListed = True Or isListedReversed Then
                     Continue For
                 End If
 
@@ -589,8 +589,8 @@ Public Class Class_Dxf2Ktima
                     pl.telosY = pl2.telosY
 
                     'The line is added at the end of the list
-                    ListaForVGProbem.Add(pl)
-                    newpureuras = False
+                    chain.Add(pl)
+                    noPleuraAdded = False
                     'The plouros is checked if it is connected at the end of the chain (end to end)
                     'Then swaps its points
 
@@ -601,13 +601,13 @@ Public Class Class_Dxf2Ktima
                     pl.telosX = pl2.arxiX
                     pl.telosY = pl2.arxiY
                     'The line is added at the end of the list
-                    ListaForVGProbem.Add(pl)
-                    newpureuras = False
+                    chain.Add(pl)
+                    noPleuraAdded = False
 
                 End If
             Next
             'If the numbers of line in the new list is equal to the original lwpoly then everuthing is done
-            If ListaForVGProbem.Count = Listapleuros1.Count Then
+            If chain.Count = Listapleuros1.Count Then
                 Return True
             End If
 
