@@ -834,7 +834,7 @@ Public Class Class_Dxf2Ktima
     ''' segments of one polyline from failing. A segment whose end lies on the middle of another
     ''' still counts, because "both" includes t = 0 and t = 1.
     ''' </summary>
-    Private Function MATH_compare_2_pleures_temnonantai(pl1 As pleura, pl2 As pleura) As String
+    Private Function MATH_compare_2_pleures_temnonantai(pl1 As pleura, pl2 As pleura) As Boolean
 
         'Αν οι γραμμές είναι ενωμένες από start to end η από end to start δεν ελέγχονται
         If pl1.arxiX = pl2.arxiX And pl1.arxiY = pl2.arxiY Then Return False
