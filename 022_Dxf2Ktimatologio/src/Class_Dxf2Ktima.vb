@@ -1551,11 +1551,10 @@ Public Class Class_Dxf2Ktima
 
 
     ''' <summary>
-    ''' Clears TboxInfo first. ta is always True, so Case ta matches a TOPO_PROP layer that exists.
+    ''' Clears TboxInfo first. Case True matches a TOPO_PROP layer that exists.
     ''' </summary>
     Sub old_checkKtimalayers_Topo_diagram_old(TboxInfo As TextBox)
 
-        Dim ta As Boolean = True
         TboxInfo.Text = ""
         TboxInfo.AppendText("-ΤΙΤΛΟΣ ΔΙΑΓΡΑΜΜΑΤΟΣ: " & DxfDoc.Name & Environment.NewLine)
         TboxInfo.AppendText("- ΤΥΠΟΣ ΔΙΑΓΡΑΜΜΑΤΟΣ ΓΙΑ ΥΠΟΒΟΛΗ: Τοπογραφικό διάγραμμα" & Environment.NewLine)
@@ -1568,7 +1567,7 @@ Public Class Class_Dxf2Ktima
                 TboxInfo.AppendText("- Δεν βρέθηκε το layer TOPO_PROP στο αρχείο DXF" & Environment.NewLine)
                 TboxInfo.AppendText("- Η ύπαρξη του layer TOPO_PROP στο αρχείο DXF είναι υποχρεωτική" & Environment.NewLine)
 
-            Case ta
+            Case True
                 If Not KtimaLayers(13).hasEntities Then
                     TboxInfo.AppendText("- Το layer TOPO_PROP δεν περιέχει πληροφορία" & Environment.NewLine)
 
