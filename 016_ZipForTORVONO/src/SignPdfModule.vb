@@ -26,9 +26,7 @@ Public Module SignPdfModule
         ' Μετατροπή όλων των chain certificates σε BouncyCastle X509Certificate
         Dim bcChain As New List(Of Org.BouncyCastle.X509.X509Certificate)
         For Each element As X509ChainElement In chain.ChainElements
-            Dim x509 = element.Certificate
-            Dim bcCert = DotNetUtilities.FromX509Certificate(x509)
-            bcChain.Add(bcCert)
+            bcChain.Add(DotNetUtilities.FromX509Certificate(element.Certificate))
         Next
 
         ' Αν δεν υπάρχει άλλο certificate στο chain, κρατάμε τουλάχιστον το δικό μας
