@@ -37,34 +37,34 @@ Public Class dt_dl3
         Dim s As New Module_triangulation_2.simio
         Dim br As New Module_triangulation_2.breakline
 
-        Dim x As String
-        Dim y() As String
+        Dim lineText As String
+        Dim fields() As String
 
         ' s_list and pinakas_simion_temp must be filled in the same order, since the
         ' triangulator's vertex positions in s_list are used as indices into pinakas_simion_temp.
         ' A line with fewer than three fields throws IndexOutOfRangeException. Parts convert to
         ' Double with the current culture, so a decimal comma would be taken as a field separator.
         For k = 0 To pin_s_f_dtm.Count - 1
-            x = pin_s_f_dtm(k)
-            y = x.Split(",")
-            s_list.Add(New Point(y(0), y(1)))
-            s.x = y(0)
-            s.y = y(1)
-            s.z = y(2)
+            lineText = pin_s_f_dtm(k)
+            fields = lineText.Split(",")
+            s_list.Add(New Point(fields(0), fields(1)))
+            s.x = fields(0)
+            s.y = fields(1)
+            s.z = fields(2)
             ' s is a structure, so Add boxes a copy and reusing s for the next line leaves earlier
             ' entries unchanged; br below works the same way.
             pinakas_simion_temp.Add(s)
         Next
 
         For k = 0 To pin_brln.Count - 1
-            x = pin_brln(k)
-            y = x.Split(",")
-            br.akri_1.x = y(0)
-            br.akri_1.y = y(1)
-            br.akri_1.z = y(2)
-            br.akri_2.x = y(3)
-            br.akri_2.y = y(4)
-            br.akri_2.z = y(5)
+            lineText = pin_brln(k)
+            fields = lineText.Split(",")
+            br.akri_1.x = fields(0)
+            br.akri_1.y = fields(1)
+            br.akri_1.z = fields(2)
+            br.akri_2.x = fields(3)
+            br.akri_2.y = fields(4)
+            br.akri_2.z = fields(5)
             temp_brk.Add(br)
         Next
 
@@ -342,11 +342,11 @@ Public Class dt_dl3
 
             ' Numbers become text with the current culture; vertices are written in their stored
             ' order.
-            x = trigono_temp.korifi1.x & "," & trigono_temp.korifi1.y & "," & trigono_temp.korifi1.z & "," & _
+            lineText = trigono_temp.korifi1.x & "," & trigono_temp.korifi1.y & "," & trigono_temp.korifi1.z & "," & _
             trigono_temp.korifi2.x & "," & trigono_temp.korifi2.y & "," & trigono_temp.korifi2.z & "," & _
             trigono_temp.korifi3.x & "," & trigono_temp.korifi3.y & "," & trigono_temp.korifi3.z
 
-            pinakas_trigonon_for_contour.Add(x)
+            pinakas_trigonon_for_contour.Add(lineText)
 
         Next
 
