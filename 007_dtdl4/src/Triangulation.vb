@@ -137,26 +137,26 @@ Public Class Triangulation
 
         Dim deletedTriangles As New List(Of scEntities.scTriangle)
         ' This is the last start index of a boundary edge, so i + 1 stays in range.
-        Dim ipdike_pMikos As Integer = korifesEksoterikouOriou.Count - 2
+        Dim lastEdgeStart As Integer = korifesEksoterikouOriou.Count - 2
 
-        For i = 0 To ipdike_pMikos
-            For Each triangleList As scEntities.scTriangle In tempTriangleList
+        For i = 0 To lastEdgeStart
+            For Each triangle1 As scEntities.scTriangle In tempTriangleList
                 ' A triangle is removed when any of its edges crosses a boundary edge. A triangle
                 ' vertex lying on the boundary does not count, since hits at the triangle edge's
                 ' own ends are ignored. A triangle that crosses several boundary edges is listed
                 ' several times.
-                If scMath.Check_2_Lines_Intersection(triangleList.vertex1, triangleList.vertex2, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
-                    deletedTriangles.Add(triangleList)
-                ElseIf scMath.Check_2_Lines_Intersection(triangleList.vertex2, triangleList.vertex3, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
-                    deletedTriangles.Add(triangleList)
-                ElseIf scMath.Check_2_Lines_Intersection(triangleList.vertex3, triangleList.vertex1, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
-                    deletedTriangles.Add(triangleList)
+                If scMath.Check_2_Lines_Intersection(triangle1.vertex1, triangle1.vertex2, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
+                    deletedTriangles.Add(triangle1)
+                ElseIf scMath.Check_2_Lines_Intersection(triangle1.vertex2, triangle1.vertex3, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
+                    deletedTriangles.Add(triangle1)
+                ElseIf scMath.Check_2_Lines_Intersection(triangle1.vertex3, triangle1.vertex1, korifesEksoterikouOriou(i), korifesEksoterikouOriou(i + 1)) Then
+                    deletedTriangles.Add(triangle1)
                 End If
             Next
         Next
 
-        For Each triangleList As scEntities.scTriangle In deletedTriangles
-            tempTriangleList.Remove(triangleList)
+        For Each triangle1 As scEntities.scTriangle In deletedTriangles
+            tempTriangleList.Remove(triangle1)
         Next
 
         Return tempTriangleList
