@@ -374,16 +374,16 @@ Public Class Class_Contours
 
             pointsSmoothedPolyline.Add(PointsOfPolyline(0))
             For i = 0 To PointsOfPolyline.Count - 2
-                Dim sinomotono As New ContourPoint
-                Dim sinomotono3_4 As New ContourPoint
+                Dim point1_4 As New ContourPoint
+                Dim point3_4 As New ContourPoint
                 Dim Apostasi As Double = distance_2_points(PointsOfPolyline(i).x, PointsOfPolyline(i).y, PointsOfPolyline(i + 1).x, PointsOfPolyline(i + 1).y)
                 Dim Apostasi1_4 As Double = Apostasi / 4
                 Dim Apostasi3_4 As Double = 3 * Apostasi / 4
                 Dim gwniaDiefthinhs As Double = gonia_dieuthinsis2(PointsOfPolyline(i).x, PointsOfPolyline(i).y, PointsOfPolyline(i + 1).x, PointsOfPolyline(i + 1).y)
-                sinomotono = CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis(PointsOfPolyline(i).x, PointsOfPolyline(i).y, Apostasi1_4, gwniaDiefthinhs)
-                sinomotono3_4 = CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis(PointsOfPolyline(i).x, PointsOfPolyline(i).y, Apostasi3_4, gwniaDiefthinhs)
-                pointsSmoothedPolyline.Add(sinomotono)
-                pointsSmoothedPolyline.Add(sinomotono3_4)
+                point1_4 = CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis(PointsOfPolyline(i).x, PointsOfPolyline(i).y, Apostasi1_4, gwniaDiefthinhs)
+                point3_4 = CalculatePointCoordsFromStartPointDistanceAndGoniaDiethinsis(PointsOfPolyline(i).x, PointsOfPolyline(i).y, Apostasi3_4, gwniaDiefthinhs)
+                pointsSmoothedPolyline.Add(point1_4)
+                pointsSmoothedPolyline.Add(point3_4)
             Next
             pointsSmoothedPolyline.Add(PointsOfPolyline.Last)
             ' The list is refilled in place, so the caller's list object holds the smoothed
