@@ -1179,7 +1179,7 @@ Public Class Class_Dxf2Ktima
         Dim yb As Double
         Dim ya As Double = y_text
         yb = y_text
-        Dim edge As Integer
+        Dim numOfIntersections As Integer
         Dim x1, y1, x2, y2, d, nA, nB, tA, tB As Double
 
         ' The ray is horizontal (yb = ya), so d reduces to (y2 - y1) * (xb - xa). Every horizontal
@@ -1219,9 +1219,9 @@ Public Class Class_Dxf2Ktima
                 ' An edge counts only when its ends lie on opposite sides of the ray, an end on the
                 ' ray taken as below it, so a vertex on the ray is counted once when the boundary
                 ' crosses there. Example: square (0,0),(10,0),(10,10),(0,10) with point
-                ' (5,5). Only the right edge x = 10 lies ahead of the point, so edge = 1 and the
-                ' point is inside.
-                edge = edge + 1
+                ' (5,5). Only the right edge x = 10 lies ahead of the point, so numOfIntersections = 1
+                ' and the point is inside.
+                numOfIntersections = numOfIntersections + 1
             End If
         Next
 
@@ -1254,7 +1254,7 @@ Public Class Class_Dxf2Ktima
 
                     '' If both parameters are between zero and one, then there is an intersection.
                     If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1 And ((y1 > ya) <> (y2 > ya))) Then
-                        edge = edge + 1
+                        numOfIntersections = numOfIntersections + 1
                     End If
 
                 End If
@@ -1263,7 +1263,7 @@ Public Class Class_Dxf2Ktima
 
         End If
 
-        If edge Mod 2 = 0 Then
+        If numOfIntersections Mod 2 = 0 Then
 
 
             Return False
