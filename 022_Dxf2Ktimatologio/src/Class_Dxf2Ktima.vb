@@ -998,7 +998,7 @@ Public Class Class_Dxf2Ktima
     ''' </summary>
     Private Function MATH_calculateIntersectionPointOf2Lines(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x3 As Double, y3 As Double, x4 As Double, y4 As Double) As String()
 
-        'Return 3 string: xIntersectcoinident, yIntersectcoinident, position of intersection point:
+        'Return 3 string: xIntersect, yIntersect, position of intersection point:
         'coincident, parallel, both (inside both lines), line1, line2, outside (outside both lines)
 
 
@@ -1039,40 +1039,40 @@ Public Class Class_Dxf2Ktima
         Dim tB As Double = numeratorB / d
 
         'Intersection X,Y of the 2 euthieion
-        Dim xIntersectcoinident As Double = x1 + tA * (x2 - x1)
-        Dim yIntersectcoinident As Double = y1 + tA * (y2 - y1)
+        Dim xIntersect As Double = x1 + tA * (x2 - x1)
+        Dim yIntersect As Double = y1 + tA * (y2 - y1)
 
         'Check if the intersection point belongs inside the line segment
         If (tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1) Then
 
-            'Intersectcoinident xy is inside both lines
-            result(0) = xIntersectcoinident
-            result(1) = yIntersectcoinident
+            'Intersection xy is inside both lines
+            result(0) = xIntersect
+            result(1) = yIntersect
             result(2) = "both"
             Return result
 
 
         ElseIf (tA >= 0 And tA <= 1) Then
 
-            'Intersectcoinident xy is inside line1 and also outside the line2 euthia
-            result(0) = xIntersectcoinident
-            result(1) = yIntersectcoinident
+            'Intersection xy is inside line1 and also outside the line2 euthia
+            result(0) = xIntersect
+            result(1) = yIntersect
             result(2) = "line1"
             Return result
 
         ElseIf (tB >= 0 And tB <= 1) Then
 
-            'Intersectcoinident xy is inside line2 and also outside the line1 euthia
-            result(0) = xIntersectcoinident
-            result(1) = yIntersectcoinident
+            'Intersection xy is inside line2 and also outside the line1 euthia
+            result(0) = xIntersect
+            result(1) = yIntersect
             result(2) = "line2"
             Return result
 
         Else
 
-            'Intersectcoinident xy is outside both lines euthies
-            result(0) = xIntersectcoinident
-            result(1) = yIntersectcoinident
+            'Intersection xy is outside both lines euthies
+            result(0) = xIntersect
+            result(1) = yIntersect
             result(2) = "outside"
             Return result
 
