@@ -142,11 +142,11 @@ Module Module_triangulation_2
         Dim x1 As Double = Math.Round(simio_breakline_1.x, 3)
         Dim y1 As Double = Math.Round(simio_breakline_1.y, 3)
 
-        Dim x As Double
-        Dim y As Double
+        Dim x2 As Double
+        Dim y2 As Double
 
-        x = Math.Round(simio_breakline_2.x, 3)
-        y = Math.Round(simio_breakline_2.y, 3)
+        x2 = Math.Round(simio_breakline_2.x, 3)
+        y2 = Math.Round(simio_breakline_2.y, 3)
 
         For idx = 0 To 2
 
@@ -162,14 +162,14 @@ Module Module_triangulation_2
             Dim y2b As Double = p_second_to_check.y
 
             ' a is zero for parallel or collinear lines; that edge then does not count as crossed.
-            a = (y2b - y1b) * (x - x1) - (x2b - x1b) * (y - y1)
+            a = (y2b - y1b) * (x2 - x1) - (x2b - x1b) * (y2 - y1)
 
             If a = 0 Then
                 'oi eutheies einai parallhles
                 test_breakline_trigono_temnontai = False
             Else
                 b = (x2b - x1b) * (y1 - y1b) - (y2b - y1b) * (x1 - x1b)
-                c = (x - x1) * (y1 - y1b) - (y - y1) * (x1 - x1b)
+                c = (x2 - x1) * (y1 - y1b) - (y2 - y1) * (x1 - x1b)
                 If a = 0 And b = 0 And c = 0 Then
                     test_breakline_trigono_temnontai = False
                 Else
@@ -183,8 +183,8 @@ Module Module_triangulation_2
                         'ektos an einai idia me tis akres tou breakline
                         Dim xint As Double
                         Dim yint As Double
-                        xint = x1 + e * (x - x1)
-                        yint = y1 + e * (y - y1)
+                        xint = x1 + e * (x2 - x1)
+                        yint = y1 + e * (y2 - y1)
 
                         xint = Math.Round(xint, 3)
                         yint = Math.Round(yint, 3)
@@ -192,7 +192,7 @@ Module Module_triangulation_2
                         ' A meeting point equal to a breakline end, to three decimals, is not a
                         ' crossing, so a breakline that only starts or ends on this edge does not
                         ' select the triangle here. The next edge is still checked.
-                        If (xint = x1 And yint = y1) Or (xint = x And yint = y) Then
+                        If (xint = x1 And yint = y1) Or (xint = x2 And yint = y2) Then
                             test_breakline_trigono_temnontai = False
 
                         Else
