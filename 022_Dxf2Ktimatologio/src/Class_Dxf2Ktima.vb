@@ -1123,8 +1123,8 @@ Public Class Class_Dxf2Ktima
         Dim Xend2 As Double = b4.telosX
         Dim Yend2 As Double = b4.telosY
 
-        Dim tempolineX As Double
-        Dim tempolineY As Double
+        Dim xIntersect As Double
+        Dim yIntersect As Double
 
         Dim d As Double = (Yend2 - Ystr2) * (Xend - Xstr) - (Xend2 - Xstr2) * (Yend - Ystr)
 
@@ -1148,11 +1148,11 @@ Public Class Class_Dxf2Ktima
         ' Ελέγχουμε αν οι ευθείες τέμνωνται στο τμήμα (line segment) που καθορίζουν οι δυο ευθείες.
         If tA >= 0 And tA <= 1 And tB >= 0 And tB <= 1 Then
 
-            tempolineX = Math.Round(Xstr + tA * (Xend - Xstr), 3)
-            tempolineY = Math.Round(Ystr + tA * (Yend - Ystr), 3)
+            xIntersect = Math.Round(Xstr + tA * (Xend - Xstr), 3)
+            yIntersect = Math.Round(Ystr + tA * (Yend - Ystr), 3)
 
             'AYTO REGULARISTEKE GIAT KAVGATE STO TELOS TOU KAI EFERE LATHOS APOTELESMA
-            If (tempolineX = Math.Round(Xstr, 3) And tempolineY = Math.Round(Ystr, 3)) Or (tempolineX = Math.Round(Xend, 3) And tempolineY = Math.Round(Yend, 3)) Then
+            If (xIntersect = Math.Round(Xstr, 3) And yIntersect = Math.Round(Ystr, 3)) Or (xIntersect = Math.Round(Xend, 3) And yIntersect = Math.Round(Yend, 3)) Then
 
                 Return False
 
