@@ -79,7 +79,7 @@ namespace pelvodex2019
                     myCad = (IntelliCAD.Application)Interaction.GetObject(null, "PelvoDex.Application");
                     myCad.Visible = true;
                 }
-                catch (Exception ex)
+                catch (Exception)
                 {
                     return false;
                 }
@@ -91,7 +91,7 @@ namespace pelvodex2019
                     Interaction.AppActivate("PelvoDex - Designing Tools");
                     Thread.Sleep(500);
                 }
-                catch (Exception exception2)
+                catch (Exception)
                 {
                 }
                 return true;
@@ -110,7 +110,7 @@ namespace pelvodex2019
                     imgPickPoint = pickPoint;
                     imgEntity = (IntelliCAD.Entity)entityObject;
                 }
-                catch (Exception ex5)
+                catch (Exception)
                 {
                     returnedMessage = "error: not selelct image";
                     return;
@@ -151,7 +151,7 @@ namespace pelvodex2019
                         maxPoint[2] = point3.z;
                     }
                 }
-                catch (Exception ex6)
+                catch (Exception)
                 {
                     returnedMessage = "error: application not open or image not selelcted";
                 }
