@@ -80,4 +80,15 @@ public class ZwcadGstarcadConnectorTests
         Assert.Equal(10.0, length);
         Assert.False(ConnectsWithout("CadHosts.dll", typeof(Gc019)));
     }
+
+    [Fact]
+    public void Gstarcad019_places_a_middle_right_text_by_its_right_middle()
+    {
+        Fresh();
+        var c = new Gc019();
+        c.connect2Cad();
+        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "MiddleRight");
+        Assert.Equal(11, Only("TEXT").Alignment);
+        Assert.Equal(new[] { 1.0, 2.0, 0.0 }, Only("TEXT").Coords);
+    }
 }

@@ -328,7 +328,8 @@ namespace ClassLibrary1
                     // By default, gcHorizontalAlignmentLeft and gcVerticalAlignmentBaseline
                     case "MiddleRight":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentCenter;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentRight;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentMiddle;
                             // When the alignment is anything other than left/baseline, the text is
                             // positioned by TextAlignmentPoint instead of the insertion point, so
                             // the same point is passed again to keep the text where it was
