@@ -264,6 +264,7 @@ Partial Public Class acad2025_x64
                         Case "white"
                             acadcolor = 7
                         Case "byLayer"
+                            acadcolor = 7
                         Case Else
                             acadcolor = Color
                     End Select

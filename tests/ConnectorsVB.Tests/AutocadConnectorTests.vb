@@ -272,6 +272,14 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_point_that_follows_its_layer_reads_colour_seven()
+        Dim p As New Acad.myPoint With {.Color = "red"}
+        Assert.NotEqual(New Acad.myPoint With {.Color = "white"}.rgbKMLcolor, p.rgbKMLcolor)
+        p.Color = "byLayer"
+        Assert.Equal(New Acad.myPoint With {.Color = "white"}.rgbKMLcolor, p.rgbKMLcolor)
+    End Sub
+
+    <Fact>
     Public Sub Kml_pipeline_runs_on_one_set_of_lists()
         Fresh("all", "")
         Dim c = Connected()
