@@ -230,7 +230,7 @@ Partial Public Class pelvodex2020_build_200617
                         texto.TextAlignmentPoint = textoPunto
                     Case "BC"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
-                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
+                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentBottom
                         texto.TextAlignmentPoint = textoPunto
                     Case "BL"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter

@@ -180,3 +180,17 @@ Public Class IntelliCadConnectorTests
     End Sub
 
 End Class
+
+' 021 ("PelvoDex 2023/24 64-bit") where its own lines differ.
+Public Class PelvodexBuild200617ConnectorTests
+
+    <Fact>
+    Public Sub A_bottom_centre_text_is_aligned_to_the_bottom()
+        Fresh()
+        Dim c As New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
+        Assert.True(c.connect2Cad())
+        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "BC")
+        Assert.Equal(13, Only("TEXT").Alignment)
+    End Sub
+
+End Class
