@@ -256,7 +256,7 @@ Partial Public Class zwcad2025_x64
 
                                 Dim lineStyleID As String
                                 Dim LineAppearence As New pathStyle
-                                lineStyleID = Riza.ToString & PolylineStyleID.ToString
+                                lineStyleID = Riza.ToString & "Path" & PolylineStyleID.ToString
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
                                 LineAppearence.color = rgbKMLcolor(tmpline.LayerName, tmpline.Color)
@@ -359,8 +359,9 @@ Partial Public Class zwcad2025_x64
                                 Dim LineAppearence As New pathStyle
                                 ' Lines, polylines, 3D faces and circles all advance
                                 ' PolylineStyleID, so their path styles never repeat an ID among
-                                ' themselves, across layers or entity kinds.
-                                lineStyleID = Riza.ToString & PolylineStyleID
+                                ' themselves, across layers or entity kinds; "Path" before the
+                                ' number keeps them apart from the point and text style IDs.
+                                lineStyleID = Riza.ToString & "Path" & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
                                 LineAppearence.color = rgbKMLcolor(tmp3dPoly.LayerName, tmp3dPoly.Color)
@@ -393,7 +394,7 @@ Partial Public Class zwcad2025_x64
 
                                 Dim lineStyleID As String
                                 Dim LineAppearence As New pathStyle
-                                lineStyleID = Riza.ToString & PolylineStyleID
+                                lineStyleID = Riza.ToString & "Path" & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
                                 LineAppearence.color = rgbKMLcolor(tmpLwPoly.LayerName, tmpLwPoly.Color)
@@ -436,7 +437,7 @@ Partial Public Class zwcad2025_x64
 
                                 Dim lineStyleID As String
                                 Dim LineAppearence As New pathStyle
-                                lineStyleID = Riza.ToString & PolylineStyleID
+                                lineStyleID = Riza.ToString & "Path" & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
                                 LineAppearence.color = rgbKMLcolor(tmp3dFace.LayerName, tmp3dFace.Color)
@@ -470,7 +471,7 @@ Partial Public Class zwcad2025_x64
 
                                 Dim lineStyleID As String
                                 Dim LineAppearence As New pathStyle
-                                lineStyleID = Riza.ToString & PolylineStyleID
+                                lineStyleID = Riza.ToString & "Path" & PolylineStyleID
                                 PolylineStyleID = PolylineStyleID + 1
                                 LineAppearence.styleName = lineStyleID
                                 LineAppearence.color = rgbKMLcolor(tmpCircle.LayerName, tmpCircle.Color)

@@ -159,17 +159,18 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
-    Public Sub Kml_point_and_text_styles_get_ids_of_their_own()
+    Public Sub Kml_point_text_and_line_styles_get_ids_of_their_own()
         Fresh("all", "")
         Dim c = Connected()
         Drawing.Add("POINT", 476000, 4206000, 0)
         c.AddText("K1", {476010.0, 4206010.0, 0.0}, 2.5, "centertop", 0)
+        c.AddLine({476000.0, 4206000.0, 0.0}, {476100.0, 4206100.0, 0.0})
         c.selectEntitiesToExportToKml()
         c.IndexAllEntities()
         Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
         c.FromAutocadEntitiesToKmlEntities(1, 2.0, "clampToGround", "", 1.0, True, True, True, True, True, True, True, False, kml)
         Dim ids = Text.RegularExpressions.Regex.Matches(File.ReadAllText(kml), "<Style id=.(\w*).").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value)
-        Assert.Equal(2, ids.Distinct().Count())
+        Assert.Equal(3, ids.Distinct().Count())
     End Sub
 
     <Fact>
