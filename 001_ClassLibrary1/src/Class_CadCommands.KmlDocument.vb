@@ -168,9 +168,8 @@ Partial Public Class acad2025_x64
                     If e.description <> "" Then
                         placemarkToKml = placemarkToKml & "<description>" & System.Security.SecurityElement.Escape(e.description) & "</description>"
                     End If
-                    ' The value is written verbatim; KML resolves a style in the same file as "#"
-                    ' followed by its id.
-                    placemarkToKml = placemarkToKml & "<styleUrl>" & e.styleName & "</styleUrl>"
+                    ' KML resolves a style in the same file as "#" followed by its id.
+                    placemarkToKml = placemarkToKml & "<styleUrl>#" & e.styleName & "</styleUrl>"
                     placemarkToKml = placemarkToKml & "<Point>"
                     placemarkToKml = placemarkToKml & "<altitudeMode>" & e.altitudeMode & "</altitudeMode>"
                     ' KML wants longitude first, then latitude, then altitude, which is why lng
@@ -188,7 +187,7 @@ Partial Public Class acad2025_x64
                     pathToKml = ""
                     pathToKml = pathToKml & "<Placemark>"
                     pathToKml = pathToKml & "<name>" & e.name & "</name>"
-                    pathToKml = pathToKml & "<styleUrl>" & e.styleName & "</styleUrl>"
+                    pathToKml = pathToKml & "<styleUrl>#" & e.styleName & "</styleUrl>"
                     pathToKml = pathToKml & "<LineString>"
                     ' The tessellate and altitude mode strings are passed through unchecked.
                     pathToKml = pathToKml & "<tessellate>" & e.tessellate & "</tessellate>"

@@ -272,6 +272,22 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Kml_placemarks_each_find_their_own_style()
+        Fresh("all", "")
+        Dim c = Connected()
+        c.AddPoint({480000.0, 4200000.0, 10.0})
+        c.AddText("A1", {480010.0, 4200010.0, 0.0}, 2.5, "topright", 0)
+        c.AddLine({480000.0, 4200000.0, 0.0}, {480020.0, 4200020.0, 0.0})
+        c.selectEntitiesToExportToKml()
+        c.IndexAllEntities()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        c.FromAutocadEntitiesToKmlEntities(1, 1.0, "absolute", "", 1.0, True, True, True, True, True, True, True, True, kml)
+        Dim doc = Xml.Linq.XDocument.Load(kml), ns = doc.Root.Name.Namespace
+        Dim ids = doc.Descendants(ns + "Style").Select(Function(s) "#" & s.@id).ToList()
+        Assert.Equal(3, doc.Descendants(ns + "Placemark").Count(Function(p) ids.Contains(p.Element(ns + "styleUrl").Value)))
+    End Sub
+
+    <Fact>
     Public Sub A_point_that_follows_its_layer_reads_colour_seven()
         Dim p As New Acad.myPoint With {.Color = "red"}
         Assert.NotEqual(New Acad.myPoint With {.Color = "white"}.rgbKMLcolor, p.rgbKMLcolor)
