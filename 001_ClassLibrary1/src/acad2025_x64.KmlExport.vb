@@ -132,10 +132,10 @@ Partial Public Class acad2025_x64
                             If currentPoint.LayerName = l.LayerName Then
                                 Dim pointStylename As String = ""
                                 Dim AcadPointStyle As New placemarkStyle
-                                ' The style name is only the counter value, and the placemark
+                                ' The style name is "Point" and the counter value, and the placemark
                                 ' refers to its style by this name, so both must use the same
                                 ' string.
-                                pointStylename = "" & pointCount.ToString
+                                pointStylename = "Point" & pointCount.ToString
                                 pointCount = pointCount + 1
                                 AcadPointStyle.styleName = pointStylename
                                 AcadPointStyle.color = rgbkmlcolor(currentPoint.LayerName, currentPoint.Color)
@@ -191,8 +191,8 @@ Partial Public Class acad2025_x64
                                 Dim AcadTextStyle As New placemarkStyle
                                 ' Points use pointCount, while texts and multiline texts share
                                 ' textCount, so texts and multiline texts never reuse each other's
-                                ' style names.
-                                Dim TextStyleName As String = "" & textCount
+                                ' style names; "Text" keeps them apart from the point and path names.
+                                Dim TextStyleName As String = "Text" & textCount
                                 textCount = textCount + 1
                                 AcadTextStyle.styleName = TextStyleName
                                 AcadTextStyle.color = rgbkmlcolor(myTexts.LayerName, myTexts.Color)
@@ -226,7 +226,7 @@ Partial Public Class acad2025_x64
                         For Each myMTexts In ListOfSelectedMTexts
                             If myMTexts.LayerName = l.LayerName Then
                                 Dim AcadTextStyle As New placemarkStyle
-                                Dim TextStyleName As String = "" & textCount
+                                Dim TextStyleName As String = "Text" & textCount
                                 textCount = textCount + 1
                                 AcadTextStyle.styleName = TextStyleName
                                 AcadTextStyle.color = rgbkmlcolor(myMTexts.LayerName, myMTexts.Color)

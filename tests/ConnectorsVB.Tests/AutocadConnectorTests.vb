@@ -284,6 +284,7 @@ Public Class AutocadConnectorTests
         c.FromAutocadEntitiesToKmlEntities(1, 1.0, "absolute", "", 1.0, True, True, True, True, True, True, True, True, kml)
         Dim doc = Xml.Linq.XDocument.Load(kml), ns = doc.Root.Name.Namespace
         Dim ids = doc.Descendants(ns + "Style").Select(Function(s) "#" & s.@id).ToList()
+        Assert.Equal(ids.Count, ids.Distinct().Count())
         Assert.Equal(3, doc.Descendants(ns + "Placemark").Count(Function(p) ids.Contains(p.Element(ns + "styleUrl").Value)))
     End Sub
 
