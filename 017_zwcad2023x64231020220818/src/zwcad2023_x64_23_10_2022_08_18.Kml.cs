@@ -151,7 +151,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			public void FromAutocadEntitiesToKmlEntities(int TessellateLine, double LineWidth, string AltitudeMode, string KmlIconPath, double IconSize, bool CheckBoxExpPoints, bool CheckBoxExpLines, bool CheckBoxExpText, bool CheckBoxExpMText, bool CheckBoxExpPolylines, bool CheckBoxExp3dFaces, bool CheckBoxExpCircles, bool KeepDwgHeight, string KmlFileSavePath, double KmlTextHeight = 1.0)
 			{
 				gs2wg.Class1 myGreekGrid = new gs2wg.Class1();
-				// counters for unique style ids: points with texts (and MTexts), and paths
+				// counters for unique style ids: points with texts (and MTexts), and paths ("Path" before the number)
 				int TextStyleId = 1, PolylineStyleID = 1;
 				Document myKmlDoc = new Document();
 				myKmlDoc.name(KmlFileSavePath);
@@ -172,7 +172,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 					// a path with its style through x,y,z triples, or x,y pairs at one elevation
 					Action<string, string, double[], int, double> path = (layer, color, vertices, step, elevation) =>
 					{
-						string styleId = (PolylineStyleID++).ToString();
+						string styleId = "Path" + (PolylineStyleID++).ToString();
 						myKmlFolder.addPathStyle(new pathStyle { styleName = styleId, color = rgbKMLcolor(layer, color), lineWidth = LineWidth });
 						List<double> pathCoordinates = new List<double>();
 						for (int i = 0; i + step - 1 < vertices.Length; i += step)

@@ -40,6 +40,9 @@ public class ZwcadBricscadJobTests
         Assert.Equal(4, ring.Length);
         Assert.Equal(ring[0], ring[3]);
         Assert.Matches(@"^23\.7\d+,38\.0\d+,0$", ring[0]);
+        // the text's and the polyline's styles are told apart by their ids
+        var ids = new System.Collections.Generic.HashSet<string>();
+        foreach (Match id in Regex.Matches(text, "<Style id=\"([^\"]*)\"")) Assert.True(ids.Add(id.Groups[1].Value), id.Value);
     }
 
     [Fact]
