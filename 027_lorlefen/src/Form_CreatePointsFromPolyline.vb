@@ -4,7 +4,7 @@ Imports System.Threading
 Public Class Form_CreatePointsFromPolyline
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Hidden so the user can pick the polyline in the CAD window; it is shown again when the
-        ' pick ends with result 2 or 3 and after a completed run.
+        ' connection fails, when the pick ends with result 2 or 3 and after a completed run.
         Me.Hide()
 
         Dim response As Boolean
@@ -13,6 +13,7 @@ Public Class Form_CreatePointsFromPolyline
         response = cadCommands.connect2Cad()
         If Not response Then
             ShowMessage(const_err_connection_refusedOrError, "")
+            Me.Show()
             Return
         End If
 

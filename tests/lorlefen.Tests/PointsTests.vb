@@ -282,4 +282,20 @@ Public Class PointsTests
         Assert.All(CadStandIn.Drawing.Entities, Sub(e) Assert.Equal(0.5, e.Scale, 9))
     End Sub
 
+    Public Class RefusingCad
+        Public Function connect2Cad() As Boolean
+            Return False
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub PolylineFormShowsAgainWhenTheCadRefusesTheConnection()
+        Module_global.cadCommands = New RefusingCad()
+        Using form As New Form_CreatePointsFromPolyline()
+            form.Show()
+            ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
+            Assert.True(form.Visible)
+        End Using
+    End Sub
+
 End Class
