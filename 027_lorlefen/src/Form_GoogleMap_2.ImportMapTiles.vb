@@ -65,6 +65,7 @@ Partial Public Class Form_GoogleMap_2
         Try
             Me.TopMost = True
             Me.BringToFront()
+            TimerImportMapTiles.Stop()
 
             Await ImportCurrentViewToCad()
 
@@ -92,6 +93,7 @@ Partial Public Class Form_GoogleMap_2
             Dim topleft_1_lon As Double = _gs2wg.lonwgs(e_form_location_EastNorth(count_tile_to_draw).East_X, e_form_location_EastNorth(count_tile_to_draw).North_Y)
             Label_countMapTiles.Text = "Import map tiles ..." & " Tile " & count_tile_to_draw + 1 & " of Total " & Me.TotalImageCount
             webCommands.gotoLaocationWithoutMarker(MapBrowser, topleft_1_lat, topleft_1_lon)
+            TimerImportMapTiles.Start()
         Catch ex As Exception
 
             ' Any failure ends the whole import with the same cleanup as completion.
