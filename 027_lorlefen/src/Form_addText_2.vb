@@ -116,7 +116,7 @@ Public Class Form_addText_2
 
             ' UserAppDataPath contains the product version, so each version keeps its own label
             ' file.
-            userTextsPathFile = Application.UserAppDataPath + "\lorlefen_texts_directives.txt"
+            userTextsPathFile = Application.UserAppDataPath + "\CustomText.txt"
 
             ' The defaults are written only when the file is missing. After that the file alone
             ' decides the list, so changes to the defaults above reach only new users.

@@ -413,4 +413,23 @@ Public Class TextsKmlTests
         form.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub TheTextListShowsTheTextsSavedInItsCustomTextsDialog()
+        Cad()
+        Dim saved = Application.UserAppDataPath & "\CustomText.txt"
+        Try
+            Using form As New Form_addText_2()
+                form.Show()
+                ' The dialog's save writes its rows to its file; the list reloads when the dialog closes.
+                Dialogs(Sub()
+                            File.WriteAllLines(saved, {"EDITED 1", "EDITED 2"})
+                            Click(form, "BtnUserTexts_Click")
+                        End Sub)
+                Assert.Equal({"EDITED 1", "EDITED 2"}, Ctl(Of ListBox)(form, "LBText").Items.Cast(Of String)())
+            End Using
+        Finally
+            File.Delete(saved)
+        End Try
+    End Sub
+
 End Class
