@@ -246,8 +246,9 @@ Public Class Form_pointID
 
         Dim fileName As String = folderPath_ & "\coordinates_forester.txt"
         ' False overwrites any earlier file, so it always holds just the current point.
-        Dim sw As New StreamWriter(fileName, False)
+        Dim sw As StreamWriter = Nothing
         Try
+            sw = New StreamWriter(fileName, False)
             Dim mapCoordX_Round As Double = Math.Round(Form1.SelectedPoint.X, 3)
 
             Dim mapCoordY_Round As Double = Math.Round(Form1.SelectedPoint.Y, 3)
@@ -297,7 +298,7 @@ Public Class Form_pointID
             sw.Close()
         Catch ex As Exception
             MsgBox("Πρέπει πρώτα να κλείσουν όλα τα αρχεία Excel" & Environment.NewLine & "που έχουν ανοίξει από το lorlefen")
-            sw.Close()
+            If sw IsNot Nothing Then sw.Close()
             Return
         End Try
         ' open in colaboration with dasikos xartis

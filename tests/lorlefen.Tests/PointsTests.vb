@@ -298,4 +298,24 @@ Public Class PointsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ForestMapsButtonSaysSoWhenTheCrossFileIsHeldOpen()
+        Form1.SelectedPoint.X = X0 : Form1.SelectedPoint.Y = Y0
+        Module_global.coordinatesValidationNumber = 1
+        Dim settings = lorlefen.My.MySettings.Default
+        Dim skip = settings.skipChekInternetConnection
+        settings.skipChekInternetConnection = True
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "lorlefen_forester")
+        Directory.CreateDirectory(folder)
+        Try
+            ' Another program holds the cross file open.
+            Using form As New Form_pointID(), held As New FileStream(folder & "\coordinates_forester.txt", FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None)
+                form.Show()
+                Assert.Single(ClosingDialogs(Sub() Click(form, "BtnDasikoiXartes_Click"), form))
+            End Using
+        Finally
+            settings.skipChekInternetConnection = skip
+        End Try
+    End Sub
+
 End Class
