@@ -281,7 +281,7 @@ Imports System.ComponentModel
                         acadText.TextAlignmentPoint = myPoint
                     Case "BottomCenter"
                         acadText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
-                        acadText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
+                        acadText.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentBottom
                         acadText.TextAlignmentPoint = myPoint
                     Case "MiddleCenterAll"
                         acadText.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter

@@ -179,6 +179,15 @@ Public Class IntelliCadConnectorTests
         Assert.Contains("A &amp; B.kml</name>", Xml.Linq.XDocument.Load(kml).ToString())
     End Sub
 
+    <Fact>
+    Public Sub Valdavik_aligns_a_bottom_centre_text_to_the_bottom()
+        Fresh()
+        Dim c As New Vv
+        Assert.True(c.connect2Cad())
+        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "BottomCenter")
+        Assert.Equal(13, Only("TEXT").Alignment)
+    End Sub
+
 End Class
 
 ' 021 ("PelvoDex 2023/24 64-bit") where its own lines differ.
