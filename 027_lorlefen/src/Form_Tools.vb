@@ -186,9 +186,10 @@ Public Class Form_Tools
         Dim filePath As String = folderPath & "\" & "CrossHair.dat"
 
         ' The file is overwritten on each click.
-        Dim sw As StreamWriter = New StreamWriter(filePath, False)
+        Dim sw As StreamWriter = Nothing
 
         Try
+            sw = New StreamWriter(filePath, False)
             ' Seven vertices trace a plus centred on the point, with arms of 3 units, returning to
             ' the centre between arms. For centre (100, 200) the vertices are 100,200 / 97,200 /
             ' 103,200 / 100,200 / 100,197 / 100,203 / 100,200.
@@ -251,7 +252,7 @@ Public Class Form_Tools
         Catch ex As Exception
             ' On a write error the file is closed and the map view is not opened.
             MsgBox("ERROOORR")
-            sw.Close()
+            If sw IsNot Nothing Then sw.Close()
             Exit Sub
         End Try
 

@@ -71,6 +71,21 @@ Public Class MapKaekAndDroneJoinsTests
     End Sub
 
     <Fact>
+    Public Sub ForestMapsButtonOfTheQuickToolsSaysSoWhenTheCrossHairFileIsHeldOpen()
+        AutoCad()
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Lorlefen_settings")
+        Directory.CreateDirectory(folder)
+        Try
+            ' Another program holds the cross-hair file open.
+            Using tools As New Form_Tools(), held As New FileStream(folder & "\CrossHair.dat", FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None)
+                Assert.Single(Answering(Sub() Click(tools, "BtnDasikoiXartes_Click")))
+            End Using
+        Finally
+            Module_global.cadCommands = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FailedKaekImportSaysSo()
         AutoCad()
         Try
