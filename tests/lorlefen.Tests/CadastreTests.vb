@@ -362,4 +362,13 @@ Public Class CadastreTests
         form.Close()
     End Sub
 
+    ' ---------- Cadastral helpers ----------
+
+    <Fact>
+    Public Sub CollinearPointLiesBetweenTheOtherTwoOnlyWhenItIsInTheirRange()
+        Assert.True(CadastralTools.CadastralHelpers.IsPointInTriangle(0, 0, 5, 5, 10, 10))
+        ' (10,10) is on the line through (0,0) and (5,5), but beyond (5,5).
+        Assert.False(CadastralTools.CadastralHelpers.IsPointInTriangle(0, 0, 10, 10, 5, 5))
+    End Sub
+
 End Class

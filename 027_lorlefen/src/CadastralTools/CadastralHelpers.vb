@@ -478,7 +478,7 @@ Partial Module CadastralHelpers
         Dim cy As Double = Math.Round(y3, 0)
 
         Dim area As Double = ax * (by - cy) + bx * (cy - ay) + cx * (ay - by)
-        If Math.Round(area, 0) = 0 And ax <= bx <= cx And ay <= by <= cy Then
+        If Math.Round(area, 0) = 0 And ax <= bx And bx <= cx And ay <= by And by <= cy Then
             Return True
         Else
             Return False
