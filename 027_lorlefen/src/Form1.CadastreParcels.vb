@@ -239,7 +239,7 @@ Partial Public Class Form1
 
             ' Coordinates are read as Polygon nesting: [ring][point][x, y]. With a MultiPolygon's
             ' extra level, c(0) is an array and CDbl throws to the caller.
-            Dim coords = f("geometry")?("coordinates")
+            Dim coords = TryCast(f("geometry"), JObject)?("coordinates")
 
             If (coords IsNot Nothing AndAlso coords.HasValues) Then
                 Dim polInd As Integer = 0

@@ -371,4 +371,12 @@ Public Class CadastreTests
         Assert.False(CadastralTools.CadastralHelpers.IsPointInTriangle(0, 0, 10, 10, 5, 5))
     End Sub
 
+    <Fact>
+    Public Sub OpenDataFeatureWithNullGeometryGivesAnEmptyParcel()
+        Dim parcels = ParseKtima("{""features"":[{""properties"":{""kaek"":""050681503001""},""geometry"":null}]}")
+
+        Assert.Equal("050681503001", parcels.Single().kaek)
+        Assert.Empty(parcels(0).points_egsa)
+    End Sub
+
 End Class
