@@ -225,7 +225,7 @@ Partial Public Class Form1
 
             Dim kaekValue As String = ""
             ' A missing "properties" or "kaek" leaves an empty code.
-            If f("properties") IsNot Nothing AndAlso f("properties")("kaek") IsNot Nothing Then
+            If TypeOf f("properties") Is JObject AndAlso f("properties")("kaek") IsNot Nothing Then
                 kaekValue = CStr(f("properties")("kaek"))
             End If
 

@@ -372,11 +372,13 @@ Public Class CadastreTests
     End Sub
 
     <Fact>
-    Public Sub OpenDataFeatureWithNullGeometryGivesAnEmptyParcel()
-        Dim parcels = ParseKtima("{""features"":[{""properties"":{""kaek"":""050681503001""},""geometry"":null}]}")
+    Public Sub OpenDataFeaturesWithNullGeometryOrPropertiesAreRead()
+        Dim parcels = ParseKtima("{""features"":[{""properties"":{""kaek"":""050681503001""},""geometry"":null}," &
+            "{""properties"":null,""geometry"":{""coordinates"":[[[476000,4206000],[476020,4206000],[476020,4206015]]]}}]}")
 
-        Assert.Equal("050681503001", parcels.Single().kaek)
+        Assert.Equal({"050681503001", ""}, parcels.Select(Function(p) p.kaek))
         Assert.Empty(parcels(0).points_egsa)
+        Assert.Equal(3, parcels(1).points_egsa.Count)
     End Sub
 
 End Class
