@@ -95,8 +95,8 @@ Public Class Form_InsertKaek
         Dim D As Double = dE / (pai1 * 0.9996)
         Dim tan1 As Double = tanF1 ^ 2
         Dim C1 As Double = e12 * cosF1 ^ 2
-        Dim latWgs As Double = mi1 - tanF1 / (2 * ri1 * pai1) * D ^ 2 + tanF1 / (24 * ri1 * pai1 ^ 3) * (5 + 3 * tan1 + 10 * C1 - 4 * C1 ^ 2 - 9 * e12) * D ^ 4 - tanF1 / (720 * ri1 * pai1 ^ 5) * (61 + 90 * tan1 + 298 * C1 + 45 * tan1 ^ 2 - 252 * e12 - 3 * C1 ^ 2) * D ^ 6
-        Dim lngWgs As Double = Lon0 + D / cosF1 - (1 + 2 * tan1 + C1) * D ^ 3 / (6 * pai1 ^ 3 * cosF1) + (5 - 2 * C1 + 28 * tan1 - 3 * C1 ^ 2 + 8 * e12 + 24 * tan1 ^ 2) * D ^ 5 / (120 * pai1 ^ 5 * cosF1)
+        Dim latWgs As Double = mi1 - pai1 * tanF1 / (2 * ri1) * D ^ 2 + pai1 * tanF1 / (24 * ri1) * (5 + 3 * tan1 + 10 * C1 - 4 * C1 ^ 2 - 9 * e12) * D ^ 4 - pai1 * tanF1 / (720 * ri1) * (61 + 90 * tan1 + 298 * C1 + 45 * tan1 ^ 2 - 252 * e12 - 3 * C1 ^ 2) * D ^ 6
+        Dim lngWgs As Double = Lon0 + D / cosF1 - (1 + 2 * tan1 + C1) * D ^ 3 / (6 * cosF1) + (5 - 2 * C1 + 28 * tan1 - 3 * C1 ^ 2 + 8 * e12 + 24 * tan1 ^ 2) * D ^ 5 / (120 * cosF1)
 
         ' Geocentric coordinates are computed with the footpoint radius pai1 and zero height, then
         ' shifted by the constants below.

@@ -381,4 +381,17 @@ Public Class CadastreTests
         Assert.Equal(3, parcels(1).points_egsa.Count)
     End Sub
 
+    <Fact>
+    Public Sub KaekEgsaPointAwayFromTheCentralMeridianTurnsIntoItsWgs84Place()
+        ' 38° N, 23° E on GGRS87 projects by hand to E 412201.582, N 4206286.758; shifted by the
+        ' form's dX, dY, dZ it is 38.0026059° N, 23.0016644° E on WGS84 (ProjNet gives the same).
+        Dim lat, lon As Double
+        Using form As New Form_InsertKaek()
+            form.Egsa87ToWGS84(412201.582, 4206286.758, lat, lon)
+        End Using
+
+        Assert.Equal(38.0026059, lat, 6)
+        Assert.Equal(23.0016644, lon, 6)
+    End Sub
+
 End Class
