@@ -278,8 +278,8 @@ Module DelaunayHelper
         For i = 1 To points.Count - 1
             aP = points(i)
             ' maxX and maxY end as the largest absolute X and Y over all points, and the helpers
-            ' sit at three times these. Example: points within |x| ≤ 10 and |y| ≤ 5 give (30, 0),
-            ' (0, 15) and (-30, -15).
+            ' sit at three times these, the left one at four times so that no point lies on an
+            ' edge. Example: points within |x| ≤ 10 and |y| ≤ 5 give (30, 0), (0, 15) and (-40, -20).
             If Math.Abs(aP.X) > Math.Abs(maxX) Then maxX = Math.Abs(aP.X)
             If Math.Abs(aP.Y) > Math.Abs(maxY) Then maxY = Math.Abs(aP.Y)
         Next
@@ -297,8 +297,8 @@ Module DelaunayHelper
         points.Add(aP)
 
         aP.Name = "left"
-        aP.X = -3 * maxX
-        aP.Y = -3 * maxY
+        aP.X = -4 * maxX
+        aP.Y = -4 * maxY
         aP.Z = 0
         points.Add(aP)
 
