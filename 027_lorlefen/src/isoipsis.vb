@@ -114,7 +114,7 @@ Public Class isoipsis
                     ' (0,0)-(4,0) becomes (1,0) and (3,0). The vertex count roughly doubles per
                     ' pass, and the maximum is 2 passes.
                     For i = 1 To NUDeksomalinsiGrammis.Value
-                        If Not crvIsoipsis.Vertices(0).x = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).x And Not crvIsoipsis.Vertices(0).y = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).y Then
+                        If Not (crvIsoipsis.Vertices(0).x = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).x And crvIsoipsis.Vertices(0).y = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).y) Then
                             listOfNewPoints.Add(crvIsoipsis.Vertices.Item(0))
                         End If
                         For j = 0 To crvIsoipsis.Vertices.Count - 2
@@ -128,7 +128,7 @@ Public Class isoipsis
                             pointsToTransformNEW.y = pointsToTransform.y * 0.25 + pointsToTransformT1.y * 0.75
                             listOfNewPoints.Add(pointsToTransformNEW)
                         Next
-                        If Not crvIsoipsis.Vertices(0).x = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).x And Not crvIsoipsis.Vertices(0).y = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).y Then
+                        If Not (crvIsoipsis.Vertices(0).x = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).x And crvIsoipsis.Vertices(0).y = crvIsoipsis.Vertices(crvIsoipsis.Vertices.Count - 1).y) Then
                             listOfNewPoints.Add(crvIsoipsis.Vertices.Item(crvIsoipsis.Vertices.Count - 1))
                         Else
                             ' For a closed contour, the first new point is repeated so the

@@ -245,6 +245,31 @@ Public Class DtmTests
         IO.File.Delete(cad.Inserted(0))
     End Sub
 
+    <Fact>
+    Public Sub OlderContourFormKeepsTheEndsOfASmoothedOpenContour()
+        ' The plane z = 100 + x / 20 on a 10 m grid: each contour is a straight north-south line,
+        ' its two ends on the same x.
+        Dim cad As New InsertingCad
+        Module_global.cadCommands = cad
+        Using form As New isoipsis
+            form.polyic_ktimatologiou1 = (From i In Enumerable.Range(0, 5) From j In Enumerable.Range(0, 3)
+                                          Select New dt_dl4.scEntities.scPoint With {.x = X0 + i * 10, .y = Y0 + j * 10, .z = 100 + i / 2}).ToList()
+            form.pointsForContours = form.polyic_ktimatologiou1
+            form.Show()
+            form.NUD_isodiastasi.Value = 0.5D
+            form.NUDeksomalinsiGrammis.Value = 1
+            AnsweringMessages(Sub() form.Button1.PerformClick())
+        End Using
+        Module_global.cadCommands = Nothing
+
+        Dim lines = DxfDocument.Load(Assert.Single(cad.Inserted)).LwPolylines.ToList()
+        Assert.NotEmpty(lines)
+        For Each l In lines
+            Assert.Equal({Y0, Y0 + 20}, {l.Vertexes.First().Position.Y, l.Vertexes.Last().Position.Y}.OrderBy(Function(y) y))
+        Next
+        IO.File.Delete(cad.Inserted(0))
+    End Sub
+
     ''' <summary>Contours of the plane z = 100 + x / 10: vertical lines every 10 m.</summary>
     Private Shared Function PlaneContours() As List(Of Class_DxfToCad.LWPolyline)
         Return Enumerable.Range(1, 9).Select(Function(k) New Class_DxfToCad.LWPolyline With {
