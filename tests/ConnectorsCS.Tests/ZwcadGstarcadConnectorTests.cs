@@ -91,4 +91,14 @@ public class ZwcadGstarcadConnectorTests
         Assert.Equal(11, Only("TEXT").Alignment);
         Assert.Equal(new[] { 1.0, 2.0, 0.0 }, Only("TEXT").Coords);
     }
+
+    [Fact]
+    public void Gstarcad019_places_a_middle_left_text_by_its_left_middle()
+    {
+        Fresh();
+        var c = new Gc019();
+        c.connect2Cad();
+        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "MiddleLeft");
+        Assert.Equal(9, Only("TEXT").Alignment);
+    }
 }

@@ -346,7 +346,7 @@ namespace ClassLibrary1
                         }
                     case "MiddleLeft":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentRight;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentLeft;
                             AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentMiddle;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
