@@ -101,4 +101,14 @@ public class ZwcadGstarcadConnectorTests
         c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "MiddleLeft");
         Assert.Equal(9, Only("TEXT").Alignment);
     }
+
+    [Fact]
+    public void Gstarcad019_places_a_top_right_text_by_its_top_right()
+    {
+        Fresh();
+        var c = new Gc019();
+        c.connect2Cad();
+        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "TopRight");
+        Assert.Equal(8, Only("TEXT").Alignment);
+    }
 }

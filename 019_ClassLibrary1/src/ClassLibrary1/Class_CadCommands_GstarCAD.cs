@@ -353,8 +353,8 @@ namespace ClassLibrary1
                         }
                     case "TopRight":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentLeft;
-                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentMiddle;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentRight;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentTop;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
