@@ -150,7 +150,7 @@ Partial Public Class zwcad2025_x64
                         myText.TextAlignmentPoint = inpoint
                     Case "topRight"
                         myText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentRight
-                        myText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentMiddle
+                        myText.VerticalAlignment = ZALDELIX.ZcVerticalAlignment.zcVerticalAlignmentTop
                         myText.TextAlignmentPoint = inpoint
                     Case "Top"
                         myText.HorizontalAlignment = ZALDELIX.ZcHorizontalAlignment.zcHorizontalAlignmentCenter

@@ -52,6 +52,13 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_top_right_text_is_aligned_to_the_top_right()
+        Fresh()
+        Connected().AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "topRight")
+        Assert.Equal(8, Only("TEXT").Alignment)
+    End Sub
+
+    <Fact>
     Public Sub Reads_the_vertices_of_a_picked_polyline()
         Fresh("pick 5,0")
         Dim c = Connected()
