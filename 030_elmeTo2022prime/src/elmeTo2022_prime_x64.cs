@@ -384,7 +384,7 @@ namespace elmeTo2022_prime
                 {
                     global::IntelliCAD.Entity entity = (global::IntelliCAD.Entity)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), i);
                     if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName,
-                        "IcadLine", false) == 0)
+                        "AcDbLine", false) == 0)
                     {
                         global::IntelliCAD.Line line = (global::IntelliCAD.Line)global::System.Linq.Enumerable.ElementAtOrDefault(global::System.Linq.Enumerable.Cast<object>(selectionSet2), i);
                         global::IntelliCAD.Point startPoint = line.StartPoint;
@@ -516,7 +516,7 @@ namespace elmeTo2022_prime
                     object obj = entity;
                     ((global::IntelliCAD.IIcadUtility)cadApp.ActiveDocument.Utility).GetEntity(ref obj, ref point, "Select a line:");
                     entity = (global::IntelliCAD.Entity)obj;
-                    if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName, "IcadLWPolyline", false) == 0)
+                    if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName, "AcDbPolyline", false) == 0)
                     {
                         global::IntelliCAD.LWPolyline lWPolyline = (global::IntelliCAD.LWPolyline)(object)entity;
                         // Polyline coordinates are appended as a flat array in the order the
@@ -532,7 +532,7 @@ namespace elmeTo2022_prime
                         }
                         result = 1;
                     }
-                    else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName, "IcadLine", false) == 0)
+                    else if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(entity.EntityName, "AcDbLine", false) == 0)
                     {
                         global::IntelliCAD.Line line = (global::IntelliCAD.Line)(object)entity;
                         global::IntelliCAD.Point startPoint = line.StartPoint;
