@@ -19,7 +19,7 @@ Partial Public Class Form_GoogleMap_2
             Dim coordinate As String
             coordinate = Await webCommands.getMapBounds(Me.MapBrowser)
             ' Four "@"-separated fields are expected: bottom-left, then top-right, each with Y
-            ' first. Fewer fields throw, and the error is swallowed below.
+            ' first. Fewer fields throw, and the error goes on to the caller.
             Dim listStr As String() = coordinate.Split("@")
 
             Dim bottomLeft As GeoPoint
@@ -135,6 +135,7 @@ Partial Public Class Form_GoogleMap_2
             Dim execText As Object
             execText = cadCommands.AddRaster(dest_path, newDxy, curCenter_mid_dist, curAngle)
         Catch ex As Exception
+            Throw
         End Try
     End Function
 

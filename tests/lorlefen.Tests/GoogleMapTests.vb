@@ -75,6 +75,22 @@ Public Class GoogleMapTests
     End Sub
 
     <Fact>
+    Public Sub ImportOfTheViewSaysItFailedWhenTheMapGivesNoBounds()
+        Dim culture = CultureInfo.CurrentCulture
+        Try
+            Using map As New Form_GoogleMap_2()
+                map.Show()
+                ' The browser stand-in loads no page, so the map's bounds cannot be read.
+                Dim shown = ScreensTests.Answering(Sub() Click(map, "TSBtn_ImportCurrentView_Click"), map)
+                Assert.Contains("图片导入出现异常", Assert.Single(shown))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentUICulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheProgramDeletesItsTemporaryFiles()
         ' The folder and file names are hidden strings; with the stand-in they are the ids' digits.
         Dim root = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(146204))
