@@ -70,6 +70,7 @@ Public Class Form_import_points
                 Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261194) & i.ToString, line)
                 ' Stopping here leaves the grid empty and skips the error list, while pointsList
                 ' keeps the rows read so far.
+                sr.Close()
                 Exit Sub
             Else
                 Try
@@ -93,6 +94,7 @@ Public Class Form_import_points
                         Continue While
                     Else
                         Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261374) & i.ToString, line)
+                        sr.Close()
                         Exit Sub
                     End If
                 End Try
@@ -111,6 +113,7 @@ Public Class Form_import_points
                         Continue While
                     Else
                         Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261554) & i.ToString, line)
+                        sr.Close()
                         Exit Sub
                     End If
                 End Try
@@ -130,11 +133,13 @@ Public Class Form_import_points
                         Continue While
                     Else
                         Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(261734) & i.ToString, line)
+                        sr.Close()
                         Exit Sub
                     End If
                 End Try
             End If
         End While
+        sr.Close()
         ' The log always starts with two entries, the file and the separator, so a count above 2
         ' means at least one line was skipped. For example, two bad lines give a count of 4 and
         ' open the error list.
@@ -585,6 +590,7 @@ Public Class Form_import_points
                     Continue While
                 ElseIf UBound(column) < 2 And CB_ignoreErros.Checked = False Then
                     Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339170) & i.ToString, line)
+                    sr.Close()
                     Exit Sub
                 Else
                     Try
@@ -601,6 +607,7 @@ Public Class Form_import_points
                             Continue While
                         Else
                             Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339350) & i.ToString, line)
+                            sr.Close()
                             Exit Sub
                         End If
                     End Try
@@ -619,6 +626,7 @@ Public Class Form_import_points
                             Continue While
                         Else
                             Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339530) & i.ToString, line)
+                            sr.Close()
                             Exit Sub
                         End If
                     End Try
@@ -638,11 +646,13 @@ Public Class Form_import_points
                             Continue While
                         Else
                             Module_Globals.ShowMessage(StringTable.ekyHrWWdEQ(339710) & i.ToString, line)
+                            sr.Close()
                             Exit Sub
                         End If
                     End Try
                 End If
             End While
+            sr.Close()
 
             If Module_Globals.ImportLog.Count > 2 Then
                 Dim errorForm As New Form_errorPoints

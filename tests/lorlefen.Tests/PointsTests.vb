@@ -123,6 +123,18 @@ Public Class PointsTests
     End Sub
 
     <Fact>
+    Public Sub ImportLeavesTheChosenFileFreeToBeSavedAgain()
+        Dim file = Temp(".txt")
+        IO.File.WriteAllLines(file, {"1,476000,4206000", "2;476050;4206029"})
+        Dim form = ImportForm(file)
+        Ctl(Of CheckBox)(form, "CB_ignoreErros").Checked = False
+
+        ClosingDialogs(Sub() form.importPointsToDataGridView(), form)
+
+        IO.File.WriteAllLines(file, PointLines())
+    End Sub
+
+    <Fact>
     Public Sub DrawingPointsAreListedExportedAndReadBackByTheImport()
         ' A drawing as the CAD saves it: numbered survey points (Α/Α, ΥΨΟΣ, ΚΩΔ), one station, one plain point.
         Dim doc As New DxfDocument()
