@@ -97,10 +97,12 @@ Public Class Form_xomatismoi
             End Try
             Me.Hide()
 
-            ' TextBox5 is read as the spacing between sections along the axis.
+            ' TextBox5 is read as the spacing between sections along the axis. A spacing of 0
+            ' or less would never move past the cut point below, so it is refused here.
             Dim ApostasiTomis1 As Double
             Try
                 ApostasiTomis1 = CDbl(TextBox5.Text)
+                If ApostasiTomis1 <= 0 Then Throw New FormatException()
             Catch ex As Exception
                 ShowMessage("System", "Only digits permitted")
                 Form1.TopMost = True

@@ -154,6 +154,20 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub OldEarthworksScreenRefusesASectionSpacingOfZero()
+        Dim cad As New CadDouble With {.Axis = Axis}
+        Module_global.cadCommands = cad
+        Using form As New Form_xomatismoi()
+            form.Show()
+            Click(form, "Button4_Click")
+            form.TextBox5.Text = "0"
+            Dim dialogs = PointsTests.ClosingDialogs(Sub() Click(form, "Button5_Click"), form)
+            Assert.Contains(dialogs, Function(d) d.Contains("Only digits permitted"))
+        End Using
+        Assert.Empty(cad.Inserted)
+    End Sub
+
+    <Fact>
     Public Sub SectionAreasAreSplitWhereTheSurfacesCross()
         ' Ground falls 2 m across the 40 m strip through the design level: 20 m2 of cut and 20 m2 of fill a section.
         Dim ground = DxfToTriangles(TinDxf(-10, 110, 0, 40, Function(x, y) 100 + 0.1 * (y - 20)))
