@@ -3715,6 +3715,9 @@ Public Class nanocad_5
                         writer.Write(styleinfo.writePlacemarkStyle(myPlacemarkStyles(i)))
                     Next i
                 End If
+                For Each ps As pathStyle In mypathStyles
+                    writer.Write(New writeKml().writePathStyle(ps))
+                Next
 
                 If myPlacemarks.Count > 0 Then
                     For i = 0 To myPlacemarks.Count - 1
@@ -3722,6 +3725,9 @@ Public Class nanocad_5
                         writer.Write(Placemarks.writePlacemark(myPlacemarks(i)))
                     Next i
                 End If
+                For Each p As Path In myPaths
+                    writer.Write(New writeKml().writePath(p))
+                Next
 
                 If myFolders.Count > 0 Then
                     For Each xFolder In myFolders
