@@ -26,7 +26,7 @@ Partial Public Class acad2009_x32_300
             End Property
 
             ''' <summary>
-            ''' All three lists must be assigned before save is called, because an unassigned list
+            ''' All the lists must be assigned before save is called, because an unassigned list
             ''' throws at its Count check. An empty list only leaves its section out, and the file
             ''' is still well-formed.
             ''' </summary>
@@ -73,6 +73,9 @@ Partial Public Class acad2009_x32_300
                     Next
 
                 End If
+                For Each ps As Class_CadCommands.pathStyle In PathStyles
+                    kml.Write(New KmlWriter().pathStyleToKml(ps))
+                Next
 
                 If myPlacemarks.Count > 0 Then
 
@@ -87,6 +90,9 @@ Partial Public Class acad2009_x32_300
                     Next
 
                 End If
+                For Each p As Class_CadCommands.Path In Paths
+                    kml.Write(New KmlWriter().pathToKml(p))
+                Next
 
                 If myFolders.Count > 0 Then
 

@@ -309,4 +309,17 @@ Public Class AutocadConnectorTests
         Assert.True(c.checkEgsa())
     End Sub
 
+    <Fact>
+    Public Sub Autocad2009_kml_document_writes_its_own_paths_and_path_styles()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        Dim d As New Acad09.Document
+        d.name(kml)
+        d.addPathStyle(New Acad09.pathStyle With {.styleName = "road", .color = "ff0000ff", .lineWidth = 2})
+        d.addPath(New Acad09.Path With {.name = "edge", .styleName = "#road", .tessellate = "1", .altitudeMode = "clampToGround", .coordinates = New List(Of Double) From {23.7, 37.9, 0}})
+        d.save()
+        Dim text = File.ReadAllText(kml)
+        Assert.Contains("<Style id=""road"">", text)
+        Assert.Contains("<name>edge</name>", text)
+    End Sub
+
 End Class
