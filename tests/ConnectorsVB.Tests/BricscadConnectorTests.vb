@@ -127,4 +127,17 @@ Public Class BricscadConnectorTests
         Assert.Contains("<kml", File.ReadAllText(kml))
     End Sub
 
+    <Fact>
+    Public Sub Kml_document_writes_its_own_paths_and_path_styles()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        Dim d As New Brics.Document
+        d.name(kml)
+        d.addPathStyle(New Brics.pathStyle With {.styleName = "road", .color = "ff0000ff", .lineWidth = 2})
+        d.addPath(New Brics.Path With {.name = "edge", .styleName = "road", .tessellate = "1", .altitudeMode = "clampToGround", .coordinates = New List(Of Double) From {23.7, 37.9, 0}})
+        d.save()
+        Dim text = File.ReadAllText(kml)
+        Assert.Contains("<Style id=""road"">", text)
+        Assert.Contains("<name>edge</name>", text)
+    End Sub
+
 End Class
