@@ -382,6 +382,7 @@ namespace ClassLibrary1
 			{
 				ZALDELIX.ZcadLWPolyline val = application.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon);
 				val.Closed = closed;
+				val.Elevation = elevation;
 				val.Update();
 				if (zoomToLine)
 				{

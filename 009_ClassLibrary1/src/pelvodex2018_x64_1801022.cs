@@ -471,6 +471,7 @@ namespace pelvodex2019
                 // Closed is set after creation, so the closing segment joins the last vertex back
                 // to the first.
                 myLWpl.Closed = closed;
+                myLWpl.Elevation = elevation;
                 myLWpl.Update();
                 // The view zooms to the polyline's own bounding box, so a single-vertex or
                 // zero-length polyline gives a degenerate window.

@@ -172,6 +172,7 @@ namespace zwcad2023_x64_23_10_2022_08_18
 			{
 				ZcadLWPolyline myPolyline = ZcadApp.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon);
 				myPolyline.Closed = closed;
+				myPolyline.Elevation = elevation;
 				myPolyline.Update();
 				// The zoom fits the view to the polyline's bounding box.
 				if (zoomToLine)

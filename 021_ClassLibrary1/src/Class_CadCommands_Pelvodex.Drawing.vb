@@ -421,6 +421,7 @@ Partial Public Class pelvodex2020_build_200617
             Dim myLine As IntelliCAD.LWPolyline
             myLine = _cadApplication.ActiveDocument.ModelSpace.AddLightWeightPolyline(pointDimInput)
             myLine.Closed = closed
+            myLine.Elevation = elevation
             myLine.Update()
 
             ' The zoom comes after Update, once the polyline and its Closed flag have been

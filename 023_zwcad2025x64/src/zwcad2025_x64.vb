@@ -266,6 +266,7 @@ Partial Public Class zwcad2025_x64
 		Public Sub AddLightWeightPolyline(PinakasSyntetagmenon() As Double, Optional closed As Boolean = False, Optional elevation As Double = 0.0, Optional zoomToLine As Boolean = False)
 			Dim myPolyline As ZALDELIX.ZcadLWPolyline = app.ActiveDocument.ModelSpace.AddLightWeightPolyline(PinakasSyntetagmenon)
 			myPolyline.Closed = closed
+			myPolyline.Elevation = elevation
 			myPolyline.Update()
 			Dim p1() As Double = Nothing
 			Dim p2() As Double = Nothing

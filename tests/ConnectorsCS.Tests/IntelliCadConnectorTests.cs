@@ -69,7 +69,7 @@ public class IntelliCadConnectorTests
         c.AddLine(new[] { 0.0, 0.0, 0.0 }, new[] { 3.0, 4.0, 0.0 });
         c.AddCircle(new[] { 5.0, 5.0, 0.0 }, 2.0);
         c.Add3DFace(new[] { 0.0, 0.0, 1.0 }, new[] { 1.0, 0.0, 1.0 }, new[] { 1.0, 1.0, 2.0 }, new[] { 0.0, 1.0, 2.0 });
-        c.AddLightWeightPolyline(new[] { 0.0, 0.0, 10.0, 0.0, 10.0, 5.0 }, true);
+        c.AddLightWeightPolyline(new[] { 0.0, 0.0, 10.0, 0.0, 10.0, 5.0 }, true, 12.5);
         c.AddContourLine(new[] { 0.0, 0.0, 5.0, 5.0 }, 120.0);
         var t = Only("TEXT");
         Assert.Equal(new[] { "A1", "SURVEY" }, new[] { t.Text, t.Layer });
@@ -79,7 +79,7 @@ public class IntelliCadConnectorTests
         Assert.Equal(2.0, Only("CIRCLE").Radius);
         Assert.Equal(12, Only("3DFACE").Coords.Length);
         Assert.True(Only("LWPOLYLINE").Closed);
-        Assert.Equal(new double[] { 0, 0, 0, 10, 0, 0, 10, 5, 0 }, Only("LWPOLYLINE").Coords);
+        Assert.Equal(new double[] { 0, 0, 12.5, 10, 0, 12.5, 10, 5, 12.5 }, Only("LWPOLYLINE").Coords);
         Assert.Equal(new double[] { 0, 0, 120, 5, 5, 120 }, Only("POLYLINE3D").Coords);
         Assert.All(Drawing.Entities, e => Assert.Equal("SURVEY", e.Layer));
     }

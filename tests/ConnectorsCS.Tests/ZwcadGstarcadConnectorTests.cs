@@ -62,6 +62,16 @@ public class ZwcadGstarcadConnectorTests
     }
 
     [Fact]
+    public void Zwcad2023_draws_the_polyline_at_the_given_elevation()
+    {
+        Fresh();
+        var c = new Zw2023();
+        c.connect2Cad();
+        c.AddLightWeightPolyline(new[] { 0.0, 0.0, 10.0, 0.0 }, false, 12.5);
+        Assert.Equal(12.5, Only("LWPOLYLINE").Elevation);
+    }
+
+    [Fact]
     public void Connector005_cannot_connect_its_progid_is_hidden()
     {
         Fresh();

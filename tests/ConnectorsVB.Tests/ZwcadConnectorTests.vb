@@ -37,7 +37,7 @@ Public Class ZwcadConnectorTests
         c.LayerAdd("TXT")
         c.LayerActive("TXT")
         c.AddText("A1", {10.0, 20.0, 0.0}, 2.5, "centertop", 0.5)
-        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, True)
+        c.AddLightWeightPolyline({0.0, 0.0, 10.0, 0.0, 10.0, 5.0}, True, 12.0)
         c.AddContourLine({0.0, 0.0, 5.0, 5.0}, 120.0)
         c.Add3DFace({0.0, 0.0, 1.0}, {1.0, 0.0, 1.0}, {1.0, 1.0, 2.0}, {0.0, 1.0, 2.0})
         Dim t = Only("TEXT")
@@ -46,7 +46,7 @@ Public Class ZwcadConnectorTests
         Assert.Equal(0.5, t.Rotation)
         Dim p = Drawing.Entities.First(Function(e) e.Type = "LWPOLYLINE")
         Assert.True(p.Closed)
-        Assert.Equal(New Double() {10, 5, 0}, p.Coords.Skip(6).ToArray())
+        Assert.Equal(New Double() {10, 5, 12}, p.Coords.Skip(6).ToArray())
         Assert.Equal(120.0, Drawing.Entities.Last(Function(e) e.Type = "LWPOLYLINE").Elevation)
         Assert.Equal(12, Only("3DFACE").Coords.Length)
     End Sub
