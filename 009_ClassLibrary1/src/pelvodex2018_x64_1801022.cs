@@ -128,7 +128,6 @@ namespace pelvodex2019
                         imageHeight = img.Height;
                         imagePath = img.ImageFile;
                         imageScale = Conversions.ToDouble(NewLateBinding.LateGet(img, null, "ScaleFactor", new object[0], null, null, null));
-                        imageScale = 1.0;
                         Guid pointGUID = new Guid("{26CE3DC3-23CC-11D1-BCE4-080009DC5D18}");
 
                         IntelliCAD.Point point1 = (IntelliCAD.Point)Activator.CreateInstance(Type.GetTypeFromCLSID(pointGUID));

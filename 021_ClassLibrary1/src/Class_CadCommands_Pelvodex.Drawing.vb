@@ -39,7 +39,6 @@ Partial Public Class pelvodex2020_build_200617
                     imageScale = CallByName(MyImage, StringTable.ekyHrWWdEQ(2098), CallType.Get)
 
                     'imageScale 1=100%, 2=200%, 0,5=50% etc
-                    imageScale = 1
 
                     Dim myGuid11 As New Guid(StringTable.ekyHrWWdEQ(2124))
                     Dim InsertionPoint11 As IntelliCAD.Point

@@ -85,6 +85,18 @@ public class IntelliCadConnectorTests
     }
 
     [Fact]
+    public void PelvoDex_2019_returns_the_scale_of_the_picked_image()
+    {
+        Fresh("pick 0,0");
+        Drawing.Add("IMAGE", 0, 0, 0).Scale = 2;
+        double[] min = new double[3], max = new double[3], at = new double[3];
+        double w = 0, h = 0, scale = 0;
+        string path = "", msg = "";
+        PelvoDex().getImageProperties(ref min, ref max, ref at, ref w, ref h, ref path, ref scale, ref msg, "image");
+        Assert.Equal(2.0, scale);
+    }
+
+    [Fact]
     public void ElmeTo_2020_draws_the_polyline_at_the_given_elevation()
     {
         Fresh();
