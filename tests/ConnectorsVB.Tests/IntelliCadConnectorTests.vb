@@ -188,6 +188,30 @@ Public Class IntelliCadConnectorTests
         Assert.Equal(13, Only("TEXT").Alignment)
     End Sub
 
+    <Fact>
+    Public Sub Valdavik_returns_the_scale_of_the_picked_image()
+        Fresh("pick 0,0")
+        Drawing.Add("IMAGE", 0, 0, 0).Scale = 2
+        Dim c As New Vv
+        Assert.True(c.connect2Cad())
+        Dim scale As Double
+        c.getImageProperties(New Double(2) {}, New Double(2) {}, New Double(2) {}, 0, 0, "", scale, "", "image")
+        Assert.Equal(2.0, scale)
+    End Sub
+
+    <Fact>
+    Public Sub Valdavik_kml_document_writes_its_own_paths_and_their_styles()
+        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".kml")
+        Dim d As New Vv.Document
+        d.SetName(kml)
+        d.addPathStyle(New Vv.pathStyle With {.styleName = "line1", .color = "ff0000ff", .lineWidth = 2})
+        d.addPath(New Vv.Path With {.name = "", .styleName = "line1", .tessellate = "1", .altitudeMode = "clampToGround", .coordinates = New List(Of Double) From {23.7, 38.0, 0, 23.8, 38.1, 0}})
+        d.save()
+        Dim text As String = File.ReadAllText(kml)
+        Assert.Contains("<Style id=""line1""><LineStyle>", text)
+        Assert.Contains("<styleUrl>#line1</styleUrl><LineString>", text)
+    End Sub
+
 End Class
 
 ' 021 ("PelvoDex 2023/24 64-bit") where its own lines differ.
