@@ -23,12 +23,12 @@ namespace pelvodex2022 {
 				public string getPlacemarkKml(Placemark placemark) {
 					string text = "";
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13516);
-					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13546) + placemark.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13562);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13546) + System.Security.SecurityElement.Escape(placemark.name) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13562);
 					// Operators.CompareString treats null and "" as equal, so a null or empty
 					// description leaves out the description element entirely.
 					if (Operators.CompareString(placemark.description, "", false) != 0)
 					{
-						text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13584) + placemark.description + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13614);
+						text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13584) + System.Security.SecurityElement.Escape(placemark.description) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13614);
 					}
 					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13650) + placemark.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13676);
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(13706);
