@@ -142,7 +142,7 @@ namespace pelvodex2022 {
 					List<placemarkStyle> myPlacemarkStyles = kmlFolder.getMyPlacemarkStyles;
 					List<pathStyle> myPathStyles = kmlFolder.getMyPathStyles;
 					text += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14984);
-					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15008) + kmlFolder.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15024);
+					text = text + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15008) + System.Security.SecurityElement.Escape(kmlFolder.getName) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15024);
 					if (myPlacemarkStyles.Count > 0)
 					{
 						int num2 = checked(myPlacemarkStyles.Count - 1);

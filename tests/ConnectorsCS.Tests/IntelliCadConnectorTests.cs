@@ -231,6 +231,23 @@ public class IntelliCadConnectorTests
         Assert.DoesNotContain(Drawing.Entities, x => x.Type == "INSERT");
     }
 
+    [Theory]
+    [InlineData(typeof(pelvodex2022.pelvodex2022_x64.Class_CadCommands_Pelvodex))]
+    public void Kml_of_a_layer_named_with_an_ampersand_is_well_formed(Type connector)
+    {
+        Fresh("all", "");
+        object c = Activator.CreateInstance(connector);
+        Func<string, object[], object> call = (name, args) => connector.GetMethod(name).Invoke(c, args);
+        Assert.True((bool)call("connect2Cad", null));
+        Drawing.AddLayer("ROADS & PATHS");
+        Drawing.Add("LINE", 480000, 4200000, 0, 480100, 4200100, 0).Layer = "ROADS & PATHS";
+        call("selectEntitiesToExportToKml", null);
+        call("IndexAllEntities", null);
+        string kml = TempFile(".kml");
+        call("FromAutocadEntitiesToKmlEntities", new object[] { 1, 2.0, "clampToGround", "", 1.0, true, true, true, true, true, true, true, false, kml, 1.0 });
+        Assert.Contains("ROADS &amp; PATHS", System.Xml.Linq.XDocument.Load(kml).ToString());
+    }
+
     [Fact]
     public void Point_block_texts_are_scaled_to_the_new_height()
     {
