@@ -24,13 +24,13 @@ namespace icad_renrefen_2023
                     } else {
                         kml = "";
                         kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14084);
-                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14114) + e.name + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14130);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14114) + System.Security.SecurityElement.Escape(e.name) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14130);
                         // The VB string comparison treats a null description as equal to the empty
                         // string, so a null description is skipped rather than written as an empty
                         // element.
                         if (Microsoft.VisualBasic.CompilerServices.Operators.CompareString(e.description, "", false) != 0)
                         {
-                            kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14152) + e.description + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14182);
+                            kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14152) + System.Security.SecurityElement.Escape(e.description) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14182);
                         }
                         kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14218) + e.styleName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(14244);
                     }
