@@ -118,7 +118,7 @@ namespace icad_renrefen_2023
                         System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.placemarkStyle> placemarkStyles = e.getMyPlacemarkStyles;
                         System.Collections.Generic.List<icad_renrefen_2023.Class_CadCommands_icad.pathStyle> pathStyles = e.getMyPathStyles;
                         kml += e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15552);
-                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15576) + e.getName + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15592);
+                        kml = kml + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15576) + System.Security.SecurityElement.Escape(e.getName) + e2vtg3P6cIKKZX1wD5.eMXEbkTbTf0VbTYqKk.ekyHrWWdEQ(15592);
                         for (int i = 0; i < placemarkStyles.Count; i++)
                         {
                             icad_renrefen_2023.Class_CadCommands_icad.KmlWriter builder = new icad_renrefen_2023.Class_CadCommands_icad.KmlWriter();
