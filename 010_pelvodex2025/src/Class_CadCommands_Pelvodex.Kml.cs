@@ -141,7 +141,7 @@ namespace pelvodex2025
                     List<placemarkStyle> kmlPlacemarkStyles = e.getMyPlacemarkStyles;
                     List<pathStyle> kmlPathStyles = e.getMyPathStyles;
                     kml += "   <Folder>"+"\r\n";
-                    kml = kml + "      <name>"+e.getName+"</name>"+"\r\n";
+                    kml = kml + "      <name>"+System.Security.SecurityElement.Escape(e.getName)+"</name>"+"\r\n";
 
                     if (kmlPlacemarkStyles.Count > 0)
                     {

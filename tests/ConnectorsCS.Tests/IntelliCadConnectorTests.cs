@@ -233,6 +233,7 @@ public class IntelliCadConnectorTests
 
     [Theory]
     [InlineData(typeof(pelvodex2022.pelvodex2022_x64.Class_CadCommands_Pelvodex))]
+    [InlineData(typeof(pelvodex2025.pelvodex2025_x64.Class_CadCommands_Pelvodex))]
     [InlineData(typeof(icad_renrefen_2023.icad_renrefen_2023.Class_CadCommands_icad))]
     public void Kml_of_a_layer_named_with_an_ampersand_is_well_formed(Type connector)
     {
