@@ -233,8 +233,8 @@ Partial Public Class pelvodex2020_build_200617
                         texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentBottom
                         texto.TextAlignmentPoint = textoPunto
                     Case "BL"
-                        texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
-                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
+                        texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft
+                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentBottom
                         texto.TextAlignmentPoint = textoPunto
                 End Select
 

@@ -226,4 +226,13 @@ Public Class PelvodexBuild200617ConnectorTests
         Assert.Equal(13, Only("TEXT").Alignment)
     End Sub
 
+    <Fact>
+    Public Sub A_bottom_left_text_is_aligned_to_the_bottom_left()
+        Fresh()
+        Dim c As New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
+        Assert.True(c.connect2Cad())
+        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "BL")
+        Assert.Equal(12, Only("TEXT").Alignment)
+    End Sub
+
 End Class
