@@ -398,13 +398,13 @@ Partial Public Class ixneNex
                     Dim codedLine As String = aPoint1.x & "," & aPoint1.y & "," & aPoint1.z & "," & aPoint2.x & "," & aPoint2.y & "," & aPoint2.z
                     alist.Add(codedLine)
                 Else
-                    ' The function stops at the first entity that is not a line and returns the
-                    ' lines read so far, so a mixed selection yields a partial list rather than an
-                    ' empty one.
+                    ' The function stops at the first entity that is not a line and, as it tells
+                    ' the user the command is cancelled, returns an empty list.
                     lorlefen_message("Select only Lines, please", "")
                     Prompt("Only lines can be used as break lines")
                     Prompt("Command cancelled")
                     Update()
+                    alist.Clear()
                     Return alist
                 End If
             Next

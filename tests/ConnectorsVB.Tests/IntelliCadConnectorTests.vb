@@ -180,6 +180,22 @@ Public Class IntelliCadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Valdavik_returns_no_break_lines_when_it_cancels_a_selection_holding_a_circle()
+        Fresh("pick 0,0", "pick 20,20", "")
+        Dim c As New Vv
+        Assert.True(c.connect2Cad())
+        Drawing.Add("LINE", 0, 0, 1, 4, 3, 2)
+        Drawing.Add("CIRCLE", 20, 20, 0).Radius = 1
+        Dim closer As EventHandler = Sub(s, e) Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+        AddHandler Windows.Forms.Application.Idle, closer
+        Try
+            Assert.Empty(c.SelectBreakLinesForDtm())
+        Finally
+            RemoveHandler Windows.Forms.Application.Idle, closer
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Valdavik_aligns_a_bottom_centre_text_to_the_bottom()
         Fresh()
         Dim c As New Vv
