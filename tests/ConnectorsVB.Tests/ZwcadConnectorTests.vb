@@ -91,6 +91,21 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub Returns_no_break_lines_when_it_cancels_a_selection_holding_a_circle()
+        Fresh("pick 0,0", "pick 20,20", "")
+        Dim c = Connected()
+        Drawing.Add("LINE", 0, 0, 1, 4, 3, 2)
+        Drawing.Add("CIRCLE", 20, 20, 0).Radius = 1
+        Dim closer As EventHandler = Sub(s, e) Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+        AddHandler Windows.Forms.Application.Idle, closer
+        Try
+            Assert.Empty(c.SelectBreakLinesForDtm())
+        Finally
+            RemoveHandler Windows.Forms.Application.Idle, closer
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Prompts_take_the_queued_answers_and_Esc_takes_the_cancel_path()
         Fresh("3,4", "2.5", "Yes")
         Dim c = Connected()
