@@ -226,7 +226,7 @@ Partial Public Class pelvodex2020_build_200617
                         texto.TextAlignmentPoint = textoPunto
                     Case "TR"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight
-                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentMiddle
+                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
                         texto.TextAlignmentPoint = textoPunto
                     Case "BC"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter

@@ -233,22 +233,16 @@ End Class
 ' 021 ("PelvoDex 2023/24 64-bit") where its own lines differ.
 Public Class PelvodexBuild200617ConnectorTests
 
-    <Fact>
-    Public Sub A_bottom_centre_text_is_aligned_to_the_bottom()
+    <Theory>
+    <InlineData("BC", 13)>
+    <InlineData("BL", 12)>
+    <InlineData("TR", 8)>
+    Public Sub A_text_is_aligned_as_its_code_says(code As String, alignment As Integer)
         Fresh()
         Dim c As New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
         Assert.True(c.connect2Cad())
-        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "BC")
-        Assert.Equal(13, Only("TEXT").Alignment)
-    End Sub
-
-    <Fact>
-    Public Sub A_bottom_left_text_is_aligned_to_the_bottom_left()
-        Fresh()
-        Dim c As New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
-        Assert.True(c.connect2Cad())
-        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, "BL")
-        Assert.Equal(12, Only("TEXT").Alignment)
+        c.AddText2("A1", {10.0, 20.0, 0.0}, 2.5, code)
+        Assert.Equal(alignment, Only("TEXT").Alignment)
     End Sub
 
 End Class
