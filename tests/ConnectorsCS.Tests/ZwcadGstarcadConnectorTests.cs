@@ -91,34 +91,17 @@ public class ZwcadGstarcadConnectorTests
         Assert.False(ConnectsWithout("CadHosts.dll", typeof(Gc019)));
     }
 
-    [Fact]
-    public void Gstarcad019_places_a_middle_right_text_by_its_right_middle()
+    [Theory]
+    [InlineData("MiddleRight", 11)]
+    [InlineData("MiddleLeft", 9)]
+    [InlineData("TopRight", 8)]
+    public void Gstarcad019_places_a_text_by_the_point_its_alignment_names(string alignment, int code)
     {
         Fresh();
         var c = new Gc019();
         c.connect2Cad();
-        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "MiddleRight");
-        Assert.Equal(11, Only("TEXT").Alignment);
+        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, alignment);
+        Assert.Equal(code, Only("TEXT").Alignment);
         Assert.Equal(new[] { 1.0, 2.0, 0.0 }, Only("TEXT").Coords);
-    }
-
-    [Fact]
-    public void Gstarcad019_places_a_middle_left_text_by_its_left_middle()
-    {
-        Fresh();
-        var c = new Gc019();
-        c.connect2Cad();
-        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "MiddleLeft");
-        Assert.Equal(9, Only("TEXT").Alignment);
-    }
-
-    [Fact]
-    public void Gstarcad019_places_a_top_right_text_by_its_top_right()
-    {
-        Fresh();
-        var c = new Gc019();
-        c.connect2Cad();
-        c.AddText("A1", new[] { 1.0, 2.0, 0.0 }, 2.5, "TopRight");
-        Assert.Equal(8, Only("TEXT").Alignment);
     }
 }
