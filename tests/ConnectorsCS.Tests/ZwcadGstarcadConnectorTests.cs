@@ -95,6 +95,11 @@ public class ZwcadGstarcadConnectorTests
     [InlineData("MiddleRight", 11)]
     [InlineData("MiddleLeft", 9)]
     [InlineData("TopRight", 8)]
+    [InlineData("TopCenter", 7)]
+    [InlineData("TopLeft", 6)]
+    [InlineData("BottomRight", 14)]
+    [InlineData("BottomCenter", 13)]
+    [InlineData("BottomLeft", 12)]
     public void Gstarcad019_places_a_text_by_the_point_its_alignment_names(string alignment, int code)
     {
         Fresh();

@@ -360,14 +360,16 @@ namespace ClassLibrary1
                         }
                     case "TopCenter":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentRight;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentCenter;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentTop;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
 
                     case "TopLeft":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentCenter;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentLeft;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentTop;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
@@ -375,21 +377,21 @@ namespace ClassLibrary1
                     case "BottomRight":
                         {
                             AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentRight;
-                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentMiddle;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentBottom;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
                     case "BottomCenter":
                         {
                             AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentCenter;
-                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentTop;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentBottom;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
                     case "BottomLeft":
                         {
-                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentCenter;
-                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentMiddle;
+                            AcadText.HorizontalAlignment = GcHorizontalAlignment.gcHorizontalAlignmentLeft;
+                            AcadText.VerticalAlignment = GcVerticalAlignment.gcVerticalAlignmentBottom;
                             AcadText.TextAlignmentPoint = inpoint;
                             break;
                         }
