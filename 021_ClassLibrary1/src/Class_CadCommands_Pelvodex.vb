@@ -220,9 +220,11 @@ Partial Public Class pelvodex2020_build_200617
                         texto.TextAlignmentPoint = textoPunto
                     Case "TC"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentCenter
+                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
                         texto.TextAlignmentPoint = textoPunto
                     Case "TL"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentLeft
+                        texto.VerticalAlignment = IntelliCAD.VerticalAlignment.vicVerticalAlignmentTop
                         texto.TextAlignmentPoint = textoPunto
                     Case "TR"
                         texto.HorizontalAlignment = IntelliCAD.HorizontalAlignment.vicHorizontalAlignmentRight

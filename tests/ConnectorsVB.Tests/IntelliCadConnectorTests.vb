@@ -237,6 +237,8 @@ Public Class PelvodexBuild200617ConnectorTests
     <InlineData("BC", 13)>
     <InlineData("BL", 12)>
     <InlineData("TR", 8)>
+    <InlineData("TC", 7)>
+    <InlineData("TL", 6)>
     Public Sub A_text_is_aligned_as_its_code_says(code As String, alignment As Integer)
         Fresh()
         Dim c As New ClassLibrary1.pelvodex2020_build_200617.Class_CadCommands_Pelvodex
