@@ -213,6 +213,7 @@ Public Class Class_Contours
                     Dim ListOfZValues As New List(Of Double)
 
                     Dim Zmin, Zmax As Double
+                    Dim Side1Crossed As Boolean = False
 
                     ListOfZValues.Clear()
                     ListOfZValues.Add(side1.Start_.z)
@@ -231,6 +232,7 @@ Public Class Class_Contours
                         Contourpoint1.z = H
                         Helpline.p1 = Contourpoint1
                         Helpline.elevation = H
+                        Side1Crossed = True
                     End If
 
                     ListOfZValues.Clear()
@@ -247,7 +249,7 @@ Public Class Class_Contours
                         Call CalculateContourPointCoordsFromTriangleSideAndElevation(Contourpoint2, side2, H)
                         Contourpoint2.z = H
 
-                        If Helpline.p1.x = 0 Then
+                        If Not Side1Crossed Then
                             Helpline.p1 = Contourpoint2
                             Helpline.elevation = H
                         Else

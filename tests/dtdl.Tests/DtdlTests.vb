@@ -173,6 +173,17 @@ Public Class DtdlTests
     End Sub
 
     <Fact>
+    Public Sub Dtdl3_CalculateContourLines_KeepsASegmentWhoseFirstCrossingLiesAtXZero()
+        ' The first side runs from (-5, 0) at height 1 to (5, 0) at height 11, so the contour 6 crosses it at x = 0.
+        Dim tri As New Class_Contours.ContourTriangle
+        tri.vertex1 = New Class_Contours.ContourPoint With {.x = -5, .y = 0, .z = 1}
+        tri.vertex2 = New Class_Contours.ContourPoint With {.x = 5, .y = 0, .z = 11}
+        tri.vertex3 = New Class_Contours.ContourPoint With {.x = 0, .y = 10, .z = 5}
+        Dim lines = New Class_Contours().CalculateContourLines(3, New List(Of Class_Contours.ContourTriangle) From {tri})
+        Assert.Equal({3.0, 6.0, 9.0}, lines.Select(Function(l) l.Elevation).OrderBy(Function(e) e).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Dtdl3_CalculateContourLines_AlongOnLevelInnerEdges_GiveOneLineThatDoesNotDoubleBack()
         ' The plane z = x / 5 puts the contours 2, 4 and 6 on the grid's inner columns, whose edges two triangles share.
         Dim tris As New List(Of Class_Contours.ContourTriangle)
