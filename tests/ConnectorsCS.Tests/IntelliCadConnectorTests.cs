@@ -251,6 +251,14 @@ public class IntelliCadConnectorTests
     }
 
     [Fact]
+    public void ElmeTo_selects_entities_for_kml_four_times_in_one_drawing()
+    {
+        Fresh();
+        var c = ElmeTo();
+        for (int run = 0; run < 4; run++) c.selectEntitiesToExportToKml();
+    }
+
+    [Fact]
     public void Point_block_texts_are_scaled_to_the_new_height()
     {
         Fresh("0.5");
