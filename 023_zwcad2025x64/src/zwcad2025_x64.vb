@@ -82,10 +82,15 @@ Partial Public Class zwcad2025_x64
 		End Sub
 
 		Public Sub LayerAddWithColorAndLineWeight(layerName As String, CadVersion As String, Optional RGB_color As String = "", Optional AC_color As String = "", Optional Lineweight As Integer = 0)
-			' A layer is only added when RGB_color is not empty. A lineweight of 30 gives 0.30 mm,
-			' any other non-zero value gives the default lineweight, and 0 keeps the layer default.
+			' A layer is only added when RGB_color is not empty, and takes that "r,g,b" colour. A
+			' lineweight of 30 gives 0.30 mm, any other non-zero value gives the default lineweight,
+			' and 0 keeps the layer default.
 			If RGB_color <> "" Then
 				Dim temp_layer As ZALDELIX.ZcadLayer = app.ActiveDocument.Layers.Add(layerName)
+				Dim rgb() As String = RGB_color.Split(",")
+				Dim layerColor As ZwCad.ZcadZcCmColor = temp_layer.TrueColor
+				layerColor.SetRGB(CInt(rgb(0)), CInt(rgb(1)), CInt(rgb(2)))
+				temp_layer.TrueColor = layerColor
 				If Lineweight <> 0 Then
 					Select Case Lineweight
 						Case 30

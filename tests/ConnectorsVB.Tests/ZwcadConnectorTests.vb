@@ -17,13 +17,13 @@ Public Class ZwcadConnectorTests
     End Sub
 
     <Fact>
-    Public Sub Layers_are_added_made_current_and_switched_off()
+    Public Sub Layers_are_added_coloured_made_current_and_switched_off()
         Fresh()
         Dim c = Connected()
         c.LayerAddWithColorAndLineWeight("ROADS", "", "255,0,0", "", 30)
         c.LayerActive("ROADS")
         c.layerOnOff("ROADS", False)
-        Assert.Equal(30, Drawing.Layers("ROADS").Lineweight)
+        Assert.Equal({1, 30}, {Drawing.Layers("ROADS").Color, Drawing.Layers("ROADS").Lineweight})
         Assert.Equal("ROADS", c.GetActiveLayerName())
         Assert.False(c.IsLayerOn("ROADS"))
         Assert.True(c.LayerExists("ROADS"))
