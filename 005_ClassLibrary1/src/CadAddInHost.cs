@@ -107,8 +107,8 @@ namespace ClassLibrary1
 			}
 
 			/// <summary>
-			/// A layer is created only when RGB_color is not empty. CadVersion and AC_color are not
-			/// read. Only a lineweight of 30 maps to a fixed weight. Any other nonzero value gives
+			/// A layer is created only when RGB_color is not empty, and takes that "r,g,b" colour.
+			/// CadVersion and AC_color are not read. Only a lineweight of 30 maps to a fixed weight. Any other nonzero value gives
 			/// the document default lineweight, and 0 leaves the layer as it is.
 			/// </summary>
 			public void LayerAddWithColorAndLineWeight(string layerName, string CadVersion, string RGB_color = "", string AC_color = "", int Lineweight = 0)
@@ -116,6 +116,10 @@ namespace ClassLibrary1
 				if (Operators.CompareString(RGB_color, "", false) != 0)
 				{
 					dynamic val = application.ActiveDocument.Layers.Add(layerName);
+					string[] rgb = RGB_color.Split(',');
+					dynamic layerColor = val.TrueColor;
+					layerColor.SetRGB(Conversions.ToInteger(rgb[0]), Conversions.ToInteger(rgb[1]), Conversions.ToInteger(rgb[2]));
+					val.TrueColor = layerColor;
 					if (Lineweight != 0)
 					{
 						switch (Lineweight)
