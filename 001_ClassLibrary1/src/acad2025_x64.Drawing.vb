@@ -146,8 +146,8 @@ Partial Public Class acad2025_x64
             '#############################################################################################
             Select Case CadVersion
                 ' Colour and lineweight are applied only for "2010". With "2010" and an empty
-                ' RGB_color, no layer is created at all. Any other version string just adds the
-                ' layer.
+                ' RGB_color, the layer is added without a colour. Any other version string just adds
+                ' the layer.
                 Case "2010"
                     If RGB_color <> "" Then
                         Dim rgbParts() As String ' Split parts
@@ -173,6 +173,8 @@ Partial Public Class acad2025_x64
                             End Select
                         End If
                         myCadUpdate()
+                    Else
+                        CadApp.ActiveDocument.Layers.Add(layerName)
                     End If
                 Case Else
                     CadApp.ActiveDocument.Layers.Add(layerName)

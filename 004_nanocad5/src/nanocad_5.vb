@@ -647,9 +647,9 @@ Public Class nanocad_5
 
                 Case "AutoCad 2010-2012"
 
-                    ' An empty RGB string leaves this branch before Layers.Add, so no layer is
-                    ' created in that case.
+                    ' An empty RGB string adds the layer without a colour and leaves this branch.
                     If RGB_color = "" Then
+                        my_autocad.ActiveDocument.Layers.Add(layerName)
                         Exit Select
                     End If
 

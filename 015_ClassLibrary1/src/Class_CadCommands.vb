@@ -125,7 +125,7 @@ Partial Public Class acad2021_x64_300
             Dim RGB() As String, colour As AutoCAD.AcadAcCmColor, AddedLayer As AutoCAD.AcadLayer
             Select Case CadVersion
                 Case "acad2021_x64_300"
-                    ' For this version an empty RGB_color creates no layer at all.
+                    ' For this version an empty RGB_color adds the layer without a colour.
                     If RGB_color <> "" Then
                         ' RGB_color is expected as "r,g,b", e.g. "255,0,0". Fewer than three parts
                         ' fail at the index below.
@@ -145,6 +145,8 @@ Partial Public Class acad2021_x64_300
                             End Select
                         End If
                         myCadUpdate()
+                    Else
+                        AddedLayer = my_acadApp.ActiveDocument.Layers.Add(layerName)
                     End If
                 Case Else
                     ' Other versions get the layer without colour or lineweight.

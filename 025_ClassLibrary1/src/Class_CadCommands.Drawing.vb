@@ -150,7 +150,7 @@ Partial Public Class acad2009_x32_300
             If eWVHxdvdya(24) Then
                 Select Case CadVersion
                     Case ekyHrWWdEQ(2122)
-                        ' For the matched version no layer is created unless RGB_color is given.
+                        ' For the matched version an empty RGB_color adds the layer without a colour.
                         If RGB_color <> "" Then
                             Dim arrayOfColors As String()
                             ' Expects three comma-separated parts, e.g. "255,0,0". Fewer than
@@ -172,6 +172,8 @@ Partial Public Class acad2009_x32_300
                                 End Select
                             End If
                             myCadUpdate()
+                        Else
+                            newLayer = accadApp.ActiveDocument.Layers.Add(layerName)
                         End If
                     Case Else
                         ' Other versions get a plain layer with no colour or lineweight applied.

@@ -38,6 +38,16 @@ Public Class AutocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_layer_of_the_coloured_version_without_a_colour_is_created()
+        Fresh()
+        Connected().LayerAddWithColorAndLineWeight("GRID", "2010")
+        Dim c21 As New Acad21
+        Assert.True(c21.connect2Cad())
+        c21.LayerAddWithColorAndLineWeight("GRID21", "acad2021_x64_300")
+        Assert.Equal({True, True}, {Drawing.Layers.ContainsKey("GRID"), Drawing.Layers.ContainsKey("GRID21")})
+    End Sub
+
+    <Fact>
     Public Sub Draws_entities_on_the_current_layer()
         Fresh()
         Dim c = Connected()

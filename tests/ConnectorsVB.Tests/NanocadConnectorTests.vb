@@ -29,6 +29,13 @@ Public Class NanocadConnectorTests
     End Sub
 
     <Fact>
+    Public Sub A_layer_without_a_colour_is_created()
+        Fresh()
+        Connected().LayerAddWithColorAndLineWeight("GRID", "AutoCad 2010-2012")
+        Assert.True(Drawing.Layers.ContainsKey("GRID"))
+    End Sub
+
+    <Fact>
     Public Sub Draws_entities()
         Fresh()
         Dim c = Connected()
