@@ -371,6 +371,15 @@ Public Class CadastreTests
         Assert.False(CadastralTools.CadastralHelpers.IsPointInTriangle(0, 0, 10, 10, 5, 5))
     End Sub
 
+    <Theory>
+    <InlineData(1, 1, 1)>
+    <InlineData(1, -1, 3)>
+    <InlineData(-1, -1, 5)>
+    <InlineData(-3, 3, 7)>
+    Public Sub VectorOnADiagonalGivesItsOddQuarterPiClockwiseFromTheBAxis(a As Double, b As Double, quarters As Integer)
+        Assert.Equal(quarters * Math.PI / 4, CadastralTools.CadastralHelpers.CalculateAngleFromVector(a, b), 9)
+    End Sub
+
     <Fact>
     Public Sub OpenDataFeaturesWithNullGeometryOrPropertiesAreRead()
         Dim parcels = ParseKtima("{""features"":[{""properties"":{""kaek"":""050681503001""},""geometry"":null}," &

@@ -539,16 +539,16 @@ Partial Module CadastralHelpers
     Public Function CalculateAngleFromVector(a As Double, b As Double) As Double
         Dim ab As Double = 0
         If a > 0 And b > 0 Then
-            ab = Math.Tan(Math.Abs(a / b))
+            ab = Math.Abs(a / b)
             ab = Math.Atan(ab)
         ElseIf a > 0 And b < 0 Then
-            ab = Math.PI - Math.Atan(Math.Tan(Math.Abs(a / b)))
+            ab = Math.PI - Math.Atan(Math.Abs(a / b))
         ElseIf a < 0 And b > 0 Then
-            ab = Math.Tan(Math.Abs(a / b))
+            ab = Math.Abs(a / b)
             ab = Math.Atan(ab)
             ab = Math.PI * 2 - ab
         ElseIf a < 0 And b < 0 Then
-            ab = Math.PI + Math.Atan(Math.Tan(Math.Abs(a / b)))
+            ab = Math.PI + Math.Atan(Math.Abs(a / b))
         ElseIf a > 0 And b = 0 Then
             ab = Math.PI / 2
         ElseIf a < 0 And b = 0 Then
