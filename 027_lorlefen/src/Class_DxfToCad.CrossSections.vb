@@ -479,7 +479,7 @@ Partial Public Class Class_DxfToCad
                     dxfdoc.AddEntity(RisiPoint)
 
                     If i < arxikiEpikefalidisLista.Count - 1 Then
-                        Dim merosAxona As Double = Math.Abs(Math.Abs(arxikiEpikefalidisLista(i + 1).X) - Math.Abs(arxikiEpikefalidisLista(i).X))
+                        Dim merosAxona As Double = Math.Abs(arxikiEpikefalidisLista(i + 1).X - arxikiEpikefalidisLista(i).X)
                         Dim textmerosAxona As New Text
                         Dim vecmerosAxona As New Vector3()
                         ' The spacing label is placed half a spacing to the right of the current
@@ -551,7 +551,7 @@ Partial Public Class Class_DxfToCad
                     dxfdoc.AddEntity(RisiPoint)
 
                     If i < telikiEpikefalidisLista.Count - 1 Then
-                        Dim merosAxona As Double = Math.Abs(Math.Abs(telikiEpikefalidisLista(i + 1).X) - Math.Abs(telikiEpikefalidisLista(i).X))
+                        Dim merosAxona As Double = Math.Abs(telikiEpikefalidisLista(i + 1).X - telikiEpikefalidisLista(i).X)
                         Dim textmerosAxona As New Text
                         Dim vecmerosAxona As New Vector3()
                         vecmerosAxona.X = rp2vec.X + merosAxona / 2

@@ -237,6 +237,27 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub SpacingUnderASectionSpansTheCentreLineBetweenItsTwoTicks()
+        ' The axis 25 m from the strip's edge: the 10 m grid lines cross the section 5 m either side of its centre.
+        Dim ground = DxfToTriangles(TinDxf(-10, 110, 0, 40, Function(x, y) 100))
+        Dim design = createSurfaceFromOrioEpifaneiasKaiIpsometro(calculateEksoterikoOrioEpifaneias(ground, 0), 101)
+        Dim orio = calculateKoinoOrio2Epifaneion(ground, design)
+        Dim lines = calculateGrammesDiatomon({X0, Y0 + 25, X0 + 100, Y0 + 25}, 200, 30, 30, False).Take(1).ToList()
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+
+        Assert.True(Class_DxfToCad.DrawDiatomesFromXomatismoiLorlefen({X0, Y0 - 200}, file, lines, calculateDiatomes(ground, design, orio, lines), orio, 1, New List(Of pinakasdiatomis)))
+
+        ' Each spacing is written midway along its band, half the spacing right of the tick it starts at.
+        Dim doc = DxfDocument.Load(file)
+        Dim ticks = doc.LwPolylines.Where(Function(l) l.Vertexes.Count = 2 AndAlso l.Vertexes(0).Position.X = l.Vertexes(1).Position.X AndAlso l.Vertexes(0).Position.Y - l.Vertexes(1).Position.Y = 2).Select(Function(l) l.Vertexes(0).Position).ToList()
+        For Each band In ticks.GroupBy(Function(t) t.Y)
+            Dim xs = band.Select(Function(t) t.X).OrderBy(Function(x) x).ToList()
+            Dim labels = doc.Texts.Where(Function(t) t.Rotation = 0 AndAlso t.Position.Y = band.Key - 1).Select(Function(t) Math.Round(t.Position.X, 6)).OrderBy(Function(x) x)
+            Assert.Equal(xs.Skip(1).Select(Function(x, i) Math.Round((x + xs(i)) / 2, 6)), labels)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub FewerThanThreeOrTwoPointsAreRefused()
         Dim ground = DxfToTriangles(TinDxf(0, 20, 0, 20, Function(x, y) 100))
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
