@@ -184,9 +184,9 @@ Partial Public Class Class_XomatismoiLorlefen
     End Function
 
     ''' <summary>
-    ''' Returns True with outL/outR set to the first piece of A→B inside the polygon. Points on the
-    ''' boundary count as outside for the endpoint tests. outL/outR may already be assigned when
-    ''' False is returned.
+    ''' Returns True with outL/outR set to A→B when both ends are inside the polygon, to the piece
+    ''' at the inside end when one is, else to the first piece inside. Points on the boundary count
+    ''' as outside for the endpoint tests. outL/outR may already be assigned when False is returned.
     ''' </summary>
     Public Shared Function ClipSegmentRespectingEndpoints(ByVal A As xPoint,
                                                           ByVal B As xPoint,
@@ -339,13 +339,13 @@ Partial Public Class Class_XomatismoiLorlefen
                 Return tMax > epsT
 
             Else
-                ' LL_A_B_B_isInside: από το μικρότερο t > ~0 έως το B
-                Dim tMin As Double = 1.0R
+                ' LL_A_B_B_isInside: από το μεγαλύτερο t < 1 έως το B
+                Dim tMin As Double = epsT
                 Dim found As Boolean = False
                 For Each t In tList
-                    ' The smallest crossing above ~0 becomes the start of the piece that ends at
-                    ' B.
-                    If t > epsT AndAlso t < tMin Then
+                    ' The last crossing above ~0 and below 1 becomes the start of the piece that
+                    ' ends at B.
+                    If t > tMin AndAlso t < 1.0R Then
                         tMin = t
                         found = True
                     End If

@@ -211,6 +211,18 @@ Public Class EarthworksTests
     End Sub
 
     <Fact>
+    Public Sub LineEndingInsideAUShapeIsClippedFromItsLastEntry()
+        ' A U open at the top between x 10 and 20: the line at y 20 enters at 0, leaves at 10 and enters again at 20.
+        Dim P = Function(x As Double, y As Double) New xPoint With {.X = x, .Y = y}
+        Dim u = {P(0, 0), P(30, 0), P(30, 30), P(20, 30), P(20, 10), P(10, 10), P(10, 30), P(0, 30)}.ToList()
+        Dim outL, outR As xPoint
+
+        Assert.True(ClipSegmentRespectingEndpoints(P(-5, 20), P(25, 20), u, outL, outR))
+
+        Assert.Equal({20.0, 20, 25, 20}, {outL.X, outL.Y, outR.X, outR.Y})
+    End Sub
+
+    <Fact>
     Public Sub StationsUnderAHundredMetresHaveThreeMetreDigits()
         Dim lines = calculateGrammesDiatomon(Axis, 20, 5, 5, False)
 
