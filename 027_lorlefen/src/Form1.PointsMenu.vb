@@ -242,17 +242,17 @@ Inherits Form
                     ' index and ends the load with the message below.
                     s = v.Split(",")
 
-                    c.P1.X = s(0)
-                    c.P1.Y = s(1)
-                    c.P1.Z = s(2)
+                    c.P1.X = Double.Parse(s(0), Globalization.CultureInfo.InvariantCulture)
+                    c.P1.Y = Double.Parse(s(1), Globalization.CultureInfo.InvariantCulture)
+                    c.P1.Z = Double.Parse(s(2), Globalization.CultureInfo.InvariantCulture)
 
-                    c.P2.X = s(3)
-                    c.P2.Y = s(4)
-                    c.P2.Z = s(5)
+                    c.P2.X = Double.Parse(s(3), Globalization.CultureInfo.InvariantCulture)
+                    c.P2.Y = Double.Parse(s(4), Globalization.CultureInfo.InvariantCulture)
+                    c.P2.Z = Double.Parse(s(5), Globalization.CultureInfo.InvariantCulture)
 
-                    c.P3.X = s(6)
-                    c.P3.Y = s(7)
-                    c.P3.Z = s(8)
+                    c.P3.X = Double.Parse(s(6), Globalization.CultureInfo.InvariantCulture)
+                    c.P3.Y = Double.Parse(s(7), Globalization.CultureInfo.InvariantCulture)
+                    c.P3.Z = Double.Parse(s(8), Globalization.CultureInfo.InvariantCulture)
 
                     Topography.Calc.Triangles.Add(c)
 
