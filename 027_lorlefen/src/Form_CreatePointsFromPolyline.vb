@@ -4,7 +4,8 @@ Imports System.Threading
 Public Class Form_CreatePointsFromPolyline
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Hidden so the user can pick the polyline in the CAD window; it is shown again when the
-        ' connection fails, when the pick ends with result 2 or 3 and after a completed run.
+        ' connection fails, when the pick ends with result 2 or 3, when the points cannot be
+        ' written or inserted, and after a completed run.
         Me.Hide()
 
         Dim response As Boolean
@@ -59,6 +60,7 @@ Public Class Form_CreatePointsFromPolyline
         response = Class_DxfToCad.ImportLorlefenPointsBlockToCad(my_points_dxf_list, NUDTextHeight.Value, True, False, my_dxf_file_path)
         If Not response Then
             ShowMessage(const_err_file_internal, "")
+            Me.Show()
             Return
         End If
 
@@ -71,6 +73,7 @@ Public Class Form_CreatePointsFromPolyline
         Catch ex As Exception
 
             ShowMessage(const_err_file_internal, "")
+            Me.Show()
             Exit Sub
         End Try
 

@@ -294,15 +294,26 @@ Public Class PointsTests
         Assert.All(CadStandIn.Drawing.Entities, Sub(e) Assert.Equal(0.5, e.Scale, 9))
     End Sub
 
-    Public Class RefusingCad
+    ''' <summary>A CAD that refuses the connection, or takes it and fails to insert the DXF.</summary>
+    Public Class FailingCad
+        Public Connects As Boolean
         Public Function connect2Cad() As Boolean
-            Return False
+            Return Connects
         End Function
+        Public Function GetLineCoordinates3(ByRef coords As List(Of Double)) As Integer
+            coords.AddRange({X0, Y0, X0 + 10, Y0})
+            Return 1
+        End Function
+        Public Sub LoadDxfTodWG_File(path As String)
+            Throw New IOException("insert failed")
+        End Sub
     End Class
 
-    <Fact>
-    Public Sub PolylineFormShowsAgainWhenTheCadRefusesTheConnection()
-        Module_global.cadCommands = New RefusingCad()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub PolylineFormShowsAgainWhenTheCadRefusesTheConnectionOrTheInsert(connects As Boolean)
+        Module_global.cadCommands = New FailingCad With {.Connects = connects}
         Using form As New Form_CreatePointsFromPolyline()
             form.Show()
             ClosingDialogs(Sub() Click(form, "Button1_Click"), form)
