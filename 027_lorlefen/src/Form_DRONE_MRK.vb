@@ -564,7 +564,7 @@ Public Class Form_DRONE_MRK
         Await webViewMark.EnsureCoreWebView2Async(Nothing)
 
         Dim rowsAll = DataGridView1.Rows.Cast(Of DataGridViewRow)() _
-            .Where(Function(row) Not row.IsNewRow) _
+            .Where(Function(row) Not row.IsNewRow AndAlso CStr(row.Cells("Y").Value) <> "") _
             .Select(Function(row) New With {
                 .Photo = row.Cells("Ime fotografija").Value?.ToString(),
                 .Latitude = Double.Parse(CStr(row.Cells("Y").Value)),

@@ -127,6 +127,42 @@ Public Class MapKaekAndDroneJoinsTests
         Assert.True(File.Exists(Path.Combine(dir, "flight.kml")))
     End Sub
 
+    ''' <summary>Runs what is posted to it at once, keeping what it throws (an Async Sub's failure arrives here).</summary>
+    Private Class Recording
+        Inherits Threading.SynchronizationContext
+        Public ReadOnly Thrown As New List(Of Exception)
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            Try
+                d(state)
+            Catch ex As Exception
+                Thrown.Add(ex)
+            End Try
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub DronePhotoLineWithoutPositionIsLeftOffTheMap()
+        Dim dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "flight.MRK"), {"DJI_20240601120001_0001_POINT1_ GPS(38.0001,23.7295,0) BAROMETER:150.000 ATTITUDE(1.5,-1.5,90.0) GIMBAL(-90,0,0)", "no position"})
+        File.WriteAllBytes(Path.Combine(dir, "DJI_0001_V.JPG"), {})
+        File.WriteAllBytes(Path.Combine(dir, "DJI_0002_V.JPG"), {})
+        Dim context = Threading.SynchronizationContext.Current, posted As New Recording()
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(posted)
+        Try
+            Using form As New Form_DRONE_MRK()
+                form.Show()
+                ScreensTests.Answering(Sub() Click(form, "Button1_Click"), form, dir)
+                Assert.Equal(2, form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
+            End Using
+        Finally
+            WindowsFormsSynchronizationContext.AutoInstall = True
+            Threading.SynchronizationContext.SetSynchronizationContext(context)
+        End Try
+        Assert.Empty(posted.Thrown)
+    End Sub
+
     <Fact>
     Public Sub CancelledPickOfSeveralParcelsEndsQuietly()
         AutoCad()
