@@ -51,7 +51,7 @@ Partial Public Class Form_GoogleMap_2
             If connected = False Then
                 ShowMessage(saveOffMessage, "")
                 Me.Show()
-                Return
+                Throw New InvalidOperationException(saveOffMessage)
             End If
 
             Dim imgPath As String
