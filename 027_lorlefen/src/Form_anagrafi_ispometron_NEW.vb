@@ -373,6 +373,7 @@ Public Class Form_anagrafi_ispometron_NEW
                                 End Try
 
                                 Dim elevKoreifRotation As Boolean = getElavationTextAndRotation(isoipsisFromDWG, crossPointer(0), crossPointer(1), elevString, AngleKorife_rad)
+                                If Not elevKoreifRotation Then Continue While
                                 Dim testDinamicoAutocadDxfSavePath = Class_Varius.Create_DxfFileSavePath_InTo_MyDocuments_Lorlefen_Dxf()
                                 Dim isDraw As Boolean = Class_DxfToCad.DrawTextIsoipsis(testDinamicoAutocadDxfSavePath, elevString, AngleKorife_rad, crossPointer(0), crossPointer(1), NudTextHeight.Value)
 
