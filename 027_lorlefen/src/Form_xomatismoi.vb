@@ -321,11 +321,11 @@ Public Class Form_xomatismoi
 
                 ElseIf posotita = ApostasiTomis1 Then
                     ' This branch runs when the accumulated length lands exactly on the
-                    ' spacing. It is an exact Double comparison, so it is reached only when
-                    ' the sums match to the last bit.
+                    ' spacing, so the section lies at the end of this segment. It is an exact
+                    ' Double comparison, so it is reached only when the sums match to the last bit.
                     gwniaAksona = Azimuth(polo1, polo2)
-                    segment(0) = polo1.X + ApostasiTomis1 * Math.Sin(gwniaAksona)
-                    segment(1) = polo1.Y + ApostasiTomis1 * Math.Cos(gwniaAksona)
+                    segment(0) = polo1.X + distance * Math.Sin(gwniaAksona)
+                    segment(1) = polo1.Y + distance * Math.Cos(gwniaAksona)
 
                     polyline1(0) = segment(0) + pl * Math.Sin(gwniaAksona - Math.PI / 2)
                     polyline1(1) = segment(1) + pl * Math.Cos(gwniaAksona - Math.PI / 2)

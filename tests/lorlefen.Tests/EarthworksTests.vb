@@ -35,8 +35,8 @@ Public Class EarthworksTests
             Inserted.Add(path)
         End Sub
         Public Function GetLineCoordinates(ByRef length As Double) As List(Of String)
-            length = Math.Sqrt((Axis(2) - Axis(0)) ^ 2 + (Axis(3) - Axis(1)) ^ 2)
-            Return {Axis(0) & "," & Axis(1), Axis(2) & "," & Axis(3)}.ToList()
+            length = Math.Sqrt((Axis(Axis.Length - 2) - Axis(0)) ^ 2 + (Axis(Axis.Length - 1) - Axis(1)) ^ 2)
+            Return Enumerable.Range(0, Axis.Length \ 2).Select(Function(k) Axis(2 * k) & "," & Axis(2 * k + 1)).ToList()
         End Function
     End Class
 
@@ -130,9 +130,12 @@ Public Class EarthworksTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub OldEarthworksScreenDrawsTheSectionsOfTwoFaceSurfaces()
-        Dim cad As New CadDouble With {.Axis = Axis}
+    <Theory>
+    <InlineData(100)>
+    <InlineData(10)>
+    Public Sub OldEarthworksScreenDrawsTheSectionsOfTwoFaceSurfaces(vertexSpacing As Integer)
+        ' The straight axis along the strip, with a vertex every vertexSpacing m.
+        Dim cad As New CadDouble With {.Axis = Enumerable.Range(0, 100 \ vertexSpacing + 1).SelectMany(Function(k) {X0 + k * vertexSpacing, Y0 + 20.0}).ToArray()}
         Module_global.cadCommands = cad
         Using form As New Form_xomatismoi()
             form.Show()
