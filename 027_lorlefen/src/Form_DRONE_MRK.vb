@@ -90,12 +90,12 @@ Public Class Form_DRONE_MRK
             If m.Success Then
                 ' mapping: group 1..3 = X, Y, H; group 4..6 = ATTITUDE
                 ' group 7 = prva vrednost GIMBAL
-                Dim X = Double.Parse(m.Groups(1).Value)
-                Dim Y = Double.Parse(m.Groups(2).Value)
-                Dim H = Double.Parse(m.Groups(3).Value).ToString("F3")
-                Dim Roll = Double.Parse(m.Groups(5).Value).ToString("F3")
-                Dim Pitch = Double.Parse(m.Groups(4).Value).ToString("F3")
-                Dim Yaw = Double.Parse(m.Groups(6).Value).ToString("F3")
+                Dim X = Double.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture)
+                Dim Y = Double.Parse(m.Groups(2).Value, CultureInfo.InvariantCulture)
+                Dim H = Double.Parse(m.Groups(3).Value, CultureInfo.InvariantCulture).ToString("F3")
+                Dim Roll = Double.Parse(m.Groups(5).Value, CultureInfo.InvariantCulture).ToString("F3")
+                Dim Pitch = Double.Parse(m.Groups(4).Value, CultureInfo.InvariantCulture).ToString("F3")
+                Dim Yaw = Double.Parse(m.Groups(6).Value, CultureInfo.InvariantCulture).ToString("F3")
                 Dim gimbal = Integer.Parse(m.Groups(7).Value)
 
 

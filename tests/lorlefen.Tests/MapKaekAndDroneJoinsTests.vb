@@ -98,8 +98,10 @@ Public Class MapKaekAndDroneJoinsTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub DronePositionsKeepTheirDecimals()
+    <Theory>
+    <InlineData("")>
+    <InlineData("el-GR")>
+    Public Sub DronePositionsKeepTheirDecimals(culture As String)
         Dim dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         File.WriteAllLines(Path.Combine(dir, "flight.MRK"), {"DJI_20240601120001_0001_POINT1_ GPS(38.00012345,23.72954321,0) BAROMETER:150.000 ATTITUDE(1.5,-1.5,90.0) GIMBAL(-90,0,0)"})
@@ -108,13 +110,20 @@ Public Class MapKaekAndDroneJoinsTests
         Dim exact As Double() = Nothing
         ScreensTests.WithGrids(Sub()
                                    exact = Class_CoordsTransformHepos2Egsa.From_Lat_Lon_Z_Hepos_2_E_N_H_egsa_with_correctionGrid_And_OrtometricHeight(38.00012345, 23.72954321, 150)
-                                   Using form As New Form_DRONE_MRK()
-                                       form.Show()
-                                       ScreensTests.Answering(Sub() Click(form, "Button1_Click"), form, dir)
-                                       form.RBwebodm.Checked = True
-                                       form.CboxKml.Checked = True
-                                       ScreensTests.Answering(Sub() Click(form, "BtnExport_Click"), form)
-                                   End Using
+                                   ' The list is read alike under a culture with a decimal comma.
+                                   Dim threadCulture = CultureInfo.CurrentCulture
+                                   CultureInfo.CurrentCulture = New CultureInfo(culture)
+                                   Try
+                                       Using form As New Form_DRONE_MRK()
+                                           form.Show()
+                                           ScreensTests.Answering(Sub() Click(form, "Button1_Click"), form, dir)
+                                           form.RBwebodm.Checked = True
+                                           form.CboxKml.Checked = True
+                                           ScreensTests.Answering(Sub() Click(form, "BtnExport_Click"), form)
+                                       End Using
+                                   Finally
+                                       CultureInfo.CurrentCulture = threadCulture
+                                   End Try
                                End Sub)
         Dim gcp = File.ReadAllLines(Path.Combine(dir, "exportWebOdmGcpFromRel.txt"))(1).Split(ControlChars.Tab)
         Dim e = Double.Parse(gcp(1), CultureInfo.InvariantCulture), n = Double.Parse(gcp(2), CultureInfo.InvariantCulture)
